@@ -1,0 +1,4 @@
+Partial Class Cash_Deno
+    Inherits MyFrmStyle
+
+End Class

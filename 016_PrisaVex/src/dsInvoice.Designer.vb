@@ -1,0 +1,4 @@
+Partial Public Class dsInvoice
+    Inherits Global.System.Data.DataSet
+    
+End Class

@@ -1,0 +1,2 @@
+Partial Class dsInvoice
+End Class

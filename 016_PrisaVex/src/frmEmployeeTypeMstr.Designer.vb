@@ -1,0 +1,239 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmEmployeeTypeMstr
+    Inherits MyFrmStyle
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim DataGridViewCellStyle21 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle22 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle23 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Me.CloseBtn = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+        Me.NewBtn = New System.Windows.Forms.ToolStripButton()
+        Me.SaveBtn = New System.Windows.Forms.ToolStripButton()
+        Me.DeleteBtn = New System.Windows.Forms.ToolStripButton()
+        Me.DataGridView1 = New System.Windows.Forms.DataGridView()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.txtETypeCode = New System.Windows.Forms.TextBox()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.txtETypeDesc = New System.Windows.Forms.TextBox()
+        Me.ToolStrip1.SuspendLayout()
+        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.GroupBox1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'CloseBtn
+        '
+        Me.CloseBtn.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
+        Me.CloseBtn.BackColor = System.Drawing.Color.Transparent
+        Me.CloseBtn.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.CloseBtn.Font = New System.Drawing.Font("Tahoma", 9.0!)
+        Me.CloseBtn.ForeColor = System.Drawing.Color.Black
+        Me.CloseBtn.Image = Global.PrisaVex.My.Resources.Resources.Closeing
+        Me.CloseBtn.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.CloseBtn.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.CloseBtn.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.CloseBtn.Name = "CloseBtn"
+        Me.CloseBtn.Size = New System.Drawing.Size(63, 47)
+        Me.CloseBtn.Text = "Close"
+        Me.CloseBtn.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.AutoSize = False
+        Me.ToolStrip1.BackColor = System.Drawing.Color.Transparent
+        Me.ToolStrip1.BackgroundImage = Global.PrisaVex.My.Resources.Resources.light
+        Me.ToolStrip1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.ToolStrip1.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewBtn, Me.SaveBtn, Me.DeleteBtn, Me.CloseBtn})
+        Me.ToolStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.ToolStrip1.Name = "ToolStrip1"
+        Me.ToolStrip1.Padding = New System.Windows.Forms.Padding(5, 0, 1, 0)
+        Me.ToolStrip1.RenderMode = System.Windows.Forms.ToolStripRenderMode.System
+        Me.ToolStrip1.Size = New System.Drawing.Size(640, 50)
+        Me.ToolStrip1.TabIndex = 3
+        Me.ToolStrip1.Text = "ToolStrip1"
+        '
+        'NewBtn
+        '
+        Me.NewBtn.AutoSize = False
+        Me.NewBtn.BackColor = System.Drawing.Color.Transparent
+        Me.NewBtn.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.NewBtn.Font = New System.Drawing.Font("Tahoma", 9.0!)
+        Me.NewBtn.ForeColor = System.Drawing.Color.Black
+        Me.NewBtn.Image = Global.PrisaVex.My.Resources.Resources._New
+        Me.NewBtn.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.NewBtn.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.NewBtn.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.NewBtn.Name = "NewBtn"
+        Me.NewBtn.Padding = New System.Windows.Forms.Padding(25, 0, 0, 0)
+        Me.NewBtn.Size = New System.Drawing.Size(65, 51)
+        Me.NewBtn.Text = "New"
+        Me.NewBtn.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'SaveBtn
+        '
+        Me.SaveBtn.AutoSize = False
+        Me.SaveBtn.BackColor = System.Drawing.Color.Transparent
+        Me.SaveBtn.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.SaveBtn.Font = New System.Drawing.Font("Tahoma", 9.0!)
+        Me.SaveBtn.ForeColor = System.Drawing.Color.Black
+        Me.SaveBtn.Image = Global.PrisaVex.My.Resources.Resources.Save
+        Me.SaveBtn.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.SaveBtn.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.SaveBtn.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.SaveBtn.Name = "SaveBtn"
+        Me.SaveBtn.Size = New System.Drawing.Size(70, 51)
+        Me.SaveBtn.Text = "Save"
+        Me.SaveBtn.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'DeleteBtn
+        '
+        Me.DeleteBtn.AutoSize = False
+        Me.DeleteBtn.BackColor = System.Drawing.Color.Transparent
+        Me.DeleteBtn.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.DeleteBtn.Font = New System.Drawing.Font("Tahoma", 9.0!)
+        Me.DeleteBtn.ForeColor = System.Drawing.Color.Black
+        Me.DeleteBtn.Image = Global.PrisaVex.My.Resources.Resources.Delete
+        Me.DeleteBtn.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.DeleteBtn.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.DeleteBtn.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.DeleteBtn.Name = "DeleteBtn"
+        Me.DeleteBtn.Padding = New System.Windows.Forms.Padding(25, 0, 0, 0)
+        Me.DeleteBtn.Size = New System.Drawing.Size(70, 51)
+        Me.DeleteBtn.Text = "Delete"
+        Me.DeleteBtn.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'DataGridView1
+        '
+        Me.DataGridView1.AllowUserToAddRows = False
+        Me.DataGridView1.AllowUserToDeleteRows = False
+        DataGridViewCellStyle21.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
+        DataGridViewCellStyle21.ForeColor = System.Drawing.Color.Black
+        DataGridViewCellStyle21.SelectionBackColor = System.Drawing.SystemColors.Info
+        DataGridViewCellStyle21.SelectionForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
+        Me.DataGridView1.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle21
+        Me.DataGridView1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.DataGridView1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
+        DataGridViewCellStyle22.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle22.BackColor = System.Drawing.SystemColors.Control
+        DataGridViewCellStyle22.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle22.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle22.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle22.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle22.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.DataGridView1.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle22
+        Me.DataGridView1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        DataGridViewCellStyle23.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle23.BackColor = System.Drawing.SystemColors.Window
+        DataGridViewCellStyle23.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle23.ForeColor = System.Drawing.SystemColors.ControlText
+        DataGridViewCellStyle23.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle23.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle23.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.DataGridView1.DefaultCellStyle = DataGridViewCellStyle23
+        Me.DataGridView1.Location = New System.Drawing.Point(11, 127)
+        Me.DataGridView1.Name = "DataGridView1"
+        Me.DataGridView1.ReadOnly = True
+        Me.DataGridView1.Size = New System.Drawing.Size(619, 252)
+        Me.DataGridView1.TabIndex = 66
+        Me.DataGridView1.TabStop = False
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = True
+        Me.Label8.Location = New System.Drawing.Point(280, 23)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(60, 13)
+        Me.Label8.TabIndex = 47
+        Me.Label8.Text = "Description"
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(21, 23)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(32, 13)
+        Me.Label1.TabIndex = 36
+        Me.Label1.Text = "Code"
+        '
+        'txtETypeCode
+        '
+        Me.txtETypeCode.Location = New System.Drawing.Point(86, 19)
+        Me.txtETypeCode.Name = "txtETypeCode"
+        Me.txtETypeCode.Size = New System.Drawing.Size(116, 20)
+        Me.txtETypeCode.TabIndex = 0
+        Me.txtETypeCode.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.GroupBox1.Controls.Add(Me.txtETypeCode)
+        Me.GroupBox1.Controls.Add(Me.txtETypeDesc)
+        Me.GroupBox1.Controls.Add(Me.Label8)
+        Me.GroupBox1.Controls.Add(Me.Label1)
+        Me.GroupBox1.Location = New System.Drawing.Point(11, 65)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(619, 56)
+        Me.GroupBox1.TabIndex = 68
+        Me.GroupBox1.TabStop = False
+        '
+        'txtETypeDesc
+        '
+        Me.txtETypeDesc.Location = New System.Drawing.Point(365, 19)
+        Me.txtETypeDesc.Name = "txtETypeDesc"
+        Me.txtETypeDesc.ScrollBars = System.Windows.Forms.ScrollBars.Both
+        Me.txtETypeDesc.Size = New System.Drawing.Size(233, 20)
+        Me.txtETypeDesc.TabIndex = 2
+        '
+        'frmEmployeeTypeMstr
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(640, 391)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.DataGridView1)
+        Me.Controls.Add(Me.ToolStrip1)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmEmployeeTypeMstr"
+        Me.Text = "Employe Type Master"
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents CloseBtn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents NewBtn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveBtn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents DeleteBtn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtETypeCode As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtETypeDesc As System.Windows.Forms.TextBox
+End Class

@@ -1,0 +1,361 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frm_jewllery_quotation_report
+    Inherits MyFrmStyle
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.btnPrint = New System.Windows.Forms.Button()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.txtDESCFrom = New System.Windows.Forms.TextBox()
+        Me.txtDocRefTo = New System.Windows.Forms.TextBox()
+        Me.txtCust_CodeFrom = New System.Windows.Forms.TextBox()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.txtDocRefFrom = New System.Windows.Forms.TextBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.MaskedTextBox2 = New PrisaVex.MaskBox_Rep()
+        Me.MaskedTextBox1 = New PrisaVex.MaskBox_Rep()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.ComboBox1 = New System.Windows.Forms.ComboBox()
+        Me.cmb_branch = New System.Windows.Forms.ComboBox()
+        Me.Label10 = New System.Windows.Forms.Label()
+        Me.txt_item_code = New System.Windows.Forms.TextBox()
+        Me.txt_item_name = New System.Windows.Forms.TextBox()
+        Me.lbl_item = New System.Windows.Forms.Label()
+        Me.Usr_document_status1 = New PrisaVex.usr_document_status()
+        Me.btn_summary = New System.Windows.Forms.Button()
+        Me.btn_collection_summary = New System.Windows.Forms.Button()
+        Me.GroupBox1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'btnPrint
+        '
+        Me.btnPrint.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnPrint.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnPrint.Location = New System.Drawing.Point(638, 369)
+        Me.btnPrint.Margin = New System.Windows.Forms.Padding(4)
+        Me.btnPrint.Name = "btnPrint"
+        Me.btnPrint.Size = New System.Drawing.Size(127, 43)
+        Me.btnPrint.TabIndex = 0
+        Me.btnPrint.Text = "Preveiw"
+        Me.btnPrint.UseVisualStyleBackColor = True
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnCancel.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnCancel.Location = New System.Drawing.Point(24, 369)
+        Me.btnCancel.Margin = New System.Windows.Forms.Padding(4)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(127, 43)
+        Me.btnCancel.TabIndex = 1
+        Me.btnCancel.Text = "Cancel"
+        Me.btnCancel.UseVisualStyleBackColor = True
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(17, 62)
+        Me.Label2.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(95, 17)
+        Me.Label2.TabIndex = 31
+        Me.Label2.Text = "From Ref.Doc"
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(17, 130)
+        Me.Label1.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(68, 17)
+        Me.Label1.TabIndex = 13
+        Me.Label1.Text = "Customer"
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Location = New System.Drawing.Point(17, 96)
+        Me.Label5.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(107, 17)
+        Me.Label5.TabIndex = 35
+        Me.Label5.Text = "From Doc. Date"
+        '
+        'txtDESCFrom
+        '
+        Me.txtDESCFrom.BackColor = System.Drawing.SystemColors.Window
+        Me.txtDESCFrom.Location = New System.Drawing.Point(327, 126)
+        Me.txtDESCFrom.Margin = New System.Windows.Forms.Padding(4)
+        Me.txtDESCFrom.Name = "txtDESCFrom"
+        Me.txtDESCFrom.ReadOnly = True
+        Me.txtDESCFrom.Size = New System.Drawing.Size(371, 22)
+        Me.txtDESCFrom.TabIndex = 14
+        '
+        'txtDocRefTo
+        '
+        Me.txtDocRefTo.BackColor = System.Drawing.Color.FromArgb(CType(CType(216, Byte), Integer), CType(CType(228, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.txtDocRefTo.Location = New System.Drawing.Point(545, 57)
+        Me.txtDocRefTo.Margin = New System.Windows.Forms.Padding(4)
+        Me.txtDocRefTo.Name = "txtDocRefTo"
+        Me.txtDocRefTo.Size = New System.Drawing.Size(152, 22)
+        Me.txtDocRefTo.TabIndex = 1
+        '
+        'txtCust_CodeFrom
+        '
+        Me.txtCust_CodeFrom.BackColor = System.Drawing.Color.FromArgb(CType(CType(216, Byte), Integer), CType(CType(228, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.txtCust_CodeFrom.Location = New System.Drawing.Point(171, 126)
+        Me.txtCust_CodeFrom.Margin = New System.Windows.Forms.Padding(4)
+        Me.txtCust_CodeFrom.Name = "txtCust_CodeFrom"
+        Me.txtCust_CodeFrom.Size = New System.Drawing.Size(152, 22)
+        Me.txtCust_CodeFrom.TabIndex = 4
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Location = New System.Drawing.Point(392, 62)
+        Me.Label6.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(80, 17)
+        Me.Label6.TabIndex = 33
+        Me.Label6.Text = "To Ref.Doc"
+        '
+        'txtDocRefFrom
+        '
+        Me.txtDocRefFrom.BackColor = System.Drawing.Color.FromArgb(CType(CType(216, Byte), Integer), CType(CType(228, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.txtDocRefFrom.Location = New System.Drawing.Point(171, 57)
+        Me.txtDocRefFrom.Margin = New System.Windows.Forms.Padding(4)
+        Me.txtDocRefFrom.Name = "txtDocRefFrom"
+        Me.txtDocRefFrom.Size = New System.Drawing.Size(152, 22)
+        Me.txtDocRefFrom.TabIndex = 0
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(392, 96)
+        Me.Label3.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(88, 17)
+        Me.Label3.TabIndex = 30
+        Me.Label3.Text = "To Doc.Date"
+        '
+        'MaskedTextBox2
+        '
+        Me.MaskedTextBox2.Location = New System.Drawing.Point(545, 89)
+        Me.MaskedTextBox2.Margin = New System.Windows.Forms.Padding(5)
+        Me.MaskedTextBox2.Name = "MaskedTextBox2"
+        Me.MaskedTextBox2.Size = New System.Drawing.Size(186, 30)
+        Me.MaskedTextBox2.TabIndex = 37
+        '
+        'MaskedTextBox1
+        '
+        Me.MaskedTextBox1.Location = New System.Drawing.Point(171, 89)
+        Me.MaskedTextBox1.Margin = New System.Windows.Forms.Padding(5)
+        Me.MaskedTextBox1.Name = "MaskedTextBox1"
+        Me.MaskedTextBox1.Size = New System.Drawing.Size(194, 30)
+        Me.MaskedTextBox1.TabIndex = 36
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.GroupBox1.Controls.Add(Me.Label4)
+        Me.GroupBox1.Controls.Add(Me.ComboBox1)
+        Me.GroupBox1.Controls.Add(Me.cmb_branch)
+        Me.GroupBox1.Controls.Add(Me.Label10)
+        Me.GroupBox1.Controls.Add(Me.txt_item_code)
+        Me.GroupBox1.Controls.Add(Me.txt_item_name)
+        Me.GroupBox1.Controls.Add(Me.lbl_item)
+        Me.GroupBox1.Controls.Add(Me.Usr_document_status1)
+        Me.GroupBox1.Controls.Add(Me.MaskedTextBox2)
+        Me.GroupBox1.Controls.Add(Me.MaskedTextBox1)
+        Me.GroupBox1.Controls.Add(Me.Label2)
+        Me.GroupBox1.Controls.Add(Me.Label1)
+        Me.GroupBox1.Controls.Add(Me.Label5)
+        Me.GroupBox1.Controls.Add(Me.Label3)
+        Me.GroupBox1.Controls.Add(Me.txtDESCFrom)
+        Me.GroupBox1.Controls.Add(Me.txtDocRefTo)
+        Me.GroupBox1.Controls.Add(Me.txtCust_CodeFrom)
+        Me.GroupBox1.Controls.Add(Me.txtDocRefFrom)
+        Me.GroupBox1.Controls.Add(Me.Label6)
+        Me.GroupBox1.Location = New System.Drawing.Point(16, 15)
+        Me.GroupBox1.Margin = New System.Windows.Forms.Padding(4)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Padding = New System.Windows.Forms.Padding(4)
+        Me.GroupBox1.Size = New System.Drawing.Size(749, 347)
+        Me.GroupBox1.TabIndex = 38
+        Me.GroupBox1.TabStop = False
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Location = New System.Drawing.Point(17, 277)
+        Me.Label4.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(52, 17)
+        Me.Label4.TabIndex = 83
+        Me.Label4.Text = "Design"
+        Me.Label4.Visible = False
+        '
+        'ComboBox1
+        '
+        Me.ComboBox1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.ComboBox1.FormattingEnabled = True
+        Me.ComboBox1.Items.AddRange(New Object() {"Normal Design", "Cargo Design"})
+        Me.ComboBox1.Location = New System.Drawing.Point(171, 272)
+        Me.ComboBox1.Margin = New System.Windows.Forms.Padding(4)
+        Me.ComboBox1.Name = "ComboBox1"
+        Me.ComboBox1.Size = New System.Drawing.Size(160, 24)
+        Me.ComboBox1.TabIndex = 82
+        Me.ComboBox1.Visible = False
+        '
+        'cmb_branch
+        '
+        Me.cmb_branch.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmb_branch.FormattingEnabled = True
+        Me.cmb_branch.Location = New System.Drawing.Point(171, 21)
+        Me.cmb_branch.Margin = New System.Windows.Forms.Padding(4)
+        Me.cmb_branch.Name = "cmb_branch"
+        Me.cmb_branch.Size = New System.Drawing.Size(152, 24)
+        Me.cmb_branch.TabIndex = 81
+        '
+        'Label10
+        '
+        Me.Label10.AutoSize = True
+        Me.Label10.Location = New System.Drawing.Point(17, 26)
+        Me.Label10.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.Label10.Name = "Label10"
+        Me.Label10.Size = New System.Drawing.Size(53, 17)
+        Me.Label10.TabIndex = 80
+        Me.Label10.Text = "Branch"
+        '
+        'txt_item_code
+        '
+        Me.txt_item_code.BackColor = System.Drawing.Color.FromArgb(CType(CType(216, Byte), Integer), CType(CType(228, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.txt_item_code.Location = New System.Drawing.Point(171, 158)
+        Me.txt_item_code.Margin = New System.Windows.Forms.Padding(4)
+        Me.txt_item_code.Name = "txt_item_code"
+        Me.txt_item_code.Size = New System.Drawing.Size(152, 22)
+        Me.txt_item_code.TabIndex = 39
+        '
+        'txt_item_name
+        '
+        Me.txt_item_name.BackColor = System.Drawing.SystemColors.Window
+        Me.txt_item_name.Location = New System.Drawing.Point(327, 158)
+        Me.txt_item_name.Margin = New System.Windows.Forms.Padding(4)
+        Me.txt_item_name.Name = "txt_item_name"
+        Me.txt_item_name.ReadOnly = True
+        Me.txt_item_name.Size = New System.Drawing.Size(371, 22)
+        Me.txt_item_name.TabIndex = 41
+        '
+        'lbl_item
+        '
+        Me.lbl_item.AutoSize = True
+        Me.lbl_item.Location = New System.Drawing.Point(17, 162)
+        Me.lbl_item.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.lbl_item.Name = "lbl_item"
+        Me.lbl_item.Size = New System.Drawing.Size(34, 17)
+        Me.lbl_item.TabIndex = 40
+        Me.lbl_item.Text = "Item"
+        '
+        'Usr_document_status1
+        '
+        Me.Usr_document_status1.Location = New System.Drawing.Point(171, 194)
+        Me.Usr_document_status1.Margin = New System.Windows.Forms.Padding(5)
+        Me.Usr_document_status1.Name = "Usr_document_status1"
+        Me.Usr_document_status1.Size = New System.Drawing.Size(528, 70)
+        Me.Usr_document_status1.TabIndex = 38
+        '
+        'btn_summary
+        '
+        Me.btn_summary.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btn_summary.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btn_summary.Location = New System.Drawing.Point(484, 369)
+        Me.btn_summary.Margin = New System.Windows.Forms.Padding(4)
+        Me.btn_summary.Name = "btn_summary"
+        Me.btn_summary.Size = New System.Drawing.Size(127, 43)
+        Me.btn_summary.TabIndex = 39
+        Me.btn_summary.Text = "Summary"
+        Me.btn_summary.UseVisualStyleBackColor = True
+        Me.btn_summary.Visible = False
+        '
+        'btn_collection_summary
+        '
+        Me.btn_collection_summary.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btn_collection_summary.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btn_collection_summary.Location = New System.Drawing.Point(296, 369)
+        Me.btn_collection_summary.Margin = New System.Windows.Forms.Padding(4)
+        Me.btn_collection_summary.Name = "btn_collection_summary"
+        Me.btn_collection_summary.Size = New System.Drawing.Size(180, 43)
+        Me.btn_collection_summary.TabIndex = 39
+        Me.btn_collection_summary.Text = "Collection Summary"
+        Me.btn_collection_summary.UseVisualStyleBackColor = True
+        Me.btn_collection_summary.Visible = False
+        '
+        'frm_jewllery_quotation_report
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.WhiteSmoke
+        Me.ClientSize = New System.Drawing.Size(781, 427)
+        Me.Controls.Add(Me.btn_collection_summary)
+        Me.Controls.Add(Me.btn_summary)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.Controls.Add(Me.btnPrint)
+        Me.Controls.Add(Me.btnCancel)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Margin = New System.Windows.Forms.Padding(5)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frm_jewllery_quotation_report"
+        Me.Text = "Sales Qutation Report(Jewellery)"
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Friend WithEvents btnCancel As Button
+    Friend WithEvents txtCust_CodeFrom As TextBox
+    Friend WithEvents txtDESCFrom As TextBox
+    Friend WithEvents btnPrint As Button
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents txtDocRefTo As TextBox
+    Friend WithEvents Label6 As Label
+    Friend WithEvents txtDocRefFrom As TextBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents MaskedTextBox2 As MaskBox_Rep
+    Friend WithEvents MaskedTextBox1 As MaskBox_Rep
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents Usr_document_status1 As usr_document_status
+    Friend WithEvents txt_item_code As TextBox
+    Friend WithEvents txt_item_name As TextBox
+    Friend WithEvents lbl_item As Label
+    Friend WithEvents cmb_branch As ComboBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label4 As Label
+    Friend WithEvents ComboBox1 As ComboBox
+    Friend WithEvents btn_summary As Button
+    Friend WithEvents btn_collection_summary As Button
+End Class

@@ -1,0 +1,3 @@
+Partial Class frm_opening_balance_wizard
+    Inherits FinancialCloseWizardFormBase
+End Class

@@ -1,0 +1,3 @@
+Partial Class frm_reopen_period
+    Inherits Form
+End Class

@@ -1,0 +1,23 @@
+Partial Public Class pop_jewelery_specifications_ver2
+    Inherits PrisaVex.MyFrmStyle
+
+    ''' <summary>
+    ''' From_Purchase is an auto-property, so it reads False until a caller sets it.
+    ''' </summary>
+    Public Property From_Purchase As Boolean
+
+#Region "Button close"
+    ''************************** on button close click event ***********************'''
+
+    Private Sub closebutton_Click(sender As Object, e As EventArgs) Handles closebutton.Click
+
+        ' A FormClosing handler can cancel this close. When the form was shown with ShowDialog,
+        ' closing hides it rather than disposing it, so the caller can still read its fields
+        ' afterwards.
+        Me.Close()
+
+    End Sub
+
+#End Region
+
+End Class

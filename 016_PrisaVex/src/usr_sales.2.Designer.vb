@@ -1,0 +1,59 @@
+Partial Class usr_sales
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents txt_net_amt As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents txt_vat As System.Windows.Forms.TextBox
+    Friend WithEvents lbl_vat As System.Windows.Forms.Label
+    Friend WithEvents txt_amt As System.Windows.Forms.TextBox
+    Friend WithEvents lbl_total As System.Windows.Forms.Label
+    Friend WithEvents txt_disc_amt As System.Windows.Forms.TextBox
+    Friend WithEvents lbl_discount As System.Windows.Forms.Label
+    Friend WithEvents lbl_discount_perc As System.Windows.Forms.Label
+    Friend WithEvents txt_disc_perc As System.Windows.Forms.TextBox
+    Friend WithEvents lbl_doc_net_amt As System.Windows.Forms.Label
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents grp_item_info As System.Windows.Forms.GroupBox
+    Friend WithEvents lbl_factor As System.Windows.Forms.Label
+    Friend WithEvents lbl_unit As System.Windows.Forms.Label
+    Friend WithEvents desc_factor As System.Windows.Forms.Label
+    Friend WithEvents desc_unit As System.Windows.Forms.Label
+    Friend WithEvents lbl_avg_cost As System.Windows.Forms.Label
+    Friend WithEvents desc_avgcost As System.Windows.Forms.Label
+    Friend WithEvents lbl_sales_price As System.Windows.Forms.Label
+    Friend WithEvents desc_salesprice As System.Windows.Forms.Label
+    Friend WithEvents lbl_last_buy_price As System.Windows.Forms.Label
+    Friend WithEvents desc_lastbuyprice As System.Windows.Forms.Label
+    Friend WithEvents lbl_on_hand As System.Windows.Forms.Label
+    Friend WithEvents desc_on_hand As System.Windows.Forms.Label
+    Friend WithEvents btn_edit_item_information As System.Windows.Forms.Button
+    Friend WithEvents btn_apply_to_all As System.Windows.Forms.Button
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents cmb_store As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents btn_check_stock As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btn_copy As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents OtherDocumentToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btn_remove As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tl_refresh As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripDropDownButton1 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ImportToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExportToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddBulkToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddFromTextToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lbl_vat_mode As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btn_package_details As System.Windows.Forms.ToolStripButton
+    Friend WithEvents FromJobOrdersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+
+End Class
