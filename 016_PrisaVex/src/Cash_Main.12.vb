@@ -248,8 +248,6 @@ Partial Public Class Cash_Main
         End Try
 
     End Sub
-    Public Property EditSelectedQty As Boolean
-    Public Property EditSelectedTransactions As Boolean
 
     Public Sub Gift_Card_Screen()
         Try

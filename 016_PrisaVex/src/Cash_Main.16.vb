@@ -4,7 +4,6 @@ Imports LanriDex
 
 Partial Public Class Cash_Main
     Inherits MyFrmStyle
-    Public Property scale_method As String
     Private Function InitializeCashMain(progress As IProgress(Of ProgressInfo), token As CancellationToken) As Boolean
         Dim tm As StepTimer = Nothing
         Dim loader As frmLoader = Nothing

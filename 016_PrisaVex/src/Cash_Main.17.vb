@@ -14,8 +14,6 @@ Imports System.Data.SqlClient
 Partial Public Class Cash_Main
     Inherits MyFrmStyle
 
-    Public Property CurrentBill As BillMasterModel
-
     ''' <summary>
     ''' Returns "" when the key exists with a Nothing value. def is returned only when the
     ''' dictionary is Nothing or the key is missing.
@@ -117,14 +115,6 @@ Partial Public Class Cash_Main
         End Set
     End Property
 
-    Public Property Day_End_Mode As String
-
-    Public Property shift_id As Integer
-
-    Public Property shift_date As String
-
-    Public Property shift_time As String
-    Public Property SelectedPriceListCode As String
 
     ''' <summary>
     ''' Updates button text & image to show the current order mode.

@@ -33,29 +33,14 @@ Partial Public Class Cash_Main
     Private autologouteachsubmit As Boolean = False
     Private applyingResponsivePosLayout As Boolean = False
 
-    ''' <summary>
-    ''' The members have explicit values, so reordering them does not change the integer each
-    ''' one converts to.
-    ''' </summary>
-    Public Enum OpenPriceMode
-        UnitPrice = 0
-        QTY = 1
-        Amount = 2
-    End Enum
-
     Public Open_Price_Mode As OpenPriceMode = OpenPriceMode.UnitPrice
     Public Weight_Barcode_Length As Integer = 5
     ''' <summary>
     ''' 60000 ms, so the promotion refresh fires once a minute.
     ''' </summary>
-    Private promotionRefreshTimer As New System.Windows.Forms.Timer With {.Interval = 60000}
+    Private WithEvents promotionRefreshTimer As New System.Windows.Forms.Timer With {.Interval = 60000}
     Public Ask_bill_mode As Boolean = False
     Private _AllowUserVoidTransactions As Boolean = False
-
-    Public Enum ScanMode
-        Barcode
-        Code
-    End Enum
 
     Public Scan_Mode As ScanMode = ScanMode.Barcode
     Public serial_customer_code As String = ""
@@ -65,11 +50,10 @@ Partial Public Class Cash_Main
     Private stringformat As New System.Drawing.StringFormat(System.Drawing.StringFormatFlags.FitBlackBox)
     Public Children_Code As String = Nothing
     Public Reserved_Tranid As Integer = 0
-    Private gcTimer As New System.Windows.Forms.Timer()
+    Private WithEvents gcTimer As New System.Windows.Forms.Timer()
     Private _scanBuffer As New System.Text.StringBuilder()
     Private _lastKeyTime As DateTime = DateTime.MinValue
     Private _manualBarcodeMode As Boolean = False
-    Private Filtering As Boolean = False
 
     Public Sub New()
         TracePosStartup("Cash_Main.Constructor", "BEGIN", Nothing)

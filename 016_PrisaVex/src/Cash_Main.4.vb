@@ -23,11 +23,6 @@ Imports MaxMessageBoxTemplate
 Partial Public Class Cash_Main
     Inherits MyFrmStyle
 
-    Property Open_Price_Mode As OpenPriceMode
-    Private WithEvents promotionRefreshTimer As System.Windows.Forms.Timer
-    Property Bill_header_footer As DataTable
-    Property Block_Sell_None_Stock_Items As Boolean
-    Property Cost_Method As CostMethod
     Public Property AllowUserVoidTransactions As Boolean
         Get
             Return _AllowUserVoidTransactions
@@ -36,24 +31,7 @@ Partial Public Class Cash_Main
             _AllowUserVoidTransactions = value
         End Set
     End Property
-    Property Scan_Mode As ScanMode
-    Property Grouping_Items As Boolean
-    Property default_receipt_paper_size As String
-    Property Print_Sales_Man_In_Receiptheader As String
 
-    Property shift_id As Integer
-    Property shift_date As String
-    Property shift_time As String
-    Property Form_Loaded As Boolean
-    Property display_pos_item_image As Boolean
-    Property Promotion_Query As String
-    Property sound As Boolean
-    Public Property BarcodeDepartments As List(Of Barcode_Department)
-    Public Property scale_method As String
-    Property advacne_customer_code As String
-    Property advacne_customer_name As String
-    Property SelectedReceiptLayOut As TemplateListItem
-    Property Children_Code As String
 
     Private Sub ApplyResponsiveActionButton(button As Button, width As Integer, height As Integer, compact As Boolean)
         If button Is Nothing Then Exit Sub

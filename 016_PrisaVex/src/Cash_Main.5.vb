@@ -255,8 +255,6 @@ Partial Public Class Cash_Main
         End Try
     End Function
 
-    Public Property Reserved_Tranid As Integer
-
     Public Function Add_Return_Line(sn As Integer, Unit_Name As Object, item_code As Object, barcode As Object, item_type As Object, Tran_Type As Object, Unit As Object, Unit_Price As Double, Qty As Double, factor As Double, net_price As Double, discount As Double, vat_amt As Double, sales_rep As Object, rep_perc As Double, sales_man_name As Object, comision_amt As Double, serial As Object, sub_tranid As Integer, cost As Double, img As Object,
                                     batch_ref As String, leasing As Boolean, return_from As String, taxHeaderID As Integer, taxPercentage As Double, taxList As String, taxValues As String, vatCategory As String, Optional promotion_doc_ref As String = "") As BillTransaction
         Try

@@ -85,12 +85,7 @@ Partial Public Class Cash_Main
     Private startupLoaderDeferredDispose As frmLoader
 #Region "Fields & Properties"
 #Region "Bill Properties"
-    ''' <summary>
-    ''' A Property with no access modifier is Public. Until it is assigned, it is Nothing.
-    ''' </summary>
-    Property CurrentBill As BillMasterModel
     Private BindingTranList As System.ComponentModel.BindingList(Of BillTransaction)
-    Property Day_End_Mode As String
     Private Const PosMasterSplitContainer1DistanceColumn As String = "spliter_distance"
     Private Const PosMasterSplitContainer2DistanceColumn As String = "spliter_distance2"
     Private Const DefaultSplitContainer1Distance As Integer = 750
@@ -117,7 +112,6 @@ Partial Public Class Cash_Main
     Private cashMainZatcaStatusBadge As frm_maxplus_zatca_submit_result
 #End Region
 #Region "Params"
-    Public Property Open_Price_Mode As OpenPriceMode
     ''' <summary>
     ''' Dim at class level declares a Private field.
     ''' </summary>
@@ -134,7 +128,6 @@ Partial Public Class Cash_Main
     Dim Ask_Terms_Condition As Boolean
     Public Property Cost_Method As CostMethod
 
-    Public Property Scan_Mode As ScanMode
     Public Property Grouping_Items As Boolean
     Dim Ask_Customer_Details As Boolean
 
@@ -154,12 +147,10 @@ Partial Public Class Cash_Main
 #End Region
 
     Property Form_Loaded As Boolean
-    Public Property display_pos_item_image As Boolean
 #Region "Promotion Properties"
     Property Promotion_Query As String
 
     Property sound As Boolean
-    Public Property BarcodeDepartments As List(Of Barcode_Department)
     Public Property scale_method As String
     Property advacne_customer_code As String
     Property advacne_customer_name As String
@@ -170,8 +161,6 @@ Partial Public Class Cash_Main
     Dim Safed_time As Integer
     Dim reseration_dropdown As ToolStripDropDown
     Public Property SelectedReceiptLayOut As TemplateListItem
-    Public Property Children_Code As String
-    Public Property Reserved_Tranid As Integer
 
     ''' <summary>
     ''' Both scan timings are in milliseconds and must stay positive. ScanSpeedMs (35) is the
@@ -180,13 +169,8 @@ Partial Public Class Cash_Main
     Private Const ScanResetMs As Integer = 100
     Private Const ScanSpeedMs As Integer = 35
 
-    Property TotToPay As Double
     Private _payCtx As BillPaymentProcessor.Context
     Property EditSelectedQty As Boolean
     Property EditSelectedTransactions As Boolean
-    Property Filtering As Boolean
     Private _currentOrderMode As OrderModeModel
-    Property DefaultOrderMode As OrderModeModel
-    Property SelectedCustomer As CustomerMaster
-    Property SelectedAddress As CustomerMaster.CustomerAddress
 End Class

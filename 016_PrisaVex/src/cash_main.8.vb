@@ -260,8 +260,6 @@ Partial Public Class Cash_Main
         End If
     End Sub
 
-    Private WithEvents gcTimer As Timer
-
     Private Sub StartMemoryCleaner()
         ' 3600000 ms is one hour.
         gcTimer.Interval = 3600000
