@@ -17,9 +17,6 @@ Imports System.Security.Cryptography.X509Certificates
 Partial Public Class usr_sales
     Inherits System.Windows.Forms.UserControl
 
-    Public Property dst_doc As DataSet
-    Public Property dst_data As DataSet
-    Property Supp_Cust_Code As String
 #Region "Template Code From Job Order"
     Private Sub FromJobOrdersToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FromJobOrdersToolStripMenuItem.Click
         Try

@@ -14,7 +14,7 @@ Imports ZXing.Common
 Partial Public Class usr_sales
     Inherits System.Windows.Forms.UserControl
 
-    Friend WithEvents cmb_price_list As System.Windows.Forms.ToolStripComboBox, cmb_store As ToolStripComboBox, TableLayoutPanel1 As TableLayoutPanel, btnColapse As Button
+    Friend WithEvents cmb_price_list As System.Windows.Forms.ToolStripComboBox
 
     Private Sub ToolStripButton2_Click_2(sender As Object, e As EventArgs) Handles btn_add_item.Click
         Dim hp As New Items_HelpBarcode(False)
@@ -325,7 +325,6 @@ Partial Public Class usr_sales
         RaiseEvent NetAmountChanged(txt_net_amt.Text)
     End Sub
 
-    Public Property ClosedStatus As Boolean
     ''' <summary>
     ''' ClosedStatus True means the side column is collapsed to width 0. Expanding sets it back to
     ''' 220.

@@ -295,7 +295,6 @@ Partial Public Class usr_sales
 
     Public Delegate Sub ImportFromPOSBillEventHandler(d As DataSet)
     Public Delegate Sub NetAmountChangedEventHandler(e As String)
-    Public Delegate Sub Rate_ChangedEventHandler()
     Public Delegate Sub RefreshGridEventHandler()
 
 End Class

@@ -9,15 +9,6 @@ Imports System.Drawing.Printing
 Partial Public Class usr_sales
     Inherits System.Windows.Forms.UserControl
 
-    Public Enum CostMethod
-
-        FIFO
-        FEFO
-
-    End Enum
-    Public Property FromEstimation As Boolean
-    Public Property Display_Expire_Item_Information As Boolean
-    Public Property check_stock_before_sales As Boolean
     Public Property Default_Price_List_code As String
         Set(value As String)
             cmb_price_list.ComboBox.SelectedValue = value
@@ -40,8 +31,6 @@ Partial Public Class usr_sales
     End Property
 
     ' Add the Currency_Format property
-    Public Property Currency_Format As String
-
     ' Usage: SetCurrencyFormat(3) → "0.000"
     Public Function SetCurrencyFormat(ByVal Digit As Integer) As String
         ' With Digit 0 or less the loop never runs and the result is "0." with no decimal places.

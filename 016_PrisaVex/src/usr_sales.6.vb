@@ -226,10 +226,6 @@ Partial Public Class usr_sales
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
-    ''' <summary>
-    ''' Set during Load from the calculcommisionwithvat parameter.
-    ''' </summary>
-    Public Property Commision_Method As CommisionMethod
 
     Private Sub usr_sales_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try

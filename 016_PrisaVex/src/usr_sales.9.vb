@@ -220,7 +220,6 @@ Partial Public Class usr_sales
     Private Sub btn_copy_from_Click(sender As Object, e As EventArgs) Handles btn_copy_from.Click
         ProcessCopyFrom(sender.tag)
     End Sub
-    Public Property isLoading As Boolean
 
     Public Sub Clear(docref As String, doctype As String, Optional UpdateGrid As Boolean = True)
         Doc_ref = docref

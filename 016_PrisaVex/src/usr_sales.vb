@@ -53,9 +53,9 @@ Partial Public Class usr_sales
     Public doc_type As String
     Public Property check_stock_before_sales As Boolean = False
     Dim rate As Double = 1
-    Private Event Copy_Finished As Copy_FinishedEventHandler
-    Private Event Cust_Subb_Changed As Cust_Subb_ChangedEventHandler
-    Private Event ImportFromPOSBill As ImportFromPOSBillEventHandler
+    Public Event Copy_Finished As Copy_FinishedEventHandler
+    Public Event Cust_Subb_Changed As Cust_Subb_ChangedEventHandler
+    Public Event ImportFromPOSBill As ImportFromPOSBillEventHandler
     Public Event RefreshGrid As RefreshGridEventHandler
     Public Event NetAmountChanged As NetAmountChangedEventHandler
     ''' <summary>
@@ -65,6 +65,9 @@ Partial Public Class usr_sales
     Public Property Currency_Format As String = Code.Currency_Format
     Dim dstdoc As DataSet
     Dim Block_Serial_Item_Qty As Boolean = False
+    ''' <summary>
+    ''' Set during Load from the calculcommisionwithvat parameter.
+    ''' </summary>
     Public Property Commision_Method As CommisionMethod = CommisionMethod.Before_Vat
     Private oldQty As Decimal
 
