@@ -3,8 +3,6 @@ Imports System.Data.SqlClient
 Partial Public Class UsrDocumentTransactions
     Inherits System.Windows.Forms.UserControl
 
-    Private Const ItemInsightCollapsedTabWidth As Single = 42.0!
-
     Protected Overrides Sub OnLoad(e As EventArgs)
         MyBase.OnLoad(e)
         If IsInDesigner Then Exit Sub

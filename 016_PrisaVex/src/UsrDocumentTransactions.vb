@@ -31,8 +31,6 @@ Partial Public Class UsrDocumentTransactions
     ''' </summary>
     Private Shared _trnSeed As Integer = Environment.TickCount And Integer.MaxValue
 
-    Public Property salesexpireiteminfo As Boolean
-    Public Property purchaseexpireiteminfo As Boolean
     Private _itemInsightHost As TableLayoutPanel
     Private _itemInsightDrawer As Panel
     Private _itemInsightTab As Button
@@ -54,26 +52,10 @@ Partial Public Class UsrDocumentTransactions
 
     Private _selectedPriceList As String
 
-    Public Property selectedBranchCode As String
-
-    Public Property selectedInventoryCode As String
-
-    Public Property Supp_Cust_Code As String
-
-    Public Property HideBatchDateColumns As Boolean
-
-    Public Property UseAlternatingRowStyle As Boolean
-
-    Public Property UseReadOnlyColumnBackColor As Boolean
-
     Public Event ItemAdded As ItemAddedEventHandler
     Public Event ItemRemoved As ItemRemovedEventHandler
     Public Event ItemValueChanged As ItemValueChangedEventHandler
     Public Event ItemTaxHeaderChanged As ItemTaxHeaderChangedEventHandler
-
-    Public Property DocumentMaster As LanriDex.DocumentMasterModel
-
-    Public Property Currency_Format As String
 
     Public Event DocumentAdjustmentsRequested As DocumentAdjustmentsRequestedEventHandler
     Private _searchTimer As System.Windows.Forms.Timer
