@@ -5,7 +5,6 @@ Partial Public Class Cust
     Inherits PrisaVex.MyFrmStyle
 
     ' ================= LOADING DATA =================
-    Public Property dst_cust As DataSet
     Public Sub Load_Customer_Data(ByVal cust_code As String)
         Try
             ' A blank code resets the data to an empty set and skips the database.

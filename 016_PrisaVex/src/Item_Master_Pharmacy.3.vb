@@ -8,7 +8,6 @@ Partial Public Class Item_Master_Pharmacy
     Function Connect() As SqlConnection
         Connect = Code.GetConnection(60)
     End Function
-    Property Stock_Barcode_Length As Integer
     Public Sub Update_Open_Stock(cmd As SqlCommand, item_code As String, qty As Double, avg_code As Double, item_name As String)
         Try
             ' A read-only on-hand box means opening stock is not editable, so nothing is recorded

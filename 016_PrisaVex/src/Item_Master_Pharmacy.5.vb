@@ -4,7 +4,6 @@ Partial Public Class Item_Master_Pharmacy
     Inherits PrisaVex.MyFrmStyle
 
 #Region "properities"
-    Property Stock_Barcode_Length As Integer
 
     Sub refreshdata()
 
@@ -70,8 +69,6 @@ Partial Public Class Item_Master_Pharmacy
         End If
     End Sub
 
-
-    Property dt_price_list As DataTable
 
     Public Sub add_new_price_list_record(ByVal barcode As String, ByVal Barcode_type As String, factor As Double, buy_price As Double, ByVal name As String)
         If Not IsNothing(dt_price_list) Then

@@ -154,7 +154,6 @@ Partial Public Class Item_Master_Pharmacy
         End Try
     End Sub
 
-    Public Property dt_price_list As DataTable
     Public Sub find_item_by_item_code(ByVal item_code As String, ByVal block_onhand As Boolean)
         Try
             dt_price_list = Nothing

@@ -146,7 +146,6 @@ Partial Public Class Item_Master_Pharmacy
     ''' These public properties have no initializer, so they hold Nothing until something assigns
     ''' them. Code that reads them must allow for that.
     ''' </summary>
-    Public Property dst_units As DataSet
     Public Property dt_price_list As DataTable
     ''' <summary>
     ''' StringFormat wraps a GDI+ object and implements IDisposable. An instance that is replaced

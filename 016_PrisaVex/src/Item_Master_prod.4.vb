@@ -9,12 +9,6 @@ Imports MaxMail.Community.Mail.Rfc822
 Partial Public Class Item_Master_prod
     Inherits MyFrmStyle
 
-    Public Property Avg_Cost As Double
-    Private Declare Auto Function SendMessage Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
-    Public Property Stock_Barcode_Length As Integer
-    Public Property defultTaxHeader As Integer
-    Public Property dst_units As DataSet
-    Public Property dt_price_list As DataTable
     Sub Item_Master_prod_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
 

@@ -5,7 +5,6 @@ Imports LanriDex
 Partial Public Class Item_Master_prod
     Inherits MyFrmStyle
 
-    Public Property Avg_Cost As Double
     Public Function Save_Item_Master() As Boolean
 
         Dim OLD_BARCODE, _item_code As String
@@ -453,8 +452,6 @@ ELSE
         End Try
 
     End Sub
-    Public Property dst_item As DataSet
-    Public Property dt_price_list As DataTable
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFind.Click
         Try

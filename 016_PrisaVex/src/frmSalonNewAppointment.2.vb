@@ -4,11 +4,6 @@ Imports System.Data.SqlClient
 Partial Public Class frmSalonNewAppointment
     Inherits MyFrmStyle
 
-    Public Enum FormMode
-        NewAppt
-        EditAppt
-    End Enum
-
 
     Public Property AllowEdit As Boolean
         Get

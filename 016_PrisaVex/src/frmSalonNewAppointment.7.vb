@@ -6,8 +6,6 @@ Imports GreenTechConnections.mycon
 Partial Public Class frmSalonNewAppointment
 	Inherits MyFrmStyle
 
-	Public Property DocRef As String
-
 	' list بعد التحويل لـ BindingList
 
 	Private Function BuildSalonBillTransactions() As List(Of BillTransaction)

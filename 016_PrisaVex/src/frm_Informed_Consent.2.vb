@@ -3,8 +3,6 @@ Imports System.Data.SqlClient
 Partial Public Class frm_Informed_Consent
     Inherits MyFrmStyle
 
-    Public Property Doc_Type As String
-
     Private Sub frm_Informed_Consent_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ApplyLocalizedFormText()
         UpdateDocumentStatus()

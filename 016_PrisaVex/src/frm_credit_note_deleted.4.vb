@@ -62,10 +62,6 @@ Partial Public Class frm_credit_note_deleted
         End If
     End Sub
 
-    Public Property Change_Payment_Method_Time As Integer
-
-    Public Property Current_Branch_Code As String
-
     Public Sub load_document(ByVal doc As String)
         Try
             ' Starts disabled so it stays off when no header row is found or the document is not

@@ -88,18 +88,9 @@ Partial Public Class frm_credit_note_deleted
     Private doc_type As String = "CN"
 
 
-    Property From_Healthy_Doc_Ref As String
-    Property From_Dental_Appointment_Doc_Ref As String
 
 
 
-    Property Effect_Stock As String
-    ''' <summary>
-    ''' Starts False on each new instance.
-    ''' </summary>
-    Property Loaded As Boolean = False
-    Property check_stock_before_sales As Boolean = False
-    Property block_sale_less_tag_price As Boolean = False
 
     ''' <summary>
     ''' No connection is opened here; cn_ and doc_Transactions stay Nothing until other code assigns

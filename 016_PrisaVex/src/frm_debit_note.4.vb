@@ -4,11 +4,6 @@ Imports LanriDex
 Partial Public Class frm_debit_note
     Inherits MyFrmStyle
 
-    Public Property DocumentMaster As DocumentMasterModel
-    Public Property doc_type As String
-    Public Property From_Healthy_Doc_Ref As String
-    Public Property From_Dental_Appointment_Doc_Ref As String
-
     ''' <summary>
     ''' Runs before saving and stops the save when a line breaks a rule. It returns True when items
     ''' is Nothing. It returns False, after showing a message, when there is no connection, a check

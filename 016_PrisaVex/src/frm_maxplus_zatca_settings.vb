@@ -50,7 +50,6 @@ Partial Public Class frm_maxplus_zatca_settings
     Friend WithEvents lblRetryDelay As Windows.Forms.Label
     Friend WithEvents lblTimeout As Windows.Forms.Label
 
-    Private Const DefaultApiBaseUrl As String = "https://vendor.example/app/zatca-runtime.php"
     ''' <summary>
     ''' This is the public ZATCA Fatoora portal, where taxpayers generate the one-time password
     ''' entered during device onboarding.

@@ -3,8 +3,6 @@ Imports GreenTech.BussinessLogic.SubscripeDoc
 Partial Public Class frm_subscripe_master
     Inherits MyFrmStyle
 
-    Public Property doc_type As String
-
     Private Sub txt_cust_code_DoubleClick(sender As Object, e As EventArgs) Handles txt_cust_code.DoubleClick
         Dim Help As New Cus_List_Help
         Help.Backoffice_mode = True

@@ -145,8 +145,6 @@ Partial Public Class frm_subscripe_master
     End Sub
 
 
-    Public Property IsClear As Boolean
-
     Public Sub ClearForm()
 
         For Each ctrl As Control In TabControl1.TabPages
@@ -230,8 +228,6 @@ Partial Public Class frm_subscripe_master
 
         End Try
     End Sub
-
-    Public Property dst_doc As DataSet
 
 
     Function Load_Document(ByVal doc_ref As String)
@@ -346,8 +342,6 @@ Partial Public Class frm_subscripe_master
         ClearForm()
 
     End Sub
-
-    Public Property Loaded As Boolean
 
 
     Private Sub frm_subscripe_master_Load(sender As Object, e As EventArgs)

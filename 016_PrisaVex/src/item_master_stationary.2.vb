@@ -1,6 +1,10 @@
 Partial Public Class item_master_stationary
     Inherits MyFrmStyle
 
+    ''' <summary>
+    ''' Holds the item's related tables; the save reads "codelist" for supplier codes and table
+    ''' index 1 for package components.
+    ''' </summary>
     Public Property dst_item As New DataSet
     Dim tb_collection As New List(Of TabPage)
 

@@ -336,11 +336,6 @@ Partial Public Class item_master_stationary
         End Try
     End Sub
     ''' <summary>
-    ''' Holds the item's related tables; the save reads "codelist" for supplier codes and table
-    ''' index 1 for package components.
-    ''' </summary>
-    Public Property dst_item As DataSet
-    ''' <summary>
     ''' Loads an item picked in the lookup dialog into the form.
     ''' </summary>
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click

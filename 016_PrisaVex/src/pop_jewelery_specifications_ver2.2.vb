@@ -1,11 +1,6 @@
 Partial Public Class pop_jewelery_specifications_ver2
     Inherits PrisaVex.MyFrmStyle
 
-    ''' <summary>
-    ''' From_Purchase is an auto-property, so it reads False until a caller sets it.
-    ''' </summary>
-    Public Property From_Purchase As Boolean
-
 #Region "Button close"
     ''************************** on button close click event ***********************'''
 

@@ -105,11 +105,6 @@ Partial Public Class pop_jewelery_specifications_ver2
         load_item("0")
 
     End Sub
-    ''' <summary>
-    ''' When False, the total weight is left as typed and not recomputed.
-    ''' </summary>
-    Public Property Auto_Calculate_Total_Weight As Boolean
-
     Public Sub Update_Total_Cost()
         Try
             Dim sales_price As Double

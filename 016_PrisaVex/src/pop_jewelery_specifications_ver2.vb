@@ -71,6 +71,7 @@ Partial Public Class pop_jewelery_specifications_ver2
 
     ''' <summary>
     ''' Both properties are Boolean auto-properties and read False until a caller sets them.
+    ''' When Auto_Calculate_Total_Weight is False, the total weight is left as typed and not recomputed.
     ''' </summary>
     Public Property From_Purchase As Boolean
     Public Property Auto_Calculate_Total_Weight As Boolean

@@ -48,7 +48,4 @@ Partial Public Class sales_invoice_optical
     'Required by the Windows Form Designer
     Dim Format1 As Globalization.CultureInfo = LanriDex.DateCultureHelper.EnglishGregorianCulture
 
-    Public Property Loaded() As Boolean = False
-    Public Property Current_Branch_Code() As String = Nothing
-
 End Class

@@ -59,9 +59,6 @@ Partial Public Class sales_invoice_optical
     End Function
 
 
-    Public Property Effect_Stock As String
-    Public Property Loaded As Boolean
-
     Private Sub Bank_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         txt_doc_date.Text = Format(Now.Date, GlobalDatedFromat)
         txt_due_date.Text = Format(Now.Date, GlobalDatedFromat)

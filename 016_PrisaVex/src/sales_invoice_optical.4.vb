@@ -104,7 +104,6 @@ Partial Public Class sales_invoice_optical
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Function
-    Public Property Current_Branch_Code As String
     Private Sub TextBox4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txt_cust_code.KeyDown
         Select Case e.KeyCode
             ' Space opens the same lookup as double-click, but the customer balance is not filled
