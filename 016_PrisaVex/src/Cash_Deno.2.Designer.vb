@@ -1,4 +1,0 @@
-Partial Class Cash_Deno
-    Inherits MyFrmStyle
-
-End Class
