@@ -765,7 +765,6 @@ Partial Class SALES_INVOICE
         btnFindEntity.Size = New Size(32, 30)
         btnFindEntity.TabIndex = 117
         btnFindEntity.UseVisualStyleBackColor = True
-        AddHandler btnFindEntity.Click, AddressOf btnFindEntity_Click_1
         ' 
         ' lbl_address
         ' 
