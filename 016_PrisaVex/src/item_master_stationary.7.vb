@@ -2,7 +2,7 @@ Imports System.Drawing.Drawing2D
 Partial Public Class item_master_stationary
     Inherits MyFrmStyle
 
-    Private Sub TabControl1_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub TabControl1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl1.SelectedIndexChanged
         If TabControl1.SelectedTab Is tb_package Then
             If dst_item.Tables.Count > 0 Then
                 If dst_item.Tables(1).Rows.Count > 0 Then
@@ -31,14 +31,14 @@ Partial Public Class item_master_stationary
             txt_stock_price.Text = Format(CDec(txt_stock_price.Text), Code.Currency_Format)
         End If
     End Sub
-    Private Sub Button4_Click(sender As Object, e As EventArgs)
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         Dim frm As New frm_select_item_group
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
             txt_group_code.Text = frm.TreeView1.SelectedNode.Name
             txt_group_name.Text = frm.TreeView1.SelectedNode.Text
         End If
     End Sub
-    Private Sub txt_on_hand_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txt_on_hand_TextChanged(sender As Object, e As EventArgs) Handles txt_on_hand.TextChanged
         ' This recalculates only while the user types in either box, so values filled in from code
         ' do not overwrite the stock value.
         If txt_on_hand.Focused Or txt_avg_cost.Focused Then
@@ -118,7 +118,7 @@ Partial Public Class item_master_stationary
         Return color1
     End Function
 
-    Private Sub MyListBox1_DrawItem(sender As Object, e As DrawItemEventArgs)
+    Private Sub MyListBox1_DrawItem(sender As Object, e As DrawItemEventArgs) Handles ListBox1.DrawItem
 
         If e.Index < 0 Then Exit Sub
         ' Errors while painting, such as a badly formed colour string, are passed over so the list
@@ -217,7 +217,7 @@ Partial Public Class item_master_stationary
         End Try
 
     End Sub
-    Private Sub MyListBox1_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub MyListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
         Load_items()
     End Sub
     Function get_new_package_trn() As Integer
@@ -270,7 +270,7 @@ Partial Public Class item_master_stationary
 
     End Sub
 
-    Private Sub Button17_Click(sender As Object, e As EventArgs)
+    Private Sub Button17_Click(sender As Object, e As EventArgs) Handles Button17.Click
         Dim frm As New pop_add_package_groups
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
             Add_Temp_Package_Item(txt_item_code.Text, 0, frm.txt_group_name.Text, 0, "",
@@ -283,7 +283,7 @@ Partial Public Class item_master_stationary
         End If
     End Sub
 
-    Private Sub Button14_Click(sender As Object, e As EventArgs)
+    Private Sub Button14_Click(sender As Object, e As EventArgs) Handles btn_pck_edit_group.Click
         If ListBox1.SelectedItems.Count > 0 Then
             Dim indx = ListBox1.SelectedIndex
             Dim dr_row As DataRow = ListBox1.SelectedItem
@@ -315,7 +315,7 @@ Partial Public Class item_master_stationary
         End If
     End Sub
 
-    Private Sub Button13_Click(sender As Object, e As EventArgs)
+    Private Sub Button13_Click(sender As Object, e As EventArgs) Handles btn_pck_remove_group.Click
         If ListBox1.SelectedItems.Count > 0 Then
             If Code.MsgBox("Are you sure want to remove selected group and items ?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
                 Dim indx = ListBox1.SelectedIndex
@@ -343,7 +343,7 @@ Partial Public Class item_master_stationary
         End If
     End Sub
 
-    Private Sub Button12_Click(sender As Object, e As EventArgs)
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles btn_pck_add_item.Click
         Try
 
             If ListBox1.SelectedItems.Count > 0 Then
@@ -384,7 +384,7 @@ Partial Public Class item_master_stationary
         End Try
     End Sub
 
-    Private Sub Button11_Click(sender As Object, e As EventArgs)
+    Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
         On Error Resume Next
         ' The first group cannot move up.
         If ListBox1.SelectedIndex = 0 Then Exit Sub
@@ -392,18 +392,18 @@ Partial Public Class item_master_stationary
 
     End Sub
 
-    Private Sub Button7_Click(sender As Object, e As EventArgs)
+    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
         On Error Resume Next
         ' The last group cannot move down.
         If ListBox1.SelectedIndex = ListBox1.Items.Count - 1 Then Exit Sub
         If ListBox1.Items.Count > 0 Then ListBox1.SelectedIndex += 1
     End Sub
 
-    Private Sub Button12_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button12_Click_1(sender As Object, e As EventArgs) Handles Button12.Click
         add_new_price_list_record()
     End Sub
 
-    Private Sub Button13_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button13_Click_1(sender As Object, e As EventArgs) Handles Button13.Click
         If Not IsNothing(dst_item) Then
             If txt_item_code.Text <> "" Then
                 If Code.MsgBox("Are you want to remove sected barcode?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
@@ -438,7 +438,7 @@ Partial Public Class item_master_stationary
         End If
     End Sub
 
-    Private Sub txt_max_disc_per_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txt_max_disc_per_TextChanged(sender As Object, e As EventArgs) Handles txt_max_disc_per.TextChanged
         On Error Resume Next
         If IsNothing(dst_item) Then Exit Sub
         If txt_item_code.Text = "" Then Exit Sub
