@@ -457,7 +457,7 @@ Namespace Rendering
         End Function
 
         Private Shared Function ResolveFitMode(element As ImageElement) As ImageFitMode
-            If element.FitMode <> ImageFitMode.Auto Then Return element.FitMode
+            If element.FitMode <> ImageFitMode.Automatic Then Return element.FitMode
             Return If(element.KeepAspectRatio, ImageFitMode.Contain, ImageFitMode.Stretch)
         End Function
 
@@ -527,7 +527,7 @@ Namespace Rendering
         End Function
 
         Private Shared Sub DrawWithRotation(g As Graphics, element As LabelElement, rect As RectangleF, drawAction As Action(Of RectangleF))
-            If element.Rotation = ElementRotation.None Then
+            If element.Rotation = ElementRotation.Rotate0 Then
                 drawAction(rect)
                 Return
             End If

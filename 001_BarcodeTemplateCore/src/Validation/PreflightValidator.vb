@@ -75,7 +75,7 @@ Namespace Validation
 
         Private Sub ValidateTemplateStructure(report As PreflightReport, template As LabelTemplate)
             Dim [structure] = _templateValidator.Validate(template)
-            For Each err In [structure].Errors
+            For Each err As String In [structure].Errors
                 report.AddIssue(PreflightIssueSeverity.Error, "Template", "", "", err)
             Next
             For Each warning In [structure].Warnings
@@ -296,7 +296,7 @@ Namespace Validation
                 End If
 
                 Dim validation = _barcodeValidator.Validate(element, data)
-                For Each err In validation.Errors
+                For Each err As String In validation.Errors
                     report.AddIssue(PreflightIssueSeverity.Error, "Barcode", sample.Name, ElementCaption(element), err)
                 Next
                 For Each warning In validation.Warnings

@@ -37,7 +37,7 @@ Namespace Validation
                 If TypeOf e Is TextElement Then
                     Dim textElement = DirectCast(e, TextElement)
                     ' Font size limits are checked only when auto-fit is enabled.
-                    If textElement.AutoFitMode <> AutoFitMode.None Then
+                    If textElement.AutoFitMode <> TextAutoFitMode.None Then
                         If textElement.MinFontSizePt <= 0F Then result.AddError($"Text element '{e.Name}' minimum font size must be greater than zero.")
                         If textElement.MaxFontSizePt <= 0F Then result.AddError($"Text element '{e.Name}' maximum font size must be greater than zero.")
                         If textElement.MaxFontSizePt < textElement.MinFontSizePt Then result.AddError($"Text element '{e.Name}' maximum font size must be greater than or equal to minimum font size.")
