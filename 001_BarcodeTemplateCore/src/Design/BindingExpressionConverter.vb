@@ -1,11 +1,9 @@
 Imports System.ComponentModel
-Imports System.Reflection
-Imports BarcodeTemplate.Core.Data
 
 Namespace Design
     ''' <summary>
-    ''' Offers a {Token} for each LabelData field that TemplateVariableResolver can fill; any other
-    ''' expression may still be typed.
+    ''' Offers the catalog's token expressions in the property grid; any other expression may still
+    ''' be typed.
     ''' </summary>
     Public Class BindingExpressionConverter
         Inherits StringConverter
@@ -19,10 +17,7 @@ Namespace Design
         End Function
 
         Public Overrides Function GetStandardValues(context As ITypeDescriptorContext) As StandardValuesCollection
-            Dim tokens = GetType(LabelData).GetProperties(BindingFlags.Instance Or BindingFlags.Public).
-                Where(Function(p) p.Name <> NameOf(LabelData.Extra)).
-                Select(Function(p) "{" & p.Name & "}").ToArray()
-            Return New StandardValuesCollection(tokens)
+            Return New StandardValuesCollection(BindingExpressionCatalog.GetExpressions())
         End Function
     End Class
 End Namespace

@@ -13,7 +13,7 @@ Partial Public Class FrmTemplateDesigner
     Private ReadOnly _serializer As New XmlTemplateSerializer()
     Private _sqlConnectionString As String = ""
     Private _sqlCompanyCode As String = ""
-    Private _sqlPrinterMode As PrinterMode = PrinterMode.ThermalStrip
+    Private _sqlPrinterMode As PrinterMode = PrinterMode.ZplRaster
     Private _lastAutoRecoverySnapshot As String = ""
     ''' <summary>
     ''' Undo and redo keep whole serialized templates as strings rather than individual edit

@@ -175,7 +175,7 @@ Partial Public Class FrmTemplateDesigner
         tabsSide.ShowToolTips = True
 
         ' Every tracked page gets the tooltip, including pages that are currently hidden.
-        For Each tab In _sideDocumentTabs
+        For Each tab As TabPage In _sideDocumentTabs
             If tab IsNot Nothing AndAlso Not tab.IsDisposed Then
                 tab.ToolTipText = "Close this document tab. Right-click the tab strip to reopen closed panels."
             End If
@@ -332,7 +332,7 @@ Partial Public Class FrmTemplateDesigner
 
         _sideTabsMenu.Items.Add(New ToolStripSeparator())
 
-        For Each tab In hiddenTabs
+        For Each tab As TabPage In hiddenTabs
             Dim openItem As New ToolStripMenuItem("Open " & tab.Text)
             openItem.Tag = tab
             AddHandler openItem.Click, AddressOf SideTabsOpenMenuItem_Click
@@ -362,7 +362,7 @@ Partial Public Class FrmTemplateDesigner
         Dim hiddenTabs As New List(Of TabPage)()
         If tabsSide Is Nothing Then Return hiddenTabs
 
-        For Each tab In _sideDocumentTabs
+        For Each tab As TabPage In _sideDocumentTabs
             ' A tab counts as hidden when it is tracked, not disposed and absent from the strip.
             If tab IsNot Nothing AndAlso Not tab.IsDisposed AndAlso Not tabsSide.TabPages.Contains(tab) Then
                 hiddenTabs.Add(tab)

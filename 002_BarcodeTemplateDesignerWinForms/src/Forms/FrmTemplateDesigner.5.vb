@@ -26,7 +26,7 @@ Namespace Forms
             EnsureSideDocumentTabsTracked()
 
             Dim selectedTab = tabsSide.SelectedTab
-            For Each tab In _sideDocumentTabs
+            For Each tab As TabPage In _sideDocumentTabs
                 If tab Is Nothing OrElse tab.IsDisposed Then Continue For
                 EnsureSideDocumentTabVisible(tab)
             Next
@@ -185,7 +185,7 @@ Namespace Forms
             ' tab pages already moved out of tabsSide, so it returns early.
             If _inspectorDockContents.Count > 0 Then Return
 
-            For Each tab In _sideDocumentTabs
+            For Each tab As TabPage In _sideDocumentTabs
                 If tab Is Nothing OrElse tab.IsDisposed Then Continue For
 
                 If tabsSide IsNot Nothing AndAlso Not tabsSide.IsDisposed AndAlso tabsSide.TabPages.Contains(tab) Then
@@ -212,7 +212,7 @@ Namespace Forms
         Private Sub ShowInspectorDockContents()
             Dim firstContent As WeifenLuo.WinFormsUI.Docking.DockContent = Nothing
 
-            For Each tab In _sideDocumentTabs
+            For Each tab As TabPage In _sideDocumentTabs
                 Dim content = GetInspectorDockContent(tab)
                 If content Is Nothing Then Continue For
 
@@ -365,7 +365,7 @@ Namespace Forms
 
             Dim firstRestored As WeifenLuo.WinFormsUI.Docking.DockContent = Nothing
 
-            For Each tab In _sideDocumentTabs
+            For Each tab As TabPage In _sideDocumentTabs
                 Dim content = GetInspectorDockContent(tab)
                 If content Is Nothing OrElse content.IsDisposed Then Continue For
 

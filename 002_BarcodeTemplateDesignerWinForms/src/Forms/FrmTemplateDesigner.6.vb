@@ -416,7 +416,7 @@ Partial Public Class FrmTemplateDesigner
             .HeightMm = 7D,
             .FontName = "Tahoma",
             .FontSizePt = 10,
-            .AutoFitMode = TextAutoFitMode.Shrink,
+            .AutoFitMode = TextAutoFitMode.ShrinkToFit,
             .MinFontSizePt = 5,
             .MaxFontSizePt = 16,
             .Bold = True,
