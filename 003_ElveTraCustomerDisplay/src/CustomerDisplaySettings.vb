@@ -353,8 +353,8 @@ Public Class CustomerDisplaySettings
     Public Function IsVfdDisplay() As Boolean
         Select Case GetDisplayType()
             Case CustomerDisplayType.SerialPole,
-                 CustomerDisplayType.SerialVfd,
-                 CustomerDisplayType.UsbPrinter,
+                 CustomerDisplayType.EscPos,
+                 CustomerDisplayType.NetworkTcp,
                  CustomerDisplayType.OposLineDisplay
                 Return True
             Case Else
