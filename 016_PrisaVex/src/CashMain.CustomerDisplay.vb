@@ -147,7 +147,7 @@ Public Class CashMainCustomerDisplayController
             EnsureSettingsLoaded()
             If settings Is Nothing Then Return False
             settings.EnsureDefaults()
-            Return settings.Enabled AndAlso settings.GetDisplayType() <> ElveTra.CustomerDisplay.DisplayType.None
+            Return settings.Enabled AndAlso settings.GetDisplayType() <> ElveTra.CustomerDisplay.CustomerDisplayType.None
         Catch ex As Exception
             LogCustomerDisplayWarning("Runtime enabled check", ex)
             Return False

@@ -158,13 +158,13 @@ END"
         End If
 
         Select Case settings.GetDisplayType()
-            Case CustomerDisplayType.LegacyPole, CustomerDisplayType.SerialDisplay
+            Case CustomerDisplayType.SerialPole, CustomerDisplayType.EscPos
                 Return String.Format("{0} - {1}", settings.DisplayType, If(settings.Serial Is Nothing, "", settings.Serial.PortName))
-            Case CustomerDisplayType.Network
+            Case CustomerDisplayType.NetworkTcp
                 Return String.Format("{0} - {1}", settings.DisplayType, If(settings.Network Is Nothing, "", settings.Network.Host & ":" & settings.Network.Port.ToString()))
             Case CustomerDisplayType.SecondScreen
                 Return String.Format("{0} - Screen {1}", settings.DisplayType, If(settings.SecondScreen Is Nothing, "0", settings.SecondScreen.ScreenIndex.ToString()))
-            Case CustomerDisplayType.Opos
+            Case CustomerDisplayType.OposLineDisplay
                 Return String.Format("{0} - {1}", settings.DisplayType, If(settings.Opos Is Nothing, "", settings.Opos.DeviceName))
             Case Else
                 Return settings.DisplayType
@@ -184,7 +184,7 @@ END"
             Return CreateDisabledSettings()
         End If
 
-        Dim settings As CustomerDisplaySettings = CustomerDisplaySettings.CreateDefault(CustomerDisplayType.LegacyPole)
+        Dim settings As CustomerDisplaySettings = CustomerDisplaySettings.CreateDefault(CustomerDisplayType.SerialPole)
         settings.Enabled = True
         ' For example, port 3 gives "COM3", and the summary then ends in "- COM3".
         settings.Serial.PortName = "COM" & legacyPolePort.ToString()
