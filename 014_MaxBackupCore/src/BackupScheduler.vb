@@ -49,10 +49,10 @@ Public Class BackupScheduler
 
             Try
                 ' The token only stops the task from starting, because ExecuteDeviceBackup
-                ' does not receive it. A result that is Nothing or has Success other than 1 is
-                ' logged as failed.
+                ' does not receive it. A result that is Nothing or has Success False is logged
+                ' as failed.
                 Dim result = Await Task.Run(Function() jobService.ExecuteDeviceBackup(device), token).ConfigureAwait(True)
-                Dim statusText = If(result Is Nothing OrElse result.Success <> 1, "failed", "completed")
+                Dim statusText = If(result Is Nothing OrElse Not result.Success, "failed", "completed")
                 BackupLogger.Info("Backup " & statusText & " for device " & If(device Is Nothing, "unknown", device.Device_Name))
             Catch ex As OperationCanceledException
                 BackupLogger.Info("Backup canceled for device " & If(device Is Nothing, "unknown", device.Device_Name))

@@ -22,7 +22,7 @@ Public Class BackupUploadClient
     Private Shared Function ResolveUploadUrl(uploadUrl As String) As String
         If Not String.IsNullOrWhiteSpace(uploadUrl) Then Return uploadUrl.Trim()
 
-        Dim configured = Configuration.ConfigurationManager.AppSettings("MaxBackup.UploadUrl")
+        Dim configured = Global.System.Configuration.ConfigurationManager.AppSettings("MaxBackup.UploadUrl")
         If Not String.IsNullOrWhiteSpace(configured) Then Return configured.Trim()
 
         Return DefaultUploadUrl
@@ -33,7 +33,7 @@ Public Class BackupUploadClient
     ''' minutes; "120" gives two minutes.
     ''' </summary>
     Private Shared Function ResolveUploadTimeout() As TimeSpan
-        Dim configured = Configuration.ConfigurationManager.AppSettings("MaxBackup.UploadTimeoutSeconds")
+        Dim configured = Global.System.Configuration.ConfigurationManager.AppSettings("MaxBackup.UploadTimeoutSeconds")
         Dim seconds As Integer
         If Integer.TryParse(configured, seconds) AndAlso seconds > 0 Then
             Return TimeSpan.FromSeconds(CDbl(seconds))

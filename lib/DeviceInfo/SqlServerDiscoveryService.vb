@@ -4,6 +4,7 @@ Imports System.Data.SqlClient
 Imports System.ServiceProcess
 Imports Microsoft.Win32
 
+Namespace MaxBackup.Core
 ''' <summary>
 ''' Provides service and registry based discovery for SQL Server instances along with helper SQL discovery APIs.
 ''' </summary>
@@ -260,3 +261,4 @@ Public Class SqlServerDiscoveryService
         Next
     End Sub
 End Class
+End Namespace

@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 
+Namespace MaxBackup.Core
 ''' <summary>
 ''' Server and credentials. DatabaseName is the default catalog when no other catalog is given.
 ''' </summary>
@@ -50,3 +51,4 @@ Public Class SqlConnectionInfo
         }
     End Function
 End Class
+End Namespace
