@@ -2,12 +2,15 @@
 ''' A date field: a caption above a date picker. With ShowCheckBox the picker's check box tells
 ''' whether the date is in use (Checked), as screens read it for optional date filters.
 ''' </summary>
-<DefaultProperty("Value")>
+<DefaultEvent("ValueChanged"), DefaultProperty("Value")>
 Public Class usrBsDateField
     Inherits UserControl
 
     Private ReadOnly captionLabel As Label = NewCaption(DockStyle.Top)
-    Private ReadOnly datePicker As New DateTimePicker()
+    Private WithEvents datePicker As New DateTimePicker()
+
+    ''' <summary>Raised when the picker's date or its check box changes.</summary>
+    Public Event ValueChanged As EventHandler
 
     Public Sub New()
         datePicker.Dock = DockStyle.Top
@@ -67,4 +70,8 @@ Public Class usrBsDateField
             datePicker.Format = value
         End Set
     End Property
+
+    Private Sub datePicker_ValueChanged(sender As Object, e As EventArgs) Handles datePicker.ValueChanged
+        RaiseEvent ValueChanged(Me, e)
+    End Sub
 End Class
