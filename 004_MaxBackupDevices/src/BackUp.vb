@@ -33,7 +33,6 @@ Public Class BackUp
                 Return sc.Status
             End Using
         Catch ex As Exception
-            MsgBox("GetServiceStatus: " & ex.Message, MsgBoxStyle.Critical, "GetServiceStatus")
             Return Nothing
         End Try
     End Function

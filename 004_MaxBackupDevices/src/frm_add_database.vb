@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 Imports DeviceInfo
 Public Class frm_add_database
     Private Default_password As String
@@ -41,7 +41,7 @@ Public Class frm_add_database
             End If
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(ex.Message, EventLogEntryType.Error)
+            GreenTechEventViewer.GreenTechEvent.Message(ex.Message, EventLogEntryType.Error)
             MsgBox(ex.Message)
         End Try
     End Sub
@@ -163,7 +163,7 @@ Public Class frm_add_database
             Return True
 
         Catch ex As Exception
-            SolviLorEvent.Message("Check: " & ex.Message, EventLogEntryType.Error)
+            GreenTechEvent.Message("Check: " & ex.Message, EventLogEntryType.Error)
             MsgBox("Check: " & ex.Message, MsgBoxStyle.Critical, "Check")
             Return False
         End Try
@@ -231,7 +231,7 @@ Public Class frm_add_database
             Return Nothing
 
         Catch ex As Exception
-            SolviLorEvent.Message(ex.Message, EventLogEntryType.Error)
+            GreenTechEvent.Message(ex.Message, EventLogEntryType.Error)
             MsgBox(ex.Message)
         End Try
 
@@ -293,7 +293,7 @@ Public Class frm_add_database
     Public Function Load_Connection_File() As Boolean
         Try
 
-            Dim _gtc As SolviLorConnections.SolviLorConnection = SolviLorConnections.MyRegistryConnection.Get_Connection(False, Nothing)
+            Dim _gtc As GreenTechConnections.GreenTechConnection = GreenTechConnections.MyRegistryConnection.Get_Connection(False, Nothing)
             If Not IsNothing(_gtc.Server_Name) Then
                 If _gtc.Server_Name <> "" Then
                     con = New Connection_details
