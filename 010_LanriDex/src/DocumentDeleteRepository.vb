@@ -14,7 +14,7 @@ Public NotInheritable Class DocumentDeleteRepository
     ''' </summary>
     Private Shared Sub LogError(ByVal fn As String, ByVal ex As Exception)
         Try
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
                 fn & " failed: " & ex.Message,
                 Diagnostics.EventLogEntryType.Error,
                 System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)

@@ -76,7 +76,7 @@ Public Class DocumentMasterModel
             .Sum(Function(i) i.NetPrice)
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             "BaseAmount failed: " & ex.Message,
             EventLogEntryType.Error,
             Nothing)
@@ -142,7 +142,7 @@ Public Class DocumentMasterModel
             Dim cloneDoc As DocumentMasterModel = JsonConvert.DeserializeObject(Of DocumentMasterModel)(jsonOriginal)
             Return cloneDoc
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
         $"DocumentMasterModel.Clone failed: {ex.Message}",
         EventLogEntryType.Error,
             MethodBase.GetCurrentMethod.DeclaringType.FullName)

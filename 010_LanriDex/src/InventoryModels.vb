@@ -1,4 +1,4 @@
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 Imports System.ComponentModel
 Imports System.IO
 Imports System.Xml.Serialization
@@ -348,7 +348,7 @@ Public Class cl_shortcut
                 Return sw.ToString()
             End Using
         Catch ex As Exception
-            SolviLorEvent.Message("SerializeShortcut cl_shortcut: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message("SerializeShortcut cl_shortcut: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return String.Empty
         End Try
     End Function
@@ -365,7 +365,7 @@ Public Class cl_shortcut
                 Return CType(xs.Deserialize(sr), cl_shortcut)
             End Using
         Catch ex As Exception
-            SolviLorEvent.Message("DeserializeShortcut cl_shortcut: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message("DeserializeShortcut cl_shortcut: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return New cl_shortcut()
         End Try
     End Function

@@ -1,12 +1,12 @@
 Imports System.Data.SqlClient
 Imports System.Drawing.Imaging
 Imports System.IO
-Imports SolviLorConnections
-Imports SolviLorEventViewer
+Imports GreenTechConnections
+Imports GreenTechEventViewer
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Serialization
 Imports Newtonsoft.Json.Converters
-Imports SolviLorTaxManager
+Imports GreenTechTaxManager
 Public Class LanriDex
     Public Shared Function get_system_parameter_value(code As String) As Object
         Try
@@ -51,14 +51,14 @@ Public Class LanriDex
         End If
     End Function
 
-    Private Shared _selectedConnectionDetails As SolviLorConnections.SolviLorConnection
+    Private Shared _selectedConnectionDetails As GreenTechConnections.GreenTechConnection
     Private Shared _connString As String
 
-    Public Shared Property selectedConnectionDetails As SolviLorConnections.SolviLorConnection
+    Public Shared Property selectedConnectionDetails As GreenTechConnections.GreenTechConnection
         Get
             Return _selectedConnectionDetails
         End Get
-        Set(value As SolviLorConnections.SolviLorConnection)
+        Set(value As GreenTechConnections.GreenTechConnection)
             _selectedConnectionDetails = value
             ' A connection string is built only when server, database and user are set. The
             ' password may be empty.
@@ -183,7 +183,7 @@ Public Class LanriDex
     Public Shared Property Business_type As BusinessType = BusinessType.Retail
 
     Public Shared Property dstSystemParameter As DataSet
-    Public Shared Property SysTaxHeaders As List(Of SolviLorTaxManager.SysTaxHeader)
+    Public Shared Property SysTaxHeaders As List(Of GreenTechTaxManager.SysTaxHeader)
 
     ''' <summary>
     ''' Falls back to TaxDataLoader.NoTaxHeader on an empty list, no match, or an error.
@@ -197,7 +197,7 @@ Public Class LanriDex
             If taxHeader IsNot Nothing Then Return taxHeader
             Return TaxDataLoader.NoTaxHeader
         Catch ex As Exception
-            SolviLorEvent.Message("GetTaxHeader: " & ex.Message,
+            GreenTechEvent.Message("GetTaxHeader: " & ex.Message,
                                     EventLogEntryType.Error,
                                     System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return TaxDataLoader.NoTaxHeader
@@ -318,7 +318,7 @@ Public Class LanriDex
                 Return $"data:{dataUriMime};base64,{base64String}"
             End Using
         Catch ex As Exception
-            SolviLorEvent.Message(procedureName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message(procedureName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return String.Empty
         End Try
     End Function
@@ -391,7 +391,7 @@ Public Class LanriDex
                 End Using
             End Using
         Catch ex As Exception
-            SolviLorEvent.Message(procedureName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message(procedureName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             MsgBox(procedureName & ": " & ex.Message, MsgBoxStyle.Critical)
             Return Nothing
         End Try

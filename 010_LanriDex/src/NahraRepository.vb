@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
 Imports System.Data.SqlClient
 Imports System.Reflection
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 
 ''' <summary>
 ''' Shared helpers that read the registry workbook, write it into nahraItemsDetail and search that
@@ -87,7 +87,7 @@ Public Class NahraRepository
             Return list
 
         Catch ex As Exception
-            SolviLorEvent.Message(
+            GreenTechEvent.Message(
             "LoadNahraListFromExcel failed: " & ex.Message,
             EventLogEntryType.[Error],
             MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -272,7 +272,7 @@ END", cn, tx)
             Return inserted
 
         Catch ex As Exception
-            SolviLorEvent.Message(
+            GreenTechEvent.Message(
             "UpsertNahraItems failed: " & ex.Message,
             EventLogEntryType.[Error],
             MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -348,7 +348,7 @@ END", cn, tx)
         Catch ex As Exception
             ' The list is still returned after an error, so it may hold the rows read before the
             ' failure.
-            SolviLorEvent.Message(
+            GreenTechEvent.Message(
             "SearchNahraItems failed: " & ex.Message,
             EventLogEntryType.[Error],
             MethodBase.GetCurrentMethod().DeclaringType.FullName)

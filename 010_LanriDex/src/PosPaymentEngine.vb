@@ -146,7 +146,7 @@ Public NotInheritable Class PosPaymentEngine
             Return True
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(methodName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(methodName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.FullName)
             Throw New InvalidOperationException(methodName & ": " & ex.Message, ex)
         End Try
     End Function
@@ -169,7 +169,7 @@ Public NotInheritable Class PosPaymentEngine
             End If
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             methodName & ": " & ex.Message,
             EventLogEntryType.Error,
             System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.FullName)
@@ -285,7 +285,7 @@ WHERE code = @mode;", conn)
             End If
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(methodName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(methodName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.FullName)
             Return 0D
         End Try
     End Function

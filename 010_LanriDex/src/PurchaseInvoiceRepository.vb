@@ -193,7 +193,7 @@ Public NotInheritable Class PurchaseInvoiceRepository
                             tran.Rollback()
                         Catch
                         End Try
-                        SolviLorEventViewer.SolviLorEvent.Message(
+                        GreenTechEventViewer.GreenTechEvent.Message(
                         FN & " failed: " & ex.Message,
                         EventLogEntryType.Error,
                         MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -206,7 +206,7 @@ Public NotInheritable Class PurchaseInvoiceRepository
         Catch ex As Exception
             ' This is reached for failures outside the inner block, such as BeginTransaction
             ' throwing.
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             FN & " outer failed: " & ex.Message,
             EventLogEntryType.Error,
             MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -235,7 +235,7 @@ Public NotInheritable Class PurchaseInvoiceRepository
             docRef = NzStr(Auto_Generate(cmd, docType, branchCode))
             Return docRef
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message("PrepareDocumentRef failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message("PrepareDocumentRef failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return ""
         End Try
     End Function
@@ -321,7 +321,7 @@ END"
             cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return False
         End Try
     End Function
@@ -369,7 +369,7 @@ END"
             Next
             Return True
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return False
         End Try
     End Function
@@ -533,7 +533,7 @@ SET @tran_trn = SCOPE_IDENTITY();"
             Return tranTrn
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return 0
         End Try
     End Function
@@ -578,7 +578,7 @@ WHERE doc_ref=@doc_ref;"
             Return True
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return False
         End Try
     End Function
@@ -622,7 +622,7 @@ WHERE doc_ref=@doc_ref;"
         )
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             FN & ex.Message,
             EventLogEntryType.Error,
             MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -830,7 +830,7 @@ WHERE pos_id=@pos_id"
             Return invHeader
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             FN & ex.Message,
             EventLogEntryType.Error,
             MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -893,7 +893,7 @@ WHERE doc_ref = @doc_ref;"
 
             ctx.PosCash.DocumentID = docId
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & " failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & " failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
         End Try
     End Sub
 
@@ -1052,7 +1052,7 @@ WHERE doc_ref=@po_doc_ref;"
             Return True
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return False
         End Try
     End Function
@@ -1150,7 +1150,7 @@ WHERE doc_ref=@po_doc_ref;"
             Return MapPOToDocumentMaster(drHead, ds.Tables(1))
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             FN & " failed: " & ex.Message,
             EventLogEntryType.Error,
             MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -1249,7 +1249,7 @@ ORDER BY d.TRN;", con)
                 End Using
             End Using
         Catch ex As Exception
-                SolviLorEventViewer.SolviLorEvent.Message(
+                GreenTechEventViewer.GreenTechEvent.Message(
                 fn & " failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
                 Return Nothing
         End Try
@@ -1359,7 +1359,7 @@ ORDER BY d.TRN;", con)
             Return stock
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(GetFullExceptionDetails(FN, ex), EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(GetFullExceptionDetails(FN, ex), EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return Nothing
         End Try
     End Function

@@ -86,7 +86,7 @@ Public Class RestaurantTableTranModel
             If String.IsNullOrWhiteSpace(json) Then Return Nothing
             Return JsonConvert.DeserializeObject(Of RestaurantTableTranModel)(json, JsonSettings)
         Catch ex As Exception
-            Call SolviLorEventViewer.SolviLorEvent.Message(s & " " & ex.Message, EventLogEntryType.Error)
+            Call GreenTechEventViewer.GreenTechEvent.Message(s & " " & ex.Message, EventLogEntryType.Error)
             Return Nothing
         End Try
     End Function
@@ -96,7 +96,7 @@ Public Class RestaurantTableTranModel
         Try
             Return JsonConvert.SerializeObject(Me, If(indented, Formatting.Indented, Formatting.None), JsonSettings)
         Catch ex As Exception
-            Call SolviLorEventViewer.SolviLorEvent.Message(s & " " & ex.Message, EventLogEntryType.Error)
+            Call GreenTechEventViewer.GreenTechEvent.Message(s & " " & ex.Message, EventLogEntryType.Error)
             ' On failure this returns an empty string, not Nothing, and passing that back to
             ' FromJson yields Nothing.
             Return ""
@@ -179,7 +179,7 @@ Public Class RestaurantTableMaster
             ' table unchanged.
             Return cloned
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message("RestaurantTableMaster.Clone failed " & ex.Message, EventLogEntryType.Error)
+            GreenTechEventViewer.GreenTechEvent.Message("RestaurantTableMaster.Clone failed " & ex.Message, EventLogEntryType.Error)
             Return Nothing
         End Try
     End Function

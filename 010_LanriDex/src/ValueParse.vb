@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 
 Public NotInheritable Class ValueParse
     Private Sub New()
@@ -18,7 +18,7 @@ Public NotInheritable Class ValueParse
             If TypeOf v Is String AndAlso String.IsNullOrWhiteSpace(CStr(v)) Then Return True
             Return False
         Catch ex As Exception
-            SolviLorEvent.Message($"ValueParse.IsNullOrEmpty : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message($"ValueParse.IsNullOrEmpty : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return True
         End Try
     End Function
@@ -30,7 +30,7 @@ Public NotInheritable Class ValueParse
             ' Only this path trims. The default is returned as given, untrimmed.
             Return CStr(v).Trim()
         Catch ex As Exception
-            SolviLorEvent.Message($"ValueParse.ToStr : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message($"ValueParse.ToStr : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return def.ToString()
         End Try
     End Function
@@ -46,7 +46,7 @@ Public NotInheritable Class ValueParse
             If Integer.TryParse(v.ToString(), parsed) Then Return parsed
             Return def
         Catch ex As Exception
-            SolviLorEvent.Message($"ValueParse.ToInt : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message($"ValueParse.ToInt : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return def
         End Try
     End Function
@@ -61,7 +61,7 @@ Public NotInheritable Class ValueParse
             If Decimal.TryParse(v.ToString(), parsed) Then Return parsed
             Return def
         Catch ex As Exception
-            SolviLorEvent.Message($"ValueParse.ToDec : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message($"ValueParse.ToDec : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return def
         End Try
     End Function
@@ -77,7 +77,7 @@ Public NotInheritable Class ValueParse
                 Case Else : Return def
             End Select
         Catch ex As Exception
-            SolviLorEvent.Message($"ValueParse.ToBool : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message($"ValueParse.ToBool : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return def
         End Try
     End Function
@@ -92,7 +92,7 @@ Public NotInheritable Class ValueParse
             If DateTime.TryParse(v.ToString(), parsed) Then Return parsed
             Return def
         Catch ex As Exception
-            SolviLorEvent.Message($"ValueParse.ToDate : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message($"ValueParse.ToDate : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return def
         End Try
     End Function

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 Imports System.Drawing
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 Imports Newtonsoft.Json
 
 ''' <summary>
@@ -57,7 +57,7 @@ Public Class VehicleCardDocumentMasterModel
             }
             Return JsonConvert.DeserializeObject(Of VehicleCardDocumentMasterModel)(json, setting)
         Catch ex As Exception
-            SolviLorEvent.Message($"VehicleCardDocumentMasterModel.FromJson failed: {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message($"VehicleCardDocumentMasterModel.FromJson failed: {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return Nothing
         End Try
     End Function
@@ -71,7 +71,7 @@ Public Class VehicleCardDocumentMasterModel
             ' Public properties inherited from DocumentMasterModel are written too.
             Return JsonConvert.SerializeObject(Me, jsonFormatting, setting)
         Catch ex As Exception
-            SolviLorEvent.Message($"VehicleCardDocumentMasterModel.ToJson failed: {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message($"VehicleCardDocumentMasterModel.ToJson failed: {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             ' An empty string here makes FromJson return Nothing.
             Return String.Empty
         End Try

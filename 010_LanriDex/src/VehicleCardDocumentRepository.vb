@@ -18,7 +18,7 @@ Public NotInheritable Class VehicleCardDocumentRepository
     ''' </summary>
     Private Shared Sub HandleError(fn As String, ex As Exception, Optional more As String = Nothing)
         Try
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
                 $"{fn} failed: {ex.Message}{If(String.IsNullOrWhiteSpace(more), "", " | " & more)}",
                 EventLogEntryType.Error,
                 System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.FullName)

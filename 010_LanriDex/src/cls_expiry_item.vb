@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Text
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 
 ''' <summary>
 ''' Writes expiry-tracked quantities through stored procedures on a command the caller supplies. The
@@ -74,7 +74,7 @@ Public Class cls_expiry_item
         Catch ex As Exception
             ' Errors are logged and turned into False. The transaction is left open, so the caller
             ' must check the result and roll back.
-            SolviLorEvent.Message("Update_Expiry_Sold_Item: " & ex.Message, EventLogEntryType.Error, Nothing)
+            GreenTechEvent.Message("Update_Expiry_Sold_Item: " & ex.Message, EventLogEntryType.Error, Nothing)
             Return False
         End Try
     End Function

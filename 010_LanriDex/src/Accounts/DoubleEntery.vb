@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
-Imports SolviLorConnections
-Imports SolviLorEventViewer
-Imports SolviLorTaxManager
+Imports GreenTechConnections
+Imports GreenTechEventViewer
+Imports GreenTechTaxManager
 Imports Newtonsoft.Json
 Imports zxc = ZXing
 

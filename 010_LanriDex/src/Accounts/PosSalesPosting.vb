@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Data.SqlTypes
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 
 Namespace Accounts
 Public NotInheritable Class PosSalesPosting
@@ -95,7 +95,7 @@ Public NotInheritable Class PosSalesPosting
                         Else
                             ' A false result here is only logged; the loop goes on and the other
                             ' shifts are still committed.
-                            SolviLorEvent.Message(
+                            GreenTechEvent.Message(
                             "Update_Tran failed for shift " & t.ShiftId,
                             EventLogEntryType.Error,
                             "Max Accounts")
@@ -116,7 +116,7 @@ Public NotInheritable Class PosSalesPosting
         Catch ex As Exception
             ' Every failure, including one in the load queries, ends here as a log entry and
             ' False. No exception reaches the caller.
-            SolviLorEvent.Message("PostSalesToAccounting failed " & ex.Message, EventLogEntryType.Error, "Max Accounts")
+            GreenTechEvent.Message("PostSalesToAccounting failed " & ex.Message, EventLogEntryType.Error, "Max Accounts")
             Return False
         End Try
 

@@ -57,7 +57,7 @@ Namespace Accounts
 		''' </summary>
 		Public Shared Function Update_Tran(header As DoubleEntery, cn As SqlConnection, trn As SqlTransaction, userId As String, ByVal Default_Currency_Code As String, Optional ScreenMode As EnteryMode = EnteryMode.NormalEntery) As Boolean
 			If header IsNot Nothing Then
-				SolviLorEventViewer.SolviLorEvent.Message(header.ToJson(False), EventLogEntryType.Warning, Nothing)
+				GreenTechEventViewer.GreenTechEvent.Message(header.ToJson(False), EventLogEntryType.Warning, Nothing)
 			End If
 			If header Is Nothing Then Return False
 			If cn Is Nothing OrElse cn.State <> ConnectionState.Open Then Return False
@@ -532,7 +532,7 @@ WHERE tran_ref = @tran_ref;"
 					msg &= Environment.NewLine & extra
 				End If
 
-				SolviLorEventViewer.SolviLorEvent.Message(msg, EventLogEntryType.Error,
+				GreenTechEventViewer.GreenTechEvent.Message(msg, EventLogEntryType.Error,
 				System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
 			Catch
 			End Try

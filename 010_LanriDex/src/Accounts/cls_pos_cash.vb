@@ -1,6 +1,6 @@
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 Imports System.Data.SqlClient
-Imports SolviLorConnections
+Imports GreenTechConnections
 Imports CrystalDecisions.CrystalReports.Engine
 Imports System.Drawing.Printing
 
@@ -17,7 +17,7 @@ Public NotInheritable Class cls_pos_cash
     ''' </summary>
     Private Shared Sub LogErr(fn As String, ex As Exception)
         Try
-            SolviLorEventViewer.SolviLorEvent.Message(fn & " failed: " & ex.Message,
+            GreenTechEventViewer.GreenTechEvent.Message(fn & " failed: " & ex.Message,
                 EventLogEntryType.Error,
                 System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
         Catch

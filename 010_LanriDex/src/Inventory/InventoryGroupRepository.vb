@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports System.Data
 Imports System.Data.SqlClient
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 Imports System.Xml.Serialization
 
 Namespace Inventory
@@ -59,7 +59,7 @@ Namespace Inventory
                     Catch
                     End Try
                 End If
-                SolviLorEvent.Message(opName & ": " & ex.Message, EventLogEntryType.Error, GetType(InventoryGroupRepository).FullName)
+                GreenTechEvent.Message(opName & ": " & ex.Message, EventLogEntryType.Error, GetType(InventoryGroupRepository).FullName)
                 Throw
             Finally
                 If ownsConnection AndAlso con IsNot Nothing Then

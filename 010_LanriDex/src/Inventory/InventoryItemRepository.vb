@@ -223,7 +223,7 @@ modifiy_date=getdate()
                     End If
                 End Using
             Catch ex As SqlException
-                SolviLorEventViewer.SolviLorEvent.Message("UpsertItemCore-saving image: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+                GreenTechEventViewer.GreenTechEvent.Message("UpsertItemCore-saving image: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             End Try
 
             Try
@@ -257,7 +257,7 @@ modifiy_date=getdate()
                     End If
                 End Using
             Catch ex As SqlException
-                SolviLorEventViewer.SolviLorEvent.Message("UpsertItemCore-pos_kitchen_printer_items: " & ex.Message,
+                GreenTechEventViewer.GreenTechEvent.Message("UpsertItemCore-pos_kitchen_printer_items: " & ex.Message,
                                                            EventLogEntryType.Error,
                                                            System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
 
@@ -277,7 +277,7 @@ modifiy_date=getdate()
         Catch ex As Exception
             ' Every failure is rethrown wrapped in InvalidOperationException with the step's
             ' message prefixed.
-            SolviLorEventViewer.SolviLorEvent.Message("UpsertItemCore: " & ex.Message,
+            GreenTechEventViewer.GreenTechEvent.Message("UpsertItemCore: " & ex.Message,
                                                        EventLogEntryType.Error,
                                                        System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             ' Do NOT rollback here – caller owns tran
@@ -430,7 +430,7 @@ modifiy_date=getdate()
 
             Return True
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message("UpsertPriceListCore: " & ex.Message,
+            GreenTechEventViewer.GreenTechEvent.Message("UpsertPriceListCore: " & ex.Message,
                                                        EventLogEntryType.Error,
                                                        System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Throw New InvalidOperationException("UpsertPriceListCore:" & ex.Message, ex)
@@ -487,7 +487,7 @@ modifiy_date=getdate()
             End Using
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
                 "LoadBarcodeLengths: " & ex.Message,
                 EventLogEntryType.Error,
                 System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -576,7 +576,7 @@ modifiy_date=getdate()
 
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
                 "EnsureBarcodeExists: " & ex.Message,
                 EventLogEntryType.Error,
                 System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -969,7 +969,7 @@ modifiy_date=getdate()
                     row("status") = ex.Message
                 Next
             End If
-            SolviLorEventViewer.SolviLorEvent.Message("SaveInventoryItemMasterFast: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message("SaveInventoryItemMasterFast: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Throw New InvalidOperationException("SaveInventoryItemMasterFast:" & ex.Message, ex)
         End Try
     End Function
@@ -1120,7 +1120,7 @@ modifiy_date=getdate()
             Next
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message("MapExcelToInventoryModels: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message("MapExcelToInventoryModels: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Throw New InvalidOperationException("MapExcelToInventoryModels" & ex.Message, ex)
         End Try
         Return result
@@ -1310,7 +1310,7 @@ WHERE code = @code;", con)
             Return result
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message("FindItemByCode: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message("FindItemByCode: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Throw New InvalidOperationException("FindItemByCode" & ex.Message, ex)
         End Try
     End Function
@@ -1389,7 +1389,7 @@ WHERE d.item_code = @code;", con)
                 End Using
             End Using
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message("LoadItemPriceList: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message("LoadItemPriceList: " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
         End Try
         Return list
     End Function

@@ -49,7 +49,7 @@ Public Class InventoryStockProcess
                         ' Rolling back undoes the SC_TRAN rows, sc_qty and sc_stat together.
                         ' Rethrowing lets the caller see the failure.
                         transx.Rollback()
-                        SolviLorEventViewer.SolviLorEvent.Message(
+                        GreenTechEventViewer.GreenTechEvent.Message(
                         "InventoryStockProcess.ProcessStock " & ex.Message,
                         EventLogEntryType.Error,
                         System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -163,7 +163,7 @@ WHERE NOT EXISTS
 
             cmd.ExecuteNonQuery()
 
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             "UpdateScQty | DONE",
             EventLogEntryType.Information,
             System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -174,7 +174,7 @@ WHERE NOT EXISTS
             Dim st = New StackTrace(ex, True)
             Dim lineNo As Integer = If(st.FrameCount > 0, st.GetFrame(0).GetFileLineNumber(), 0)
 
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             "UpdateScQty | Line=" & lineNo & " | " & ex.Message,
             EventLogEntryType.Error,
             System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -218,7 +218,7 @@ CREATE TABLE #sc_stat_stage
             Dim st = New StackTrace(ex, True)
             Dim lineNo As Integer = If(st.FrameCount > 0, st.GetFrame(0).GetFileLineNumber(), 0)
 
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             "CreateTempScStat | Line: " & lineNo & " | " & ex.Message,
             Diagnostics.EventLogEntryType.Error,
             System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName
@@ -341,7 +341,7 @@ CREATE TABLE #sc_stat_stage
 
         Catch ex As Exception
 
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             "InventoryStockProcess.BulkInsertScTran " & ex.Message,
             EventLogEntryType.Error,
             System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -445,7 +445,7 @@ CREATE TABLE #sc_stat_stage
             Dim st = New StackTrace(ex, True)
             Dim lineNo As Integer = If(st.FrameCount > 0, st.GetFrame(0).GetFileLineNumber(), 0)
 
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             "BulkInsertTempScStat | Line: " & lineNo & " | " & ex.Message,
             Diagnostics.EventLogEntryType.Error,
             System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName
@@ -541,7 +541,7 @@ WHEN NOT MATCHED THEN
 
             cmd.ExecuteNonQuery()
 
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             "MergeScStat | DONE",
             EventLogEntryType.Information,
             System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -551,7 +551,7 @@ WHEN NOT MATCHED THEN
             Dim st = New StackTrace(ex, True)
             Dim lineNo As Integer = If(st.FrameCount > 0, st.GetFrame(0).GetFileLineNumber(), 0)
 
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             "MergeScStat | Line=" & lineNo & " | " & ex.Message,
             EventLogEntryType.Error,
             System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)

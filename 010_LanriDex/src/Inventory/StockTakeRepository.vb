@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Reflection
-Imports SolviLorEventViewer.SolviLorEvent
+Imports GreenTechEventViewer.GreenTechEvent
 
 Namespace Inventory
     Public Class StockTakeRepository

@@ -1,7 +1,7 @@
 Imports System.Data
 Imports System.Data.SqlClient
 Imports System.Reflection
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 Imports LanriDex.SolviLorDatabaseManagers
 Imports LanriDex.SolviLorGlblClass
 
@@ -143,7 +143,7 @@ VALUES (@log_id, @user_id, @user_name, @descr, @pos_id, @version);"
                 End If
                 ' The source passed is this class's full name,
                 ' LanriDex.SolviLorSecurity.UserTracking.
-                SolviLorEvent.Message(msg, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+                GreenTechEvent.Message(msg, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Catch
                 ' avoid throwing from logger
             End Try
