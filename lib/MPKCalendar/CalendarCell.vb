@@ -10,13 +10,15 @@ Public Class CalendarCell
         Style.Format = "d"
     End Sub
 
+    ''' <summary>Mono's text box cell would put its own text box editor in place of the date picker.</summary>
+    Private Shared ReadOnly OnMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+
     Public Overrides Sub InitializeEditingControl(rowIndex As Integer, initialFormattedValue As Object, dataGridViewCellStyle As DataGridViewCellStyle)
-        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
-        Dim picker = DirectCast(DataGridView.EditingControl, CalendarEditingControl)
+        If Not OnMono Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        Dim picker = TryCast(DataGridView.EditingControl, CalendarEditingControl)
+        If picker Is Nothing Then Return
         Dim current = GetValue(rowIndex)
-        If TypeOf current Is Date Then
-            picker.Value = CDate(current)
-        ElseIf current IsNot Nothing AndAlso Not IsDBNull(current) AndAlso IsDate(current) Then
+        If current IsNot Nothing AndAlso Not IsDBNull(current) AndAlso IsDate(current) Then
             picker.Value = CDate(current)
         Else
             picker.Value = Date.Today
