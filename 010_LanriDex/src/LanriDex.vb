@@ -266,7 +266,11 @@ Public Class LanriDex
 #Region "Image to Base 64 Conversions"
 
     ' Converts an Image object to a Base64 string with a dynamically selected MIME type
-    Public Shared Function ImageToBase64(img As Image, Optional jpegQuality As Long = 90) As String
+    ''' <summary>
+    ''' maxWidth and maxHeight above 0 first scale the image down to fit inside them; forcePng
+    ''' saves PNG whatever the pixel format.
+    ''' </summary>
+    Public Shared Function ImageToBase64(img As Image, Optional jpegQuality As Long = 90, Optional maxWidth As Integer = 0, Optional maxHeight As Integer = 0, Optional forcePng As Boolean = False) As String
         If img Is Nothing Then Return String.Empty
 
         Dim procedureName As String = "ImageToBase64"
@@ -276,7 +280,9 @@ Public Class LanriDex
             Dim mimeType As String = GetMimeFromImage(img)
 
             ' Determine data URI mime based on alpha pixel formats
-            Dim hasAlpha As Boolean = Image.IsAlphaPixelFormat(img.PixelFormat) OrElse Image.IsExtendedPixelFormat(img.PixelFormat)
+            Dim scale As Double = Math.Min(If(maxWidth > 0, maxWidth / img.Width, 1.0), If(maxHeight > 0, maxHeight / img.Height, 1.0))
+            If scale < 1.0 Then img = New Bitmap(img, Math.Max(1, CInt(img.Width * scale)), Math.Max(1, CInt(img.Height * scale)))
+            Dim hasAlpha As Boolean = forcePng OrElse Image.IsAlphaPixelFormat(img.PixelFormat) OrElse Image.IsExtendedPixelFormat(img.PixelFormat)
             Dim dataUriMime As String = If(hasAlpha, "image/png",
                                            If(mimeType.StartsWith("image/"), mimeType, "image/jpeg"))
 
@@ -640,6 +646,30 @@ re_generate:
         Document_Clearance
         Laundry
         Wedding_Hall
+        Restaurant
+        Laboratory
+        Clinic
+        Wholesale
+        Erp
+        Concert
+        Jazz
+        Cinema
+        Workshop
+        Trainer_Fee
+        TYRES
+        SpecialProduction
+        SUP
+        LawyerOffice
+        HighCarb
+        Grocery
+        ElectronicMarket
+        Bakery
+        Accountency
+        Abattoir
+        Education_Management_System
+        School_Management_System
+        Contracting_Management_System
+        Habitat_Hyper_Market_System
     End Enum
 
 End Class

@@ -19,6 +19,28 @@ Public NotInheritable Class PosSalesPosting
         Return PostCore(con, shiftId, Nothing, Nothing, userId, Default_Currency_Code)
     End Function
 
+    ''' <summary>
+    ''' PostSalesByShift with a result the shift-close screen can show; a failed save of a journal
+    ''' adds the error Transactions logged.
+    ''' </summary>
+    Public Shared Function PostSalesByShiftDetailed(con As SqlConnection, shiftId As Integer, userId As String, Default_Currency_Code As String) As PostingResult
+        Dim ok As Boolean = PostSalesByShift(con, shiftId, userId, Default_Currency_Code)
+        Return New PostingResult With {
+            .Success = ok,
+            .ShiftId = shiftId,
+            .Message = If(ok, "POS sales posted.", Transactions.GetLastFailureMessage("POS sales were not posted."))}
+    End Function
+
+    Public Class PostingResult
+        Public Property Success As Boolean
+        Public Property ShiftId As Integer
+        Public Property Message As String
+
+        Public Function ToDisplayText() As String
+            Return "Shift " & ShiftId & ": " & Message
+        End Function
+    End Class
+
     ' ---------------------------------------------------------------------
     ' Date-range based posting
     Public Shared Function PostSalesByDateRange(

@@ -84,6 +84,7 @@ Namespace Accounts
 		''' owns the transaction.
 		''' </summary>
 		Private Shared Function DoUpdate(header As DoubleEntery, cmd As SqlCommand, screenMode As EnteryMode, userId As String, ByVal Default_Currency_Code As String) As Boolean
+			_lastFailureMessage = Nothing
 			If header Is Nothing Then Return False
 			If cmd Is Nothing OrElse cmd.Connection Is Nothing OrElse cmd.Connection.State <> ConnectionState.Open Then Return False
 
@@ -520,6 +521,16 @@ WHERE tran_ref = @tran_ref;"
 			End Try
 		End Function
 
+		<ThreadStatic> Private Shared _lastFailureMessage As String
+
+		''' <summary>
+		''' The caller's text, followed by the error the last save on this thread logged, if any.
+		''' </summary>
+		Public Shared Function GetLastFailureMessage(defaultMessage As String) As String
+			If String.IsNullOrEmpty(_lastFailureMessage) Then Return defaultMessage
+			Return defaultMessage & " " & _lastFailureMessage
+		End Function
+
 		''' <summary>
 		''' Logging errors are swallowed so a failed event-log write never replaces the result the
 		''' caller gets.
@@ -527,6 +538,7 @@ WHERE tran_ref = @tran_ref;"
 		Private Shared Sub LogError(fn As String, ex As Exception, Optional extra As String = Nothing)
 			Try
 				Dim msg As String = fn & " failed: " & ex.Message
+				_lastFailureMessage = msg
 
 				If Not String.IsNullOrWhiteSpace(extra) Then
 					msg &= Environment.NewLine & extra
