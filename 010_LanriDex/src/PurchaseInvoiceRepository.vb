@@ -88,6 +88,16 @@ Public NotInheritable Class PurchaseInvoiceRepository
 
 #Region "Public Entry"
 
+    <ThreadStatic> Private Shared _lastFailureMessage As String
+
+    ''' <summary>
+    ''' The caller's text, followed by the error the last SaveDocument on this thread logged, if any.
+    ''' </summary>
+    Public Shared Function GetLastFailureMessage(defaultMessage As String) As String
+        If String.IsNullOrEmpty(_lastFailureMessage) Then Return defaultMessage
+        Return defaultMessage & " " & _lastFailureMessage
+    End Function
+
     ''' <summary>
     ''' Returns True only after the transaction commits. Preconditions are an open connection, a
     ''' non-blank DocType and DocStatus, and a non-null Items list, which may be empty. Any failing
@@ -105,6 +115,7 @@ Public NotInheritable Class PurchaseInvoiceRepository
     ) As Boolean
 
         Const FN As String = "PurchaseInvoice.SaveDocument"
+        _lastFailureMessage = Nothing
 
         Try
             ' These guards return False without logging and before any transaction is opened.
@@ -193,6 +204,7 @@ Public NotInheritable Class PurchaseInvoiceRepository
                             tran.Rollback()
                         Catch
                         End Try
+                        _lastFailureMessage = FN & " failed: " & ex.Message
                         GreenTechEventViewer.GreenTechEvent.Message(
                         FN & " failed: " & ex.Message,
                         EventLogEntryType.Error,
@@ -206,6 +218,7 @@ Public NotInheritable Class PurchaseInvoiceRepository
         Catch ex As Exception
             ' This is reached for failures outside the inner block, such as BeginTransaction
             ' throwing.
+            _lastFailureMessage = FN & " outer failed: " & ex.Message
             GreenTechEventViewer.GreenTechEvent.Message(
             FN & " outer failed: " & ex.Message,
             EventLogEntryType.Error,
