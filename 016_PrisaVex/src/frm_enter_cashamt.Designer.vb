@@ -26,7 +26,7 @@ Partial Class frm_enter_cashamt
         Me.txt_amt = New System.Windows.Forms.TextBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.txt_requir_amt = New System.Windows.Forms.TextBox()
-        Me.CashKeys1 = New PrisaVex.CashKeys()
+        Me.CashKeys1 = New PrisaVex.MyKeys()
         Me.btn_ok = New System.Windows.Forms.Button()
         Me.btn_cancel = New System.Windows.Forms.Button()
         Me.GroupBox5 = New System.Windows.Forms.GroupBox()
@@ -196,7 +196,7 @@ Partial Class frm_enter_cashamt
     Friend WithEvents txt_amt As TextBox
     Friend WithEvents Label2 As Label
     Friend WithEvents txt_requir_amt As TextBox
-    Friend WithEvents CashKeys1 As CashKeys
+    Friend WithEvents CashKeys1 As MyKeys
     Friend WithEvents btn_ok As Button
     Friend WithEvents btn_cancel As Button
     Friend WithEvents GroupBox5 As GroupBox

@@ -32,7 +32,7 @@ Partial Class frm_enter_voucher_no
         Me.DataGridView1 = New System.Windows.Forms.DataGridView()
         Me.txt_amt_to_pay = New System.Windows.Forms.TextBox()
         Me.txt_amt = New System.Windows.Forms.TextBox()
-        Me.CashKeys1 = New PrisaVex.CashKeys()
+        Me.CashKeys1 = New PrisaVex.MyKeys()
         Me.GroupBox1.SuspendLayout()
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -190,5 +190,5 @@ Partial Class frm_enter_voucher_no
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents txt_amt_to_pay As System.Windows.Forms.TextBox
     Friend WithEvents txt_amt As System.Windows.Forms.TextBox
-    Friend WithEvents CashKeys1 As PrisaVex.CashKeys
+    Friend WithEvents CashKeys1 As PrisaVex.MyKeys
 End Class

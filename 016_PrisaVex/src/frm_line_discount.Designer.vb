@@ -32,7 +32,7 @@ Partial Class frm_line_discount
         Me.Label5 = New System.Windows.Forms.Label()
         Me.txt_current_price = New System.Windows.Forms.TextBox()
         Me.txt_disc_permit_user = New System.Windows.Forms.TextBox()
-        Me.CashKeys1 = New PrisaVex.CashKeys()
+        Me.CashKeys1 = New PrisaVex.MyKeys()
         Me.Button25 = New System.Windows.Forms.Button()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.txt_disc_permit_item = New System.Windows.Forms.TextBox()
@@ -289,7 +289,7 @@ Partial Class frm_line_discount
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents txt_current_price As System.Windows.Forms.TextBox
     Friend WithEvents txt_disc_permit_user As System.Windows.Forms.TextBox
-    Friend WithEvents CashKeys1 As PrisaVex.CashKeys
+    Friend WithEvents CashKeys1 As PrisaVex.MyKeys
     Friend WithEvents Button25 As System.Windows.Forms.Button
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents txt_disc_permit_item As System.Windows.Forms.TextBox

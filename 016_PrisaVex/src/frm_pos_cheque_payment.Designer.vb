@@ -28,7 +28,7 @@ Partial Class frm_pos_cheque_payment
         Me.lbl_rate = New System.Windows.Forms.Label()
         Me.lbl_curr_name = New System.Windows.Forms.Label()
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
-        Me.CashKeys1 = New PrisaVex.CashKeys()
+        Me.CashKeys1 = New PrisaVex.MyKeys()
         Me.txt_requir_amt = New System.Windows.Forms.TextBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.txt_amt = New System.Windows.Forms.TextBox()
@@ -301,7 +301,7 @@ Partial Class frm_pos_cheque_payment
     Friend WithEvents lbl_rate As System.Windows.Forms.Label
     Friend WithEvents lbl_curr_name As System.Windows.Forms.Label
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
-    Friend WithEvents CashKeys1 As PrisaVex.CashKeys
+    Friend WithEvents CashKeys1 As PrisaVex.MyKeys
     Friend WithEvents txt_requir_amt As System.Windows.Forms.TextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents txt_amt As System.Windows.Forms.TextBox

@@ -44,7 +44,7 @@ Partial Class frm_pos_edit_net_price
         Me.Label6 = New System.Windows.Forms.Label()
         Me.Label7 = New System.Windows.Forms.Label()
         Me.lbl_net_price = New System.Windows.Forms.Label()
-        Me.CashKeys1 = New PrisaVex.CashKeys()
+        Me.CashKeys1 = New PrisaVex.MyKeys()
         Me.ButtonLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button25 = New System.Windows.Forms.Button()
@@ -454,7 +454,7 @@ Partial Class frm_pos_edit_net_price
     Friend WithEvents Label5 As Label
     Friend WithEvents txt_current_price As TextBox
     Friend WithEvents txt_disc_permit_user As TextBox
-    Friend WithEvents CashKeys1 As CashKeys
+    Friend WithEvents CashKeys1 As MyKeys
     Friend WithEvents Button25 As Button
     Friend WithEvents Button1 As Button
     Friend WithEvents txt_disc_permit_item As TextBox

@@ -34,7 +34,7 @@ Partial Class frm_pos_unit_price
         Me.txt_disc_permit_item = New System.Windows.Forms.TextBox()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.Label7 = New System.Windows.Forms.Label()
-        Me.CashKeys1 = New PrisaVex.CashKeys()
+        Me.CashKeys1 = New PrisaVex.MyKeys()
         Me.ButtonLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button25 = New System.Windows.Forms.Button()
@@ -407,7 +407,7 @@ Partial Class frm_pos_unit_price
     Friend WithEvents lbl_unit_price As Label
     Friend WithEvents txt_current_price As TextBox
     Friend WithEvents txt_disc_permit_user As TextBox
-    Friend WithEvents CashKeys1 As CashKeys
+    Friend WithEvents CashKeys1 As MyKeys
     Friend WithEvents Button25 As Button
     Friend WithEvents Button1 As Button
     Friend WithEvents txt_disc_permit_item As TextBox

@@ -27,7 +27,7 @@ Partial Class subtotal
         Me.Label3 = New System.Windows.Forms.Label
         Me.txt_disc_per = New System.Windows.Forms.TextBox
         Me.Button1 = New System.Windows.Forms.Button
-        Me.CashKeys1 = New PrisaVex.CashKeys
+        Me.CashKeys1 = New PrisaVex.MyKeys
         Me.SuspendLayout()
         '
         'Label1
@@ -165,5 +165,5 @@ Partial Class subtotal
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents txt_disc_per As System.Windows.Forms.TextBox
     Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents CashKeys1 As PrisaVex.CashKeys
+    Friend WithEvents CashKeys1 As PrisaVex.MyKeys
 End Class
