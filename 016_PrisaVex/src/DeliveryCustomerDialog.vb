@@ -869,7 +869,7 @@ Public Class DeliveryCustomerDialog
 
 
             ' The parameter is used as a cityID, the city combo's value member.
-            Dim city As String = system_parameter_value("defaultDeilveryCity").ToString
+            Dim city As String = get_system_parameter_value("defaultDeilveryCity").ToString
             cmbCity.SelectedValue = city
 
 

@@ -397,6 +397,7 @@ Partial Public Class item_master_stationary
 
 
 #Region "cateogory"
+    Dim _dst_units As DataSet
     Public Property dst_units() As DataSet
         Get
             Return _dst_units

@@ -275,6 +275,7 @@ Partial Public Class item_master_stationary
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
+    Dim _dt_price_list As DataTable
     Public Property dt_price_list() As DataTable
         Get
             Return _dt_price_list

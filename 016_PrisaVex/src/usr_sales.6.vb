@@ -27,13 +27,13 @@ Partial Public Class usr_sales
                 Case "IN", "SR", "QU", "SO", "DT", "CAR_M", "CN", "DN"
                     ' A missing parameter counts as "No", so expiry information stays off unless
                     ' the setting is exactly "Yes".
-                    If IsNull(Code.system_parameter_value("salesexpireiteminfo"), "No") = "Yes" Then Me.Display_Expire_Item_Information = True
+                    If IsNull(Code.get_system_parameter_value("salesexpireiteminfo"), "No") = "Yes" Then Me.Display_Expire_Item_Information = True
                 Case "GRN", "PO", "PINV", "PR", "PSR"
 
                     ' Purchase documents hide the price list selector and its label.
                     Me.cmb_price_list.Visible = False
                     Me.ToolStripLabel2.Visible = False
-                    If IsNull(Code.system_parameter_value("purchaseexpireiteminfo"), "No") = "Yes" Then Me.Display_Expire_Item_Information = True
+                    If IsNull(Code.get_system_parameter_value("purchaseexpireiteminfo"), "No") = "Yes" Then Me.Display_Expire_Item_Information = True
 
 
             End Select
@@ -43,9 +43,9 @@ Partial Public Class usr_sales
                 ' This list differs from the expiry list: QU, SO, PO and PSR never block serial
                 ' items without serial numbers.
                 Case "IN", "SR", "DT", "CAR_M", "CN", "DN"
-                    If IsNull(Code.system_parameter_value("BlockSaleSerialItemWithoutSerialNo"), "No") = "Yes" Then Me.Block_Serial_Item_Qty = True
+                    If IsNull(Code.get_system_parameter_value("BlockSaleSerialItemWithoutSerialNo"), "No") = "Yes" Then Me.Block_Serial_Item_Qty = True
                 Case "GRN", "PINV", "PR"
-                    If IsNull(Code.system_parameter_value("BlockPurchaseSerialItemWithoutSerialNo"), "No") = "Yes" Then Me.Block_Serial_Item_Qty = True
+                    If IsNull(Code.get_system_parameter_value("BlockPurchaseSerialItemWithoutSerialNo"), "No") = "Yes" Then Me.Block_Serial_Item_Qty = True
             End Select
 
             ' Clearing first keeps repeated calls from duplicating menu items.
@@ -257,7 +257,7 @@ Partial Public Class usr_sales
 
 
                 ' Cost method from system parameters
-                Dim costMethodValue As String = IsNull(Code.system_parameter_value("COST_METHOD"), "Average Cost")
+                Dim costMethodValue As String = IsNull(Code.get_system_parameter_value("COST_METHOD"), "Average Cost")
                 Dim commissionMethodStr As String
                 ' The value is trimmed and upper-cased, so " fifo" matches FIFO. Both spellings of
                 ' standard cost map to Buy_Price. A missing or unrecognised value falls back to
@@ -277,7 +277,7 @@ Partial Public Class usr_sales
                         Me.Cost_Method = CostMethod.Average_Cost
                 End Select
                 ' Commission method from system parameters
-                commissionMethodStr = IsNull(Code.system_parameter_value("calculcommisionwithvat"), "After Vat")
+                commissionMethodStr = IsNull(Code.get_system_parameter_value("calculcommisionwithvat"), "After Vat")
                 ' Only "After Vat", ignoring case but not spaces, gives After_VAT. A missing
                 ' parameter also gives After_VAT. Any other text, including "After Vat " with a
                 ' trailing space, gives Before_Vat.
