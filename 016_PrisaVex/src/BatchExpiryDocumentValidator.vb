@@ -41,7 +41,7 @@ Namespace Global.LanriDex
         ''' The line rules; batchDates, when given, returns the stored expiry and production dates
         ''' of the line's batch, or Nothing when the batch is unknown for the item.
         ''' </summary>
-        Friend Shared Function ValidateLines(items As IEnumerable(Of BillTransaction),
+        Private Shared Function ValidateLines(items As IEnumerable(Of BillTransaction),
                                              batchDates As Func(Of BillTransaction, Tuple(Of Date?, Date?))) As BatchExpiryValidationResult
             For Each item In items
                 If item Is Nothing OrElse String.IsNullOrWhiteSpace(item.BatchRef) OrElse item.Qty = 0D Then Continue For
