@@ -323,7 +323,7 @@ Partial Public Class Parameters
         Try
             Dim result = Await RunMedicalSignatureServiceTestAsync()
             ' Invariant culture keeps the status code as plain digits, e.g. " (HTTP 401)".
-            Dim statusCodeSuffix = If(result.HttpStatus.HasValue, " (HTTP " & result.HttpStatus.Value.ToString(Globalization.CultureInfo.InvariantCulture) & ")", String.Empty)
+            Dim statusCodeSuffix = If(result.HttpStatus.HasValue, " (HTTP " & result.HttpStatus.Value.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")", String.Empty)
             AppErrorLogger.LogInfo("Parameters.TestMedicalSignatureService", "Success=" & result.Success.ToString() & "; Code=" & result.Code & statusCodeSuffix)
             If result.Success Then
                 lbl_medical_signature_client_status.ForeColor = Color.FromArgb(21, 128, 61)
