@@ -24,7 +24,7 @@ Public Class Cachedrpt_en_receipt_voucher_summary
     ''' <summary>
     ''' Returns Nothing for every request, so no custom cache key is supplied.
     ''' </summary>
-    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String
+    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String Implements CrystalDecisions.ReportSource.ICachedReport.GetCustomizedCacheKey
         Dim key As String = Nothing
         GetCustomizedCacheKey = key
     End Function

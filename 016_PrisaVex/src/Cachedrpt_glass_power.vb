@@ -24,7 +24,7 @@ Public Class Cachedrpt_glass_power
     ''' <summary>
     ''' The key is always Nothing, whatever the request holds.
     ''' </summary>
-    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String
+    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String Implements CrystalDecisions.ReportSource.ICachedReport.GetCustomizedCacheKey
         Dim key As String = Nothing
         GetCustomizedCacheKey = key
     End Function

@@ -26,7 +26,7 @@ Public Class Cachedrpt_kids_status_screen
         rpt.Site = Me.Site
         CreateReport = rpt
     End Function
-    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String
+    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String Implements CrystalDecisions.ReportSource.ICachedReport.GetCustomizedCacheKey
         Dim key As String = Nothing
         GetCustomizedCacheKey = key
     End Function

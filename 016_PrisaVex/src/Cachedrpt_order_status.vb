@@ -24,7 +24,7 @@ Public Class Cachedrpt_order_status
     ''' <summary>
     ''' Gives Nothing for any request, including a null one, since the argument is never read.
     ''' </summary>
-    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String
+    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String Implements CrystalDecisions.ReportSource.ICachedReport.GetCustomizedCacheKey
         Dim key As String = Nothing
         GetCustomizedCacheKey = key
     End Function

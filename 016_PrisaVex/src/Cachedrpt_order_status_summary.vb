@@ -24,7 +24,7 @@ Public Class Cachedrpt_order_status_summary
     ''' <summary>
     ''' The request argument is unused, and the result is always Nothing.
     ''' </summary>
-    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String
+    Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String Implements CrystalDecisions.ReportSource.ICachedReport.GetCustomizedCacheKey
         Dim key As String = Nothing
         GetCustomizedCacheKey = key
     End Function

@@ -15,7 +15,7 @@ Imports System.Windows.Forms
 ''' in the report type that CreateReport builds, so a change to the caching rules here belongs in
 ''' all six.
 ''' </summary>
-<ToolboxBitmap(GetType(ExportOptions), "report.bmp")> _
+<ToolboxBitmap(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")> _
 Public Class Cachedrpt_item_master_ar
 Inherits System.ComponentModel.Component
 Implements CrystalDecisions.ReportSource.ICachedReport
@@ -72,7 +72,7 @@ End Class
 ''' <summary>
 ''' Same pattern as Cachedrpt_item_master_ar, but CreateReport builds rpt_item_master_en.
 ''' </summary>
-<ToolboxBitmap(GetType(ExportOptions), "report.bmp")> _
+<ToolboxBitmap(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")> _
 Public Class Cachedrpt_item_master_en
 Inherits System.ComponentModel.Component
 Implements CrystalDecisions.ReportSource.ICachedReport
@@ -114,7 +114,7 @@ End Class
 ''' <summary>
 ''' Same pattern as Cachedrpt_item_master_ar, but CreateReport builds rpt_non_zero_stock_en.
 ''' </summary>
-<ToolboxBitmap(GetType(ExportOptions), "report.bmp")> _
+<ToolboxBitmap(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")> _
 Public Class Cachedrpt_non_zero_stock_en
 Inherits System.ComponentModel.Component
 Implements CrystalDecisions.ReportSource.ICachedReport
@@ -156,7 +156,7 @@ End Class
 ''' <summary>
 ''' Same pattern as Cachedrpt_item_master_ar, but CreateReport builds rpt_serial_item_history.
 ''' </summary>
-<ToolboxBitmap(GetType(ExportOptions), "report.bmp")> _
+<ToolboxBitmap(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")> _
 Public Class Cachedrpt_serial_item_history
 Inherits System.ComponentModel.Component
 Implements CrystalDecisions.ReportSource.ICachedReport
@@ -198,7 +198,7 @@ End Class
 ''' <summary>
 ''' Same pattern as Cachedrpt_item_master_ar, but CreateReport builds rpt_stock_statement_ar.
 ''' </summary>
-<ToolboxBitmap(GetType(ExportOptions), "report.bmp")> _
+<ToolboxBitmap(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")> _
 Public Class Cachedrpt_stock_statement_ar
 Inherits System.ComponentModel.Component
 Implements CrystalDecisions.ReportSource.ICachedReport
@@ -240,7 +240,7 @@ End Class
 ''' <summary>
 ''' Same pattern as Cachedrpt_item_master_ar, but CreateReport builds rpt_stock_statement_en.
 ''' </summary>
-<ToolboxBitmap(GetType(ExportOptions), "report.bmp")> _
+<ToolboxBitmap(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")> _
 Public Class Cachedrpt_stock_statement_en
 Inherits System.ComponentModel.Component
 Implements CrystalDecisions.ReportSource.ICachedReport

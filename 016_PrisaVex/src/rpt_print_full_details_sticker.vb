@@ -240,7 +240,7 @@ End Class
 ''' Component that lets a report viewer obtain and cache this report instead of constructing it
 ''' directly.
 ''' </summary>
-<Global.System.Drawing.ToolboxBitmapAttribute(GetType(ExportOptions), "report.bmp")>  _
+<Global.System.Drawing.ToolboxBitmapAttribute(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")>  _
 Public Class Cachedrpt_print_full_details_sticker
     Inherits System.ComponentModel.Component
     Implements CrystalDecisions.ReportSource.ICachedReport

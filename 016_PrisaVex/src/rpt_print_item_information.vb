@@ -188,7 +188,7 @@ End Class
 ''' Cacheable source for report viewers. Settings below are fixed because every setter ignores its
 ''' value.
 ''' </summary>
-<Global.System.Drawing.ToolboxBitmapAttribute(GetType(ExportOptions), "report.bmp")>  _
+<Global.System.Drawing.ToolboxBitmapAttribute(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")>  _
 Public Class Cachedrpt_print_item_information
     Inherits System.ComponentModel.Component
     Implements CrystalDecisions.ReportSource.ICachedReport

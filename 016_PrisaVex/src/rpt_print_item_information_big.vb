@@ -187,7 +187,7 @@ End Class
 ''' <summary>
 ''' Lets a report viewer create and cache this report through ICachedReport.
 ''' </summary>
-<Global.System.Drawing.ToolboxBitmapAttribute(GetType(ExportOptions), "report.bmp")>  _
+<Global.System.Drawing.ToolboxBitmapAttribute(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")>  _
 Public Class Cachedrpt_print_item_information_big
     Inherits System.ComponentModel.Component
     Implements CrystalDecisions.ReportSource.ICachedReport

@@ -187,7 +187,7 @@ End Class
 ''' <summary>
 ''' Cacheable source used by report viewers. All setters ignore their value.
 ''' </summary>
-<Global.System.Drawing.ToolboxBitmapAttribute(GetType(ExportOptions), "report.bmp")>  _
+<Global.System.Drawing.ToolboxBitmapAttribute(GetType(CrystalDecisions.Shared.ExportOptions), "report.bmp")>  _
 Public Class Cachedrpt_print_item_shelf_sticker_big
     Inherits System.ComponentModel.Component
     Implements CrystalDecisions.ReportSource.ICachedReport
