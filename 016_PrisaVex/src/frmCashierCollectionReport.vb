@@ -146,9 +146,9 @@ Public Class frmCashierCollectionReport
         On Error Resume Next
         ' OK takes the first cell of the selected row, while Yes takes supp_code. Neither changes
         ' the text box when the grid is empty.
-        If x.DataGridView1.RowCount > 0 And result = Windows.Forms.DialogResult.OK Then
+        If x.DataGridView1.RowCount > 0 And result = DialogResult.OK Then
             txt_shift_id.Text = x.DataGridView1.CurrentRow.Cells(0).Value
-        ElseIf x.DataGridView1.RowCount > 0 And result = Windows.Forms.DialogResult.Yes Then
+        ElseIf x.DataGridView1.RowCount > 0 And result = DialogResult.Yes Then
             txt_shift_id.Text = supp_code
         End If
     End Sub
@@ -174,10 +174,10 @@ Public Class frmCashierCollectionReport
         Dim result As DialogResult = New DialogResult
         result = x.ShowDialog(Me)
         On Error Resume Next
-        If x.DataGridView1.RowCount > 0 And result = Windows.Forms.DialogResult.OK Then
+        If x.DataGridView1.RowCount > 0 And result = DialogResult.OK Then
             txt_pos_id.Text = x.DataGridView1.CurrentRow.Cells(0).Value
             txt_pos_id.Text = x.DataGridView1.CurrentRow.Cells(0).Value
-        ElseIf x.DataGridView1.RowCount > 0 And result = Windows.Forms.DialogResult.Yes Then
+        ElseIf x.DataGridView1.RowCount > 0 And result = DialogResult.Yes Then
             txt_pos_id.Text = supp_code
         End If
     End Sub

@@ -160,6 +160,10 @@ Namespace CrystalDecisions.CrystalReports.Engine
             DataDefinition.ParameterFields(name).CurrentValue = val
         End Sub
 
+        Public Sub SetParameterValue(name As String, val As Object, subreport As String)
+            Subreports(subreport).SetParameterValue(name, val)
+        End Sub
+
         Public Sub SetParameterValue(index As Integer, val As Object)
             Dim fields = DataDefinition.ParameterFields
             While fields.Count <= index
