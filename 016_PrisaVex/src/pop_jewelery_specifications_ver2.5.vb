@@ -264,7 +264,7 @@ Partial Public Class pop_jewelery_specifications_ver2
         Return ret + 1
     End Function
 
-    Private WithEvents Filter As frm_jewllery_items_filter
+    Private WithEvents Filter As frm_filter
     Private WithEvents m_EditingControl As DataGridViewTextBoxEditingControl
 
     Public Sub CallFilter()
@@ -292,7 +292,7 @@ Partial Public Class pop_jewelery_specifications_ver2
                 Exit Sub
             End If
 
-            Filter = New frm_jewllery_items_filter
+            Filter = New frm_filter
             Filter.Width = Me.dg_item_packages.Width
             Filter.Height = 300
             Filter.Grid.AutoGenerateColumns = True
