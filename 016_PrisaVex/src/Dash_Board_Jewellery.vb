@@ -361,7 +361,7 @@ WHERE SO_IN_HEADER.doc_type IN ('IN')
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim frm_new_invioce As New frm_jewelery_sales_invoice
+        Dim frm_new_invioce As New SalesInvoice2
         Call frm_new_invioce.Show()
     End Sub
 
@@ -372,7 +372,7 @@ WHERE SO_IN_HEADER.doc_type IN ('IN')
         Try
             Dim doc As String
             doc = DataGridView1.Rows(e.RowIndex).Cells("Invoice_No").Value
-            Dim frm_new_invioce As New frm_jewelery_sales_invoice
+            Dim frm_new_invioce As New SalesInvoice2
             Call frm_new_invioce.Show()
             Call frm_new_invioce.load_document(doc)
         Catch

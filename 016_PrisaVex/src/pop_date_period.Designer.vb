@@ -1,0 +1,62 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class pop_date_period
+    Inherits System.Windows.Forms.Form
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.DateTimePicker1 = New System.Windows.Forms.DateTimePicker()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.DateTimePicker2 = New System.Windows.Forms.DateTimePicker()
+        Me.btn_ok = New System.Windows.Forms.Button()
+        Me.btn_cancel = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        Me.Label1.Location = New System.Drawing.Point(12, 15)
+        Me.Label1.Size = New System.Drawing.Size(60, 20)
+        Me.Label1.Text = "From"
+        Me.DateTimePicker1.Format = System.Windows.Forms.DateTimePickerFormat.Short
+        Me.DateTimePicker1.Location = New System.Drawing.Point(78, 12)
+        Me.DateTimePicker1.Size = New System.Drawing.Size(150, 20)
+        Me.Label2.Location = New System.Drawing.Point(12, 45)
+        Me.Label2.Size = New System.Drawing.Size(60, 20)
+        Me.Label2.Text = "To"
+        Me.DateTimePicker2.Format = System.Windows.Forms.DateTimePickerFormat.Short
+        Me.DateTimePicker2.Location = New System.Drawing.Point(78, 42)
+        Me.DateTimePicker2.Size = New System.Drawing.Size(150, 20)
+        Me.btn_ok.Location = New System.Drawing.Point(22, 76)
+        Me.btn_ok.Size = New System.Drawing.Size(100, 30)
+        Me.btn_ok.Text = "OK"
+        Me.btn_cancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btn_cancel.Location = New System.Drawing.Point(128, 76)
+        Me.btn_cancel.Size = New System.Drawing.Size(100, 30)
+        Me.btn_cancel.Text = "Cancel"
+        Me.AcceptButton = Me.btn_ok
+        Me.CancelButton = Me.btn_cancel
+        Me.ClientSize = New System.Drawing.Size(242, 118)
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.DateTimePicker1, Me.Label2, Me.DateTimePicker2, Me.btn_ok, Me.btn_cancel})
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Period"
+        Me.ResumeLayout(False)
+    End Sub
+
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents DateTimePicker1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents DateTimePicker2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents btn_ok As System.Windows.Forms.Button
+    Friend WithEvents btn_cancel As System.Windows.Forms.Button
+End Class
