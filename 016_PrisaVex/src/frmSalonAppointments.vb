@@ -439,7 +439,7 @@ WHERE CAST(m.doc_date AS date) = @d;", conn)
     Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles ToolStripButton1.Click
         Try
             ' 1. Create the form
-            Using f As New frmStaffSummaryPop()
+            Using f As New pop_date_period()
                 f.Text = "Summary Report" ' Set window title
                 If f.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                     ' 2. Use the values from the controls inside f
@@ -453,7 +453,7 @@ WHERE CAST(m.doc_date AS date) = @d;", conn)
     Private Sub btnStaffSummary_Click(sender As Object, e As EventArgs) Handles btnStaffSummary.Click
         Try
 
-            Using f As New frmStaffSummaryPop()
+            Using f As New pop_date_period()
                 If f.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                     ' The report range comes from the popup's two pickers. The last argument is
                     ' left as Nothing.
