@@ -750,7 +750,7 @@ Public Class PosMaster
                     .FontStyle = IsNull(row.Cells("font_style").Value, FontStyle.Bold)
                 }
                 f.PropertyGrid1.SelectedObject = cls_pos_function
-                If f.ShowDialog Then
+                If f.ShowDialog = DialogResult.OK Then
                     cls_pos_function = f.PropertyGrid1.SelectedObject
                     row.Cells("backcolor").Value = cls_pos_function.BackColor.ToArgb
                     row.Cells("forecolor").Value = cls_pos_function.FontColor.ToArgb
@@ -775,7 +775,7 @@ Public Class PosMaster
             .FontStyle = FontStyle.Regular
         }
         f.PropertyGrid1.SelectedObject = cls_pos_function
-        If f.ShowDialog Then
+        If f.ShowDialog = DialogResult.OK Then
             cls_pos_function = f.PropertyGrid1.SelectedObject
             For Each row As DataGridViewRow In dg_functions.Rows
                 row.Cells("backcolor").Value = cls_pos_function.BackColor.ToArgb
