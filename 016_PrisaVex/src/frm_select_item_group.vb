@@ -11,7 +11,7 @@ Public Class frm_select_item_group
                 Using da As New SqlClient.SqlDataAdapter("SELECT code, name, PARENT FROM SC_GROUPS ORDER BY NAME", con)
                     Dim dt As New DataTable
                     da.Fill(dt)
-                    FillTree(TreeView1, dt)
+                    FillTree(TreeView1.Nodes, dt)
                 End Using
             End Using
         Catch ex As Exception
@@ -23,9 +23,9 @@ Public Class frm_select_item_group
     ''' Fills the tree from rows of code, name and PARENT: a blank PARENT makes a root, other rows
     ''' go under the node of their parent's code. Rows whose parent never reaches a root are left out.
     ''' </summary>
-    Public Shared Sub FillTree(ByVal tree As TreeView, ByVal groups As DataTable)
-        tree.Nodes.Clear()
-        AddChildren(tree.Nodes, Nothing, groups)
+    Public Shared Sub FillTree(ByVal nodes As TreeNodeCollection, ByVal groups As DataTable)
+        nodes.Clear()
+        AddChildren(nodes, Nothing, groups)
     End Sub
 
     Private Shared Sub AddChildren(ByVal nodes As TreeNodeCollection, ByVal parent As String, ByVal groups As DataTable)
