@@ -90,7 +90,7 @@ Public Class FinancialCloseReportService
 
                 ' Each sheet reference is released inside the loop so no COM references are left
                 ' to keep the Excel process alive.
-                Runtime.InteropServices.Marshal.ReleaseComObject(xlSheet)
+                If Runtime.InteropServices.Marshal.IsComObject(xlSheet) Then Runtime.InteropServices.Marshal.ReleaseComObject(xlSheet)
                 sheetIndex += 1
             Next
 
@@ -105,12 +105,12 @@ Public Class FinancialCloseReportService
             ' writing or saving throws.
             If xlWb IsNot Nothing Then
                 xlWb.Close(SaveChanges:=False)
-                Runtime.InteropServices.Marshal.ReleaseComObject(xlWb)
+                If Runtime.InteropServices.Marshal.IsComObject(xlWb) Then Runtime.InteropServices.Marshal.ReleaseComObject(xlWb)
             End If
 
             If xlApp IsNot Nothing Then
                 xlApp.Quit()
-                Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
+                If Runtime.InteropServices.Marshal.IsComObject(xlApp) Then Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
             End If
         End Try
     End Sub
@@ -146,12 +146,12 @@ Public Class FinancialCloseReportService
         Finally
             If xlWb IsNot Nothing Then
                 xlWb.Close(SaveChanges:=False)
-                Runtime.InteropServices.Marshal.ReleaseComObject(xlWb)
+                If Runtime.InteropServices.Marshal.IsComObject(xlWb) Then Runtime.InteropServices.Marshal.ReleaseComObject(xlWb)
             End If
 
             If xlApp IsNot Nothing Then
                 xlApp.Quit()
-                Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
+                If Runtime.InteropServices.Marshal.IsComObject(xlApp) Then Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
             End If
 
             ' A failed temp cleanup is swallowed so that it neither hides an export exception nor
@@ -190,7 +190,7 @@ Public Class FinancialCloseReportService
 
         Dim rng As Excel.Range = ws.UsedRange
         rng.Columns.AutoFit()
-        Runtime.InteropServices.Marshal.ReleaseComObject(rng)
+        If Runtime.InteropServices.Marshal.IsComObject(rng) Then Runtime.InteropServices.Marshal.ReleaseComObject(rng)
     End Sub
 
     Private Function SafeSheetName(baseName As String, index As Integer) As String
