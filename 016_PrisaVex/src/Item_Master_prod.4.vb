@@ -87,7 +87,7 @@ Partial Public Class Item_Master_prod
 
             ' This is outside the inner Try, so a failure of the native call reaches the outer
             ' message box. Reading Handle forces the window handle to be created.
-            SendMessage(tv.Handle, &H1100 + 44, IntPtr.Zero, CType(4, IntPtr))
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then SendMessage(tv.Handle, &H1100 + 44, IntPtr.Zero, CType(4, IntPtr))
 
         Catch ex As Exception
             MsgBox("EnableTreeViewDoubleBuffer: " & ex.Message, MsgBoxStyle.Critical, "EnableTreeViewDoubleBuffer")

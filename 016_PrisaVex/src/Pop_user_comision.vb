@@ -328,7 +328,7 @@ Public Class Pop_user_comision
             preview.btn_action.Visible = True
             preview.btn_action.Text = "Hide Zero Balance"
             preview.WebBrowser1.DocumentText = str_rpt
-            preview.WebBrowser1.Document.Window.Size = New Drawing.Size(80, 80)
+            If preview.WebBrowser1.Document IsNot Nothing Then preview.WebBrowser1.Document.Window.Size = New Drawing.Size(80, 80)
 
             preview.Show()
 

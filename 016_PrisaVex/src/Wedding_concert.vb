@@ -303,7 +303,7 @@ Module Wedding_concert
         frm_review.btn_action.Visible = True
         frm_review.btn_action.Text = "Hide Zero Balance"
         frm_review.WebBrowser1.DocumentText = html_content
-        frm_review.WebBrowser1.Document.Window.Size = New Size(210, 297)
+        If frm_review.WebBrowser1.Document IsNot Nothing Then frm_review.WebBrowser1.Document.Window.Size = New Size(210, 297)
         frm_review.Show()
         Return
 
@@ -377,7 +377,7 @@ Module Wedding_concert
         frm_review.btn_action.Visible = True
         frm_review.btn_action.Text = "Hide Zero Balance"
         frm_review.WebBrowser1.DocumentText = html_content
-        frm_review.WebBrowser1.Document.Window.Size = New Size(210, 297)
+        If frm_review.WebBrowser1.Document IsNot Nothing Then frm_review.WebBrowser1.Document.Window.Size = New Size(210, 297)
         frm_review.Show()
         Return
 

@@ -1312,7 +1312,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
         frm.btn_action.Text = "Hide Zero Balance"
 
         frm.WebBrowser1.DocumentText = html_string
-        frm.WebBrowser1.Document.Window.Size = New Size(80, 80) 'new size
+        If frm.WebBrowser1.Document IsNot Nothing Then frm.WebBrowser1.Document.Window.Size = New Size(80, 80) 'new size
         frm.Show()
     End Sub
 

@@ -1022,7 +1022,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
         frm.btn_action.Visible = True
         frm.btn_action.Text = "Hide Zero Balance"
         frm.WebBrowser1.DocumentText = header
-        frm.WebBrowser1.Document.Window.Size = New Size(80, 80)
+        If frm.WebBrowser1.Document IsNot Nothing Then frm.WebBrowser1.Document.Window.Size = New Size(80, 80)
 
         frm.Show()
 

@@ -1029,7 +1029,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
         frmhlp.btn_action.Visible = True
         frmhlp.btn_action.Text = "Hide Zero Balance"
         frmhlp.WebBrowser1.DocumentText = HTML_Text
-        frmhlp.WebBrowser1.Document.Window.Size = New Size(80, 80)
+        If frmhlp.WebBrowser1.Document IsNot Nothing Then frmhlp.WebBrowser1.Document.Window.Size = New Size(80, 80)
         frmhlp.Show()
     End Sub
 

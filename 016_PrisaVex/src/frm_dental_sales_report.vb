@@ -626,7 +626,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
         F.btn_action.Visible = True
         F.btn_action.Text = "Hide Zero Balance"
         F.WebBrowser1.DocumentText = MyStringBuilder
-        F.WebBrowser1.Document.Window.Size = New System.Drawing.Size(80, 80)
+        If F.WebBrowser1.Document IsNot Nothing Then F.WebBrowser1.Document.Window.Size = New System.Drawing.Size(80, 80)
         F.Show()
     End Sub
     ''' <summary>

@@ -674,7 +674,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
         k.btn_action.Visible = True
         k.btn_action.Text = "Hide Zero Balance"
         k.WebBrowser1.DocumentText = html
-        k.WebBrowser1.Document.Window.Size = New Size(80, 80)
+        If k.WebBrowser1.Document IsNot Nothing Then k.WebBrowser1.Document.Window.Size = New Size(80, 80)
 
         k.Show()
 

@@ -1646,7 +1646,7 @@ Public Class frmfirst
 
 
     Private Sub FlashWindow(ByVal frm As Form)
-        Call FlashWindow(frm.Handle, True)
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then Call FlashWindow(frm.Handle, True)
     End Sub
     ''' <summary>
     ''' An open form whose Name matches the page's form_name is brought back instead of opening a

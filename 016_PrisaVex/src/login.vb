@@ -261,7 +261,7 @@ Public Class login : Inherits MyFrmStyle
             Dim inputBox As TextBox = GetLoginTextBox(field)
             If inputBox Is Nothing OrElse inputBox.IsDisposed Then Return
             If Not inputBox.IsHandleCreated Then inputBox.CreateControl()
-            If inputBox.IsHandleCreated Then
+            If inputBox.IsHandleCreated AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 SendMessage(inputBox.Handle, EM_SETCUEBANNER, IntPtr.Zero, cueText)
             End If
         Catch ex As Exception
