@@ -47,7 +47,7 @@ Public Class pop_find_item_batches
             ' are kept.
             If dst_batches.Tables.Contains("batches") Then dst_batches.Tables("batches").Clear()
 
-            Using cn As SqlConnection = GetConnection(CONNECTIONS.Localhost)
+            Using cn As SqlConnection = GetConnection()
                 Using cmd As New SqlCommand(sql, cn)
                     cmd.Parameters.Add("@ITEM_CODE", SqlDbType.VarChar, 50).Value = item_code
                     ' A parameter whose value is Nothing is not sent at all, which would make the
