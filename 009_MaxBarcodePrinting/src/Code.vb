@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.Data.Common
 Imports System.IO
 Imports Max_Barcode_Printing.EllaRa
-Imports SolviLorTaxManager
+Imports GreenTechTaxManager
 Imports BarcodeConfigurations
 Imports System.Drawing.Printing
 Imports ZXing
@@ -1231,9 +1231,10 @@ Module Code
     Public tab_name As String, clname As String, clorder As String, clcode As String, clbname As String, CLWHERE As String
     Public Async Function PreviewZpl(zplCommand As String) As Task(Of Image)
         Try
-            ' The ZPL is sent to a public rendering service as an 8 dots/mm (203 dpi), 4 × 6 inch
-            ' label, and the first label comes back as PNG.
-            Dim url As String = "https://api.labelary.com/v1/printers/8dpmm/labels/4x6/0/"
+            ' The ZPL is sent to the rendering service named by the ZplPreviewUrl setting (by
+            ' default a public one, as an 8 dots/mm (203 dpi), 4 × 6 inch label), and the first
+            ' label comes back as PNG.
+            Dim url As String = My.Settings.ZplPreviewUrl
             ' ASCII encoding turns any non-ASCII character in the label into "?" before it is
             ' sent.
             Dim byteArray As Byte() = System.Text.Encoding.ASCII.GetBytes(zplCommand)

@@ -10,7 +10,7 @@ Imports SolviLorConnections
 ''' <summary>
 ''' Lookup dialog for items. The user searches by text or picks a product group, optionally filtered
 ''' by price list, supplier code and record count, then selects one row. The row's code and name are
-''' handed back through SolviLorConnections.Code.
+''' handed back through Code.
 ''' </summary>
 Public Class Items_HelpBarcode
 
@@ -72,7 +72,7 @@ Public Class Items_HelpBarcode
 
             TreeView1.Nodes.Clear()
 
-            Dim conn As Data.SqlClient.SqlConnection = SolviLorConnections.Code.GetConnection
+            Dim conn As Data.SqlClient.SqlConnection = Code.GetConnection
             Dim sql As String = "Select * From SC_GROUPS ORDER BY NAME"
             Dim cmd As New SqlCommand(sql, conn)
             cmd.CommandType = CommandType.Text
@@ -167,7 +167,7 @@ Public Class Items_HelpBarcode
     End Sub
 
     Public Function Connect() As Data.SqlClient.SqlConnection
-        Connect = SolviLorConnections.Code.GetConnection
+        Connect = Code.GetConnection
 
     End Function
 
@@ -551,8 +551,8 @@ Public Class Items_HelpBarcode
             If DataGridView1.SelectedRows.Count > 0 Then
                 ' Only the current row is returned here. In multi-select mode, ticked rows stay in
                 ' the public dst_items. Without a selected row the dialog stays open.
-                SolviLorConnections.Code.supp_code = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("code").Value
-                SolviLorConnections.Code.supp_name = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("name").Value
+                Code.supp_code = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("code").Value
+                Code.supp_name = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("name").Value
                 DialogResult = DialogResult.OK
             End If
         Catch ex As Exception

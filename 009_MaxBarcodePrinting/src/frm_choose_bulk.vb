@@ -42,7 +42,7 @@ Public Class frm_choose_bulk
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        Dim frm As New frm_from_purchase
+        Dim frm As New frm_from_purchase(mycon.Connection_String())
         Items = New List(Of BarcodeItem)
         frm.doc_type = "GRN"
         If frm.ShowDialog = DialogResult.OK Then
@@ -61,7 +61,7 @@ Public Class frm_choose_bulk
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        Dim frm As New frm_from_purchase
+        Dim frm As New frm_from_purchase(mycon.Connection_String())
         Items = New List(Of BarcodeItem)
         frm.doc_type = "PINV"
         If frm.ShowDialog = DialogResult.OK Then

@@ -4,7 +4,7 @@ Imports System.Drawing.Printing
 Imports BarcodeConfigurations
 Imports System.IO
 Imports System.Runtime.Serialization.Formatters.Binary
-Imports SolviLorTaxManager
+Imports GreenTechTaxManager
 Public Class frm_print_barcode
     Public Property Currency_Format As String
     Private barcode_printer_name As String
@@ -274,7 +274,7 @@ Public Class frm_print_barcode
             If Not load_connection_file() Then End
 
 
-            TaxManagement = New SolviLorTaxManager.TaxManagement(SelectedConnectionDetails)
+            TaxManagement = New GreenTechTaxManager.TaxManagement(SelectedConnectionDetails)
             SysTaxHeaders = TaxDataLoader.LoadAllSysTaxHeaders()
 
             BarcodeFile = New BarcodeConfigurations.barcode_configurations

@@ -66,6 +66,12 @@ Module mycon
             MessageBox.Show(ex.Message)
         End Try
     End Function
+    ''' <summary>
+    ''' The connection string of the loaded profile, as Get_Connection builds it.
+    ''' </summary>
+    Public Function Connection_String() As String
+        Return "Data Source=" + mycon.con.servername + ";Initial Catalog=" + mycon.con.databasename + ";Password=" + mycon.con.password + ";User Id=" + mycon.con.userid + ";"
+    End Function
     Public Function Get_Connection() As SqlConnection
         'Declare Connections
         Dim conn As SqlConnection

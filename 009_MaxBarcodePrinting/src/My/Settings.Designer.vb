@@ -43,6 +43,18 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        ''' <summary>
+        ''' Web service that turns ZPL into a PNG for the template preview.
+        ''' </summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.labelary.com/v1/printers/8dpmm/labels/4x6/0/")> _
+        Public ReadOnly Property ZplPreviewUrl() As String
+            Get
+                Return CType(Me("ZplPreviewUrl"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -7,9 +7,10 @@ Public Class frm_from_purchase
     Private _loadingPriceLists As Boolean
 
     ''' <summary>
-    ''' Returns PINV unless Goods Receipt Note is checked.
+    ''' Returns PINV unless Goods Receipt Note is checked. Setting GRN checks Goods Receipt Note,
+    ''' any other type checks Purchase Invoice.
     ''' </summary>
-    Public ReadOnly Property doc_type() As String
+    Public Property doc_type() As String
         Get
 
             If rdPurchase.Checked = True Then
@@ -21,6 +22,10 @@ Public Class frm_from_purchase
             End If
 
         End Get
+        Set(value As String)
+            rdGoods.Checked = String.Equals(value, "GRN", StringComparison.OrdinalIgnoreCase)
+            rdPurchase.Checked = Not rdGoods.Checked
+        End Set
     End Property
     Public GlobalDatedFromat As String = "dd/MMMM/yyyy"
     Public Property InitialPriceCode As String = ""
