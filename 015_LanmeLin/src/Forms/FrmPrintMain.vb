@@ -34,7 +34,7 @@ Partial Public Class FrmPrintMain
     Private _loadingPreferences As Boolean
     Private _pendingTemplateCode As String = ""
     Private _preferredPrinterModeLoaded As Boolean
-    Private _preferredPrinterMode As PrinterMode = PrinterMode.TSPL
+    Private _preferredPrinterMode As PrinterMode = PrinterMode.ZplRaster
     Private _lastPrintBarcodeValue As String = ""
     Private _isPreviewRendering As Boolean
     Private _previewRefreshPending As Boolean

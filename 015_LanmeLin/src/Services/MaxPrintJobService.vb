@@ -66,9 +66,9 @@ Public Class MaxPrintJobService
         If template Is Nothing Then Throw New ArgumentNullException(NameOf(template))
         If String.IsNullOrWhiteSpace(outputPath) Then Throw New ArgumentException("Output path is required.", NameOf(outputPath))
 
-        ' Production mode writes the rendered bitmap image (PNG or BMP by extension), not a
+        ' Production (WindowsBitmap) mode writes the rendered bitmap image (PNG or BMP by extension), not a
         ' printer command file. The quantity is ignored on this path.
-        If mode = PrinterMode.Production Then
+        If mode = PrinterMode.WindowsBitmap Then
             SaveProductionPreview(template, data, printerName, mode, outputPath)
             Return outputPath
         End If
