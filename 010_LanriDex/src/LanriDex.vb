@@ -1,12 +1,12 @@
 Imports System.Data.SqlClient
 Imports System.Drawing.Imaging
 Imports System.IO
-Imports SolviLorConnections
-Imports SolviLorEventViewer
+Imports GreenTechConnections
+Imports GreenTechEventViewer
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Serialization
 Imports Newtonsoft.Json.Converters
-Imports SolviLorTaxManager
+Imports GreenTechTaxManager
 Public Class LanriDex
     Public Shared Function get_system_parameter_value(code As String) As Object
         Try
@@ -51,14 +51,14 @@ Public Class LanriDex
         End If
     End Function
 
-    Private Shared _selectedConnectionDetails As SolviLorConnections.SolviLorConnection
+    Private Shared _selectedConnectionDetails As GreenTechConnections.GreenTechConnection
     Private Shared _connString As String
 
-    Public Shared Property selectedConnectionDetails As SolviLorConnections.SolviLorConnection
+    Public Shared Property selectedConnectionDetails As GreenTechConnections.GreenTechConnection
         Get
             Return _selectedConnectionDetails
         End Get
-        Set(value As SolviLorConnections.SolviLorConnection)
+        Set(value As GreenTechConnections.GreenTechConnection)
             _selectedConnectionDetails = value
             ' A connection string is built only when server, database and user are set. The
             ' password may be empty.
@@ -183,7 +183,7 @@ Public Class LanriDex
     Public Shared Property Business_type As BusinessType = BusinessType.Retail
 
     Public Shared Property dstSystemParameter As DataSet
-    Public Shared Property SysTaxHeaders As List(Of SolviLorTaxManager.SysTaxHeader)
+    Public Shared Property SysTaxHeaders As List(Of GreenTechTaxManager.SysTaxHeader)
 
     ''' <summary>
     ''' Falls back to TaxDataLoader.NoTaxHeader on an empty list, no match, or an error.
@@ -197,7 +197,7 @@ Public Class LanriDex
             If taxHeader IsNot Nothing Then Return taxHeader
             Return TaxDataLoader.NoTaxHeader
         Catch ex As Exception
-            SolviLorEvent.Message("GetTaxHeader: " & ex.Message,
+            GreenTechEvent.Message("GetTaxHeader: " & ex.Message,
                                     EventLogEntryType.Error,
                                     System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return TaxDataLoader.NoTaxHeader
@@ -266,7 +266,11 @@ Public Class LanriDex
 #Region "Image to Base 64 Conversions"
 
     ' Converts an Image object to a Base64 string with a dynamically selected MIME type
-    Public Shared Function ImageToBase64(img As Image, Optional jpegQuality As Long = 90) As String
+    ''' <summary>
+    ''' maxWidth and maxHeight above 0 first scale the image down to fit inside them; forcePng
+    ''' saves PNG whatever the pixel format.
+    ''' </summary>
+    Public Shared Function ImageToBase64(img As Image, Optional jpegQuality As Long = 90, Optional maxWidth As Integer = 0, Optional maxHeight As Integer = 0, Optional forcePng As Boolean = False) As String
         If img Is Nothing Then Return String.Empty
 
         Dim procedureName As String = "ImageToBase64"
@@ -276,7 +280,9 @@ Public Class LanriDex
             Dim mimeType As String = GetMimeFromImage(img)
 
             ' Determine data URI mime based on alpha pixel formats
-            Dim hasAlpha As Boolean = Image.IsAlphaPixelFormat(img.PixelFormat) OrElse Image.IsExtendedPixelFormat(img.PixelFormat)
+            Dim scale As Double = Math.Min(If(maxWidth > 0, maxWidth / img.Width, 1.0), If(maxHeight > 0, maxHeight / img.Height, 1.0))
+            If scale < 1.0 Then img = New Bitmap(img, Math.Max(1, CInt(img.Width * scale)), Math.Max(1, CInt(img.Height * scale)))
+            Dim hasAlpha As Boolean = forcePng OrElse Image.IsAlphaPixelFormat(img.PixelFormat) OrElse Image.IsExtendedPixelFormat(img.PixelFormat)
             Dim dataUriMime As String = If(hasAlpha, "image/png",
                                            If(mimeType.StartsWith("image/"), mimeType, "image/jpeg"))
 
@@ -318,7 +324,7 @@ Public Class LanriDex
                 Return $"data:{dataUriMime};base64,{base64String}"
             End Using
         Catch ex As Exception
-            SolviLorEvent.Message(procedureName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message(procedureName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return String.Empty
         End Try
     End Function
@@ -391,7 +397,7 @@ Public Class LanriDex
                 End Using
             End Using
         Catch ex As Exception
-            SolviLorEvent.Message(procedureName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
+            GreenTechEvent.Message(procedureName & ": " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             MsgBox(procedureName & ": " & ex.Message, MsgBoxStyle.Critical)
             Return Nothing
         End Try
@@ -640,6 +646,30 @@ re_generate:
         Document_Clearance
         Laundry
         Wedding_Hall
+        Restaurant
+        Laboratory
+        Clinic
+        Wholesale
+        Erp
+        Concert
+        Jazz
+        Cinema
+        Workshop
+        Trainer_Fee
+        TYRES
+        SpecialProduction
+        SUP
+        LawyerOffice
+        HighCarb
+        Grocery
+        ElectronicMarket
+        Bakery
+        Accountency
+        Abattoir
+        Education_Management_System
+        School_Management_System
+        Contracting_Management_System
+        Habitat_Hyper_Market_System
     End Enum
 
 End Class

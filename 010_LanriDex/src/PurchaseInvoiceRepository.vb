@@ -88,6 +88,16 @@ Public NotInheritable Class PurchaseInvoiceRepository
 
 #Region "Public Entry"
 
+    <ThreadStatic> Private Shared _lastFailureMessage As String
+
+    ''' <summary>
+    ''' The caller's text, followed by the error the last SaveDocument on this thread logged, if any.
+    ''' </summary>
+    Public Shared Function GetLastFailureMessage(defaultMessage As String) As String
+        If String.IsNullOrEmpty(_lastFailureMessage) Then Return defaultMessage
+        Return defaultMessage & " " & _lastFailureMessage
+    End Function
+
     ''' <summary>
     ''' Returns True only after the transaction commits. Preconditions are an open connection, a
     ''' non-blank DocType and DocStatus, and a non-null Items list, which may be empty. Any failing
@@ -105,6 +115,7 @@ Public NotInheritable Class PurchaseInvoiceRepository
     ) As Boolean
 
         Const FN As String = "PurchaseInvoice.SaveDocument"
+        _lastFailureMessage = Nothing
 
         Try
             ' These guards return False without logging and before any transaction is opened.
@@ -193,7 +204,8 @@ Public NotInheritable Class PurchaseInvoiceRepository
                             tran.Rollback()
                         Catch
                         End Try
-                        SolviLorEventViewer.SolviLorEvent.Message(
+                        _lastFailureMessage = FN & " failed: " & ex.Message
+                        GreenTechEventViewer.GreenTechEvent.Message(
                         FN & " failed: " & ex.Message,
                         EventLogEntryType.Error,
                         MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -206,7 +218,8 @@ Public NotInheritable Class PurchaseInvoiceRepository
         Catch ex As Exception
             ' This is reached for failures outside the inner block, such as BeginTransaction
             ' throwing.
-            SolviLorEventViewer.SolviLorEvent.Message(
+            _lastFailureMessage = FN & " outer failed: " & ex.Message
+            GreenTechEventViewer.GreenTechEvent.Message(
             FN & " outer failed: " & ex.Message,
             EventLogEntryType.Error,
             MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -235,7 +248,7 @@ Public NotInheritable Class PurchaseInvoiceRepository
             docRef = NzStr(Auto_Generate(cmd, docType, branchCode))
             Return docRef
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message("PrepareDocumentRef failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message("PrepareDocumentRef failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return ""
         End Try
     End Function
@@ -321,7 +334,7 @@ END"
             cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return False
         End Try
     End Function
@@ -369,7 +382,7 @@ END"
             Next
             Return True
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return False
         End Try
     End Function
@@ -533,7 +546,7 @@ SET @tran_trn = SCOPE_IDENTITY();"
             Return tranTrn
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return 0
         End Try
     End Function
@@ -578,7 +591,7 @@ WHERE doc_ref=@doc_ref;"
             Return True
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return False
         End Try
     End Function
@@ -622,7 +635,7 @@ WHERE doc_ref=@doc_ref;"
         )
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             FN & ex.Message,
             EventLogEntryType.Error,
             MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -830,7 +843,7 @@ WHERE pos_id=@pos_id"
             Return invHeader
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             FN & ex.Message,
             EventLogEntryType.Error,
             MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -893,7 +906,7 @@ WHERE doc_ref = @doc_ref;"
 
             ctx.PosCash.DocumentID = docId
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & " failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & " failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
         End Try
     End Sub
 
@@ -1052,7 +1065,7 @@ WHERE doc_ref=@po_doc_ref;"
             Return True
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(FN & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return False
         End Try
     End Function
@@ -1150,7 +1163,7 @@ WHERE doc_ref=@po_doc_ref;"
             Return MapPOToDocumentMaster(drHead, ds.Tables(1))
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(
+            GreenTechEventViewer.GreenTechEvent.Message(
             FN & " failed: " & ex.Message,
             EventLogEntryType.Error,
             MethodInfo.GetCurrentMethod.DeclaringType.FullName
@@ -1249,7 +1262,7 @@ ORDER BY d.TRN;", con)
                 End Using
             End Using
         Catch ex As Exception
-                SolviLorEventViewer.SolviLorEvent.Message(
+                GreenTechEventViewer.GreenTechEvent.Message(
                 fn & " failed: " & ex.Message, EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
                 Return Nothing
         End Try
@@ -1359,7 +1372,7 @@ ORDER BY d.TRN;", con)
             Return stock
 
         Catch ex As Exception
-            SolviLorEventViewer.SolviLorEvent.Message(GetFullExceptionDetails(FN, ex), EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
+            GreenTechEventViewer.GreenTechEvent.Message(GetFullExceptionDetails(FN, ex), EventLogEntryType.Error, MethodInfo.GetCurrentMethod.DeclaringType.FullName)
             Return Nothing
         End Try
     End Function

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Data.SqlTypes
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 
 Namespace Accounts
 Public NotInheritable Class PosSalesPosting
@@ -18,6 +18,28 @@ Public NotInheritable Class PosSalesPosting
     Public Shared Function PostSalesByShift(con As SqlConnection, shiftId As Integer, userId As String, Default_Currency_Code As String) As Boolean
         Return PostCore(con, shiftId, Nothing, Nothing, userId, Default_Currency_Code)
     End Function
+
+    ''' <summary>
+    ''' PostSalesByShift with a result the shift-close screen can show; a failed save of a journal
+    ''' adds the error Transactions logged.
+    ''' </summary>
+    Public Shared Function PostSalesByShiftDetailed(con As SqlConnection, shiftId As Integer, userId As String, Default_Currency_Code As String) As PostingResult
+        Dim ok As Boolean = PostSalesByShift(con, shiftId, userId, Default_Currency_Code)
+        Return New PostingResult With {
+            .Success = ok,
+            .ShiftId = shiftId,
+            .Message = If(ok, "POS sales posted.", Transactions.GetLastFailureMessage("POS sales were not posted."))}
+    End Function
+
+    Public Class PostingResult
+        Public Property Success As Boolean
+        Public Property ShiftId As Integer
+        Public Property Message As String
+
+        Public Function ToDisplayText() As String
+            Return "Shift " & ShiftId & ": " & Message
+        End Function
+    End Class
 
     ' ---------------------------------------------------------------------
     ' Date-range based posting
@@ -95,7 +117,7 @@ Public NotInheritable Class PosSalesPosting
                         Else
                             ' A false result here is only logged; the loop goes on and the other
                             ' shifts are still committed.
-                            SolviLorEvent.Message(
+                            GreenTechEvent.Message(
                             "Update_Tran failed for shift " & t.ShiftId,
                             EventLogEntryType.Error,
                             "Max Accounts")
@@ -116,7 +138,7 @@ Public NotInheritable Class PosSalesPosting
         Catch ex As Exception
             ' Every failure, including one in the load queries, ends here as a log entry and
             ' False. No exception reaches the caller.
-            SolviLorEvent.Message("PostSalesToAccounting failed " & ex.Message, EventLogEntryType.Error, "Max Accounts")
+            GreenTechEvent.Message("PostSalesToAccounting failed " & ex.Message, EventLogEntryType.Error, "Max Accounts")
             Return False
         End Try
 
