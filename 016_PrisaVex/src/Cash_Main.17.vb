@@ -70,12 +70,10 @@ Partial Public Class Cash_Main
                         ' Invoke runs the shift dialog on the owner's UI thread and blocks until
                         ' it closes, so this method can be called from a worker thread.
                         owner.Invoke(Sub()
-                                         Dim cre As New frmShift
+                                         Dim cre As New Cash_Deno
                                          cre.owner = Me
-                                         cre.IsManualOpening = False
-                                         If cre.ShowDialog() <> Windows.Forms.DialogResult.OK Then
-                                             need_create = False
-                                         End If
+                                         cre.From_Pos = True
+                                         need_create = (cre.ShowDialog() = Windows.Forms.DialogResult.OK)
                                      End Sub)
                         If Not need_create Then Return False
                     End If
