@@ -1,0 +1,57 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class frmSpliteQty
+    Inherits System.Windows.Forms.Form
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.lbl_qty = New System.Windows.Forms.Label()
+        Me.NumericUpDown1 = New System.Windows.Forms.NumericUpDown()
+        Me.btn_ok = New System.Windows.Forms.Button()
+        Me.btn_cancel = New System.Windows.Forms.Button()
+        CType(Me.NumericUpDown1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        Me.lbl_qty.Location = New System.Drawing.Point(12, 12)
+        Me.lbl_qty.Size = New System.Drawing.Size(256, 20)
+        Me.lbl_qty.Text = ""
+        Me.NumericUpDown1.Location = New System.Drawing.Point(12, 40)
+        Me.NumericUpDown1.Size = New System.Drawing.Size(256, 26)
+        Me.NumericUpDown1.DecimalPlaces = 3
+        Me.NumericUpDown1.Font = New System.Drawing.Font("Tahoma", 12.0!)
+        Me.btn_ok.Location = New System.Drawing.Point(62, 88)
+        Me.btn_ok.Size = New System.Drawing.Size(100, 30)
+        Me.btn_ok.Text = "OK"
+        Me.btn_ok.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.btn_cancel.Location = New System.Drawing.Point(168, 88)
+        Me.btn_cancel.Size = New System.Drawing.Size(100, 30)
+        Me.btn_cancel.Text = "Cancel"
+        Me.btn_cancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.AcceptButton = Me.btn_ok
+        Me.CancelButton = Me.btn_cancel
+        Me.ClientSize = New System.Drawing.Size(280, 130)
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lbl_qty, Me.NumericUpDown1, Me.btn_ok, Me.btn_cancel})
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Split Quantity"
+        CType(Me.NumericUpDown1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
+    Friend WithEvents lbl_qty As System.Windows.Forms.Label
+    Friend WithEvents NumericUpDown1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents btn_ok As System.Windows.Forms.Button
+    Friend WithEvents btn_cancel As System.Windows.Forms.Button
+End Class
