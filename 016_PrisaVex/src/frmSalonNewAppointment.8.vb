@@ -513,7 +513,7 @@ Partial Public Class frmSalonNewAppointment
             Dim r As MsgBoxResult = Code.MsgBox("Are you sure you want to cancel this appointment?", , , MsgBoxStyle.YesNo)
             ' Only an explicit No stops here; any other answer goes on to the reason dialog.
             If r = MsgBoxResult.No Then Exit Sub
-            Using dlg As New frmCancelReason()
+            Using dlg As New frmVoidReason()
                 If dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Dim reasonText As String = dlg.TextBox1.Text.Trim()
                     ' An empty or whitespace-only reason quietly leaves the appointment

@@ -404,7 +404,7 @@ WHERE h.tran_date >= @from_date
             If Not GetRights("delete_double_entery_manual", True) Then Exit Sub
 
             Dim deleteReason As String = String.Empty
-            Using dlg As New frm_delete_reason()
+            Using dlg As New frmVoidReason()
                 If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
                 ' The reason is only trimmed, so it may reach the delete call as an empty string.
                 deleteReason = Convert.ToString(dlg.TextBox1.Text).Trim()

@@ -79,7 +79,7 @@ Public Class frm_export
     End Sub
 
     Private Sub btn_export_shift_sales_Click(sender As Object, e As EventArgs) Handles btn_export_shift_sales.Click
-        Dim frm As New PrisaVex.frm_pop_sales
+        Dim frm As New PrisaVex.pop_date_period
         If frm.ShowDialog = Global.System.Windows.Forms.DialogResult.OK Then
             ' The picker values are Dates passed to String parameters, so they are converted to
             ' text here and parsed again in export_sales.

@@ -566,7 +566,7 @@ font-style:  italic;
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         ' Any error, including a failed query, is swallowed without a message.
         Try
-            Dim frm As New frm_date_range
+            Dim frm As New pop_date_period
             If frm.ShowDialog = DialogResult.OK Then
                 ' Both ends of the to_date range are inclusive, and subscriptions with status 'D'
                 ' are left out.

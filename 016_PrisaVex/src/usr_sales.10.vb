@@ -264,10 +264,10 @@ Partial Public Class usr_sales
         If Not IsNothing(DataGridView1.CurrentRow) Then
             Select Case Business_type
                 Case BusinessType.Jewellery
-                    Dim frm As New frm_jewllery_item_master
+                    Dim frm As New pop_jewelery_specifications_ver2
                     frm.Show()
                     frm.txt_product_no.ReadOnly = True
-                    frm.load_item_info(IsNull(DataGridView1.CurrentRow.Cells("item_code").Value, ""))
+                    frm.load_item(IsNull(DataGridView1.CurrentRow.Cells("item_code").Value, ""))
                 Case BusinessType.Stationery
                     Dim frm As New item_master_stationary
                     frm.Show()
