@@ -818,7 +818,7 @@ Public Class frm_dental_appointment
     End Sub
 
     Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles ToolStripButton1.Click
-        Dim frm_dent As New frm_dental_report
+        Dim frm_dent As New frm_dental_sales_report
         frm_dent.Show()
     End Sub
 

@@ -1,0 +1,51 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class So_Show_Items
+    Inherits System.Windows.Forms.Form
+
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.DataGridView1 = New System.Windows.Forms.DataGridView()
+        Me.btn_ok = New System.Windows.Forms.Button()
+        Me.btn_cancel = New System.Windows.Forms.Button()
+        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        Me.DataGridView1.Location = New System.Drawing.Point(12, 12)
+        Me.DataGridView1.Size = New System.Drawing.Size(496, 298)
+        Me.DataGridView1.AllowUserToAddRows = False
+        Me.DataGridView1.AllowUserToDeleteRows = False
+        Me.DataGridView1.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.DataGridView1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.DataGridView1.ReadOnly = True
+        Me.DataGridView1.MultiSelect = True
+        Me.btn_ok.Location = New System.Drawing.Point(302, 318)
+        Me.btn_ok.Size = New System.Drawing.Size(100, 30)
+        Me.btn_ok.Text = "OK"
+        Me.btn_cancel.Location = New System.Drawing.Point(408, 318)
+        Me.btn_cancel.Size = New System.Drawing.Size(100, 30)
+        Me.btn_cancel.Text = "Cancel"
+        Me.btn_cancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.CancelButton = Me.btn_cancel
+        Me.ClientSize = New System.Drawing.Size(520, 360)
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.DataGridView1, Me.btn_ok, Me.btn_cancel})
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Document Items"
+        CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents btn_ok As System.Windows.Forms.Button
+    Friend WithEvents btn_cancel As System.Windows.Forms.Button
+End Class
