@@ -1,0 +1,69 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports maxmail
+Imports Xunit
+
+Public Class MailTests
+    ''' <summary>
+    ''' A one-message SMTP receiver on 127.0.0.1 standing in for the mail server; gives the
+    ''' recipients and the DATA it took.
+    ''' </summary>
+    Private Shared Async Function ReceiveOneAsync(listener As TcpListener) As Task(Of String)
+        Using client = Await listener.AcceptTcpClientAsync()
+            Dim stream = client.GetStream()
+            Dim reader As New StreamReader(stream)
+            Dim writer As New StreamWriter(stream) With {.AutoFlush = True, .NewLine = vbCrLf}
+            Dim log As New Text.StringBuilder()
+            writer.WriteLine("220 localhost")
+            Do
+                Dim line As String = Await reader.ReadLineAsync()
+                If line Is Nothing Then Exit Do
+                Dim verb As String = line.Split(" "c)(0).ToUpperInvariant()
+                If verb = "DATA" Then
+                    writer.WriteLine("354 go on")
+                    Do
+                        Dim dataLine As String = Await reader.ReadLineAsync()
+                        If dataLine = "." Then Exit Do
+                        log.AppendLine(dataLine)
+                    Loop
+                    writer.WriteLine("250 queued")
+                ElseIf verb = "QUIT" Then
+                    writer.WriteLine("221 bye")
+                    Exit Do
+                Else
+                    If verb = "RCPT" Then log.AppendLine(line)
+                    writer.WriteLine("250 ok")
+                End If
+            Loop
+            Return log.ToString()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub Shift_report_mail_goes_to_every_receiver_with_its_pdf()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Try
+            Dim received = ReceiveOneAsync(listener)
+            Dim sender As New MaxEmail.MailSender With {.Name = "POS", .MailId = "pos@shop.test", .Host = "127.0.0.1", .Port = CType(listener.LocalEndpoint, IPEndPoint).Port}
+            Dim message = MaxEmail.ComposeMessage(sender, "a@shop.test;b@shop.test,", "Shift End Report", "<p>done</p>", "Auto Mail", Text.Encoding.ASCII.GetBytes("%PDF-1.4"), "pdf")
+            MaxEmail.SendAsync(sender, message).Wait(30000)
+            Dim data As String = received.Result
+            Assert.Contains("RCPT TO:<a@shop.test>", data)
+            Assert.Contains("RCPT TO:<b@shop.test>", data)
+            Assert.Contains("Subject: Shift End Report", data)
+            Assert.Contains("filename=attachment.pdf", data)
+        Finally
+            listener.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub A_failed_send_reads_as_zero()
+        Dim result = New MaxEmail("01").SendMail("dev", "NO-SUCH-LICENCE-" & Guid.NewGuid().ToString("N"), "a@shop.test", "s", "b", "n", Nothing, "").Result
+        Dim status As Integer = result
+        Assert.Equal(0, status)
+        Assert.False(String.IsNullOrEmpty(result.message))
+    End Sub
+End Class
