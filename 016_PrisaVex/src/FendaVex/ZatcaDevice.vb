@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 Imports PrisaVex
-Imports SolviLorConnections
+Imports GreenTechConnections
 
 Namespace Global.FendaVex
 ''' <summary>
@@ -17,7 +17,7 @@ Public NotInheritable Class ZatcaDevice
     ''' The connection argument is not stored or used. Only the optional device is kept, and it may
     ''' be Nothing.
     ''' </summary>
-    Public Sub New(_con As SolviLorConnection, Optional _device As ZatcaDeviceInfo = Nothing)
+    Public Sub New(_con As GreenTechConnection, Optional _device As ZatcaDeviceInfo = Nothing)
         selectedDevice = _device
     End Sub
 
