@@ -110,7 +110,7 @@ Partial Public Class frm_maxplus_zatca_management
                 UpdateOperationRow(logRow, "Queueing", "Running", "Creating secure outbox row.")
 
                 Try
-                    Dim outboxId As Long = Await Task.Run(Function() _repository.QueueInvoice(item.DocumentType, item.LocalInvoiceId, ResolveQueueBranchId(item), profileId, CurrentUserName()))
+                    Dim outboxId As Long = Await Task.Run(Function() _repository.QueueInvoice(item.SourceDocType, PreferredInvoiceNo(item), ResolveQueueBranchId(item), profileId, MaxPlusZatcaUiSupport.CurrentUserName()))
                     queuedCount += 1
                     UpdateOperationRow(logRow, "Queued", "Success", "Outbox " & outboxId.ToString(CultureInfo.InvariantCulture) & " is ready for service processing.")
                 Catch ex As Exception

@@ -165,12 +165,12 @@ Partial Public Class frm_maxplus_zatca_management
         If dgvOutbox Is Nothing Then Return
         For Each column As DataGridViewColumn In dgvOutbox.Columns
             ' Reset every header first so at most one column shows a glyph.
-            column.HeaderCell.SortGlyphDirection = SortOrder.None
+            column.HeaderCell.SortGlyphDirection = System.Windows.Forms.SortOrder.None
         Next
         Dim columnName = OutboxColumnNameForSortKey(_sortColumn)
         If String.IsNullOrWhiteSpace(columnName) OrElse Not dgvOutbox.Columns.Contains(columnName) Then Return
         dgvOutbox.Columns(columnName).HeaderCell.SortGlyphDirection =
-            If(_sortAscending, SortOrder.Ascending, SortOrder.Descending)
+            If(_sortAscending, System.Windows.Forms.SortOrder.Ascending, System.Windows.Forms.SortOrder.Descending)
     End Sub
 
     ''' <summary>

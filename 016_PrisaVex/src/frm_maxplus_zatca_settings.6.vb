@@ -297,7 +297,7 @@ Partial Public Class frm_maxplus_zatca_settings
         If source Is Nothing OrElse names Is Nothing Then Return Nothing
 
         Dim dictionary = TryCast(source, System.Collections.IDictionary)
-        For Each name In names
+        For Each name As String In names
             If String.IsNullOrWhiteSpace(name) Then Continue For
             If dictionary IsNot Nothing AndAlso dictionary.Contains(name) Then Return dictionary(name)
 

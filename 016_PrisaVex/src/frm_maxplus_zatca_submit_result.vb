@@ -5,6 +5,7 @@ Imports MaxPlusZatca.Core
 Imports MaxPlusZatca.Security
 
 Public Class frm_maxplus_zatca_submit_result
+    Inherits Form
 
     Private Const AutoCloseIntervalMilliseconds As Integer = 60000
 

@@ -14,7 +14,7 @@ Public Class ZatcaInvoice
     Public Enum RowStatus
         Loading = 0
         Success = 1
-        Faild = 2
+        Failed = 2
         Warning = 3
     End Enum
 

@@ -345,6 +345,10 @@ SELECT CASE WHEN EXISTS (SELECT 1 FROM dbo.maxplus_zatca_service_lease WHERE lea
             Return If(dt.Rows.Count = 0, Nothing, dt.Rows(0))
         End Function
 
+        Public Function LoadOutboxAttempts(outboxId As Long) As DataTable
+            Return Table("SELECT attempt_id, attempted_at, http_status, response_payload, payload_path FROM dbo.maxplus_zatca_attempt WHERE outbox_id = @id ORDER BY attempt_id DESC", "@id", outboxId)
+        End Function
+
         Public Function FindOutboxId(invoiceNo As String) As Long
             Return Convert.ToInt64(If(Scalar("SELECT TOP 1 outbox_id FROM dbo.maxplus_zatca_outbox WHERE invoice_no = @no OR source_doc_ref = @no ORDER BY outbox_id DESC", "@no", If(invoiceNo, "").Trim()), 0L), CultureInfo.InvariantCulture)
         End Function
