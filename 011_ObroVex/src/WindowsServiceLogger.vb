@@ -33,7 +33,7 @@ Friend NotInheritable Class WindowsServiceLogger
         ' Event log failures are swallowed so they cannot undo a line already in the file. File
         ' append errors are not caught here.
         Try
-            SolviLorEventViewer.SolviLorEvent.Message(S, ToEntryType(level), "ObroVex")
+            GreenTechEventViewer.GreenTechEvent.Message(S, ToEntryType(level), "ObroVex")
         Catch
         End Try
     End Sub
