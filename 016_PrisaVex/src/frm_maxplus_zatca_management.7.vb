@@ -221,6 +221,7 @@ Partial Public Class frm_maxplus_zatca_management
                 }
 
                 Dim table As DataTable = Await Task.Run(Function() _repository.LoadDashboard(filter))
+                _totalRows = If(table.Rows.Count = 0, 0, CInt(table.Rows(0)("total_rows")))
 
                 ' Page count from _totalRows, at least 1. Example: 250 rows at page size 100 gives
                 ' 3 pages, and 0 rows still gives 1 page.
@@ -231,6 +232,7 @@ Partial Public Class frm_maxplus_zatca_management
                     _pageNumber = totalPages
                     filter.PageNumber = _pageNumber
                     table = Await Task.Run(Function() _repository.LoadDashboard(filter))
+                    _totalRows = If(table.Rows.Count = 0, 0, CInt(table.Rows(0)("total_rows")))
                 End If
 
                 ' A failure here is only logged as a warning. The list still binds, and the
