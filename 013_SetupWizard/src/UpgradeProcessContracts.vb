@@ -7,12 +7,6 @@ Public Class UpgradePreviewItem
     Public Property FileId As String
 End Class
 
-Public Class UpgradeProgressInfo
-    Public Property Message As String
-    Public Property CurrentStep As Integer
-    Public Property TotalSteps As Integer
-End Class
-
 Public Class UpgradeProcessOptions
     Public Property UpgradeDate As Date?
     Public Property ConnectionString As String
