@@ -475,7 +475,7 @@ Public NotInheritable Class UpgradeDatabaseProcessor
         End If
 
         ' Polled once per row, on the thread running the upgrade.
-        Return options.CancellationRequested()
+        Return options.CancellationRequested.Invoke()
     End Function
 
     Private Shared Sub Report(ByVal progressCallback As Action(Of UpgradeProgressInfo), ByVal message As String, ByVal currentStep As Integer, ByVal totalSteps As Integer)
