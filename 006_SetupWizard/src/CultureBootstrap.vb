@@ -19,7 +19,10 @@ Public NotInheritable Class CultureBootstrap
             ' The shared en-US instance is read-only, so it is cloned before its date and number
             ' settings are changed.
             Dim ci As CultureInfo = CType(CultureInfo.GetCultureInfo("en-US").Clone(), CultureInfo)
-            ci.DateTimeFormat.Calendar = New GregorianCalendar(GregorianCalendarTypes.USEnglish)
+            ' Mono's en-US offers only the localized Gregorian calendar, which it then keeps.
+            If ci.OptionalCalendars.Any(Function(c) TypeOf c Is GregorianCalendar AndAlso CType(c, GregorianCalendar).CalendarType = GregorianCalendarTypes.USEnglish) Then
+                ci.DateTimeFormat.Calendar = New GregorianCalendar(GregorianCalendarTypes.USEnglish)
+            End If
             ci.DateTimeFormat.ShortDatePattern = "MM/dd/yyyy"
             ci.DateTimeFormat.LongDatePattern = "MMMM dd, yyyy"
             ci.DateTimeFormat.ShortTimePattern = "hh:mm tt"
