@@ -47,7 +47,7 @@ Public NotInheritable Class EmbeddedSetupPackageStore
     ''' </summary>
     Public Shared Function GetPayloadFolder() As String
         If Not ResourceExists(PayloadZipResource) Then
-            Return Path.Combine(Application.StartupPath, "Payload")
+            Return Path.Combine(Path.GetDirectoryName(GetType(EmbeddedSetupPackageStore).Assembly.Location), "Payload")
         End If
 
         Dim payloadFolder = Path.Combine(WorkFolder(), "Payload")

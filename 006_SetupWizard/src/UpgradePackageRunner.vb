@@ -1068,7 +1068,7 @@ Public NotInheritable Class UpgradePackageRunner
         ' (case-insensitive, optionally followed by a -- comment). Each non-blank piece then runs
         ' as its own batch and its own transaction. Earlier batches stay committed when a later
         ' one fails, so a script is not atomic and must be safe to rerun.
-        Dim batches = Regex.Split(sql, "^\s*GO\s*(?:--.*)?$", RegexOptions.IgnoreCase Or RegexOptions.Multiline)
+        Dim batches = SplitSqlBatches(sql)
         For Each batch In batches
             If Not String.IsNullOrWhiteSpace(batch) Then
                 batchIndex += 1
@@ -1143,6 +1143,10 @@ Public NotInheritable Class UpgradePackageRunner
             Throw New ApplicationException("One or more SQL batches failed while continue-after-failure mode was enabled." & Environment.NewLine & String.Join(Environment.NewLine, failures.ToArray()))
         End If
     End Sub
+
+    Private Shared Function SplitSqlBatches(sql As String) As String()
+        Return Regex.Split(sql, "^\s*GO\s*(?:--.*)?$", RegexOptions.IgnoreCase Or RegexOptions.Multiline)
+    End Function
 
     Private Shared Function IsAlreadyBoundDefaultConstraintBatch(cn As SqlConnection, batch As String) As Boolean
         Dim schemaName As String = String.Empty
