@@ -75,7 +75,7 @@ Public NotInheritable Class BillPaymentProcessor
                "; billNo=" & CleanPayBillTraceText(GetTraceBillNo(bill))
     End Function
 
-    Private Shared Function GetSubmitStatusText(status As LanriDex.BillMasterService.SubmitStatus) As String
+    Private Shared Function GetSubmitStatusText(status As BillMasterService.SubmitStatus) As String
         Try
             If status Is Nothing Then Return "submitStatus=null"
             Return "submitStatus=" & status.Status.ToString() &

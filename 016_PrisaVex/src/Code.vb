@@ -445,18 +445,18 @@ OUTER APPLY (
         myBinaryReader.Close()
         ExportedStream = Bytes
     End Sub
-    Public Property Selected_language As LanriDex.Language = LanriDex.Language.english
+    Public Property Selected_language As LanriDex.LanriDex.Language = LanriDex.LanriDex.Language.english
 
     ''' <summary>
     ''' Reads and writes the shared LanriDex value, so both layers always see the same
     ''' business type.
     ''' </summary>
-    Public Property Business_type As LanriDex.BusinessType
+    Public Property Business_type As LanriDex.LanriDex.BusinessType
         Get
-            Return LanriDex.Business_type
+            Return LanriDex.LanriDex.Business_type
         End Get
-        Set(value As LanriDex.BusinessType)
-            LanriDex.Business_type = value
+        Set(value As LanriDex.LanriDex.BusinessType)
+            LanriDex.LanriDex.Business_type = value
         End Set
     End Property
 
@@ -545,7 +545,7 @@ OUTER APPLY (
     Public Function get_system_parameter_value(ByVal code As String) As Object
         Try
             ' Delegate to the shared layer
-            Return LanriDex.get_system_parameter_value(code)
+            Return LanriDex.LanriDex.get_system_parameter_value(code)
         Catch ex As Exception
             MsgBox("get_system_parameter_value: " & ex.Message,
                MsgBoxStyle.Critical, "SystemParameter")
@@ -1602,7 +1602,7 @@ OUTER APPLY (
     Public Function GetConnection(Optional timeout As Integer = 60) As SqlConnection
         Try
 
-            Return LanriDex.GetConnection(60)
+            Return LanriDex.LanriDex.GetConnection(60)
         Catch ex As Exception
             MessageBox.Show("Connection error: " & ex.Message, "Error",
                         MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -25,14 +25,14 @@ Public NotInheritable Class ZatcaPrintQrResolver
     ''' and the gate is active.
     ''' </summary>
     Public Shared Function ApplyBackOfficeQr(dr As DataRow, companyName As String, companyVatRef As String) As ZatcaPrintQrResult
-        Return ApplyDataRowQr(dr, companyName, companyVatRef, GreenTechQR.Bill_Type.SALES, True)
+        Return ApplyDataRowQr(dr, companyName, companyVatRef, SolviLorQR.Bill_Type.BackOffice, True)
     End Function
 
     ''' <summary>
     ''' Passing requireArtifact False always produces the legacy QR, even for posted receipts.
     ''' </summary>
     Public Shared Function ApplyPosQr(dr As DataRow, companyName As String, companyVatRef As String, Optional requireArtifact As Boolean = True) As ZatcaPrintQrResult
-        Return ApplyDataRowQr(dr, companyName, companyVatRef, GreenTechQR.Bill_Type.POS, requireArtifact)
+        Return ApplyDataRowQr(dr, companyName, companyVatRef, SolviLorQR.Bill_Type.POS, requireArtifact)
     End Function
 
     ''' <summary>
@@ -122,7 +122,7 @@ Public NotInheritable Class ZatcaPrintQrResolver
         End Try
     End Function
 
-    Private Shared Function ApplyDataRowQr(dr As DataRow, companyName As String, companyVatRef As String, billType As GreenTechQR.Bill_Type, requireArtifactWhenPosted As Boolean) As ZatcaPrintQrResult
+    Private Shared Function ApplyDataRowQr(dr As DataRow, companyName As String, companyVatRef As String, billType As SolviLorQR.Bill_Type, requireArtifactWhenPosted As Boolean) As ZatcaPrintQrResult
         Dim result As New ZatcaPrintQrResult()
 
         Try
@@ -138,7 +138,7 @@ Public NotInheritable Class ZatcaPrintQrResolver
             Dim invoiceNo As String = ResolveInvoiceNo(dr, billType)
             Dim docRef As String = ResolveDocReference(dr, billType)
             Dim branchCode As String = ResolveBranchCode(dr)
-            Dim sourceModule As String = If(billType = GreenTechQR.Bill_Type.POS, "POS", "SALES")
+            Dim sourceModule As String = If(billType = SolviLorQR.Bill_Type.POS, "POS", "SALES")
             Dim sourceDocType As String = ResolveDocType(dr, billType)
             Dim isPosted As Boolean = IsPostedRow(dr, billType)
 
@@ -166,7 +166,7 @@ Public NotInheritable Class ZatcaPrintQrResolver
                     If String.IsNullOrWhiteSpace(qrValue) Then
                         ' Here Success depends on SetQR returning a path. On the inactive-gate
                         ' path below, Success is always True.
-                        result.QrPath = GreenTechQR.SetQR(dr, billType, companyName, companyVatRef)
+                        result.QrPath = SolviLorQR.SetQR(dr, billType, companyName, companyVatRef)
                         result.Success = Not String.IsNullOrWhiteSpace(result.QrPath)
                         result.UsedLegacy = result.Success
                         result.Message = If(result.Success, "Max Plus ZATCA printable QR artifact is not available. Existing QR fallback was used so printing can continue; retry Max Plus ZATCA processing to refresh the official artifact.", "ZATCA printable QR artifact is not available and the existing QR fallback could not be generated.")
@@ -187,7 +187,7 @@ Public NotInheritable Class ZatcaPrintQrResolver
                 End If
             End Using
 
-            result.QrPath = GreenTechQR.SetQR(dr, billType, companyName, companyVatRef)
+            result.QrPath = SolviLorQR.SetQR(dr, billType, companyName, companyVatRef)
             result.Success = True
             result.Message = "Legacy QR generated because Max Plus ZATCA artifact gate is not active for this row."
             Return result
@@ -451,16 +451,16 @@ Public NotInheritable Class ZatcaPrintQrResolver
     ''' For POS the receipt number is preferred and bill_no is the last resort. In that case
     ''' invoiceNo and the document reference are the same value.
     ''' </summary>
-    Private Shared Function ResolveInvoiceNo(dr As DataRow, billType As GreenTechQR.Bill_Type) As String
-        If billType = GreenTechQR.Bill_Type.POS Then
+    Private Shared Function ResolveInvoiceNo(dr As DataRow, billType As SolviLorQR.Bill_Type) As String
+        If billType = SolviLorQR.Bill_Type.POS Then
             Return FirstNonEmpty(FieldText(dr, "receiptNo"), FieldText(dr, "receipt_no"), FieldText(dr, "bill_no"))
         End If
 
         Return FirstNonEmpty(FieldText(dr, "invoice_no"), FieldText(dr, "doc_ref"))
     End Function
 
-    Private Shared Function ResolveDocReference(dr As DataRow, billType As GreenTechQR.Bill_Type) As String
-        If billType = GreenTechQR.Bill_Type.POS Then
+    Private Shared Function ResolveDocReference(dr As DataRow, billType As SolviLorQR.Bill_Type) As String
+        If billType = SolviLorQR.Bill_Type.POS Then
             Return FieldText(dr, "bill_no")
         End If
 
@@ -475,8 +475,8 @@ Public NotInheritable Class ZatcaPrintQrResolver
     ''' Defaults are "POS" for POS rows and "SI" for sales rows, so the doc-type filter is
     ''' always applied when the column exists.
     ''' </summary>
-    Private Shared Function ResolveDocType(dr As DataRow, billType As GreenTechQR.Bill_Type) As String
-        If billType = GreenTechQR.Bill_Type.POS Then
+    Private Shared Function ResolveDocType(dr As DataRow, billType As SolviLorQR.Bill_Type) As String
+        If billType = SolviLorQR.Bill_Type.POS Then
             Return FirstNonEmpty(FieldText(dr, "bill_type"), FieldText(dr, "BillType"), "POS")
         End If
 
@@ -487,12 +487,12 @@ Public NotInheritable Class ZatcaPrintQrResolver
     ''' Status is taken from status, then doc_status, then bill_status. Only "P" or "POSTED"
     ''' count as posted.
     ''' </summary>
-    Private Shared Function IsPostedRow(dr As DataRow, billType As GreenTechQR.Bill_Type) As Boolean
+    Private Shared Function IsPostedRow(dr As DataRow, billType As SolviLorQR.Bill_Type) As Boolean
         Dim statusText As String = FirstNonEmpty(FieldText(dr, "status"), FieldText(dr, "doc_status"), FieldText(dr, "bill_status")).Trim().ToUpperInvariant()
         ' With no status, a sales row is treated as posted. A POS row is posted only if it has
         ' a receipt number, because bill_no alone does not count.
         If String.IsNullOrWhiteSpace(statusText) Then
-            If billType = GreenTechQR.Bill_Type.POS Then
+            If billType = SolviLorQR.Bill_Type.POS Then
                 Return Not String.IsNullOrWhiteSpace(FirstNonEmpty(FieldText(dr, "receiptNo"), FieldText(dr, "receipt_no")))
             End If
             Return True

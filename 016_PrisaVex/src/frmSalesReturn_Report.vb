@@ -192,7 +192,7 @@ where acc_receipt_voucher_details.collect_from_doc_ref in (" & temp & ")  ;"
                 ' keeps its empty qr and arabicnum, and the loop carries on.
                 For Each r As DataRow In ds_rpt.Tables(reportTableName).Rows
                     Try
-                        LanriDex.SolviLorQR.SetQR(r, LanriDex.SolviLorQR.Bill_Type.Bill, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
+                        LanriDex.SolviLorQR.SetQR(r, LanriDex.SolviLorQR.Bill_Type.BackOffice, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
                         ' A null base_amt is written as zero in words.
                         r("arabicnum") = NumericToLiteral.Convert(mycon.IsNull(r("base_amt"), 0), False, "", "")
                     Catch ex As Exception

@@ -134,7 +134,7 @@ Public Class frmVoidBill
                 billTemp.TranList.Remove(item)
             Next
 
-            Dim STR = BillMasterService.Submit_bill(mycon.selectedConnectionDetails, billTemp, ShiftID, ShiftDate, "H", LanriDex.Code.Branch_Code, LanriDex.Code.usr_id, LanriDex.Code.pos_id, LanriDex.Code.Default_Location_Code, LanriDex.Code.user_name, LanriDex.Code.Default_Currency_Code, LanriDex.Code.GlobalDatedFromat, Nothing, Nothing, 0, True, Nothing, "")
+            Dim STR = BillMasterService.Submit_bill(mycon.selectedConnectionDetails, billTemp, ShiftID, ShiftDate, "H", Code.Branch_Code, Code.usr_id, Code.pos_id, Code.Default_Location_Code, Code.user_name, Code.Default_Currency_Code, Code.GlobalDatedFromat, Nothing, Nothing, 0, True, Nothing, "")
 
             ' On any failed or empty result the dialog stays open and DialogResult is not set.
             If STR Is Nothing OrElse Not STR.Status OrElse STR.billModel Is Nothing OrElse STR.billModel.Bill Is Nothing _

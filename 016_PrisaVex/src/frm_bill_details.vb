@@ -29,7 +29,7 @@ Public Class frm_bill_details
             ' ===== Templates =====
             Dim templates As List(Of LanriDex.TemplateListItem) = Nothing
             Try
-                templates = LanriDex.TemplateRepository.ListAll().ToList()
+                templates = TemplateRepository.ListAll().ToList()
             Catch exListAll As Exception
                 MsgBox("frm_bill_details_Shown(ListAll): " & exListAll.Message, MsgBoxStyle.Critical, "frm_bill_details_Shown", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 ' A failing template list leaves the combo empty instead of stopping the grid

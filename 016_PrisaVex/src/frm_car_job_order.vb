@@ -541,7 +541,7 @@ Public Class frm_car_job_order
 
             ' SetQR fills each row of the first table before the data set is bound to the report.
             For Each r As DataRow In dst_doc.Tables(0).Rows
-                GreenTechQR.SetQR(r, LanriDex.GreenTechQR.Bill_Type.Value,
+                SolviLorQR.SetQR(r, SolviLorQR.Bill_Type.Vehicle_invoice,
                       Old_Program.frmfirst.lbl_companyname.Text, Code.Company_Vat_Ref)
             Next
 

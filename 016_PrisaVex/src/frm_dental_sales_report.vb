@@ -289,7 +289,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
             For Each dr As DataRow In ds.Tables("Sales_Invoice_report").Rows
                 ' The QR and the amount in words are set on every line row. The words come from
                 ' the header base_amt, with NULL read as 0.
-                LanriDex.GreenTechQR.SetQR(dr, LanriDex.GreenTechQR.Bill_Type.INVOICE, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
+                LanriDex.SolviLorQR.SetQR(dr, LanriDex.SolviLorQR.Bill_Type.BackOffice, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
                 dr.Item("arabicnum") = NumericToLiteral.Convert(IsNull(dr.Item("base_amt"), 0), False, "", "")
 
             Next

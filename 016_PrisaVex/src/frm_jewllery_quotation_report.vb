@@ -332,7 +332,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
             For Each r As DataRow In ds.Tables("Sales_Invoice_report").Rows
                 ' Each row gets its QR value and its amount in words before the data is bound. The
                 ' columns written here come from the placeholder columns in Get_Sql.
-                LanriDex.GreenTechQR.SetQR(r, LanriDex.GreenTechQR.Bill_Type.Sales_Invoice, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
+                LanriDex.SolviLorQR.SetQR(r, LanriDex.SolviLorQR.Bill_Type.BackOffice, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
                 r("arabicnum") = NumericToLiteral.Convert(mycon.IsNull(r("base_amt"), 0), False, "", "")
             Next
             ' AcceptChanges clears the row edits made above, so every row is unchanged before it

@@ -46,6 +46,6 @@ Partial Public Class sales_invoice_optical
     End Sub
 
     'Required by the Windows Form Designer
-    Dim Format1 As Globalization.CultureInfo = LanriDex.DateCultureHelper.EnglishGregorianCulture
+    Dim Format1 As Globalization.CultureInfo = DateCultureHelper.EnglishGregorianCulture
 
 End Class

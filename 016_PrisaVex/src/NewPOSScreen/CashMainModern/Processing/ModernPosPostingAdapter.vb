@@ -111,7 +111,7 @@ Namespace NewPOSScreen.CashMainModern.Processing
                     Return ModernPosOperationResult.Fail("Posting bill model is missing.", True)
                 End If
 
-                Dim submitResult = LanriDex.BillMasterService.Submit_bill(
+                Dim submitResult = BillMasterService.Submit_bill(
                     readiness.ConnectionDetails,
                     bill.Clone(),
                     readiness.ShiftId,

@@ -87,7 +87,7 @@ Public Class ModernPosReturnPostingService
             submitModel.Bill.BillType = "CN"
             Dim session = readiness.State.Session
 
-            Dim status = LanriDex.BillMasterService.Submit_bill(
+            Dim status = BillMasterService.Submit_bill(
                 readiness.ConnectionDetails,
                 submitModel,
                 session.ShiftId,
