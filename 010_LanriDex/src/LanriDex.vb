@@ -647,15 +647,12 @@ re_generate:
         Laundry
         Wedding_Hall
         Restaurant
-        Laboratory
-        Clinic
         Wholesale
         Erp
         Concert
         Jazz
         Cinema
         Workshop
-        Trainer_Fee
         TYRES
         SpecialProduction
         SUP
@@ -664,10 +661,7 @@ re_generate:
         Grocery
         ElectronicMarket
         Bakery
-        Accountency
         Abattoir
-        Education_Management_System
-        School_Management_System
         Contracting_Management_System
         Habitat_Hyper_Market_System
     End Enum

@@ -78,7 +78,7 @@ Public Class Cus_List_Help
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim FForm As New Form
         Select Case code.Business_type
-            Case LanriDex.LanriDex.BusinessType.Dental
+            Case LanriDex.LanriDex.BusinessType.Dental_Cinic
                 FForm = New frm_cust_master_dental
                 FForm.ShowDialog()
                 rd_any.Checked = True

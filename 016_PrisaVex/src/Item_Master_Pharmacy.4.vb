@@ -256,7 +256,7 @@ Partial Public Class Item_Master_Pharmacy
             Next
             ' Pharmacy details are replaced only for the pharmacy business type. For other types
             ' any existing row is left as it is.
-            If Business_type = BusinessType.Pharmancy Then
+            If Business_type = BusinessType.Pharmacy_Medical Then
                 mycmd.Parameters.Clear()
                 str = "delete from sc_mast_pharmcy where item_code=@item_code;"
                 mycmd.CommandText = str

@@ -230,7 +230,7 @@ Partial Public Class Item_Master_Pharmacy
             ' Load_price_list must run before this block, because the nutrition columns exist only
             ' after it binds the grid.
             Load_price_list()
-            If Business_type <> LanriDex.LanriDex.BusinessType.medical Then
+            If Business_type <> LanriDex.LanriDex.BusinessType.Pharmacy_Medical Then
                 dg_price_list.Columns("calories").Visible = False
                 dg_price_list.Columns("fat").Visible = False
                 dg_price_list.Columns("carbs").Visible = False

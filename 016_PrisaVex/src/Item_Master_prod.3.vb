@@ -51,7 +51,7 @@ Partial Public Class Item_Master_prod
             ' again.
             cmb_item_type.DataSource = Nothing
             ' Only English uses EnName; every other language shows ArName.
-            cmb_item_type.DisplayMember = If(Code.Selected_language = LanriDex.LanriDex.Language.En, "EnName", "ArName")
+            cmb_item_type.DisplayMember = If(Code.Selected_language = LanriDex.LanriDex.Language.English, "EnName", "ArName")
             cmb_item_type.ValueMember = "Code"
             cmb_item_type.DataSource = Inventory.InventoryItemTypes.Items
         Catch ex As Exception

@@ -552,7 +552,7 @@ Public Class Items_HelpBarcode
         Dim valid As New Validation()
         Dim count = valid.return_count("sc_mast")
         Select Case Business_type
-            Case BusinessType.Pharmacy
+            Case BusinessType.Pharmacy_Medical
                 Dim pharmacy As New Item_Master_Pharmacy
                 pharmacy.ShowDialog()
             Case BusinessType.Stationary

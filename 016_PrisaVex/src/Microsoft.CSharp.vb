@@ -137,11 +137,11 @@ Public Class cls_delete_document
                         End If
 
                         Select Case Business_type
-                            Case BusinessType.Laboratory
+                            Case BusinessType.Dental_Lab
                                 str &= " update lab_job_order_master set inv_doc_ref=NULL where doc_ref in (select  from_doc_ref  from so_in_detail where doc_ref=@doc_ref);"
-                            Case BusinessType.Clinic
+                            Case BusinessType.Dental_Cinic
                                 str &= " update cl_appointment_master set inv_doc_ref =null where inv_doc_ref=@doc_ref;"
-                            Case BusinessType.Jewelery
+                            Case BusinessType.Jewellery
                                 ' Jewelry product flags are only touched when the document status
                                 ' is 'P'.
                                 If status = "P" Then
@@ -260,7 +260,7 @@ Public Class cls_delete_document
                         Select Case doc_type
                             Case "IN", "PINV"
                                 Select Case Business_type
-                                    Case BusinessType.Jewelery
+                                    Case BusinessType.Jewellery
                                         loc_code = IsNull(row("locn_code"), "")
                                         str = str & "exec Update_SC_STAT @LOCN_CODE=" & AddParameter(cmd, "@loc_code" & n, loc_code) & ",@prd=" & AddParameter(cmd, "@stat_prd", month) & ",@year=" & AddParameter(cmd, "@stat_year", year) & ",@ITEM=" & AddParameter(cmd, "@item_code" & n, Convert.ToString(row("item_code"))) & ",@DOC_TYPE=" & AddParameter(cmd, "@stat_doc_type", doc_type) & ",@USR=" & AddParameter(cmd, "@usr_id", Convert.ToString(usr_id)) & " ;"
                                         str = str & " update sc_jewelery_specifications set sold_out= null,sales_invoice=null where product_no=" & AddParameter(cmd, "@product_no" & n, Convert.ToString(IsNull(row("item_code"), ""))) & " "

@@ -832,7 +832,7 @@ Public Class PosUsers
 
     Private Sub PosUsers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Select Case Code.Business_type
-            Case LanriDex.LanriDex.BusinessType.Dental
+            Case LanriDex.LanriDex.BusinessType.Dental_Cinic
             Case Else
                 TabControl1.TabPages.Remove(tb_doctor)
 

@@ -248,7 +248,7 @@ Partial Public Class SALES_INVOICE_old
                     ' Jewelry lines with a total cost derive unit cost from it, e.g. 300 over qty
                     ' 3 gives 100. The stock call below repeats this rule, and the two must stay
                     ' in step.
-                    If Code.Business_type = BusinessType.Jewelry AndAlso IsNull(row.Item("total_cost"), 0) <> 0 Then
+                    If Code.Business_type = BusinessType.Jewellery AndAlso IsNull(row.Item("total_cost"), 0) <> 0 Then
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row.Item("total_cost"), 0) / row.Item("qty"))
                     Else
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row.Item("item_cost"), 0))
@@ -297,7 +297,7 @@ Partial Public Class SALES_INVOICE_old
                         cmd.Parameters.AddWithValue("@USR", usr_id)
                         cmd.Parameters.AddWithValue("@fprice", Code.Currency(IsNull(row.Item("local_price"), 0), False))
                         cmd.Parameters.AddWithValue("@total_line_discount", Code.Currency(IsNull(row.Item("discount"), 0), False))
-                        If Code.Business_type = BusinessType.Jewelry AndAlso IsNull(row.Item("total_cost"), 0) <> 0 Then
+                        If Code.Business_type = BusinessType.Jewellery AndAlso IsNull(row.Item("total_cost"), 0) <> 0 Then
                             cmd.Parameters.AddWithValue("@item_cost", IsNull(row.Item("total_cost"), 0) / row.Item("qty"))
                         Else
                             cmd.Parameters.AddWithValue("@item_cost", IsNull(row.Item("item_cost"), 0))
@@ -400,14 +400,14 @@ Partial Public Class SALES_INVOICE_old
                 ' job orders whose doc_ref is "". The Jewelry statements cover all detail rows
                 ' saved so far, not only this row.
                 Select Case Code.Business_type
-                    Case BusinessType.Laboratory
+                    Case BusinessType.Dental_Lab
                         cmd.Parameters.Clear()
                         cmd.CommandText = " update lab_job_order_master set inv_doc_ref=@doc_ref where doc_ref=@from_doc_ref;"
                         cmd.CommandType = CommandType.Text
                         cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
                         cmd.Parameters.AddWithValue("@from_doc_ref", IsNull(row.Item("from_doc_ref"), ""))
                         cmd.ExecuteNonQuery()
-                    Case BusinessType.Jewelry
+                    Case BusinessType.Jewellery
                         If doc_status = "P" Then
                             lsql = " update sc_jewelery_specifications set sold_out=1,sales_invoice=@doc_ref where product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
                             lsql = lsql & "update sc_jewelery_specifications set sold_amount=(select top(1) LOC_TOT_AMT from SO_IN_DETAIL where SO_IN_DETAIL.item_code=product_no and   doc_ref=@doc_ref);"

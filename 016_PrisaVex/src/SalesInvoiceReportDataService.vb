@@ -577,7 +577,7 @@ WHERE cam.address_code IN (
             Dim inParams As String = BuildInListParameters("d", docRefs)
 
             Select Case biz
-                Case LanriDex.LanriDex.BusinessType.ConcertTicket
+                Case LanriDex.LanriDex.BusinessType.Concert
                     Dim sql As String = "SELECT * FROM concert_master WHERE doc_ref IN (" & inParams & ")"
                     Using cmd As New SqlClient.SqlCommand(sql, con)
                         cmd.CommandTimeout = 0
@@ -587,7 +587,7 @@ WHERE cam.address_code IN (
                         End Using
                     End Using
 
-                Case LanriDex.LanriDex.BusinessType.Laboratory
+                Case LanriDex.LanriDex.BusinessType.Dental_Lab
                     ' Job orders are reached through the from_doc_ref of the invoice lines,
                     ' not the invoice refs themselves. closed_time is the latest closed_time
                     ' among the order's status rows, or NULL when there are none.
@@ -600,7 +600,7 @@ WHERE cam.address_code IN (
                         End Using
                     End Using
 
-                Case LanriDex.LanriDex.BusinessType.Optical
+                Case LanriDex.LanriDex.BusinessType.Jewellery
                     ' sc_jewellery_details (notes per item)
                     Dim sql As String = "SELECT item_code, note FROM sc_jewellery_details WHERE note IS NOT NULL AND ISNULL(note,'')<>'' AND item_code IN (SELECT barcode FROM SO_IN_DETAIL WHERE doc_ref IN (" & inParams & "))"
                     Using cmd As New SqlClient.SqlCommand(sql, con)
@@ -680,7 +680,7 @@ WHERE cam.address_code IN (
                         dst.Tables("sys_delivery_method").AcceptChanges()
                     End If
 
-                Case LanriDex.LanriDex.BusinessType.Accountency
+                Case LanriDex.LanriDex.BusinessType.Optical
                     ' SELECT * over the joined tables brings back repeated names such as
                     ' doc_ref, branch_code and code. The DataAdapter stores the repeats with
                     ' numeric suffixes, for example doc_ref1. The filter is on inv_REF, not
@@ -694,7 +694,7 @@ WHERE cam.address_code IN (
                         End Using
                     End Using
 
-                Case LanriDex.LanriDex.BusinessType.Trainer_Fee
+                Case LanriDex.LanriDex.BusinessType.Dental_Cinic
                     Try
                         Call Load_Multi_Payment(con, dst)
                     Catch ex As Exception

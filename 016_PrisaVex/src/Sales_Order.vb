@@ -1177,7 +1177,7 @@ WHERE a.code = @code", Sqlconn1)
 
     Private Function UiText(ByVal englishText As String, ByVal arabicText As String) As String
         ' Any language other than Arabic gets the English text.
-        Return If(Selected_language = LanriDex.LanriDex.Language.ARABIC_LANGUAGE, arabicText, englishText)
+        Return If(Selected_language = LanriDex.LanriDex.Language.Arabic, arabicText, englishText)
     End Function
 
     Private Sub ApplyLocalizedFormText()
@@ -1221,7 +1221,7 @@ WHERE a.code = @code", Sqlconn1)
         lbl_add_new.Text = UiText("Add New Customer", "عميل جديد")
 
         ' Only free-text fields switch direction.
-        Dim textDirection As RightToLeft = If(Selected_language = LanriDex.LanriDex.Language.ARABIC_LANGUAGE, RightToLeft.Yes, RightToLeft.No)
+        Dim textDirection As RightToLeft = If(Selected_language = LanriDex.LanriDex.Language.Arabic, RightToLeft.Yes, RightToLeft.No)
         txt_cust_name.RightToLeft = textDirection
         txt_address.RightToLeft = textDirection
         cmb_address.RightToLeft = textDirection

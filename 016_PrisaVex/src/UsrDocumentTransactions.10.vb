@@ -52,7 +52,7 @@ Partial Public Class UsrDocumentTransactions
                 _query &= ";select item_code,convert(bit,1) as [Select] ,code,(select top(1) status from sc_serial where sc_serial.code=so_in_serials.code and sc_serial.item_code=so_in_serials.item_Code ) as status,tr_trn as trn,doc_ref from so_in_serials where doc_ref='" & _doc_ref & "' "
                 _query &= ";select * from sc_optical_tran where doc_ref='" & _doc_ref & "'  ; "
 
-                If Code.Business_type = BusinessType.Jewelery Then
+                If Code.Business_type = BusinessType.Jewellery Then
                     _query &= "select *, 1 as  old from sc_jewelery_specifications where grn_doc_ref='" & _doc_ref & "';"
                 End If
 
@@ -73,7 +73,7 @@ Partial Public Class UsrDocumentTransactions
 
                 _query &= ";select * from sc_optical_tran where doc_ref='" & _doc_ref & "'  and doc_type='" & _doc_type & "' ; "
 
-                If Code.Business_type = BusinessType.Jewelery Then
+                If Code.Business_type = BusinessType.Jewellery Then
                     _query &= "select *, 1 as  old from sc_jewelery_specifications where grn_doc_ref='" & _doc_ref & "';"
                 End If
 
@@ -107,7 +107,7 @@ Partial Public Class UsrDocumentTransactions
 
                 _query &= ";select * from sc_optical_tran where doc_ref='" & _doc_ref & "'  ; "
 
-                If Code.Business_type = BusinessType.Jewelery Then
+                If Code.Business_type = BusinessType.Jewellery Then
                     _query &= "select *, 1 as  old from sc_jewelery_specifications where grn_doc_ref='" & _doc_ref & "';"
                 End If
 
@@ -174,7 +174,7 @@ Partial Public Class UsrDocumentTransactions
                          "  SC_MAST AS SC_MAST_2 ON PO_PO_DETAIL.ITEM_CODE = SC_MAST_2.code   where doc_ref='" & _doc_ref & "' order by PO_PO_DETAIL.stampdatetime ;"
 
                 _query &= ";select item_code,convert(bit,1) as [Select] ,code,(select top(1) status from sc_serial where sc_serial.code=po_grn_serials.code and sc_serial.item_code=po_grn_serials.item_Code ) as status,tr_trn as trn,doc_ref from po_grn_serials where doc_ref='" & _doc_ref & "' "
-                If Code.Business_type = BusinessType.Jewelery Then
+                If Code.Business_type = BusinessType.Jewellery Then
                     _query &= "select *, 1 as  old from sc_jewelery_specifications where grn_doc_ref='" & _doc_ref & "';"
                 End If
 

@@ -55,7 +55,7 @@ Partial Public Class UsrDocumentTransactions
                             textAr As String,
                             handler As ImportHandler)
 
-        Dim text = If(Code.Selected_language = Language.MainAr,
+        Dim text = If(Code.Selected_language = LanriDex.LanriDex.Language.Arabic,
                   textAr,
                   textEn)
 

@@ -95,7 +95,7 @@ Partial Public Class UsrDocumentTransactions
 
         ' For optics an empty items table does not show a warning here. It still ends at the
         ' empty-selection return below, with no totals refresh and no Copy_Finished.
-        If Business_type <> LanriDex.BusinessType.optics Then
+        If Business_type <> LanriDex.LanriDex.BusinessType.Optical Then
             If dt.Tables("items").Rows.Count = 0 Then
                 Code.MsgBox("There is no items to import ! ...", Nothing, Nothing, MsgBoxStyle.Exclamation)
                 Return New List(Of BillTransaction)()
@@ -146,7 +146,7 @@ Partial Public Class UsrDocumentTransactions
                 End If
 
                 If iDr.Table.Columns.Contains("isnew") Then iDr("isnew") = True
-                If Business_type = LanriDex.BusinessType.Wholesale Then
+                If Business_type = LanriDex.LanriDex.BusinessType.Wholesale Then
                     If iDr.Table.Columns.Contains("AvailableQty") Then
                         ' On a wholesale return, a line whose AvailableQty is 1 is skipped with a
                         ' message. It is also left out of insertedRows.

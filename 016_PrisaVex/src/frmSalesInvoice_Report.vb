@@ -467,7 +467,7 @@ WHERE
                 ' Each business line adds the extra tables its own layout reads. Contracting,
                 ' Hyper Market and Restaurant add none and print from the common tables only.
                 Select Case Business_type
-                    Case LanriDex.BusinessType.Education_Management_System
+                    Case LanriDex.LanriDex.BusinessType.Concert
                         sql = $"SELECT * FROM concert_master WHERE doc_ref IN ({docRefs})"
 
                         Using cmd As New SqlClient.SqlCommand(sql, conn)
@@ -477,7 +477,7 @@ WHERE
                         End Using
 
 
-                    Case LanriDex.BusinessType.Laboratory_System
+                    Case LanriDex.LanriDex.BusinessType.Dental_Lab
 
                         ' Lab job orders are reached through the detail lines' from_doc_ref, not
                         ' the invoice ref. closed_time is the latest close time recorded for each
@@ -489,14 +489,14 @@ WHERE
                                 da.Fill(ds, "lab_job_order_master")
                             End Using
                         End Using
-                    Case LanriDex.BusinessType.Jewellery_System
+                    Case LanriDex.LanriDex.BusinessType.Jewellery
                         ' Load_Jewellery_Data shows its own failures and returns False. Printing
                         ' continues with whichever jewellery tables were filled before the
                         ' failure.
                         Using cmd As SqlClient.SqlCommand = conn.CreateCommand
                             Load_Jewellery_Data(conn, cmd, docRefs, ds)
                         End Using
-                    Case LanriDex.BusinessType.EyeGlasses_System
+                    Case LanriDex.LanriDex.BusinessType.Optical
                         ' SELECT * over these joins returns repeated column names such as doc_ref
                         ' and code. The adapter keeps the first and renames later copies with a
                         ' number suffix, such as code1. The join order therefore decides which
@@ -509,15 +509,15 @@ WHERE
                             End Using
                         End Using
 
-                    Case LanriDex.BusinessType.School_Management_System
+                    Case LanriDex.LanriDex.BusinessType.Dental_Cinic
                         ' School layouts read split payments from multi_payment, keyed by doc_ref
                         ' and branch.
                         Load_Multi_Payment(conn, ds)
-                    Case LanriDex.BusinessType.Contracting_Management_System
+                    Case LanriDex.LanriDex.BusinessType.Contracting_Management_System
 
-                    Case LanriDex.BusinessType.Habitat_Hyper_Market_System
+                    Case LanriDex.LanriDex.BusinessType.Habitat_Hyper_Market_System
 
-                    Case LanriDex.BusinessType.Restaurant_System
+                    Case LanriDex.LanriDex.BusinessType.Restaurant
 
                 End Select
                 ' ===== Customer Addresses =====
@@ -721,9 +721,9 @@ FROM     cl_sales_invoice_payment INNER JOIN
         Dim Rpt As New CrystalDecisions.CrystalReports.Engine.ReportDocument
         Dim strReportpath As String
         Select Case Business_type
-            Case LanriDex.BusinessType.Education_Management_System
+            Case LanriDex.LanriDex.BusinessType.Concert
 
-            Case LanriDex.BusinessType.School_Management_System
+            Case LanriDex.LanriDex.BusinessType.Dental_Cinic
                 If default_language_master_id <> 1 Then
                     strReportpath = mycon.con().Report_Path & "\SalesInvoice_Report_dental_ar.rpt"
                     If Not System.IO.File.Exists(strReportpath) Then
@@ -740,7 +740,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
                     End If
                 End If
 
-            Case LanriDex.BusinessType.EyeGlasses_System
+            Case LanriDex.LanriDex.BusinessType.Optical
 
                 If default_language_master_id <> 1 Then
                     strReportpath = mycon.con().Report_Path & "\SalesInvoice_Report_ar_optical.rpt"
@@ -758,7 +758,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
                     End If
                 End If
 
-            Case LanriDex.BusinessType.Jewellery_System
+            Case LanriDex.LanriDex.BusinessType.Jewellery
                 If default_language_master_id <> 1 Then
                     strReportpath = mycon.con().Report_Path & "\SalesInvoice_Report_ar_jewellery.rpt"
                     If Not System.IO.File.Exists(strReportpath) Then

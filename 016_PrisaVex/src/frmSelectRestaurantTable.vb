@@ -341,7 +341,7 @@ Public Class frmSelectRestaurantTable
             End If
 
             Dim _FastAccessMode As Boolean = False
-            If Selected_language = Global.LanriDex.LanriDex.Language.En Then
+            If Selected_language = Global.LanriDex.LanriDex.Language.English Then
                 _FastAccessMode = True
             End If
 

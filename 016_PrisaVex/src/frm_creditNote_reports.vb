@@ -267,7 +267,7 @@ where acc_receipt_voucher_header.STATUS='P' and acc_receipt_voucher_details.coll
             ' Each business type adds the tables its report layout reads, keyed on the documents
             ' already loaded. Types with an empty case add nothing beyond the common tables.
             Select Case Business_type
-                Case BusinessType.Restaurant
+                Case BusinessType.Concert
                     strSql2 = "select * from concert_master  where doc_ref in (" & docs & ")  ;"
 
                     cmd = New SqlClient.SqlCommand(strSql2, cn)
@@ -276,7 +276,7 @@ where acc_receipt_voucher_header.STATUS='P' and acc_receipt_voucher_details.coll
 
                     dad = New SqlClient.SqlDataAdapter(cmd)
                     dad.Fill(dst, "concert_master")
-                Case BusinessType.ChemicalLab
+                Case BusinessType.Dental_Lab
 
                     ' Lab job orders are found through the detail lines' from_doc_ref, not the
                     ' credit note itself. closed_time is the latest closing time recorded for each
@@ -368,7 +368,7 @@ FROM     sc_jewelery_specifications where convert(varchar(50),product_no) in (se
 
                     dad = New SqlClient.SqlDataAdapter(cmd)
                     dad.Fill(dst, "optical")
-                Case BusinessType.DentalLab
+                Case BusinessType.Dental_Cinic
 
                     Call Load_Multi_Payment(cn, dst)
 
@@ -464,7 +464,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
         Select Case Business_type
             Case BusinessType.Restaurant
 
-            Case BusinessType.DentalLab
+            Case BusinessType.Dental_Cinic
                 If default_language_master_id <> 1 Then
                     Dim report_file = con.Report_Path & "\SalesInvoice_Report_dental_ar.rpt"
                     If Not System.IO.File.Exists(report_file) Then

@@ -270,7 +270,7 @@ where acc_receipt_voucher_header.STATUS='P' and acc_receipt_voucher_details.coll
                     reviewAdapter = New SqlDataAdapter(cmd)
                     reviewAdapter.Fill(dst, "concert_master")
 
-                Case BusinessType.LabBusiness
+                Case BusinessType.Dental_Lab
 
 
                     ' Lab orders are reached through the detail lines' from_doc_ref, not the debit
@@ -348,14 +348,14 @@ FROM     sc_jewelery_specifications where convert(varchar(50),product_no) in (se
                     reviewAdapter.Fill(dst, "optical")
 
 
-                Case BusinessType.Dental
+                Case BusinessType.Dental_Cinic
                     Load_Multi_Payment(cn, dst)
 
 
                 Case BusinessType.Bakery
                 Case BusinessType.Jazz
 
-                Case BusinessType.FullPharmacy
+                Case BusinessType.Pharmacy_Medical
             End Select
             sql = "select id, address_code, cust_code, city, block, road, building, flat, floor, note, full_address, loc_li, loc_it, google_map_address, address_name from cust_address_master where cust_code in (select distinct cust_code from so_in_header where doc_ref in (" & freferncelist & ")  ) AND (address_code is not null or address_code <> '') ;"
 
@@ -447,7 +447,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
 
             ' For Concert, the ReportDocument created above is returned with no report loaded.
             Case BusinessType.Concert
-            Case BusinessType.Dental
+            Case BusinessType.Dental_Cinic
                 If default_language_master_id <> 1 Then
                     report_path = con().Report_Path & "\SalesInvoice_Report_dental_ar.rpt"
                     If Not System.IO.File.Exists(report_path) Then

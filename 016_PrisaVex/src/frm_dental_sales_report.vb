@@ -326,11 +326,11 @@ FROM     cl_sales_invoice_payment INNER JOIN
                         End If
 
                     Next
-                Case LanriDex.LanriDex.BusinessType.Jewelry
+                Case LanriDex.LanriDex.BusinessType.Jewellery
                     report.Database.Tables("jewelery_details").SetDataSource(ds.Tables("jewelery_details"))
                 ' For dental, the multi_payment table filled by get_dataset is bound to the main
                 ' report.
-                Case LanriDex.LanriDex.BusinessType.dental
+                Case LanriDex.LanriDex.BusinessType.Dental_Cinic
                     report.Database.Tables("multi_payment").SetDataSource(ds.Tables("multi_payment"))
             End Select
             If default_language_master_id <> 1 Then

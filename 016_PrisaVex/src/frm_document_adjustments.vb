@@ -708,7 +708,7 @@ Public Class frm_document_adjustments
     Private Function IsArabicUi() As Boolean
         Try
             ' If reading the language fails, the UI falls back to English.
-            Return Code.Selected_language = LanriDex.LanriDex.Language.ARB
+            Return Code.Selected_language = LanriDex.LanriDex.Language.Arabic
         Catch
             Return False
         End Try

@@ -115,7 +115,7 @@ Public Class frm_inv_alert
         ' Does nothing when no row is selected.
         If IsNothing(DataGridView1.CurrentRow) Then Return
         Select Case Code.Business_type
-            Case LanriDex.LanriDex.BusinessType.Pharma
+            Case LanriDex.LanriDex.BusinessType.Pharmacy_Medical
                 Dim frm As New Item_Master_Pharmacy()
                 frm.Show()
                 frm.txt_item_code.Text = IsNull(DataGridView1.CurrentRow.Cells("code").Value, "")

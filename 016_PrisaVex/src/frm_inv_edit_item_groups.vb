@@ -371,7 +371,7 @@ Public Class frm_inv_edit_item_groups
 
         Select Case (PrisaVex.Business_type)
 
-            Case LanriDex.LanriDex.BusinessType.Pharmacy
+            Case LanriDex.LanriDex.BusinessType.Pharmacy_Medical
                 Dim fm As New Item_Master_Pharmacy()
                 fm.ShowDialog()
             Case LanriDex.LanriDex.BusinessType.Stationary

@@ -232,7 +232,7 @@ FROM     sc_jewelery_specifications where convert(varchar(50),product_no) in (se
                     command.CommandType = CommandType.Text
                     da = New SqlDataAdapter(command)
                     da.Fill(ds, "optical")
-                Case LanriDex.LanriDex.BusinessType.Resturant
+                Case LanriDex.LanriDex.BusinessType.Restaurant
 
             End Select
 
@@ -369,7 +369,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
                     ' The Jewellery layout needs jewelery_details bound explicitly; the table is
                     ' filled only in that branch of get_dataset.
                     doc.Database.Tables("jewelery_details").SetDataSource(ds.Tables("jewelery_details"))
-                Case LanriDex.LanriDex.BusinessType.Resturant
+                Case LanriDex.LanriDex.BusinessType.Restaurant
                     doc.Database.Tables("multi_payment").SetDataSource(ds.Tables("multi_payment"))
             End Select
 

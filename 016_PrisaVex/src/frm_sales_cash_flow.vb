@@ -211,7 +211,7 @@ Public Class frm_sales_cash_flow
     Dim s As String
 
     Select Case Business_type
-      Case LanriDex.LanriDex.BusinessType.CLINIC_SYSTEM
+      Case LanriDex.LanriDex.BusinessType.Dental_Cinic
         s = s & "SELECT cl_sales_invoice_payment.doc_date, cl_appointment_master.inv_doc_ref AS doc_ref, cust_master.NAME AS Name, cl_appointment_master.patient_code AS Code, UserMast_1.User_Name AS UserName,  cl_sales_invoice_payment.payment_acc_ref AS acc_ref, cl_sales_invoice_payment.amount, 'Sales Invoice' AS doc_type, cl_sales_invoice_payment.stampdatetime, N'" & Tran("Sales Invoice") & "' AS doc_name FROM     cust_master INNER JOIN cl_appointment_master ON cust_master.CODE = cl_appointment_master.patient_code INNER JOIN  cl_sales_invoice_payment INNER JOIN   UserMast AS UserMast_1 ON cl_sales_invoice_payment.user_code = UserMast_1.User_Id ON cl_appointment_master.inv_doc_ref = cl_sales_invoice_payment.doc_ref "
 
         s = s & " where   cl_sales_invoice_payment.doc_date=convert(datetime,@sales_date ) "

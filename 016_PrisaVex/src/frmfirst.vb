@@ -1280,7 +1280,7 @@ Public Class frmfirst
     Public Sub OpenDashBoard()
         If IsNothing(dashboard) Then
             Select Case Code.Business_type
-                Case LanriDex.LanriDex.BusinessType.documentClearance
+                Case LanriDex.LanriDex.BusinessType.Document_Clearance
 
                     dashboard = New Dash_Board_Document_Clearance
                     Dim dash As Dash_Board_Document_Clearance = CType(dashboard, Dash_Board_Document_Clearance)

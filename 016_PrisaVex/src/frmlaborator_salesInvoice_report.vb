@@ -157,7 +157,7 @@ FROM         sc_doc_terms RIGHT OUTER JOIN
             ' Only these two business types get an extra table. btnPrint_Click binds each table
             ' only for the same type.
             Select Case Business_type
-                Case BusinessType.GoldShop
+                Case BusinessType.Jewellery
                     ' Jewellery rows are matched by product_no against the barcodes on the
                     ' selected documents' lines.
                     sql = "Select item_code, product_no, certification_no, total_weight, gold_weight, gold_type, gold_cost, no_of_pearls, pearls_weight, pearls_cost, chain, carat, chew, working_charge, baladyia, lab, diamond_cost, other, grn_doc_ref, grn_doc_tran_id, tag_price, total_cost From sc_jewelery_specifications where product_no in (select barcode from SO_IN_DETAIL where doc_ref in (" & st & ") ) ;"
@@ -284,7 +284,7 @@ FROM         sc_doc_terms RIGHT OUTER JOIN
                         End If
                     Next
 
-                Case BusinessType.GoldShop
+                Case BusinessType.Jewellery
                     myReport.Database.Tables("jewelery_details").SetDataSource(ds.Tables("jewelery_details"))
 
             End Select

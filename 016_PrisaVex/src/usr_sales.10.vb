@@ -268,7 +268,7 @@ Partial Public Class usr_sales
                     frm.Show()
                     frm.txt_product_no.ReadOnly = True
                     frm.load_item_info(IsNull(DataGridView1.CurrentRow.Cells("item_code").Value, ""))
-                Case BusinessType.Stationery
+                Case BusinessType.Stationary
                     Dim frm As New item_master_stationary
                     frm.Show()
                     frm.txt_item_code.Text = IsNull(DataGridView1.CurrentRow.Cells("item_code").Value, "")

@@ -51,7 +51,7 @@ Partial Public Class usr_sales
                     ' The dental lab business type reads lab job orders. Every other business type
                     ' reads customer projects.
                     Select Case Business_type
-                        Case LanriDex.LanriDex.BusinessType.DentalLab
+                        Case LanriDex.LanriDex.BusinessType.Dental_Lab
                             LoadDentalLabOrders(cust_name)
                         Case Else
                             LoadCustomerProjects(cust_name)

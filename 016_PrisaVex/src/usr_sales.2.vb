@@ -297,7 +297,7 @@ Partial Public Class usr_sales
             Select Case Business_type
                 ' In retail, a return line with AvailableQty of 1 is skipped with a message; the
                 ' other selected lines are still imported.
-                Case BusinessType.Reatil
+                Case BusinessType.Retail
                     '"can not return item already in the stock"
 
                     If mycon.IsNull(DR("AvailableQty"), 0) = 1 AndAlso (Tran_type = "R") Then
