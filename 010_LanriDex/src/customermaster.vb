@@ -179,3 +179,11 @@ Public Class CustomerMaster
     End Function
 
 End Class
+
+''' <summary>
+''' Party kind stored in party_type: Customer is 1, as in 016's PartyTypes list. It is the constant
+''' default of Code.Update_Customer's partyType argument.
+''' </summary>
+Public Enum PartyType
+    Customer = 1
+End Enum

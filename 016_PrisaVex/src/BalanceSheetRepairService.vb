@@ -178,7 +178,7 @@ Public Class BalanceSheetRepairService
             If connection Is Nothing Then Return Fail("CONNECTION", "Database connection is not available.", "اتصال قاعدة البيانات غير متاح.")
             ' On failure the method returns before the close run is inserted, so a failed
             ' posting leaves no close run record.
-            If Not Transactions.Update_Tran(tran, connection, Code.usr_id, Code.Default_Currency_Code, Transactions.EnteryMode.Add) Then
+            If Not Transactions.Update_Tran(tran, connection, Code.usr_id, Code.Default_Currency_Code, Transactions.EnteryMode.OpenBalance) Then
                 Return Fail("POST_FAILED", Transactions.GetLastFailureMessage("Could not generate OPEN journal."), "تعذر توليد قيد الافتتاح.")
             End If
         End Using

@@ -188,7 +188,7 @@ FROM bs;"
                 End If
             End Using
 
-            If Not Accounts.Transactions.Update_Tran(tran_code, cn, Code.usr_id, Code.Default_Currency_Code, Accounts.Transactions.EnteryMode.Adding) Then
+            If Not Accounts.Transactions.Update_Tran(tran_code, cn, Code.usr_id, Code.Default_Currency_Code, Accounts.Transactions.EnteryMode.OpenBalance) Then
                 Return Fail("POST_FAILED", Accounts.Transactions.GetLastFailureMessage("Could not generate OPEN journal."), "تعذر توليد قيد الافتتاح.")
             End If
         End Using

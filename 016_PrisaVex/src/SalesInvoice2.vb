@@ -1072,7 +1072,7 @@ Public Class SalesInvoice2
 
                 ' Posting runs on this command's connection and transaction, so a failure here
                 ' undoes the invoice as well.
-                Dim IN_posted As Boolean = LanriDex.Accounts.Transactions.Update_Tran(IN_entry, cmd.Connection, cmd.Transaction, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.Normal)
+                Dim IN_posted As Boolean = LanriDex.Accounts.Transactions.Update_Tran(IN_entry, cmd.Connection, cmd.Transaction, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.NormalEntery)
                 If Not IN_posted Then
                     ' A false result is turned into an exception so the catch rolls everything
                     ' back.

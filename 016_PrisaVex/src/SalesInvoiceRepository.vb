@@ -946,7 +946,7 @@ SELECT SCOPE_IDENTITY();"
 
             ' A False result is turned into an exception so the whole save rolls back, carrying
             ' the last failure message.
-            If Not Accounts.Transactions.Update_Tran(tran, con, trn, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.Normal) Then
+            If Not Accounts.Transactions.Update_Tran(tran, con, trn, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.NormalEntery) Then
                 Throw New ApplicationException(Accounts.Transactions.GetLastFailureMessage("Failed to post Sales Invoice accounting."))
             End If
         End Using
@@ -1098,7 +1098,7 @@ SELECT SCOPE_IDENTITY();"
                 End If
 
             End With
-            If Not Accounts.Transactions.Update_Tran(tran, con, trn, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.Normal) Then
+            If Not Accounts.Transactions.Update_Tran(tran, con, trn, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.NormalEntery) Then
                 Throw New ApplicationException(Accounts.Transactions.GetLastFailureMessage("Failed to post Sales Invoice accounting."))
             End If
         End Using
@@ -1247,7 +1247,7 @@ SELECT SCOPE_IDENTITY();"
                 End If
             End With
 
-            If Not Accounts.Transactions.Update_Tran(tran, con, trn, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.Normal) Then
+            If Not Accounts.Transactions.Update_Tran(tran, con, trn, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.NormalEntery) Then
                 Throw New ApplicationException(Accounts.Transactions.GetLastFailureMessage("Failed to post Credit Note accounting."))
             End If
 
@@ -1405,7 +1405,7 @@ SELECT SCOPE_IDENTITY();"
                     End If
                 End With
 
-                If Not Accounts.Transactions.Update_Tran(tran, con, trn, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.Normal) Then
+                If Not Accounts.Transactions.Update_Tran(tran, con, trn, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.NormalEntery) Then
                     Throw New ApplicationException(Accounts.Transactions.GetLastFailureMessage("Failed to post Debit Note accounting."))
                 End If
 

@@ -204,7 +204,7 @@ Public Class YearEndCloseService
                 Return Fail("YE_EXISTS", "Year-end close already posted for this period.", "تم ترحيل إقفال نهاية السنة لهذه الفترة بالفعل.")
             End If
 
-            If Not Accounts.Transactions.Update_Tran(dbe, cnDoc, Code.usr_id, Code.Default_Currency_Code, Accounts.Transactions.EnteryMode.Insert) Then
+            If Not Accounts.Transactions.Update_Tran(dbe, cnDoc, Code.usr_id, Code.Default_Currency_Code, Accounts.Transactions.EnteryMode.NormalEntery) Then
                 Return Fail("POST_FAILED", Accounts.Transactions.GetLastFailureMessage("Could not post YE_CLOSE journal."), "تعذر ترحيل قيد نهاية السنة.")
             End If
 

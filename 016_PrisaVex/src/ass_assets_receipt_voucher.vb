@@ -778,7 +778,7 @@ Public Class ass_assets_receipt_voucher
                     .descr = receiptEntry.Description
                 })
 
-                If Not LanriDex.Accounts.Transactions.Update_Tran(receiptEntry, sqlComm.Connection, myTrans, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.Normal) Then
+                If Not LanriDex.Accounts.Transactions.Update_Tran(receiptEntry, sqlComm.Connection, myTrans, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.NormalEntery) Then
                     Throw New ApplicationException("Failed to post accounting transaction.")
                 End If
 

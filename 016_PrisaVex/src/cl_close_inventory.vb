@@ -234,7 +234,7 @@ Public Class cl_close_inventory
 
                 If Not Accounts.Transactions.Update_Tran(dob, cmd.Connection, cmd.Transaction,
                                                          Code.usr_id, Code.Default_Currency_Code,
-                                                         Accounts.Transactions.EnteryMode.One_Tran) Then
+                                                         Accounts.Transactions.EnteryMode.NormalEntery) Then
                     ' This exception is caught below and only shown, so the caller is not told
                     ' that the posting failed.
                     Throw New ApplicationException("Stock adjustment accounting failed to save.")

@@ -353,7 +353,7 @@ Public Class cls_build_assembly
                     ' 6. Post
                     If Accounts.Transactions.Update_Tran(dt_acc_tran, _
                 cmd.Connection, cmd.Transaction, usr_id, _
-                Default_Currency_Code, Accounts.Transactions.EnteryMode.Add) = False Then
+                Default_Currency_Code, Accounts.Transactions.EnteryMode.NormalEntery) = False Then
                         ' A False result is turned into an exception, so the rollback below also
                         ' undoes the header, lines, cost and stock updates written earlier in this
                         ' transaction.

@@ -223,7 +223,7 @@ Public Class cls_location_transfere
                     cmd.Transaction,
                     usr_id,
                     Default_Currency_Code,
-                    LanriDex.Accounts.Transactions.EnteryMode.Zoom)
+                    LanriDex.Accounts.Transactions.EnteryMode.NormalEntery)
 
                 If Not isPosted Then
                     Throw New ApplicationException("Failed to post location transfer accounting (LT).")

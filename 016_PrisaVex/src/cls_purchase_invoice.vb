@@ -202,7 +202,7 @@ Public Class cls_purchase_invoice
                 ' exception.
                 If Not LanriDex.Accounts.Transactions.Update_Tran(
             dbl, cmd.Connection, cmd.Transaction, Code.usr_id, Code.Default_Currency_Code,
-            LanriDex.Accounts.Transactions.EnteryMode.Auto) Then
+            LanriDex.Accounts.Transactions.EnteryMode.NormalEntery) Then
                     Throw New ApplicationException("Failed to post Purchase Invoice accounting (PINV).")
                 End If
             End If

@@ -218,7 +218,7 @@ Partial Public Class frmSalonNewAppointment
                 Return True
             End If
 
-            If Not Transactions.Update_Tran(new_trans, cmd.Connection, cmd.Transaction, Code.usr_id, Code.Default_Currency_Code, Transactions.EnteryMode.Other) Then
+            If Not Transactions.Update_Tran(new_trans, cmd.Connection, cmd.Transaction, Code.usr_id, Code.Default_Currency_Code, Transactions.EnteryMode.NormalEntery) Then
                 Code.MsgBox(LanriDex.Accounts.Transactions.GetLastFailureMessage("Failed to post accounting entries for invoice: " & doc_ref),
                             , , MsgBoxStyle.Critical)
                 Return False

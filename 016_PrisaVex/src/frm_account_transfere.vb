@@ -284,7 +284,7 @@ Public Class frm_account_transfere
                             })
                         End If
 
-                        If Not LanriDex.Accounts.Transactions.Update_Tran(doubleEntery, cmd.Connection, cmd.Transaction, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.Automatic) Then
+                        If Not LanriDex.Accounts.Transactions.Update_Tran(doubleEntery, cmd.Connection, cmd.Transaction, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.NormalEntery) Then
                             tran.Rollback()
                             Code.MsgBox("Saving transfer entries failed.", Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
                             Exit Sub

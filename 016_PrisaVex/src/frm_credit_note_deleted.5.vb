@@ -561,9 +561,9 @@ Partial Public Class frm_credit_note_deleted
                 ' Passing the open transaction makes the journal commit or roll back together with
                 ' the document.
                 If cmd.Transaction IsNot Nothing Then
-                    If Not Accounts.Transactions.Update_Tran(totalEntery, cmd.Connection, cmd.Transaction, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.Auto) Then Throw New ApplicationException("Failed to post Credit Note (CN) accounting.")
+                    If Not Accounts.Transactions.Update_Tran(totalEntery, cmd.Connection, cmd.Transaction, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.NormalEntery) Then Throw New ApplicationException("Failed to post Credit Note (CN) accounting.")
                 Else
-                    If Not Accounts.Transactions.Update_Tran(totalEntery, cmd.Connection, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.Auto) Then Throw New ApplicationException("Failed to post Credit Note (CN) accounting.")
+                    If Not Accounts.Transactions.Update_Tran(totalEntery, cmd.Connection, usr_id, Default_Currency_Code, Accounts.Transactions.EnteryMode.NormalEntery) Then Throw New ApplicationException("Failed to post Credit Note (CN) accounting.")
                 End If
 
                 cmd.Parameters.Clear()

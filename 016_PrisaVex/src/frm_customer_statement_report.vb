@@ -404,7 +404,7 @@ Public Class frm_customer_statement_report
                 If value Is Nothing OrElse IsDBNull(value) Then Exit Sub
 
                 Dim x As New frm_double_entery_tran
-                x.ScreenMode = LanriDex.Accounts.Transactions.EnteryMode.Insert
+                x.ScreenMode = LanriDex.Accounts.Transactions.EnteryMode.Edit
                 x.tran_ref = Convert.ToString(value)
                 x.Show()
                 Exit Sub

@@ -300,7 +300,7 @@ Public Class frm_deposit_document
                                 Return
                             End If
 
-                            Dim updateSuccess As Boolean = LanriDex.Accounts.Transactions.Update_Tran(tranObj, con, tr, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.Normal)
+                            Dim updateSuccess As Boolean = LanriDex.Accounts.Transactions.Update_Tran(tranObj, con, tr, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.NormalEntery)
 
                             ' Rolling back here also undoes the deletion of an edited document's
                             ' old rows.

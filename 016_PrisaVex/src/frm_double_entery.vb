@@ -139,7 +139,7 @@ WHERE h.tran_date >= @from_date
             Using f As New frm_double_entery_tran()
 
                 ' وضع الشاشة: جديد
-                f.ScreenMode = Accounts.Transactions.EnteryMode.New
+                f.ScreenMode = Accounts.Transactions.EnteryMode.NormalEntery
 
                 ' لا يوجد مرجع حركة لأنه جديد
                 f.tran_ref = 0
@@ -179,7 +179,7 @@ WHERE h.tran_date >= @from_date
             Dim docType As String = mycon.IsNull(row.Cells("from_doc_type").Value, String.Empty).ToString()
 
             Using f As New frm_double_entery_tran()
-                f.ScreenMode = Accounts.Transactions.EnteryMode.New
+                f.ScreenMode = Accounts.Transactions.EnteryMode.NormalEntery
                 f.tran_ref = tran_ref
 
                 ' Without the edit-all right, only Manual vouchers can be saved. This comparison
@@ -219,7 +219,7 @@ WHERE h.tran_date >= @from_date
             Dim trn_ref_list As String
 
             Dim frm As New frm_double_entery_tran
-            frm.ScreenMode = Accounts.Transactions.EnteryMode.New
+            frm.ScreenMode = Accounts.Transactions.EnteryMode.NormalEntery
             For Each c As DataGridViewCell In DataGridView1.SelectedCells
                 ' Cells from the same row add the same tran_ref again, so this list can contain
                 ' duplicates, unlike Get_Tran_Ref.

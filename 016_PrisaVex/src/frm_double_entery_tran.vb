@@ -78,7 +78,7 @@ Public Class frm_double_entery_tran
  ''' <summary>
  ''' A form shown without ScreenMode set opens as the opening-balance screen.
  ''' </summary>
- Dim _ScreenMode As Transactions.EnteryMode = Transactions.EnteryMode.Open
+ Dim _ScreenMode As Transactions.EnteryMode = Transactions.EnteryMode.OpenBalance
  Public Property ScreenMode() As Transactions.EnteryMode
      Get
          Return _ScreenMode
@@ -199,7 +199,7 @@ Public Class frm_double_entery_tran
                     ' Opening-balance mode loads the lowest tran_ref among the OPEN headers of the
                     ' picker's year. SaveOpenBalance picks the same header. The paid and balance
                     ' columns are always zero, and the doc and sub fields come back empty.
-                    Case Transactions.EnteryMode.Open
+                    Case Transactions.EnteryMode.OpenBalance
                         ' Open balance mode - search by from_doc_type = 'OPEN' and year from DateTimePicker
                         sb.Append("SELECT h.tran_ref, h.tran_date, m.acc_ref, a.acc_name, ")
                         sb.Append("ISNULL(m.descr, '') AS tran_desc, h.descr, a.acc_code, m.tran_id, ")
@@ -223,7 +223,7 @@ Public Class frm_double_entery_tran
                     ' Add parameters based on mode
                     If ScreenMode = Transactions.EnteryMode.Edit AndAlso String.IsNullOrEmpty(Trans_Ref_List) Then
                         sqlComm.Parameters.AddWithValue("@tran_ref", CInt(mycon.IsNull(tran_ref, 0)))
-                    ElseIf ScreenMode = Transactions.EnteryMode.Open Then
+                    ElseIf ScreenMode = Transactions.EnteryMode.OpenBalance Then
                         sqlComm.Parameters.AddWithValue("@period", DateTimePicker1.Value.Year)
                     End If
 
@@ -289,7 +289,7 @@ Public Class frm_double_entery_tran
 
             DataGridView1.Columns("debit").Visible = True
             DataGridView1.Columns("credit").Visible = True
-            If ScreenMode = Transactions.EnteryMode.Open Then
+            If ScreenMode = Transactions.EnteryMode.OpenBalance Then
                 If dt.Columns.Contains("Paid") Then
                     DataGridView1.Columns("Paid").Visible = True
                     DataGridView1.Columns("Paid").ReadOnly = True
@@ -424,7 +424,7 @@ Public Class frm_double_entery_tran
                 Return
             End If
 
-            If ScreenMode = Transactions.EnteryMode.Open Then
+            If ScreenMode = Transactions.EnteryMode.OpenBalance Then
                 SaveOpenBalance()
             Else
                 Dim selectedMode As RepeatMode = RepeatMode.None
@@ -591,7 +591,7 @@ Public Class frm_double_entery_tran
                     ' call is committed or rolled back.
                     Dim ok As Boolean = False
                     Try
-                        ok = Transactions.Update_Tran(ledger, cn, sqlTran, Code.usr_id, Code.Default_Currency_Code, Transactions.EnteryMode.Open)
+                        ok = Transactions.Update_Tran(ledger, cn, sqlTran, Code.usr_id, Code.Default_Currency_Code, Transactions.EnteryMode.OpenBalance)
                         If ok Then
                             sqlTran.Commit()
                             Code.MsgBox("Opening balance updated successfully.", Nothing, Nothing, MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
@@ -640,7 +640,7 @@ Public Class frm_double_entery_tran
             Load_account_master()
             LoadRepeatCombo()
             Select Case ScreenMode
-                Case Transactions.EnteryMode.Open
+                Case Transactions.EnteryMode.OpenBalance
                     ' Open balance mode
 
                     Me.Text = "Open Balance"
@@ -985,7 +985,7 @@ Public Class frm_double_entery_tran
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(sender As Object, e As EventArgs) Handles DateTimePicker1.ValueChanged
-        If ScreenMode = Transactions.EnteryMode.Open Then
+        If ScreenMode = Transactions.EnteryMode.OpenBalance Then
 
             Load_tran()
         End If

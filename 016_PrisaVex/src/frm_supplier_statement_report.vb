@@ -304,7 +304,7 @@ Public Class frm_supplier_statement_report
                     ' and skips the document lookup below.
                     If DataGridView1.Columns("tran_ref").Index = e.ColumnIndex Then
                         Dim DEdit As New frm_double_entery_tran
-                        DEdit.ScreenMode = LanriDex.Accounts.Transactions.EnteryMode.Edit_Record
+                        DEdit.ScreenMode = LanriDex.Accounts.Transactions.EnteryMode.Edit
 
                         DEdit.tran_ref = DataGridView1.CurrentCell.Value
                         DEdit.Show()

@@ -305,7 +305,7 @@ Public Class frm_withdrawal_transactions
                         ' tran_master.tran_ref is 0 before this call and is read afterwards for
                         ' acc_tran_ref and the PDC lookup, so both inserts must stay after it. A
                         ' False result rolls back and leaves without any message.
-                        If LanriDex.Accounts.Transactions.Update_Tran(tran_master, my_con, trans, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.Normal) = False Then
+                        If LanriDex.Accounts.Transactions.Update_Tran(tran_master, my_con, trans, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.NormalEntery) = False Then
                             trans.Rollback()
                             Exit Sub
                         End If

@@ -529,7 +529,7 @@ Partial Public Class sales_invoice_optical
 
                     ' Passing the open connection and transaction makes the journal part of this
                     ' unit of work, so it is undone if the invoice rolls back.
-                    Dim posted As Boolean = LanriDex.Accounts.Transactions.Update_Tran(db, cmd.Connection, cmd.Transaction, usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.Multi_Payment)
+                    Dim posted As Boolean = LanriDex.Accounts.Transactions.Update_Tran(db, cmd.Connection, cmd.Transaction, usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.NormalEntery)
                     If Not posted Then
                         Throw New ApplicationException("Failed to post Sales Invoice (IN) accounting.")
                     End If

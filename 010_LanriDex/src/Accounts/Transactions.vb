@@ -15,6 +15,8 @@ Namespace Accounts
 		Public Enum EnteryMode
 			NormalEntery
 			OpenBalance
+			''' <summary>The journal screen's mode for an entry loaded by tran_ref; Update_Tran posts it as a normal entry.</summary>
+			Edit
 		End Enum
 
 		Public Shared Function Update_Tran(header As DoubleEntery, cn As SqlConnection, userId As String, ByVal Default_Currency_Code As String, Optional ScreenMode As EnteryMode = EnteryMode.NormalEntery) As Boolean
