@@ -199,4 +199,12 @@ Public Class BillInfo
     Public Property branchCode As String
 
     Public Property KitchenPrinterName As String
+    ''' <summary>Receipt number shown on the printed bill; 0 when the bill has none.</summary>
+    Public Property receiptNo As Integer
+    ''' <summary>
+    ''' A QR image (Base64) that replaces the generated one on the receipt, such as the e-invoice
+    ''' artifact's QR; empty keeps the generated QR.
+    ''' </summary>
+    Public Property QRBase64Override As String
+    Public Property BillOrderMode As OrderModeModel
 End Class

@@ -75,10 +75,14 @@ Public Class BillMasterModel
     Public Property KitchenPrinters As List(Of KitchenPrinterItem)
     Public Property RestaurantTableTran As RestaurantTableTranModel
     Public Property Customer As CustomerMaster
+    Public Property DocumentAdjustments As List(Of DocumentAdjustment)
+    Public Property SchedualBillDetails As SchedualBill
+    ''' <summary>Loyalty points, discounts and vouchers the promotions gave on this bill.</summary>
+    Public Property LoyaltyBenefitLedger As List(Of LoyaltyBenefitLedgerEntry)
 
     ''' <summary>
     ''' Returns the Base64-encoded QR image string,
-    ''' generated at print-time from live bill data.
+    ''' generated at print-time from live bill data, or Bill.QRBase64Override when that is set.
     '''
     ''' Returns String.Empty under any of these conditions:
     '''   • COUNTRY is not "SA"
@@ -90,6 +94,7 @@ Public Class BillMasterModel
             ' Computed on every read. Each access calls the generator again, and that includes
             ' ToJson and Clone serialising this property.
             Try
+                If Bill IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(Bill.QRBase64Override) Then Return Bill.QRBase64Override
                 ' ── Guard: Bill and BillHeader must be populated ───────
                 If Bill Is Nothing OrElse BillHeader Is Nothing Then
                     Return String.Empty

@@ -153,6 +153,21 @@ Public Class BillTransaction
     Public Property modifireEn As String
     Public Property modifireAr As String
 
+    ''' <summary>A complimentary line: its whole value is given away for the reason recorded here.</summary>
+    Public Property IsComplimentary As Boolean
+    Public Property ComplimentaryReasonCode As String
+    Public Property ComplimentaryReasonEnName As String
+    Public Property ComplimentaryReasonArName As String
+    Public Property ComplimentaryReasonDescription As String
+    Public Property ComplimentaryOriginalUnitPrice As Decimal
+    Public Property ComplimentaryOriginalGrossAmount As Decimal
+    Public Property ComplimentaryAmount As Decimal
+    Public Property ComplimentaryApprovedUserId As String
+    Public Property ComplimentaryApprovedDateTime As Date?
+    Public Property ComplimentaryStatus As String
+    ''' <summary>A return line whose quantity is locked to the whole invoiced quantity.</summary>
+    Public Property ReturnRequiresFullInvoice As Boolean
+
     Public Overrides Function ToString() As String
         Return $"SN={SN}, BillNo={BillNo}, TranId={TranId}, ItemCode={ItemCode}, Qty={Qty}, UnitPrice={UnitPrice}, NetPrice={NetPrice}, Gross={Gross}, TotalPrice={TotalPrice}, VatAmt={VatAmt}, VatMode={VatMode}, , ItemEnName={ItemEnName} ,ItemArName={ItemArName}"
     End Function

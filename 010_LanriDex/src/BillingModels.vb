@@ -65,6 +65,16 @@ Public Class PaymentDetail
     Property OtherBalance As Double
     Property Rate As Double
     Property PAYMODETYPE As String
+    ''' <summary>Ledger account of the payment method (or the customer's receivable for credit).</summary>
+    Public Property AccRef As String
+    Public Property ChargePerc As Decimal
+    Public Property posID As String
+
+    ''' <summary>Copies of the lines, so the bill's list does not share objects with the caller's.</summary>
+    Public Shared Function CloneList(list As List(Of PaymentDetail)) As List(Of PaymentDetail)
+        If list Is Nothing Then Return New List(Of PaymentDetail)()
+        Return list.Select(Function(p) If(p Is Nothing, Nothing, DirectCast(p.MemberwiseClone(), PaymentDetail))).ToList()
+    End Function
 
     ''' <summary>
     ''' Recomputed on every read and never throws: a non-credit-note payment, a missing card

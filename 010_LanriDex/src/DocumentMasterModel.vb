@@ -22,6 +22,7 @@ End Class
 
 <Serializable>
 Public Class DocumentMasterModel
+    Public Property DocumentAdjustments As New List(Of DocumentAdjustment)
     <JsonProperty("docRef")>
     Public Property docRef As String
 

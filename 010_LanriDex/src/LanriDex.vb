@@ -628,6 +628,14 @@ re_generate:
 
 #End Region
 
+    ''' <summary>
+    ''' Screens hand a role to GetConnection, whose argument is the command timeout: each role is
+    ''' worth the usual 60 seconds.
+    ''' </summary>
+    Public Enum User_Roles
+        Sales = 60
+    End Enum
+
     Public Enum Language As Integer
         English
         Arabic

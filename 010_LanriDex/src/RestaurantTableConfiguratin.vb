@@ -146,6 +146,8 @@ Public Class RestaurantTableMaster
     ' Control Class Defaul Style Forwiding
     Public Property statusColorHex As String
 
+    ''' <summary>Guests seated at the table now (RestaurantTableTran.guestCount).</summary>
+    Public Property guestCount As Integer
     Public Property SplitedCount As Integer ' for display purpose only 
 
     ''' <summary>

@@ -47,6 +47,7 @@ Public Class CustomerMaster
 
     Public Property Balance As Decimal
     Public Property acc_ref As String
+    Public Property LoyaltyCode As String
 
     Public Class CustomerAddress
         Public Property CustomerCode As String

@@ -298,7 +298,7 @@ Public Class BillMasterService
 
                 ' 1) Update restaurant table master status 
                 Dim restauranTabledMastTran = model.RestaurantTableTran
-                model.RestaurantTableTran.tableStatusID = RestaurantTableTranModel.TableStatus.Close
+                model.RestaurantTableTran.tableStatusID = RestaurantTableTranModel.TableStatus.Closed
                 If Submit_Mode = "P" Then
                     model.RestaurantTableTran.tableStatusID = RestaurantTableTranModel.TableStatus.Paid
                 End If

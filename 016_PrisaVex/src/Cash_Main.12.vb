@@ -112,7 +112,7 @@ Partial Public Class Cash_Main
                     For Each dt As DataRow In DST.Tables(0).Rows
 
                         Dim tax_Header_Id As Integer = mycon.IsNull(dt("taxHeaderID"), 0)
-                        Dim TaxHeader As GreenTechTaxManager.SysTaxHeader = GetTaxHeader(tax_Header_Id)
+                        Dim TaxHeader As GreenTechTaxManager.SysTaxHeader = LanriDex.LanriDex.GetTaxHeader(tax_Header_Id)
                         ' Stock and selected unit are both the stored unit, so job lines are sold
                         ' in the unit they were recorded in.
                         Dim Stock_Unit As String = dt("unit")

@@ -240,14 +240,14 @@ Partial Public Class Cash_Main
                             ' table or section changed. The old table is set to 0 and the new one
                             ' to C. TryOccupyTable always returns True and changes nothing, so
                             ' only newTable.tableStatusID is affected.
-                            If newTable.tableStatusID = RestaurantTableTranModel.TableStatus.A Then
+                            If newTable.tableStatusID = RestaurantTableTranModel.TableStatus.Available Then
                                 If (newTable.tableID <> CurrentBill.RestaurantTableTran.tableID) Or (newTable.sectionID <> CurrentBill.RestaurantTableTran.sectionID) Then
 
                                     '  Old table → Available
                                     TryOccupyTable(CurrentBill.RestaurantTableTran.tableID, CurrentBill.RestaurantTableTran.sectionID, 0)
 
                                     ' New/current table → Occupied
-                                    newTable.tableStatusID = RestaurantTableTranModel.TableStatus.C
+                                    newTable.tableStatusID = RestaurantTableTranModel.TableStatus.Occupied
                                     TryOccupyTable(newTable.tableID, newTable.sectionID, newTable.tableStatusID)
 
                                 End If
@@ -558,7 +558,7 @@ Partial Public Class Cash_Main
             pnl_header.Controls.Add(PaintedTransactionGrid)
         End If
 
-        PaintedTransactionGrid.UseArabicText = Code.Selected_language = Language.Arabic
+        PaintedTransactionGrid.UseArabicText = Code.Selected_language = LanriDex.LanriDex.Language.Arabic
         PaintedTransactionGrid.AmountFormat = Code.Currency_Format
         ApplyPaintedTransactionGridMode()
         ' VScrollBar1 stays hidden while the painted grid is in use.

@@ -64,7 +64,7 @@ Module Code
 
             cmbTaxHeader.DataSource = tse
 
-            If Selected_language = Language.arabic Then
+            If Selected_language = LanriDex.LanriDex.Language.arabic Then
                 cmbTaxHeader.DisplayMember = "ArName"
             Else
                 cmbTaxHeader.DisplayMember = "EnName"
@@ -930,7 +930,7 @@ OUTER APPLY (
     ''' </summary>
     Public Property default_language_master_id As Integer
         Get
-            If Code.Selected_language = Language.arabic Then
+            If Code.Selected_language = LanriDex.LanriDex.Language.arabic Then
                 Return 2
             Else
                 Return 1
@@ -938,9 +938,9 @@ OUTER APPLY (
         End Get
         Set(ByVal value As Integer)
             If value = 2 Then
-                Code.Selected_language = Language.arabic
+                Code.Selected_language = LanriDex.LanriDex.Language.arabic
             Else
-                Code.Selected_language = Language.english
+                Code.Selected_language = LanriDex.LanriDex.Language.english
             End If
         End Set
     End Property

@@ -66,7 +66,7 @@ Partial Public Class Cust
                         cmb_group.DataSource = Nothing
                         ' Supplier groups follow the selected language, while the customer list
                         ' always shows en_name.
-                        cmb_group.DisplayMember = If(Selected_language = Language.arabic, "ar_name", "en_name")
+                        cmb_group.DisplayMember = If(Selected_language = LanriDex.LanriDex.Language.arabic, "ar_name", "en_name")
                         cmb_group.ValueMember = "code"
                         cmb_group.DataSource = dt
                         cmb_group.SelectedIndex = 0

@@ -22,7 +22,7 @@ Public Class PosComplimentaryReason
             Dim en As String = If(ReasonEnName, "").Trim()
             ' Arabic applies only when selected and non-blank; otherwise English, then the bare
             ' code, e.g. English "Birthday" with code "B1" gives "Birthday - B1".
-            If Selected_language = Language.Arabic AndAlso ar <> "" Then
+            If Selected_language = LanriDex.LanriDex.Language.Arabic AndAlso ar <> "" Then
                 Return ar & " - " & If(ReasonCode, "").Trim()
             End If
             If en <> "" Then

@@ -11,7 +11,7 @@ Partial Public Class SALES_INVOICE_old
     Public Function Save_Document(ByVal doc_status As String) As Boolean
         Dim doc_ref As String
         doc_ref = Me.txt_doc_ref.Text
-        Dim expiry_item As cls_expiry_item = Nothing
+        Dim expiry_item As LanriDex.cls_expiry_item = Nothing
 
         Dim cn As SqlClient.SqlConnection = GetConnection(100000)
         Dim cmd As SqlClient.SqlCommand = cn.CreateCommand
@@ -424,7 +424,7 @@ Partial Public Class SALES_INVOICE_old
                 ' cls_expiry_item is created on first use and reused for later rows.
                 If IsNull(row.Item("stock_type"), "") = "ExpiryItem" Then
                     If IsNothing(expiry_item) Then
-                        expiry_item = New cls_expiry_item
+                        expiry_item = New LanriDex.cls_expiry_item
                     End If
                     expiry_item.Update_Expiry_Sold_Item(cmd, row.Item("item_code"), row.Item("barcode"), row.Item("expire_date"), IsNull(row.Item("batch_ref"), ""), doc_ref, tran_trn, doc_type, CDbl(row.Item("qty")) * CDbl(row.Item("factor")), usr_sales1.cmb_store.SelectedItem("code"), doc_status, IsNull(row.Item("production_date"), ""))
                 End If
@@ -518,19 +518,19 @@ Partial Public Class SALES_INVOICE_old
                 End Using
                 If Vat_Acc_Ref = "" Then Vat_Acc_Ref = IsNull(Code.get_system_parameter_value("pos_vat_Acc_ref"), "")
 
-                Dim PCN As New DoubleEntery
+                Dim PCN As New LanriDex.Accounts.DoubleEntery
                 PCN.tran_date = CDate(txt_doc_date.Text)
                 PCN.from_doc_ref = doc_ref
                 PCN.from_doc_type = "IN"
                 PCN.sub_code = txt_cust_code.Text
                 PCN.sub_name = txt_cust_name.Text
                 PCN.Description = IsNull(txt_rmarks.Text, "")
-                PCN.Enteries = New List(Of AccountEntery)
+                PCN.Enteries = New List(Of LanriDex.Accounts.AccountEntery)
                 Dim CurrencyCode As String = cmb_currency.SelectedValue
                 Dim ExchangeRate As Decimal = rate
                 Dim Remark As String = PCN.Description
                 ' cash account 
-                PCN.Enteries.Add(New AccountEntery With {.user_id = Code.usr_id,
+                PCN.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id,
                                                          .curr_code = CurrencyCode,
                                                          .rate = ExchangeRate,
                                                          .amt = Customer_Amt,
@@ -540,7 +540,7 @@ Partial Public Class SALES_INVOICE_old
                 ' With base 115 and VAT 15, the invoice posts 115 to the payment or customer
                 ' account and −100 to sales. The VAT account receives −15 only when VAT is above 0
                 ' and a VAT account is set.
-                PCN.Enteries.Add(New AccountEntery With {.user_id = Code.usr_id,
+                PCN.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id,
                                                          .curr_code = CurrencyCode,
                                                          .rate = ExchangeRate,
                                                          .amt = -VAtable_Amt + Vat_Amt,
@@ -550,7 +550,7 @@ Partial Public Class SALES_INVOICE_old
 
                 If Vat_Amt > 0 AndAlso Vat_Acc_Ref <> "" Then
                     ' vat account 
-                    PCN.Enteries.Add(New AccountEntery With {.user_id = Code.usr_id,
+                    PCN.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id,
                                              .curr_code = CurrencyCode,
                                              .rate = ExchangeRate,
                                              .amt = -Vat_Amt,
@@ -561,7 +561,7 @@ Partial Public Class SALES_INVOICE_old
                 ' The discount entry is added only for a positive combined discount with a
                 ' discount account set.
                 If Cash_Amt > 0 AndAlso Discount_Acc_Ref <> "" Then
-                    PCN.Enteries.Add(New AccountEntery With {.user_id = Code.usr_id,
+                    PCN.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id,
                          .curr_code = CurrencyCode,
                          .rate = ExchangeRate,
                          .amt = Cash_Amt,
@@ -571,7 +571,7 @@ Partial Public Class SALES_INVOICE_old
 
                 ' A failed posting throws, so the Catch rolls back the whole invoice, lines and
                 ' stock included.
-                If Not Transactions.Update_Tran(PCN, cmd.Connection, cmd.Transaction, frm_double_entery_tran.EnteryMode.NormalEntery) Then Throw New ApplicationException("Failed to post Invoice (IN) double-entry.")
+                If Not LanriDex.Accounts.Transactions.Update_Tran(PCN, cmd.Connection, cmd.Transaction, Code.usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.NormalEntery) Then Throw New ApplicationException("Failed to post Invoice (IN) double-entry.")
                 ''
                 cmd.Parameters.Clear()
                 cmd.CommandText = "UPDATE sc_mast 

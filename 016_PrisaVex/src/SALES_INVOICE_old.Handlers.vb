@@ -837,10 +837,10 @@ SELECT
 
                     ' Load addresses
                     If ds.Tables.Count > 1 AndAlso ds.Tables(1).Rows.Count > 0 Then
-                        Dim addressList As New List(Of CustomerMaster.CustomerAddress)
+                        Dim addressList As New List(Of LanriDex.CustomerMaster.CustomerAddress)
 
                         For Each addrRow As DataRow In ds.Tables(1).Rows
-                            Dim addr As New CustomerMaster.CustomerAddress() With {
+                            Dim addr As New LanriDex.CustomerMaster.CustomerAddress() With {
                             .CustomerCode = codee,
                             .AddressCode = mycon.IsNull(addrRow("address_code"), ""),
                             .AddressName = mycon.IsNull(addrRow("address_name"), ""),

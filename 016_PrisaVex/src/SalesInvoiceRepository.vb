@@ -917,7 +917,7 @@ SELECT SCOPE_IDENTITY();"
                     .rate = invrate,
                     .amt = (-invoicePayableAmount + vatAmount) - discountToCredit,
                     .acc_ref = salesAccRef,
-                    .descr = .Description
+                    .descr = tran.Description
                 })
 
                 If vatAmount <> 0D AndAlso posVatAccRef <> "" Then
@@ -927,7 +927,7 @@ SELECT SCOPE_IDENTITY();"
                         .rate = invrate,
                         .amt = -vatAmount,
                         .acc_ref = posVatAccRef,
-                        .descr = .Description
+                        .descr = tran.Description
                     })
                 End If
 
@@ -938,7 +938,7 @@ SELECT SCOPE_IDENTITY();"
                         .rate = invrate,
                         .amt = discountToCredit,
                         .acc_ref = posDiscountAccRef,
-                        .descr = .Description
+                        .descr = tran.Description
                     })
                 End If
 
@@ -1063,7 +1063,7 @@ SELECT SCOPE_IDENTITY();"
                     .rate = invrate,
                     .amt = invoicePayableAmount,
                     .acc_ref = CustAccRef,
-                    .descr = .Description
+                    .descr = tran.Description
                 })
 
                 .Enteries.Add(New AccountEntery() With {
@@ -1072,7 +1072,7 @@ SELECT SCOPE_IDENTITY();"
                     .rate = invrate,
                     .amt = (-invoicePayableAmount + vatAmount) - discountToCredit,
                     .acc_ref = salesAccRef,
-                    .descr = .Description
+                    .descr = tran.Description
                 })
 
                 If vatAmount > 0D AndAlso VatAccRef <> "" Then
@@ -1082,7 +1082,7 @@ SELECT SCOPE_IDENTITY();"
                         .rate = invrate,
                         .amt = -vatAmount,
                         .acc_ref = VatAccRef,
-                        .descr = .Description
+                        .descr = tran.Description
                     })
                 End If
 
@@ -1093,7 +1093,7 @@ SELECT SCOPE_IDENTITY();"
                         .rate = invrate,
                         .amt = discountToCredit,
                         .acc_ref = PosDiscountAccRef,
-                        .descr = .Description
+                        .descr = tran.Description
                     })
                 End If
 
@@ -1233,17 +1233,17 @@ SELECT SCOPE_IDENTITY();"
             If VatAmt > 0D AndAlso String.IsNullOrWhiteSpace(VatAccRef) Then Throw New ApplicationException("VAT account is not configured for credit note posting.")
 
             With tran
-                .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = -totamt, .acc_ref = custAccRef, .descr = .Description})
+                .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = -totamt, .acc_ref = custAccRef, .descr = tran.Description})
 
                 If (salesamt <> 0D OrElse creditToCredit <> 0D) AndAlso Not String.IsNullOrWhiteSpace(SalesAccRef) Then
-                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = salesamt + creditToCredit, .acc_ref = SalesAccRef, .descr = .Description})
+                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = salesamt + creditToCredit, .acc_ref = SalesAccRef, .descr = tran.Description})
                 End If
 
                 If VatAmt > 0D AndAlso Not String.IsNullOrWhiteSpace(VatAccRef) Then
-                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = VatAmt, .acc_ref = VatAccRef, .descr = .Description})
+                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = VatAmt, .acc_ref = VatAccRef, .descr = tran.Description})
                 End If
                 If creditToCredit > 0D Then
-                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = -creditToCredit, .acc_ref = DiscountAccRef, .descr = .Description})
+                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = -creditToCredit, .acc_ref = DiscountAccRef, .descr = tran.Description})
                 End If
             End With
 
@@ -1393,15 +1393,15 @@ SELECT SCOPE_IDENTITY();"
                 End If
 
                 With tran
-                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = totalPosted, .acc_ref = custAccRef, .descr = .Description})
-                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = -salesAmount - discountToCredit, .acc_ref = otherRevenueAccRef, .descr = .Description})
+                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = totalPosted, .acc_ref = custAccRef, .descr = tran.Description})
+                    .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = -salesAmount - discountToCredit, .acc_ref = otherRevenueAccRef, .descr = tran.Description})
 
                     If vatAmt > 0D AndAlso Not String.IsNullOrWhiteSpace(vatAccRef) Then
-                        .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = -vatAmt, .acc_ref = vatAccRef, .descr = .Description})
+                        .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = -vatAmt, .acc_ref = vatAccRef, .descr = tran.Description})
                     End If
 
                     If discountToCredit > 0D Then
-                        .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = discountToCredit, .acc_ref = discountAccRef, .descr = .Description})
+                        .Enteries.Add(New AccountEntery() With {.user_id = usr_id, .curr_code = doc.currencyCode, .rate = invRate, .amt = discountToCredit, .acc_ref = discountAccRef, .descr = tran.Description})
                     End If
                 End With
 

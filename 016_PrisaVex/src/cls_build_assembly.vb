@@ -46,7 +46,7 @@ Public Class cls_build_assembly
             Dim ds_status As New DocumentStatus
             Dim cmd As SqlClient.SqlCommand, Tr As SqlClient.SqlTransaction
             Dim tran_trn As Integer
-            Dim cls_exp As cls_expiry_item
+            Dim cls_exp As LanriDex.cls_expiry_item
             cmd = cn.CreateCommand
             ' Every command below runs on cmd, which carries this transaction, so all the writes
             ' commit or roll back together.
@@ -250,7 +250,7 @@ Public Class cls_build_assembly
                         ' One cls_expiry_item is created on first use and reused for every later
                         ' expiry row.
                         If IsNothing(cls_exp) Then
-                            cls_exp = New cls_expiry_item
+                            cls_exp = New LanriDex.cls_expiry_item
                         End If
                         ' Quantity is passed in base units as qty times factor. For example, 3 of
                         ' a unit with factor 12 gives 36.
@@ -332,10 +332,10 @@ Public Class cls_build_assembly
                     Dim cos_amount As Decimal = If(cos_value IsNot Nothing AndAlso Not IsDBNull(cos_value), CDec(cos_value), 0D)
 
                     ' 4. Build transaction
-                    Dim dt_acc_tran As New Accounts.DoubleEntery With {
+                    Dim dt_acc_tran As New LanriDex.Accounts.DoubleEntery With {
              .tran_ref = 0, .tran_date = CDate(doc_date), .from_doc_ref = doc_ref,
              .from_doc_type = "DT", .sub_code = cust_code, .sub_name = cust_name,
-             .Description = remarks, .Enteries = New List(Of Accounts.AccountEntery)}
+             .Description = remarks, .Enteries = New List(Of LanriDex.Accounts.AccountEntery)}
 
                     Dim dt_curr As String = Default_Currency_Code
                     Dim dt_rate As Double = 1
@@ -345,15 +345,15 @@ Public Class cls_build_assembly
                     '  Credit : pos_sales     : -net_amt
                     '  Debit  : pos_cos       : +cos_amt
                     '  Credit : inv_acc       : -cos_amt
-                    dt_acc_tran.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = dt_curr, .rate = dt_rate, .amt = net_amt, .acc_ref = receivable_Acc_ref, .descr = remarks})
-                    dt_acc_tran.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = dt_curr, .rate = dt_rate, .amt = -net_amt, .acc_ref = pos_sales_acc_ref, .descr = remarks})
-                    dt_acc_tran.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = dt_curr, .rate = dt_rate, .amt = cos_amount, .acc_ref = pos_cos_ac_ref, .descr = remarks})
-                    dt_acc_tran.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = dt_curr, .rate = dt_rate, .amt = -cos_amount, .acc_ref = inv_acc_ref, .descr = remarks})
+                    dt_acc_tran.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = usr_id, .curr_code = dt_curr, .rate = dt_rate, .amt = net_amt, .acc_ref = receivable_Acc_ref, .descr = remarks})
+                    dt_acc_tran.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = usr_id, .curr_code = dt_curr, .rate = dt_rate, .amt = -net_amt, .acc_ref = pos_sales_acc_ref, .descr = remarks})
+                    dt_acc_tran.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = usr_id, .curr_code = dt_curr, .rate = dt_rate, .amt = cos_amount, .acc_ref = pos_cos_ac_ref, .descr = remarks})
+                    dt_acc_tran.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = usr_id, .curr_code = dt_curr, .rate = dt_rate, .amt = -cos_amount, .acc_ref = inv_acc_ref, .descr = remarks})
 
                     ' 6. Post
-                    If Accounts.Transactions.Update_Tran(dt_acc_tran, _
+                    If LanriDex.Accounts.Transactions.Update_Tran(dt_acc_tran, _
                 cmd.Connection, cmd.Transaction, usr_id, _
-                Default_Currency_Code, Accounts.Transactions.EnteryMode.NormalEntery) = False Then
+                Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.NormalEntery) = False Then
                         ' A False result is turned into an exception, so the rollback below also
                         ' undoes the header, lines, cost and stock updates written earlier in this
                         ' transaction.

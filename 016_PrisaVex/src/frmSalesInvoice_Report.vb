@@ -657,7 +657,7 @@ WHERE address_code IN (
             ' Adding it a second time to the same dataset would throw.
             dst.Tables("sys_delivery_method").Columns.Add("decoded_image", GetType(Byte()))
             For Each dr As DataRow In dst.Tables("sys_delivery_method").Rows
-                dr("decoded_image") = Base64ToBytes(dr("img").ToString())
+                dr("decoded_image") = LanriDex.LanriDex.Base64ToBytes(dr("img").ToString())
             Next
             dst.Tables("sys_delivery_method").AcceptChanges()
 

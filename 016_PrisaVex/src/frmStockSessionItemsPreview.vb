@@ -53,7 +53,7 @@ ORDER BY itemName"
 
             ' Adding rows is turned off, so Rows.Count has no blank new-row entry and equals the
             ' number of lines loaded.
-            lblCount.Text = If(Selected_language = Language.Arabic,
+            lblCount.Text = If(Selected_language = LanriDex.LanriDex.Language.Arabic,
             "عدد الأصناف: " & DataGridView1.Rows.Count,
             "Items count: " & DataGridView1.Rows.Count)
 

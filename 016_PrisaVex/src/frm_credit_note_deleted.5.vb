@@ -241,7 +241,7 @@ Partial Public Class frm_credit_note_deleted
                     cmd.Parameters.AddWithValue("@total_cost", IsNull(ROW_DETAIL("total_cost"), 0))
                     ' Jewellery lines with a total cost store a per-unit cost of total_cost / qty,
                     ' for example 900 over 3 gives 300. Other lines keep item_cost as entered.
-                    If Business_type = BusinessType.Jewellery AndAlso IsNull(ROW_DETAIL("total_cost"), 0) <> 0 Then
+                    If Business_type = LanriDex.LanriDex.BusinessType.Jewellery AndAlso IsNull(ROW_DETAIL("total_cost"), 0) <> 0 Then
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(ROW_DETAIL("total_cost"), 0) / ROW_DETAIL("qty"))
                     Else
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(ROW_DETAIL("item_cost"), 0))
@@ -286,7 +286,7 @@ Partial Public Class frm_credit_note_deleted
                         cmd.Parameters.AddWithValue("@USR", usr_id)
                         cmd.Parameters.AddWithValue("@fprice", Currency(IsNull(ROW_DETAIL("local_price"), 0), False))
                         cmd.Parameters.AddWithValue("@total_line_discount", Currency(IsNull(ROW_DETAIL("discount"), 0), False))
-                        If Business_type = BusinessType.Jewellery AndAlso IsNull(ROW_DETAIL("total_cost"), 0) <> 0 Then
+                        If Business_type = LanriDex.LanriDex.BusinessType.Jewellery AndAlso IsNull(ROW_DETAIL("total_cost"), 0) <> 0 Then
                             cmd.Parameters.AddWithValue("@item_cost", IsNull(ROW_DETAIL("total_cost"), 0) / ROW_DETAIL("qty"))
                         Else
                             cmd.Parameters.AddWithValue("@item_cost", IsNull(ROW_DETAIL("item_cost"), 0))
@@ -391,7 +391,7 @@ Partial Public Class frm_credit_note_deleted
                 usr_sales1.ProgressBar1.Value += 1
 
                 Select Case Business_type
-                    Case BusinessType.Dental_Lab
+                    Case LanriDex.LanriDex.BusinessType.Dental_Lab
                         cmd.Parameters.Clear()
                         ' On Clinic_Lite, the source lab job order is linked to this document,
                         ' once per line.
@@ -400,7 +400,7 @@ Partial Public Class frm_credit_note_deleted
                         cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
                         cmd.Parameters.AddWithValue("@from_doc_ref", IsNull(ROW_DETAIL("from_doc_ref"), ""))
                         cmd.ExecuteNonQuery()
-                    Case BusinessType.Jewellery
+                    Case LanriDex.LanriDex.BusinessType.Jewellery
                         If doc_status = "P" Then
                             ' The first statement covers every saved line of the document, not
                             ' only the current row.

@@ -139,7 +139,7 @@ Public Class frm_dental_patient_historical
 
                                 Dim imgb64 As String = Convert.ToString(If(r.IsNull("img"), "", r("img")))
                                 If Not String.IsNullOrWhiteSpace(imgb64) Then
-                                    PictureBox1.Image = Base64ToImage(imgb64)
+                                    PictureBox1.Image = LanriDex.LanriDex.Base64ToImage(imgb64)
                                 Else
                                     PictureBox1.Image = Nothing
                                 End If

@@ -265,7 +265,7 @@ Partial Public Class sales_invoice_optical
 
                     ' For retail, when a total cost is present, unit cost is total_cost / qty, so
                     ' 120 over 4 units gives 30. Otherwise the row's item_cost is used as is.
-                    If Business_type = BusinessType.Retail AndAlso IsNull(row("total_cost"), 0) <> 0 Then
+                    If Business_type = LanriDex.LanriDex.BusinessType.Retail AndAlso IsNull(row("total_cost"), 0) <> 0 Then
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row("total_cost"), 0) / row("qty"))
                     Else
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row("item_cost"), 0))

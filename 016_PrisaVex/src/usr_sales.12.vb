@@ -182,7 +182,7 @@ Partial Public Class usr_sales
         Try
             Dim dt As DataTable = dst_doc.Tables("items")
             If dt Is Nothing Then Throw New ApplicationException("items table not found")
-            Dim taxHeader = GetTaxHeader(taxHeaderID)
+            Dim taxHeader = LanriDex.LanriDex.GetTaxHeader(taxHeaderID)
             ' Without a tax header the line gets a zero-rate header, so the divisor is 1 and
             ' prices pass through only rounded.
             If taxHeader Is Nothing Then

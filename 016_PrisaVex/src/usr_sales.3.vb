@@ -30,7 +30,7 @@ Partial Public Class usr_sales
                 SQL = SQL & " FROM   SO_SO_DETAIL INNER JOIN  SC_MAST AS SC_MAST_2 ON SO_SO_DETAIL.ITEM_CODE = SC_MAST_2.code   where doc_ref='" & _doc_ref & "' order by SO_SO_DETAIL.stampdatetime ;"
                 SQL = SQL & ";select item_code,convert(bit,1) as [Select] ,code,(select top(1) status from sc_serial where sc_serial.code=so_in_serials.code and sc_serial.item_code=so_in_serials.item_Code ) as status,tr_trn as trn,doc_ref from so_in_serials where doc_ref='" & _doc_ref & "' "
                 SQL = SQL & ";select * from sc_optical_tran where doc_ref='" & _doc_ref & "'  ; "
-                If Business_type = (BusinessType.Jewellery) Then
+                If Business_type = (LanriDex.LanriDex.BusinessType.Jewellery) Then
                     SQL = SQL & "select *, 1 as  old from sc_jewelery_specifications where grn_doc_ref='" & _doc_ref & "';"
                 End If
 
@@ -45,7 +45,7 @@ Partial Public Class usr_sales
                 SQL = SQL & ";select item_code,convert(bit,1) as [Select] ,code,(select top(1) status from sc_serial where sc_serial.code=po_grn_serials.code and sc_serial.item_code=po_grn_serials.item_Code ) as status,tr_trn as trn,doc_ref from po_grn_serials where doc_ref='" & _doc_ref & "' "
 
                 SQL = SQL & ";select * from sc_optical_tran where doc_ref='" & _doc_ref & "'  and doc_type='" & _doc_type & "' ; "
-                If Business_type = (BusinessType.Jewellery) Then
+                If Business_type = (LanriDex.LanriDex.BusinessType.Jewellery) Then
                     SQL = SQL & "select *, 1 as  old from sc_jewelery_specifications where grn_doc_ref='" & _doc_ref & "';"
                 End If
             Case "BS"
@@ -62,7 +62,7 @@ Partial Public Class usr_sales
                 SQL = SQL & ";select item_code,convert(bit,1) as [Select] ,code,(select top(1) status from sc_serial where sc_serial.code=po_grn_serials.code and sc_serial.item_code=po_grn_serials.item_Code ) as status,tr_trn as trn,doc_ref from po_grn_serials where doc_ref='" & _doc_ref & "' "
 
                 SQL = SQL & ";select * from sc_optical_tran where doc_ref='" & _doc_ref & "'  ; "
-                If Business_type = (BusinessType.Jewellery) Then
+                If Business_type = (LanriDex.LanriDex.BusinessType.Jewellery) Then
                     SQL = SQL & "select *, 1 as  old from sc_jewelery_specifications where grn_doc_ref='" & _doc_ref & "';"
                 End If
             Case "LT"
@@ -92,7 +92,7 @@ Partial Public Class usr_sales
                 SQL = SQL & " , (Select batch_ref from sc_batch_item_trans where sc_batch_item_trans.tranid=PO_PO_DETAIL.trn And PO_PO_DETAIL.doc_ref=sc_batch_item_trans.doc_ref And sc_batch_item_trans.doc_type='" & _doc_type & "')   as batch_ref ,  (Select expire_date from sc_batch_item_trans where sc_batch_item_trans.tranid=PO_PO_DETAIL.trn And PO_PO_DETAIL.doc_ref=sc_batch_item_trans.doc_ref And sc_batch_item_trans.doc_type='" & _doc_type & "') as expire_date  ,  (Select product_date from sc_batch_item_trans where sc_batch_item_trans.tranid=PO_PO_DETAIL.trn And PO_PO_DETAIL.doc_ref=sc_batch_item_trans.doc_ref And sc_batch_item_trans.doc_type='" & _doc_type & "') as production_date, PO_PO_DETAIL.lineRounding "
                 SQL = SQL & " FROM            PO_PO_DETAIL INNER JOIN   SC_MAST AS SC_MAST_2 ON PO_PO_DETAIL.ITEM_CODE = SC_MAST_2.code   where doc_ref='" & _doc_ref & "' order by PO_PO_DETAIL.stampdatetime ;"
                 SQL = SQL & ";select item_code,convert(bit,1) as [Select] ,code,(select top(1) status from sc_serial where sc_serial.code=po_grn_serials.code and sc_serial.item_code=po_grn_serials.item_Code ) as status,tr_trn as trn,doc_ref from po_grn_serials where doc_ref='" & _doc_ref & "' "
-                If Business_type = (BusinessType.Jewellery) Then
+                If Business_type = (LanriDex.LanriDex.BusinessType.Jewellery) Then
                     SQL = SQL & "select *, 1 as  old from sc_jewelery_specifications where grn_doc_ref='" & _doc_ref & "';"
                 End If
 

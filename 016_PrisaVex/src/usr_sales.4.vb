@@ -37,14 +37,14 @@ Partial Public Class usr_sales
 
                 Case "PO", "PINV", "PSR", "PI"
                     SafeSetTableName(1, "serial")
-                    If Business_type = BusinessType.Jewellery Then
+                    If Business_type = LanriDex.LanriDex.BusinessType.Jewellery Then
                         SafeSetTableName(2, "sc_jewelery_specifications")
                     End If
 
                 Case "GRN"
                     SafeSetTableName(1, "serial")
                     SafeSetTableName(2, "optical")
-                    If Business_type = BusinessType.Jewellery Then
+                    If Business_type = LanriDex.LanriDex.BusinessType.Jewellery Then
                         SafeSetTableName(3, "sc_jewelery_specifications")
                     End If
                 Case Else
