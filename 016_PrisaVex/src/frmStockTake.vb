@@ -168,7 +168,7 @@ ORDER BY m.createdTime DESC
             If String.IsNullOrWhiteSpace(docRef) Then Exit Sub
 
             Dim status As String = Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("status").Value)
-            ' A "P" status is handled as posted. It is reversed with Cancel before the editor
+            ' A "P" status is handled as posted. It is reversed with ReOpenDocument before the editor
             ' opens. Declining or a failed reversal stops here.
             If status = "P" Then
                 Dim answer = MsgBox(
@@ -181,7 +181,7 @@ ORDER BY m.createdTime DESC
 
                 If answer <> MsgBoxResult.Yes Then Exit Sub
 
-                Dim reverseRes = StockTakeRepository.ReverseStockAndProcessDocument(docRef, StockTakeAction.Cancel)
+                Dim reverseRes = StockTakeRepository.ReverseStockAndProcessDocument(docRef, StockTakeAction.ReOpenDocument)
 
                 If reverseRes.Result = False Then
                     MsgBox(reverseRes.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)

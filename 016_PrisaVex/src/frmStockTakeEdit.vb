@@ -191,14 +191,14 @@ Public Class frmStockTakeEdit
                          Nothing, Nothing, MsgBoxStyle.YesNoCancel, MsgBoxStyle.OkOnly)
         If res = MsgBoxResult.Cancel Then Return
 
-        ' Yes deletes the document. No re-opens it through CancelDoc.
-        Dim action = If(res = MsgBoxResult.Yes, StockTakeAction.DeleteDoc, StockTakeAction.CancelDoc)
+        ' Yes deletes the document. No re-opens it through ReOpenDocument.
+        Dim action = If(res = MsgBoxResult.Yes, StockTakeAction.DeleteDocument, StockTakeAction.ReOpenDocument)
         Dim result = StockTakeRepository.ReverseStockAndProcessDocument(txtDocRef.Text, action)
 
         If Not result.Result Then
             Code.MsgBox(result.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         Else
-            Code.MsgBox(If(action = StockTakeAction.DeleteDoc, "Document deleted successfully.", "Document re-opened successfully."),
+            Code.MsgBox(If(action = StockTakeAction.DeleteDocument, "Document deleted successfully.", "Document re-opened successfully."),
                     Nothing, Nothing, MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
             Me.Close()
         End If
