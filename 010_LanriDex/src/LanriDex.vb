@@ -628,6 +628,14 @@ re_generate:
 
 #End Region
 
+    ''' <summary>
+    ''' Screens hand a role to GetConnection, whose argument is the command timeout: each role is
+    ''' worth the usual 60 seconds.
+    ''' </summary>
+    Public Enum User_Roles
+        Sales = 60
+    End Enum
+
     Public Enum Language As Integer
         English
         Arabic
@@ -647,15 +655,12 @@ re_generate:
         Laundry
         Wedding_Hall
         Restaurant
-        Laboratory
-        Clinic
         Wholesale
         Erp
         Concert
         Jazz
         Cinema
         Workshop
-        Trainer_Fee
         TYRES
         SpecialProduction
         SUP
@@ -664,10 +669,7 @@ re_generate:
         Grocery
         ElectronicMarket
         Bakery
-        Accountency
         Abattoir
-        Education_Management_System
-        School_Management_System
         Contracting_Management_System
         Habitat_Hyper_Market_System
     End Enum

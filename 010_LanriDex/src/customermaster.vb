@@ -47,6 +47,7 @@ Public Class CustomerMaster
 
     Public Property Balance As Decimal
     Public Property acc_ref As String
+    Public Property LoyaltyCode As String
 
     Public Class CustomerAddress
         Public Property CustomerCode As String
@@ -179,3 +180,11 @@ Public Class CustomerMaster
     End Function
 
 End Class
+
+''' <summary>
+''' Party kind stored in party_type: Customer is 1, as in 016's PartyTypes list. It is the constant
+''' default of Code.Update_Customer's partyType argument.
+''' </summary>
+Public Enum PartyType
+    Customer = 1
+End Enum

@@ -289,7 +289,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
             For Each dr As DataRow In ds.Tables("Sales_Invoice_report").Rows
                 ' The QR and the amount in words are set on every line row. The words come from
                 ' the header base_amt, with NULL read as 0.
-                LanriDex.GreenTechQR.SetQR(dr, LanriDex.GreenTechQR.Bill_Type.INVOICE, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
+                LanriDex.SolviLorQR.SetQR(dr, LanriDex.SolviLorQR.Bill_Type.BackOffice, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
                 dr.Item("arabicnum") = NumericToLiteral.Convert(IsNull(dr.Item("base_amt"), 0), False, "", "")
 
             Next
@@ -326,11 +326,11 @@ FROM     cl_sales_invoice_payment INNER JOIN
                         End If
 
                     Next
-                Case LanriDex.LanriDex.BusinessType.Jewelry
+                Case LanriDex.LanriDex.BusinessType.Jewellery
                     report.Database.Tables("jewelery_details").SetDataSource(ds.Tables("jewelery_details"))
                 ' For dental, the multi_payment table filled by get_dataset is bound to the main
                 ' report.
-                Case LanriDex.LanriDex.BusinessType.dental
+                Case LanriDex.LanriDex.BusinessType.Dental_Cinic
                     report.Database.Tables("multi_payment").SetDataSource(ds.Tables("multi_payment"))
             End Select
             If default_language_master_id <> 1 Then

@@ -232,7 +232,7 @@ FROM     sc_jewelery_specifications where convert(varchar(50),product_no) in (se
                     command.CommandType = CommandType.Text
                     da = New SqlDataAdapter(command)
                     da.Fill(ds, "optical")
-                Case LanriDex.LanriDex.BusinessType.Resturant
+                Case LanriDex.LanriDex.BusinessType.Restaurant
 
             End Select
 
@@ -332,7 +332,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
             For Each r As DataRow In ds.Tables("Sales_Invoice_report").Rows
                 ' Each row gets its QR value and its amount in words before the data is bound. The
                 ' columns written here come from the placeholder columns in Get_Sql.
-                LanriDex.GreenTechQR.SetQR(r, LanriDex.GreenTechQR.Bill_Type.Sales_Invoice, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
+                LanriDex.SolviLorQR.SetQR(r, LanriDex.SolviLorQR.Bill_Type.BackOffice, Old_Program.frmfirst.lbl_companyname.Text, Company_Vat_Ref)
                 r("arabicnum") = NumericToLiteral.Convert(mycon.IsNull(r("base_amt"), 0), False, "", "")
             Next
             ' AcceptChanges clears the row edits made above, so every row is unchanged before it
@@ -369,7 +369,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
                     ' The Jewellery layout needs jewelery_details bound explicitly; the table is
                     ' filled only in that branch of get_dataset.
                     doc.Database.Tables("jewelery_details").SetDataSource(ds.Tables("jewelery_details"))
-                Case LanriDex.LanriDex.BusinessType.Resturant
+                Case LanriDex.LanriDex.BusinessType.Restaurant
                     doc.Database.Tables("multi_payment").SetDataSource(ds.Tables("multi_payment"))
             End Select
 

@@ -265,7 +265,7 @@ Partial Public Class sales_invoice_optical
 
                     ' For retail, when a total cost is present, unit cost is total_cost / qty, so
                     ' 120 over 4 units gives 30. Otherwise the row's item_cost is used as is.
-                    If Business_type = BusinessType.Retail AndAlso IsNull(row("total_cost"), 0) <> 0 Then
+                    If Business_type = LanriDex.LanriDex.BusinessType.Retail AndAlso IsNull(row("total_cost"), 0) <> 0 Then
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row("total_cost"), 0) / row("qty"))
                     Else
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row("item_cost"), 0))
@@ -529,7 +529,7 @@ Partial Public Class sales_invoice_optical
 
                     ' Passing the open connection and transaction makes the journal part of this
                     ' unit of work, so it is undone if the invoice rolls back.
-                    Dim posted As Boolean = LanriDex.Accounts.Transactions.Update_Tran(db, cmd.Connection, cmd.Transaction, usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.Multi_Payment)
+                    Dim posted As Boolean = LanriDex.Accounts.Transactions.Update_Tran(db, cmd.Connection, cmd.Transaction, usr_id, Code.Default_Currency_Code, LanriDex.Accounts.Transactions.EnteryMode.NormalEntery)
                     If Not posted Then
                         Throw New ApplicationException("Failed to post Sales Invoice (IN) accounting.")
                     End If
