@@ -154,14 +154,16 @@ Module Program
         Dim tempExePath As String = Path.Combine(tempFolder, Path.GetFileName(sourceExePath))
 
         File.Copy(sourceExePath, tempExePath, True)
+        ' The settings (the update server's address) go with the copy.
+        CopyIfExists(sourceExePath & ".config", tempExePath & ".config")
         ' The dependencies must sit beside the copied executable, or the relaunched process cannot
         ' load them. Files that are absent are skipped.
         CopyIfExists(Path.Combine(sourceFolder, "PrisaVexUpdater.dll"), Path.Combine(tempFolder, "PrisaVexUpdater.dll"))
         CopyIfExists(Path.Combine(sourceFolder, "PrisaVexUpdater.pdb"), Path.Combine(tempFolder, "PrisaVexUpdater.pdb"))
         CopyIfExists(Path.Combine(sourceFolder, "EvteLin.pdb"), Path.Combine(tempFolder, "EvteLin.pdb"))
-        CopyIfExists(Path.Combine(sourceFolder, "SolviLorConnections.dll"), Path.Combine(tempFolder, "SolviLorConnections.dll"))
-        CopyIfExists(Path.Combine(sourceFolder, "SolviLorConnections.pdb"), Path.Combine(tempFolder, "SolviLorConnections.pdb"))
-        CopyIfExists(Path.Combine(sourceFolder, "SolviLorConnections.xml"), Path.Combine(tempFolder, "SolviLorConnections.xml"))
+        CopyIfExists(Path.Combine(sourceFolder, "GreenTechConnections.dll"), Path.Combine(tempFolder, "GreenTechConnections.dll"))
+        CopyIfExists(Path.Combine(sourceFolder, "GreenTechConnections.pdb"), Path.Combine(tempFolder, "GreenTechConnections.pdb"))
+        CopyIfExists(Path.Combine(sourceFolder, "GreenTechConnections.xml"), Path.Combine(tempFolder, "GreenTechConnections.xml"))
         CopyIfExists(Path.Combine(sourceFolder, "Newtonsoft.Json.dll"), Path.Combine(tempFolder, "Newtonsoft.Json.dll"))
         CopyIfExists(Path.Combine(sourceFolder, "Newtonsoft.Json.xml"), Path.Combine(tempFolder, "Newtonsoft.Json.xml"))
 
@@ -187,7 +189,9 @@ Module Program
 
     Private Sub EnsureConsoleAttached()
         ' A Windows Forms process has no console of its own. It attaches to the parent's console,
-        ' such as cmd, or else opens a new one.
+        ' such as cmd, or else opens a new one. Elsewhere (Mono) the process keeps the console it
+        ' was given, and kernel32 is not there.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return
         If Not AttachConsole(ATTACH_PARENT_PROCESS) Then
             AllocConsole()
         End If

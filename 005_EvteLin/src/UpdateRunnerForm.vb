@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Text
 Imports System.Text.RegularExpressions
 Imports PrisaVexUpdater
-Imports SolviLorConnections
+Imports GreenTechConnections
 
 Public Class UpdateRunnerForm
     Private ReadOnly _context As UpdateLaunchContext
