@@ -1070,7 +1070,7 @@ Public Class login : Inherits MyFrmStyle
             Dim debugX86 As String = "F:\Projects\Projects\Max Retail\PrisaVexUpdater\UpdaterRunner\bin\x86\Debug\EvteLin.exe"
             Dim debugX64 As String = "F:\Projects\Projects\Max Retail\PrisaVexUpdater\UpdaterRunner\bin\x64\Debug\EvteLin.exe"
 
-            Dim candidates() As String = {updaterSameFolder, updaterParentFolder, knownDevelopmentOutput, knownDevelopmentOutputConfused, setupWizardResource, releaseX86, releaseX64, debugX86, debugX64}
+            Dim candidates() As String = {updaterSameFolder, updaterParentFolder}
             For Each candidate As String In candidates
                 If Not String.IsNullOrWhiteSpace(candidate) AndAlso File.Exists(candidate) Then
                     Return candidate
