@@ -1,4 +1,4 @@
-Imports SolviLorConnections
+Imports GreenTechConnections
 Imports System.Data.SqlClient
 Module MyCode
 
@@ -45,7 +45,7 @@ Module MyCode
 
     Public Function LoadConnectionFile() As Boolean
         Try
-            Dim MyConnection As SolviLorConnection = MyRegistryConnection.Get_Connection(False, "RETA")
+            Dim MyConnection As GreenTechConnection = MyRegistryConnection.Get_Connection(False, "RETA")
 
             ' An empty server name counts as no profile. In that case con keeps its previous
             ' values.
@@ -75,17 +75,28 @@ Module MyCode
     End Function
     Dim popup As New frmConnectionPopup
 
+    ''' <summary>
+    ''' Start of ObmeVik.exe: loads the saved RETA connection; while there is none, or its server
+    ''' cannot be reached, the reconnect popup counts down and retries; then the scan prompt shows.
+    ''' </summary>
+    <STAThread>
+    Public Sub Main()
+        Application.EnableVisualStyles()
+        Application.SetCompatibleTextRenderingDefault(False)
+        If Not LoadConnectionFile() OrElse Not IsSqlServerAvailable() Then popup.ShowDialog()
+        Application.Run(New frmscannow())
+    End Sub
+
     Public Function Get_Connection(Optional frm As Form = Nothing) As SqlClient.SqlConnection
 
         Try
             ' A Nothing server name means no profile was loaded, so no attempt is made.
             If IsNothing(con.servername) = False Then
                 ' This local con shadows the module field. getconnectionstring still reads the
-                ' module-level details.
-                Using con As SqlConnection = New SqlConnection(getconnectionstring())
-                    con.Open()
-                    Return con
-                End Using
+                ' module-level details. The caller gets it open and disposes it.
+                Dim con As SqlConnection = New SqlConnection(getconnectionstring())
+                con.Open()
+                Return con
 
             Else
                 Return Nothing

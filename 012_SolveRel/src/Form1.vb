@@ -1,15 +1,15 @@
 Imports System.IO
 Imports System.Text.RegularExpressions
-Imports SolviLorConnections
-Imports SolviLorDatabaseManager
+Imports GreenTechConnections
+Imports GreenTechDatabaseManager
 Public Class Form1
-    Public Property selectedConnectionDetails As SolviLorConnection
+    Public Property selectedConnectionDetails As GreenTechConnection
     Public Property DB As DatabaseManager
     Public Property getConnection As SqlClient.SqlConnection
     ''' <summary>
     ''' Example: "dev|srv|db|lic".
     ''' </summary>
-    Public Function GenerateMachineID(ByVal deviceId As String, ByVal connection As SolviLorConnection) As String
+    Public Function GenerateMachineID(ByVal deviceId As String, ByVal connection As GreenTechConnection) As String
         Return $"{deviceId}|{connection.Server_Name}|{connection.Database_Name}|{connection.License_Type}"
     End Function
     Public Function LoadConnectionFile() As Boolean
@@ -23,7 +23,7 @@ Public Class Form1
             ' A blank or "/reports" path is replaced with a reports folder beside the executable,
             ' which is created if missing.
             If String.IsNullOrWhiteSpace(selectedConnectionDetails.Report_Path) OrElse selectedConnectionDetails.Report_Path = "/reports" Then
-                Dim details As SolviLorConnection = selectedConnectionDetails
+                Dim details As GreenTechConnection = selectedConnectionDetails
                 details.Report_Path = Path.Combine(Application.StartupPath, "reports")
                 selectedConnectionDetails = details
             End If
