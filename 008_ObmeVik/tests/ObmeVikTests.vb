@@ -1,0 +1,47 @@
+Imports ObmeVik
+
+Public Class ObmeVikTests
+    Private Shared Sub CallHandler(target As Object, name As String, e As EventArgs)
+        target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {target, e})
+    End Sub
+
+    <Fact>
+    Public Sub AnUnreachableServerIsReportedUnavailable()
+        MyCode.con = New MyCode.Connection_details With {.servername = "127.0.0.1,1", .databasename = "ait_erp", .userid = "sa", .password = "x"}
+        Try
+            Assert.False(MyCode.IsSqlServerAvailable())
+        Finally
+            MyCode.con = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ThePopupCountsDownThenRetriesAndStartsAgainWhenNoConnectionComes()
+        ' No profile loaded: the retry gives no connection and shows no message.
+        MyCode.con = Nothing
+        Using popup As New frmConnectionPopup()
+            CallHandler(popup, "frmConnectionPopup_Load", EventArgs.Empty)
+            Assert.Equal("Reconnecting in 60 seconds...", popup.lblCounter.Text)
+
+            CallHandler(popup, "Timer1_Tick", EventArgs.Empty)
+            Assert.Equal("Reconnecting in 59 seconds...", popup.lblCounter.Text)
+
+            For tick = 1 To 59
+                CallHandler(popup, "Timer1_Tick", EventArgs.Empty)
+            Next
+            Assert.Equal("Reconnecting in 0 seconds...", popup.lblCounter.Text)
+            Assert.True(popup.Timer1.Enabled)
+
+            CallHandler(popup, "Timer1_Tick", EventArgs.Empty)
+            Assert.Equal("Reconnecting in 59 seconds...", popup.lblCounter.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EnterAnswersTheScanPromptWithOk()
+        Using prompt As New frmscannow()
+            CallHandler(prompt, "frmscannow_KeyDown", New KeyEventArgs(Keys.Enter))
+            Assert.Equal(DialogResult.OK, prompt.DialogResult)
+        End Using
+    End Sub
+End Class
