@@ -28,7 +28,7 @@ Public NotInheritable Class SetupWizardUpdater
         Dim fileName As String = If(String.IsNullOrWhiteSpace(request.DownloadedFileName), Path.GetFileName(downloadUri.LocalPath), request.DownloadedFileName.Trim())
         If String.IsNullOrWhiteSpace(fileName) Then fileName = "MAX Setup Wizard.zip"
         Directory.CreateDirectory(request.DownloadFolder)
-        Dim targetPath As String = Path.Combine(request.DownloadFolder, fileName)
+        Dim targetPath As String = Path.GetFullPath(Path.Combine(request.DownloadFolder, fileName))
 
         ShowStatus(statusLabel, "Downloading " & fileName & "...")
         ShowProgress(progressBar, 0)
@@ -78,7 +78,7 @@ Public NotInheritable Class SetupWizardUpdater
             Dim setupPath As String = result.DownloadedFilePath
             If String.Equals(Path.GetExtension(setupPath), ".zip", StringComparison.OrdinalIgnoreCase) Then
                 ShowStatus(statusLabel, "Unpacking the update...")
-                Dim unpackFolder As String = Path.Combine(request.DownloadFolder, Path.GetFileNameWithoutExtension(setupPath))
+                Dim unpackFolder As String = Path.Combine(Path.GetDirectoryName(setupPath), Path.GetFileNameWithoutExtension(setupPath))
                 If Directory.Exists(unpackFolder) Then Directory.Delete(unpackFolder, True)
                 ZipFile.ExtractToDirectory(setupPath, unpackFolder)
                 setupPath = FindSetupWizard(unpackFolder)
@@ -88,7 +88,7 @@ Public NotInheritable Class SetupWizardUpdater
                 Return result
             End If
 
-            result.SetupLogFilePath = Path.Combine(request.DownloadFolder, "Logs", "SetupWizardCli_" & If(request.Mode, "full") & "_" & DateTime.Now.ToString("yyyyMMdd_HHmmss") & ".log")
+            result.SetupLogFilePath = Path.Combine(Path.GetDirectoryName(result.DownloadedFilePath), "Logs", "SetupWizardCli_" & If(request.Mode, "full") & "_" & DateTime.Now.ToString("yyyyMMdd_HHmmss") & ".log")
             Directory.CreateDirectory(Path.GetDirectoryName(result.SetupLogFilePath))
             ShowStatus(statusLabel, "Running the Setup Wizard...")
             ShowProgress(setupProgressBar, 0)
