@@ -464,7 +464,7 @@ Partial Public Class Cash_Main
         ' ESC/POS "ESC p m t1 t2" drawer pulse. m = 48 ('0') selects the first drawer pin, and t1
         ' = t2 = 64 give on and off times of 64 × 2 ms = 128 ms each.
         Dim cmd As String = ChrW(&H1B) & "p" & ChrW(48) & ChrW(64) & ChrW(64)
-        RawPrinter.PrintRaw(Get_Printer_Name(), cmd)
+        GreenTechPrint.RawPrinter.PrintRaw(Get_Printer_Name(), cmd)
     End Sub
 
     Public Sub Show_Balance_Form(bill As BillMasterModel)

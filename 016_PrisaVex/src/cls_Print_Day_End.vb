@@ -145,7 +145,7 @@ Public Class cls_Print_Day_End
                 ' sent as raw bytes, outside the print job.
                 cutchr = ChrW(27) + ChrW(64)
                 cutchr &= ChrW(29) & "V" & ChrW(1)
-                RawPrinterHelper.SendStringToPrinter(PrinterName, cutchr)
+                GreenTechPrint.RawPrinter.PrintRaw(PrinterName, cutchr)
             End If
 
             Return PrintDocument1

@@ -164,7 +164,7 @@ Public Class cls_Print_Receipt_Voucher
                 Dim seq As String = ""
                 seq = ChrW(27) & ChrW(64) ' Reset
                 seq &= ChrW(29) & "V" & ChrW(1)    ' full cut
-                RawPrinterHelper.SendStringToPrinter((PrinterName), seq)
+                GreenTechPrint.RawPrinter.PrintRaw((PrinterName), seq)
 
 
             End If

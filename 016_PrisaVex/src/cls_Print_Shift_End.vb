@@ -170,7 +170,7 @@ Imports System.Data.SqlClient
                 Dim diamondCutPaperCommand As String = ""
                 diamondCutPaperCommand = Chr(27) & "@"
                 diamondCutPaperCommand = diamondCutPaperCommand & (Chr(29) & "V" + Chr(1))
-                RawPrinterHelper.SendStringToPrinter(Me.PrinterName, diamondCutPaperCommand)
+                GreenTechPrint.RawPrinter.PrintRaw(Me.PrinterName, diamondCutPaperCommand)
             End If
             Return PrintDocument1
         Catch ex As Exception
