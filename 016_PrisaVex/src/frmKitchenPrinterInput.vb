@@ -26,7 +26,7 @@ Public Class frmKitchenPrinterInput
         Try
             cmbTemplate.DisplayMember = "DisplayName"
             cmbTemplate.ValueMember = "TemplateId"
-            cmbTemplate.DataSource = TemplateRepository.ListAll()
+            cmbTemplate.DataSource = LanriDex.TemplateRepository.ListAll()
             If InitialTemplateId.HasValue Then cmbTemplate.SelectedValue = InitialTemplateId.Value
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
