@@ -68,6 +68,7 @@ Public Class CustomerMaster
         Public Property FullAddress As String
         Public Property GoogleMapAddress As String
         Public Property CountryCode As String
+        Public Property PostalCode As String
         Public Property cityEnName As String
         Public Property cityArName As String
 

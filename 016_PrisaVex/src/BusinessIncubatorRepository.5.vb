@@ -156,7 +156,7 @@ WHERE stock_action_id = @stock_action_id
         Dim unitCost = ReadPostingDecimal(itemInfo, "unit_cost")
         ' The line total is rounded to 3 decimals away from zero. For example, qty 5 at cost
         ' 0.0005 gives 0.0025, which becomes 0.003 (banker's rounding would give 0.002).
-        Dim lineTotal = Math.Round(qty * unitCost, 3, MidpointRounding.AwayFromZero)
+        Dim lineTotal = System.Math.Round(qty * unitCost, 3, MidpointRounding.AwayFromZero)
         NormalizeStockQuantityRows(cmd, itemCode, locCode)
         NormalizeBarcodeRows(cmd, itemCode, barcode, locCode)
         cmd.Parameters.Clear()
@@ -226,7 +226,7 @@ SELECT CONVERT(int, SCOPE_IDENTITY());"
         Dim unitCode = ReadPostingText(itemInfo, "unit_code", ShelfRentDefaultUnit)
         Dim itemName = ReadPostingText(itemInfo, "item_name", itemCode)
         Dim unitCost = ReadPostingDecimal(itemInfo, "unit_cost")
-        Dim lineTotal = Math.Round(qty * unitCost, 3, MidpointRounding.AwayFromZero)
+        Dim lineTotal = System.Math.Round(qty * unitCost, 3, MidpointRounding.AwayFromZero)
         Dim locationName = GetLocationName(cmd, locCode)
         NormalizeStockQuantityRows(cmd, itemCode, locCode)
         NormalizeBarcodeRows(cmd, itemCode, barcode, locCode)

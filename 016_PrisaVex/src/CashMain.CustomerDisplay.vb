@@ -307,7 +307,7 @@ Public Class CashMainCustomerDisplayController
         Try
             Dim message = If(e?.Message, "Customer display error.")
             If e?.Exception IsNot Nothing Then message = $"{message} {e.Exception.Message}"
-            SolviLorEventViewer.SolviLorEvent.Message("Customer display: " & message, EventLogEntryType.Warning, Nothing)
+            GreenTechEventViewer.GreenTechEvent.Message("Customer display: " & message, EventLogEntryType.Warning, Nothing)
         Catch
         End Try
     End Sub
@@ -316,7 +316,7 @@ Public Class CashMainCustomerDisplayController
         Try
             Dim message = $"Customer display {If(context, "operation")} failed."
             If ex IsNot Nothing Then message = $"{message} {ex.Message}"
-            SolviLorEventViewer.SolviLorEvent.Message(message, EventLogEntryType.Warning, Nothing)
+            GreenTechEventViewer.GreenTechEvent.Message(message, EventLogEntryType.Warning, Nothing)
         Catch
         End Try
     End Sub

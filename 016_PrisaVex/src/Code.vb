@@ -1072,6 +1072,8 @@ OUTER APPLY (
         Post_GRN = 30
         Delete_Account_Double_Entery = 31
         Delete_Customer_Address = 32
+        edit_approval_document = 33
+        edit_sales_quo = 34
     End Enum
 
     Public Enum RoundingMode
@@ -1084,6 +1086,13 @@ OUTER APPLY (
     End Enum
 
     Public Rounding_System As RoundingMode = RoundingMode.None
+    ' A line's VAT mode as the lines store it: 0 no VAT, 1 VAT included in the price, 2 VAT added to it.
+    Public Enum VAT_MODE
+        NOT_VAT = 0
+        VAT_INCLUDE_PRICE = 1
+        VAT_EXCLUD_PRICE = 2
+    End Enum
+
     ''' <Summary>
     ''' Enum Hold Allowed Current Of The System
     ''' </Summary>

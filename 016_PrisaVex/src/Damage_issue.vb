@@ -89,7 +89,7 @@ Public Class Damage_issue
         usr_sales1.cmb_store.ComboBox.SelectedValue = Default_Location_Code
         Button10.Enabled = True
         usr_sales1.doc_type = doc_type
-        usr_sales1.Fill_Grid()
+        usr_sales1.Fill_Grid("", Nothing, True)
 
     End Sub
     ''' <summary>
@@ -300,7 +300,7 @@ Public Class Damage_issue
                             ' Serial stock records are only written when the document is posted,
                             ' not on a plain save.
                             If doc_status = "P" Then
-                                Insert(cmd, r!item_code, r_serial!code, doc, doc_type, , usr_sales1.cmb_store.ComboBox.SelectedValue)
+                                Insert(cmd, r!item_code, r_serial!code, doc, doc_type, "", usr_sales1.cmb_store.ComboBox.SelectedValue)
                             End If
                         Next
                     End If

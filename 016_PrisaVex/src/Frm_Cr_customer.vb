@@ -715,7 +715,7 @@ Public Class Frm_Cr_customer
     ''' </summary>
     Private Shared Function GridCellText(ByVal row As DataGridViewRow, ByVal ParamArray names() As String) As String
         If row Is Nothing OrElse names Is Nothing Then Return String.Empty
-        For Each name In names
+        For Each name As String In names
             If String.IsNullOrWhiteSpace(name) Then Continue For
             If row.DataGridView IsNot Nothing AndAlso row.DataGridView.Columns.Contains(name) Then
                 Dim cellValue = row.Cells(name).Value

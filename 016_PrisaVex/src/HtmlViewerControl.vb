@@ -131,7 +131,7 @@ Public Class HtmlViewerControl
 
             ' This is Nothing if the sender is not an HtmlElement.
             Dim clicked As HtmlElement = TryCast(sender, HtmlElement)
-            Dim args As New HtmlElementClickedEventArgs(clicked, Control.MouseButtons, e.ClientMousePosition.X, e.ClientMousePosition.Y)
+            Dim args As New HtmlElementClickedEventArgs(clicked, System.Windows.Forms.Control.MouseButtons, e.ClientMousePosition.X, e.ClientMousePosition.Y)
 
             RaiseEvent LinkElementClicked(Me, args)
         Catch ex As System.Exception
@@ -234,7 +234,7 @@ Public Class HtmlViewerControl
         If Me.IsDisposed OrElse ProgressBar1 Is Nothing Then Return
         ' The value is clamped because ToolStripProgressBar.Value throws outside Minimum..Maximum,
         ' which is 0..100.
-        Dim val As Integer = Math.Max(0, Math.Min(100, p))
+        Dim val As Integer = System.Math.Max(0, System.Math.Min(100, p))
         ' BeginInvoke lets the export report from a worker thread without touching the control off
         ' the UI thread.
         If Me.InvokeRequired Then
@@ -351,7 +351,7 @@ Public Class HtmlViewerControl
                     For Each r In rowGrid
                         Dim len As Integer = 0
                         For Each ci In r
-                            len += Math.Max(1, ci.ColSpan)
+                            len += System.Math.Max(1, ci.ColSpan)
                         Next
                         If len > maxLogicalCols Then maxLogicalCols = len
                     Next
@@ -374,8 +374,8 @@ Public Class HtmlViewerControl
                             End While
                             If ci2 >= maxLogicalCols Then Exit For
 
-                            Dim cs As Integer = Math.Max(1, cinfo.ColSpan)
-                            Dim rs As Integer = Math.Max(1, cinfo.RowSpan)
+                            Dim cs As Integer = System.Math.Max(1, cinfo.ColSpan)
+                            Dim rs As Integer = System.Math.Max(1, cinfo.RowSpan)
 
                             For k As Integer = 0 To cs - 1
                                 If ci2 + k >= maxLogicalCols Then Exit For
@@ -383,7 +383,7 @@ Public Class HtmlViewerControl
                                 ' slots get empty strings, and slots never written stay Nothing
                                 ' until output.
                                 grid(c, ci2 + k) = If(k = 0, cinfo.Text, String.Empty)
-                                If rs > 1 Then spanRemain(ci2 + k) = Math.Max(spanRemain(ci2 + k), rs - 1)
+                                If rs > 1 Then spanRemain(ci2 + k) = System.Math.Max(spanRemain(ci2 + k), rs - 1)
                             Next
 
                             ci2 += cs
@@ -430,7 +430,7 @@ Public Class HtmlViewerControl
                     For ci As Integer = 1 To count
                         ' Two characters of padding are added, then the width is clamped to 12–60.
                         ' A measured width of 14 gives 16.
-                        Dim w As Double = Math.Min(60, Math.Max(12, colCharWidths(ci - 1) + 2))
+                        Dim w As Double = System.Math.Min(60, System.Math.Max(12, colCharWidths(ci - 1) + 2))
                         cols.Append(New Column() With {.Min = CUInt(ci), .Max = CUInt(ci), .Width = w, .CustomWidth = True})
                     Next
                     ' Columns must come before SheetData in a worksheet, so it is inserted at
@@ -607,7 +607,7 @@ Public Class HtmlViewerControl
 
     Private Shared Function MeasureDisplayChars(ByVal val As String, ByVal isHeader As Boolean) As Integer
         ' Header text is clamped to 6–60 characters.
-        If isHeader Then Return Math.Max(6, Math.Min(60, val.Length))
+        If isHeader Then Return System.Math.Max(6, System.Math.Min(60, val.Length))
         Dim d As Date
         ' The date test runs before the number test, so text that parses as both is measured as a
         ' date.
@@ -620,7 +620,7 @@ Public Class HtmlViewerControl
             Dim txt As String = dn.ToString("#,##0.00", CultureInfo.InvariantCulture)
             Return txt.Length + 6
         End If
-        Return Math.Min(60, Math.Max(6, val.Length))
+        Return System.Math.Min(60, System.Math.Max(6, val.Length))
     End Function
 #End Region
 
@@ -638,7 +638,7 @@ Public Class HtmlViewerControl
                 If sfd.ShowDialog(Me) <> DialogResult.OK Then Return
 
                 Dim settings = BuildSettingsFromHtml(Me.Html)
-                Dim pdfPath As String = SolviLorPrint.WkHtmlToPdfPrinter.RenderPDF(Me.Html, sfd.FileName, settings, 180000)
+                Dim pdfPath As String = GreenTechPrint.WkHtmlToPdfPrinter.RenderPDF(Me.Html, sfd.FileName, settings, 180000)
                 MsgBox("PDF exported: " & sfd.FileName, , , MsgBoxStyle.Information)
             End Using
         Catch ex As Exception
@@ -646,9 +646,9 @@ Public Class HtmlViewerControl
         End Try
     End Sub
 
-    ' Builds SolviLorPrint.WkhtmlSettings from the HTML meta tags and the @page size rule.
-    Private Function BuildSettingsFromHtml(ByVal html As String) As SolviLorPrint.WkhtmlSettings
-        Dim settings As New SolviLorPrint.WkhtmlSettings()
+    ' Builds GreenTechPrint.WkhtmlSettings from the HTML meta tags and the @page size rule.
+    Private Function BuildSettingsFromHtml(ByVal html As String) As GreenTechPrint.WkhtmlSettings
+        Dim settings As New GreenTechPrint.WkhtmlSettings()
 
         settings.PageSize = "A4"
         settings.Orientation = "Portrait"
@@ -705,7 +705,7 @@ Public Class HtmlViewerControl
         Return settings
     End Function
 
-    Private Sub EnsureMinimumA4Layout(ByVal settings As SolviLorPrint.WkhtmlSettings)
+    Private Sub EnsureMinimumA4Layout(ByVal settings As GreenTechPrint.WkhtmlSettings)
         If settings Is Nothing Then Return
 
         Dim pageSize As String = If(settings.PageSize, String.Empty)
@@ -733,8 +733,8 @@ Public Class HtmlViewerControl
         ' short side with 210 mm and the long side with 297 mm, so orientation does not matter.
         ' For example, 200mm by 300mm is replaced with A4 because 200 < 210.
         If pageWidthMm > 0 AndAlso pageHeightMm > 0 Then
-            Dim minDimension As Decimal = Math.Min(pageWidthMm, pageHeightMm)
-            Dim maxDimension As Decimal = Math.Max(pageWidthMm, pageHeightMm)
+            Dim minDimension As Decimal = System.Math.Min(pageWidthMm, pageHeightMm)
+            Dim maxDimension As Decimal = System.Math.Max(pageWidthMm, pageHeightMm)
             If minDimension < 210D OrElse maxDimension < 297D Then
                 settings.PageSize = "A4"
                 settings.PageWidth = String.Empty

@@ -239,7 +239,7 @@ Partial Public NotInheritable Class InsuranceService
                 If createAccountIfMissing AndAlso String.IsNullOrWhiteSpace(accountRef) Then
                     ' The customers parent account is a required setting; without it the save
                     ' stops before anything is written.
-                    Dim customersParent As String = SafeText(Code.system_parameter_value("Customer_Acc_ref"))
+                    Dim customersParent As String = SafeText(Code.get_system_parameter_value("Customer_Acc_ref"))
                     If String.IsNullOrWhiteSpace(customersParent) Then
                         Throw New ApplicationException("Please set Customer_Acc_ref before creating insurance company accounts.")
                     End If

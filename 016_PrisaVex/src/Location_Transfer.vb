@@ -590,7 +590,7 @@ Public Class Location_Transfer
 #End Region
 
     Private Sub Location_Transfer_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        PosRights()
+        Old_Program.PosRights()
 
     End Sub
 End Class

@@ -43,7 +43,7 @@ Public Class MultiYearCloseService
                 ' blocking issues of which 2 are AMT_SYNC leave 1 unresolved, so the row says
                 ' Stop. During execution, the repair runs only when ApplyDerivedAmountRepair is
                 ' set.
-                Dim repairable = issues.Count(Function(i) String.Equals(i.Severity, "BLOCKING", StringComparison.OrdinalIgnoreCase) AndAlso String.Equals(i.RuleCode, "AMT_SYNC", StringComparison.OrdinalIgnoreCase))
+                Dim repairable = issues.Where(Function(i) String.Equals(i.Severity, "BLOCKING", StringComparison.OrdinalIgnoreCase) AndAlso String.Equals(i.RuleCode, "AMT_SYNC", StringComparison.OrdinalIgnoreCase)).Count()
                 Dim unresolvedBlocking = blocking - repairable
                 Dim action = FinancialCloseText.T("Skip", "تخطي")
                 Dim message = FinancialCloseText.T("Period is already hard-closed.", "الفترة مقفلة نهائيًا بالفعل.")

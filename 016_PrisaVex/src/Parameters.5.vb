@@ -196,7 +196,7 @@ Partial Public Class Parameters
                                 ' The Cast assumes LoadTaxHeaders filled the list only with
                                 ' SysTaxHeader items. The stored code is selected only if a header
                                 ' with that code exists; otherwise 0 is selected.
-                                If cmb_values.Items.Cast(Of SysTaxHeader).Any(Function(t) t.Code = ids) Then
+                                If cmb_values.Items.Cast(Of SysTaxHeader).Any(Function(t) t.Id = ids) Then
                                     cmb_values.SelectedValue = ids
 
                                 Else

@@ -1400,7 +1400,7 @@ Friend NotInheritable Class PosSummaryReportHtmlBuilder
         ' report never stops over bad settings. The width then depends on what
         ' NormalizeThermalWidthMm makes of that object's value.
         Try
-            Dim rawSettings = Convert.ToString(mycon.IsNull(Code.system_parameter_value("shiftendreportsections"),
+            Dim rawSettings = Convert.ToString(mycon.IsNull(Code.get_system_parameter_value("shiftendreportsections"),
                                                             PrintShift.GetDefaultShiftReportSettingsJson()))
             Return PrintShift.CreateShiftReportSectionOptions(rawSettings)
         Catch ex As Exception

@@ -120,9 +120,9 @@ Partial Public Class UsrDocumentTransactions
     Private _loadingDocumentLines As Boolean = False
     ''' <summary>
     ''' Negative configured decimals are clamped to zero. For example, -2 becomes 0 and 2 stays 2.
-    ''' The value is read once, when the control is constructed.
+    ''' The value is read when the control is constructed; SetCurrency_Decimal sets it again.
     ''' </summary>
-    Private ReadOnly _currencyDecimals As Integer = System.Math.Max(0, Code.Default_Currency_Decimal)
+    Private _currencyDecimals As Integer = System.Math.Max(0, Code.Default_Currency_Decimal)
     Private _batchPickerBusy As Boolean = False
     ''' <summary>
     ''' Document types where the user is expected to enter batches manually.

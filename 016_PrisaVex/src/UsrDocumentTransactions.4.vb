@@ -347,7 +347,7 @@ Partial Public Class UsrDocumentTransactions
             bs.ResetBindings(False)
 
             col.HeaderCell.SortGlyphDirection =
-            If(asc, SortOrder.Ascending, SortOrder.Descending)
+            If(asc, System.Windows.Forms.SortOrder.Ascending, System.Windows.Forms.SortOrder.Descending)
 
         Catch ex As Exception
             MsgBox("Grid sort failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)

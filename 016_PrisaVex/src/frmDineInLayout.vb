@@ -416,7 +416,7 @@ WHERE m.sectionID = @id;", cn)
                                                       String.Equals(If(tt.tableCode, "").Trim(), t, StringComparison.OrdinalIgnoreCase)
                                            End Function)
         Catch ex As Exception
-            Code.MsgBox("IsTableCodeDuplicate: " & ex.Message, , , MsgBoxStyle.Critical)
+            PrisaVex.Code.MsgBox("IsTableCodeDuplicate: " & ex.Message, , , MsgBoxStyle.Critical)
             Return True
         End Try
     End Function

@@ -522,7 +522,7 @@ Public Class frmItemMasterExpireItems
     ''' <summary>
     ''' Needs a code, the permanent-delete right and a Yes confirmation. The repository decides
     ''' whether references block the delete. The transaction is committed only on
-    ''' DeleteItemStatus.Ok; any other status rolls back and shows that status with its message.
+    ''' DeleteItemStatus.Success; any other status rolls back and shows that status with its message.
     ''' </summary>
     Private Sub btnDeleteItemMaster_Click(sender As Object, e As EventArgs) Handles btnDeleteItemMaster.Click
         Try
@@ -545,7 +545,7 @@ Public Class frmItemMasterExpireItems
                         cmd.CommandTimeout = 0
                         Dim errMessage As String = Nothing
                         Dim result = InventoryItemRepository.Delete_Item(cmd, ItemMaster.Code, errMessage)
-                        If result = InventoryItemRepository.DeleteItemStatus.Ok Then
+                        If result = InventoryItemRepository.DeleteItemStatus.Success Then
                             tx.Commit()
                             Code.MsgBox("Item deleted successfully.", Nothing, Nothing, MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
                             ' Cancel, not OK, so a caller waiting for a saved item does not treat

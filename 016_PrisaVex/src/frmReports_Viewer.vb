@@ -300,7 +300,7 @@ Public Class frmReports_Viewer
                                                     f.Show()
                                                     f.LoadSalesInvoice(e.ObjectInfo.Text)
                                                 Case "Sales Return"
-                                                    Dim f As New Sales_Return
+                                                    Dim f As New frm_credit_note_deleted
                                                     f.Show()
                                                     f.load_document(e.ObjectInfo.Text)
                                             End Select
@@ -320,7 +320,7 @@ Public Class frmReports_Viewer
                                             ' amount is treated as a sales return. Text that is
                                             ' not numeric throws, and the outer Catch ignores it.
                                             If oe.Text < 0 Then
-                                                Dim f As New Sales_Return
+                                                Dim f As New frm_credit_note_deleted
                                                 f.Show()
                                                 f.load_document(e.ObjectInfo.Text)
                                                 ' Leaves the Select on the field name, so a return

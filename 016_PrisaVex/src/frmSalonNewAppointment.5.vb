@@ -455,9 +455,9 @@ WHERE ISNULL(s.doc_ref,'') = @docRef;"
             ' Ensure the binding list exists; init grid if needed
             If _svcList Is Nothing Then InitServicesGrid()
 
-            ' Try to update quantity if same od_trn already exists (typical for services),
+            ' Try to update quantity if the same item already exists (typical for services),
             ' otherwise add a new row.
-            Dim existing = _svcList.FirstOrDefault(Function(r) r.od_trn = itm.od_trn)
+            Dim existing = _svcList.FirstOrDefault(Function(r) r.item_code = itm.Item_code)
             If existing IsNot Nothing Then
                 existing.qty += qty
                 Exit Sub

@@ -20,7 +20,7 @@ Partial Public Class frmSalonNewAppointment
 
     ' Keep one in-memory list for the whole appointment (re-used by grid + handlers)
 
-    Private Sub SvcItem_PropertyChanged(sender As Object, e As ComponentModel.PropertyChangedEventArgs)
+    Private Sub SvcItem_PropertyChanged(sender As Object, e As System.ComponentModel.PropertyChangedEventArgs)
         Try
             ' Only these property names trigger a recalculation. Any other change on a row leaves
             ' the footer as it is.

@@ -6,7 +6,7 @@ Public Class frm_ass_status
     Public Function Connect() As SqlClient.SqlConnection
 
 
-        Return Code.GetConnection(Code.ConType.Assets)
+        Return Code.GetConnection()
     End Function
 
     Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click

@@ -61,7 +61,7 @@ Public Class frm_cpr_reader
     End Function
 
     ' ── reader + event handlers ───────────────────────────────────────────
-    Private WithEvents reader As GreenTechCprReader
+    Private WithEvents reader As GreenTechCPRReader.GreenTechCprReader
 
 
     ''' <summary>
@@ -71,7 +71,7 @@ Public Class frm_cpr_reader
     Private Sub frm_cpr_reader_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             Load_Nationality()
-            reader = New GreenTechCprReader()
+            reader = New GreenTechCPRReader.GreenTechCprReader()
 
             AddHandler reader.ErrorOccurred, AddressOf Reader_ErrorOccurred
             AddHandler reader.LogMessage, AddressOf Reader_LogMessage

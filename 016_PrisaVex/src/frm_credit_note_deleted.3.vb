@@ -153,7 +153,7 @@ Partial Public Class frm_credit_note_deleted
         Loaded = True
     End Sub
 
-    Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
+    Friend Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
         ' Asks for confirmation only when the grid has rows flagged isnew; otherwise it clears
         ' without asking.
         If usr_sales1.dst_doc.Tables(0).Select("isnew=TRUE", "").Length > 0 Then

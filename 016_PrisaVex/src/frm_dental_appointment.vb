@@ -535,9 +535,9 @@ Public Class frm_dental_appointment
         Dim frm_rs As DialogResult = frm.ShowDialog()
         If frm_rs = DialogResult.OK Then
             Select Case frm.OpenMode
-                Case pop_dental_find_pateint.OpenMode_Return.Non
+                Case pop_dental_find_pateint.OpenMode_Return.Other
                     Exit Sub
-                Case pop_dental_find_pateint.OpenMode_Return.Last_Appointment
+                Case pop_dental_find_pateint.OpenMode_Return.LastAppointment
                     Filter_Appointment(frm.lbl_last_appointment.Text)
             End Select
         End If

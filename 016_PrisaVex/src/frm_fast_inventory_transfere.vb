@@ -1,4 +1,4 @@
-Imports Max_documents
+Imports PrisaVex.Max_documents
 
 Public Class frm_fast_inventory_transfere
     ''' <summary>

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Chooses one payment type (Cash, Cheques or Transfer) and its source (a cash account for cash,
-''' a bank otherwise) that the salary screens then apply to every employee line.
+''' Chooses one payment type (Cash, Cheques or Transfer), its source (a cash account for cash,
+''' a bank otherwise) and the cheque date, that the salary screens then apply to every employee line.
 ''' </summary>
 Public Class frm_hr_applyall
 

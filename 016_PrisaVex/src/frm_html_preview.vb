@@ -267,7 +267,7 @@ Public Class frm_html_preview
         If Not Integer.TryParse(numericText, zoomPercent) Then Return 0
 
         ' For example, "125%" gives 125. Parsed values are clamped to 10–500, so "5%" becomes 10.
-        Return Math.Max(BrowserZoomMinimumPercent, Math.Min(BrowserZoomMaximumPercent, zoomPercent))
+        Return System.Math.Max(BrowserZoomMinimumPercent, System.Math.Min(BrowserZoomMaximumPercent, zoomPercent))
     End Function
 
     Private Sub TryApplyFitViewZoom()
@@ -300,20 +300,20 @@ Public Class frm_html_preview
     Private Function CalculateFitViewZoomPercent() As Integer
         ' Worked example: a client width of 1095 minus 48 padding gives 1047. Content of 300 gives
         ' 349%, and content of 2000 gives 52%. The result is always clamped to 10–500.
-        Dim viewportWidth As Integer = Math.Max(1, WebBrowser1.ClientSize.Width - BrowserZoomHorizontalPadding)
+        Dim viewportWidth As Integer = System.Math.Max(1, WebBrowser1.ClientSize.Width - BrowserZoomHorizontalPadding)
         Dim contentWidth As Integer = GetPreviewContentWidth()
         ' With no measurable content, fit falls back to 100% rather than dividing by zero.
         If contentWidth <= 0 Then Return BrowserZoomActualPercent
 
         Dim zoomPercent As Integer = CInt((viewportWidth / CDbl(contentWidth)) * 100.0R)
-        Return Math.Max(BrowserZoomMinimumPercent, Math.Min(BrowserZoomMaximumPercent, zoomPercent))
+        Return System.Math.Max(BrowserZoomMinimumPercent, System.Math.Min(BrowserZoomMaximumPercent, zoomPercent))
     End Function
 
     Private Function GetPreviewContentWidth() As Integer
         Dim doc = WebBrowser1.Document
         If doc Is Nothing OrElse doc.Body Is Nothing Then Return 0
 
-        Dim clientWidth As Integer = Math.Max(1, WebBrowser1.ClientSize.Width)
+        Dim clientWidth As Integer = System.Math.Max(1, WebBrowser1.ClientSize.Width)
         Dim bodyWidth As Integer = GetElementContentWidth(doc.Body)
         Dim narrowestContainerWidth As Integer = 0
 
@@ -335,10 +335,10 @@ Public Class frm_html_preview
                 ' Containers wider than the viewer less 16 px are folded into the body width. Only
                 ' containers that already fit compete for the container width.
                 If elementWidth > clientWidth - 16 Then
-                    bodyWidth = Math.Max(bodyWidth, elementWidth)
+                    bodyWidth = System.Math.Max(bodyWidth, elementWidth)
                     Continue For
                 End If
-                narrowestContainerWidth = Math.Max(narrowestContainerWidth, elementWidth)
+                narrowestContainerWidth = System.Math.Max(narrowestContainerWidth, elementWidth)
             Next
         Next
 
@@ -356,14 +356,14 @@ Public Class frm_html_preview
         Dim width As Integer = 0
         ' The larger of the scroll and offset widths is taken so that content overflowing its box
         ' still counts.
-        width = Math.Max(width, element.ScrollRectangle.Width)
-        width = Math.Max(width, element.OffsetRectangle.Width)
+        width = System.Math.Max(width, element.ScrollRectangle.Width)
+        width = System.Math.Max(width, element.OffsetRectangle.Width)
 
         Return width
     End Function
 
     Private Sub ApplyPreviewZoom(zoomPercent As Integer, Optional updateStatus As Boolean = True)
-        Dim safeZoomPercent As Integer = Math.Max(BrowserZoomMinimumPercent, Math.Min(BrowserZoomMaximumPercent, zoomPercent))
+        Dim safeZoomPercent As Integer = System.Math.Max(BrowserZoomMinimumPercent, System.Math.Min(BrowserZoomMaximumPercent, zoomPercent))
         Dim activeX = WebBrowser1.ActiveXInstance
         ' ActiveXInstance is Nothing until the control has been created. Callers catch this
         ' exception and show it as a message box or status text.
@@ -409,7 +409,7 @@ Public Class frm_html_preview
                 Return
             End If
 
-            Dim zoomText As String = Math.Max(BrowserZoomMinimumPercent, Math.Min(BrowserZoomMaximumPercent, zoomPercent)).ToString(CultureInfo.InvariantCulture) & "%"
+            Dim zoomText As String = System.Math.Max(BrowserZoomMinimumPercent, System.Math.Min(BrowserZoomMaximumPercent, zoomPercent)).ToString(CultureInfo.InvariantCulture) & "%"
             If cboZoom.Items.Contains(zoomText) Then
                 cboZoom.SelectedItem = zoomText
             Else
@@ -480,7 +480,7 @@ Public Class frm_html_preview
     Private Sub ReportProgress(p As Integer)
         If Me.IsDisposed OrElse ProgressBar1 Is Nothing Then Return
         ' The value is clamped to 0–100 to match the bar's 0–100 range.
-        Dim v As Integer = Math.Max(0, Math.Min(BrowserZoomActualPercent, p))
+        Dim v As Integer = System.Math.Max(0, System.Math.Min(BrowserZoomActualPercent, p))
         ' Progress and status may be reported from a non-UI thread. BeginInvoke marshals the
         ' update without blocking the caller.
         If Me.InvokeRequired Then
@@ -659,8 +659,8 @@ Public Class frm_html_preview
         Dim heightMm As Decimal = ConvertToMillimeters(settings.PageHeight)
 
         If widthMm > 0D AndAlso heightMm > 0D Then
-            Dim smallestSide As Decimal = Math.Min(widthMm, heightMm)
-            Dim largestSide As Decimal = Math.Max(widthMm, heightMm)
+            Dim smallestSide As Decimal = System.Math.Min(widthMm, heightMm)
+            Dim largestSide As Decimal = System.Math.Max(widthMm, heightMm)
 
             ' An explicit size is replaced by A4 if either side is smaller than A4's 210 × 297 mm.
             ' For example, 148 × 210 mm has a short side of 148 < 210, so it becomes A4.
@@ -681,7 +681,7 @@ Public Class frm_html_preview
         If String.IsNullOrWhiteSpace(numericText) Then Return 0D
 
         Dim numericValue As Decimal
-        If Not Decimal.TryParse(numericText, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, numericValue) Then Return 0D
+        If Not Decimal.TryParse(numericText, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, numericValue) Then Return 0D
 
         ' Only mm, cm and in suffixes are converted. Anything else, such as px, returns 0 and is
         ' treated as "no width". Examples: "8cm" gives 80, and "3in" gives 76.2.
@@ -836,7 +836,7 @@ Public Class frm_html_preview
                         "<t[dh]\b[\s\S]*?</t[dh]>",
                         RegexOptions.IgnoreCase Or RegexOptions.Compiled)
 
-                        Dim values As New System.Collections.Generic.List(Of String)(Math.Max(cellMatches.Count, 1))
+                        Dim values As New System.Collections.Generic.List(Of String)(System.Math.Max(cellMatches.Count, 1))
                         For Each c As Match In cellMatches
                             ' Cell text is built in this order: strip the outer td or th tag, turn
                             ' <br> into LF, strip remaining tags, decode entities, then trim.
@@ -893,7 +893,7 @@ Public Class frm_html_preview
                     For i = 1 To maxWidths.Count
                         ' Widths are measured plus 2, clamped to 12–60. For example, 8 gives 12,
                         ' 30 gives 32, and 70 gives 60.
-                        Dim width = Math.Min(60, Math.Max(12, maxWidths(i - 1) + 2))
+                        Dim width = System.Math.Min(60, System.Math.Max(12, maxWidths(i - 1) + 2))
                         cols.Append(New [Column] With {
                         .Min = CType(i, UInt32Value),
                         .Max = CType(i, UInt32Value),
@@ -1074,7 +1074,7 @@ Public Class frm_html_preview
         ' Simple estimate: header width = text length; numbers/dates = fixed approx
         If isHeader Then
             ' Header width is the text length clamped to 6–60.
-            Return Math.Max(6, Math.Min(60, val.Length))
+            Return System.Math.Max(6, System.Math.Min(60, val.Length))
         End If
 
         Dim d As Date
@@ -1085,16 +1085,16 @@ Public Class frm_html_preview
         End If
 
         Dim n As Double
-        If Double.TryParse(val, Globalization.NumberStyles.Any, Globalization.CultureInfo.CurrentCulture, n) OrElse
-       Double.TryParse(val, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, n) Then
+        If Double.TryParse(val, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.CurrentCulture, n) OrElse
+       Double.TryParse(val, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, n) Then
             ' Numbers are measured in their "#,##0.00" form plus 6. For example, 1234.5 gives
             ' "1,234.50", 8 + 6 = 14.
-            Dim s = n.ToString("#,##0.00", Globalization.CultureInfo.InvariantCulture)
+            Dim s = n.ToString("#,##0.00", System.Globalization.CultureInfo.InvariantCulture)
             Return s.Length + 6
         End If
 
         ' Plain text is clamped to 6–60 characters, so an empty cell still counts as 6.
-        Return Math.Min(60, Math.Max(6, val.Length))
+        Return System.Math.Min(60, System.Math.Max(6, val.Length))
     End Function
 
     Private Sub btnExportExcel_Click_1(sender As Object, e As EventArgs)

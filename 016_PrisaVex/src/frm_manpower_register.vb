@@ -674,7 +674,7 @@ Partial Public Class frm_manpower_register
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        Dim sale_ret As New Sales_Return
+        Dim sale_ret As New frm_credit_note_deleted
         sale_ret.Button16_Click(sender, New EventArgs)
         sale_ret.txt_cust_code.Text = txt_cust_code.Text
         sale_ret.txt_cust_name.Text = txt_cust_name.Text

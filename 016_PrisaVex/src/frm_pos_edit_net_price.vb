@@ -13,7 +13,7 @@ Public Class frm_pos_edit_net_price
 
     Sub Load_item_price_list()
         Try
-            Dim cn As New SqlClient.SqlConnection : cn = GetConnection(Connections.Connection_Type.Main)
+            Dim cn As New SqlClient.SqlConnection : cn = GetConnection()
             Dim ds As New DataSet
             ' There is one row per price list that holds this barcode. The name comes from
             ' so_sales by matching price_code.
@@ -37,7 +37,7 @@ Public Class frm_pos_edit_net_price
             txt_disc_permit_user.Text = 0
             txt_disc_permit_item.Text = 0
             txt_current_price.Text = 0
-            Dim cn As New SqlClient.SqlConnection : cn = GetConnection(Connections.Connection_Type.Main)
+            Dim cn As New SqlClient.SqlConnection : cn = GetConnection()
             Dim ds As New DataSet
             '####          get max consumer discount
             Dim mysql As String = "select (select top(1)  isnull(u_maxdix,0) from usermast where User_Id =@user_id) as maxdisc,(select top(1) isnull(max_discount,0)  from SO_sALES_DETAIL where item_code=@item_code and unit=@unit and price_code=@price_code) as max_item,(select top(1) isnull(cur_price,0)  from SO_sALES_DETAIL where item_code=@item_code and unit=@unit and price_code=@price_code) as curr_price"

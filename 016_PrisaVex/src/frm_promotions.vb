@@ -17,7 +17,7 @@ Public Class frm_promotions
 
     Private Sub frm_promotions_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' The designer also runs Load, so stop here before any database or grid setup.
-        If ComponentModel.LicenseManager.UsageMode = ComponentModel.LicenseUsageMode.Designtime Then
+        If System.ComponentModel.LicenseManager.UsageMode = System.ComponentModel.LicenseUsageMode.Designtime Then
             Return
         End If
 

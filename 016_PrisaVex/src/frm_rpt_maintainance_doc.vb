@@ -187,7 +187,7 @@ Public Class frm_rpt_maintainance_doc
         Dim pop As New FrmHelp
         ' The dates are cleared after a document is picked, so a leftover date range cannot
         ' exclude that document.
-        pop.PosHelp("select doc_ref,serial_no,doc_date ", FrmHelp.Tables.Maintainance_details, ComboBox.Reterive, {"serial_no:serial_no", "doc_ref:doc_ref"})
+        pop.PosHelp("select doc_ref,serial_no,doc_date ", FrmHelp.Tables.Maintainance_details, 0, {"serial_no:serial_no", "doc_ref:doc_ref"})
         If pop.ShowDialog = Windows.Forms.DialogResult.OK Then
             txt_doc_ref.Text = pop.DataGridRow.Cells("doc_ref").Value
             dt_fromdate.Text = ""

@@ -887,7 +887,7 @@ Public Class frmfirst
     Private Function TryGetEmbeddedResourceImage(resourceName As String) As Image
         For Each candidate As String In BuildResourceNameCandidates(resourceName)
             Try
-                Dim resourceValue As Object = My.Resources.ResourceManager.GetObject(candidate)
+                Dim resourceValue As Object = My.Resources.Resources.ResourceManager.GetObject(candidate)
                 Dim resourceImage As Image = TryCast(resourceValue, Image)
                 If resourceImage IsNot Nothing Then
                     Return resourceImage

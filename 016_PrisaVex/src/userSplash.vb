@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.IO
 Imports System.Threading
 Imports Microsoft.Win32
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 
 Public Class userSplash
     Private WithEvents browser As New WebBrowser
@@ -74,7 +74,7 @@ Public Class userSplash
             RemoveHandler browser.DocumentCompleted, AddressOf OnDocumentCompleted
             AddHandler browser.DocumentCompleted, AddressOf OnDocumentCompleted
         Catch ex As Exception
-            SolviLorEvent.Message("ConfigureOnlineBrowser failed: " & ex.Message,
+            GreenTechEvent.Message("ConfigureOnlineBrowser failed: " & ex.Message,
                                    EventLogEntryType.Error,
                                    System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.FullName)
             ShowFallback()

@@ -154,7 +154,7 @@ Public Class usr_grid
                             ' time plus its own qty in minutes. The first item starts at the
                             ' appointment time. Example: an appointment at 09:00 with items of qty
                             ' 15, 30 and 10 gives 09:00, 09:30 and 09:40.
-                            newdate = DateAdd(DateInterval.Minute, mycon.IsNull(iitem.Item("qty"), 0), datt)
+                            newdate = DateAdd(DateInterval.Minute, CDbl(mycon.IsNull(iitem.Item("qty"), 0)), CDate(datt))
                         End If
 
                         drw.Item("time") = newdate

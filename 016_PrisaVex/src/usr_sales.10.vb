@@ -52,7 +52,7 @@ Partial Public Class usr_sales
                 store = cmb_store.ComboBox.SelectedValue
             End If
 
-            Dim obj = Get_Item_Details(Item_code, barcode, unit, price_list_code, store)
+            Dim obj = Code.Get_Item_Details(Item_code, barcode, unit, price_list_code, store)
             If obj IsNot Nothing Then
                 lbl_last_buy_price.Text = IsNull(obj.Last_Buy_Price, 0)
                 lbl_unit.Text = unit

@@ -57,7 +57,7 @@ Partial Public Class usr_sales
                 Else
                     selected_store_code = Default_Location_Code
                 End If
-                Dim current_item_dtls = Get_Item_Details(Item_code, barcode, unit, selected_price_list_code, selected_store_code)
+                Dim current_item_dtls = Code.Get_Item_Details(Item_code, barcode, unit, selected_price_list_code, selected_store_code)
                 Dim qty As Decimal = 1
                 ' Lookup items always go in with "S". The jewellery path passes "P".
                 Dim stock_code = "S"
@@ -152,7 +152,7 @@ Partial Public Class usr_sales
                     End If
                     ' The product number serves as both barcode and code, with unit PCS and factor
                     ' 1. The store stays Nothing unless the combo item is a DataRowView.
-                    Dim details = Get_Item_Details(Item_code, Item_code, "PCS", CStr(cmb_price_list.ComboBox.SelectedValue), CStr(store_code))
+                    Dim details = Code.Get_Item_Details(Item_code, Item_code, "PCS", CStr(cmb_price_list.ComboBox.SelectedValue), CStr(store_code))
                     AddItem(1, Item_code, Item_code, details.Item_Name, "PCS", 1, details.sales_price,
                             details.avg_cost, details.Buy_Price, details.Last_Buy_Price, details.stock_type,
                             details.taxHeaderID, details.force_batch_ref, "P")
