@@ -34,7 +34,7 @@ Partial Public Class MyCombobox
         e.DrawFocusRectangle()
 
         ' Biraz buyutulmus resim icin 
-        e.Graphics.DrawImage(CType(My.Resources.Resources.ResourceManager.GetObject(Me.Items.Item(e.Index)), Image), 3, e.Bounds.Top, e.Bounds.Width / 2, e.Bounds.Height)
+        e.Graphics.DrawImage(CType(My.Resources.Resources.ResourceManager.GetObject(Me.Items.Item(e.Index)), Image), 3, e.Bounds.Top, e.Bounds.Width \ 2, e.Bounds.Height)
         e.Graphics.FillPath(Brushes.Black, pth)
 
 
