@@ -44,7 +44,9 @@ Public Class frm_send_email
 
         ' Every line becomes a recipient, so blank lines leave empty entries between the
         ' semicolons.
-        Dim res = Await dsmail.SendMail(DeviceID, "RETA", String.Join(";", sendto), UcRTFEditor1.GetHtml(), txt_subject.Text, Old_Program.frmfirst.lbl_companyname.Text, Nothing, "")
+        ' The library carries one attachment a mail: the document the screen was opened with, the first of the list.
+        Dim att = Attachments.FirstOrDefault()
+        Dim res = Await dsmail.SendMail(DeviceID, "RETA", String.Join(";", sendto), txt_subject.Text, UcRTFEditor1.GetHtml(), Old_Program.frmfirst.lbl_companyname.Text, att?.Data, If(att Is Nothing, "", IO.Path.GetExtension(If(att.FileName, ""))))
         MsgBox(res.message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
     End Sub
 End Class
