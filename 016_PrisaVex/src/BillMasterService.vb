@@ -5,12 +5,21 @@ Imports LanriDex
 
 Public Class BillMasterService
     ''' <summary>
+    ''' The form the POS screens call, with the session's connection profile and values. The steps
+    ''' read the same session values from Code and open the connection through Code.GetConnection
+    ''' (the profile the start hands to LanriDex), so the bill is saved in its own transaction.
+    ''' </summary>
+    Public Shared Function Submit_bill(connectionDetails As GreenTechConnections.GreenTechConnection, currentModel As BillMasterModel, shift_id As Integer, shift_date As String, Submit_Mode As String, branch_code As String, usr_id As String, pos_id As String, location_code As String, user_name As String, currency_code As String, date_format As String, Promotion_Query As String, Maintainance_doc_ref As String, receipt_voucher_id As Integer, showLoader As Boolean, preparePaymentsBeforeProcess As Action(Of SqlCommand, BillMasterModel, Integer, String), role As String) As SubmitStatus
+        Return Submit_bill(Nothing, currentModel, shift_id, shift_date, Submit_Mode, Promotion_Query, Maintainance_doc_ref, receipt_voucher_id, showLoader, preparePaymentsBeforeProcess)
+    End Function
+
+    ''' <summary>
     ''' Runs the whole save as ordered steps on one SqlCommand. Header comes first because every
     ''' later step needs the bill number the stored procedure assigns. Deleted lines are removed
     ''' before inserts and updates, and FinalizeBill comes last because it sums the rows written
     ''' before it. Any step failing throws into the Catch, and the result then has Status False.
     ''' </summary>
-    Public Shared Function Submit_bill(cmdconn As SqlCommand, currentModel As BillMasterModel, shift_id As Integer, shift_date As String, Submit_Mode As String, Optional Promotion_Query As String = Nothing, Optional Maintainance_doc_ref As String = Nothing, Optional receipt_voucher_id As Integer = 0, Optional showLoader As Boolean = False) As SubmitStatus
+    Public Shared Function Submit_bill(cmdconn As SqlCommand, currentModel As BillMasterModel, shift_id As Integer, shift_date As String, Submit_Mode As String, Optional Promotion_Query As String = Nothing, Optional Maintainance_doc_ref As String = Nothing, Optional receipt_voucher_id As Integer = 0, Optional showLoader As Boolean = False, Optional preparePaymentsBeforeProcess As Action(Of SqlCommand, BillMasterModel, Integer, String) = Nothing) As SubmitStatus
         Dim unsuccessFlag As New SubmitStatus With {.Status = False}
         Dim conn As SqlConnection = Nothing
         Dim tran As SqlTransaction = Nothing
@@ -137,6 +146,9 @@ Public Class BillMasterService
             End If
 
 
+            ' The caller's step on this command and bill number (e.g. the credit note of a negative bill).
+            If preparePaymentsBeforeProcess IsNot Nothing Then preparePaymentsBeforeProcess(cmd, model, newBillNo, Code.Branch_Code)
+
             '-----------------------------------------------------------------------
             ' 4-2) PROMOTION or special data
             '-----------------------------------------------------------------------
@@ -262,7 +274,7 @@ Public Class BillMasterService
     End Function
     ''' <summary>
     ''' Brings the restaurant table in line with this bill. With a table and section set, the table
-    ''' master is marked Close (Paid in "P" mode), history is added, and RestaurantTableTran is
+    ''' master is marked Closed (Available again, the bill paid, in "P" mode), history is added, and RestaurantTableTran is
     ''' upserted. Otherwise the bill's table rows are deleted. It returns True with no work when the
     ''' model has no RestaurantTableTran.
     ''' </summary>
@@ -300,7 +312,7 @@ Public Class BillMasterService
                 Dim restauranTabledMastTran = model.RestaurantTableTran
                 model.RestaurantTableTran.tableStatusID = RestaurantTableTranModel.TableStatus.Closed
                 If Submit_Mode = "P" Then
-                    model.RestaurantTableTran.tableStatusID = RestaurantTableTranModel.TableStatus.Paid
+                    model.RestaurantTableTran.tableStatusID = RestaurantTableTranModel.TableStatus.Available
                 End If
                 ' If this returns False, after showing its own message, the upsert below is
                 ' skipped and the method still returns True.
@@ -392,10 +404,10 @@ Public Class BillMasterService
                 cmd.Parameters.Add("@branchCode", SqlDbType.VarChar, 50).Value = branchCode
                 cmd.ExecuteNonQuery()
 
-                ' The table is set to Paid only when an id is present. The result of the status
+                ' The table is set to Available (paid) only when an id is present. The result of the status
                 ' update is not checked on this path.
                 If Not IsNothing(model.RestaurantTableTran.id) Then
-                    model.RestaurantTableTran.tableStatusID = RestaurantTableTranModel.TableStatus.Paid
+                    model.RestaurantTableTran.tableStatusID = RestaurantTableTranModel.TableStatus.Available
                     UpdateTableStatusAndHistory(cmd, model.RestaurantTableTran)
                 End If
 
