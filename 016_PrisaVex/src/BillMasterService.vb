@@ -1351,7 +1351,7 @@ VALUES (
             Next
 
             ' 6) Insert leasing
-            For Each l In model.LeasingList
+            For Each l As LeasingTransaction In model.LeasingList
                 cmd.Parameters.Clear()
                 cmd.CommandText =
                 "

@@ -150,13 +150,13 @@ Partial Public Class Cash_Main
                             Dim Frm As New html_laundry_statement(Nothing)
                             Frm.View_Report()
                         Catch ex As Exception
-                            Code.MsgBox(ex.Message, Exclamation:=MsgBoxStyle.Exclamation)
+                            Code.MsgBox(ex.Message, Icon:=MsgBoxStyle.Exclamation)
                         End Try
                     Case 43
                         ' Purchases are recorded against the open shift. With shift_id 0 the
                         ' screen is not opened, and the Finally block still traces END.
                         If shift_id = 0 Then
-                            Code.MsgBox("sorry, you do not have open shift !,please open new shift to continue this process", Exclamation:=MsgBoxStyle.Exclamation)
+                            Code.MsgBox("sorry, you do not have open shift !,please open new shift to continue this process", Icon:=MsgBoxStyle.Exclamation)
                             Exit Sub
                         End If
 
@@ -173,7 +173,7 @@ Partial Public Class Cash_Main
 
                     Case 44
                         If shift_id = 0 Then
-                            Code.MsgBox("sorry, you do not have open shift !,please open new shift to continue this process", Exclamation:=MsgBoxStyle.Exclamation)
+                            Code.MsgBox("sorry, you do not have open shift !,please open new shift to continue this process", Icon:=MsgBoxStyle.Exclamation)
                             Exit Sub
                         End If
 

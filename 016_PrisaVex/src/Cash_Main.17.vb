@@ -146,7 +146,7 @@ Partial Public Class Cash_Main
             ' previous price list code.
             SelectedPriceListCode = Selected.priceListCode
         Catch ex As Exception
-            Code.MsgBox("UpdateOrderMode: " & ex.Message, MsgBoxStyle:=MsgBoxStyle.Critical)
+            Code.MsgBox("UpdateOrderMode: " & ex.Message, Icon:=MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -200,7 +200,7 @@ Partial Public Class Cash_Main
                                 ' stay as they were, but the order mode is still stamped on the
                                 ' bill and the button is still updated below.
                                 If CurrentBill.TranList.Count > 0 AndAlso Not String.IsNullOrEmpty(selectTableDialog.SelectedBillNo) Then
-                                    If Code.MsgBox("Current bill has items. Do you want to clear it?", MsgBoxStyle:=MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
+                                    If Code.MsgBox("Current bill has items. Do you want to clear it?", Icon:=MsgBoxStyle.YesNo) <> MsgBoxResult.Yes Then
                                         Exit Select
                                     End If
                                 End If
@@ -443,7 +443,7 @@ Partial Public Class Cash_Main
             Call_Function(function_id)
 
         Catch ex As Exception
-            Code.MsgBox("PosFunctionKeys1_FunctionItemClick: " & ex.Message, MsgBoxStyle:=MsgBoxStyle.Critical)
+            Code.MsgBox("PosFunctionKeys1_FunctionItemClick: " & ex.Message, Icon:=MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -520,13 +520,13 @@ Partial Public Class Cash_Main
             TracePosStartup("Cash_Main.OpenRequestedStartupFormAfterReady", "SKIPPED", "CashMainModern is not available in this build; Cash_Main remains active.")
         Catch ex As Exception
             TracePosStartup("Cash_Main.OpenRequestedStartupFormAfterReady", "ERROR", ex.GetType().Name & ": " & ex.Message)
-            Code.MsgBox("Open modern POS test form failed: " & ex.Message, MsgBoxStyle:=MsgBoxStyle.Critical)
+            Code.MsgBox("Open modern POS test form failed: " & ex.Message, Icon:=MsgBoxStyle.Critical)
         End Try
     End Sub
 
     Private Sub Label3_Click(sender As Object, e As EventArgs) Handles Label3.Click
 
-        Code.MsgBox("Modern POS screen is not available in this build. This terminal uses Cash_Main.", MsgBoxStyle:=MsgBoxStyle.Information)
+        Code.MsgBox("Modern POS screen is not available in this build. This terminal uses Cash_Main.", Icon:=MsgBoxStyle.Information)
         Return
 
     End Sub
@@ -606,7 +606,7 @@ Partial Public Class Cash_Main
         Try
             EnsurePaintedTransactionGrid()
         Catch ex As Exception
-            Code.MsgBox("EnsureTransactionGridSurface: " & ex.Message, MsgBoxStyle:=MsgBoxStyle.Critical)
+            Code.MsgBox("EnsureTransactionGridSurface: " & ex.Message, Icon:=MsgBoxStyle.Critical)
         End Try
     End Sub
 

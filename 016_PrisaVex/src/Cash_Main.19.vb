@@ -215,7 +215,7 @@ Partial Public Class Cash_Main
 
         Dim pendingReturnQty As Decimal = 0
         If CurrentBill IsNot Nothing AndAlso CurrentBill.TranList IsNot Nothing Then
-            For Each tran In CurrentBill.TranList
+            For Each tran As BillTransaction In CurrentBill.TranList
                 ' The line being edited is skipped so its current quantity is not counted against
                 ' its own new quantity.
                 If tran Is selectedTran Then Continue For

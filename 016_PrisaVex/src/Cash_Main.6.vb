@@ -29,7 +29,7 @@ Partial Public Class Cash_Main
             Return False
         End If
 
-        For Each tran In CurrentBill.TranList
+        For Each tran As BillTransaction In CurrentBill.TranList
             ' Sub-transactions and complimentary rows are ignored. Any other row that is not a
             ' sale (SA) makes the bill ineligible, and an empty bill is never eligible.
             If tran Is Nothing OrElse tran.SubTranId <> 0 OrElse tran.IsComplimentary Then Continue For
@@ -119,7 +119,7 @@ Partial Public Class Cash_Main
     Private Function BillHasPromotedTransactions() As Boolean
         If CurrentBill Is Nothing OrElse CurrentBill.TranList Is Nothing Then Return False
 
-        For Each tran In CurrentBill.TranList
+        For Each tran As BillTransaction In CurrentBill.TranList
             If tran IsNot Nothing AndAlso IsPromotedTransaction(tran) Then
                 Return True
             End If
@@ -131,7 +131,7 @@ Partial Public Class Cash_Main
     Private Function BillHasSalesReturnTransactions() As Boolean
         If CurrentBill Is Nothing OrElse CurrentBill.TranList Is Nothing Then Return False
 
-        For Each tran In CurrentBill.TranList
+        For Each tran As BillTransaction In CurrentBill.TranList
             If tran Is Nothing Then Continue For
             If String.Equals(mycon.IsNull(tran.TranType, "").ToString(), "SR", StringComparison.OrdinalIgnoreCase) Then
                 Return True
@@ -144,7 +144,7 @@ Partial Public Class Cash_Main
     Private Function BillHasVoidTransactions() As Boolean
         If CurrentBill Is Nothing OrElse CurrentBill.TranList Is Nothing Then Return False
 
-        For Each tran In CurrentBill.TranList
+        For Each tran As BillTransaction In CurrentBill.TranList
             If tran Is Nothing Then Continue For
             If String.Equals(mycon.IsNull(tran.TranType, "").ToString(), "V", StringComparison.OrdinalIgnoreCase) Then
                 Return True
@@ -347,7 +347,7 @@ Partial Public Class Cash_Main
         Dim nonSalesDocRefs = GetNonSalesPromotionDocRefs()
         If nonSalesDocRefs.Count = 0 Then Return
 
-        For Each tran In CurrentBill.TranList
+        For Each tran As BillTransaction In CurrentBill.TranList
             If tran Is Nothing OrElse tran.SubTranId <> 0 Then Continue For
             If tran.IsComplimentary Then Continue For
 
@@ -414,7 +414,7 @@ Partial Public Class Cash_Main
             TracePosStartup("RecalculateTransactionPromotions.UpdateRowValues", "BEGIN", BuildBillTraceState())
             ' Each main, non-complimentary row is recomputed as a discount change, so gross, VAT
             ' and net follow the new promotion discounts.
-            For Each tran In CurrentBill.TranList
+            For Each tran As BillTransaction In CurrentBill.TranList
                 If tran Is Nothing OrElse tran.SubTranId <> 0 Then Continue For
                 If tran.IsComplimentary Then Continue For
                 UpdateRowValues(tran.TranId, FeildName.Discount)

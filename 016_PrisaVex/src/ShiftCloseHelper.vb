@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Text
-Imports SolviLorEventViewer
+Imports GreenTechEventViewer
 
 Public Class ShiftCloseResult
 
@@ -160,7 +160,7 @@ Public NotInheritable Class ShiftCloseHelper
         }
 
         If result.HasAccountingWarning Then
-            SolviLorEvent.Message("Shift close completed with accounting warning" & Environment.NewLine & result.ToDisplayText(), EventLogEntryType.Warning, "Shift Close")
+            GreenTechEvent.Message("Shift close completed with accounting warning" & Environment.NewLine & result.ToDisplayText(), EventLogEntryType.Warning, "Shift Close")
         End If
 
         Return result
@@ -179,7 +179,7 @@ Public NotInheritable Class ShiftCloseHelper
             .BranchCode = branchCode
         }
 
-        SolviLorEvent.Message("Shift close failed" & Environment.NewLine & result.ToDisplayText(), EventLogEntryType.Error, "Shift Close")
+        GreenTechEvent.Message("Shift close failed" & Environment.NewLine & result.ToDisplayText(), EventLogEntryType.Error, "Shift Close")
         Return result
     End Function
 
