@@ -228,7 +228,7 @@ Partial Public Class Cash_Main
             Update_Total_Info()
             ' This follows Update_Total_Info and the promotion recalculation, so the customer
             ' display shows the net after the removal.
-            ShowCustomerDisplayMessage("Total Bill", Format(NetBill(), Code.Currency_Format).ToString())
+            ShowCustomerDisplayMessage("Total Bill", Strings.Format(NetBill(), Code.Currency_Format).ToString())
             LoadTranListToGrid(False)
 
             TracePosStartup("btn_remove_Click.RefreshGridTotalPole", "END", BuildBillTraceState())

@@ -331,7 +331,7 @@ Partial Public Class Cash_Main
         Try
             If loader Is Nothing OrElse loader.IsDisposed Then Return
 
-            Dim u As New MethodInvoker(Sub() loader.Set_Shift_progress(pct, msg))
+            Dim u As New MethodInvoker(Sub() loader.UpdateProgress(pct, msg))
             If loader.InvokeRequired Then
                 ' BeginInvoke queues the update without blocking the worker thread.
                 loader.BeginInvoke(CType(u, System.Delegate))

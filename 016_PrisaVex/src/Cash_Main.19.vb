@@ -68,6 +68,14 @@ Partial Public Class Cash_Main
         End Try
     End Sub
 
+    ' The net-price popup opens with its net price focused and selected: its TextChanged works
+    ' only on the focused box.
+    Private Sub crl_Shown(sender As Object, e As EventArgs)
+        Dim crl = DirectCast(sender, frm_pos_edit_net_price)
+        crl.txt_net_price.Focus()
+        crl.txt_net_price.SelectAll()
+    End Sub
+
     Private Sub EditQtyTransaction(ByVal selectedTran As BillTransaction)
         Try
             Safed_time = 0

@@ -104,6 +104,31 @@ Partial Public Class Cash_Main
         End Try
     End Sub
 
+    ' The steps Cash_Main_Shown runs once InitializeCashMain has succeeded.
+    Private Sub MarkFormLoaded()
+        Form_Loaded = True
+    End Sub
+
+    Private Sub MarkStartupCompleted()
+        startupCompleted = True
+    End Sub
+
+    ' frmCashMain_Load and the constructor keep the form off the taskbar and at Opacity 0 until
+    ' startup completes.
+    Private Sub ShowFormInTaskbar()
+        ShowInTaskbar = True
+    End Sub
+
+    Private Sub MakeFormOpaqueAndVisible()
+        Opacity = 1
+        Visible = True
+    End Sub
+
+    ' The bill discount state that LoadTranListToGrid leaves to its caller while startup runs.
+    Private Sub ApplyDeferredBillDiscountState()
+        UpdateBillDiscountControlState()
+    End Sub
+
 #End Region
 
 #Region "Enums"

@@ -169,6 +169,12 @@ Partial Public Class Cash_Main
         Return If(startupLoader IsNot Nothing AndAlso Not startupLoader.IsDisposed, startupLoader, Nothing)
     End Function
     ''' <summary>
+    ''' The startup loader when one is open; unlike GetStartupLoader it never shows a new one.
+    ''' </summary>
+    Private Function GetStartupLoaderIfOpen() As frmLoader
+        Return If(startupLoader IsNot Nothing AndAlso Not startupLoader.IsDisposed, startupLoader, Nothing)
+    End Function
+    ''' <summary>
     ''' Clears the field before any other step, so a second call, or one made while this one is
     ''' still running, finds nothing and returns. When markCompleted is False the loader is disposed
     ''' at once. Otherwise it is only dismissed visually here, and disposal waits for

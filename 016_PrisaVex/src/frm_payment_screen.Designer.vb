@@ -148,14 +148,14 @@ Partial Class frm_payment_screen
         'Usr_paymentmethod1
         '
         Me.Usr_paymentmethod1.BackColor = System.Drawing.Color.White
-        Me.Usr_paymentmethod1.Column_Count = 7
+        Me.Usr_paymentmethod1.ColumnsCount = 7
         Me.Usr_paymentmethod1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Usr_paymentmethod1.Font = New System.Drawing.Font("Tahoma", 9.75!)
         Me.Usr_paymentmethod1.Location = New System.Drawing.Point(40, 0)
         Me.Usr_paymentmethod1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.Usr_paymentmethod1.Name = "Usr_paymentmethod1"
-        Me.Usr_paymentmethod1.Page_No = 0
-        Me.Usr_paymentmethod1.Row_Count = 2
+        Me.Usr_paymentmethod1.PageIndex = 0
+        Me.Usr_paymentmethod1.RowsCount = 2
         Me.Usr_paymentmethod1.Size = New System.Drawing.Size(720, 217)
         Me.Usr_paymentmethod1.TabIndex = 62
         '

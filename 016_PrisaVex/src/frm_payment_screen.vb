@@ -13,6 +13,7 @@ Public Class frm_payment_screen
     Public Credit_Customer_Collection As Boolean = False
     Public selected_voucher_doc_ref As String
     Private Cheque As Cheque_Detals
+    Private paymentMethodRows As DataTable
     ''' <summary>
     ''' Fills the method buttons from a copy of the shared payment method table, so the filter and
     ''' the decimal fallback below never change dst_payment_method itself.
@@ -36,7 +37,12 @@ Public Class frm_payment_screen
                 Next
                 Dim ds As New DataSet
                 ds.Tables.Add(dt_paymentmethod)
-                Usr_paymentmethod1.Set_DataSource(ds, False)
+                ' The cards show these rows; a chosen card is found again here by its code.
+                paymentMethodRows = dt_paymentmethod
+                Usr_paymentmethod1.LoadPaymentMethods(dt_paymentmethod.Rows.Cast(Of DataRow)().Select(Function(r) New PaymentMethodInfo With {
+                    .Code = IsNull(r("code"), "").ToString(), .Name = IsNull(r("name"), "").ToString(), .Rate = CDec(Val(IsNull(r("rate"), 1))),
+                    .TranType = IsNull(r("trantype"), "").ToString(), .AssignTo = IsNull(r("assign_to"), "").ToString(),
+                    .CurrDigit = CInt(Val(r("curr_digit"))), .Img = If(IsDBNull(r("icon")), Nothing, r("icon"))}).ToList(), False, Default_Currency_Decimal)
                 Tbl.Dispose()
                 ds.Dispose()
             End Using
@@ -301,11 +307,11 @@ WHERE
         Return Val(txt_total_paid.Text) - Val(txt_have_to_pay.Text)
     End Function
     Private Sub btn_next_group1_Click(sender As Object, e As EventArgs) Handles btn_next_group1.Click
-        Usr_paymentmethod1.Page_No += 1
+        Usr_paymentmethod1.PageIndex += 1
     End Sub
 
     Private Sub btn_prev_group1_Click(sender As Object, e As EventArgs) Handles btn_prev_group1.Click
-        Usr_paymentmethod1.Page_No -= 1
+        Usr_paymentmethod1.PageIndex -= 1
     End Sub
     ''' <summary>
     ''' Returns the newest trn among this bill's temp rows, or 0 when there is none or the query
@@ -332,10 +338,11 @@ WHERE
             Return 0
         End Try
     End Function
-    Private Sub Usr_paymentmethod1_Selected_Item(e As usr_paymentmethod.Item) Handles Usr_paymentmethod1.Selected_Item
+    Private Sub Usr_paymentmethod1_Selected_Item(sender As Object, e As usr_paymentmethod.PaymentMethodSelectedEventArgs) Handles Usr_paymentmethod1.SelectedPayment
         Try
-            If e Is Nothing OrElse e.Item_Data Is Nothing Then Exit Sub
-            Dim dr As DataRow = e.Item_Data
+            If e Is Nothing OrElse e.PaymentMethod Is Nothing Then Exit Sub
+            Dim dr As DataRow = paymentMethodRows.Rows.Cast(Of DataRow)().FirstOrDefault(Function(r) IsNull(r("code"), "").ToString() = e.PaymentMethod.Code)
+            If dr Is Nothing Then Exit Sub
             ' Only trantype "O" and "P" items act. "O" opens the currency entry, "P" the
             ' method-specific dialogs, and any other value is ignored.
             Select Case dr("trantype").ToString()
@@ -658,11 +665,8 @@ WHERE
                     Dim keyText As String = e.KeyCode.ToString.Replace("NumPad", "").Replace("D", "")
                     If IsNumeric(keyText) Then
                         Dim numKey As Integer = Val(keyText)
-                        Dim items = Usr_paymentmethod1.Items.FindAll(Function(m) m.Index = numKey)
-                        If items IsNot Nothing AndAlso items.Count > 0 Then
-                            ' Only the first matching button is used.
-                            Usr_paymentmethod1_Selected_Item(items(0))
-                        End If
+                        ' The number is the card's place on the current page, from 0.
+                        Usr_paymentmethod1.SelectVisibleItemByNumber(numKey)
                     End If
             End Select
 
