@@ -240,7 +240,7 @@ EndSub:
     End Sub
 
 
-    Private Sub Usr_hotkeys1_Selected_Item(ByVal e As GreenTechPrint.POSHotKeyMenuItemsControl.POSHotKeyMenuItem) Handles Usr_pos_shortcut1.Selected_Item
+    Private Sub Usr_hotkeys1_Selected_Item(ByVal e As POSHotKeyMenuItemsControl.POSHotKeyMenuItem) Handles Usr_pos_shortcut1.Selected_Item
         Try
             If IsNothing(ItemMasterList) OrElse ItemMasterList.Count <= 0 Then Exit Sub
 
@@ -252,7 +252,7 @@ EndSub:
 
             ' This match is exact and case-sensitive on ItemCode, unlike
             ' ResolveShortcutItemMatches.
-            Dim shortcutMatches As List(Of ItemMasterModel) = ItemMasterList.Where(Function(x) x.ItemCode = Yitem_code).ToList()
+            Dim shortcutMatches As List(Of ItemMasterModel) = ItemMasterList.Where(Function(x) x.Code = Yitem_code).ToList()
 
             If shortcutMatches Is Nothing OrElse shortcutMatches.Count = 0 Then
                 Exit Sub
@@ -285,7 +285,7 @@ EndSub:
 
     End Sub
 
-    Private Function ResolveShortcutItemMatches(shortcutItem As GreenTechPrint.POSHotKeyMenuItemsControl.POSHotKeyMenuItem) As List(Of ItemMasterModel)
+    Private Function ResolveShortcutItemMatches(shortcutItem As POSHotKeyMenuItemsControl.POSHotKeyMenuItem) As List(Of ItemMasterModel)
         Dim matchesResult As New List(Of ItemMasterModel)()
 
         If shortcutItem Is Nothing Then Return matchesResult
@@ -304,11 +304,11 @@ EndSub:
         ' Items are first narrowed to the default location when one is set. If none of the code's
         ' items sit there, the result is empty and there is no fallback to other locations.
         Dim matches As List(Of ItemMasterModel) = ItemMasterList.
-            Where(Function(p) String.Equals(ShortcutText(p.ItemCode), itemCode, StringComparison.OrdinalIgnoreCase)).
+            Where(Function(p) String.Equals(ShortcutText(p.Code), itemCode, StringComparison.OrdinalIgnoreCase)).
             ToList()
 
         If Not String.IsNullOrWhiteSpace(shortcutLocationCode) Then
-            matches = matches.Where(Function(p) String.Equals(ShortcutText(p.LocationCode), shortcutLocationCode, StringComparison.OrdinalIgnoreCase)).ToList()
+            matches = matches.Where(Function(p) String.Equals(ShortcutText(p.Locn), shortcutLocationCode, StringComparison.OrdinalIgnoreCase)).ToList()
         End If
 
         If matches.Count = 0 Then Return matchesResult
@@ -353,7 +353,7 @@ EndSub:
         End If
 
         If Not String.IsNullOrWhiteSpace(unit) Then
-            query = query.Where(Function(x) String.Equals(ShortcutText(x.UnitName), unit, StringComparison.OrdinalIgnoreCase))
+            query = query.Where(Function(x) String.Equals(ShortcutText(x.Unit), unit, StringComparison.OrdinalIgnoreCase))
         End If
 
         If Not String.IsNullOrWhiteSpace(stockType) Then
@@ -364,7 +364,7 @@ EndSub:
     End Function
 
 
-    Private Shared Function PreferShortcutBarcode(shortcutItem As GreenTechPrint.POSHotKeyMenuItemsControl.POSHotKeyMenuItem, item As ItemMasterModel) As String
+    Private Shared Function PreferShortcutBarcode(shortcutItem As POSHotKeyMenuItemsControl.POSHotKeyMenuItem, item As ItemMasterModel) As String
         Dim shortcutBarcode As String = String.Empty
         If shortcutItem IsNot Nothing Then
             shortcutBarcode = ShortcutText(shortcutItem.Barcode)

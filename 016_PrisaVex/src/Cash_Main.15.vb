@@ -598,14 +598,14 @@ Partial Public Class Cash_Main
 
             Dim cq = vl.ToLowerInvariant()
             ' Matching ignores case on both sides, and a null text field counts as empty.
-            ' Tran_cur_lc is tried only when above 0, using its current-culture text.
-            Dim matchedTransactions As List(Of BillTransaction) = BindingTranList.Where(Function(c) (If(c.Item_code, "").ToLowerInvariant().Contains(cq) OrElse
-                                                                                                (If(c.Item_name_1, "").ToLowerInvariant().Contains(cq)) OrElse
-                                                                                                (If(c.Tran_cur_lc, 0) > 0 AndAlso CDbl(c.Tran_cur_lc).ToString.Contains(cq)) OrElse
-                                                                                                (If(c.Second_bar_code, "").ToLowerInvariant().Contains(cq)) OrElse
-                                                                                                (If(c.Serial_no, "").ToLowerInvariant().Contains(cq)) OrElse
-                                                                                                (If(c.Supp_bar_code, "").ToLowerInvariant().Contains(cq)) OrElse
-                                                                                                (If(c.Tran_code, "").ToLowerInvariant().Contains(cq)))).ToList()
+            ' The line's net amount is tried only when above 0, using its current-culture text.
+            Dim matchedTransactions As List(Of BillTransaction) = BindingTranList.Where(Function(c) (If(c.ItemCode, "").ToLowerInvariant().Contains(cq) OrElse
+                                                                                                (If(c.ItemEnName, "").ToLowerInvariant().Contains(cq)) OrElse
+                                                                                                (c.NetPrice > 0 AndAlso CDbl(c.NetPrice).ToString.Contains(cq)) OrElse
+                                                                                                (If(c.Barcode, "").ToLowerInvariant().Contains(cq)) OrElse
+                                                                                                (If(c.Serial, "").ToLowerInvariant().Contains(cq)) OrElse
+                                                                                                (If(c.Barcode, "").ToLowerInvariant().Contains(cq)) OrElse
+                                                                                                (If(c.TranType, "").ToLowerInvariant().Contains(cq)))).ToList()
             ApplyPaintedTransactionFilter(matchedTransactions)
 
         Catch ex As Exception

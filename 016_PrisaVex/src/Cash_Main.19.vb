@@ -146,7 +146,7 @@ Partial Public Class Cash_Main
                     End Try
 
                     If CurrentBill IsNot Nothing AndAlso CurrentBill.PackageList IsNot Nothing Then
-                        For Each pkg In CurrentBill.PackageList.Where(Function(x) x.BarcodePrnCode = selectedTran.BarcodePrnCode)
+                        For Each pkg In CurrentBill.PackageList.Where(Function(x) x.SubTranId = selectedTran.TranId)
                             ' Ratio is taken after a return's quantity is negated, so both values
                             ' are negative and the ratio stays positive. Example: old 2, new 5
                             ' gives 2.5, and a package quantity of 4 becomes 10.

@@ -205,9 +205,9 @@ Partial Public Class Cash_Main
             Dim loc = Default_Location_Code
             Dim pricrListCode = mycon.IsNull(SelectedPriceListCode, Default_Price_List_code).ToString()
             ' A null loc skips the location and price-list check. The price list falls back to
-            ' Default_Price_List_code when no list is selected.
-            Dim itemMasterInfo = ItemMasterList.Where(Function(o) o.ItemLocationInfoList IsNot Nothing AndAlso
-                                          (loc Is Nothing OrElse o.ItemLocationInfoList.Exists(Function(oo) oo.ItemCode = o.ItemCode AndAlso oo.LocationCode = loc AndAlso oo.PriceList = pricrListCode)))
+            ' Default_Price_List_code when no list is selected. Each cached row is one item at one
+            ' location in one price list.
+            Dim itemMasterInfo = ItemMasterList.Where(Function(o) loc Is Nothing OrElse (o.Locn = loc AndAlso o.PriceCode = pricrListCode))
             Dim getItemMasterInfo As List(Of Inventory.ItemMasterModel)
 
             ' In non-specific mode a barcode prefix is enough, so several items can match. In
@@ -215,8 +215,7 @@ Partial Public Class Cash_Main
             If Specific_Barcode = False Then
 
                 getItemMasterInfo = itemMasterInfo.Where(Function(o)
-                                                             If o.ItemLocationInfoList IsNot Nothing AndAlso
-                                                                (loc Is Nothing OrElse o.ItemLocationInfoList.Exists(Function(oo) oo.ItemCode = o.ItemCode AndAlso oo.LocationCode = loc AndAlso oo.PriceList = pricrListCode)) AndAlso
+                                                             If (loc Is Nothing OrElse (o.Locn = loc AndAlso o.PriceCode = pricrListCode)) AndAlso
                                                                 (o.Barcode IsNot Nothing AndAlso o.Barcode.StartsWith(Colored_Barcode_Code)) Then
                                                                  Return True
                                                              Else
@@ -225,8 +224,7 @@ Partial Public Class Cash_Main
                                                          End Function).ToList()
             Else
                 getItemMasterInfo = itemMasterInfo.Where(Function(o)
-                                                             If o.ItemLocationInfoList IsNot Nothing AndAlso
-                                                                (loc Is Nothing OrElse o.ItemLocationInfoList.Exists(Function(oo) oo.ItemCode = o.ItemCode AndAlso oo.LocationCode = loc AndAlso oo.PriceList = pricrListCode)) AndAlso
+                                                             If (loc Is Nothing OrElse (o.Locn = loc AndAlso o.PriceCode = pricrListCode)) AndAlso
                                                                 (o.Barcode IsNot Nothing AndAlso o.Barcode = Colored_Barcode_Code OrElse
                                                 (o.Serial IsNot Nothing AndAlso o.Serial().ToList IsNot Nothing AndAlso o.Serial().ToList.Exists(Function(oo) oo.SerialCode = Colored_Barcode_Code)) OrElse
                                                 (o.ItemAlterList IsNot Nothing AndAlso o.ItemAlterList.Exists(Function(oo) oo.AlterCode = Colored_Barcode_Code))) Then

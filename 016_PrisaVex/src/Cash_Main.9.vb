@@ -512,9 +512,10 @@ Partial Public Class Cash_Main
             ' With no transaction list there is nothing to add up, so any quantity passes.
             If BindingTranList Is Nothing Then Return True
 
-            ' Counts quantity already on the bill for the same transaction code, item, LvsCode and
-            ' PosNo. If the selected line is in the list, its own quantity is counted too.
-            Dim currentItemLvsQty = BindingTranList.Where(Function(t) t.TrCode = selectedTran.TrCode AndAlso t.ItemCode = selectedTran.ItemCode AndAlso t.LvsCode = selectedTran.LvsCode AndAlso t.PosNo = selectedTran.PosNo).Sum(Function(t) Val(t.Qty))
+            ' Counts quantity already on the bill for the same transaction type and item (the line
+            ' model carries no level or POS code: every line is this till's). If the selected line
+            ' is in the list, its own quantity is counted too.
+            Dim currentItemLvsQty = BindingTranList.Where(Function(t) t.TranType = selectedTran.TranType AndAlso t.ItemCode = selectedTran.ItemCode).Sum(Function(t) Val(t.Qty))
 
             If Block_Sell_None_Stock_Items = True Then
                 ' Example: onHand 5, 3 already on the bill, newQty 3 gives 6 > 5, so the line is

@@ -43,6 +43,13 @@ Namespace Inventory
         Public Property GroupName As String
 
         ''' <summary>
+        ''' Serial numbers and alternative codes that an exact scan may also give for this item
+        ''' (POS barcode lookup). The item cache loaded from get_item_master_filter fills neither.
+        ''' </summary>
+        Public Property Serial As List(Of ItemSerial)
+        Public Property ItemAlterList As List(Of ItemAlterCode)
+
+        ''' <summary>
         ''' Deep copy by a JSON round trip, so Img and the strings end up in the copy as separate
         ''' objects. Returns Nothing if either step throws.
         ''' </summary>
@@ -74,6 +81,16 @@ Namespace Inventory
                 Return "{}"
             End Try
         End Function
+    End Class
+
+    <Serializable>
+    Public Class ItemSerial
+        Public Property SerialCode As String
+    End Class
+
+    <Serializable>
+    Public Class ItemAlterCode
+        Public Property AlterCode As String
     End Class
 
 End Namespace
