@@ -61,7 +61,11 @@ Namespace NewPOSScreen.CashMainModern.Processing
             Me.customerService = If(customerService, New ModernPosCustomerService())
             Me.receiptService = If(receiptService, New ModernPosReceiptService())
             Me.postSubmitService = If(postSubmitService, New ModernPosPostSubmitService())
-            Me.holdService = If(holdService, New ModernPosHoldService())
+            ' The default hold service writes through the selected connection behind the same gate as
+            ' posting.
+            Me.holdService = If(holdService, New ModernPosHoldService(Nothing,
+                Function() mycon.selectedConnectionDetails,
+                Function() ModernPosPostingGate.IsLivePostingEnabledForUat()))
             Me.heldBillService = If(heldBillService, New ModernPosHeldBillService())
             Me.returnService = If(returnService, New ModernPosReturnService())
             Me.returnPostingService = If(returnPostingService, New ModernPosReturnPostingService())

@@ -12,7 +12,7 @@ Namespace NewPOSScreen.CashMainModern.Processing
 
         Private ReadOnly resolveAuditFolder As Func(Of String)
 
-        Public Sub New(resolveAuditFolder As Func(Of String))
+        Public Sub New(Optional resolveAuditFolder As Func(Of String) = Nothing)
             ' A null resolver is replaced by one that returns Nothing, so Invoke never throws here
             ' and the default folder is used instead.
             Me.resolveAuditFolder = If(resolveAuditFolder, Function() Nothing)

@@ -22,7 +22,7 @@ Namespace NewPOSScreen.CashMainModern.Processing
         ''' A null delegate is replaced by one that returns Nothing, so ExportReport can always
         ''' invoke it and then fall back to the default folder.
         ''' </summary>
-        Public Sub New(resolveExportFolder As Func(Of String))
+        Public Sub New(Optional resolveExportFolder As Func(Of String) = Nothing)
             If resolveExportFolder Is Nothing Then
                 resolveExportFolder = Function() Nothing
             End If

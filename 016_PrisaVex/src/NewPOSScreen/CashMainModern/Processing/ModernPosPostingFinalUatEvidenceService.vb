@@ -12,7 +12,7 @@ Namespace NewPOSScreen.CashMainModern.Processing
 
         Private ReadOnly resolveEvidenceFolder As Func(Of String)
 
-        Public Sub New(resolveEvidenceFolder As Func(Of String))
+        Public Sub New(Optional resolveEvidenceFolder As Func(Of String) = Nothing)
             ' A null resolver becomes one returning Nothing, which selects the default folder
             ' below.
             Me.resolveEvidenceFolder = If(resolveEvidenceFolder, Function() Nothing)

@@ -13,7 +13,7 @@ Public Class ModernPosReturnPostingService
     ''' Each null argument falls back to a default: a new totals service, the selected connection,
     ''' or the UAT posting gate.
     ''' </summary>
-    Public Sub New(totalsService As ModernPosTotalsService, resolveConnection As Func(Of GreenTechConnections.GreenTechConnection), canPostReturn As Func(Of Boolean))
+    Public Sub New(Optional totalsService As ModernPosTotalsService = Nothing, Optional resolveConnection As Func(Of GreenTechConnections.GreenTechConnection) = Nothing, Optional canPostReturn As Func(Of Boolean) = Nothing)
         Me.totalsService = If(totalsService, New ModernPosTotalsService())
         Me.resolveConnection = If(resolveConnection, Function() mycon.selectedConnectionDetails)
         Me.canPostReturn = If(canPostReturn, Function() ModernPosPostingGate.IsLivePostingEnabledForUat())
