@@ -83,7 +83,7 @@ ELSE
     Private Function IsInternetAvailable() As Boolean
         Try
             Dim ping As New Ping()
-            Dim reply = ping.Send("8.8.8.8", 1000)
+            Dim reply = ping.Send(My.Settings.InternetCheckHost, 1000)
             Return (reply.Status = IPStatus.Success)
         Catch
             Return False

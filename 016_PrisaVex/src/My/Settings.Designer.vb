@@ -316,6 +316,15 @@ Namespace My
                 Me("PosSummarySalesReportIncludeGroups") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("8.8.8.8")>  _
+        Public ReadOnly Property InternetCheckHost() As String
+            Get
+                Return CType(Me("InternetCheckHost"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
