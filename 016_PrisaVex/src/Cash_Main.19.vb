@@ -68,6 +68,14 @@ Partial Public Class Cash_Main
         End Try
     End Sub
 
+    ' The net-price popup opens with its net price focused and selected: its TextChanged works
+    ' only on the focused box.
+    Private Sub crl_Shown(sender As Object, e As EventArgs)
+        Dim crl = DirectCast(sender, frm_pos_edit_net_price)
+        crl.txt_net_price.Focus()
+        crl.txt_net_price.SelectAll()
+    End Sub
+
     Private Sub EditQtyTransaction(ByVal selectedTran As BillTransaction)
         Try
             Safed_time = 0
@@ -138,7 +146,7 @@ Partial Public Class Cash_Main
                     End Try
 
                     If CurrentBill IsNot Nothing AndAlso CurrentBill.PackageList IsNot Nothing Then
-                        For Each pkg In CurrentBill.PackageList.Where(Function(x) x.BarcodePrnCode = selectedTran.BarcodePrnCode)
+                        For Each pkg In CurrentBill.PackageList.Where(Function(x) x.SubTranId = selectedTran.TranId)
                             ' Ratio is taken after a return's quantity is negated, so both values
                             ' are negative and the ratio stays positive. Example: old 2, new 5
                             ' gives 2.5, and a package quantity of 4 becomes 10.
@@ -215,7 +223,7 @@ Partial Public Class Cash_Main
 
         Dim pendingReturnQty As Decimal = 0
         If CurrentBill IsNot Nothing AndAlso CurrentBill.TranList IsNot Nothing Then
-            For Each tran In CurrentBill.TranList
+            For Each tran As BillTransaction In CurrentBill.TranList
                 ' The line being edited is skipped so its current quantity is not counted against
                 ' its own new quantity.
                 If tran Is selectedTran Then Continue For
