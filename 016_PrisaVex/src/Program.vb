@@ -491,7 +491,9 @@ Public Class StartupContext
 
                 If splashResult <> DialogResult.OK Then
                     AppErrorLogger.LogWarning("StartupContext.New", "Startup cancelled from splash dialog.")
-                    ExitThread()
+                    ' Application.Run has not started its loop yet, so ExitThread here would go
+                    ' unheard and the loop would run on with no window; Exit ends it.
+                    Application.Exit()
                     Return
                 End If
             End Using
@@ -505,7 +507,7 @@ Public Class StartupContext
         Catch ex As Exception
             AppErrorLogger.LogException("StartupContext.New", ex)
             Code.MsgBox("StartupContext.New: " & ex.Message, MsgBoxStyle.Critical, "StartupContext.New", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
-            ExitThread()
+            Application.Exit()
         End Try
     End Sub
 
