@@ -19,6 +19,7 @@ Partial Class Purchase_Invoice
         Me.Button10 = New System.Windows.Forms.Button()
         Me.Button9 = New System.Windows.Forms.Button()
         Me.closebutton = New System.Windows.Forms.Button()
+        Me.Button15 = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.txt_doc_ref = New System.Windows.Forms.TextBox()
         Me.Label2 = New System.Windows.Forms.Label()
@@ -52,6 +53,9 @@ Partial Class Purchase_Invoice
         Me.closebutton.Location = New System.Drawing.Point(270, 8)
         Me.closebutton.Size = New System.Drawing.Size(80, 28)
         Me.closebutton.Text = "Close"
+        Me.Button15.Location = New System.Drawing.Point(356, 8)
+        Me.Button15.Size = New System.Drawing.Size(80, 28)
+        Me.Button15.Text = "Print"
         Me.Label1.Location = New System.Drawing.Point(12, 49)
         Me.Label1.Size = New System.Drawing.Size(95, 20)
         Me.Label1.Text = "Doc Ref."
@@ -108,7 +112,7 @@ Partial Class Purchase_Invoice
         Me.UsrDocumentTransactions2.Size = New System.Drawing.Size(960, 392)
         Me.UsrDocumentTransactions2.Anchor = CType(System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.ClientSize = New System.Drawing.Size(984, 620)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button16, Me.Button10, Me.Button9, Me.closebutton, Me.Label1, Me.txt_doc_ref, Me.Label2, Me.txt_doc_date, Me.Label3, Me.txt_supp_code, Me.txt_supp_name, Me.Label4, Me.txt_other_ref, Me.Label5, Me.cmb_location, Me.Label6, Me.cmb_currency, Me.Label7, Me.txt_rate, Me.Label9, Me.cmb_payment, Me.Label8, Me.txt_rmarks, Me.UsrDocumentTransactions2})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button16, Me.Button10, Me.Button9, Me.closebutton, Me.Button15, Me.Label1, Me.txt_doc_ref, Me.Label2, Me.txt_doc_date, Me.Label3, Me.txt_supp_code, Me.txt_supp_name, Me.Label4, Me.txt_other_ref, Me.Label5, Me.cmb_location, Me.Label6, Me.cmb_currency, Me.Label7, Me.txt_rate, Me.Label9, Me.cmb_payment, Me.Label8, Me.txt_rmarks, Me.UsrDocumentTransactions2})
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "Purchase Invoice"
         Me.ResumeLayout(False)
@@ -119,6 +123,7 @@ Partial Class Purchase_Invoice
     Friend WithEvents Button10 As System.Windows.Forms.Button
     Friend WithEvents Button9 As System.Windows.Forms.Button
     Friend WithEvents closebutton As System.Windows.Forms.Button
+    Friend WithEvents Button15 As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents txt_doc_ref As System.Windows.Forms.TextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label

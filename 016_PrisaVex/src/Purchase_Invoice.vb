@@ -175,7 +175,7 @@ Public Class Purchase_Invoice
         Dim pay As DataRowView = TryCast(cmb_payment.SelectedItem, DataRowView)
         Dim rate As Decimal = Val(mycon.IsNull(txt_rate.Text, 1))
         Dim ctx As New PurchaseInvoiceRepository.PurchaseInvoiceContext With {
-            .DocStatus = ps.status, .DocRef = txt_doc_ref.Text, .DocType = doc_type, .BranchCode = Branch_Code, .DocDate = docDate,
+            .DocStatus = ps.status, .DocRef = txt_doc_ref.Text, .DocType = doc_type, .BranchCode = If(String.IsNullOrWhiteSpace(DocumentMaster?.branchCode), Branch_Code, DocumentMaster.branchCode), .DocDate = docDate,
             .SuppCode = txt_supp_code.Text, .SuppName = txt_supp_name.Text, .Mobile = "",
             .CurrCode = mycon.IsNull(cmb_currency.SelectedValue, Default_Currency_Code), .Rate = rate, .CurrencyRate = rate,
             .BaseAmount = UsrDocumentTransactions2.NetAmount, .DiscountAmount = UsrDocumentTransactions2.TotalDiscount,
@@ -201,7 +201,24 @@ Public Class Purchase_Invoice
                 Exit Sub
             End If
         End Using
+        Print_Invoice()
         load_document(saved_ref)
+    End Sub
+
+    ''' <summary>Prints this invoice through the purchase invoice report, as the return screen does.</summary>
+    Private Sub Print_Invoice()
+        If txt_doc_ref.Text = "" Then Exit Sub
+        Dim rpt As New Pop_Purchase_iNVOICE_Report
+        rpt.txtDocRefFrom.Text = txt_doc_ref.Text
+        rpt.txtDocRefTo.Text = txt_doc_ref.Text
+        rpt.MaskedTextBox1.Text = ""
+        rpt.MaskedTextBox2.Text = ""
+        rpt.Usr_document_status1.chk_all.Checked = True
+        rpt.btnPrint_Click(Me, New EventArgs)
+    End Sub
+
+    Private Sub Button15_Click(sender As Object, e As EventArgs) Handles Button15.Click
+        Print_Invoice()
     End Sub
 
 End Class
