@@ -1,3 +1,4 @@
+' Stand-in for the ZPL label preview web service that 009 posts its label commands to (details below).
 Imports System.Drawing
 Imports System.Drawing.Imaging
 Imports System.IO
