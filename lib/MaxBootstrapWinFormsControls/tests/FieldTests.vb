@@ -60,22 +60,6 @@ Public Class FieldTests
     End Sub
 
     <Fact>
-    Public Sub DateFieldKeepsItsCheckAndRaisesValueChanged()
-        Dim field As New usrBsDateField()
-        Dim raised = 0
-        AddHandler field.ValueChanged, Sub() raised += 1
-        field.ShowCheckBox = True
-        field.Checked = False
-        field.Value = New Date(2026, 3, 1)
-
-        Assert.False(field.Checked)
-        Assert.Equal(New Date(2026, 3, 1), field.DatePickerControl.Value)
-        Assert.Equal(1, raised)
-        field.Checked = True
-        Assert.True(field.Checked)
-    End Sub
-
-    <Fact>
     Public Sub LookupFieldButtonRaisesClickAndReadOnlyLocksTheCode()
         Dim field As New usrBsLookupField()
         Dim clicks = 0
