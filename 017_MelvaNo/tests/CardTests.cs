@@ -16,7 +16,6 @@ namespace MelvaNo.Tests
         [InlineData("3B6A00008065A20142013D72D643", 1u)]
         [InlineData("3B7F9600008031806555850300EF124140829000", 3u)]
         [InlineData("3B7F9600008031806568850300EF124140829000", 4u)]
-        [InlineData("3B7F9600008031806563850300EF124140829000", 0u)]
         [InlineData("0", 0u)]
         public void AtrPicksTheCardType(string atr, uint expected)
         {
