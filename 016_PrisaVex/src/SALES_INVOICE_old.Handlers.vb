@@ -689,16 +689,19 @@ SELECT
                 dtItems.Columns.Add("qty", GetType(Double))
                 dtItems.Columns.Add("item_name", GetType(String))
                 Dim itemCodes As String = Nothing
+                cmd.Parameters.Clear()
                 For Each row As DataRow In dtItems.Rows
                     Dim itemRows As DataRow() = usr_sales1.dst_doc.Tables("items").Select("item_code='" & row("item_code").ToString().Replace("'", "''") & "'")
                     For Each itemRow In itemRows
                         row("qty") = IsNull(row("qty"), 0) + (IsNull(itemRow("qty"), 0) * IsNull(itemRow("factor"), 1))
                         row("item_name") = IsNull(itemRow("Name"), 0)
                     Next
-                    If IsNothing(itemCodes) Then itemCodes = "'" & row("item_code").ToString().Replace("'", "''") & "'" Else itemCodes = itemCodes.ToString() & ",'" & row("item_code").ToString().Replace("'", "''") & "'"
+                    Dim codeParam As String = "@item_code" & cmd.Parameters.Count
+                    cmd.Parameters.AddWithValue(codeParam, row("item_code").ToString())
+                    If IsNothing(itemCodes) Then itemCodes = codeParam Else itemCodes = itemCodes & "," & codeParam
                 Next
-                sqlQuery = "select item_code,qty from sc_qty  where item_code in (" & itemCodes.ToString() & ") and locn='" & usr_sales1.cmb_store.ComboBox.SelectedValue.ToString.Replace("'", "''") & "'"
-                cmd.Parameters.Clear()
+                sqlQuery = "select item_code,qty from sc_qty  where item_code in (" & itemCodes & ") and locn=@locn"
+                cmd.Parameters.AddWithValue("@locn", usr_sales1.cmb_store.ComboBox.SelectedValue.ToString())
                 cmd.CommandText = sqlQuery
                 Dim dtSCQty As New DataTable
                 dtSCQty.Load(cmd.ExecuteReader())
@@ -733,6 +736,7 @@ SELECT
                 Dim sqlValues As String = Nothing
                 sqlQuery = "DECLARE @items TABLE (name NVARCHAR(MAX) NOT NULL, barcode VARCHAR(50) NOT NULL, price DEC(18,3) ,tag_price DEC(18,3) ,TRN int );"
                 If usr_sales1.dst_doc.Tables("items").Columns.Contains("TagPrice") = False Then usr_sales1.dst_doc.Tables("items").Columns.Add("TagPrice", GetType(Boolean))
+                cmd.Parameters.Clear()
                 For Each row As DataRow In usr_sales1.dst_doc.Tables("items").Rows
                     ' Lines with no barcode are not checked and keep their TagPrice value.
                     If row("barcode").ToString.Length > 0 Then
@@ -740,16 +744,19 @@ SELECT
                         ' Unit price in the rate's base, e.g. net_price 60, qty 3, rate 2 gives
                         ' 10. A null qty counts as 1.
                         Dim subbPrice As Double = IsNull(row("net_price"), 0) / IsNull(row("qty"), 1) / usr_sales1.Currency_Rate
+                        Dim n As String = CStr(cmd.Parameters.Count)
                         sqlQuery = sqlQuery & "insert into @items (name,barcode,price,tag_price,TRN) values  " & _
-                                            "(N'" & row("name").ToString().Replace("'", "''") & "',N'" & row("barcode").ToString().Replace("'", "''") & "'," & subbPrice & "," & _
-                                                "(select top(1) tag_price from so_sales_detail where barcode=N'" & row("barcode").ToString().Replace("'", "''") & "')," & _
-                                                row("TRN").ToString() & ");"
+                                            "(@name" & n & ",@barcode" & n & ",@price" & n & "," & _
+                                                "(select top(1) tag_price from so_sales_detail where barcode=@barcode" & n & "),@trn" & n & ");"
+                        cmd.Parameters.AddWithValue("@name" & n, row("name").ToString())
+                        cmd.Parameters.AddWithValue("@barcode" & n, row("barcode").ToString())
+                        cmd.Parameters.AddWithValue("@price" & n, subbPrice)
+                        cmd.Parameters.AddWithValue("@trn" & n, row("TRN"))
                     End If
                 Next
                 ' Only items whose tag price is set and above zero can fail. A null or zero tag
                 ' price never blocks a line.
                 sqlQuery = sqlQuery & "select * from @items where isnull(tag_price,0) > 0 and price < tag_price  ;"
-                cmd.Parameters.Clear()
                 cmd.CommandText = sqlQuery
                 Dim dtDiffPrice As New DataTable
                 dtDiffPrice.Load(cmd.ExecuteReader())
