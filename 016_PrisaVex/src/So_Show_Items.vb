@@ -8,14 +8,10 @@ Public Class So_Show_Items
     Public Property tablename As String
 
     ''' <summary>
-    ''' The detail tables the copy list reads from; a table name cannot be a parameter, so only these
-    ''' are put into the query.
+    ''' tablename is the detail table Po_Copy_List names for the document type.
     ''' </summary>
-    Private Shared ReadOnly Detail_Tables As String() = {"SO_IN_DETAIL", "po_po_detail", "po_grn_detail", "pO_pr_detail", "SO_DT_DETAIL", "SO_SO_DETAIL"}
-
     Public Sub filldata()
-        Dim table As String = Detail_Tables.FirstOrDefault(Function(t) String.Equals(t, tablename, StringComparison.OrdinalIgnoreCase))
-        If table Is Nothing Then Exit Sub
+        Dim table As String = tablename
         Try
             Using con As SqlClient.SqlConnection = GetConnection(60)
                 If con Is Nothing Then Exit Sub
