@@ -28,38 +28,11 @@ Public NotInheritable Partial Class BillPaymentRepository
     End Function
 
     ''' <summary>
-    ''' Draws a credit-note number that is not yet in POS_CN_MASTER and stores it unused against the new
-    ''' bill, on the caller's command (and its transaction). "" when no free number was drawn.
-    ''' The same numbering as the modern POS return posting.
+    ''' Draws a credit-note number on the caller's command (and its transaction): the modern POS
+    ''' return posting's numbering. "" when no free number was drawn.
     ''' </summary>
     Public Shared Function GenerateCreditNote(cmd As SqlCommand, new_bill_no As Integer, amount As Decimal, branch_code As String) As String
-        cmd.Parameters.Clear()
-        cmd.CommandType = CommandType.Text
-        cmd.CommandText = "WITH RandomNumbers (RowNumber, RandomNumber) AS (
-    SELECT 1 AS RowNumber, RAND(CHECKSUM(NEWID())) AS RandomNumber
-    UNION ALL
-    SELECT rn.RowNumber + 1,
-           RAND(CHECKSUM(NEWID()))
-    FROM RandomNumbers rn
-    WHERE rn.RowNumber < 100
-)
-SELECT TOP (1)
-       ROUND(rn.RandomNumber * 10000000000, 0) AS RoundedRandomNumber
-FROM RandomNumbers rn
-WHERE ROUND(rn.RandomNumber * 10000000000, 0) NOT IN (SELECT cn_no FROM POS_CN_MASTER);"
-        Dim cnNoValue = cmd.ExecuteScalar()
-        Dim creditNoteNo = If(cnNoValue Is Nothing OrElse Convert.IsDBNull(cnNoValue), "", Convert.ToString(cnNoValue).Trim())
-        If creditNoteNo = "" Then Return ""
-
-        cmd.Parameters.Clear()
-        cmd.CommandText = "INSERT INTO POS_CN_MASTER (CN_NO, BILL_NO, USED, cn_amt, branch_code)
- VALUES (@cn_no, @bill_no, 'N', @cn_amt, @branch_code);"
-        cmd.Parameters.Add("@cn_no", SqlDbType.VarChar, 50).Value = creditNoteNo
-        cmd.Parameters.Add("@bill_no", SqlDbType.Int).Value = new_bill_no
-        cmd.Parameters.Add("@cn_amt", SqlDbType.Money).Value = amount
-        cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = If(branch_code, "")
-        cmd.ExecuteNonQuery()
-        Return creditNoteNo
+        Return NewPOSScreen.CashMainModern.Processing.ModernPosReturnPostingService.GenerateCreditNote(cmd, new_bill_no, amount, branch_code)
     End Function
 
 End Class

@@ -345,7 +345,7 @@ Public Class ModernPosReturnPostingService
         Return creditNoteNo
     End Function
 
-    Private Shared Function GenerateCreditNote(cmd As SqlCommand, newBillNo As Integer, amount As Decimal, branchCode As String) As String
+    Friend Shared Function GenerateCreditNote(cmd As SqlCommand, newBillNo As Integer, amount As Decimal, branchCode As String) As String
         ' This reuses the command handed to the callback. The text and parameters it carried
         ' before this call are cleared and replaced.
         cmd.Parameters.Clear()
