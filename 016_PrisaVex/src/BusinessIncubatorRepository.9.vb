@@ -91,16 +91,14 @@ ORDER BY cs.shelf_code;", cn)
 
     ''' <summary>
     ''' The reasons a contract can be deactivated with (reason_code, display_name). No table holds
-    ''' them, so the list is fixed here; the code is what the contract stores.
+    ''' them and the code names only CLOSED, so the list holds that one; the code is what the
+    ''' contract stores.
     ''' </summary>
     Public Shared Function LoadDeactivateReasons() As DataTable
         Dim dt As New DataTable()
         dt.Columns.Add("reason_code", GetType(String))
         dt.Columns.Add("display_name", GetType(String))
         dt.Rows.Add("CLOSED", "Contract closed")
-        dt.Rows.Add("EXPIRED", "Contract expired")
-        dt.Rows.Add("SUPPLIER_REQUEST", "Supplier request")
-        dt.Rows.Add("OTHER", "Other")
         Return dt
     End Function
 
