@@ -1,6 +1,5 @@
 Imports System.Drawing.Printing
 Imports BarcodeTemplate.Core.Models
-Imports BarcodeTemplate.Core.Serialization
 Imports BarcodeTemplate.Designer.WinForms.Diagnostics
 
 Namespace Dialogs
@@ -96,10 +95,5 @@ Namespace Dialogs
                 prop.SetValue(target, prop.GetValue(source, Nothing), Nothing)
             Next
         End Sub
-
-        Protected Shared Function CloneTemplate(template As LabelTemplate) As LabelTemplate
-            Dim serializer As New XmlTemplateSerializer()
-            Return serializer.Deserialize(serializer.Serialize(template))
-        End Function
     End Class
 End Namespace
