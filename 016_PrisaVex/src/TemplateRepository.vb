@@ -51,7 +51,7 @@ CREATE TABLE dbo.pos_html_templates (
                 If table.Rows.Count = 0 Then Return Nothing
                 Dim r As DataRow = table.Rows(0)
                 Dim item = DirectCast(Fill(New TemplateWithContent(), r), TemplateWithContent)
-                item.Html = HtmlStorage.DecompressUtf8(If(IsDBNull(r("html_gzip")), Nothing, DirectCast(r("html_gzip"), Byte())))
+                item.Html = HtmlOf(r)
                 Return item
             End Using
         End Function
@@ -113,13 +113,13 @@ SELECT CAST(SCOPE_IDENTITY() AS INT);")
                 Dim folder As String = Path.GetDirectoryName(TemplateFilePath(reportPath, 0))
                 Directory.CreateDirectory(folder)
                 Dim written As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
-                For Each item In ListAll()
-                    Dim template = LoadById(item.TemplateId)
-                    If template Is Nothing Then Continue For
-                    Dim file As String = TemplateFilePath(reportPath, template.TemplateId)
-                    IO.File.WriteAllText(file, If(template.Html, ""), Text.Encoding.UTF8)
-                    written.Add(file)
-                Next
+                Using table = Query("SELECT template_id, html_gzip FROM dbo.pos_html_templates;", Nothing)
+                    For Each r As DataRow In table.Rows
+                        Dim file As String = TemplateFilePath(reportPath, CInt(r("template_id")))
+                        IO.File.WriteAllText(file, If(HtmlOf(r), ""), Text.Encoding.UTF8)
+                        written.Add(file)
+                    Next
+                End Using
                 For Each file In Directory.GetFiles(folder, "template_*.html")
                     If Not written.Contains(file) Then IO.File.Delete(file)
                 Next
@@ -135,6 +135,10 @@ SELECT CAST(SCOPE_IDENTITY() AS INT);")
             item.IsMain = Not IsDBNull(r("is_main")) AndAlso CBool(r("is_main"))
             item.UpdatedAt = If(IsDBNull(r("updated_at")), Date.MinValue, CDate(r("updated_at")))
             Return item
+        End Function
+
+        Private Shared Function HtmlOf(r As DataRow) As String
+            Return HtmlStorage.DecompressUtf8(If(IsDBNull(r("html_gzip")), Nothing, DirectCast(r("html_gzip"), Byte())))
         End Function
 
         Private Shared Function Query(sql As String, templateId As Object) As DataTable
