@@ -94,13 +94,10 @@ Public Class frmsplash
                 Using da As New SqlDataAdapter("SELECT * FROM param;", con)
                     da.Fill(ds, "param")
                 End Using
-            End Using
-            LanriDex.LanriDex.dstSystemParameter = ds
+                LanriDex.LanriDex.dstSystemParameter = ds
 
-            Code.Default_Currency_Code = mycon.IsNull(get_system_parameter_value("CURR"), "").ToString()
-            Code.Default_Group_Code = mycon.IsNull(get_system_parameter_value("DEF_group"), "").ToString()
-            Using con As SqlConnection = GetConnection(60)
-                If con Is Nothing Then Return
+                Code.Default_Currency_Code = mycon.IsNull(get_system_parameter_value("CURR"), "").ToString()
+                Code.Default_Group_Code = mycon.IsNull(get_system_parameter_value("DEF_group"), "").ToString()
                 Using cmd As New SqlCommand("SELECT curr_digit FROM curr_master WHERE code = @code;", con)
                     cmd.Parameters.AddWithValue("@code", Code.Default_Currency_Code)
                     Dim digits As Object = cmd.ExecuteScalar()
