@@ -20,18 +20,13 @@ Public Class frm_get_keys
         Return String.Join("+", parts)
     End Function
 
-    Private Sub frm_get_keys_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        KeyPreview = True
-    End Sub
-
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
-        Dim e As New KeyEventArgs(keyData)
-        If e.KeyCode = Keys.Enter AndAlso Not e.Control AndAlso Not e.Alt AndAlso Not e.Shift AndAlso Label2.Text <> "" Then
+        If keyData = Keys.Enter AndAlso Label2.Text <> "" Then
             DialogResult = DialogResult.OK
             Return True
         End If
-        If e.KeyCode = Keys.Escape AndAlso keyData = Keys.Escape Then Return MyBase.ProcessCmdKey(msg, keyData)
-        Label2.Text = Key_Text(e)
+        If keyData = Keys.Escape Then Return MyBase.ProcessCmdKey(msg, keyData)
+        Label2.Text = Key_Text(New KeyEventArgs(keyData))
         Return True
     End Function
 
