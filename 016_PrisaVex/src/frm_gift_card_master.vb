@@ -156,6 +156,7 @@ Public Class frm_gift_card_master
     ''' </summary>
     Private Function Save_Tran(doc_type As String, issue As Double, discount As Double, bill_no As Integer) As Boolean
         Dim cn As SqlConnection = GetConnection(60)
+        If cn Is Nothing Then Return False
         Dim tran As SqlTransaction = cn.BeginTransaction()
         Try
             Using cmd As New SqlCommand() With {.Connection = cn, .Transaction = tran, .CommandType = CommandType.Text}

@@ -115,6 +115,7 @@ Public Class frm_maintainance
         End If
         DataGridView1.EndEdit()
         Dim cn As SqlConnection = GetConnection(60)
+        If cn Is Nothing Then Exit Sub
         Dim tran As SqlTransaction = cn.BeginTransaction()
         Try
             Using cmd As New SqlCommand() With {.Connection = cn, .Transaction = tran, .CommandType = CommandType.Text}
