@@ -81,7 +81,7 @@ Module mycon
             ' con is a Structure and is never Nothing, so a Nothing servername means
             ' load_connection_file has not succeeded.
             If IsNothing(mycon.con.servername) = False Then 'If Server Configration File is NOT Nothing
-                conn = New SqlClient.SqlConnection("Data Source=" + mycon.con.servername + ";Initial Catalog=" + mycon.con.databasename + ";Password=" + mycon.con.password + ";User Id=" + mycon.con.userid + ";")
+                conn = New SqlClient.SqlConnection(Connection_String())
             Else
                 Return Nothing
             End If
