@@ -372,10 +372,7 @@ Partial Public Class FrmPrintMain
     End Sub
 
     Private Sub btnPreview_Click(sender As Object, e As EventArgs) Handles _btnPreview.Click
-        If _template Is Nothing Then
-            MessageBox.Show(Me, "Select a template first.", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Return
-        End If
+        If Not RequireTemplate() Then Return
         _livePreviewTimer.Stop()
         RefreshPreview()
         SetStatus("Preview updated.")
