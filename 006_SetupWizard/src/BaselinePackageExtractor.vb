@@ -247,8 +247,9 @@ Public NotInheritable Class BaselinePackageExtractor
                 Continue For
             End If
 
-            Dim relativePath = scriptType & "/" & SafeFileName(databaseObject.SchemaName & "." & databaseObject.Name) & ".sql"
-            Dim fullPath = Path.Combine(packageFolder, scriptType, SafeFileName(databaseObject.SchemaName & "." & databaseObject.Name) & ".sql")
+            Dim fileName = SafeFileName(databaseObject.SchemaName & "." & databaseObject.Name) & ".sql"
+            Dim relativePath = scriptType & "/" & fileName
+            Dim fullPath = Path.Combine(packageFolder, scriptType, fileName)
             Directory.CreateDirectory(Path.GetDirectoryName(fullPath))
             File.WriteAllText(fullPath, databaseObject.Definition.TrimEnd() & Environment.NewLine & "GO" & Environment.NewLine, New UTF8Encoding(False))
 
