@@ -4,7 +4,6 @@
 ' through System.Drawing.Printing and exports them as a one-font PDF.
 Imports System.ComponentModel
 Imports System.Drawing.Printing
-Imports System.Text
 Imports CrystalDecisions.Shared
 
 Namespace CrystalDecisions.CrystalReports.Engine
@@ -258,41 +257,9 @@ Namespace CrystalDecisions.CrystalReports.Engine
 
         ''' <summary>The text lines as a PDF of Courier pages; characters outside Latin-1 become '?'.</summary>
         Public Function ExportToStream(formatType As ExportFormatType) As Stream
-            Const PerPage As Integer = 60
-            Dim lines = ToLines()
-            Dim pages = Enumerable.Range(0, Math.Max(1, (lines.Count + PerPage - 1) \ PerPage)) _
-                .Select(Function(i) lines.Skip(i * PerPage).Take(PerPage).ToList()).ToList()
-            Dim objects As New List(Of String) From {
-                "<< /Type /Catalog /Pages 2 0 R >>",
-                "<< /Type /Pages /Kids [" & String.Join(" ", pages.Select(Function(p, i) (4 + i * 2) & " 0 R")) & "] /Count " & pages.Count & " >>",
-                "<< /Type /Font /Subtype /Type1 /BaseFont /Courier >>"}
-            For Each page In pages
-                Dim text As New StringBuilder("BT /F1 9 Tf 11 TL 36 806 Td")
-                For Each l In page
-                    text.Append(" (" & l.Replace("\", "\\").Replace("(", "\(").Replace(")", "\)") & ") '")
-                Next
-                text.Append(" ET")
-                objects.Add("<< /Type /Page /Parent 2 0 R /MediaBox [0 0 595 842] /Resources << /Font << /F1 3 0 R >> >> /Contents " & (objects.Count + 2) & " 0 R >>")
-                objects.Add("<< /Length " & text.Length & " >>" & vbLf & "stream" & vbLf & text.ToString() & vbLf & "endstream")
-            Next
-            Dim latin1 = Encoding.GetEncoding("ISO-8859-1")
+            Dim pdf = TextPdf.Build(ToLines(), "BT /F1 9 Tf 11 TL 36 806 Td")
             Dim ms As New MemoryStream()
-            Dim offsets As New List(Of Long)
-            Dim write = Sub(s As String)
-                            Dim b = latin1.GetBytes(s)
-                            ms.Write(b, 0, b.Length)
-                        End Sub
-            write("%PDF-1.4" & vbLf)
-            For i = 0 To objects.Count - 1
-                offsets.Add(ms.Position)
-                write((i + 1) & " 0 obj" & vbLf & objects(i) & vbLf & "endobj" & vbLf)
-            Next
-            Dim xref = ms.Position
-            write("xref" & vbLf & "0 " & (objects.Count + 1) & vbLf & "0000000000 65535 f " & vbLf)
-            For Each o In offsets
-                write(o.ToString("0000000000") & " 00000 n " & vbLf)
-            Next
-            write("trailer" & vbLf & "<< /Size " & (objects.Count + 1) & " /Root 1 0 R >>" & vbLf & "startxref" & vbLf & xref & vbLf & "%%EOF")
+            ms.Write(pdf, 0, pdf.Length)
             ms.Position = 0
             Return ms
         End Function
