@@ -48,15 +48,18 @@ Namespace MaxPlusZatca.Core
             End If
             If Not directSubmit Then Return _repository.LoadInvoiceProcessingResult(no)
 
-            Return Await SubmitAsync(profile, outboxId, If(timeoutSeconds > 0, timeoutSeconds, profile.RequestTimeoutSeconds), cancellationToken).ConfigureAwait(False)
+            Return Await SubmitAsync(profile, outboxId, _repository.LoadDeviceRegistrationDefaults(), If(timeoutSeconds > 0, timeoutSeconds, profile.RequestTimeoutSeconds), cancellationToken).ConfigureAwait(False)
         End Function
 
         ''' <summary>The service's cycle for one profile: every due row, in order; counts summed.</summary>
         Public Async Function ProcessPendingAsync(profile As EndpointProfile, cancellationToken As CancellationToken) As Task(Of ProcessingResult)
             Dim total As New ProcessingResult With {.LocalStatus = "idle"}
-            For Each id In _repository.LoadPendingOutboxIds(profile.ProfileId, profile.BatchSize, profile.MaxRetryCount)
+            Dim ids = _repository.LoadPendingOutboxIds(profile.ProfileId, profile.BatchSize, profile.MaxRetryCount)
+            ' The seller (company) is the same for every row of the cycle: read once, and only when there is work.
+            Dim seller = If(ids.Count = 0, Nothing, _repository.LoadDeviceRegistrationDefaults())
+            For Each id In ids
                 cancellationToken.ThrowIfCancellationRequested()
-                Dim one = Await SubmitAsync(profile, id, profile.RequestTimeoutSeconds, cancellationToken).ConfigureAwait(False)
+                Dim one = Await SubmitAsync(profile, id, seller, profile.RequestTimeoutSeconds, cancellationToken).ConfigureAwait(False)
                 total.ProcessedCount += one.ProcessedCount
                 total.SuccessCount += one.SuccessCount
                 total.FailedCount += one.FailedCount
@@ -67,10 +70,10 @@ Namespace MaxPlusZatca.Core
             Return total
         End Function
 
-        Private Async Function SubmitAsync(profile As EndpointProfile, outboxId As Long, timeoutSeconds As Integer, cancellationToken As CancellationToken) As Task(Of ProcessingResult)
+        Private Async Function SubmitAsync(profile As EndpointProfile, outboxId As Long, seller As DeviceRegistrationDefaults, timeoutSeconds As Integer, cancellationToken As CancellationToken) As Task(Of ProcessingResult)
             Dim row = _repository.LoadOutboxRow(outboxId)
             Dim result As New ProcessingResult With {.OutboxId = outboxId, .InvoiceNo = Text(row, "invoice_no"), .ProcessedCount = 1}
-            Dim payload = BuildInvoicePayload(row)
+            Dim payload = BuildInvoicePayload(row, seller)
             Dim reply As PlatformHttp.PlatformReply = Nothing
             _repository.MarkSubmitting(outboxId)
             Try
@@ -122,7 +125,7 @@ Namespace MaxPlusZatca.Core
         End Function
 
         ''' <summary>The invoice header the platform turns into a signed document; amounts from the row, else from the POS bill.</summary>
-        Private Function BuildInvoicePayload(row As DataRow) As JObject
+        Private Function BuildInvoicePayload(row As DataRow, seller As DeviceRegistrationDefaults) As JObject
             Dim issued = If(row.IsNull("issue_date"), Date.Now, CDate(row("issue_date")))
             Dim total = Text(row, "total_amount")
             Dim vat = Text(row, "vat_amount")
@@ -134,7 +137,6 @@ Namespace MaxPlusZatca.Core
                     If Not bill.IsNull("sales_date") Then issued = CDate(bill("sales_date"))
                 End If
             End If
-            Dim seller = _repository.LoadDeviceRegistrationDefaults()
             Return New JObject From {
                 {"action", "submit_invoice"},
                 {"invoice_no", Text(row, "invoice_no")},
