@@ -41,11 +41,6 @@ Public NotInheritable Class PrintTemplateService
         Dim html As String = RenderByTemplateId(templateId, model, reportPath)
         If String.IsNullOrWhiteSpace(html) Then Return String.Empty
         If String.IsNullOrWhiteSpace(printerName) Then Return WkHtmlToPdfPrinter.RenderPDF(html, outputPath, settings, RenderTimeoutMs)
-        Dim pdf As String = String.Empty
-        For copy As Integer = 1 To Math.Max(copies, 1)
-            pdf = WkHtmlToPdfPrinter.RenderAndPrint(html, printerName, outputPath, settings, True, RenderTimeoutMs, PrintTimeoutMs)
-            If pdf = "" Then Exit For
-        Next
-        Return pdf
+        Return WkHtmlToPdfPrinter.RenderAndPrint(html, printerName, outputPath, settings, True, RenderTimeoutMs, PrintTimeoutMs, copies)
     End Function
 End Class

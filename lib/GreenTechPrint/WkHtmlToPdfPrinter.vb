@@ -34,16 +34,21 @@ Public NotInheritable Class WkHtmlToPdfPrinter
     End Function
 
     ''' <summary>
-    ''' Renders the PDF and prints it on printerName. Returns the PDF path, or "" when rendering or
-    ''' printing failed; with showErrors the failure is also shown in a message box.
+    ''' Renders the PDF once and prints it copies times on printerName. Returns the PDF path, or ""
+    ''' when rendering or printing failed; with showErrors the failure is also shown in a message box.
     ''' </summary>
-    Public Shared Function RenderAndPrint(html As String, printerName As String, outputPath As String, settings As WkhtmlSettings, showErrors As Boolean, renderTimeoutMs As Integer, printTimeoutMs As Integer) As String
+    Public Shared Function RenderAndPrint(html As String, printerName As String, outputPath As String, settings As WkhtmlSettings, showErrors As Boolean, renderTimeoutMs As Integer, printTimeoutMs As Integer, Optional copies As Integer = 1) As String
         Dim pdf As String = RenderPDF(html, outputPath, settings, renderTimeoutMs)
         Dim failure As String = Nothing
         If pdf = "" Then
             failure = "The HTML could not be converted to PDF (wkhtmltopdf)."
-        ElseIf Not PrintPdf(pdf, printerName, printTimeoutMs) Then
-            failure = "The PDF could not be sent to printer '" & printerName & "'."
+        Else
+            For copy As Integer = 1 To Math.Max(copies, 1)
+                If Not PrintPdf(pdf, printerName, printTimeoutMs) Then
+                    failure = "The PDF could not be sent to printer '" & printerName & "'."
+                    Exit For
+                End If
+            Next
         End If
         If failure Is Nothing Then Return pdf
         GreenTechEvent.Message("RenderAndPrint: " & failure, EventLogEntryType.Error, GetType(WkHtmlToPdfPrinter))
