@@ -604,7 +604,6 @@ Partial Public Class Cash_Main
                                                                                                 (c.NetPrice > 0 AndAlso CDbl(c.NetPrice).ToString.Contains(cq)) OrElse
                                                                                                 (If(c.Barcode, "").ToLowerInvariant().Contains(cq)) OrElse
                                                                                                 (If(c.Serial, "").ToLowerInvariant().Contains(cq)) OrElse
-                                                                                                (If(c.Barcode, "").ToLowerInvariant().Contains(cq)) OrElse
                                                                                                 (If(c.TranType, "").ToLowerInvariant().Contains(cq)))).ToList()
             ApplyPaintedTransactionFilter(matchedTransactions)
 
