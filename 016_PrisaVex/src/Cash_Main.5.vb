@@ -215,8 +215,7 @@ Partial Public Class Cash_Main
             If Specific_Barcode = False Then
 
                 getItemMasterInfo = itemMasterInfo.Where(Function(o)
-                                                             If (loc Is Nothing OrElse (o.Locn = loc AndAlso o.PriceCode = pricrListCode)) AndAlso
-                                                                (o.Barcode IsNot Nothing AndAlso o.Barcode.StartsWith(Colored_Barcode_Code)) Then
+                                                             If (o.Barcode IsNot Nothing AndAlso o.Barcode.StartsWith(Colored_Barcode_Code)) Then
                                                                  Return True
                                                              Else
                                                                  Return False
@@ -224,8 +223,7 @@ Partial Public Class Cash_Main
                                                          End Function).ToList()
             Else
                 getItemMasterInfo = itemMasterInfo.Where(Function(o)
-                                                             If (loc Is Nothing OrElse (o.Locn = loc AndAlso o.PriceCode = pricrListCode)) AndAlso
-                                                                (o.Barcode IsNot Nothing AndAlso o.Barcode = Colored_Barcode_Code OrElse
+                                                             If (o.Barcode IsNot Nothing AndAlso o.Barcode = Colored_Barcode_Code OrElse
                                                 (o.Serial IsNot Nothing AndAlso o.Serial().ToList IsNot Nothing AndAlso o.Serial().ToList.Exists(Function(oo) oo.SerialCode = Colored_Barcode_Code)) OrElse
                                                 (o.ItemAlterList IsNot Nothing AndAlso o.ItemAlterList.Exists(Function(oo) oo.AlterCode = Colored_Barcode_Code))) Then
 
