@@ -166,7 +166,7 @@ Partial Public Class Cash_Main
             ShowStartupLoader("Initializing POS system...")
         End If
 
-        Return If(startupLoader IsNot Nothing AndAlso Not startupLoader.IsDisposed, startupLoader, Nothing)
+        Return GetStartupLoaderIfOpen()
     End Function
     ''' <summary>
     ''' The startup loader when one is open; unlike GetStartupLoader it never shows a new one.
