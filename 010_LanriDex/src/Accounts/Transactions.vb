@@ -20,6 +20,7 @@ Namespace Accounts
 		End Enum
 
 		Public Shared Function Update_Tran(header As DoubleEntery, cn As SqlConnection, userId As String, ByVal Default_Currency_Code As String, Optional ScreenMode As EnteryMode = EnteryMode.NormalEntery) As Boolean
+			_lastFailureMessage = Nothing
 			If header Is Nothing Then Return False
 			' The connection must already be open; it is never opened here.
 			If cn Is Nothing OrElse cn.State <> ConnectionState.Open Then Return False
@@ -58,6 +59,7 @@ Namespace Accounts
 		''' must act on False. Without one it falls back to the overload that owns its transaction.
 		''' </summary>
 		Public Shared Function Update_Tran(header As DoubleEntery, cn As SqlConnection, trn As SqlTransaction, userId As String, ByVal Default_Currency_Code As String, Optional ScreenMode As EnteryMode = EnteryMode.NormalEntery) As Boolean
+			_lastFailureMessage = Nothing
 			If header IsNot Nothing Then
 				GreenTechEventViewer.GreenTechEvent.Message(header.ToJson(False), EventLogEntryType.Warning, Nothing)
 			End If
@@ -86,7 +88,6 @@ Namespace Accounts
 		''' owns the transaction.
 		''' </summary>
 		Private Shared Function DoUpdate(header As DoubleEntery, cmd As SqlCommand, screenMode As EnteryMode, userId As String, ByVal Default_Currency_Code As String) As Boolean
-			_lastFailureMessage = Nothing
 			If header Is Nothing Then Return False
 			If cmd Is Nothing OrElse cmd.Connection Is Nothing OrElse cmd.Connection.State <> ConnectionState.Open Then Return False
 
