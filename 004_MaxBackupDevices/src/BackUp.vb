@@ -148,8 +148,7 @@ Public Class BackUp
                     Using tmp = EnsureRootKeyWritable()
                         ' لا نكتب شيئاً هنا، فقط ننشئ المسار إن لم يكن موجوداً
                     End Using
-                    Exit Sub
-                End If
+                Else
                 For Each deviceName In rootKey.GetSubKeyNames()
                     Using devKey = rootKey.OpenSubKey(deviceName, False)
                         ' A missing "name" value falls back to the subkey name.
@@ -163,6 +162,7 @@ Public Class BackUp
                         dst_device_list.Tables("list").Rows.Add(nm, dat, lb)
                     End Using
                 Next
+                End If
             End Using
             lst_devices.DataSource = dst_device_list.Tables("list")
             lst_devices.DisplayMember = "name"
