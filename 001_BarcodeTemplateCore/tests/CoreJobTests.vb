@@ -106,12 +106,28 @@ Public Class CoreJobTests
         Assert.Contains("^GFA,", zpl.TextCommand)
         Assert.Contains("^PQ3", zpl.TextCommand)
 
+        ' An EAN-13 label sent as EPL, drawn as an EPL2 printer reads GW (0 bits print black),
+        ' scans as that EAN-13.
+        template.Elements.OfType(Of BarcodeElement)().First().Symbology = BarcodeType.EAN13
         Dim epl = PrinterCommandExporter.Export(PrinterMode.EplRaster, template, Data(), 2)
-        Dim head = Encoding.ASCII.GetString(epl.BytesCommand, 0, 40)
+        Dim text = Encoding.ASCII.GetString(epl.BytesCommand)
         Assert.False(epl.IsText)
-        Assert.StartsWith("N" & vbLf, head)
-        Assert.Contains("GW0,0,50,", head)
-        Assert.EndsWith(vbLf & "P2" & vbLf, Encoding.ASCII.GetString(epl.BytesCommand))
+        Assert.StartsWith("N" & vbLf, text)
+        Assert.EndsWith(vbLf & "P2" & vbLf, text)
+        Dim gw = text.IndexOf("GW0,0,50,240,") + "GW0,0,50,240,".Length
+        Assert.True(gw > 20)
+        Using printed As New Bitmap(400, 240)
+            For y = 0 To 239
+                For x = 0 To 399
+                    Dim bit = (epl.BytesCommand(gw + y * 50 + x \ 8) >> (7 - x Mod 8)) And 1
+                    printed.SetPixel(x, y, If(bit = 0, Color.Black, Color.White))
+                Next
+            Next
+            Dim scan = New ZXing.BarcodeReader().Decode(printed)
+            Assert.NotNull(scan)
+            Assert.Equal(ZXing.BarcodeFormat.EAN_13, scan.BarcodeFormat)
+            Assert.Equal("6291041500213", scan.Text)
+        End Using
 
         Assert.Throws(Of NotSupportedException)(Function() PrinterCommandExporter.Export(PrinterMode.WindowsBitmap, template, Data(), 1))
     End Sub

@@ -95,7 +95,7 @@ Namespace Printing
             Return New PrinterCommandExport() With {.FormatName = "ZPL Raster", .FileExtension = ".zpl", .TextCommand = zpl, .BytesCommand = Encoding.ASCII.GetBytes(zpl), .IsText = True}
         End Function
 
-        Private Shared Function ExportEpl(raster As MonochromeRaster, quantity As Integer, profile As PrinterCalibrationProfile) As PrinterCommandExport
+        Public Shared Function ExportEpl(raster As MonochromeRaster, quantity As Integer, profile As PrinterCalibrationProfile) As PrinterCommandExport
             If raster Is Nothing Then Throw New ArgumentNullException(NameOf(raster))
             If profile Is Nothing Then profile = PrinterCalibrationProfile.CreateDefault()
             profile.Normalize()
@@ -113,8 +113,9 @@ Namespace Printing
             ' GW takes the width in bytes and the height in rows. For example, a 400-dot-wide row
             ' is 50 bytes.
             commands.AddRange(Encoding.ASCII.GetBytes("GW0,0," & raster.BytesPerRow.ToString(inv) & "," & raster.Height.ToString(inv) & ","))
-            ' Raw raster bytes follow the comma directly, with no encoding.
-            commands.AddRange(raster.Data)
+            ' Raw raster bytes follow the comma directly, with no encoding. EPL2 prints the 0 bits,
+            ' so the raster's 1 = black is inverted (the row padding then stays white).
+            commands.AddRange(raster.Data.Select(Function(b) CByte(b Xor &HFF)))
             commands.AddRange(Encoding.ASCII.GetBytes(ControlChars.Lf & "P" & totalCopies.ToString(inv) & ControlChars.Lf))
 
             Return New PrinterCommandExport() With {.FormatName = "EPL Raster", .FileExtension = ".epl", .TextCommand = String.Empty, .BytesCommand = commands.ToArray(), .IsText = False}
