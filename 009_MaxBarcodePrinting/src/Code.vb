@@ -154,16 +154,16 @@ Module Code
                             zpl.AppendLine($"^B3N,N,{Sticker_Settings.Barcode_Height},{printBarText},N")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.UPCA
-                            zpl.AppendLine($"^BCN,{Sticker_Settings.Barcode_Height},{printBarText},N,N,{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^BUN,{Sticker_Settings.Barcode_Height},{printBarText},N,Y")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.CODABAR
-                            zpl.AppendLine($"^B9N,{Sticker_Settings.Barcode_Height},{printBarText},N,N,{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^BKN,N,{Sticker_Settings.Barcode_Height},{printBarText},N")
 
-                        Case BarcodeConfigurations.barcode_configurations.BarcodeType.INTERLEAVED_2_OF_5
-                            zpl.AppendLine($"^BAN,{Sticker_Settings.Barcode_Height},{printBarText},N,N")
+                        Case BarcodeConfigurations.barcode_configurations.BarcodeType.INTERLEAVED_2_OF_5, BarcodeConfigurations.barcode_configurations.BarcodeType.ITF_14
+                            zpl.AppendLine($"^B2N,{Sticker_Settings.Barcode_Height},{printBarText},N,N")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.AZTEC
-                            zpl.AppendLine($"^BXN,{Sticker_Settings.Barcode_Width},{Sticker_Settings.Barcode_Height}")
+                            zpl.AppendLine($"^BON,{Sticker_Settings.Barcode_Width}")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.QR_CODE
                             zpl.AppendLine($"^BQN,2,{Sticker_Settings.Barcode_Width}")
@@ -172,43 +172,40 @@ Module Code
                             zpl.AppendLine($"^B7N,10,{Sticker_Settings.Barcode_Width},5,2,{printBarText}")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.UPCE
-                            zpl.AppendLine($"^BEN,{Sticker_Settings.Barcode_Height},{printBarText},{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^B9N,{Sticker_Settings.Barcode_Height},{printBarText},N,Y")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.EAN_8
-                            zpl.AppendLine($"^B8N,{Sticker_Settings.Barcode_Height},{printBarText},{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^B8N,{Sticker_Settings.Barcode_Height},{printBarText},N")
 
-                        Case BarcodeConfigurations.barcode_configurations.BarcodeType.GS1_DATABAR
-                            zpl.AppendLine($"^BUN,{Sticker_Settings.Barcode_Height},{printBarText},N,{Sticker_Settings.Barcode_Width}")
+                        Case BarcodeConfigurations.barcode_configurations.BarcodeType.EAN_13
+                            zpl.AppendLine($"^BEN,{Sticker_Settings.Barcode_Height},{printBarText},N")
+
+                        Case BarcodeConfigurations.barcode_configurations.BarcodeType.GS1_DATABAR, BarcodeConfigurations.barcode_configurations.BarcodeType.RSS_14
+                            zpl.AppendLine($"^BRN,1,{Sticker_Settings.Barcode_Width},1,{Sticker_Settings.Barcode_Height}")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.DATA_MATRIX
-                            zpl.AppendLine($"^BUN,{Sticker_Settings.Barcode_Height},{printBarText},N,{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^BXN,{Sticker_Settings.Barcode_Width},200")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.CODE_128
-                            zpl.AppendLine($"^BQN,2,{Sticker_Settings.Barcode_Width}")
-
-                        Case BarcodeConfigurations.barcode_configurations.BarcodeType.ITF_14
-                            zpl.AppendLine($"^BIM,{Sticker_Settings.Barcode_Height},{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^BCN,{Sticker_Settings.Barcode_Height},{printBarText},N,N")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.CODE_93
-                            zpl.AppendLine($"^B2N,{Sticker_Settings.Barcode_Height},{printBarText},N,N,{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^BAN,{Sticker_Settings.Barcode_Height},{printBarText},N,N")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.Code_Two_Of_Five
-                            zpl.AppendLine($"^BQN,2,{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^BJN,{Sticker_Settings.Barcode_Height},{printBarText},N")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.MICRO_QRCODE
                             zpl.AppendLine($"^MSN,{Sticker_Settings.Barcode_Height},{Sticker_Settings.Barcode_Width}")
 
-                        Case BarcodeConfigurations.barcode_configurations.BarcodeType.RSS_14
-                            zpl.AppendLine($"^BPN,{Sticker_Settings.Barcode_Height},{Sticker_Settings.Barcode_Width}")
-
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.RSS_14_LIMIT
-                            zpl.AppendLine($"^BPN,{Sticker_Settings.Barcode_Height},{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^BRN,5,{Sticker_Settings.Barcode_Width},1,{Sticker_Settings.Barcode_Height}")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.RSS_EXPANDED
-                            zpl.AppendLine($"^RSN,{Sticker_Settings.Barcode_Height},{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^BRN,6,{Sticker_Settings.Barcode_Width},1,{Sticker_Settings.Barcode_Height}")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.RSS_EXPANDED_STACK
-                            zpl.AppendLine($"^RSN,{Sticker_Settings.Barcode_Height},2,4,{Sticker_Settings.Barcode_Width}")
+                            zpl.AppendLine($"^BRN,6,{Sticker_Settings.Barcode_Width},1,{Sticker_Settings.Barcode_Height},4")
 
                         Case BarcodeConfigurations.barcode_configurations.BarcodeType.TELEPEN
                             zpl.AppendLine($"^EX,{Sticker_Settings.Barcode_Height},{Sticker_Settings.Barcode_Width}")
@@ -398,10 +395,12 @@ Module Code
 
             Select Case BarcodeFile.CommandType
                 Case barcode_configurations.CommandPrinterType.EPL
-                    Using emptyBitmap As New Bitmap(300, 300)
-                        For q As Integer = 1 To Qty
-                            zph.PrintLabelBase64Image(printerName, emptyBitmap, "label")
-                        Next
+                    ' The label as the graphic branch draws it goes out as an EPL2 raster (GW), the
+                    ' Qty copies through its P command.
+                    Using label As Bitmap = PrintGraphics(printerName, 1, BarcodeFile)
+                        If label Is Nothing Then Return
+                        Dim epl = BarcodeTemplate.Core.Printing.PrinterCommandExporter.ExportEpl(BarcodeTemplate.Core.Printing.MonochromeRasterConverter.BitmapToRaster(label), Qty, Nothing)
+                        Call New BarcodeTemplate.Core.Printing.RawPrinterTransport().SendBytes(printerName, epl.BytesCommand)
                     End Using
 
                 Case barcode_configurations.CommandPrinterType.ZPL

@@ -53,6 +53,25 @@ Public Class LabelJobTests
     End Sub
 
     <Fact>
+    Public Sub ZplCommandWritesEachFormatsOwnSymbology()
+        Dim expected As New Dictionary(Of barcode_configurations.BarcodeType, String) From {
+            {barcode_configurations.BarcodeType.CODE_128, "^BCN,80,Y,N,N"}, {barcode_configurations.BarcodeType.EAN_13, "^BEN,80,Y,N"},
+            {barcode_configurations.BarcodeType.EAN_8, "^B8N,80,Y,N"}, {barcode_configurations.BarcodeType.UPCA, "^BUN,80,Y,N,Y"},
+            {barcode_configurations.BarcodeType.UPCE, "^B9N,80,Y,N,Y"}, {barcode_configurations.BarcodeType.CODABAR, "^BKN,N,80,Y,N"},
+            {barcode_configurations.BarcodeType.INTERLEAVED_2_OF_5, "^B2N,80,Y,N,N"}, {barcode_configurations.BarcodeType.CODE_93, "^BAN,80,Y,N,N"},
+            {barcode_configurations.BarcodeType.AZTEC, "^BON,2"}, {barcode_configurations.BarcodeType.DATA_MATRIX, "^BXN,2,200"},
+            {barcode_configurations.BarcodeType.QR_CODE, "^BQN,2,2"}, {barcode_configurations.BarcodeType.RSS_EXPANDED, "^BRN,6,2,1,80"}
+        }
+        For Each pair In expected
+            Dim layout = SampleLayout()
+            layout.BarcodeFormat = pair.Key
+            Dim lines = Code.GenerateZplCommand(layout).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            ' The symbology command follows the module width; the format names a failing line.
+            Assert.Equal($"{pair.Key} {pair.Value}", $"{pair.Key} {lines(Array.IndexOf(lines, "^BY2") + 1)}")
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SavedLayoutLoadsBackAndDrawsTheLabel()
         Dim layout = SampleLayout()
         layout.BarcodeFormat = barcode_configurations.BarcodeType.CODE_128
