@@ -154,8 +154,8 @@ Partial Class FrmPrintMain
         leftStackPanel.RowCount = 3
         leftStackPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 144F))
         leftStackPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 230F))
-        leftStackPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 266F))
-        leftStackPanel.Size = New System.Drawing.Size(582, 640)
+        leftStackPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 274F))
+        leftStackPanel.Size = New System.Drawing.Size(582, 648)
         leftStackPanel.TabIndex = 0
         ' 
         ' templateGroup
@@ -595,7 +595,7 @@ Partial Class FrmPrintMain
         printGroup.Margin = New System.Windows.Forms.Padding(0)
         printGroup.Name = "printGroup"
         printGroup.Padding = New System.Windows.Forms.Padding(12, 8, 12, 12)
-        printGroup.Size = New System.Drawing.Size(582, 266)
+        printGroup.Size = New System.Drawing.Size(582, 274)
         printGroup.TabIndex = 3
         printGroup.TabStop = False
         printGroup.Text = "Print"
@@ -632,7 +632,7 @@ Partial Class FrmPrintMain
         printLayoutPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 32F))
         printLayoutPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 32F))
         printLayoutPanel.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100F))
-        printLayoutPanel.Size = New System.Drawing.Size(558, 230)
+        printLayoutPanel.Size = New System.Drawing.Size(558, 238)
         printLayoutPanel.TabIndex = 0
         ' 
         ' lblWeight
@@ -832,11 +832,13 @@ Partial Class FrmPrintMain
         printActionPanel.Controls.Add(_btnBulkPrintImport)
         printActionPanel.Controls.Add(_btnExportCommand)
         printActionPanel.Controls.Add(_btnPrint)
+        printActionPanel.Controls.Add(_btnPreview)
+        printActionPanel.Controls.Add(_btnSavePreview)
         printActionPanel.Dock = System.Windows.Forms.DockStyle.Fill
         printActionPanel.Location = New System.Drawing.Point(0, 168)
         printActionPanel.Margin = New System.Windows.Forms.Padding(0, 8, 0, 0)
         printActionPanel.Name = "printActionPanel"
-        printActionPanel.Size = New System.Drawing.Size(558, 62)
+        printActionPanel.Size = New System.Drawing.Size(558, 70)
         printActionPanel.TabIndex = 15
         ' 
         ' _btnPrintFromDocuments
@@ -1103,7 +1105,7 @@ Partial Class FrmPrintMain
         _btnPreview.ForeColor = System.Drawing.Color.FromArgb(CByte(32), CByte(42), CByte(54))
         _btnPreview.Image = CType(resources.GetObject("_btnPreview.Image"), System.Drawing.Image)
         _btnPreview.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
-        _btnPreview.Location = New System.Drawing.Point(0, 0)
+        _btnPreview.Location = New System.Drawing.Point(0, 38)
         _btnPreview.Margin = New System.Windows.Forms.Padding(0, 0, 8, 8)
         _btnPreview.Name = "_btnPreview"
         _btnPreview.Padding = New System.Windows.Forms.Padding(4, 0, 4, 0)
@@ -1121,7 +1123,7 @@ Partial Class FrmPrintMain
         _btnSavePreview.ForeColor = System.Drawing.Color.FromArgb(CByte(32), CByte(42), CByte(54))
         _btnSavePreview.Image = CType(resources.GetObject("_btnSavePreview.Image"), System.Drawing.Image)
         _btnSavePreview.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
-        _btnSavePreview.Location = New System.Drawing.Point(0, 38)
+        _btnSavePreview.Location = New System.Drawing.Point(100, 38)
         _btnSavePreview.Margin = New System.Windows.Forms.Padding(0, 0, 8, 8)
         _btnSavePreview.Name = "_btnSavePreview"
         _btnSavePreview.Padding = New System.Windows.Forms.Padding(4, 0, 4, 0)
