@@ -67,4 +67,19 @@ Public Class StartTests
         Assert.False(frmsplash.OpenConnection())
         Assert.Null(codeModule.GetProperty("DeviceID").GetValue(Nothing))
     End Sub
+
+    <Fact>
+    Public Sub UpdaterGetsAPlainProductVersionAndReportsANewerRelease()
+        ' PrisaVex.exe's Application.ProductVersion, which the login hands to the updater.
+        Dim version As String = App.GetCustomAttribute(Of AssemblyInformationalVersionAttribute)().InformationalVersion
+        Assert.Matches("^\d+(\.\d+){1,3}$", version)
+
+        Dim evaluate As MethodInfo = GetType(EvteLin.UpdateLaunchContext).Assembly.GetType("EvteLin.UpdateAvailabilityEvaluator").GetMethod("Evaluate")
+        Dim context As New EvteLin.UpdateLaunchContext With {.CurrentVersion = version}
+        For Each release In {New With {.Code = version, .Newer = False}, New With {.Code = version & ".2", .Newer = True}}
+            Dim data As New PrisaVexUpdater.LatestVersionData With {.latest_version = New PrisaVexUpdater.VersionInfo With {.version_code = release.Code, .download_url = "setup.zip"}}
+            Dim decision As Object = evaluate.Invoke(Nothing, New Object() {data, context.CurrentVersion})
+            Assert.Equal(release.Newer, CBool(decision.GetType().GetProperty("UpdateAvailable").GetValue(decision)))
+        Next
+    End Sub
 End Class
