@@ -6,11 +6,52 @@ Imports LanriDex
 Public Class BillMasterService
     ''' <summary>
     ''' The form the POS screens call, with the session's connection profile and values. The steps
-    ''' read the same session values from Code and open the connection through Code.GetConnection
-    ''' (the profile the start hands to LanriDex), so the bill is saved in its own transaction.
+    ''' save under these values (Session) and open the connection on this profile, so the bill is
+    ''' saved in its own transaction. No step reads a role.
     ''' </summary>
     Public Shared Function Submit_bill(connectionDetails As GreenTechConnections.GreenTechConnection, currentModel As BillMasterModel, shift_id As Integer, shift_date As String, Submit_Mode As String, branch_code As String, usr_id As String, pos_id As String, location_code As String, user_name As String, currency_code As String, date_format As String, Promotion_Query As String, Maintainance_doc_ref As String, receipt_voucher_id As Integer, showLoader As Boolean, preparePaymentsBeforeProcess As Action(Of SqlCommand, BillMasterModel, Integer, String), role As String) As SubmitStatus
-        Return Submit_bill(Nothing, currentModel, shift_id, shift_date, Submit_Mode, Promotion_Query, Maintainance_doc_ref, receipt_voucher_id, showLoader, preparePaymentsBeforeProcess)
+        callerSession = New SaveSession With {.Connection = connectionDetails, .BranchCode = branch_code, .UsrId = usr_id, .PosId = pos_id, .LocationCode = location_code, .UserName = user_name, .CurrencyCode = currency_code, .DateFormat = date_format}
+        Try
+            Return Submit_bill(Nothing, currentModel, shift_id, shift_date, Submit_Mode, Promotion_Query, Maintainance_doc_ref, receipt_voucher_id, showLoader, preparePaymentsBeforeProcess)
+        Finally
+            callerSession = Nothing
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The session values a save runs under: those handed to Submit_bill above (for the save on
+    ''' this thread, and its stock thread), else Code's, as when a step such as GeneratePay is
+    ''' called on its own.
+    ''' </summary>
+    Private Class SaveSession
+        Public Connection As GreenTechConnections.GreenTechConnection
+        Public BranchCode, UsrId, PosId, LocationCode, UserName, CurrencyCode, DateFormat As String
+    End Class
+
+    <ThreadStatic> Private Shared callerSession As SaveSession
+
+    Private Shared ReadOnly Property Session As SaveSession
+        Get
+            Return If(callerSession, New SaveSession With {.Connection = mycon.selectedConnectionDetails, .BranchCode = Code.Branch_Code, .UsrId = Code.usr_id, .PosId = Code.pos_id, .LocationCode = Code.Default_Location_Code, .UserName = Code.user_name, .CurrencyCode = Code.Default_Currency_Code, .DateFormat = Code.GlobalDatedFromat})
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A new open connection on the session's profile (the string LanriDex built for it, with
+    ''' MultipleActiveResultSets), or Code.GetConnection's for a profile without one. On failure it
+    ''' shows a message and returns Nothing.
+    ''' </summary>
+    Private Shared Function OpenSessionConnection() As SqlConnection
+        Dim details = Session.Connection
+        If details Is Nothing OrElse String.IsNullOrWhiteSpace(details.ConnectionString) Then Return Code.GetConnection(60)
+        Try
+            Dim con As New SqlConnection(details.ConnectionString)
+            con.Open()
+            Return con
+        Catch ex As Exception
+            MsgBox("GetConnection: " & ex.Message, MsgBoxStyle.Critical, "GetConnection")
+            Return Nothing
+        End Try
     End Function
 
     ''' <summary>
@@ -66,7 +107,7 @@ Public Class BillMasterService
                 ' We'll pick an available pooled connection. To keep code simple, create new and let pooling handle it.
                 ' Use Using-friendly approach but keep references for cleanup.
                 ' Attempt to open connection quickly:
-                Using testConn = Code.GetConnection(60)
+                Using testConn = OpenSessionConnection()
                     ' This connection is opened and released only as a check. If it fails, the
                     ' method returns before any transaction exists, so there is nothing to roll
                     ' back.
@@ -74,7 +115,7 @@ Public Class BillMasterService
                 End Using
 
                 ' Acquire a fresh connection (not in Using block since we need to keep it open across transaction)
-                conn = Code.GetConnection(60)
+                conn = OpenSessionConnection()
                 If conn Is Nothing OrElse conn.State <> ConnectionState.Open Then Return unsuccessFlag
                 tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
                 cmd = conn.CreateCommand()
@@ -147,7 +188,7 @@ Public Class BillMasterService
 
 
             ' The caller's step on this command and bill number (e.g. the credit note of a negative bill).
-            If preparePaymentsBeforeProcess IsNot Nothing Then preparePaymentsBeforeProcess(cmd, model, newBillNo, Code.Branch_Code)
+            If preparePaymentsBeforeProcess IsNot Nothing Then preparePaymentsBeforeProcess(cmd, model, newBillNo, Session.BranchCode)
 
             '-----------------------------------------------------------------------
             ' 4-2) PROMOTION or special data
@@ -185,14 +226,16 @@ Public Class BillMasterService
             '-----------------------------------------------------------------------
             If Submit_Mode = "P" Then
                 ' These are copied into locals so the thread uses the final bill number and the
-                ' sales date assigned by the stored procedure.
+                ' sales date assigned by the stored procedure, under this save's session values.
                 Dim minusNo = newBillNo
                 Dim dateShift = model.Bill.SalesDate
+                Dim stockSession = Session
                 ' Deduction starts only in "P" mode and only after the header and lines are
                 ' written. Its failures are logged to the event log and never reach the caller,
                 ' whose result is already Status True.
                 Dim stockThread As New Threading.Thread(Sub()
                                                             Try
+                                                                callerSession = stockSession
                                                                 MinuseStock(minusNo, dateShift)
                                                             Catch ex As Exception
                                                                 GreenTechEvent.Message("MinuseStock(Thread): " & ex.Message, EventLogEntryType.Error, System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
@@ -284,8 +327,8 @@ Public Class BillMasterService
 
         '------------------------------ local helpers ----------------------------
         Dim billNo As String = newBillNo
-        Dim branchCode As String = If(String.IsNullOrEmpty(model.Bill.branchCode), Convert.ToString(Code.Branch_Code), model.Bill.branchCode)
-        Dim userID As String = Code.usr_id
+        Dim branchCode As String = If(String.IsNullOrEmpty(model.Bill.branchCode), Convert.ToString(Session.BranchCode), model.Bill.branchCode)
+        Dim userID As String = Session.UsrId
         Dim shiftID As Integer = model.Bill.ShiftId
 
         If model.RestaurantTableTran.tableID > 0 AndAlso
@@ -601,7 +644,7 @@ Public Class BillMasterService
 
             ' @branch_code
             Dim p1 = cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50)
-            p1.Value = Code.Branch_Code
+            p1.Value = Session.BranchCode
 
             ' @bill_id (Input/Output Integer)
             Dim p2 = cmd.Parameters.Add("@bill_id", SqlDbType.Int)
@@ -620,7 +663,7 @@ Public Class BillMasterService
 
             ' @usr_id
             Dim p4 = cmd.Parameters.Add("@usr_id", SqlDbType.VarChar, 50)
-            p4.Value = Code.usr_id
+            p4.Value = Session.UsrId
 
             ' @day_date
             Dim p5 = cmd.Parameters.Add("@day_date", SqlDbType.DateTime)
@@ -635,7 +678,7 @@ Public Class BillMasterService
 
             ' @pos_id
             Dim p6 = cmd.Parameters.Add("@pos_id", SqlDbType.Int)
-            p6.Value = Code.pos_id
+            p6.Value = Session.PosId
 
             ' @Cust_Id
             Dim p7 = cmd.Parameters.Add("@Cust_Id", SqlDbType.VarChar, 50)
@@ -681,7 +724,7 @@ Public Class BillMasterService
             p12.Value = If(Not String.IsNullOrWhiteSpace(model?.Bill?.Note), model.Bill.Note, CObj(DBNull.Value))
 
             Dim p13 = cmd.Parameters.Add("@loc_code", SqlDbType.VarChar, 50)
-            p13.Value = Code.Default_Location_Code
+            p13.Value = Session.LocationCode
 
             Dim p14 = cmd.Parameters.Add("@voucher_note", SqlDbType.NVarChar)
             p14.Value = If(Not String.IsNullOrWhiteSpace(model?.Bill?.VoucherNote), model.Bill.VoucherNote, CObj(DBNull.Value))
@@ -727,9 +770,9 @@ Public Class BillMasterService
             model.Bill.BillNo = newBillNo.ToString()
             model.Bill.ShiftId = newShiftId
             model.Bill.SalesDate = newDayDate
-            model.Bill.UserName = Code.user_name
-            model.Bill.LocCode = Code.Default_Location_Code
-            model.Bill.PosId = Code.pos_id.ToString()
+            model.Bill.UserName = Session.UserName
+            model.Bill.LocCode = Session.LocationCode
+            model.Bill.PosId = Session.PosId.ToString()
 
             ' Return the new bill number from SP
             Return newBillNo
@@ -793,13 +836,13 @@ Public Class BillMasterService
                 cmd.Parameters.AddWithValue("@rep_perc", tr.RepPerc)
                 cmd.Parameters.AddWithValue("@comision_amt", tr.CommissionAmt)
                 cmd.Parameters.AddWithValue("@promotion_doc_ref", mycon.IsNull(tr.PromotionDocRef, DBNull.Value))
-                cmd.Parameters.AddWithValue("@branch_code", Code.Branch_Code)
+                cmd.Parameters.AddWithValue("@branch_code", Session.BranchCode)
                 cmd.Parameters.AddWithValue("@taxHeaderID", mycon.IsNull(tr.TaxHeaderId, 0))
                 cmd.Parameters.AddWithValue("@taxPercentage", mycon.IsNull(tr.TaxPercentage, 0))
                 cmd.Parameters.AddWithValue("@taxList", mycon.IsNull(tr.TaxList, DBNull.Value))
                 cmd.Parameters.AddWithValue("@taxValues", mycon.IsNull(tr.TaxValues, DBNull.Value))
                 cmd.Parameters.AddWithValue("@vatCategory", mycon.IsNull(tr.vatCategory, DBNull.Value))
-                cmd.Parameters.AddWithValue("@userID", mycon.IsNull(tr.userID, Code.usr_id))
+                cmd.Parameters.AddWithValue("@userID", mycon.IsNull(tr.userID, Session.UsrId))
                 cmd.Parameters.AddWithValue("@itemNote", mycon.IsNull(tr.itemNote, DBNull.Value))
                 ' subTranid is the database tranid returned by OUTPUT INSERTED.tranid. Package
                 ' children are linked to it. They are still looked up by the model's tr.TranId, so
@@ -826,7 +869,7 @@ VALUES
                     cmd.Parameters.AddWithValue("@qty", qty)
                     cmd.Parameters.AddWithValue("@doc_ref", newBillNo)
                     cmd.Parameters.AddWithValue("@doc_type", If(tr.TranType = "SA", "PN", "PC"))
-                    cmd.Parameters.AddWithValue("@loc_code", Code.Branch_Code)
+                    cmd.Parameters.AddWithValue("@loc_code", Session.BranchCode)
 
                     cmd.ExecuteNonQuery()
 
@@ -884,13 +927,13 @@ VALUES
                     cmd.Parameters.AddWithValue("@rep_perc", item.RepPerc)
                     cmd.Parameters.AddWithValue("@comision_amt", item.CommissionAmt)
                     cmd.Parameters.AddWithValue("@promotion_doc_ref", mycon.IsNull(item.PromotionDocRef, DBNull.Value))
-                    cmd.Parameters.AddWithValue("@branch_code", Code.Branch_Code)
+                    cmd.Parameters.AddWithValue("@branch_code", Session.BranchCode)
                     cmd.Parameters.AddWithValue("@taxHeaderID", mycon.IsNull(item.TaxHeaderId, 0))
                     cmd.Parameters.AddWithValue("@taxPercentage", mycon.IsNull(item.TaxPercentage, 0))
                     cmd.Parameters.AddWithValue("@taxList", mycon.IsNull(item.TaxList, DBNull.Value))
                     cmd.Parameters.AddWithValue("@taxValues", mycon.IsNull(item.TaxValues, DBNull.Value))
                     cmd.Parameters.AddWithValue("@vatCategory", mycon.IsNull(item.vatCategory, DBNull.Value))
-                    cmd.Parameters.AddWithValue("@userID", mycon.IsNull(item.userID, Code.usr_id))
+                    cmd.Parameters.AddWithValue("@userID", mycon.IsNull(item.userID, Session.UsrId))
                     cmd.ExecuteNonQuery()
                 Next
             Next
@@ -1142,17 +1185,17 @@ VALUES (
                 cmd.Parameters.AddWithValue("@rep_perc", tr.RepPerc)
                 cmd.Parameters.AddWithValue("@comision_amt", tr.CommissionAmt)
                 cmd.Parameters.AddWithValue("@promotion_doc_ref", mycon.IsNull(tr.PromotionDocRef, DBNull.Value))
-                cmd.Parameters.AddWithValue("@branch_code", Code.Branch_Code)
+                cmd.Parameters.AddWithValue("@branch_code", Session.BranchCode)
                 cmd.Parameters.AddWithValue("@taxHeaderID", mycon.IsNull(tr.TaxHeaderId, 0))
                 cmd.Parameters.AddWithValue("@taxPercentage", mycon.IsNull(tr.TaxPercentage, 0))
                 cmd.Parameters.AddWithValue("@taxList", mycon.IsNull(tr.TaxList, DBNull.Value))
                 cmd.Parameters.AddWithValue("@taxValues", mycon.IsNull(tr.TaxValues, DBNull.Value))
                 cmd.Parameters.AddWithValue("@vatCategory", mycon.IsNull(tr.vatCategory, DBNull.Value))
-                cmd.Parameters.AddWithValue("@userID", mycon.IsNull(tr.userID, Code.usr_id))
+                cmd.Parameters.AddWithValue("@userID", mycon.IsNull(tr.userID, Session.UsrId))
                 cmd.Parameters.AddWithValue("@itemNote", mycon.IsNull(tr.itemNote, DBNull.Value))
-                cmd.Parameters.AddWithValue("@voidUserID", mycon.IsNull(tr.voidUserID, Code.usr_id))
+                cmd.Parameters.AddWithValue("@voidUserID", mycon.IsNull(tr.voidUserID, Session.UsrId))
                 cmd.Parameters.AddWithValue("@voidReason", mycon.IsNull(tr.voidReason, ""))
-                cmd.Parameters.AddWithValue("@voidPosID", mycon.IsNull(tr.voidPosId, Code.pos_id))
+                cmd.Parameters.AddWithValue("@voidPosID", mycon.IsNull(tr.voidPosId, Session.PosId))
                 ' Missing void details default to the current user, POS and the shift returned for
                 ' this bill.
                 cmd.Parameters.AddWithValue("@voidShiftID", mycon.IsNull(tr.voidShiftID, shift_id))
@@ -1191,16 +1234,16 @@ VALUES (
                     cmd.Parameters.AddWithValue("@rep_perc", item.RepPerc)
                     cmd.Parameters.AddWithValue("@comision_amt", item.CommissionAmt)
                     cmd.Parameters.AddWithValue("@promotion_doc_ref", mycon.IsNull(item.PromotionDocRef, DBNull.Value))
-                    cmd.Parameters.AddWithValue("@branch_code", Code.Branch_Code)
+                    cmd.Parameters.AddWithValue("@branch_code", Session.BranchCode)
                     cmd.Parameters.AddWithValue("@taxHeaderID", mycon.IsNull(item.TaxHeaderId, 0))
                     cmd.Parameters.AddWithValue("@taxPercentage", mycon.IsNull(item.TaxPercentage, 0))
                     cmd.Parameters.AddWithValue("@taxList", mycon.IsNull(item.TaxList, DBNull.Value))
                     cmd.Parameters.AddWithValue("@taxValues", mycon.IsNull(item.TaxValues, DBNull.Value))
                     cmd.Parameters.AddWithValue("@vatCategory", mycon.IsNull(item.vatCategory, DBNull.Value))
-                    cmd.Parameters.AddWithValue("@userID", mycon.IsNull(item.userID, Code.usr_id))
-                    cmd.Parameters.AddWithValue("@voidUserID", mycon.IsNull(item.voidUserID, Code.usr_id))
+                    cmd.Parameters.AddWithValue("@userID", mycon.IsNull(item.userID, Session.UsrId))
+                    cmd.Parameters.AddWithValue("@voidUserID", mycon.IsNull(item.voidUserID, Session.UsrId))
                     cmd.Parameters.AddWithValue("@voidReason", mycon.IsNull(item.voidReason, ""))
-                    cmd.Parameters.AddWithValue("@voidPosID", mycon.IsNull(item.voidPosId, Code.pos_id))
+                    cmd.Parameters.AddWithValue("@voidPosID", mycon.IsNull(item.voidPosId, Session.PosId))
                     cmd.Parameters.AddWithValue("@voidShiftID", mycon.IsNull(item.voidShiftID, shift_id))
 
                     cmd.ExecuteNonQuery()
@@ -1243,13 +1286,13 @@ VALUES (
         cmd.Parameters.AddWithValue("@rep_perc", dr.RepPerc)
         cmd.Parameters.AddWithValue("@comision_amt", dr.CommissionAmt)
         cmd.Parameters.AddWithValue("@promotion_doc_ref", mycon.IsNull(dr.PromotionDocRef, DBNull.Value))
-        cmd.Parameters.AddWithValue("@branch_code", Code.Branch_Code)
+        cmd.Parameters.AddWithValue("@branch_code", Session.BranchCode)
         cmd.Parameters.AddWithValue("@taxHeaderID", mycon.IsNull(dr.TaxHeaderId, 0))
         cmd.Parameters.AddWithValue("@taxPercentage", mycon.IsNull(dr.TaxPercentage, 0))
         cmd.Parameters.AddWithValue("@taxList", mycon.IsNull(dr.TaxList, DBNull.Value))
         cmd.Parameters.AddWithValue("@taxValues", mycon.IsNull(dr.TaxValues, DBNull.Value))
         cmd.Parameters.AddWithValue("@vatCategory", mycon.IsNull(dr.vatCategory, DBNull.Value))
-        cmd.Parameters.AddWithValue("@userID", mycon.IsNull(dr.userID, Code.usr_id))
+        cmd.Parameters.AddWithValue("@userID", mycon.IsNull(dr.userID, Session.UsrId))
         cmd.Parameters.AddWithValue("@itemNote", mycon.IsNull(dr.itemNote, DBNull.Value))
     End Sub
 
@@ -1271,7 +1314,7 @@ VALUES (
                 cmd.CommandText =
                 "DELETE FROM Transactions WITH (ROWLOCK)
  WHERE branch_code = @branch_code AND sub_tranid = @tranid AND bill_no=@billNo;"
-                cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Code.Branch_Code
+                cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Session.BranchCode
                 cmd.Parameters.Add("@tranid", SqlDbType.Int).Value = dt.TranId
                 cmd.Parameters.Add("@billNo", SqlDbType.Int).Value = dt.BillNo
                 cmd.ExecuteNonQuery()
@@ -1279,7 +1322,7 @@ VALUES (
                 cmd.CommandText =
 "DELETE FROM Transactions WITH (ROWLOCK)
  WHERE branch_code = @branch_code AND tranid = @tranid AND bill_no=@billNo;"
-                cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Code.Branch_Code
+                cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Session.BranchCode
                 cmd.Parameters.Add("@tranid", SqlDbType.Int).Value = dt.TranId
                 cmd.Parameters.Add("@billNo", SqlDbType.Int).Value = dt.BillNo
                 cmd.ExecuteNonQuery()
@@ -1319,7 +1362,7 @@ VALUES (
                         ' written back into the model.
                         cmd.Parameters.AddWithValue("@tranid", tr.TranId)
                         cmd.Parameters.AddWithValue("@return_from_bill", parts(0))
-                        cmd.Parameters.AddWithValue("@branch_code", Code.Branch_Code)
+                        cmd.Parameters.AddWithValue("@branch_code", Session.BranchCode)
                         cmd.Parameters.AddWithValue("@from_branch_code", parts(1))
                         cmd.Parameters.AddWithValue("@from_tranid", parts(2))
                         cmd.ExecuteNonQuery()
@@ -1338,7 +1381,7 @@ VALUES (
                     VALUES 
                     (@bill_no, @Branch_Code, @tranid, @cust_code, @age, @qty, @net_price, @kids_name, @in_time);"
                     cmd.Parameters.AddWithValue("@bill_no", newBillNo)
-                    cmd.Parameters.AddWithValue("@Branch_Code", Code.Branch_Code)
+                    cmd.Parameters.AddWithValue("@Branch_Code", Session.BranchCode)
                     cmd.Parameters.AddWithValue("@tranid", kid.TranId)
                     cmd.Parameters.AddWithValue("@cust_code", kid.CustomerCode)
                     cmd.Parameters.AddWithValue("@age", kid.Age)
@@ -1367,7 +1410,7 @@ VALUES (
                 cmd.Parameters.AddWithValue("@serial", mycon.IsNull(l.Serial, DBNull.Value))
                 cmd.Parameters.AddWithValue("@barcode", mycon.IsNull(l.Barcode, DBNull.Value))
                 cmd.Parameters.AddWithValue("@item_code", l.ItemCode)
-                cmd.Parameters.AddWithValue("@Branch_Code", Code.Branch_Code)
+                cmd.Parameters.AddWithValue("@Branch_Code", Session.BranchCode)
                 cmd.ExecuteNonQuery()
             Next
             Return True
@@ -1384,14 +1427,14 @@ VALUES (
                 cmd.CommandType = CommandType.Text
                 cmd.Parameters.AddWithValue("@bill_no", newBillNo)
                 cmd.Parameters.AddWithValue("@sales_date", shift_date)
-                cmd.Parameters.AddWithValue("@Branch_Code", Code.Branch_Code)
+                cmd.Parameters.AddWithValue("@Branch_Code", Session.BranchCode)
                 cmd.ExecuteNonQuery()
 
                 ' reload
                 cmd.CommandText = "SELECT voucher_note FROM bill_mast WHERE bill_no = @bill_no AND Branch_Code = @Branch_Code;"
                 cmd.Parameters.Clear()
                 cmd.Parameters.AddWithValue("@bill_no", newBillNo)
-                cmd.Parameters.AddWithValue("@Branch_Code", Code.Branch_Code)
+                cmd.Parameters.AddWithValue("@Branch_Code", Session.BranchCode)
                 Dim returnVal = cmd.ExecuteScalar()
                 If returnVal IsNot DBNull.Value AndAlso returnVal IsNot Nothing Then
                     model.Bill.VoucherNote = returnVal.ToString()
@@ -1413,11 +1456,11 @@ VALUES (
             If Submit_Mode = "Cash" Then
 
                 Dim totNetAmt As Double = model.Bill.NetAmt
-                Dim defCurName As String = Code.Default_Currency_Code
+                Dim defCurName As String = Session.CurrencyCode
                 Try
                     ' If the lookup finds no match or fails, the currency code itself is used as
                     ' the payment name.
-                    Dim rr = Code.dst_payment_method.Tables(0).Select("code='" & Code.Default_Currency_Code & "'")
+                    Dim rr = Code.dst_payment_method.Tables(0).Select("code='" & Session.CurrencyCode & "'")
                     If rr.Length > 0 Then defCurName = rr(0).Item("name").ToString
                 Catch ex As Exception
                     MsgBox("Payment name lookup failed: " & ex.Message, "ProcessPromotionsAndPayments", MsgBoxStyle.Critical)
@@ -1428,7 +1471,7 @@ VALUES (
                     .FcAmt = totNetAmt,
                     .LcAmt = totNetAmt,
                     .PaymentGiven = totNetAmt,
-                    .PayMode = Code.Default_Currency_Code,
+                    .PayMode = Session.CurrencyCode,
                     .PaymentName = defCurName
                     }
 
@@ -1532,8 +1575,8 @@ VALUES (
                         If(String.IsNullOrWhiteSpace(model?.Bill?.BillModeRef), String.Empty, model.Bill.BillModeRef)
             cmd.Parameters.AddWithValue("@round_amt", model.Bill.RoundAmt)
             cmd.Parameters.AddWithValue("@status", Status)
-            cmd.Parameters.AddWithValue("@branch_code", Code.Branch_Code)
-            cmd.Parameters.AddWithValue("@pos_id", Code.pos_id)
+            cmd.Parameters.AddWithValue("@branch_code", Session.BranchCode)
+            cmd.Parameters.AddWithValue("@pos_id", Session.PosId)
 
             cmd.ExecuteNonQuery()
 
@@ -1548,7 +1591,7 @@ VALUES (
                         cmd.CommandText = "UPDATE RestaurantTableTran SET tranStatus = 'P' WHERE billNo = @bill_no AND branchCode = @branch_code; "
 
                         cmd.Parameters.Add("@bill_no", SqlDbType.Int).Value = newBillNo
-                        cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Code.Branch_Code
+                        cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Session.BranchCode
                         cmd.ExecuteNonQuery()
                     Catch ex As Exception
                         MsgBox("Update RestaurantTableTran failed: " & ex.Message, MsgBoxStyle.Critical)
@@ -1569,7 +1612,7 @@ VALUES (
                     cmd.CommandType = CommandType.Text
                     cmd.Parameters.Clear()
                     cmd.Parameters.AddWithValue("@bill_no", newBillNo)
-                    cmd.Parameters.AddWithValue("@branch_code", Code.Branch_Code)
+                    cmd.Parameters.AddWithValue("@branch_code", Session.BranchCode)
                     cmd.ExecuteNonQuery()
                 End If
             End If
@@ -1593,8 +1636,8 @@ VALUES (
             cmd.CommandText = "generatepay"
             cmd.CommandType = CommandType.StoredProcedure
             cmd.Parameters.AddWithValue("@bill_no", SqlDbType.VarChar).Value = bill
-            cmd.Parameters.AddWithValue("@sales_date", SqlDbType.DateTime).Value = Format(CDate(sales_date), Code.GlobalDatedFromat)
-            cmd.Parameters.AddWithValue("@branch_code", SqlDbType.VarChar).Value = Code.Branch_Code
+            cmd.Parameters.AddWithValue("@sales_date", SqlDbType.DateTime).Value = Format(CDate(sales_date), Session.DateFormat)
+            cmd.Parameters.AddWithValue("@branch_code", SqlDbType.VarChar).Value = Session.BranchCode
             cmd.Parameters.AddWithValue("@shift_id", SqlDbType.Int).Value = shift_id
             ' A receipt voucher id of 0 or less is sent as NULL.
             cmd.Parameters.AddWithValue("@receipt_voucher_id", SqlDbType.Int).Value = If(receipt_voucher_id > 0, receipt_voucher_id, CType(DBNull.Value, Object))
@@ -1635,7 +1678,7 @@ VALUES (
         Try
 
             ' Get connection from pool; it will be returned to the pool when disposed.
-            Using conn = Code.GetConnection(60)
+            Using conn = OpenSessionConnection()
                 If conn Is Nothing Then Exit Sub
 
                 Using cmd As New SqlCommand("
@@ -1649,7 +1692,7 @@ VALUES (
                     cmd.CommandTimeout = 0
 
                     cmd.Parameters.Add("@bill_no", SqlDbType.Int).Value = minus_bill_no
-                    cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Code.Branch_Code
+                    cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Session.BranchCode
 
                     ' SequentialAccess means columns must be read strictly in ordinal order (0, 1,
                     ' 2, 3, 4), as the loop below does. Reading a lower column after a higher one,
@@ -1665,8 +1708,8 @@ VALUES (
 
                             cmdins.Parameters.Add("@Qty", SqlDbType.Decimal)
                             cmdins.Parameters.Add("@Barcode", SqlDbType.VarChar, 50)
-                            cmdins.Parameters.Add("@LocID", SqlDbType.VarChar, 50).Value = Code.Default_Location_Code
-                            cmdins.Parameters.Add("@User", SqlDbType.Int).Value = Code.usr_id
+                            cmdins.Parameters.Add("@LocID", SqlDbType.VarChar, 50).Value = Session.LocationCode
+                            cmdins.Parameters.Add("@User", SqlDbType.Int).Value = Session.UsrId
                             cmdins.Parameters.Add("@BillNo", SqlDbType.Int).Value = minus_bill_no
                             cmdins.Parameters.Add("@DocDate", SqlDbType.Date).Value = shift_date
                             ' The month is sent as two characters (3 becomes "03") and the year as
