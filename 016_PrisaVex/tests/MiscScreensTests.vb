@@ -31,4 +31,36 @@ Public Class MiscScreensTests
         Assert.DoesNotContain("Dye", html)
     End Sub
 
+    ''' <summary>Rows of the first table point at the second (child, header).</summary>
+    Private Shared ReadOnly ChildHeader As String(,) = {
+        {"transactions", "bill_mast"}, {"transactionsvoid", "bill_mast"}, {"pos_bill_payment", "bill_mast"}, {"pos_kids_tran", "bill_mast"},
+        {"pos_return_bill", "bill_mast"}, {"hold_trans", "bill_mast"}, {"cust_tran_details", "cust_tran"}, {"custtranpaymentdetails", "cust_tran"},
+        {"bill_vouchers", "vouch_master"}, {"vouch_master", "vouch_master_header"}, {"maintainance_details_required", "maintainance_details"},
+        {"sc_bar_code", "sc_mast"}, {"so_sales_detail", "sc_mast"}, {"sc_qty", "sc_mast"}, {"sc_tran", "sc_sthd"}, {"cost_tran", "sc_sthd"}, {"sc_stdl", "sc_sthd"},
+        {"scstocktaketrans", "scstocktakemaster"}, {"sc_trln", "sc_trhd"}, {"so_in_serials", "sc_trhd"}, {"pos_short_items", "pos_short_groups"},
+        {"po_grn_serials", "po_grn_header"}, {"po_grn_detail", "po_grn_header"}, {"po_po_detail", "po_po_header"}, {"po_land_cost_details", "po_land_cost_header"},
+        {"po_pr_detail", "po_pr_header"}, {"acc_payment_voucher_details", "acc_payment_voucher_header"}, {"acc_receipt_voucher_details", "acc_receipt_voucher_header"},
+        {"so_in_serials", "so_in_header"}, {"sc_doc_terms", "so_in_header"}, {"so_in_detail", "so_in_header"}, {"so_so_detail", "so_so_header"},
+        {"cust_address_master", "cust_master"}, {"acc_trans_master", "acc_tran_header"}, {"acc_pdc_history", "acc_pdc_master"},
+        {"hr_salary_details", "hr_salary_header"}, {"hr_salary_allow_dedu", "hr_salary_header"}}
+
+    <Fact>
+    Public Sub EveryDataResetBoxClearsTablesChildrenBeforeHeaders()
+        Using f As New frm_initializing_data
+            ' The boxes as the reset's Start button lists them, the Everything box (Tag 0) aside.
+            Dim boxes = New ControlsCollection(f).Controls.OfType(Of System.Windows.Forms.CheckBox)().Where(Function(c) CInt(c.Tag) > 0).ToList()
+            Assert.Equal(30, boxes.Count)
+            For Each box In boxes
+                Dim tables As String() = Nothing
+                Assert.True(frm_initialize_data_progress.TablesByCode.TryGetValue(CInt(box.Tag), tables), box.Text)
+                Dim names = tables.Select(Function(t) t.Split(" "c)(0).ToLowerInvariant()).ToList()
+                Assert.NotEmpty(names)
+                For i = 0 To ChildHeader.GetLength(0) - 1
+                    Dim child = names.IndexOf(ChildHeader(i, 0)), header = names.IndexOf(ChildHeader(i, 1))
+                    Assert.False(child >= 0 AndAlso header >= 0 AndAlso child > header, box.Text & ": " & ChildHeader(i, 0) & " after " & ChildHeader(i, 1))
+                Next
+            Next
+        End Using
+    End Sub
+
 End Class
