@@ -175,7 +175,7 @@ Partial Public Class SALES_INVOICE_old
             Dim frm As New frm_change_payment_method
             frm.txt_cust_code.Text = txt_cust_code.Text
             frm.txt_cust_name.Text = txt_cust_name.Text
-            Dim qur As String = "select payment_acc_ref,cust_code,(select acc_ref from cust_master where code=cust_code) as cust_acc_ref,'' as receipt_voucher from SO_IN_HEADER where doc_ref='" & txt_doc_ref.Text.Replace("'", "''") & "'"
+            Dim qur As String = "select payment_acc_ref,cust_code,(select acc_ref from cust_master where code=cust_code) as cust_acc_ref,'' as receipt_voucher from SO_IN_HEADER where doc_ref=@doc_ref"
             frm.Load_doc_info(txt_doc_ref.Text, qur)
             If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
                 'get doc acc info

@@ -6,12 +6,13 @@ Public Class frm_change_payment_method
     Public Property cust_acc_ref As String = Nothing
     ''' <summary>
     ''' Runs the caller's query and keeps only the first row, which needs the columns cust_code,
-    ''' payment_acc_ref, receipt_voucher and cust_acc_ref. Call it before the form is shown, because
-    ''' Load reads Payment only once.
+    ''' payment_acc_ref, receipt_voucher and cust_acc_ref; doc_ref is the query's @doc_ref. Call it
+    ''' before the form is shown, because Load reads Payment only once.
     ''' </summary>
     Function Load_doc_info(doc_ref As String, sql As String)
         Try
             Dim Cmd As New SqlCommand(sql, Connect)
+            Cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
             Dim dt As New DataTable
             dt.Load(Cmd.ExecuteReader())
             If dt.Rows.Count > 0 Then
