@@ -25,6 +25,7 @@ Public Class frmsplash
             ' The shared library loads tax headers and order modes from the same connection.
             Dim sharedLayer As New LanriDex.LanriDex()
             load_System_parameters()
+            load_company_master()
             SetStatus("Loading payment methods...")
             load_payment_methode()
             load_mail_sender()
@@ -112,7 +113,10 @@ Public Class frmsplash
     ''' <summary>
     ''' The tenders of the payment screens: each active currency (its code, rate and decimals, so
     ''' cash in the default currency is the currency's own row) and each active payment_method row;
-    ''' and the cash-amount shortcuts, the denominations of each currency.
+    ''' and the cash-amount shortcuts, the denominations of each currency. Code.paymentMethods
+    ''' tags them as bill payments do (PAYMODETYPE C for a currency, O for a payment method);
+    ''' Code.dst_payment_method holds the same tenders as the payment screen reads them (trantype
+    ''' O for a currency, P for a payment method, the picture in icon).
     ''' </summary>
     Public Sub load_payment_methode()
         Try
@@ -120,29 +124,43 @@ Public Class frmsplash
             Dim shortcuts As New List(Of PaymentShortcutInfo)()
             Using con As SqlConnection = GetConnection(60)
                 If con Is Nothing Then Return
-                Using cmd As New SqlCommand("SELECT code, name, RATE, trn, acc_ref, curr_digit, img FROM curr_master WHERE ISNULL(active, 0) = 1;", con)
+                Using cmd As New SqlCommand("SELECT code, name, RATE, acc_ref, curr_digit, img FROM curr_master WHERE ISNULL(active, 0) = 1;", con)
                     Using r As SqlDataReader = cmd.ExecuteReader()
                         While r.Read()
                             methods.Add(New PaymentMethodInfo With {
                                 .Code = r("code").ToString(), .Name = r("name").ToString(),
-                                .Rate = CDec(mycon.IsNull(r("RATE"), 1)), .TranType = r("trn").ToString(),
+                                .Rate = CDec(mycon.IsNull(r("RATE"), 1)), .TranType = "C",
                                 .AccRef = r("acc_ref").ToString(), .CurrDigit = CInt(mycon.IsNull(r("curr_digit"), 0)),
                                 .Img = If(IsDBNull(r("img")), Nothing, r("img"))})
                         End While
                     End Using
                 End Using
-                Using cmd As New SqlCommand("SELECT code, name, pay_type, trn, assign_to, acc_ref, charge_perc, requirecardref, img FROM payment_method WHERE ISNULL(active, 0) = 1 ORDER BY ORD;", con)
+                Using cmd As New SqlCommand("SELECT code, name, pay_type, assign_to, acc_ref, charge_perc, requirecardref, img FROM payment_method WHERE ISNULL(active, 0) = 1 ORDER BY ORD;", con)
                     Using r As SqlDataReader = cmd.ExecuteReader()
                         While r.Read()
                             methods.Add(New PaymentMethodInfo With {
                                 .Code = r("code").ToString(), .Name = r("name").ToString(), .Rate = 1D,
-                                .PayType = r("pay_type").ToString(), .TranType = r("trn").ToString(),
+                                .PayType = r("pay_type").ToString(), .TranType = "O",
                                 .AssignTo = r("assign_to").ToString(), .AccRef = r("acc_ref").ToString(),
                                 .ChargePerc = CDec(mycon.IsNull(r("charge_perc"), 0)),
                                 .RequireCardRef = CBool(mycon.IsNull(r("requirecardref"), False)),
                                 .Img = If(IsDBNull(r("img")), Nothing, r("img"))})
                         End While
                     End Using
+                End Using
+                ' assign_to and requirecardref are never NULL, so the screen's filter on
+                ' assign_to keeps the currencies.
+                Using da As New SqlDataAdapter(
+"SELECT code, name, RATE AS rate, 'O' AS trantype, '' AS assign_to, acc_ref, curr_digit, CONVERT(bit, 0) AS requirecardref, img
+ FROM curr_master WHERE ISNULL(active, 0) = 1
+ UNION ALL
+ SELECT code, name, 1, 'P', ISNULL(assign_to, ''), acc_ref, 0, ISNULL(requirecardref, 0), img
+ FROM payment_method WHERE ISNULL(active, 0) = 1
+ ORDER BY trantype;", con)
+                    Dim ds As New DataSet()
+                    da.Fill(ds, "payment_method")
+                    AddPaymentMethodIcons(ds.Tables(0))
+                    Code.dst_payment_method = ds
                 End Using
                 Using cmd As New SqlCommand("SELECT name, RATE, curr_code FROM denom_master WHERE ISNULL(DELFLAG, 'N') <> 'Y' ORDER BY RATE;", con)
                     Using r As SqlDataReader = cmd.ExecuteReader()
@@ -158,6 +176,94 @@ Public Class frmsplash
             Code.MsgBox("load_payment_methode: " & ex.Message, MsgBoxStyle.Critical, "load_payment_methode", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Adds the icon column the payment screen shows on its cards and entry dialogs: the picture
+    ''' stored in img. A tender without a picture, or with bytes that are no picture, has none.
+    ''' </summary>
+    Public Shared Sub AddPaymentMethodIcons(table As DataTable)
+        table.Columns.Add("icon", GetType(Image))
+        For Each row As DataRow In table.Rows
+            Dim picture As Image = ReadPicture(TryCast(row("img"), Byte()))
+            If picture IsNot Nothing Then row("icon") = picture
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The picture the bytes hold, or Nothing when there are none or they are no picture.
+    ''' </summary>
+    Private Shared Function ReadPicture(bytes As Byte()) As Image
+        If bytes Is Nothing OrElse bytes.Length = 0 Then Return Nothing
+        Try
+            Using ms As New MemoryStream(bytes)
+                Using picture As Image = Image.FromStream(ms)
+                    ' A copy, so the stream can close.
+                    Return New Bitmap(picture)
+                End Using
+            End Using
+        Catch ex As ArgumentException
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The company the program runs for, the first company_master row not deleted: its code
+    ''' (Code.companyid), VAT number, country code (as HR_NAT_MASTER.Alpha2code) and its logo,
+    ''' from company_logo (logotype "logo") or else the row's Hdrimg.
+    ''' </summary>
+    Public Sub load_company_master()
+        Try
+            Using con As SqlConnection = GetConnection(60)
+                If con Is Nothing Then Return
+                Dim logo As Byte() = Nothing
+                Using cmd As New SqlCommand("SELECT TOP 1 code, company_vat_ref, country, Hdrimg FROM company_master WHERE ISNULL(delflag, 'N') <> 'Y' ORDER BY code;", con)
+                    Using r As SqlDataReader = cmd.ExecuteReader()
+                        If Not r.Read() Then Return
+                        Code.companyid = r("code").ToString().Trim()
+                        Code.Company_Vat_Ref = r("company_vat_ref").ToString().Trim()
+                        Code.DefaultCountryCode = r("country").ToString().Trim()
+                        logo = TryCast(r("Hdrimg"), Byte())
+                    End Using
+                End Using
+                Try
+                    Using cmd As New SqlCommand("SELECT TOP 1 logo FROM company_logo WHERE company_code = @code AND logotype = @logotype;", con)
+                        cmd.Parameters.Add("@code", SqlDbType.NVarChar, 50).Value = Code.companyid
+                        cmd.Parameters.Add("@logotype", SqlDbType.NVarChar, 20).Value = "logo"
+                        Dim stored As Byte() = TryCast(cmd.ExecuteScalar(), Byte())
+                        If stored IsNot Nothing AndAlso stored.Length > 0 Then logo = stored
+                    End Using
+                Catch ex As SqlException
+                    ' A database without company_logo keeps the Hdrimg logo.
+                    AppErrorLogger.LogException("frmsplash.load_company_master", ex, "company_logo was not read; Hdrimg is used.")
+                End Try
+                Code.company_logo_path = SaveCompanyLogo(AppDomain.CurrentDomain.BaseDirectory, Code.companyid, logo)
+            End Using
+        Catch ex As Exception
+            Code.MsgBox("load_company_master: " & ex.Message, MsgBoxStyle.Critical, "load_company_master", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The logo file the receipts, reports and main window open (Code.company_logo_path): the
+    ''' stored picture written to "company code.logo" in the folder, where the shared library's
+    ''' bill header also reads *.logo. Without a stored picture a *.logo file already there
+    ''' serves; without either, "".
+    ''' </summary>
+    Public Shared Function SaveCompanyLogo(folder As String, companyCode As String, logo As Byte()) As String
+        Dim picture As Image = ReadPicture(logo)
+        If picture IsNot Nothing Then
+            picture.Dispose()
+            Dim logoPath As String = Path.Combine(folder, If(String.IsNullOrWhiteSpace(companyCode), "company", companyCode) & ".logo")
+            Try
+                File.WriteAllBytes(logoPath, logo)
+                Return logoPath
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                AppErrorLogger.LogException("frmsplash.SaveCompanyLogo", ex)
+            End Try
+        End If
+        Dim existing As String() = Directory.GetFiles(folder, "*.logo")
+        Return If(existing.Length > 0, existing(0), "")
+    End Function
 
     ''' <summary>
     ''' The mail senders; FullName is what the sender pickers show.
@@ -221,7 +327,9 @@ Public Class frmsplash
     End Sub
 
     ''' <summary>
-    ''' The rights of the signed-in role, read by Get_New_User_Right_System.
+    ''' The rights of the signed-in role, read by Get_New_User_Right_System; and in Code.USRSET its
+    ''' privilege codes (table ROLE_PRIV, the code in column 0, read by Validation's SETPRIV*) and
+    ''' its desktop pages (table desktop, column page_id, read by the main menu).
     ''' </summary>
     Public Sub Load_User_Rightes()
         Try
@@ -234,6 +342,16 @@ Public Class frmsplash
                         da.Fill(dt)
                     End Using
                     Code.dt_New_User_Right_System = dt
+                End Using
+                Using cmd As New SqlCommand("SELECT PRIV_CODE FROM ROLE_PRIV WHERE ROLE_CODE = @role; SELECT report_id AS page_id FROM sys_desktop_rolles WHERE roll_code = @role;", con)
+                    cmd.Parameters.Add("@role", SqlDbType.VarChar, 50).Value = If(Code.role, "")
+                    Dim ds As New DataSet()
+                    Using da As New SqlDataAdapter(cmd)
+                        da.TableMappings.Add("Table", "ROLE_PRIV")
+                        da.TableMappings.Add("Table1", "desktop")
+                        da.Fill(ds)
+                    End Using
+                    Code.USRSET = ds
                 End Using
             End Using
         Catch ex As Exception
