@@ -47,9 +47,9 @@ Public Class BackupRetentionService
 
         ' Names are compared after CleanFileName and upper-casing. A file matches when its
         ' base name starts with the company and database names joined by a space, or with the
-        ' database name followed by a space.
+        ' database name, followed by a space either way (as BuildBackupFilePath names them).
         If companyPart.Length > 0 Then
-            Dim fullPrefix = (companyPart & " " & databasePart).Trim()
+            Dim fullPrefix = companyPart & " " & databasePart & " "
             If baseName.StartsWith(fullPrefix, StringComparison.OrdinalIgnoreCase) Then Return True
         End If
 

@@ -40,6 +40,16 @@ Public Class RetentionAndFileNameTests
     End Sub
 
     <Fact>
+    Public Sub ApplyRetention_LeavesTheFilesOfADatabaseWhoseNameStartsWithItsOwn()
+        MakeFiles("Shop ait_erp 1.bak", "Shop ait 1.bak", "Shop ait_erp 2.bak", "Shop ait 2.bak",
+                  "Shop ait_erp 3.bak", "Shop ait 3.bak", "Shop ait_erp 4.bak")
+
+        Call New BackupRetentionService().ApplyRetention(folder, "ait", "Shop", 2)
+
+        Assert.Equal({"Shop ait 2.bak", "Shop ait 3.bak", "Shop ait_erp 1.bak", "Shop ait_erp 2.bak", "Shop ait_erp 3.bak", "Shop ait_erp 4.bak"}, Remaining())
+    End Sub
+
+    <Fact>
     Public Sub ApplyRetention_KeepsOneFileForACountBelowOneAndDeletesNothingWithoutADatabase()
         MakeFiles("Sales 1.bak", "Sales 2.bak", "Sales 3.bak")
 
