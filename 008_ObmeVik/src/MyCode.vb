@@ -77,14 +77,15 @@ Module MyCode
 
     ''' <summary>
     ''' Start of ObmeVik.exe: loads the saved RETA connection; while there is none, or its server
-    ''' cannot be reached, the reconnect popup counts down and retries; then the scan prompt shows.
+    ''' cannot be reached, the reconnect popup counts down and retries; then the scan prompt shows
+    ''' as a dialog, which Enter closes with OK.
     ''' </summary>
     <STAThread>
     Public Sub Main()
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         If Not LoadConnectionFile() OrElse Not IsSqlServerAvailable() Then popup.ShowDialog()
-        Application.Run(New frmscannow())
+        Call New frmscannow().ShowDialog()
     End Sub
 
     Public Function Get_Connection(Optional frm As Form = Nothing) As SqlClient.SqlConnection

@@ -18,8 +18,9 @@ Public Class frmConnectionPopup
             ' keep ticking behind it.
             Timer1.Stop()
 
-            ' On success the timer stays stopped and the form stays open.
+            ' On success the timer stays stopped and the popup closes with OK.
             If TryReconnect() Then
+                DialogResult = DialogResult.OK
             Else
                 ' Connection failed, reset counter and continue
                 counter = 60

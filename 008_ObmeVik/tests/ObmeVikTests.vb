@@ -16,6 +16,26 @@ Public Class ObmeVikTests
     End Sub
 
     <Fact>
+    Public Sub AServerThatAnswersIsAvailableAndTheRetryClosesThePopupWithOk()
+        Using server As New LoginOnlySqlServer()
+            MyCode.con = New MyCode.Connection_details With {.servername = server.ServerName, .databasename = "ait_erp", .userid = "sa", .password = "x"}
+            Try
+                Assert.True(MyCode.IsSqlServerAvailable())
+                Using popup As New frmConnectionPopup()
+                    CallHandler(popup, "frmConnectionPopup_Load", EventArgs.Empty)
+                    For tick = 1 To 60
+                        CallHandler(popup, "Timer1_Tick", EventArgs.Empty)
+                    Next
+                    Assert.Equal(DialogResult.OK, popup.DialogResult)
+                    Assert.False(popup.Timer1.Enabled)
+                End Using
+            Finally
+                MyCode.con = Nothing
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ThePopupCountsDownThenRetriesAndStartsAgainWhenNoConnectionComes()
         ' No profile loaded: the retry gives no connection and shows no message.
         MyCode.con = Nothing
@@ -38,10 +58,13 @@ Public Class ObmeVikTests
     End Sub
 
     <Fact>
-    Public Sub EnterAnswersTheScanPromptWithOk()
+    Public Sub EnterAfterAScanClosesThePromptShownAsMainShowsItWithOk()
         Using prompt As New frmscannow()
-            CallHandler(prompt, "frmscannow_KeyDown", New KeyEventArgs(Keys.Enter))
-            Assert.Equal(DialogResult.OK, prompt.DialogResult)
+            AddHandler prompt.Shown, Sub()
+                                         prompt.TextBox1.Text = "6291041500213"
+                                         CallHandler(prompt, "frmscannow_KeyDown", New KeyEventArgs(Keys.Enter))
+                                     End Sub
+            Assert.Equal(DialogResult.OK, prompt.ShowDialog())
         End Using
     End Sub
 End Class
