@@ -262,7 +262,7 @@ Public Class MyRegistery
 
             Dim connection_key As RegistryKey = Get_Connection_Registery_Key()
             Dim arr_strs As String() = connection_key.GetSubKeyNames()
-            Dim ind As Integer = Array.FindIndex(Of String)(arr_strs, Function(m) m = x)
+            Dim ind As Integer = Array.FindIndex(Of String)(arr_strs, Function(m) String.Equals(m, x, StringComparison.OrdinalIgnoreCase))
             If ind <> -1 Then
                 connection_key.OpenSubKey(x, True).SetValue("Server_Name", Server_Name)
                 connection_key.OpenSubKey(x, True).SetValue("Database_Name", Database_Name)
@@ -432,7 +432,7 @@ Public Class MyRegistery
                 Dim arr_strs As String() = connection_key.GetSubKeyNames()
 
 
-                Dim ind As Integer = Array.FindIndex(arr_strs, Function(m) m = x)
+                Dim ind As Integer = Array.FindIndex(arr_strs, Function(m) String.Equals(m, x, StringComparison.OrdinalIgnoreCase))
                 If ind = -1 Then
                     ' value does not exist
                     'Fill x to create new Connection
@@ -449,7 +449,8 @@ Public Class MyRegistery
     End Function
     ''' <summary>
     ''' The loop repeats only when AutoRename replaces a taken name. Every other path returns or
-    ''' leaves the loop, and any exception ends in Nothing.
+    ''' leaves the loop, and any exception ends in Nothing. Key names compare without case, as the
+    ''' registry holds them (Mono lists them in lower case).
     ''' </summary>
     Public Function Add_New_Connection(Connection_Name As String, Server_Name As String, Database_Name As String, User As String, Password As String, Version As String, License_Type As String, app_path As String, Optional AutoRename As Boolean = False) As SolviLorConnection
         Dim x As String = Connection_Name
@@ -458,7 +459,7 @@ Public Class MyRegistery
 
                 Dim connection_key As RegistryKey = Get_Connection_Registery_Key()
                 Dim arr_strs As String() = connection_key.GetSubKeyNames()
-                Dim ind As Integer = Array.FindIndex(arr_strs, Function(m) m = x)
+                Dim ind As Integer = Array.FindIndex(arr_strs, Function(m) String.Equals(m, x, StringComparison.OrdinalIgnoreCase))
                 If ind = -1 Then
                     ' value does not exist
                     connection_key.CreateSubKey(x)

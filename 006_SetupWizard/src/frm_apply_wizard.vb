@@ -248,12 +248,13 @@ Public Class frm_apply_wizard
     End Function
 
     Private Sub RegisterFreshConnection(connectionName As String, serverName As String, databaseName As String, userId As String, password As String, applicationVersion As String, installPath As String)
-        ' The connection is added at most once per Run, and Run resets the flag.
+        ' The connection is added at most once per Run, and Run resets the flag. When the name is
+        ' taken it is registered under a new one (PrisaVex1...), which the file step then updates.
         If connectionRegistered Then
             Return
         End If
 
-        code.frm_conn.Add_New_Connection_Verified(connectionName, serverName, databaseName, userId, password, applicationVersion, "RETA", installPath, True)
+        mycon.con.Connectionname = code.frm_conn.Add_New_Connection_Verified(connectionName, serverName, databaseName, userId, password, applicationVersion, "RETA", installPath, True).Connection_Name
         connectionRegistered = True
     End Sub
 

@@ -1,14 +1,23 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Calls the wizard's own private steps (argument parsing, GO splitting) the way its entry points
-''' call them.
+''' Calls the wizard's own private steps (argument parsing, GO splitting, connection registration)
+''' the way its entry points and screens call them.
 ''' </summary>
 Friend Module ProgramCode
     Friend Function CallPrivate(type As Type, name As String, ParamArray args As Object()) As Object
         Dim method = type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static)
         Try
             Return method.Invoke(Nothing, args)
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Function
+
+    Friend Function CallPrivateOn(target As Object, name As String, ParamArray args As Object()) As Object
+        Dim method = target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Try
+            Return method.Invoke(target, args)
         Catch ex As TargetInvocationException
             Throw ex.InnerException
         End Try
