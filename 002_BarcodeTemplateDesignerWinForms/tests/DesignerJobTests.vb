@@ -58,6 +58,35 @@ Public Class DesignerJobTests
         Return DirectCast(Field(form, "_template").GetValue(form), LabelTemplate)
     End Function
 
+    Private Shared Function Member(form As FrmTemplateDesigner, name As String) As Object
+        Return GetType(FrmTemplateDesigner).GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(form)
+    End Function
+
+    <Fact>
+    Public Sub Toolbar_toolbox_canvas_quick_editor_preset_and_layer_menu_reach_their_handlers()
+        Using form = NewDesigner()
+            form.Show()
+            DirectCast(Member(form, "btnAddText"), ToolStripButton).PerformClick()
+            DirectCast(Member(form, "_btnToolBarcode"), Button).PerformClick()
+            Assert.IsType(Of TextElement)(CurrentTemplate(form).Elements(4))
+            Assert.IsType(Of BarcodeElement)(CurrentTemplate(form).Elements(5))
+
+            ' Selecting on the canvas puts the element in the property grid; a quick editor moves it.
+            Dim barcode = CurrentTemplate(form).Elements(2)
+            DirectCast(Member(form, "_canvas"), BarcodeTemplate.Designer.WinForms.Controls.LabelDesignerCanvas).SelectSingleElement(barcode)
+            Assert.Same(barcode, DirectCast(Member(form, "_propertyGrid"), PropertyGrid).SelectedObject)
+            DirectCast(Member(form, "_nudQuickX"), NumericUpDown).Value = 3D
+            Assert.Equal(3D, barcode.Xmm)
+            DirectCast(Member(form, "_lstPresets"), ListBox).SelectedItem = "Barcode without text"
+            ' The Presets pane is not the one showing, so its button is clicked through OnClick.
+            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Member(form, "_btnApplyPreset"), {EventArgs.Empty})
+            Assert.False(DirectCast(barcode, BarcodeElement).ShowText)
+
+            DirectCast(Member(form, "mnuLayerDelete"), ToolStripMenuItem).PerformClick()
+            Assert.DoesNotContain(barcode, CurrentTemplate(form).Elements)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Adding_an_element_can_be_undone_and_redone()
         Using form = NewDesigner()

@@ -75,139 +75,139 @@ Partial Public Class FrmTemplateDesigner
         BindTemplate(False)
     End Sub
 
-    Private Sub btnNew_Click(sender As Object, e As EventArgs)
+    Private Sub btnNew_Click(sender As Object, e As EventArgs) Handles btnNew.Click
         NewTemplate()
     End Sub
 
-    Private Sub btnOpen_Click(sender As Object, e As EventArgs)
+    Private Sub btnOpen_Click(sender As Object, e As EventArgs) Handles btnOpen.Click
         OpenTemplateXml()
     End Sub
 
-    Private Sub btnSave_Click(sender As Object, e As EventArgs)
+    Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         SaveTemplateXml(False)
     End Sub
 
-    Private Sub btnSaveAs_Click(sender As Object, e As EventArgs)
+    Private Sub btnSaveAs_Click(sender As Object, e As EventArgs) Handles btnSaveAs.Click
         SaveTemplateXml(True)
     End Sub
 
-    Private Sub btnRecovery_Click(sender As Object, e As EventArgs)
+    Private Sub btnRecovery_Click(sender As Object, e As EventArgs) Handles _btnRecovery.Click
         ShowRecoveryManager()
     End Sub
 
-    Private Sub btnSqlTemplates_Click(sender As Object, e As EventArgs)
+    Private Sub btnSqlTemplates_Click(sender As Object, e As EventArgs) Handles _btnSqlTemplates.Click
         ShowTemplateBrowser()
     End Sub
 
-    Private Sub btnItemLookup_Click(sender As Object, e As EventArgs)
+    Private Sub btnItemLookup_Click(sender As Object, e As EventArgs) Handles _btnItemLookup.Click
         ShowItemLookup()
     End Sub
 
-    Private Sub btnUndo_Click(sender As Object, e As EventArgs)
+    Private Sub btnUndo_Click(sender As Object, e As EventArgs) Handles _btnUndo.Click
         UndoTemplateChange()
     End Sub
 
-    Private Sub btnRedo_Click(sender As Object, e As EventArgs)
+    Private Sub btnRedo_Click(sender As Object, e As EventArgs) Handles _btnRedo.Click
         RedoTemplateChange()
     End Sub
 
-    Private Sub btnAddText_Click(sender As Object, e As EventArgs)
+    Private Sub btnAddText_Click(sender As Object, e As EventArgs) Handles btnAddText.Click, _btnToolText.Click
         AddTextElement()
     End Sub
 
-    Private Sub btnAddBarcode_Click(sender As Object, e As EventArgs)
+    Private Sub btnAddBarcode_Click(sender As Object, e As EventArgs) Handles btnAddBarcode.Click, _btnToolBarcode.Click
         AddBarcodeElement()
     End Sub
 
-    Private Sub btnAddImage_Click(sender As Object, e As EventArgs)
+    Private Sub btnAddImage_Click(sender As Object, e As EventArgs) Handles btnAddImage.Click, _btnToolImage.Click
         AddImageElement()
     End Sub
 
-    Private Sub btnAddRect_Click(sender As Object, e As EventArgs) Handles btnAddRect.Click
+    Private Sub btnAddRect_Click(sender As Object, e As EventArgs) Handles btnAddRect.Click, _btnToolRectangle.Click
         AddRectangleElement()
     End Sub
 
-    Private Sub btnAddLine_Click(sender As Object, e As EventArgs) Handles btnAddLine.Click
+    Private Sub btnAddLine_Click(sender As Object, e As EventArgs) Handles btnAddLine.Click, _btnToolLine.Click
         AddLineElement()
     End Sub
 
-    Private Sub btnToolProductName_Click(sender As Object, e As EventArgs)
+    Private Sub btnToolProductName_Click(sender As Object, e As EventArgs) Handles _btnToolProductName.Click
         AddProductNameElement()
     End Sub
 
-    Private Sub btnToolPrice_Click(sender As Object, e As EventArgs)
+    Private Sub btnToolPrice_Click(sender As Object, e As EventArgs) Handles _btnToolPrice.Click
         AddPriceElement()
     End Sub
 
-    Private Sub btnToolQr_Click(sender As Object, e As EventArgs)
+    Private Sub btnToolQr_Click(sender As Object, e As EventArgs) Handles _btnToolQr.Click
         AddQrCodeElement()
     End Sub
 
-    Private Sub btnToolBorder_Click(sender As Object, e As EventArgs)
+    Private Sub btnToolBorder_Click(sender As Object, e As EventArgs) Handles _btnToolBorder.Click
         AddBorderElement()
     End Sub
 
-    Private Sub btnCopy_Click(sender As Object, e As EventArgs)
+    Private Sub btnCopy_Click(sender As Object, e As EventArgs) Handles _btnCopy.Click
         CopySelectedElements()
     End Sub
 
-    Private Sub btnPaste_Click(sender As Object, e As EventArgs)
+    Private Sub btnPaste_Click(sender As Object, e As EventArgs) Handles _btnPaste.Click
         PasteClipboardElements()
     End Sub
 
-    Private Sub btnDuplicate_Click(sender As Object, e As EventArgs)
+    Private Sub btnDuplicate_Click(sender As Object, e As EventArgs) Handles _btnDuplicate.Click
         DuplicateSelectedElements()
     End Sub
 
-    Private Sub btnBackward_Click(sender As Object, e As EventArgs)
+    Private Sub btnBackward_Click(sender As Object, e As EventArgs) Handles _btnBackward.Click
         MoveSelectedElements(-1)
     End Sub
 
-    Private Sub btnForward_Click(sender As Object, e As EventArgs)
+    Private Sub btnForward_Click(sender As Object, e As EventArgs) Handles _btnForward.Click
         MoveSelectedElements(1)
     End Sub
 
-    Private Sub btnDelete_Click(sender As Object, e As EventArgs)
+    Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles _btnDelete.Click
         DeleteSelectedElements()
     End Sub
 
-    Private Sub btnToggleLock_Click(sender As Object, e As EventArgs)
+    Private Sub btnToggleLock_Click(sender As Object, e As EventArgs) Handles _btnToggleLock.Click
         ToggleSelectedLocked()
     End Sub
 
-    Private Sub btnToggleVisible_Click(sender As Object, e As EventArgs)
+    Private Sub btnToggleVisible_Click(sender As Object, e As EventArgs) Handles _btnToggleVisible.Click
         ToggleSelectedVisible()
     End Sub
 
-    Private Sub CanvasCopy_Click(sender As Object, e As EventArgs)
+    Private Sub CanvasCopy_Click(sender As Object, e As EventArgs) Handles mnuCanvasCopy.Click
         CopySelectedElements()
     End Sub
 
-    Private Sub CanvasPaste_Click(sender As Object, e As EventArgs)
+    Private Sub CanvasPaste_Click(sender As Object, e As EventArgs) Handles mnuCanvasPaste.Click
         PasteClipboardElements()
     End Sub
 
-    Private Sub CanvasDuplicate_Click(sender As Object, e As EventArgs)
+    Private Sub CanvasDuplicate_Click(sender As Object, e As EventArgs) Handles mnuCanvasDuplicate.Click
         DuplicateSelectedElements()
     End Sub
 
-    Private Sub CanvasDelete_Click(sender As Object, e As EventArgs)
+    Private Sub CanvasDelete_Click(sender As Object, e As EventArgs) Handles mnuCanvasDelete.Click
         DeleteSelectedElements()
     End Sub
 
-    Private Sub CanvasForward_Click(sender As Object, e As EventArgs)
+    Private Sub CanvasForward_Click(sender As Object, e As EventArgs) Handles mnuCanvasForward.Click
         MoveSelectedElements(1)
     End Sub
 
-    Private Sub CanvasBackward_Click(sender As Object, e As EventArgs)
+    Private Sub CanvasBackward_Click(sender As Object, e As EventArgs) Handles mnuCanvasBackward.Click
         MoveSelectedElements(-1)
     End Sub
 
-    Private Sub CanvasLock_Click(sender As Object, e As EventArgs)
+    Private Sub CanvasLock_Click(sender As Object, e As EventArgs) Handles mnuCanvasLock.Click
         ToggleSelectedLocked()
     End Sub
 
-    Private Sub CanvasVisible_Click(sender As Object, e As EventArgs)
+    Private Sub CanvasVisible_Click(sender As Object, e As EventArgs) Handles mnuCanvasVisible.Click
         ToggleSelectedVisible()
     End Sub
 
@@ -263,41 +263,41 @@ Partial Public Class FrmTemplateDesigner
         End Using
     End Sub
 
-    Private Sub btnTemplateSettings_Click(sender As Object, e As EventArgs)
+    Private Sub btnTemplateSettings_Click(sender As Object, e As EventArgs) Handles _btnTemplateSettings.Click, mnuCanvasTemplateSettings.Click
         ShowTemplateSettings()
     End Sub
 
-    Private Sub btnCalibration_Click(sender As Object, e As EventArgs)
+    Private Sub btnCalibration_Click(sender As Object, e As EventArgs) Handles _btnCalibration.Click
         ShowPrinterCalibration()
     End Sub
 
-    Private Sub btnPrinterDiagnostics_Click(sender As Object, e As EventArgs)
+    Private Sub btnPrinterDiagnostics_Click(sender As Object, e As EventArgs) Handles _btnPrinterDiagnostics.Click
         ShowPrinterDiagnostics()
     End Sub
 
-    Private Sub btnGrid_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub btnGrid_CheckedChanged(sender As Object, e As EventArgs) Handles _btnGrid.CheckedChanged
         _canvas.GridVisible = _btnGrid.Checked
         UpdateStatus()
     End Sub
 
-    Private Sub btnSnap_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub btnSnap_CheckedChanged(sender As Object, e As EventArgs) Handles _btnSnap.CheckedChanged
         _canvas.SnapToGrid = _btnSnap.Checked
         UpdateStatus()
     End Sub
 
-    Private Sub zoomCombo_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub zoomCombo_SelectedIndexChanged(sender As Object, e As EventArgs) Handles _zoomCombo.SelectedIndexChanged
         ApplyZoomComboValue()
     End Sub
 
-    Private Sub canvas_DeleteSelectedRequested(sender As Object, e As EventArgs)
+    Private Sub canvas_DeleteSelectedRequested(sender As Object, e As EventArgs) Handles _canvas.DeleteSelectedRequested
         DeleteSelectedElements()
     End Sub
 
-    Private Sub canvas_EditStarting(sender As Object, e As EventArgs)
+    Private Sub canvas_EditStarting(sender As Object, e As EventArgs) Handles _canvas.EditStarting
         BeginDesignerChange()
     End Sub
 
-    Private Sub canvas_ZoomChanged(sender As Object, e As EventArgs)
+    Private Sub canvas_ZoomChanged(sender As Object, e As EventArgs) Handles _canvas.ZoomChanged
         UpdateZoomCombo()
         UpdateStatus()
     End Sub
@@ -310,11 +310,11 @@ Partial Public Class FrmTemplateDesigner
         ApplyDesignerSplitLayout(False)
     End Sub
 
-    Private Sub splitWorkspace_HandleCreated(sender As Object, e As EventArgs)
+    Private Sub splitWorkspace_HandleCreated(sender As Object, e As EventArgs) Handles splitWorkspace.HandleCreated
         ApplyToolboxSplitLayout(splitWorkspace, True)
     End Sub
 
-    Private Sub splitWorkspace_SizeChanged(sender As Object, e As EventArgs)
+    Private Sub splitWorkspace_SizeChanged(sender As Object, e As EventArgs) Handles splitWorkspace.SizeChanged
         ApplyToolboxSplitLayout(splitWorkspace, False)
     End Sub
 
@@ -322,115 +322,115 @@ Partial Public Class FrmTemplateDesigner
         ApplyDesignerSplitLayout(True)
     End Sub
 
-    Private Sub AlignLeft_Click(sender As Object, e As EventArgs)
+    Private Sub AlignLeft_Click(sender As Object, e As EventArgs) Handles mnuAlignLeft.Click
         AlignSelectedElements(ArrangeCommand.AlignLeft)
     End Sub
 
-    Private Sub AlignRight_Click(sender As Object, e As EventArgs)
+    Private Sub AlignRight_Click(sender As Object, e As EventArgs) Handles mnuAlignRight.Click
         AlignSelectedElements(ArrangeCommand.AlignRight)
     End Sub
 
-    Private Sub AlignTop_Click(sender As Object, e As EventArgs)
+    Private Sub AlignTop_Click(sender As Object, e As EventArgs) Handles mnuAlignTop.Click
         AlignSelectedElements(ArrangeCommand.AlignTop)
     End Sub
 
-    Private Sub AlignBottom_Click(sender As Object, e As EventArgs)
+    Private Sub AlignBottom_Click(sender As Object, e As EventArgs) Handles mnuAlignBottom.Click
         AlignSelectedElements(ArrangeCommand.AlignBottom)
     End Sub
 
-    Private Sub AlignHorizontalCenter_Click(sender As Object, e As EventArgs)
+    Private Sub AlignHorizontalCenter_Click(sender As Object, e As EventArgs) Handles mnuAlignHorizontalCenter.Click
         AlignSelectedElements(ArrangeCommand.AlignHorizontalCenter)
     End Sub
 
-    Private Sub AlignVerticalCenter_Click(sender As Object, e As EventArgs)
+    Private Sub AlignVerticalCenter_Click(sender As Object, e As EventArgs) Handles mnuAlignVerticalCenter.Click
         AlignSelectedElements(ArrangeCommand.AlignVerticalCenter)
     End Sub
 
-    Private Sub SameWidth_Click(sender As Object, e As EventArgs)
+    Private Sub SameWidth_Click(sender As Object, e As EventArgs) Handles mnuSameWidth.Click
         AlignSelectedElements(ArrangeCommand.SameWidth)
     End Sub
 
-    Private Sub SameHeight_Click(sender As Object, e As EventArgs)
+    Private Sub SameHeight_Click(sender As Object, e As EventArgs) Handles mnuSameHeight.Click
         AlignSelectedElements(ArrangeCommand.SameHeight)
     End Sub
 
-    Private Sub DistributeHorizontal_Click(sender As Object, e As EventArgs)
+    Private Sub DistributeHorizontal_Click(sender As Object, e As EventArgs) Handles mnuDistributeHorizontal.Click
         DistributeSelectedElements(True)
     End Sub
 
-    Private Sub DistributeVertical_Click(sender As Object, e As EventArgs)
+    Private Sub DistributeVertical_Click(sender As Object, e As EventArgs) Handles mnuDistributeVertical.Click
         DistributeSelectedElements(False)
     End Sub
 
-    Private Sub LayerMoveUp_Click(sender As Object, e As EventArgs)
+    Private Sub LayerMoveUp_Click(sender As Object, e As EventArgs) Handles mnuLayerUp.Click, _btnLayerUp.Click
         MoveSelectedElements(1)
     End Sub
 
-    Private Sub LayerMoveDown_Click(sender As Object, e As EventArgs)
+    Private Sub LayerMoveDown_Click(sender As Object, e As EventArgs) Handles mnuLayerDown.Click, _btnLayerDown.Click
         MoveSelectedElements(-1)
     End Sub
 
-    Private Sub LayerMoveTop_Click(sender As Object, e As EventArgs)
+    Private Sub LayerMoveTop_Click(sender As Object, e As EventArgs) Handles mnuLayerTop.Click, _btnLayerTop.Click
         MoveSelectedElementsToEdge(True)
     End Sub
 
-    Private Sub LayerMoveBottom_Click(sender As Object, e As EventArgs)
+    Private Sub LayerMoveBottom_Click(sender As Object, e As EventArgs) Handles mnuLayerBottom.Click, _btnLayerBottom.Click
         MoveSelectedElementsToEdge(False)
     End Sub
 
-    Private Sub LayerRename_Click(sender As Object, e As EventArgs)
+    Private Sub LayerRename_Click(sender As Object, e As EventArgs) Handles mnuLayerRename.Click, _btnLayerRename.Click
         RenameSelectedLayer()
     End Sub
 
-    Private Sub LayerLock_Click(sender As Object, e As EventArgs)
+    Private Sub LayerLock_Click(sender As Object, e As EventArgs) Handles mnuLayerLock.Click, _btnLayerLock.Click
         ToggleSelectedLocked()
     End Sub
 
-    Private Sub LayerVisible_Click(sender As Object, e As EventArgs)
+    Private Sub LayerVisible_Click(sender As Object, e As EventArgs) Handles mnuLayerVisible.Click, _btnLayerVisible.Click
         ToggleSelectedVisible()
     End Sub
 
-    Private Sub LayerDelete_Click(sender As Object, e As EventArgs)
+    Private Sub LayerDelete_Click(sender As Object, e As EventArgs) Handles mnuLayerDelete.Click, _btnLayerDelete.Click
         DeleteSelectedElements()
     End Sub
 
-    Private Sub PropertyGrid_Enter(sender As Object, e As EventArgs)
+    Private Sub PropertyGrid_Enter(sender As Object, e As EventArgs) Handles _propertyGrid.Enter
         PreparePropertyGridEdit()
     End Sub
 
-    Private Sub PropertyGrid_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub PropertyGrid_MouseDown(sender As Object, e As MouseEventArgs) Handles _propertyGrid.MouseDown
         PreparePropertyGridEdit()
     End Sub
 
-    Private Sub PropertyGrid_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub PropertyGrid_KeyDown(sender As Object, e As KeyEventArgs) Handles _propertyGrid.KeyDown
         PreparePropertyGridEdit()
     End Sub
 
-    Private Sub SampleData_TextChanged(sender As Object, e As EventArgs)
+    Private Sub SampleData_TextChanged(sender As Object, e As EventArgs) Handles _txtSampleBarcode.TextChanged, _txtSampleProduct.TextChanged, _txtSamplePrice.TextChanged, _txtSampleCurrency.TextChanged
         ApplySampleDataFromControls()
     End Sub
 
-    Private Sub QuickEditorValueChanged(sender As Object, e As EventArgs)
+    Private Sub QuickEditorValueChanged(sender As Object, e As EventArgs) Handles _txtQuickName.TextChanged, _cmbQuickBindTo.TextChanged, _nudQuickX.ValueChanged, _nudQuickY.ValueChanged, _nudQuickWidth.ValueChanged, _nudQuickHeight.ValueChanged, _cmbQuickFont.SelectedIndexChanged, _nudQuickFontSize.ValueChanged, _cmbQuickAlign.SelectedIndexChanged, _chkQuickBold.CheckedChanged, _chkQuickItalic.CheckedChanged, _chkQuickUnderline.CheckedChanged, _chkQuickRightToLeft.CheckedChanged, _chkQuickVisible.CheckedChanged, _chkQuickLocked.CheckedChanged
         ApplyQuickEditorValues()
     End Sub
 
-    Private Sub QuickBindBrowse_Click(sender As Object, e As EventArgs)
+    Private Sub QuickBindBrowse_Click(sender As Object, e As EventArgs) Handles _btnQuickBindBrowse.Click
         ShowVariableMenu(_btnQuickBindBrowse)
     End Sub
 
-    Private Sub QuickBarcodeSettings_Click(sender As Object, e As EventArgs)
+    Private Sub QuickBarcodeSettings_Click(sender As Object, e As EventArgs) Handles _btnQuickBarcodeSettings.Click
         ShowBarcodeSettingsForSelectedElement()
     End Sub
 
-    Private Sub RunValidation_Click(sender As Object, e As EventArgs)
+    Private Sub RunValidation_Click(sender As Object, e As EventArgs) Handles _btnRunValidation.Click
         RefreshValidationList(True)
     End Sub
 
-    Private Sub ApplyPreset_Click(sender As Object, e As EventArgs)
+    Private Sub ApplyPreset_Click(sender As Object, e As EventArgs) Handles _btnApplyPreset.Click
         ApplySelectedPreset()
     End Sub
 
-    Private Sub ApplySamplePreset_Click(sender As Object, e As EventArgs)
+    Private Sub ApplySamplePreset_Click(sender As Object, e As EventArgs) Handles _btnApplySamplePreset.Click
         ApplySelectedSamplePreset()
     End Sub
 

@@ -397,10 +397,10 @@ Partial Public Class FrmTemplateDesigner
             If barcodeElement IsNot Nothing Then
                 ' Matched by case-insensitive prefix. A preset name that matches no branch leaves
                 ' changed False, so nothing is redrawn and no undo entry is added.
-                If preset.StartsWith("Barcode with", StringComparison.OrdinalIgnoreCase) Then
-                    barcodeElement.ShowText = True : barcodeElement.FontName = "Arial" : barcodeElement.FontSize = 8.0F : changed = True
-                ElseIf preset.StartsWith("Barcode without", StringComparison.OrdinalIgnoreCase) Then
+                If preset.StartsWith("Barcode without", StringComparison.OrdinalIgnoreCase) Then
                     barcodeElement.ShowText = False : changed = True
+                ElseIf preset.StartsWith("Barcode with", StringComparison.OrdinalIgnoreCase) Then
+                    barcodeElement.ShowText = True : barcodeElement.FontName = "Arial" : barcodeElement.FontSize = 8.0F : changed = True
                 End If
             End If
         End If

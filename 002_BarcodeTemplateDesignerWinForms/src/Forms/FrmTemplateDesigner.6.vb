@@ -25,7 +25,7 @@ Partial Public Class FrmTemplateDesigner
         UpdateStatus()
     End Sub
 
-    Private Sub CanvasSelectedElementChanged(sender As Object, e As EventArgs)
+    Private Sub CanvasSelectedElementChanged(sender As Object, e As EventArgs) Handles _canvas.SelectedElementChanged
         SetPropertyGridForCurrentSelection()
         UpdateQuickControls()
         UpdateLayerListSelection()
@@ -33,7 +33,7 @@ Partial Public Class FrmTemplateDesigner
         UpdateUiState()
     End Sub
 
-    Private Sub CanvasElementChanged(sender As Object, e As EventArgs)
+    Private Sub CanvasElementChanged(sender As Object, e As EventArgs) Handles _canvas.ElementChanged
         _propertyGrid.Refresh()
         UpdateQuickControls()
         MarkDirty()
@@ -75,7 +75,7 @@ Partial Public Class FrmTemplateDesigner
         _pendingPropertyEditSnapshot = SafeSerializeTemplate()
     End Sub
 
-    Private Sub PropertyGridValueChanged(sender As Object, e As PropertyValueChangedEventArgs)
+    Private Sub PropertyGridValueChanged(sender As Object, e As PropertyValueChangedEventArgs) Handles _propertyGrid.PropertyValueChanged
         ' The before-edit snapshot becomes the undo step. Without one, BeginDesignerChange records
         ' the state instead.
         If Not String.IsNullOrEmpty(_pendingPropertyEditSnapshot) Then
