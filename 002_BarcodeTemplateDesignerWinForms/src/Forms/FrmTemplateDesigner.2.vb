@@ -42,6 +42,16 @@ Partial Public Class FrmTemplateDesigner
         InitializeAutoRecovery()
     End Sub
 
+    ''' <summary>
+    ''' A copy of the caller's template on files only, with no SQL save (a Nothing template keeps
+    ''' the sample).
+    ''' </summary>
+    Public Sub New(template As LabelTemplate)
+        Me.New()
+        If template IsNot Nothing Then _template = _serializer.Deserialize(_serializer.Serialize(template))
+        BindTemplate(False)
+    End Sub
+
     Public Sub New(sqlConnectionString As String,
                    companyCode As String,
                    template As LabelTemplate,

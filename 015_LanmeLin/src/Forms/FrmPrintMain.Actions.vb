@@ -179,7 +179,7 @@ Partial Public Class FrmPrintMain
             End Try
 
             If connectionString Is Nothing Then
-                Using designer As New FrmTemplateDesigner()
+                Using designer As New FrmTemplateDesigner(_template)
                     designer.ShowDialog(Me)
                 End Using
                 Return
