@@ -171,7 +171,7 @@ Public NotInheritable Class MaxPlusZatcaManagementLauncher
                                               Dim repository As Global.MaxPlusZatca.Data.MaxPlusZatcaRepository = PrisaVex.MaxPlusZatca.MaxPlusZatcaUiSupport.CreateRepository(mycon.selectedConnectionDetails)
                                               Dim processor As New Global.MaxPlusZatca.Core.MaxPlusZatcaProcessor(repository)
                                               Try
-                                                  Dim result As Global.MaxPlusZatca.Core.ProcessingResult = Await processor.ProcessInvoiceOnceAsync(normalizedInvoiceNo, PrisaVex.MaxPlusZatca.MaxPlusZatcaUiSupport.CurrentUserName(), cts.Token, True, InteractiveSubmitTimeoutSeconds, False, False, False).ConfigureAwait(False)
+                                                  Dim result As Global.MaxPlusZatca.Core.ProcessingResult = Await processor.ProcessInvoiceOnceAsync(normalizedInvoiceNo, PrisaVex.MaxPlusZatca.MaxPlusZatcaUiSupport.CurrentUserName(), cts.Token, True, InteractiveSubmitTimeoutSeconds, False, False, False, documentKind, branchCode).ConfigureAwait(False)
                                                   ' The processor can return a non-terminal status
                                                   ' while the stored row is already terminal, for
                                                   ' example when the watcher or another process
@@ -556,7 +556,7 @@ Public NotInheritable Class MaxPlusZatcaManagementLauncher
                                                  Try
                                                      Dim repository As Global.MaxPlusZatca.Data.MaxPlusZatcaRepository = PrisaVex.MaxPlusZatca.MaxPlusZatcaUiSupport.CreateRepository(mycon.selectedConnectionDetails)
                                                      Dim processor As New Global.MaxPlusZatca.Core.MaxPlusZatcaProcessor(repository)
-                                                     Dim result As Global.MaxPlusZatca.Core.ProcessingResult = Await processor.ProcessInvoiceOnceAsync(invoiceNo, PrisaVex.MaxPlusZatca.MaxPlusZatcaUiSupport.CurrentUserName(), cts.Token, True, InteractiveSubmitTimeoutSeconds, False, False, False).ConfigureAwait(False)
+                                                     Dim result As Global.MaxPlusZatca.Core.ProcessingResult = Await processor.ProcessInvoiceOnceAsync(invoiceNo, PrisaVex.MaxPlusZatca.MaxPlusZatcaUiSupport.CurrentUserName(), cts.Token, True, InteractiveSubmitTimeoutSeconds, False, False, False, documentKind, branchCode).ConfigureAwait(False)
                                                      ' Success is judged by whether a printable artifact
                                                      ' now exists, not by the result's status.
                                                      If repository.HasPrintableArtifact(invoiceNo, branchCode) Then

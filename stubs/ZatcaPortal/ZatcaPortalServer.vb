@@ -3,8 +3,10 @@
 ' local HTTP endpoint that answers the JSON actions the MaxPlusZatca library sends, from what it
 ' receives: register_device / reset_device / delete_device keep devices in memory and issue a
 ' client id and secret; submit_invoice checks those credentials and the invoice's seller VAT
-' number and amounts, then answers REPORTED (simplified, type 02...) or CLEARED with a SHA-256
-' hash, a TLV QR value and a plain XML document carrying the hash (no real signature).
+' number, invoice type and amounts, then answers REPORTED (simplified, or a note in reporting) or
+' CLEARED with a SHA-256 hash, a TLV QR value and a plain XML document carrying the hash and the
+' UBL type code (388 invoice, 381 credit note, 383 debit note; no real signature). The issue date
+' stays the text it was sent.
 ' Start: ZatcaPortal.exe [prefix], default http://127.0.0.1:8780/ ; set that as the profile's
 ' API URL with "allow developer http".
 Imports System.Globalization
@@ -55,7 +57,7 @@ Public NotInheritable Class ZatcaPortalServer
             Try
                 Dim body As JObject
                 Using reader As New StreamReader(context.Request.InputStream, Encoding.UTF8)
-                    body = JObject.Parse(reader.ReadToEnd())
+                    body = JObject.Load(New Newtonsoft.Json.JsonTextReader(reader) With {.DateParseHandling = Newtonsoft.Json.DateParseHandling.None})
                 End Using
                 Dim status As Integer = 200
                 Dim answer = Handle(body, context.Request.Headers("Authorization"), status)
@@ -137,11 +139,13 @@ Public NotInheritable Class ZatcaPortalServer
 
         Dim invoiceNo = CStr(body("invoice_no"))
         Dim invoiceType = If(CStr(body("invoice_type")), "")
-        Dim simplified = invoiceType.StartsWith("02")
+        Dim simplified = invoiceType = "simplified" OrElse CStr(body("submission_model")) = "reporting"
+        Dim typeCode = If(invoiceType = "credit_note", "381", If(invoiceType = "debit_note", "383", "388"))
         Dim total, vat As Decimal
         Dim errors As New JArray()
         Dim warnings As New JArray()
         If String.IsNullOrWhiteSpace(invoiceNo) Then errors.Add(Message("BR-02", "The invoice number is missing."))
+        If Not {"simplified", "standard", "credit_note", "debit_note"}.Contains(invoiceType) Then errors.Add(Message("BR-KSA-05", "The invoice type is not known: " & invoiceType))
         If Not Decimal.TryParse(CStr(body("total_amount")), NumberStyles.Number, CultureInfo.InvariantCulture, total) OrElse total < 0 Then errors.Add(Message("BR-CO-15", "The invoice total is not a valid amount."))
         If Not Decimal.TryParse(CStr(body("vat_amount")), NumberStyles.Number, CultureInfo.InvariantCulture, vat) OrElse vat < 0 OrElse vat > total Then errors.Add(Message("BR-CO-14", "The VAT total is not a valid amount."))
         If Not IsVatNumber(CStr(body("seller_vat_number"))) Then errors.Add(Message("BR-KSA-39", "The seller VAT number must be 15 digits starting and ending with 3."))
@@ -165,7 +169,7 @@ Public NotInheritable Class ZatcaPortalServer
         result("status") = If(simplified, "REPORTED", "CLEARED")
         result("hash") = hash
         result("qr_value") = Tlv(CStr(body("seller_name")), CStr(body("seller_vat_number")), timestamp, total.ToString("0.00", CultureInfo.InvariantCulture), vat.ToString("0.00", CultureInfo.InvariantCulture), hash)
-        result("signed_xml") = New XElement("Invoice", New XElement("ID", invoiceNo), New XElement("InvoiceTypeCode", invoiceType), New XElement("IssueDateTime", timestamp),
+        result("signed_xml") = New XElement("Invoice", New XElement("ID", invoiceNo), New XElement("InvoiceTypeCode", New XAttribute("name", If(simplified, "0200000", "0100000")), typeCode), New XElement("IssueDateTime", timestamp),
                                             New XElement("TaxTotal", vat.ToString("0.00", CultureInfo.InvariantCulture)), New XElement("PayableAmount", total.ToString("0.00", CultureInfo.InvariantCulture)),
                                             New XElement("InvoiceHash", hash)).ToString()
         Return result

@@ -25,9 +25,10 @@ Namespace MaxPlusZatca.Core
         ''' One document, from a screen: queued when it has no outbox row, then submitted at once
         ''' (directSubmit) through this PC's profile. A document already reported or cleared is
         ''' only read back, unless forceFreshRebuild. requeueFailed lets a failed row go again.
-        ''' timeoutSeconds 0 takes the profile's request timeout.
+        ''' timeoutSeconds 0 takes the profile's request timeout. documentKind and branchCode are what
+        ''' the screen passes (e.g. "Credit Note", "POS Bill"); they say where the document is read.
         ''' </summary>
-        Public Async Function ProcessInvoiceOnceAsync(invoiceNo As String, requestedBy As String, cancellationToken As CancellationToken, directSubmit As Boolean, timeoutSeconds As Integer, manualUpload As Boolean, requeueFailed As Boolean, forceFreshRebuild As Boolean) As Task(Of ProcessingResult)
+        Public Async Function ProcessInvoiceOnceAsync(invoiceNo As String, requestedBy As String, cancellationToken As CancellationToken, directSubmit As Boolean, timeoutSeconds As Integer, manualUpload As Boolean, requeueFailed As Boolean, forceFreshRebuild As Boolean, Optional documentKind As String = "", Optional branchCode As String = "") As Task(Of ProcessingResult)
             Dim no = If(invoiceNo, "").Trim()
             Dim profile = _repository.LoadCurrentDeviceProfile()
             If profile Is Nothing Then
@@ -35,7 +36,7 @@ Namespace MaxPlusZatca.Core
             End If
 
             Dim outboxId = _repository.FindOutboxId(no)
-            If outboxId = 0 Then outboxId = _repository.QueueInvoice("", no, "", profile.ProfileId, requestedBy)
+            If outboxId = 0 Then outboxId = _repository.QueueInvoice(documentKind, no, branchCode, profile.ProfileId, requestedBy)
             Dim row = _repository.LoadOutboxRow(outboxId)
             Dim local = Text(row, "local_status").ToLowerInvariant()
             Dim terminal = Text(row, "terminal_status").ToLowerInvariant()
@@ -74,6 +75,13 @@ Namespace MaxPlusZatca.Core
             Dim row = _repository.LoadOutboxRow(outboxId)
             Dim result As New ProcessingResult With {.OutboxId = outboxId, .InvoiceNo = Text(row, "invoice_no"), .ProcessedCount = 1}
             Dim payload = BuildInvoicePayload(row, seller)
+            If payload Is Nothing Then
+                result.LocalStatus = "failed"
+                result.FailedCount = 1
+                result.Message = "The document's date and amounts were not found in " & Text(row, "source_table") & "; it was not sent."
+                _repository.SaveSubmissionResult(outboxId, "failed", "", "", "", "", "", result.Message)
+                Return result
+            End If
             Dim reply As PlatformHttp.PlatformReply = Nothing
             _repository.MarkSubmitting(outboxId)
             Try
@@ -124,18 +132,21 @@ Namespace MaxPlusZatca.Core
             Return result
         End Function
 
-        ''' <summary>The invoice header the platform turns into a signed document; amounts from the row, else from the POS bill.</summary>
+        ''' <summary>
+        ''' The invoice header the platform turns into a signed document; amounts from the row, else
+        ''' from the document's own table. Nothing when neither has them.
+        ''' </summary>
         Private Function BuildInvoicePayload(row As DataRow, seller As DeviceRegistrationDefaults) As JObject
             Dim issued = If(row.IsNull("issue_date"), Date.Now, CDate(row("issue_date")))
             Dim total = Text(row, "total_amount")
             Dim vat = Text(row, "vat_amount")
-            If total = "" AndAlso Text(row, "source_module") = "POS" Then
-                Dim bill = _repository.LoadPosBill(Text(row, "invoice_no"), Text(row, "branch_code"))
-                If bill IsNot Nothing Then
-                    total = Text(bill, "net_amt")
-                    vat = Text(bill, "vat_amt")
-                    If Not bill.IsNull("sales_date") Then issued = CDate(bill("sales_date"))
-                End If
+            If total = "" OrElse vat = "" Then
+                Dim source = _repository.LoadSourceDocument(Text(row, "source_module"), Text(row, "invoice_no"), Text(row, "branch_code"))
+                If source Is Nothing Then Return Nothing
+                total = Text(source, "total_amount")
+                vat = Text(source, "vat_amount")
+                If Not source.IsNull("issue_date") Then issued = CDate(source("issue_date"))
+                If total = "" OrElse vat = "" Then Return Nothing
             End If
             Return New JObject From {
                 {"action", "submit_invoice"},
@@ -145,8 +156,8 @@ Namespace MaxPlusZatca.Core
                 {"submission_model", Text(row, "submission_model")},
                 {"branch_code", Text(row, "branch_code")},
                 {"issue_date", issued.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture)},
-                {"total_amount", If(total = "", "0", total)},
-                {"vat_amount", If(vat = "", "0", vat)},
+                {"total_amount", total},
+                {"vat_amount", vat},
                 {"seller_name", seller.LegalNameEn},
                 {"seller_vat_number", seller.TaxRegistrationNo}
             }

@@ -368,26 +368,62 @@ SELECT CASE WHEN EXISTS (SELECT 1 FROM dbo.maxplus_zatca_service_lease WHERE lea
         End Function
 
         ''' <summary>
-        ''' Adds the document to the outbox for the profile (or returns the row it already has).
-        ''' A POS bill is looked up in bill_mast for its date and amounts.
+        ''' What the outbox records for a document: a POS bill (a kind naming POS or a bill, or no
+        ''' kind) is a simplified invoice, reported; a sales invoice, credit note or debit note of the
+        ''' office screens goes for clearance. The document's own type (SO_IN_HEADER.DOC_TYPE IN, CN,
+        ''' DN, or the bill's BillType, where CN and SR are returns) makes it a credit or debit note.
+        ''' </summary>
+        Public Shared Function ClassifyDocument(documentType As String, sourceDocType As String) As (SourceModule As String, InvoiceType As String, SubmissionModel As String)
+            Dim kind = If(documentType, "").Trim().ToUpperInvariant()
+            Dim docType = If(sourceDocType, "").Trim().ToUpperInvariant()
+            Dim pos = kind.Length = 0 OrElse kind.Contains("POS") OrElse kind.Contains("BILL")
+            Dim invoiceType = If(docType = "CN" OrElse docType = "SR" OrElse kind.Contains("CREDIT"), "credit_note",
+                              If(docType = "DN" OrElse kind.Contains("DEBIT"), "debit_note", If(pos, "simplified", "standard")))
+            Return (If(pos, "POS", "SALES"), invoiceType, If(pos, "reporting", "clearance"))
+        End Function
+
+        ''' <summary>
+        ''' The document as its screen saved it: a POS bill in bill_mast (by receipt or bill number),
+        ''' an office document in SO_IN_HEADER (by DOC_REF); columns doc_type, issue_date,
+        ''' total_amount, vat_amount. Nothing when it is not there.
+        ''' </summary>
+        Public Function LoadSourceDocument(sourceModule As String, docRef As String, branchCode As String) As DataRow
+            Dim dt = Table("IF @module = 'POS' AND OBJECT_ID('dbo.bill_mast') IS NOT NULL
+  SELECT TOP 1 BillType AS doc_type, sales_date AS issue_date, net_amt AS total_amount, vat_amt AS vat_amount FROM dbo.bill_mast
+  WHERE (CONVERT(NVARCHAR(80), receiptNo) = @no OR CONVERT(NVARCHAR(80), bill_no) = @no) AND (@branch = '' OR branch_code = @branch)
+  ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @no THEN 0 ELSE 1 END
+ELSE IF @module <> 'POS' AND OBJECT_ID('dbo.SO_IN_HEADER') IS NOT NULL
+  SELECT TOP 1 DOC_TYPE AS doc_type, DOC_DATE AS issue_date, BASE_AMT AS total_amount, vat_amt AS vat_amount FROM dbo.SO_IN_HEADER
+  WHERE DOC_REF = @no AND (@branch = '' OR branch_code = @branch)", "@module", If(sourceModule, ""), "@no", If(docRef, "").Trim(), "@branch", If(branchCode, "").Trim())
+            Return If(dt.Rows.Count = 0, Nothing, dt.Rows(0))
+        End Function
+
+        ''' <summary>
+        ''' Adds the document to the outbox for the profile (or returns the row it already has), as
+        ''' what it is (ClassifyDocument), with its date, total and VAT from the table its screen
+        ''' saved it in; source_module is POS or SALES, as the print QR lookup reads it.
         ''' </summary>
         Public Function QueueInvoice(documentType As String, invoiceNo As String, branchCode As String, profileId As Long, userName As String) As Long
             Dim no = If(invoiceNo, "").Trim()
             If no.Length = 0 Then Throw New ArgumentException("The document reference is required.", NameOf(invoiceNo))
-            Dim existing = Scalar("SELECT TOP 1 outbox_id FROM dbo.maxplus_zatca_outbox WHERE (invoice_no = @no OR source_doc_ref = @no) AND ISNULL(branch_code,'') = @branch ORDER BY outbox_id DESC", "@no", no, "@branch", If(branchCode, "").Trim())
+            Dim branch = If(branchCode, "").Trim()
+            Dim existing = Scalar("SELECT TOP 1 outbox_id FROM dbo.maxplus_zatca_outbox WHERE (invoice_no = @no OR source_doc_ref = @no) AND ISNULL(branch_code,'') = @branch ORDER BY outbox_id DESC", "@no", no, "@branch", branch)
             If existing IsNot Nothing Then Return Convert.ToInt64(existing, CultureInfo.InvariantCulture)
-            Dim type = If(documentType, "").Trim().ToUpperInvariant()
-            Dim module_ = If(type.Length = 0 OrElse type.Contains("POS") OrElse type.Contains("BILL"), "POS", "OFFICE")
+            Dim kind = ClassifyDocument(documentType, "")
+            Dim source = LoadSourceDocument(kind.SourceModule, no, branch)
+            Dim docType = If(source IsNot Nothing, Str(source, "doc_type"), If(kind.SourceModule = "POS", "", If(kind.InvoiceType = "credit_note", "CN", If(kind.InvoiceType = "debit_note", "DN", "IN"))))
+            kind = ClassifyDocument(documentType, docType)
             Return Convert.ToInt64(Scalar("
-DECLARE @date DATETIME, @total DECIMAL(18,4), @vat DECIMAL(18,4);
-IF @module = 'POS' AND OBJECT_ID('dbo.bill_mast') IS NOT NULL
-  SELECT TOP 1 @date = sales_date, @total = net_amt, @vat = vat_amt FROM dbo.bill_mast WHERE CONVERT(NVARCHAR(80), bill_no) = @no AND (@branch = '' OR branch_code = @branch);
 INSERT INTO dbo.maxplus_zatca_outbox (profile_id, source_module, source_table, source_doc_ref, source_doc_type, branch_code, invoice_no, invoice_type,
   submission_model, issue_date, total_amount, vat_amount, local_status, retry_count, created_at, created_by, updated_at)
-VALUES (@profile, @module, CASE WHEN @module = 'POS' THEN 'bill_mast' ELSE '' END, @no, @type, @branch, @no,
-  CASE WHEN @module = 'POS' THEN '0200000' ELSE '0100000' END, CASE WHEN @module = 'POS' THEN 'reporting' ELSE 'clearance' END,
-  ISNULL(@date, GETDATE()), @total, @vat, 'queued', 0, GETDATE(), @user, GETDATE());
-SELECT CONVERT(BIGINT, SCOPE_IDENTITY());", "@profile", profileId, "@module", module_, "@no", no, "@type", type, "@branch", If(branchCode, "").Trim(), "@user", If(userName, "")), CultureInfo.InvariantCulture)
+VALUES (@profile, @module, @table, @no, @type, @branch, @no, @invoice_type, @model, ISNULL(@date, GETDATE()), @total, @vat, 'queued', 0, GETDATE(), @user, GETDATE());
+SELECT CONVERT(BIGINT, SCOPE_IDENTITY());", "@profile", profileId, "@module", kind.SourceModule, "@table", If(kind.SourceModule = "POS", "bill_mast", "SO_IN_HEADER"),
+                "@no", no, "@type", docType, "@branch", branch, "@invoice_type", kind.InvoiceType, "@model", kind.SubmissionModel,
+                "@date", SourceValue(source, "issue_date"), "@total", SourceValue(source, "total_amount"), "@vat", SourceValue(source, "vat_amount"), "@user", If(userName, "")), CultureInfo.InvariantCulture)
+        End Function
+
+        Private Shared Function SourceValue(row As DataRow, column As String) As Object
+            Return If(row Is Nothing, DBNull.Value, row(column))
         End Function
 
         ''' <summary>Queues a failed, blocked or cancelled row again; False when it is not retryable.</summary>
@@ -432,12 +468,6 @@ SELECT CONVERT(BIGINT, SCOPE_IDENTITY());", "@profile", profileId, "@module", mo
             Execute("INSERT INTO dbo.maxplus_zatca_attempt (outbox_id, http_status, request_payload, response_payload, attempted_at) VALUES (@id, @status, @req, @resp, GETDATE())",
                     "@id", outboxId, "@status", httpStatus, "@req", Security.ZatcaRedactor.Redact(requestPayload, 0), "@resp", Security.ZatcaRedactor.Redact(responsePayload, 0))
         End Sub
-
-        ''' <summary>The POS bill's date and amounts for the invoice payload, when bill_mast has it.</summary>
-        Public Function LoadPosBill(billNo As String, branchCode As String) As DataRow
-            Dim dt = Table("IF OBJECT_ID('dbo.bill_mast') IS NOT NULL SELECT TOP 1 sales_date, net_amt, vat_amt FROM dbo.bill_mast WHERE CONVERT(NVARCHAR(80), bill_no) = @no AND (@branch = '' OR branch_code = @branch)", "@no", If(billNo, ""), "@branch", If(branchCode, ""))
-            Return If(dt.Rows.Count = 0, Nothing, dt.Rows(0))
-        End Function
 
         Private Shared Function SortExpression(column As String, ascending As Boolean) As String
             Dim allowed = {"invoice_no", "branch_code", "source_doc_type", "issue_date", "local_status", "source_module", "terminal_status", "retry_count", "updated_at", "outbox_id"}
