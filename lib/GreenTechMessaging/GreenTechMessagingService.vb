@@ -49,6 +49,11 @@ Public Class GreenTechMessagingService
         Dim text As String = MessageTemplateRenderer.Render(request.MessageText, tokens)
         If request.Channel = MessageChannel.WhatsApp Then Return OpenManualWhatsApp(request.RecipientMobile, text, mode)
         Dim result As New MessageSendResult With {.EffectiveSendMode = mode}
+        If Digits(request.RecipientMobile) = "" Then
+            result.Status = "Failed"
+            result.ErrorMessage = "The customer has no mobile number."
+            Return result
+        End If
         Try
             Using client As New HttpClient() With {.Timeout = TimeSpan.FromSeconds(If(request.TimeoutSeconds > 0, request.TimeoutSeconds, 15))}
                 Dim response As HttpResponseMessage
@@ -79,17 +84,22 @@ Public Class GreenTechMessagingService
     End Function
 
     ''' <summary>
-    ''' The gateway URL with its tokens filled; when it has no {Message} token the keyword and the
-    ''' message (URL-encoded when asked) are appended, e.g. "...&amp;Message=Hello%20Sara".
+    ''' The gateway URL with its placeholders filled: {Token} names and the @names the SMS settings
+    ''' screen offers (@receivermobile the recipient, @msg the message, @billno, @customername...
+    ''' from the tokens), each URL-encoded when asked; an @name with no value stays as written. When
+    ''' the URL names no message ({Message} or @msg) the keyword and the message are appended, e.g.
+    ''' "...&amp;Message=Hello%20Sara".
     ''' </summary>
     Friend Shared Function BuildSmsUrl(template As String, tokens As IDictionary(Of String, Object), message As String, keyword As String, encodeMessage As Boolean) As String
-        Dim encoded As String = If(encodeMessage, Uri.EscapeDataString(If(message, "")), message)
-        If Text.RegularExpressions.Regex.IsMatch(If(template, ""), "\{message\}", Text.RegularExpressions.RegexOptions.IgnoreCase) Then
-            Dim withMessage As New Dictionary(Of String, Object)(tokens, StringComparer.OrdinalIgnoreCase)
-            withMessage("Message") = encoded
-            Return MessageTemplateRenderer.Render(template, withMessage)
-        End If
-        Return MessageTemplateRenderer.Render(template, tokens) & If(keyword, "") & encoded
+        Dim encode As Func(Of String, String) = Function(v) If(encodeMessage, Uri.EscapeDataString(If(v, "")), v)
+        Dim values As New Dictionary(Of String, Object)(tokens, StringComparer.OrdinalIgnoreCase)
+        values("Message") = message
+        values("msg") = message
+        values("receivermobile") = If(values.ContainsKey("Mobile"), values("Mobile"), "")
+        Dim url As String = Text.RegularExpressions.Regex.Replace(MessageTemplateRenderer.Render(template, values, encode), "@(\w+)",
+            Function(m) If(values.ContainsKey(m.Groups(1).Value), encode(Convert.ToString(values(m.Groups(1).Value), Globalization.CultureInfo.InvariantCulture)), m.Value))
+        If Text.RegularExpressions.Regex.IsMatch(If(template, ""), "\{message\}|@msg\b", Text.RegularExpressions.RegexOptions.IgnoreCase) Then Return url
+        Return url & If(keyword, "") & encode(message)
     End Function
 
     Private Shared Function JsonEscape(value As String) As String

@@ -25,7 +25,8 @@ Public Class cls_sms
     End Function
 
     ''' <summary>
-    ''' Sends the message and returns the gateway's reply, or the error text.
+    ''' Sends the message and returns the gateway's reply, or the error text. The values go in as
+    ''' the @names the SMS settings screen offers for the gateway URL (@billno, @totalbill...).
     ''' </summary>
     Public Function Send_SMS(mode As SMS_Mode, sms_URL As String, mobile As String, bill_no As String, cust_name As String, Optional app_date As String = "", Optional app_time As String = "", Optional giftcardref As String = "", Optional otherbalance As Object = 0, Optional totalbillamount As Object = 0, Optional KeyWords As String = "Message=", Optional EncodingMessage As Boolean = True, Optional dr_en_name As String = "", Optional dr_ar_name As String = "") As String
         Dim request As New MessageRequest With {
@@ -35,7 +36,10 @@ Public Class cls_sms
             .MessageText = BuildMessage(mode, bill_no, cust_name, app_date, app_time, giftcardref, otherbalance, totalbillamount, dr_en_name),
             .SmsUrlTemplate = sms_URL,
             .SmsKeyword = KeyWords,
-            .SmsEncodingMessage = EncodingMessage
+            .SmsEncodingMessage = EncodingMessage,
+            .Tokens = New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase) From {
+                {"billno", bill_no}, {"customername", cust_name}, {"totalbill", Format(Val(totalbillamount), "0.000")}, {"app_date", app_date}, {"app_time", app_time},
+                {"giftcardref", giftcardref}, {"giftcardbalance", Format(Val(otherbalance), "0.000")}, {"dr_en_name", dr_en_name}, {"dr_ar_name", dr_ar_name}}
         }
         Dim result As MessageSendResult = New GreenTechMessagingService().SendAsync(request, CancellationToken.None).GetAwaiter().GetResult()
         Return If(result.Success, result.ProviderResponse, result.ErrorMessage)

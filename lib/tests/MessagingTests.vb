@@ -22,6 +22,25 @@ Public Class MessagingTests
     End Sub
 
     <Fact>
+    Public Sub Sms_url_written_with_the_settings_screen_placeholders_reaches_the_gateway_filled()
+        Using gateway As New LocalSmsGateway(FreePort())
+            Dim url = gateway.Prefix & "send?to=@receivermobile&text=@msg&ref=@billno&amt=@totalbill&user=@username"
+            Dim reply As String = New cls_sms().Send_SMS(cls_sms.SMS_Mode.For_total_amount, url, "+966 50 000 0001", "B-12", "Sara", "", "", "", 0, 115.5, "Message=", True)
+            Assert.Equal("OK", reply)
+            Assert.Equal("/send?to=966500000001&text=Dear Sara, bill B-12 total 115.500.&ref=B-12&amt=115.500&user=@username", gateway.Received.Single().Url)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_message_without_a_number_is_refused_before_the_gateway()
+        Using gateway As New LocalSmsGateway(FreePort())
+            Dim reply As String = New cls_sms().Send_SMS(cls_sms.SMS_Mode.For_total_amount, gateway.Prefix & "send?to=@receivermobile&text=@msg", "", "B-12", "Sara")
+            Assert.Equal("The customer has no mobile number.", reply)
+            Assert.Empty(gateway.Received)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Json_endpoint_gets_the_rendered_message_escaped_inside_the_body()
         Using gateway As New LocalSmsGateway(FreePort())
             Dim request As New MessageRequest With {
