@@ -69,13 +69,14 @@ Public Module ExportModule
             Dim table As New DataTable(If(sheet?.Name?.Value, "Sheet1"))
             If sheet Is Nothing Then Return table
             Dim strings = book.SharedStringTablePart?.SharedStringTable?.Elements(Of SharedStringItem)().Select(Function(s) s.InnerText).ToList()
+            Dim dates = DateStyles(book.WorkbookStylesPart?.Stylesheet)
             Dim first = True
             For Each row In CType(book.GetPartById(sheet.Id), WorksheetPart).Worksheet.Descendants(Of Row)()
                 Dim values As New Dictionary(Of Integer, String)
                 Dim position = 0
                 For Each c In row.Elements(Of Cell)()
                     position = If(c.CellReference Is Nothing, position, ColumnIndex(c.CellReference))
-                    values(position) = CellText(c, strings)
+                    values(position) = CellText(c, strings, dates)
                     position += 1
                 Next
                 If first Then
@@ -103,10 +104,38 @@ Public Module ExportModule
         Return row
     End Function
 
-    Private Function CellText(c As Cell, strings As List(Of String)) As String
+    ''' <summary>
+    ''' The cell's text; a number under a date style is the date it shows (Excel keeps dates as
+    ''' days since 1899-12-30), written in the current culture so that CDate reads it back.
+    ''' </summary>
+    Private Function CellText(c As Cell, strings As List(Of String), dates As HashSet(Of UInteger)) As String
         If c.DataType IsNot Nothing AndAlso c.DataType.Value = CellValues.SharedString Then Return strings(CInt(c.CellValue.Text))
         If c.DataType IsNot Nothing AndAlso c.DataType.Value = CellValues.InlineString Then Return c.InlineString?.InnerText
+        Dim serial As Double
+        If (c.DataType Is Nothing OrElse c.DataType.Value = CellValues.Number) AndAlso c.StyleIndex IsNot Nothing AndAlso dates.Contains(c.StyleIndex.Value) AndAlso
+           Double.TryParse(c.CellValue?.Text, NumberStyles.Float, CultureInfo.InvariantCulture, serial) Then
+            Dim d = Date.FromOADate(serial)
+            Return If(d.TimeOfDay = TimeSpan.Zero, d.ToShortDateString(), d.ToString())
+        End If
         Return c.CellValue?.Text
+    End Function
+
+    ''' <summary>
+    ''' The cell styles whose number format shows a date or time: built-in formats 14-22 and 45-47,
+    ''' or a custom code holding d, m, y, h or s outside quotes and brackets.
+    ''' </summary>
+    Private Function DateStyles(styles As Stylesheet) As HashSet(Of UInteger)
+        Dim custom = If(styles?.NumberingFormats?.Elements(Of NumberingFormat)(), Enumerable.Empty(Of NumberingFormat)()).ToDictionary(Function(f) f.NumberFormatId.Value, Function(f) f.FormatCode.Value)
+        Dim result As New HashSet(Of UInteger)
+        Dim index = 0UI
+        For Each xf In If(styles?.CellFormats?.Elements(Of CellFormat)(), Enumerable.Empty(Of CellFormat)())
+            Dim id = If(xf.NumberFormatId Is Nothing, 0UI, xf.NumberFormatId.Value)
+            Dim code As String = Nothing
+            If (id >= 14UI AndAlso id <= 22UI) OrElse (id >= 45UI AndAlso id <= 47UI) OrElse
+               (custom.TryGetValue(id, code) AndAlso System.Text.RegularExpressions.Regex.IsMatch(System.Text.RegularExpressions.Regex.Replace(code, "\[[^\]]*\]|""[^""]*""", ""), "[dmyhs]", System.Text.RegularExpressions.RegexOptions.IgnoreCase)) Then result.Add(index)
+            index += 1UI
+        Next
+        Return result
     End Function
 
     ' "C7" -> 2; a cell without a reference follows the one before it.

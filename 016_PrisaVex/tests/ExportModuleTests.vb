@@ -27,4 +27,28 @@ Public Class ExportModuleTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DateColumnWrittenByExcelReadsBackAsADate()
+        ' A subscription sheet as Excel saves it: start_date a date cell, i.e. a serial number under a date format.
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "subscriptions_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Try
+            Dim excel As New Microsoft.Office.Interop.Excel.Application()
+            Dim sheet = CType(excel.Workbooks.Add().Worksheets(1), Microsoft.Office.Interop.Excel.Worksheet)
+            sheet.Cells(1, 1) = "code" : sheet.Cells(1, 2) = "start_date"
+            sheet.Cells(2, 1) = "C1" : sheet.Cells(2, 2) = New Date(2026, 3, 1)
+            sheet.Cells(2, 2).NumberFormat = "dd/mm/yyyy"
+            sheet.SaveAs(path)
+            excel.Quit()
+
+            ' The import screen's read, then its CDate of start_date.
+            Dim rows = ExportModule.ImportExcel_OpenXml_ToDataTable(path, Nothing)
+            Assert.Equal(New Date(2026, 3, 1), CDate(rows.Rows(0)("start_date")))
+            ' The sheet preview's read (frm_export_item_master): the cell's shown text.
+            Dim reopened = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(path)
+            Assert.Equal("01/03/2026", reopened.Worksheets(1).Cells(2, 2).Text)
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
 End Class

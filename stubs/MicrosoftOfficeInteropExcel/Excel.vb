@@ -1,7 +1,8 @@
 ' Stand-in for Microsoft.Office.Interop.Excel (Excel driven through COM), with the members the
 ' program calls. There is no Excel here: a workbook lives in memory, Workbooks.Open reads an
-' .xlsx and SaveAs writes one through the Open XML SDK (DocumentFormat.OpenXml), with the cells'
-' number formats and fitted column widths; ExportAsFixedFormat writes the sheets' text as a
+' .xlsx (values and number formats) and SaveAs writes one through the Open XML SDK
+' (DocumentFormat.OpenXml), with the cells' number formats and fitted column widths; a cell's Text
+' shows a number under a date format as the date; ExportAsFixedFormat writes the sheets' text as a
 ' one-font PDF. Visible and DisplayAlerts are kept but show nothing.
 Imports System.Globalization
 Imports DocumentFormat.OpenXml
@@ -65,12 +66,13 @@ Namespace Microsoft.Office.Interop.Excel
             Return Track(book)
         End Function
 
-        ''' <summary>The sheets and cell values of an .xlsx file.</summary>
+        ''' <summary>The sheets, cell values and number formats of an .xlsx file.</summary>
         Public Function Open(Filename As String, Optional UpdateLinks As Object = Nothing, Optional [ReadOnly] As Object = Nothing) As Workbook
             Dim book As New Workbook(_app)
             Using doc = SpreadsheetDocument.Open(Filename, False)
                 Dim part = doc.WorkbookPart
                 Dim sharedStrings = part.SharedStringTablePart?.SharedStringTable?.Elements(Of X.SharedStringItem)().Select(Function(s) s.InnerText).ToList()
+                Dim formats = StyleFormats(part.WorkbookStylesPart?.Stylesheet)
                 For Each s In part.Workbook.Descendants(Of X.Sheet)()
                     Dim sheet = book.Worksheets.Add(After:=book.Worksheets.Count)
                     sheet.Name = s.Name
@@ -79,6 +81,7 @@ Namespace Microsoft.Office.Interop.Excel
                         Dim row As Integer, col As Integer
                         ParseReference(c.CellReference, row, col)
                         sheet.SetValue(row, col, ReadCell(c, sharedStrings))
+                        If c.StyleIndex IsNot Nothing AndAlso c.StyleIndex.Value < formats.Count Then sheet.Entry(row, col).NumberFormat = formats(CInt(c.StyleIndex.Value))
                     Next
                 Next
             End Using
@@ -90,6 +93,24 @@ Namespace Microsoft.Office.Interop.Excel
             Items.Add(book)
             _app.ActiveWorkbook = book
             Return book
+        End Function
+
+        ' Built-in number format ids as Excel shows them in English (14 and 22 follow the system's date order there).
+        Private Shared ReadOnly BuiltInFormats As New Dictionary(Of UInteger, String) From {
+            {1UI, "0"}, {2UI, "0.00"}, {3UI, "#,##0"}, {4UI, "#,##0.00"}, {9UI, "0%"}, {10UI, "0.00%"}, {14UI, "m/d/yyyy"}, {15UI, "d-mmm-yy"}, {16UI, "d-mmm"},
+            {17UI, "mmm-yy"}, {18UI, "h:mm AM/PM"}, {19UI, "h:mm:ss AM/PM"}, {20UI, "h:mm"}, {21UI, "h:mm:ss"}, {22UI, "m/d/yyyy h:mm"}, {49UI, "@"}}
+
+        ''' <summary>The number format of each cell style, by style index (Nothing for General).</summary>
+        Private Shared Function StyleFormats(styles As X.Stylesheet) As List(Of String)
+            Dim custom = If(styles?.NumberingFormats?.Elements(Of X.NumberingFormat)(), Enumerable.Empty(Of X.NumberingFormat)()).ToDictionary(Function(f) f.NumberFormatId.Value, Function(f) f.FormatCode.Value)
+            Dim result As New List(Of String)
+            For Each xf In If(styles?.CellFormats?.Elements(Of X.CellFormat)(), Enumerable.Empty(Of X.CellFormat)())
+                Dim id = If(xf.NumberFormatId Is Nothing, 0UI, xf.NumberFormatId.Value)
+                Dim code As String = Nothing
+                If Not custom.TryGetValue(id, code) Then BuiltInFormats.TryGetValue(id, code)
+                result.Add(code)
+            Next
+            Return result
         End Function
 
         Private Shared Function ReadCell(c As X.Cell, sharedStrings As List(Of String)) As Object
@@ -300,7 +321,7 @@ Namespace Microsoft.Office.Interop.Excel
                 For Each kv In rowGroup.OrderBy(Function(k) k.Key.Item2)
                     Dim cell = kv.Value.ToOpenXml()
                     cell.CellReference = ColumnName(kv.Key.Item2) & rowGroup.Key
-                    Dim fmt = If(kv.Value.NumberFormat, "General")
+                    Dim fmt = If(kv.Value.NumberFormat, If(TypeOf kv.Value.Value Is Date, "m/d/yyyy", "General"))
                     If Not formats.Contains(fmt) Then formats.Add(fmt)
                     If fmt <> "General" Then cell.StyleIndex = CUInt(formats.IndexOf(fmt))
                     row.Append(cell)
@@ -361,11 +382,29 @@ Namespace Microsoft.Office.Interop.Excel
                 If _value Is Nothing Then Return ""
                 Dim fmt = NumberFormat
                 Dim plain = String.IsNullOrEmpty(fmt) OrElse fmt = "General" OrElse fmt = "@"
-                If TypeOf _value Is Date Then Return DirectCast(_value, Date).ToString(If(plain, "d", fmt.Replace("m", "M")), CultureInfo.InvariantCulture)
+                Dim pattern = DatePattern(fmt)
+                If TypeOf _value Is Date Then Return DirectCast(_value, Date).ToString(If(pattern, "d"), CultureInfo.InvariantCulture)
                 If TypeOf _value Is String OrElse TypeOf _value Is Boolean OrElse Not IsNumeric(_value) Then Return Convert.ToString(_value, CultureInfo.InvariantCulture)
+                If pattern IsNot Nothing Then Return Date.FromOADate(Convert.ToDouble(_value, CultureInfo.InvariantCulture)).ToString(pattern, CultureInfo.InvariantCulture)
                 Return Convert.ToDouble(_value, CultureInfo.InvariantCulture).ToString(If(plain, "G15", fmt), CultureInfo.InvariantCulture)
             End Get
         End Property
+
+        ''' <summary>
+        ''' The .NET pattern of an Excel date or time format ("dd/mm/yyyy hh:mm" -> "dd/MM/yyyy HH:mm":
+        ''' m is minutes after an hour or before seconds, else the month), or Nothing for one that
+        ''' shows no date or time. Brackets ([$-409], colours) and later sections are left out.
+        ''' </summary>
+        Friend Shared Function DatePattern(fmt As String) As String
+            If String.IsNullOrEmpty(fmt) OrElse fmt = "General" OrElse fmt = "@" Then Return Nothing
+            Dim f = Regex.Replace(fmt.Split(";"c)(0), "\[[^\]]*\]", "")
+            If Not Regex.IsMatch(Regex.Replace(f, """[^""]*""", ""), "[dmyhs]", RegexOptions.IgnoreCase) Then Return Nothing
+            Dim twelveHour = f.IndexOf("AM/PM", StringComparison.OrdinalIgnoreCase) >= 0
+            f = Regex.Replace(Regex.Replace(f, "AM/PM", "tt", RegexOptions.IgnoreCase), "[DMYHS]", Function(m) m.Value.ToLowerInvariant())
+            f = Regex.Replace(f, "(?<=h[^a-z]*)m+|m+(?=[^a-z]*s)", Function(m) New String(ChrW(1), m.Length))
+            f = f.Replace("m", "M").Replace(ChrW(1), "m")
+            Return If(twelveHour, f, f.Replace("h", "H"))
+        End Function
 
         Friend Function ToOpenXml() As X.Cell
             Dim cell As New X.Cell()
