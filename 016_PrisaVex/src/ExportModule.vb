@@ -60,13 +60,15 @@ Public Module ExportModule
     End Function
 
     ''' <summary>
-    ''' The first sheet (or the one named) as a table of text columns named by its first row.
+    ''' The first sheet (or the one named) as a table of text columns named by its first row. The
+    ''' table has no name: the import screens bind it with DataMember = TableName, which only an
+    ''' empty name fits.
     ''' </summary>
     Public Function ImportExcel_OpenXml_ToDataTable(filePath As String, sheetName As String) As DataTable
         Using doc = SpreadsheetDocument.Open(filePath, False)
             Dim book = doc.WorkbookPart
             Dim sheet = book.Workbook.Descendants(Of Sheet)().FirstOrDefault(Function(s) String.IsNullOrEmpty(sheetName) OrElse s.Name.Value = sheetName)
-            Dim table As New DataTable(If(sheet?.Name?.Value, "Sheet1"))
+            Dim table As New DataTable()
             If sheet Is Nothing Then Return table
             Dim strings = book.SharedStringTablePart?.SharedStringTable?.Elements(Of SharedStringItem)().Select(Function(s) s.InnerText).ToList()
             Dim dates = DateStyles(book.WorkbookStylesPart?.Stylesheet)

@@ -19,7 +19,8 @@ Public Class ExportModuleTests
             Assert.True(ExportModule.ExportDataTableToExcel_OpenXml(customers, path))
 
             Dim back = ExportModule.ImportExcel_OpenXml_ToDataTable(path, Nothing)
-            Assert.Equal("customer_export", back.TableName)
+            ' The import screens bind the table with DataMember = TableName: only "" fits a table itself.
+            Assert.Equal("", back.TableName)
             Assert.Equal({"code", "name", "balance"}, back.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName).ToArray())
             Assert.Equal({"0001|Ali|10.5", "0002||0"}, back.Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)).ToArray())
         Finally
