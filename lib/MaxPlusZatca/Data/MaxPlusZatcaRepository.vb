@@ -476,7 +476,10 @@ SELECT CONVERT(BIGINT, SCOPE_IDENTITY());", "@profile", profileId, "@module", ki
             Return c & If(ascending, " ASC", " DESC") & ", outbox_id DESC"
         End Function
 
-        ''' <summary>One page of outbox rows with the filter applied; total_rows carries the count of all matches.</summary>
+        ''' <summary>
+        ''' One page of outbox rows with the filter applied; total_rows carries the count of all matches.
+        ''' The dashboard's source filter Office is every row not from the POS (the office screens' SALES).
+        ''' </summary>
         Public Function LoadDashboard(filter As DashboardFilter) As DataTable
             Dim f = If(filter, New DashboardFilter())
             Dim size = Math.Max(1, If(f.PageSize > 0, f.PageSize, f.RecordLimit))
@@ -485,7 +488,7 @@ SELECT CONVERT(BIGINT, SCOPE_IDENTITY());", "@profile", profileId, "@module", ki
   submission_model, issue_date, local_status, terminal_status, maxplus_request_id, retry_count, last_error, updated_at, COUNT(*) OVER () AS total_rows
 FROM dbo.maxplus_zatca_outbox
 WHERE (@from IS NULL OR issue_date >= @from) AND (@to IS NULL OR issue_date < DATEADD(DAY, 1, @to))
-  AND (@branch = '' OR branch_code = @branch) AND (@module = '' OR source_module = @module) AND (@type = '' OR invoice_type = @type OR source_doc_type = @type)
+  AND (@branch = '' OR branch_code = @branch) AND (@module = '' OR source_module = @module OR (@module = 'Office' AND ISNULL(source_module,'') <> 'POS')) AND (@type = '' OR invoice_type = @type OR source_doc_type = @type)
   AND (@status = '' OR local_status = @status OR terminal_status = @status)
   AND (@needs = 0 OR LOWER(ISNULL(local_status,'')) NOT IN (" & LocalSuccessStatuses & "))
 ORDER BY " & SortExpression(f.SortColumn, f.SortAscending) & " OFFSET @skip ROWS FETCH NEXT @size ROWS ONLY",
