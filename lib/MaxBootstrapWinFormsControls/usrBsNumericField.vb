@@ -1,9 +1,12 @@
 ''' <summary>
 ''' A numeric field: a caption above a numeric up-down box. KeyDown and Focus reach the inner box.
+''' BeginInit/EndInit reach it too, so a designer's Value is checked against its Minimum and Maximum
+''' only once all three are set.
 ''' </summary>
 <DefaultProperty("Value")>
 Public Class usrBsNumericField
     Inherits UserControl
+    Implements ISupportInitialize
 
     Private ReadOnly captionLabel As Label = NewCaption(DockStyle.Top)
     Private WithEvents numericBox As New NumericUpDown()
@@ -91,6 +94,14 @@ Public Class usrBsNumericField
     Public Shadows Function Focus() As Boolean
         Return numericBox.Focus()
     End Function
+
+    Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        numericBox.BeginInit()
+    End Sub
+
+    Public Sub EndInit() Implements ISupportInitialize.EndInit
+        numericBox.EndInit()
+    End Sub
 
     Private Sub numericBox_KeyDown(sender As Object, e As KeyEventArgs) Handles numericBox.KeyDown
         OnKeyDown(e)
