@@ -391,7 +391,7 @@ Partial Public Class Cash_Main
                 End If
                 cashFunctionLayout.Controls.Add(PosFunctionKeys1, 0, 0)
             Else
-                Dim position As System.Windows.Forms.TableLayoutPanelCellPosition = cashFunctionLayout.GetPositionFromControl(PosFunctionKeys1)
+                Dim position As System.Windows.Forms.TableLayoutPanelCellPosition = cashFunctionLayout.GetCellPosition(PosFunctionKeys1)
 
                 If position.Column <> 0 OrElse position.Row <> 0 Then
                     cashFunctionLayout.SetCellPosition(PosFunctionKeys1, New System.Windows.Forms.TableLayoutPanelCellPosition(0, 0))

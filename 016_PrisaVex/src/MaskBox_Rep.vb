@@ -19,7 +19,7 @@ Public Class MaskBox_Rep
     Public Function GetDateValue() As Date?
         Try
             Dim parsedDate As Date
-            If TryParseReportDate(MaskedTextBox1.Text, parsedDate) Then
+            If TryParseReportDate(MaskedTextBox1?.Text, parsedDate) Then
                 Return parsedDate.Date
             End If
 
