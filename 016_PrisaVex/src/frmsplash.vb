@@ -124,41 +124,35 @@ Public Class frmsplash
             Dim shortcuts As New List(Of PaymentShortcutInfo)()
             Using con As SqlConnection = GetConnection(60)
                 If con Is Nothing Then Return
-                Using cmd As New SqlCommand("SELECT code, name, RATE, acc_ref, curr_digit, img FROM curr_master WHERE ISNULL(active, 0) = 1;", con)
-                    Using r As SqlDataReader = cmd.ExecuteReader()
-                        While r.Read()
-                            methods.Add(New PaymentMethodInfo With {
-                                .Code = r("code").ToString(), .Name = r("name").ToString(),
-                                .Rate = CDec(mycon.IsNull(r("RATE"), 1)), .TranType = "C",
-                                .AccRef = r("acc_ref").ToString(), .CurrDigit = CInt(mycon.IsNull(r("curr_digit"), 0)),
-                                .Img = If(IsDBNull(r("img")), Nothing, r("img"))})
-                        End While
-                    End Using
-                End Using
-                Using cmd As New SqlCommand("SELECT code, name, pay_type, assign_to, acc_ref, charge_perc, requirecardref, img FROM payment_method WHERE ISNULL(active, 0) = 1 ORDER BY ORD;", con)
-                    Using r As SqlDataReader = cmd.ExecuteReader()
-                        While r.Read()
-                            methods.Add(New PaymentMethodInfo With {
-                                .Code = r("code").ToString(), .Name = r("name").ToString(), .Rate = 1D,
-                                .PayType = r("pay_type").ToString(), .TranType = "O",
-                                .AssignTo = r("assign_to").ToString(), .AccRef = r("acc_ref").ToString(),
-                                .ChargePerc = CDec(mycon.IsNull(r("charge_perc"), 0)),
-                                .RequireCardRef = CBool(mycon.IsNull(r("requirecardref"), False)),
-                                .Img = If(IsDBNull(r("img")), Nothing, r("img"))})
-                        End While
-                    End Using
-                End Using
-                ' assign_to and requirecardref are never NULL, so the screen's filter on
+                ' One read of the tenders, the currencies first, then the payment methods in their ORD
+                ' order. assign_to and requirecardref are never NULL, so the screen's filter on
                 ' assign_to keeps the currencies.
                 Using da As New SqlDataAdapter(
-"SELECT code, name, RATE AS rate, 'O' AS trantype, '' AS assign_to, acc_ref, curr_digit, CONVERT(bit, 0) AS requirecardref, img
+"SELECT code, name, RATE AS rate, 'O' AS trantype, '' AS assign_to, acc_ref, curr_digit, CONVERT(bit, 0) AS requirecardref, img, '' AS pay_type, 0 AS charge_perc, 0 AS ord
  FROM curr_master WHERE ISNULL(active, 0) = 1
  UNION ALL
- SELECT code, name, 1, 'P', ISNULL(assign_to, ''), acc_ref, 0, ISNULL(requirecardref, 0), img
+ SELECT code, name, 1, 'P', ISNULL(assign_to, ''), acc_ref, 0, ISNULL(requirecardref, 0), img, pay_type, charge_perc, ORD
  FROM payment_method WHERE ISNULL(active, 0) = 1
- ORDER BY trantype;", con)
+ ORDER BY trantype, ord;", con)
                     Dim ds As New DataSet()
                     da.Fill(ds, "payment_method")
+                    For Each r As DataRow In ds.Tables(0).Rows
+                        Dim method As New PaymentMethodInfo With {
+                            .Code = r("code").ToString(), .Name = r("name").ToString(),
+                            .Rate = CDec(mycon.IsNull(r("rate"), 1)), .AccRef = r("acc_ref").ToString(),
+                            .Img = If(IsDBNull(r("img")), Nothing, r("img"))}
+                        If r("trantype").ToString() = "O" Then
+                            method.TranType = "C"
+                            method.CurrDigit = CInt(mycon.IsNull(r("curr_digit"), 0))
+                        Else
+                            method.TranType = "O"
+                            method.PayType = r("pay_type").ToString()
+                            method.AssignTo = r("assign_to").ToString()
+                            method.ChargePerc = CDec(mycon.IsNull(r("charge_perc"), 0))
+                            method.RequireCardRef = CBool(r("requirecardref"))
+                        End If
+                        methods.Add(method)
+                    Next
                     AddPaymentMethodIcons(ds.Tables(0))
                     Code.dst_payment_method = ds
                 End Using
