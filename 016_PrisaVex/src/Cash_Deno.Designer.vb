@@ -1,6 +1,7 @@
 Imports System.ComponentModel
 Imports MaxBootstrapWinFormsControls
 
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class Cash_Deno
     Inherits MyFrmStyle
 

@@ -77,6 +77,7 @@ Partial Class frmLoader
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "frmLoader"
+        Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "frmLoader"
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()

@@ -279,9 +279,9 @@ WHERE ISNULL(s.doc_ref,'') = @docRef;"
             linkCol.HeaderText = "Salesman"
             linkCol.DataPropertyName = "SalesManName"            ' uses AppointmentDetailRow.SalesManName
             linkCol.Width = 140
-            linkCol.TrackVisitedState = False
-
+            ' Set once the column is in the grid: Mono's setter reads the grid.
             dg.Columns.Add(linkCol)
+            linkCol.TrackVisitedState = False
 
             ' Wire once
             RemoveHandler dg.CellClick, AddressOf dgServices_CellContentClick
@@ -435,10 +435,10 @@ WHERE ISNULL(s.doc_ref,'') = @docRef;"
         .Name = prop,
         .HeaderText = header,
         .DataPropertyName = prop,
-        .Width = width,
         .ValueType = t,
         .[ReadOnly] = Not editable
     }
+        c.Width = Math.Max(width, c.MinimumWidth)
         If Not editable Then
             c.DefaultCellStyle.BackColor = System.Drawing.Color.WhiteSmoke
         End If

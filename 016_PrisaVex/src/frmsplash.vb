@@ -124,11 +124,13 @@ Public Class frmsplash
             Dim shortcuts As New List(Of PaymentShortcutInfo)()
             Using con As SqlConnection = GetConnection(60)
                 If con Is Nothing Then Return
-                ' One read of the tenders, the currencies first, then the payment methods in their ORD
-                ' order. assign_to and requirecardref are never NULL, so the screen's filter on
-                ' assign_to keeps the currencies.
+                ' One read of the tenders, the currencies first, then the payment methods. Each column
+                ' of the first SELECT has the type of the second's: ord is the text Curr and
+                ' Payment_Methods save ('O', 'P'), so curr_master's own ord stands there. assign_to
+                ' and requirecardref are never NULL, so the screen's filter on assign_to keeps the
+                ' currencies.
                 Using da As New SqlDataAdapter(
-"SELECT code, name, RATE AS rate, 'O' AS trantype, '' AS assign_to, acc_ref, curr_digit, CONVERT(bit, 0) AS requirecardref, img, '' AS pay_type, 0 AS charge_perc, 0 AS ord
+"SELECT code, name, RATE AS rate, 'O' AS trantype, '' AS assign_to, acc_ref, curr_digit, CONVERT(bit, 0) AS requirecardref, img, '' AS pay_type, 0 AS charge_perc, ord
  FROM curr_master WHERE ISNULL(active, 0) = 1
  UNION ALL
  SELECT code, name, 1, 'P', ISNULL(assign_to, ''), acc_ref, 0, ISNULL(requirecardref, 0), img, pay_type, charge_perc, ORD
