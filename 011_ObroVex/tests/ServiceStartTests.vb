@@ -26,6 +26,8 @@ Public Class ServiceStartTests
                 Loop Until lines.Any(Function(l) l.Contains("First poll.")) OrElse Date.UtcNow > deadline
                 If Not p.HasExited Then p.StandardInput.WriteLine()
                 p.WaitForExit(20000)
+                ' The poll writes its lines after "First poll.": the log is read again once the service has stopped.
+                If File.Exists(log) Then lines = File.ReadAllLines(log).Skip(before).ToArray()
                 Assert.True(lines.Length > 0, p.StandardError.ReadToEnd())
                 Assert.Contains(lines, Function(l) l.Contains("ObroVex started."))
                 Assert.Contains(lines, Function(l) l.Contains("First poll."))

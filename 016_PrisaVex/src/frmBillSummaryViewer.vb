@@ -246,6 +246,8 @@ Public Class frmBillSummaryViewer
         column.MinimumWidth = 60
         column.SortMode = DataGridViewColumnSortMode.Automatic
         column.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
+        ' Set once the column is in the grid: Mono's setter reads the grid.
+        dgvSummary.Columns.Add(column)
         column.LinkBehavior = LinkBehavior.HoverUnderline
         ' The link, active and visited colours are all the same, so bill numbers look alike
         ' however they were last used.
@@ -253,7 +255,6 @@ Public Class frmBillSummaryViewer
         column.ActiveLinkColor = Color.FromArgb(29, 78, 216)
         column.VisitedLinkColor = Color.FromArgb(29, 78, 216)
         column.TrackVisitedState = False
-        dgvSummary.Columns.Add(column)
     End Sub
 
     Private Sub AddTextColumn(name As String,

@@ -122,8 +122,9 @@ WHERE (@docRef = '' OR H.DOC_REF = @docRef)"
             col.DataPropertyName = "ITEM_CODE"
             col.ReadOnly = True
             col.UseColumnTextForLinkValue = False
-            col.TrackVisitedState = False
+            ' Set once the column is in the grid: Mono's setter reads the grid.
             DataGridView1.Columns.Insert(idx, col)
+            col.TrackVisitedState = False
         End If
 
         If DataGridView1.Columns.Contains("DOC_DATE") Then

@@ -341,12 +341,13 @@ Public Class frm_dental_appointment
                 .Name = "NAME"
                 .DataPropertyName = "NAME2"
                 .HeaderText = "Patient"
+                ' Set once the column is in the grid: Mono's setter reads the grid.
+                DataGridView1.Columns.Insert(0, linkColumn)
                 .TrackVisitedState = False
                 .LinkColor = Color.FromArgb(30, 64, 175)
                 .ActiveLinkColor = Color.FromArgb(37, 99, 235)
                 .VisitedLinkColor = Color.FromArgb(30, 64, 175)
             End With
-            DataGridView1.Columns.Insert(0, linkColumn)
         End If
 
         With DataGridView1.Columns("NAME")

@@ -407,12 +407,13 @@ ORDER BY PAYMODE, name;
             linkColumn.DataPropertyName = BillNoLinkColumnName
             linkColumn.ReadOnly = True
             linkColumn.UseColumnTextForLinkValue = False
-            linkColumn.TrackVisitedState = False
             linkColumn.SortMode = DataGridViewColumnSortMode.Automatic
+            ' Set once the column is in the grid: Mono's setter reads the grid.
+            DataGridView1.Columns.Insert(originalDisplayIndex, linkColumn)
+            linkColumn.TrackVisitedState = False
             linkColumn.LinkColor = Color.FromArgb(29, 78, 216)
             linkColumn.ActiveLinkColor = Color.FromArgb(29, 78, 216)
             linkColumn.VisitedLinkColor = Color.FromArgb(29, 78, 216)
-            DataGridView1.Columns.Insert(originalDisplayIndex, linkColumn)
         End If
 
         Dim targetColumn As DataGridViewLinkColumn = CType(DataGridView1.Columns(BillNoLinkColumnName), DataGridViewLinkColumn)
