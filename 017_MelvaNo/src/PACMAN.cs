@@ -771,10 +771,16 @@ namespace MelvaNo
                                     && ((ReaderStates[i].dwCurrentState & SCARD_STATE_MUTE) != SCARD_STATE_MUTE))
                                 {
                                     //Card Removed from reader
-                                    Result = Disconnect(i, SCARD_LEAVE_CARD);
-                                    // Resets the stored card type so later reads on this index
-                                    // throw until a new card is connected.
-                                    MatchMavATR(i, "0"); //0 will fail regex test and return MAVCARDUNKNOWN
+                                    lock (readersLock)
+                                    {
+                                        if (i < Readers.Count)
+                                        {
+                                            Result = Disconnect(i, SCARD_LEAVE_CARD);
+                                            // Resets the stored card type so later reads on this index
+                                            // throw until a new card is connected.
+                                            MatchMavATR(i, "0"); //0 will fail regex test and return MAVCARDUNKNOWN
+                                        }
+                                    }
                                     if (CardDisconnectionEvent != null)
                                         CardDisconnectionEvent(i);
                                 }
@@ -789,8 +795,14 @@ namespace MelvaNo
                                         // Caches are cleared only when a handler is attached;
                                         // without one, data from the earlier card stays cached
                                         // until another removal or refresh.
-                                        ListOfCachedCardInfo[i] = null;
-                                        ListOfCachedCertificates[i] = null;
+                                        lock (readersLock)
+                                        {
+                                            if (i < Readers.Count)
+                                            {
+                                                ListOfCachedCardInfo[i] = null;
+                                                ListOfCachedCertificates[i] = null;
+                                            }
+                                        }
                                         Thread.Sleep(200);
                                         CardConnectionEvent(i);
                                     }
@@ -2409,12 +2421,12 @@ namespace MelvaNo
         }
 
         /// <summary>
-        /// Throws when ReadAllCertificates returns null, since its Length is read without a check.
+        /// Returns null when ReadAllCertificates returns null or no card certificate is found.
         /// </summary>
         public X509Certificate2 ReadCardCertificate(int ReaderIndex)
         {
             X509Certificate2[] arr = ReadAllCertificates(ReaderIndex);
-            if (arr.Length != 0)
+            if (arr != null && arr.Length != 0)
                 return FindCardCertificate(arr);
             return null;
         }
@@ -2424,7 +2436,7 @@ namespace MelvaNo
             X509Certificate2[] arr = ReadAllCertificates(ReaderIndex);
             // A signature certificate is looked for only when the card holds at least two
             // certificates.
-            if (arr.Length > 1)
+            if (arr != null && arr.Length > 1)
                 return FindDigitalSignatureCertificate(arr);
             return null;
         }
@@ -3174,7 +3186,7 @@ namespace MelvaNo
 
                     // Paths not starting with 3F00 are completed: a two-byte id gets the four-byte
                     // prefix 3F005100, a longer path gets 3F00 in front.
-                    if (spubKeyArray[0] != 0x3F && spubKeyArray[1] != 0x00)
+                    if (spubKeyArray[0] != 0x3F || spubKeyArray[1] != 0x00)
                     {
                         if (spubKeyArray.Length == 2)
                         {
@@ -3185,7 +3197,7 @@ namespace MelvaNo
                         else
                         {
                             Array.Resize(ref spubKeyArray, spubKeyArray.Length + 2);
-                            Buffer.BlockCopy(spubKeyArray, 0, spubKeyArray, spubKeyArray.Length - 2, 2);
+                            Buffer.BlockCopy(spubKeyArray, 0, spubKeyArray, 2, spubKeyArray.Length - 2);
                             Buffer.BlockCopy(new byte[] { 0x3F, 0x00 }, 0, spubKeyArray, 0, 2);
                         }
                     }
