@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
 using System.Runtime.Serialization;
+using System.Security.Cryptography.X509Certificates;
 using System.Xml.Linq;
 using Xunit;
 
@@ -27,6 +28,22 @@ namespace MelvaNo.Tests
             typeof(PACMAN).GetMethod("MatchMavATR", Hidden).Invoke(pacman, new object[] { 0, atr });
 
             Assert.Equal(expected, ((List<uint>)typeof(PACMAN).GetField("MavCardType", Hidden).GetValue(pacman))[0]);
+        }
+
+        [Fact]
+        public void CertificateChecksAreFalseWhenTheCardApplicationCannotBeSelected()
+        {
+            // One reader slot holding a card handle pcsclite does not know, so the select fails
+            // and no certificate is read.
+            PACMAN pacman = (PACMAN)FormatterServices.GetUninitializedObject(typeof(PACMAN));
+            typeof(PACMAN).GetField("Readers", Hidden).SetValue(pacman, new List<string> { "reader" });
+            typeof(PACMAN).GetField("CardHandles", Hidden).SetValue(pacman, new List<IntPtr> { new IntPtr(1) });
+            typeof(PACMAN).GetField("ListOfCachedCertificates", Hidden).SetValue(pacman, new List<X509Certificate2[]> { null });
+            typeof(PACMAN).GetField("MavCardType", Hidden).SetValue(pacman, new List<uint> { 1 });
+            typeof(PACMAN).GetField("ActiveProtocol", Hidden).SetValue(pacman, new List<uint> { 0 });
+
+            Assert.False(pacman.ValidateCardCertificateWithCRL(0, false));
+            Assert.False(pacman.ValidateDigitalSignatureCertificateWithCRL(0, false));
         }
 
         [Fact]
