@@ -201,7 +201,7 @@ namespace MelvaNo
         /// <summary>
         /// Taken only around event dispatch in the card monitor, so handlers run one at a time.
         /// </summary>
-        readonly static object myLock = new object();
+        readonly static object cardEventLock = new object();
 
         private Assembly MyAssembly;
 
@@ -757,7 +757,7 @@ namespace MelvaNo
                         return;
 
 
-                    lock (myLock)
+                    lock (cardEventLock)
                     {
                         for (int i = 0; i < ReadersLength; i++)
                         {
@@ -3157,56 +3157,56 @@ namespace MelvaNo
 
                     i2 = 3;
 
-                    byte[] spubKeyArray = new byte[(int)TLV[i2]];
-                    Buffer.BlockCopy(TLV, i2 + 1, spubKeyArray, 0, spubKeyArray.Length);
+                    byte[] certPathArray = new byte[(int)TLV[i2]];
+                    Buffer.BlockCopy(TLV, i2 + 1, certPathArray, 0, certPathArray.Length);
                     i2 += (TLV[i2]) + 2;
 
-                    byte[] spubKeyOIDArray;
+                    byte[] certOffsetArray;
                     if (i2 >= TLV.Length)
                     {
-                        spubKeyOIDArray = new byte[1];
+                        certOffsetArray = new byte[1];
                     }
                     else
                     {
-                        spubKeyOIDArray = new byte[(int)TLV[i2]];
-                        Buffer.BlockCopy(TLV, i2 + 1, spubKeyOIDArray, 0, spubKeyOIDArray.Length);
+                        certOffsetArray = new byte[(int)TLV[i2]];
+                        Buffer.BlockCopy(TLV, i2 + 1, certOffsetArray, 0, certOffsetArray.Length);
                     }
 
-                    byte[] scardKeyOIDArray;
+                    byte[] certLengthArray;
                     if (i2 >= TLV.Length)
                     {
-                        scardKeyOIDArray = new byte[1];
+                        certLengthArray = new byte[1];
                     }
                     else
                     {
                         i2 += (TLV[i2]) + 2;
-                        scardKeyOIDArray = new byte[(int)TLV[i2]];
-                        Buffer.BlockCopy(TLV, i2 + 1, scardKeyOIDArray, 0, scardKeyOIDArray.Length);
+                        certLengthArray = new byte[(int)TLV[i2]];
+                        Buffer.BlockCopy(TLV, i2 + 1, certLengthArray, 0, certLengthArray.Length);
                     }
 
                     // Paths not starting with 3F00 are completed: a two-byte id gets the four-byte
                     // prefix 3F005100, a longer path gets 3F00 in front.
-                    if (spubKeyArray[0] != 0x3F || spubKeyArray[1] != 0x00)
+                    if (certPathArray[0] != 0x3F || certPathArray[1] != 0x00)
                     {
-                        if (spubKeyArray.Length == 2)
+                        if (certPathArray.Length == 2)
                         {
-                            Array.Resize(ref spubKeyArray, spubKeyArray.Length + 4);
-                            Buffer.BlockCopy(spubKeyArray, 0, spubKeyArray, 4, 2);
-                            Buffer.BlockCopy(new byte[] { 0x3F, 0x00, 0x51, 0x00 }, 0, spubKeyArray, 0, 4);
+                            Array.Resize(ref certPathArray, certPathArray.Length + 4);
+                            Buffer.BlockCopy(certPathArray, 0, certPathArray, 4, 2);
+                            Buffer.BlockCopy(new byte[] { 0x3F, 0x00, 0x51, 0x00 }, 0, certPathArray, 0, 4);
                         }
                         else
                         {
-                            Array.Resize(ref spubKeyArray, spubKeyArray.Length + 2);
-                            Buffer.BlockCopy(spubKeyArray, 0, spubKeyArray, 2, spubKeyArray.Length - 2);
-                            Buffer.BlockCopy(new byte[] { 0x3F, 0x00 }, 0, spubKeyArray, 0, 2);
+                            Array.Resize(ref certPathArray, certPathArray.Length + 2);
+                            Buffer.BlockCopy(certPathArray, 0, certPathArray, 2, certPathArray.Length - 2);
+                            Buffer.BlockCopy(new byte[] { 0x3F, 0x00 }, 0, certPathArray, 0, 2);
                         }
                     }
 
                     certInfoArray.Clear();
 
-                    certInfoArray.Add(spubKeyArray);
-                    certInfoArray.Add(spubKeyOIDArray);
-                    certInfoArray.Add(scardKeyOIDArray);
+                    certInfoArray.Add(certPathArray);
+                    certInfoArray.Add(certOffsetArray);
+                    certInfoArray.Add(certLengthArray);
 
                     // The directory name goes last, after the path, offset and length in lowercase
                     // hex.
