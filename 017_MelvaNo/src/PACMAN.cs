@@ -1474,8 +1474,7 @@ namespace MelvaNo
                         }
                         // The last two reply bytes are the status word and are dropped; runs of
                         // NUL padding between names become single spaces.
-                        string mavNameString111 = Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
-                        return mavNameString111;
+                        return Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
                     }
                     else if (element == LATIN_NAME_FULL_)
                     {
@@ -1524,8 +1523,7 @@ namespace MelvaNo
                         {
                             SmartCardErrorHandler(mavnameReturn);
                         }
-                        string mavNameString = Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
-                        return mavNameString;
+                        return Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
                     }
                     else
                     {
@@ -1564,8 +1562,6 @@ namespace MelvaNo
                         // bytes early and asks for that many extra bytes. Example: index 214 sends
                         // offset 0035 with remainder 2, reads ByteSize plus 2 bytes, and the first
                         // 2 characters are dropped.
-                        int mavFile = int.Parse(DeviceDictionary[element].File);
-                        int length = int.Parse(DeviceDictionary[element].ByteSize);
                         int index = int.Parse(DeviceDictionary[element].Index) / 4;
                         int totaRemainingBytes = int.Parse(DeviceDictionary[element].Index) % 4;
                         string selDeviceByteASCIIStr = "00B0" + index.ToString("X4") + (int.Parse(DeviceDictionary[element].ByteSize) + totaRemainingBytes).ToString("X2");
@@ -1631,9 +1627,7 @@ namespace MelvaNo
                             {
                                 SmartCardErrorHandler(mavnameReturn);
                             }
-                            string mavNameString111 = Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
-
-                            return mavNameString111;
+                            return Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
                         }
                         else if (element == LATIN_NAME_FULL_)
                         {
@@ -1676,9 +1670,7 @@ namespace MelvaNo
                             {
                                 SmartCardErrorHandler(mavnameReturn);
                             }
-                            string mavNameString111 = Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
-
-                            return mavNameString111;
+                            return Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
                         }
                         else
                         {
@@ -1707,7 +1699,6 @@ namespace MelvaNo
                                 SmartCardErrorHandler(ERROR_RETURN);
                             }
                             mavBufferLength = MAX_ATR_SIZE;
-                            int mavFile = int.Parse(DeviceDictionary[element].File);
                             int mavLength = int.Parse(DeviceDictionary[element].ByteSize);
                             int mavOffset = int.Parse(DeviceDictionary[element].Index);
                             string mavCommand = "00B0" + mavOffset.ToString("X4") + mavLength.ToString("X2");
@@ -1766,9 +1757,7 @@ namespace MelvaNo
                             {
                                 SmartCardErrorHandler(mavnameReturn);
                             }
-                            string mavNameString111 = Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
-
-                            return mavNameString111;
+                            return Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
                         }
                         else if (element == LATIN_NAME_FULL_)
                         {
@@ -1811,9 +1800,7 @@ namespace MelvaNo
                             {
                                 SmartCardErrorHandler(mavnameReturn);
                             }
-                            string mavNameString111 = Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
-
-                            return mavNameString111;
+                            return Regex.Replace(Encoding.UTF8.GetString(mavnameBuffer, 0, (int)mavnameBufferLength - 2), @"\0+", " ");
                         }
                         else
                         {
@@ -1842,7 +1829,6 @@ namespace MelvaNo
                                 SmartCardErrorHandler(ERROR_RETURN);
                             }
                             mavBufferLength = MAX_ATR_SIZE;
-                            int mavFile = int.Parse(DeviceDictionary[element].File);
                             int mavLength = int.Parse(DeviceDictionary[element].ByteSize);
                             int mavOffset = int.Parse(DeviceDictionary[element].Index);
                             string mavCommand = "00B0" + mavOffset.ToString("X4") + mavLength.ToString("X2");
