@@ -1295,7 +1295,7 @@ namespace MelvaNo
             }
             catch
             {
-                return (uint)0;
+                return 0;
             }
         }
 
@@ -3080,7 +3080,7 @@ namespace MelvaNo
                 int Indexz = 4;
                 if (certBufferArray[z][1] > 0x80)
                 {
-                    int lengthByteNumb = (int)certBufferArray[z][3 + certBufferArray[z][1] - 0x80];
+                    int lengthByteNumb = certBufferArray[z][3 + certBufferArray[z][1] - 0x80];
                     Indexz = 4 + certBufferArray[z][1] - 0x80 + (lengthByteNumb > 0x80 ? lengthByteNumb - 0x80 : 0);
                 }
                 // Only records whose field at Indexz is a UTF8String carry a directory name and
@@ -3088,14 +3088,14 @@ namespace MelvaNo
                 if (certBufferArray[z][Indexz] == 0x0c)
                 {
                     int lenOfLenByte = 1;
-                    int lengthOfDirName = (int)certBufferArray[z][Indexz + lenOfLenByte];
+                    int lengthOfDirName = certBufferArray[z][Indexz + lenOfLenByte];
                     if (lengthOfDirName > 0x80)
                     { //loop 2
                         lenOfLenByte = lengthOfDirName - 0x80;
                         lengthOfDirName = 0;
                         for (int i = lenOfLenByte; i > 0; --i)
                         {
-                            int lengthByteNumb = (int)certBufferArray[z][3 + certBufferArray[z][1] - 0x80];
+                            int lengthByteNumb = certBufferArray[z][3 + certBufferArray[z][1] - 0x80];
                             Indexz = 4 + certBufferArray[z][1] - 0x80 + (lengthByteNumb > 0x80 ? lengthByteNumb - 0x80 : 0); ;
                         }
                     }
@@ -3130,7 +3130,7 @@ namespace MelvaNo
                         {
                             if (certBufferArray[subjectIndex][i2] < 0x80 && (certBufferArray[subjectIndex][i2 + 1]) == 0x30)
                             {
-                                TLV = new byte[(int)certBufferArray[subjectIndex][i2 + 2]];
+                                TLV = new byte[certBufferArray[subjectIndex][i2 + 2]];
                                 Buffer.BlockCopy(certBufferArray[subjectIndex], i2 + 3, TLV, 0, TLV.Length);
                             }
                         }
@@ -3143,7 +3143,7 @@ namespace MelvaNo
 
                     i2 = 3;
 
-                    byte[] certPathArray = new byte[(int)TLV[i2]];
+                    byte[] certPathArray = new byte[TLV[i2]];
                     Buffer.BlockCopy(TLV, i2 + 1, certPathArray, 0, certPathArray.Length);
                     i2 += (TLV[i2]) + 2;
 
@@ -3154,7 +3154,7 @@ namespace MelvaNo
                     }
                     else
                     {
-                        certOffsetArray = new byte[(int)TLV[i2]];
+                        certOffsetArray = new byte[TLV[i2]];
                         Buffer.BlockCopy(TLV, i2 + 1, certOffsetArray, 0, certOffsetArray.Length);
                     }
 
@@ -3166,7 +3166,7 @@ namespace MelvaNo
                     else
                     {
                         i2 += (TLV[i2]) + 2;
-                        certLengthArray = new byte[(int)TLV[i2]];
+                        certLengthArray = new byte[TLV[i2]];
                         Buffer.BlockCopy(TLV, i2 + 1, certLengthArray, 0, certLengthArray.Length);
                     }
 
