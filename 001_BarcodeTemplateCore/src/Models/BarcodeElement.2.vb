@@ -109,7 +109,7 @@ Public NotInheritable Class BarcodeSymbologyResolver
             Case 7
                 Return If(gs1InputLoose, BarcodeGenerator.BarcodeType.UPCE, BarcodeGenerator.BarcodeType.Code128)
             Case 8
-                Return If(gs1InputLoose OrElse BarcodeGenerator.CheckDigits.IsValidEanUpc(digits), BarcodeGenerator.BarcodeType.UPCE, BarcodeGenerator.BarcodeType.Code128)
+                Return If(gs1InputLoose OrElse BarcodeGenerator.CheckDigits.IsValidEanUpc(digits), BarcodeGenerator.BarcodeType.EAN8, BarcodeGenerator.BarcodeType.Code128)
             Case 11
                 Return If(gs1InputLoose, BarcodeGenerator.BarcodeType.UPCA, BarcodeGenerator.BarcodeType.Code128)
             ' A valid 12-digit value stays UPC-A. An invalid one becomes EAN-13 in loose mode when
