@@ -121,7 +121,14 @@ Namespace Printing
             If raster Is Nothing Then Throw New ArgumentNullException(NameOf(raster))
 
             Dim totalBytes As Integer = raster.BytesPerRow * raster.Height
-            Dim hex As String = BytesToHex(raster.Data)
+            ' Only the leading BytesPerRow * Height bytes are encoded, matching the declared count.
+            Dim payload As Byte() = raster.Data
+            If payload IsNot Nothing AndAlso totalBytes >= 0 AndAlso payload.Length > totalBytes Then
+                Dim trimmed(totalBytes - 1) As Byte
+                Array.Copy(payload, trimmed, totalBytes)
+                payload = trimmed
+            End If
+            Dim hex As String = BytesToHex(payload)
             Return "^GFA," & totalBytes & "," & totalBytes & "," & raster.BytesPerRow & "," & hex
         End Function
 

@@ -114,8 +114,9 @@ Namespace Printing
             ' is 50 bytes.
             commands.AddRange(Encoding.ASCII.GetBytes("GW0,0," & raster.BytesPerRow.ToString(inv) & "," & raster.Height.ToString(inv) & ","))
             ' Raw raster bytes follow the comma directly, with no encoding. EPL2 prints the 0 bits,
-            ' so the raster's 1 = black is inverted (the row padding then stays white).
-            commands.AddRange(raster.Data.Select(Function(b) CByte(b Xor &HFF)))
+            ' so the raster's 1 = black is inverted (the row padding then stays white). Only the
+            ' leading BytesPerRow * Height bytes are sent, matching the declared size.
+            commands.AddRange(raster.Data.Take(raster.BytesPerRow * raster.Height).Select(Function(b) CByte(b Xor &HFF)))
             commands.AddRange(Encoding.ASCII.GetBytes(ControlChars.Lf & "P" & totalCopies.ToString(inv) & ControlChars.Lf))
 
             Return New PrinterCommandExport() With {.FormatName = "EPL Raster", .FileExtension = ".epl", .TextCommand = String.Empty, .BytesCommand = commands.ToArray(), .IsText = False}
