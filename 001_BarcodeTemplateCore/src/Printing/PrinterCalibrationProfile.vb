@@ -212,7 +212,7 @@ Namespace Printing
             Dim result As Decimal
             ' The invariant culture is tried first because that is the format ToKeyValueText
             ' writes.
-            If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, result) Then Return result
+            If Decimal.TryParse(value, NumberStyles.Float, CultureInfo.InvariantCulture, result) Then Return result
             If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.CurrentCulture, result) Then Return result
             Return fallback
         End Function
