@@ -43,43 +43,48 @@ Namespace Rendering
             Dim width = Math.Max(1, settings.OutputWidthDots)
             Dim height = Math.Max(1, settings.OutputHeightDots)
             Dim labelBitmap = New Bitmap(width, height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
-            ' Resolution must be set before Graphics.FromImage, because point-sized fonts are
-            ' converted to dots using the bitmap's DPI. For example, at 203 dpi a 10 pt font is
-            ' about 28 dots tall.
-            labelBitmap.SetResolution(CSng(settings.DpiX), CSng(settings.DpiY))
+            Try
+                ' Resolution must be set before Graphics.FromImage, because point-sized fonts are
+                ' converted to dots using the bitmap's DPI. For example, at 203 dpi a 10 pt font is
+                ' about 28 dots tall.
+                labelBitmap.SetResolution(CSng(settings.DpiX), CSng(settings.DpiY))
 
-            Using g = Graphics.FromImage(labelBitmap)
-                ConfigureGraphics(g)
-                ' An empty or unparsable page color gives a white background.
-                g.Clear(ParseColor(template.Page.BackgroundColor, System.Drawing.Color.White))
+                Using g = Graphics.FromImage(labelBitmap)
+                    ConfigureGraphics(g)
+                    ' An empty or unparsable page color gives a white background.
+                    g.Clear(ParseColor(template.Page.BackgroundColor, System.Drawing.Color.White))
 
-                If template.Elements IsNot Nothing Then
-                    ' Elements are drawn in list order, so later ones cover earlier ones. Nothing
-                    ' entries, hidden elements and unknown element types are skipped.
-                    For Each element In template.Elements
-                        If element Is Nothing OrElse Not element.Visible Then Continue For
+                    If template.Elements IsNot Nothing Then
+                        ' Elements are drawn in list order, so later ones cover earlier ones. Nothing
+                        ' entries, hidden elements and unknown element types are skipped.
+                        For Each element In template.Elements
+                            If element Is Nothing OrElse Not element.Visible Then Continue For
 
-                        If TypeOf element Is TextElement Then
-                            DrawText(g, CType(element, TextElement), data, template.Page, settings)
-                        ElseIf TypeOf element Is BarcodeElement Then
-                            DrawBarcode(g, CType(element, BarcodeElement), data, template.Page, settings)
-                        ElseIf TypeOf element Is RectangleElement Then
-                            DrawRectangle(g, CType(element, RectangleElement), template.Page, settings)
-                        ElseIf TypeOf element Is LineElement Then
-                            DrawLine(g, CType(element, LineElement), template.Page, settings)
-                        ElseIf TypeOf element Is ImageElement Then
-                            DrawImageElement(g, CType(element, ImageElement), settings)
-                        End If
-                    Next
-                End If
+                            If TypeOf element Is TextElement Then
+                                DrawText(g, CType(element, TextElement), data, template.Page, settings)
+                            ElseIf TypeOf element Is BarcodeElement Then
+                                DrawBarcode(g, CType(element, BarcodeElement), data, template.Page, settings)
+                            ElseIf TypeOf element Is RectangleElement Then
+                                DrawRectangle(g, CType(element, RectangleElement), template.Page, settings)
+                            ElseIf TypeOf element Is LineElement Then
+                                DrawLine(g, CType(element, LineElement), template.Page, settings)
+                            ElseIf TypeOf element Is ImageElement Then
+                                DrawImageElement(g, CType(element, ImageElement), settings)
+                            End If
+                        Next
+                    End If
 
-                ' The guide border is drawn last, so it stays visible over every element.
-                If template.Page.ShowGuideBorder Then
-                    Dim guideRect = settings.PageContentRectangle(template.Page)
-                    Dim borderThickness = settings.ScaleStrokeDots(template.Page.GuideBorderThicknessDots, template.Page.Dpi)
-                    DrawSolidRectangleBorder(g, guideRect, System.Drawing.Color.Black, borderThickness)
-                End If
-            End Using
+                    ' The guide border is drawn last, so it stays visible over every element.
+                    If template.Page.ShowGuideBorder Then
+                        Dim guideRect = settings.PageContentRectangle(template.Page)
+                        Dim borderThickness = settings.ScaleStrokeDots(template.Page.GuideBorderThicknessDots, template.Page.Dpi)
+                        DrawSolidRectangleBorder(g, guideRect, System.Drawing.Color.Black, borderThickness)
+                    End If
+                End Using
+            Catch
+                labelBitmap.Dispose()
+                Throw
+            End Try
 
             Return labelBitmap
         End Function
