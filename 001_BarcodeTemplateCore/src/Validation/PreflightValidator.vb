@@ -622,7 +622,7 @@ Namespace Validation
                 Else
                     drawWidthInches = imageHeightInches * imageAspect
                 End If
-            ElseIf fit = ImageFitMode.ActualSize Then
+            ElseIf fit = ImageFitMode.ActualSize AndAlso template.Page IsNot Nothing Then
                 ' ActualSize draws one source pixel per printer dot, capped by the element box.
                 ' Since the draw size is at most pixels / dpi, its effective PPI is never below
                 ' the label dpi, and the resolution warnings cannot fire for it.
@@ -634,7 +634,7 @@ Namespace Validation
             ' The lower of the two axes decides, so a stretched image is judged by its most
             ' enlarged direction.
             Dim effectivePpi = Math.Min(croppedWidth / Math.Max(0.001R, drawWidthInches), croppedHeight / Math.Max(0.001R, drawHeightInches))
-            Dim labelDpi = Math.Max(1, template.Page.Dpi)
+            Dim labelDpi = If(template.Page Is Nothing, 0, Math.Max(1, template.Page.Dpi))
             ' At 300 dpi this warns below 150 PPI, and the softer warning below fires from 150 up
             ' to 255 PPI.
             If effectivePpi < labelDpi * 0.5R Then
@@ -776,10 +776,10 @@ Namespace Validation
                                 If element.RightToLeft Then
                                     fmt.FormatFlags = fmt.FormatFlags Or StringFormatFlags.DirectionRightToLeft
                                 End If
-                                ' The layout area is clamped to the element box, and a 1px
-                                ' tolerance absorbs measurement rounding. Any exception during
-                                ' measuring is treated as no clipping.
-                                Dim size = g.MeasureString(value, font, New SizeF(Math.Max(1, rect.Width), Math.Max(1, rect.Height)), fmt)
+                                ' The layout width is clamped to the element box with unlimited
+                                ' height, and a 1px tolerance absorbs measurement rounding. Any
+                                ' exception during measuring is treated as no clipping.
+                                Dim size = g.MeasureString(value, font, New SizeF(Math.Max(1, rect.Width), 0.0F), fmt)
                                 Return size.Width > rect.Width + 1 OrElse size.Height > rect.Height + 1
                             End Using
                         End Using
