@@ -472,34 +472,34 @@ Namespace Controls
             ' gives x 7, width 23.
             Select Case _dragMode
                 Case DesignerDragMode.ResizeNorthWest
-                    x = state.Xmm + dxMm
-                    y = state.Ymm + dyMm
+                    x = SnapDragMm(state.Xmm + dxMm)
+                    y = SnapDragMm(state.Ymm + dyMm)
                     width = originalRight - x
                     height = originalBottom - y
                 Case DesignerDragMode.ResizeNorth
-                    y = state.Ymm + dyMm
+                    y = SnapDragMm(state.Ymm + dyMm)
                     height = originalBottom - y
                 Case DesignerDragMode.ResizeNorthEast
-                    y = state.Ymm + dyMm
-                    width = state.WidthMm + dxMm
+                    y = SnapDragMm(state.Ymm + dyMm)
+                    width = SnapDragMm(originalRight + dxMm) - x
                     height = originalBottom - y
                 Case DesignerDragMode.ResizeEast
-                    width = state.WidthMm + dxMm
+                    width = SnapDragMm(originalRight + dxMm) - x
                 Case DesignerDragMode.ResizeSouthEast
-                    width = state.WidthMm + dxMm
-                    height = state.HeightMm + dyMm
+                    width = SnapDragMm(originalRight + dxMm) - x
+                    height = SnapDragMm(originalBottom + dyMm) - y
                 Case DesignerDragMode.ResizeSouth
-                    height = state.HeightMm + dyMm
+                    height = SnapDragMm(originalBottom + dyMm) - y
                 Case DesignerDragMode.ResizeSouthWest
-                    x = state.Xmm + dxMm
+                    x = SnapDragMm(state.Xmm + dxMm)
                     width = originalRight - x
-                    height = state.HeightMm + dyMm
+                    height = SnapDragMm(originalBottom + dyMm) - y
                 Case DesignerDragMode.ResizeWest
-                    x = state.Xmm + dxMm
+                    x = SnapDragMm(state.Xmm + dxMm)
                     width = originalRight - x
             End Select
 
-            ApplyElementBounds(state.Element, x, y, width, height, True)
+            ApplyElementBounds(state.Element, x, y, width, height, False)
         End Sub
 
         Private Sub MoveElementsBy(elements As IEnumerable(Of LabelElement), dxMm As Decimal, dyMm As Decimal, snap As Boolean)
@@ -862,6 +862,12 @@ Namespace Controls
             Dim y1 = CDbl(r.Top)
             Dim x2 = CDbl(r.Right)
             Dim y2 = CDbl(r.Bottom)
+            ' Turned 90 or 270 degrees, the renderer draws the line from the top-right to the
+            ' bottom-left corner.
+            If element.Rotation = ElementRotation.Rotate90 OrElse element.Rotation = ElementRotation.Rotate270 Then
+                x1 = CDbl(r.Right)
+                x2 = CDbl(r.Left)
+            End If
 
             If DistanceToSegment(point.X, point.Y, x1, y1, x2, y2) <= tolerance Then
                 Return True
@@ -869,7 +875,7 @@ Namespace Controls
 
             Dim lineRect = r
             lineRect.Inflate(CInt(Math.Ceiling(tolerance)), CInt(Math.Ceiling(tolerance)))
-            Return lineRect.Contains(point)
+            Return (element.WidthMm = 0D OrElse element.HeightMm = 0D) AndAlso lineRect.Contains(point)
         End Function
 
         ''' <summary>
@@ -1095,6 +1101,10 @@ Namespace Controls
         Private Function SnapMm(value As Decimal) As Decimal
             If GridSizeMm <= 0D Then Return value
             Return Math.Round(value / GridSizeMm, 0, MidpointRounding.AwayFromZero) * GridSizeMm
+        End Function
+
+        Private Function SnapDragMm(value As Decimal) As Decimal
+            Return If(SnapToGrid, SnapMm(value), value)
         End Function
 
         Private Shared Function RoundMm(value As Decimal) As Decimal
