@@ -466,21 +466,22 @@ Namespace Controls
             Dim height As Decimal = state.HeightMm
             Dim originalRight As Decimal = state.Xmm + state.WidthMm
             Dim originalBottom As Decimal = state.Ymm + state.HeightMm
+            Dim minimumSize As Decimal = If(TypeOf state.Element Is LineElement, 0D, MinimumElementSizeMm)
 
-            ' North and west handles move that edge and keep the opposite edge fixed through
-            ' originalRight and originalBottom. Example: x 10, width 20, west handle dragged -3 mm
-            ' gives x 7, width 23.
+            ' North and west handles move that edge, up to the minimum size short of the opposite
+            ' edge, and keep the opposite edge fixed through originalRight and originalBottom.
+            ' Example: x 10, width 20, west handle dragged -3 mm gives x 7, width 23.
             Select Case _dragMode
                 Case DesignerDragMode.ResizeNorthWest
-                    x = SnapDragMm(state.Xmm + dxMm)
-                    y = SnapDragMm(state.Ymm + dyMm)
+                    x = Math.Min(SnapDragMm(state.Xmm + dxMm), originalRight - minimumSize)
+                    y = Math.Min(SnapDragMm(state.Ymm + dyMm), originalBottom - minimumSize)
                     width = originalRight - x
                     height = originalBottom - y
                 Case DesignerDragMode.ResizeNorth
-                    y = SnapDragMm(state.Ymm + dyMm)
+                    y = Math.Min(SnapDragMm(state.Ymm + dyMm), originalBottom - minimumSize)
                     height = originalBottom - y
                 Case DesignerDragMode.ResizeNorthEast
-                    y = SnapDragMm(state.Ymm + dyMm)
+                    y = Math.Min(SnapDragMm(state.Ymm + dyMm), originalBottom - minimumSize)
                     width = SnapDragMm(originalRight + dxMm) - x
                     height = originalBottom - y
                 Case DesignerDragMode.ResizeEast
@@ -491,11 +492,11 @@ Namespace Controls
                 Case DesignerDragMode.ResizeSouth
                     height = SnapDragMm(originalBottom + dyMm) - y
                 Case DesignerDragMode.ResizeSouthWest
-                    x = SnapDragMm(state.Xmm + dxMm)
+                    x = Math.Min(SnapDragMm(state.Xmm + dxMm), originalRight - minimumSize)
                     width = originalRight - x
                     height = SnapDragMm(originalBottom + dyMm) - y
                 Case DesignerDragMode.ResizeWest
-                    x = SnapDragMm(state.Xmm + dxMm)
+                    x = Math.Min(SnapDragMm(state.Xmm + dxMm), originalRight - minimumSize)
                     width = originalRight - x
             End Select
 

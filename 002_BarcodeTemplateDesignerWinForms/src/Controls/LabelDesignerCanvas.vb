@@ -686,40 +686,43 @@ Namespace Controls
             Dim newHeight As Decimal = state.HeightMm
             Dim rightMm As Decimal = state.Xmm + state.WidthMm
             Dim bottomMm As Decimal = state.Ymm + state.HeightMm
+            Dim minimumSize As Decimal = If(TypeOf state.Element Is LineElement, 0D, MinimumElementSizeMm)
 
-            ' North and west handles keep the opposite edge fixed: X or Y follows the mouse, and
-            ' the size is recomputed from the stored right or bottom edge. Example: X 10, width
-            ' 20, dx +3 on the west handle gives X 13, width 17.
+            ' North and west handles keep the opposite edge fixed: X or Y follows the mouse up to
+            ' the minimum size short of that edge, and the size is recomputed from the stored
+            ' right or bottom edge. Example: X 10, width 20, dx +3 on the west handle gives X 13,
+            ' width 17. With snapping on, only the dragged edges snap to the grid, so the others
+            ' stay where they were even when off the grid.
             Select Case _dragMode
                 Case DesignerDragMode.ResizeNorthWest
-                    x = state.Xmm + dxMm
-                    y = state.Ymm + dyMm
+                    x = Math.Min(SnapDragMm(state.Xmm + dxMm), rightMm - minimumSize)
+                    y = Math.Min(SnapDragMm(state.Ymm + dyMm), bottomMm - minimumSize)
                     newWidth = rightMm - x
                     newHeight = bottomMm - y
                 Case DesignerDragMode.ResizeNorth
-                    y = state.Ymm + dyMm
+                    y = Math.Min(SnapDragMm(state.Ymm + dyMm), bottomMm - minimumSize)
                     newHeight = bottomMm - y
                 Case DesignerDragMode.ResizeNorthEast
-                    y = state.Ymm + dyMm
-                    newWidth = state.WidthMm + dxMm
+                    y = Math.Min(SnapDragMm(state.Ymm + dyMm), bottomMm - minimumSize)
+                    newWidth = SnapDragMm(rightMm + dxMm) - x
                     newHeight = bottomMm - y
                 Case DesignerDragMode.ResizeEast
-                    newWidth = state.WidthMm + dxMm
+                    newWidth = SnapDragMm(rightMm + dxMm) - x
                 Case DesignerDragMode.ResizeSouthEast
-                    newWidth = state.WidthMm + dxMm
-                    newHeight = state.HeightMm + dyMm
+                    newWidth = SnapDragMm(rightMm + dxMm) - x
+                    newHeight = SnapDragMm(bottomMm + dyMm) - y
                 Case DesignerDragMode.ResizeSouth
-                    newHeight = state.HeightMm + dyMm
+                    newHeight = SnapDragMm(bottomMm + dyMm) - y
                 Case DesignerDragMode.ResizeSouthWest
-                    x = state.Xmm + dxMm
+                    x = Math.Min(SnapDragMm(state.Xmm + dxMm), rightMm - minimumSize)
                     newWidth = rightMm - x
-                    newHeight = state.HeightMm + dyMm
+                    newHeight = SnapDragMm(bottomMm + dyMm) - y
                 Case DesignerDragMode.ResizeWest
-                    x = state.Xmm + dxMm
+                    x = Math.Min(SnapDragMm(state.Xmm + dxMm), rightMm - minimumSize)
                     newWidth = rightMm - x
             End Select
 
-            ApplyElementBounds(state.Element, x, y, newWidth, newHeight, True)
+            ApplyElementBounds(state.Element, x, y, newWidth, newHeight, False)
         End Sub
 
         Private Sub MoveElementsBy(ByVal elements As IEnumerable(Of LabelElement), ByVal dxMm As Decimal, ByVal dyMm As Decimal, ByVal snap As Boolean)
@@ -1169,13 +1172,18 @@ Namespace Controls
         Private Function LineContainsPoint(ByVal element As LineElement, ByVal r As Rectangle, ByVal hitPoint As Point) As Boolean
             Dim tolerance As Double = Math.Max(MinimumHitTolerancePixels, CDbl(Math.Max(1, element.ThicknessDots)) * CDbl(Math.Max(1.0F, Zoom)))
             ' The line is treated as running from the top-left to the bottom-right corner of its
-            ' bounds.
+            ' bounds; turned 90 or 270 degrees, as the renderer draws it, from the top-right to the
+            ' bottom-left corner.
             Dim startX As Double = r.Left
             Dim startY As Double = r.Top
             Dim endX As Double = r.Right
             Dim endY As Double = r.Bottom
-            If DistanceToSegment(hitPoint.X, hitPoint.Y, startX, startY, endX, endY) <= tolerance Then
-                Return True
+            If element.Rotation = ElementRotation.Rotate90 OrElse element.Rotation = ElementRotation.Rotate270 Then
+                startX = r.Right
+                endX = r.Left
+            End If
+            If DistanceToSegment(hitPoint.X, hitPoint.Y, startX, startY, endX, endY) > tolerance Then
+                Return False
             End If
 
             Dim hitBounds As Rectangle = r
@@ -1444,6 +1452,10 @@ Namespace Controls
             ' Rounds to the nearest grid multiple, with midpoints away from zero. Example with a
             ' 0.5 mm grid: 1.26 becomes 1.5 and 1.25 becomes 1.5.
             Return Math.Round(value / GridSizeMm, 0, MidpointRounding.AwayFromZero) * GridSizeMm
+        End Function
+
+        Private Function SnapDragMm(ByVal value As Decimal) As Decimal
+            Return If(SnapToGrid, SnapMm(value), value)
         End Function
 
         Private Shared Function RoundMm(ByVal value As Decimal) As Decimal
