@@ -516,7 +516,7 @@ Namespace Forms
                 preferredCanvasMin = 360
                 preferredPanelMin = 260
             ElseIf available >= 420 Then
-                preferredCanvasMin = LiveValidationDelayMilliseconds
+                preferredCanvasMin = 220
                 preferredPanelMin = 160
             Else
                 preferredCanvasMin = 60

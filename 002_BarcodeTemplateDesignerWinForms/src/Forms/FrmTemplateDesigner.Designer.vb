@@ -258,7 +258,7 @@ Partial Class FrmTemplateDesigner
         '
         Me.canvasContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuCanvasCopy, Me.mnuCanvasPaste, Me.mnuCanvasDuplicate, Me.mnuCanvasDelete, Me.mnuCanvasSepClipboard, Me.mnuCanvasForward, Me.mnuCanvasBackward, Me.mnuCanvasSepArrange, Me.mnuCanvasLock, Me.mnuCanvasVisible, Me.mnuCanvasSepTools, Me.mnuCanvasTemplateSettings})
         Me.canvasContextMenu.Name = "canvasContextMenu"
-        Me.canvasContextMenu.Size = New System.Drawing.Size(169, LiveValidationDelayMilliseconds)
+        Me.canvasContextMenu.Size = New System.Drawing.Size(169, 220)
         '
         'mnuCanvasCopy
         '
