@@ -104,6 +104,7 @@ Namespace Services
             ' With overwrite False, a file created after MakeUniquePath chose the name raises
             ' IOException instead of being replaced.
             File.Copy(fileName, backupPath, False)
+            File.SetLastWriteTimeUtc(backupPath, DateTime.UtcNow)
             ' These backups share the Backups folder with manual snapshots and count toward the
             ' same 120-file limit.
             PruneOldSnapshots(BackupFolder(), MaxBackupFiles)
