@@ -114,7 +114,7 @@ EXEC sp_executesql @dyn;"
             csb.UserID = userID
             csb.Password = userPassword
             csb.MultipleActiveResultSets = True
-            csb.ConnectTimeout = 0
+            csb.ConnectTimeout = 15
             Dim cs = csb.ConnectionString
             Dim cn As New SqlConnection(cs)
             cn.Open()
