@@ -79,6 +79,7 @@ Module Program
 
             Application.Run(New UpdateRunnerForm(context))
         Catch ex As Exception
+            Environment.ExitCode = 1
             ' The parsed flags are out of scope here, so the arguments are scanned again. Only the
             ' literal --console switch counts.
             If HasConsoleSwitch(args) Then
