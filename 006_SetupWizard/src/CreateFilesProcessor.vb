@@ -337,7 +337,12 @@ Public NotInheritable Class CreateFilesProcessor
         Dim appSettingsNode As XmlNode = configurationNode.SelectSingleNode("appSettings")
         If appSettingsNode Is Nothing Then
             appSettingsNode = doc.CreateElement("appSettings")
-            configurationNode.PrependChild(appSettingsNode)
+            Dim configSectionsNode As XmlNode = configurationNode.SelectSingleNode("configSections")
+            If configSectionsNode IsNot Nothing Then
+                configurationNode.InsertAfter(appSettingsNode, configSectionsNode)
+            Else
+                configurationNode.PrependChild(appSettingsNode)
+            End If
         End If
 
         SetAppSetting(doc, appSettingsNode, "MaxPlusZatca.ConnectionString", connectionString)
@@ -424,7 +429,7 @@ Public NotInheritable Class CreateFilesProcessor
 
         ' CreateSubKey opens an existing key, so a reinstall overwrites these values. Writing
         ' under LocalMachine needs administrator rights.
-        Dim uninstallerKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall", True).CreateSubKey(appKey)
+        Using uninstallRootKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall", True), uninstallerKey As Microsoft.Win32.RegistryKey = uninstallRootKey.CreateSubKey(appKey)
         uninstallerKey.SetValue("DisplayName", appKey, Microsoft.Win32.RegistryValueKind.String)
         uninstallerKey.SetValue("DisplayVersion", mycon.IsNull(applicationVersion, ""), Microsoft.Win32.RegistryValueKind.String)
         uninstallerKey.SetValue("DisplayIcon", icoPath, Microsoft.Win32.RegistryValueKind.String)
@@ -439,6 +444,7 @@ Public NotInheritable Class CreateFilesProcessor
             uninstallerKey.SetValue("NoModify", 1, Microsoft.Win32.RegistryValueKind.DWord)
             uninstallerKey.SetValue("NoRepair", 1, Microsoft.Win32.RegistryValueKind.DWord)
         End If
+        End Using
     End Sub
 
     Private Shared Function EnsureUninstallBinary(targetFolder As String) As String
