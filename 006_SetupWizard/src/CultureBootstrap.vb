@@ -70,7 +70,7 @@ Public NotInheritable Class CultureBootstrap
             Dim dtp As Object = TryCast(root, DateTimePicker)
             If dtp IsNot Nothing Then
                 dtp.Format = DateTimePickerFormat.Custom
-                dtp.CustomFormat = "dd/MM/yyyy hh:mm tt"
+                dtp.CustomFormat = "MM/dd/yyyy hh:mm tt"
             End If
 
 
