@@ -42,6 +42,11 @@ Public NotInheritable Class MaxReportsV2RegistrationBootstrap
             ' The plain key file is written before the protected save, so the generated key can
             ' also be configured on the server side.
             WriteGeneratedKeyFile(installPath, registrationKey)
+            If Not GeneratedKeyFileHoldsKey(installPath, registrationKey) Then
+                result.KeyCreated = False
+                result.Message = "MaxReports v2 registration key could not be written to a readable key file; no key was saved."
+                Return result
+            End If
         End If
 
         ' With no key, nothing is written and KeySaved stays False; any existing secret file is
@@ -236,7 +241,11 @@ Public NotInheritable Class MaxReportsV2RegistrationBootstrap
             Dim root As String = If(String.IsNullOrWhiteSpace(installPath), Application.StartupPath, installPath)
             IO.Directory.CreateDirectory(root)
             Dim path As String = IO.Path.Combine(root, PrimaryKeyFileName)
-            ' Never overwrites an existing key file.
+            ' Never overwrites an existing key file; when the primary file exists without a usable
+            ' key, the alternate name is used.
+            If IO.File.Exists(path) Then
+                path = IO.Path.Combine(root, AlternateKeyFileName)
+            End If
             If IO.File.Exists(path) Then
                 Return
             End If
@@ -245,6 +254,16 @@ Public NotInheritable Class MaxReportsV2RegistrationBootstrap
         Catch
         End Try
     End Sub
+
+    Private Shared Function GeneratedKeyFileHoldsKey(installPath As String, registrationKey As String) As Boolean
+        Dim root As String = If(String.IsNullOrWhiteSpace(installPath), Application.StartupPath, installPath)
+        For Each fileName As String In {PrimaryKeyFileName, AlternateKeyFileName}
+            If String.Equals(ReadRegistrationKeyFile(IO.Path.Combine(root, fileName)).Trim(), registrationKey, StringComparison.Ordinal) Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
 
     Private Shared Sub SaveProtectedBootstrapKey(registrationKey As String)
         Dim path As String = GetSecretPath()
