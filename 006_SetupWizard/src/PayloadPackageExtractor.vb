@@ -230,11 +230,12 @@ Public NotInheritable Class PayloadPackageExtractor
             End Using
 
             ' File.Move fails when the destination exists, so the old file is deleted first, after
-            ' waiting for locks and clearing read-only, which would block the delete.
+            ' clearing read-only, which would block the delete and read as a lock, and waiting for
+            ' locks.
             If File.Exists(targetPath) Then
-                EnsureFileUnlocked(targetPath)
                 Dim existing As New FileInfo(targetPath)
                 existing.IsReadOnly = False
+                EnsureFileUnlocked(targetPath)
                 File.Delete(targetPath)
             End If
 
