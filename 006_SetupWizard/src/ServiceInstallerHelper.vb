@@ -203,7 +203,11 @@ Public Class ServiceInstallerHelper
             Try
                 If String.IsNullOrWhiteSpace(exePath) Then Continue For
                 If IsServiceInstalled(serviceName) Then
-                    StopServiceIfRunning(serviceName, TimeSpan.FromSeconds(ServiceStopTimeoutSeconds))
+                    Try
+                        StopServiceIfRunning(serviceName, TimeSpan.FromSeconds(ServiceStopTimeoutSeconds))
+                    Catch ex As System.ServiceProcess.TimeoutException
+                        ' The service did not reach Stopped in time; its process is ended below.
+                    End Try
                 End If
                 ' Runs even when the service is not installed, so a leftover exe process is still
                 ' ended.
@@ -285,7 +289,11 @@ Public Class ServiceInstallerHelper
                 Return True
             End If
 
-            StopServiceIfRunning(serviceName, wait)
+            Try
+                StopServiceIfRunning(serviceName, wait)
+            Catch ex As System.ServiceProcess.TimeoutException
+                ' The service did not reach Stopped in time; its process is ended below.
+            End Try
 
             ' A PID of 0 means no process is left. A non-zero PID remains when the service is
             ' stopped but its process lives on, or when it does not accept a stop request.
