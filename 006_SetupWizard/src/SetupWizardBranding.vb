@@ -445,10 +445,15 @@ Public Module SetupWizardBranding
 
         ' Clearing Tag drops any earlier PictureImageState. Without this, the next polish pass
         ' would keep re-rendering the old original over the new icon.
+        Dim previousState = TryCast(picture.Tag, PictureImageState)
+        Dim previousImage = picture.Image
         picture.Tag = Nothing
         ' The icon side comes from the box's larger side, clamped to 48..160. For example, 200x90
         ' gives 160 and 60x56 gives 60. Zoom keeps it square inside the box.
         picture.Image = CreateStatusIcon(content.IconKind, Math.Max(48, Math.Min(160, Math.Max(picture.Width, picture.Height))))
+        If previousState IsNot Nothing AndAlso previousImage IsNot Nothing AndAlso Not Object.ReferenceEquals(previousImage, previousState.Original) Then
+            previousImage.Dispose()
+        End If
         picture.SizeMode = PictureBoxSizeMode.Zoom
         picture.BackColor = Color.White
         picture.BorderStyle = BorderStyle.None
