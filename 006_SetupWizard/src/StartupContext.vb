@@ -7,7 +7,7 @@ Public Class StartupContext
             ' killed. Exit code 3 means it is still running.
             If Not EnsureSingleInstance(False) Then
                 code.SetCliExitCode(3)
-                ExitThread()
+                ExitWhenRunning()
                 Return
             End If
 
@@ -15,8 +15,21 @@ Public Class StartupContext
         Catch ex As Exception
             Console.WriteLine("StartupContext.New: " & ex.Message)
             code.SetCliExitCode(1)
-            ExitThread()
+            ExitWhenRunning()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Application.Run listens for ThreadExit only once its loop starts, so an exit asked for in
+    ''' the constructor waits for the loop's first idle moment.
+    ''' </summary>
+    Private Sub ExitWhenRunning()
+        Dim handler As EventHandler = Nothing
+        handler = Sub(s As Object, e As EventArgs)
+                      RemoveHandler Application.Idle, handler
+                      ExitThread()
+                  End Sub
+        AddHandler Application.Idle, handler
     End Sub
 
     ''' <summary>
@@ -82,9 +95,10 @@ Public Class StartupContext
                     End Sub
             End If
         Catch ex As Exception
-            ' Errors are only written to the console and not rethrown, so the constructor's catch
-            ' never sees them.
+            ' Errors are written to the console and rethrown, so the constructor's catch
+            ' sets the exit code and ends the thread.
             Console.WriteLine("InitializeConnectionScreens: " & ex.Message)
+            Throw
         End Try
     End Sub
 End Class
