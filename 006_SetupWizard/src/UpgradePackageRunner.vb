@@ -1190,7 +1190,7 @@ Public NotInheritable Class UpgradePackageRunner
         End If
 
         Dim batchWithoutTarget As String = Regex.Replace(normalized, defaultPattern, String.Empty, RegexOptions.IgnoreCase)
-        If Regex.IsMatch(batchWithoutTarget, "\b(CREATE|INSERT|UPDATE|DELETE|MERGE|DROP|TRUNCATE)\b", RegexOptions.IgnoreCase) Then
+        If Regex.IsMatch(batchWithoutTarget, "\b(CREATE|ALTER|INSERT|UPDATE|DELETE|MERGE|DROP|TRUNCATE)\b", RegexOptions.IgnoreCase) Then
             Return False
         End If
 
