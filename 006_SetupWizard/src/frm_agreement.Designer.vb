@@ -87,7 +87,7 @@ Partial Class frm_agreement
         Me.HeaderStagePanel.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.HeaderStagePanel.BackColor = System.Drawing.Color.FromArgb(CType(CType(243, Byte), Integer), CType(CType(201, Byte), Integer), CType(CType(105, Byte), Integer))
         Me.HeaderStagePanel.Controls.Add(Me.HeaderStageLabel)
-        Me.HeaderStagePanel.Location = New System.Drawing.Point(962, 25)
+        Me.HeaderStagePanel.Location = New System.Drawing.Point(484, 25)
         Me.HeaderStagePanel.Name = "HeaderStagePanel"
         Me.HeaderStagePanel.Size = New System.Drawing.Size(98, 28)
         Me.HeaderStagePanel.TabIndex = 92
