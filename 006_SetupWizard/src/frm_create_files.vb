@@ -44,8 +44,20 @@ Public Class frm_create_files
         End If
     End Sub
 
+    Private _isCreatingFiles As Boolean = False
+
     Private Sub btn_next_Click(sender As Object, e As EventArgs) Handles btn_next.Click
-        CreateFiles()
+        If _isCreatingFiles Then
+            Return
+        End If
+        _isCreatingFiles = True
+        btn_next.Enabled = False
+        Try
+            CreateFiles()
+        Finally
+            _isCreatingFiles = False
+            btn_next.Enabled = True
+        End Try
     End Sub
 
     Public Sub CreateFiles()
@@ -54,11 +66,13 @@ Public Class frm_create_files
         options.CreateDesktopShortcut = CheckBox1.Checked
         options.IsUpgrade = Is_Upgrade
         options.ApplicationVersion = Application_Version
-        options.ConnectionName = mycon.con.Connectionname
-        options.ServerName = mycon.con.servername
-        options.DatabaseName = mycon.con.databasename
-        options.UserId = mycon.con.userid
-        options.Password = mycon.con.password
+        If Not IsNothing(mycon.con) Then
+            options.ConnectionName = mycon.con.Connectionname
+            options.ServerName = mycon.con.servername
+            options.DatabaseName = mycon.con.databasename
+            options.UserId = mycon.con.userid
+            options.Password = mycon.con.password
+        End If
         ' With no server form, the connection is treated as not trusted.
         options.TrustedConnection = (frmserver IsNot Nothing AndAlso frmserver.CheckBox1.Checked)
         options.ConnectionUpdater = AddressOf UpdateConnectionRegistration
@@ -117,7 +131,9 @@ Public Class frm_create_files
     End Sub
 
     Private Sub btn_cancel_Click(sender As Object, e As EventArgs) Handles btn_cancel.Click
-        frmserver.Show()
-        Me.Hide()
+        If frmserver IsNot Nothing Then
+            frmserver.Show()
+            Me.Hide()
+        End If
     End Sub
 End Class
