@@ -161,7 +161,7 @@ Public Class frm_install_requerment
             End While
 
             ' Set port in registry
-            Dim registryPath = $"SOFTWARE\Microsoft\Microsoft SQL Server\MSSQL.{instanceName}.MSSQLSERVER\SuperSocketNetLib\Tcp\IPAll"
+            Dim registryPath = $"SOFTWARE\Microsoft\Microsoft SQL Server\MSSQL12.{instanceName}\MSSQLServer\SuperSocketNetLib\Tcp\IPAll"
             ' If this key is absent, no port is written, but the service is still restarted and
             ' the firewall rule is still added.
             Using key = Registry.LocalMachine.OpenSubKey(registryPath, True)
@@ -230,9 +230,10 @@ Public Class frm_install_requerment
             reportProgress(counter)
 
             If proc.HasExited Then
-                proc.Close()
+                Exit While
             End If
         End While
+        proc.Close()
 
     End Sub
     ''' <summary>
