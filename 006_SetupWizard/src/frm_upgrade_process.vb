@@ -114,6 +114,9 @@ Public Class frm_upgrade_process
 
     Function connect() As SqlConnection
         Try
+            If current_connection.State = ConnectionState.Open OrElse current_connection.State = ConnectionState.Connecting Then
+                Return current_connection
+            End If
             current_connection.ConnectionString = GetCOnnectString()
             If String.IsNullOrWhiteSpace(current_connection.ConnectionString) Then
                 Return Nothing
