@@ -2,11 +2,12 @@ Public Class frm_welcome
     Private isInitializing As Boolean = False
 
     Private Sub btn_next_Click(sender As System.Object, e As System.EventArgs) Handles btn_next.Click
-        Dim mf As New frm_install_requerment
+        Using mf As New frm_install_requerment
 
-        ApplySelectedTasks(mf)
-        ' Any result other than OK keeps the user on this screen.
-        If mf.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return
+            ApplySelectedTasks(mf)
+            ' Any result other than OK keeps the user on this screen.
+            If mf.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return
+        End Using
 
         ' The SQL Server check applies to server installs only.
         If rd_server.Checked AndAlso Not EnsureSqlServerAvailable() Then Return
