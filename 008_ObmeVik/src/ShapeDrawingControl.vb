@@ -65,21 +65,24 @@ Public Class ShapeDrawingControl
 
         ' Ensure the shape is drawn based on mouse drag
         If isDrawing OrElse startPoint <> endPoint Then
-            Dim pen As New Pen(ShapeColor) ' Border pen
+            Using pen As New Pen(ShapeColor) ' Border pen
 
-            Select Case CurrentShape
-                Case ShapeType.Rectangle
-                    e.Graphics.DrawRectangle(pen, GetRectangleFromPoints(startPoint, endPoint))
+                Select Case CurrentShape
+                    Case ShapeType.Rectangle
+                        e.Graphics.DrawRectangle(pen, GetRectangleFromPoints(startPoint, endPoint))
 
-                Case ShapeType.Ellipse
-                    e.Graphics.DrawEllipse(pen, GetRectangleFromPoints(startPoint, endPoint))
+                    Case ShapeType.Ellipse
+                        e.Graphics.DrawEllipse(pen, GetRectangleFromPoints(startPoint, endPoint))
 
-                Case ShapeType.Line
-                    e.Graphics.DrawLine(pen, startPoint, endPoint)
+                    Case ShapeType.Line
+                        e.Graphics.DrawLine(pen, startPoint, endPoint)
 
-                Case ShapeType.RoundRectangle
-                    e.Graphics.DrawPath(pen, GetRoundedRectangle(GetRectangleFromPoints(startPoint, endPoint), CornerRadius))
-            End Select
+                    Case ShapeType.RoundRectangle
+                        Using path As GraphicsPath = GetRoundedRectangle(GetRectangleFromPoints(startPoint, endPoint), CornerRadius)
+                            e.Graphics.DrawPath(pen, path)
+                        End Using
+                End Select
+            End Using
         End If
     End Sub
 
