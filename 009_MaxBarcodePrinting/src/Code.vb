@@ -732,7 +732,7 @@ Module Code
 
             ' Convert the bitmap to a byte array (EPL expects 1-bit image data)
             Dim imageData As String = GetEplImageData(monoBmp)
-            sb.AppendLine($"GW0,0,{monoBmp.Width / 8},{monoBmp.Height},{imageData}") ' Define the graphic field
+            sb.AppendLine($"GW0,0,{(monoBmp.Width + 7) \ 8},{monoBmp.Height},{imageData}") ' Define the graphic field
 
             ' Print the label
             sb.AppendLine("P1")
@@ -746,9 +746,9 @@ Module Code
         Dim data As Imaging.BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format1bppIndexed)
         Try
             Dim stride As Integer = data.Stride
-            Dim pixels As Byte() = New Byte(stride - 1) {}
+            Dim pixels As Byte() = New Byte((bmp.Width + 7) \ 8 - 1) {}
             For y As Integer = 0 To bmp.Height - 1
-                Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, pixels, 0, stride)
+                Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, pixels, 0, pixels.Length)
                 For Each pixel As Byte In pixels
                     sb.Append(pixel.ToString("X2"))
                 Next

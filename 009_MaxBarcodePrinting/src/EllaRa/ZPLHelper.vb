@@ -33,9 +33,9 @@ Public Class ZPLHelper
             Dim ms As New MemoryStream()
 
             ' Write the EPL data to the memory stream
-            Dim writer As New StreamWriter(ms, Encoding.UTF8)
-            ' StreamWriter with Encoding.UTF8 writes the UTF-8 byte order mark at stream position
-            ' 0, so the job bytes start with EF BB BF before the command.
+            Dim writer As New StreamWriter(ms, Encoding.GetEncoding("iso-8859-1"))
+            ' Latin-1 maps each character to exactly one byte and writes no byte order mark, so
+            ' the job bytes start with the command.
             writer.WriteLine(zplCommand)
             writer.Flush()
             ' Rewind so the whole command is read from the first byte instead of from the end of
@@ -75,7 +75,7 @@ Public Class ZPLHelper
             eplString.AppendLine("Q" & bmp.Height & ",24")
 
             ' Convert Bitmap data to EPL graphic command
-            eplString.AppendLine("GW0,0," & bmp.Width / 8 & "," & bmp.Height & "," & GetBitmapData(bmp))
+            eplString.AppendLine("GW0,0," & (bmp.Width + 7) \ 8 & "," & bmp.Height & "," & GetBitmapData(bmp))
 
             ' Set up EPL command to print the label
             eplString.AppendLine("P1")
@@ -87,21 +87,21 @@ Public Class ZPLHelper
     ' Get the bitmap data from the image
     Private Function GetBitmapData(bmp As Bitmap) As String
         Dim sData As New StringBuilder()
-        ' Each row is emitted with its full stride, padding bytes included, at two hex digits per
-        ' byte. For example, width 203 needs 26 bytes, but the 4-byte-aligned stride is 28, so
-        ' each row gives 56 characters.
+        ' Each row is emitted as its (width + 7) \ 8 data bytes, one character per byte, with the
+        ' stride padding left out. For example, width 203 needs 26 bytes, so each row gives 26
+        ' characters.
         Dim bmpData As Imaging.BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadOnly, PixelFormat.Format1bppIndexed)
 
         Try
             Dim stride As Integer = bmpData.Stride
-            Dim row(stride - 1) As Byte
+            Dim row((bmp.Width + 7) \ 8 - 1) As Byte
             Dim ptr As IntPtr = bmpData.Scan0
 
-            ' Convert image data to bytes in a String and embed as an ASCII hexadecimal string
+            ' Convert image data to bytes in a String, one character per byte
             For y As Integer = 0 To bmp.Height - 1
-                Runtime.InteropServices.Marshal.Copy(ptr + (y * bmpData.Stride), row, 0, stride)
+                Runtime.InteropServices.Marshal.Copy(ptr + (y * bmpData.Stride), row, 0, row.Length)
                 For Each b As Byte In row
-                    sData.Append(b.ToString("X2"))
+                    sData.Append(ChrW(b))
                 Next
             Next
         Finally
@@ -129,10 +129,7 @@ Public Class ZPLHelper
                 resizedBitmap.SetResolution(203, 203) ' Set DPI
 
                 ' Convert the image to monochrome
-                Using monochromeBitmap As New Bitmap(resizedBitmap.Width, resizedBitmap.Height, PixelFormat.Format1bppIndexed)
-                    Using g As Graphics = Graphics.FromImage(monochromeBitmap)
-                        g.DrawImage(resizedBitmap, 0, 0, resizedBitmap.Width, resizedBitmap.Height)
-                    End Using
+                Using monochromeBitmap As Bitmap = ConvertToMonochrome(resizedBitmap)
 
                     ' Start ZPL command
                     zplCommand.Append("^XA")
@@ -140,10 +137,10 @@ Public Class ZPLHelper
 
                     ' Add the image data to the ZPL command
                     zplCommand.Append("^GFA,")
-                    ' The payload is the PNG-encoded file, so its byte count fills both size
-                    ' fields.
+                    ' The payload is the raw rows at whole bytes per row, so its byte count
+                    ' fills both size fields.
                     Dim imageData As Byte() = GetImageData(monochromeBitmap)
-                    zplCommand.Append($"{imageData.Length},{imageData.Length},1,")
+                    zplCommand.Append($"{imageData.Length},{imageData.Length},{(monochromeBitmap.Width + 7) \ 8},")
                     zplCommand.Append(ConvertToHex(imageData))
                     zplCommand.Append("^FS")
 
@@ -162,9 +159,17 @@ Public Class ZPLHelper
 
     ' Get the image data as a byte array
     Private Function GetImageData(image As Bitmap) As Byte()
-        Dim stream As New MemoryStream()
-        image.Save(stream, ImageFormat.Png)
-        Return stream.ToArray()
+        Dim bytesPerRow As Integer = (image.Width + 7) \ 8
+        Dim data(bytesPerRow * image.Height - 1) As Byte
+        Dim bmpData As BitmapData = image.LockBits(New Rectangle(0, 0, image.Width, image.Height), ImageLockMode.ReadOnly, PixelFormat.Format1bppIndexed)
+        Try
+            For y As Integer = 0 To image.Height - 1
+                Marshal.Copy(bmpData.Scan0 + y * bmpData.Stride, data, y * bytesPerRow, bytesPerRow)
+            Next
+        Finally
+            image.UnlockBits(bmpData)
+        End Try
+        Return data
     End Function
 
     ' Convert byte array to hexadecimal string
@@ -201,7 +206,7 @@ Public Class ZPLHelper
     End Function
 
     ''' <summary>
-    ''' Returns False only when an exception reaches this method.
+    ''' Returns False when the conversion fails or an exception reaches this method.
     ''' </summary>
     Public Function PrintLabelBase64Image(printerName As String, bmpLabel As Bitmap, Optional jobName As String = "label") As Boolean
         Dim sb As String
@@ -209,6 +214,7 @@ Public Class ZPLHelper
         Try
 
             sb = ConvertImageToZPL(bmpLabel)
+            If sb Is Nothing Then Return False
 
             SendToPrinter(sb, printerName)
 
@@ -257,13 +263,13 @@ Public Class ZPLHelper
 
         Try
             ' Convert the Base64 string to a Bitmap
-            Dim bmp As Bitmap = Base64ToBitmap(base64Image)
+            Using bmp As Bitmap = Base64ToBitmap(base64Image)
 
             ' Resize the image to fit within 600x400 pixels
-            Dim resizedBitmap As Bitmap = ResizeImage(bmp, 600, 400)
+            Using resizedBitmap As Bitmap = ResizeImage(bmp, 600, 400)
 
             ' Convert the Bitmap to monochrome
-            Dim monochromeBitmap As Bitmap = ConvertToMonochrome(resizedBitmap)
+            Using monochromeBitmap As Bitmap = ConvertToMonochrome(resizedBitmap)
 
             ' Create a memory stream to hold the ZPL data
             Dim ms As New MemoryStream()
@@ -287,6 +293,9 @@ Public Class ZPLHelper
 
             ' Complete the print job
             printJob.CompleteJob()
+            End Using
+            End Using
+            End Using
 
             Return True
         Catch ex As Exception
@@ -422,7 +431,7 @@ Public Class ZPLHelper
         Try
             Dim bmp As Bitmap
             Using msImage As New System.IO.MemoryStream(Convert.FromBase64String(base64Image))
-                Dim img As Image = Image.FromStream(msImage)
+                Using img As Image = Image.FromStream(msImage)
                 ' Check image dimensions for potential overflow
                 If img.Width > 5000 Or img.Height > 5000 Then ' Define reasonable limits
                     Throw New OverflowException("Image dimensions are too large to process.")
@@ -430,6 +439,7 @@ Public Class ZPLHelper
                 ' Copying into a new Bitmap keeps the pixels valid after the stream is disposed.
                 ' Image.FromStream needs its stream to stay open.
                 bmp = New Bitmap(img)
+                End Using
             End Using
             Return bmp
         Catch ex As OverflowException
