@@ -65,9 +65,17 @@ Public NotInheritable Class MyRegistryConnection
         Return If(value Is Nothing, String.Empty, value.ToString())
     End Function
 
+    ''' <summary>
+    ''' A stored password that does not decrypt reads as empty, as 006's reader has it, so one
+    ''' damaged profile does not hide the others.
+    ''' </summary>
     Private Shared Function ReadPassword(key As RegistryKey) As String
         Dim stored As String = ReadValue(key, "Password")
         If String.IsNullOrWhiteSpace(stored) Then Return String.Empty
-        Return MySecurity.DeCrypt(stored)
+        Try
+            Return MySecurity.DeCrypt(stored)
+        Catch
+            Return String.Empty
+        End Try
     End Function
 End Class

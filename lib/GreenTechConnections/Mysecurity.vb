@@ -47,7 +47,7 @@ Public Module MySecurity
                 Dim input() As Byte = Convert.FromBase64String(text)
                 Dim output() As Byte = Transform(input, m_des.CreateDecryptor(m_key, m_iv))
                 Return m_utf8.GetString(output)
-            Catch e As Exception : Return 0
+            Catch e As Exception : Throw
             End Try
         End Function
         Private Function Transform(ByVal input() As Byte, ByVal CryptoTransform As ICryptoTransform) As Byte()
