@@ -64,8 +64,6 @@ Public Class RawPrinterHelper
 
         ' Free the memory allocated by  StringToCoTaskMemAnsi():
         Marshal.FreeCoTaskMem(pBytes)
-
-        Return True
     End Function
 
     ''' <summary>
