@@ -689,7 +689,7 @@ Module Code
             sb.AppendLine("^XA")
             ' Define the graphic field using the GFA command
             Dim imageData As String = GetZplImageData(monoBmp)
-            sb.AppendLine($"^FO50,50^GFA,{imageData.Length},{imageData.Length},{bmp.Width / 8},")
+            sb.AppendLine($"^FO50,50^GFA,{imageData.Length \ 2},{imageData.Length \ 2},{(bmp.Width + 7) \ 8},")
             ' Append the image data
             sb.AppendLine(imageData)
             ' End ZPL
@@ -703,14 +703,15 @@ Module Code
         Dim data As Imaging.BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format1bppIndexed)
         Try
             Dim stride As Integer = data.Stride
-            ' Each row contributes Stride bytes, which includes the padding that rounds each row
-            ' up to a multiple of 4 bytes. For example, a 203-pixel row needs 26 bytes, but its
-            ' stride is 28.
-            Dim pixels As Byte() = New Byte(stride - 1) {}
+            ' Each row contributes its data bytes only, not the padding that rounds the stride up
+            ' to a multiple of 4 bytes. For example, a 203-pixel row gives 26 bytes, though its
+            ' stride is 28. The clone's 0 bits are black and ZPL prints 1 bits, so each is inverted.
+            Dim pixels As Byte() = New Byte((bmp.Width + 7) \ 8 - 1) {}
             For y As Integer = 0 To bmp.Height - 1
-                Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, pixels, 0, stride)
+                Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, pixels, 0, pixels.Length)
+                pixels(pixels.Length - 1) = pixels(pixels.Length - 1) Or CByte(&HFF >> (bmp.Width - (pixels.Length - 1) * 8))
                 For Each pixel As Byte In pixels
-                    sb.Append(pixel.ToString("X2"))
+                    sb.Append((Not pixel).ToString("X2"))
                 Next
             Next
         Finally

@@ -17,10 +17,10 @@ Module zplConverter
             Dim imageData As String = GetZplImageData(img)
 
             ' Calculate total bytes of image data
-            Dim totalBytes As Integer = CInt(imageData.Length / 2)
+            Dim totalBytes As Integer = ((img.Width + 7) \ 8) * img.Height
 
             ' Calculate bytes per row
-            Dim bytesPerRow As Integer = CInt(img.Width / 8)
+            Dim bytesPerRow As Integer = (img.Width + 7) \ 8
 
             ' Add image command
             zpl.AppendLine($"^FO50,50^GFA,{totalBytes},{totalBytes},{bytesPerRow},")
@@ -39,8 +39,8 @@ Module zplConverter
 
         Try
             ' Stride is the row width rounded up to a multiple of 4 bytes, e.g. 100 px wide: 13
-            ' data bytes, stride 16, so 32 hex characters per row.
-            Dim bytesPerRow As Integer = bitmapData.Stride
+            ' data bytes, stride 16; only the 13 data bytes, 26 hex characters, are emitted per row.
+            Dim bytesPerRow As Integer = (bmp.Width + 7) \ 8
             Dim scan0 As IntPtr = bitmapData.Scan0
 
             Dim bytes(bytesPerRow - 1) As Byte
@@ -48,10 +48,12 @@ Module zplConverter
             For y As Integer = 0 To bmp.Height - 1
                 ' Copy scanline to byte array
                 Runtime.InteropServices.Marshal.Copy(scan0 + (y * bitmapData.Stride), bytes, 0, bytesPerRow)
+                ' The bits past the width are made white (1) first, so the inversion leaves them blank.
+                bytes(bytesPerRow - 1) = bytes(bytesPerRow - 1) Or CByte(&HFF >> (bmp.Width - (bytesPerRow - 1) * 8))
 
                 ' Convert row to hex string
                 For Each b As Byte In bytes
-                    zpl.Append(b.ToString("X2"))
+                    zpl.Append((Not b).ToString("X2"))
                 Next
             Next
         Finally
@@ -85,8 +87,8 @@ Module zplConverter
     End Function
 
     ''' <summary>
-    ''' A run is written as the character followed by its decimal count: "F" once gives "F", twice
-    ''' "FF", five times "F5".
+    ''' A run is written as the character, or a repeat count in letters (G-Y for 1-19, g-z for
+    ''' multiples of 20) before it: "F" once gives "F", twice "FF", five times "KF".
     ''' </summary>
     Private Function EncodeRunLength(character As Char, count As Integer) As String
         If count = 1 Then
@@ -94,7 +96,14 @@ Module zplConverter
         ElseIf count = 2 Then
             Return character.ToString() & character.ToString()
         Else
-            Return character & count.ToString()
+            Dim encoded As New StringBuilder()
+            While count > 419
+                encoded.Append("z"c).Append(character)
+                count -= 400
+            End While
+            If count >= 20 Then encoded.Append(ChrW(AscW("g"c) + count \ 20 - 1))
+            If count Mod 20 > 0 Then encoded.Append(ChrW(AscW("G"c) + count Mod 20 - 1))
+            Return encoded.Append(character).ToString()
         End If
     End Function
 End Module
