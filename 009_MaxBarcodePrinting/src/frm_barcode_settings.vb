@@ -72,9 +72,8 @@ Public Class frm_barcode_settings
                 End Using
             End Using
 
-            If cmbDesign.Items.Count > 0 AndAlso cmbDesign.SelectedIndex = -1 Then
-                cmbDesign.SelectedIndex = 0
-            End If
+            ' No template is picked here: picking one loads it over the configuration in the grid,
+            ' and the box must name the template that Save writes the grid to.
 
         Catch ex As Exception
             MsgBox("LoadBarcodeTemplates: " & ex.Message)
@@ -371,7 +370,9 @@ ELSE
             Dim img As Bitmap = Code.PrintGraphics(printerName, 1, Barcode, False)
 
             ' Show preview
+            Dim oldImg As Image = PictureBox1.Image
             PictureBox1.Image = img
+            If oldImg IsNot Nothing AndAlso oldImg IsNot img Then oldImg.Dispose()
 
         Catch ex As Exception
             MsgBox("PropertyGrid1_PropertyValueChanged: " & ex.Message)
