@@ -39,6 +39,7 @@ Public Class frm_choose_bulk
             ' Setting DialogResult closes this modal dialog and reports success.
             Me.DialogResult = DialogResult.OK
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
@@ -58,6 +59,7 @@ Public Class frm_choose_bulk
             Next
             Me.DialogResult = DialogResult.OK
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
@@ -69,12 +71,13 @@ Public Class frm_choose_bulk
                 Dim item As BarcodeItem = Nothing
                 item.barcode = row.Cells("Barcode").Value
                 item.Name = row.Cells("item_name").Value
-                item.Price = row.Cells("Sales_Price").Value
+                item.Price = mycon.IsNull(row.Cells("Sales_Price").Value, "")
                 If row.Cells("Qty").Value > 0 Then item.Qty = row.Cells("Qty").Value
                 Items.Add(item)
             Next
             Me.DialogResult = DialogResult.OK
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub frm_choose_bulk_Load(sender As Object, e As EventArgs) Handles MyBase.Load
