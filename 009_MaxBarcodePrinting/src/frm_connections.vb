@@ -62,19 +62,23 @@ TR:
 
             'registry
 
-            For Each s As String In My.Computer.Registry.CurrentConfig.OpenSubKey(filename).GetSubKeyNames
+            Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename)
+            For Each s As String In root_key.GetSubKeyNames
 
                 ' Rows.Add with no values starts every column as DBNull. Only the five connection
                 ' fields are filled here. The layout, stand type and printer values are read
                 ' straight from the registry when a connection is edited.
                 Dim dr As DataRow = dst_connections.Tables(0).Rows.Add
-                dr.Item("name") = My.Computer.Registry.CurrentConfig.OpenSubKey(filename).OpenSubKey(s).GetValue("name")
-                dr.Item("server") = My.Computer.Registry.CurrentConfig.OpenSubKey(filename).OpenSubKey(s).GetValue("server")
-                dr.Item("database") = My.Computer.Registry.CurrentConfig.OpenSubKey(filename).OpenSubKey(s).GetValue("database")
-                dr.Item("user") = My.Computer.Registry.CurrentConfig.OpenSubKey(filename).OpenSubKey(s).GetValue("user")
-                dr.Item("pass") = MySecurity.Crypt(My.Computer.Registry.CurrentConfig.OpenSubKey(filename).OpenSubKey(s).GetValue("pass"))
+                Using conn_key As Microsoft.Win32.RegistryKey = root_key.OpenSubKey(s)
+                dr.Item("name") = conn_key.GetValue("name")
+                dr.Item("server") = conn_key.GetValue("server")
+                dr.Item("database") = conn_key.GetValue("database")
+                dr.Item("user") = conn_key.GetValue("user")
+                dr.Item("pass") = MySecurity.DeCrypt(CType(conn_key.GetValue("pass"), String))
+                End Using
 
             Next
+            End Using
             ' Marks all loaded rows as unchanged, so the DataSet holds no pending additions.
             dst_connections.AcceptChanges()
 
@@ -90,12 +94,14 @@ TR:
     ''' key must already exist, which load_connection_list ensures on form load.
     ''' </summary>
     Function check_key(ByVal name As String) As Boolean
-        For Each st As String In My.Computer.Registry.CurrentConfig.OpenSubKey(filename).GetSubKeyNames
+        Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename)
+        For Each st As String In root_key.GetSubKeyNames
             If st = name Then
                 Return True
             End If
 
         Next
+        End Using
         Return False
 
 
@@ -111,50 +117,52 @@ TR:
             ' Existing connection: every value is rewritten in place. No other subkey is touched.
             If check_key(key) = True Then
 
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("name", frm.txt_connection_name.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("server", frm.txt_server.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("database", frm.txt_database.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("user", frm.txt_user.Text)
+                Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True), conn_key As Microsoft.Win32.RegistryKey = root_key.OpenSubKey(key, True)
+                conn_key.SetValue("name", frm.txt_connection_name.Text)
+                conn_key.SetValue("server", frm.txt_server.Text)
+                conn_key.SetValue("database", frm.txt_database.Text)
+                conn_key.SetValue("user", frm.txt_user.Text)
                 ' The password is stored only in its MySecurity.Crypt form. The edit path reverses
                 ' it with MySecurity.DeCrypt.
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("printername", frm.txt_printer_name.Text)
+                conn_key.SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
+                conn_key.SetValue("printername", frm.txt_printer_name.Text)
 
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodeleft", frm.txt_barcode_l.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodetop", frm.txt_barcode_T.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr1left", frm.descr1left.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr1top", frm.descr1top.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr2left", frm.descr2left.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr2top", frm.descr2top.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr3left", frm.descr3left.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr3top", frm.descr3top.Text)
+                conn_key.SetValue("barcodeleft", frm.txt_barcode_l.Text)
+                conn_key.SetValue("barcodetop", frm.txt_barcode_T.Text)
+                conn_key.SetValue("descr1left", frm.descr1left.Text)
+                conn_key.SetValue("descr1top", frm.descr1top.Text)
+                conn_key.SetValue("descr2left", frm.descr2left.Text)
+                conn_key.SetValue("descr2top", frm.descr2top.Text)
+                conn_key.SetValue("descr3left", frm.descr3left.Text)
+                conn_key.SetValue("descr3top", frm.descr3top.Text)
 
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("standtype", frm.txt_standtype.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodeh", frm.txt_barcode_h.Text)
+                conn_key.SetValue("standtype", frm.txt_standtype.Text)
+                conn_key.SetValue("barcodeh", frm.txt_barcode_h.Text)
+                End Using
 
             Else
-                ' The subkey must be created first, so that OpenSubKey(key, True) below returns a
-                ' writable key instead of Nothing.
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).CreateSubKey(key)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("name", frm.txt_connection_name.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("server", frm.txt_server.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("database", frm.txt_database.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("user", frm.txt_user.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("printername", frm.txt_printer_name.Text)
+                ' CreateSubKey makes the subkey and returns it writable for the values below.
+                Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True), conn_key As Microsoft.Win32.RegistryKey = root_key.CreateSubKey(key)
+                conn_key.SetValue("name", frm.txt_connection_name.Text)
+                conn_key.SetValue("server", frm.txt_server.Text)
+                conn_key.SetValue("database", frm.txt_database.Text)
+                conn_key.SetValue("user", frm.txt_user.Text)
+                conn_key.SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
+                conn_key.SetValue("printername", frm.txt_printer_name.Text)
 
 
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodeleft", frm.txt_barcode_l.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodetop", frm.txt_barcode_T.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr1left", frm.descr1left.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr1top", frm.descr1top.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr2left", frm.descr2left.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr2top", frm.descr2top.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr3left", frm.descr3left.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr3top", frm.descr3top.Text)
+                conn_key.SetValue("barcodeleft", frm.txt_barcode_l.Text)
+                conn_key.SetValue("barcodetop", frm.txt_barcode_T.Text)
+                conn_key.SetValue("descr1left", frm.descr1left.Text)
+                conn_key.SetValue("descr1top", frm.descr1top.Text)
+                conn_key.SetValue("descr2left", frm.descr2left.Text)
+                conn_key.SetValue("descr2top", frm.descr2top.Text)
+                conn_key.SetValue("descr3left", frm.descr3left.Text)
+                conn_key.SetValue("descr3top", frm.descr3top.Text)
 
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("standtype", frm.txt_standtype.Text)
-                My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodeh", frm.txt_barcode_h.Text)
+                conn_key.SetValue("standtype", frm.txt_standtype.Text)
+                conn_key.SetValue("barcodeh", frm.txt_barcode_h.Text)
+                End Using
 
             End If
         End If
@@ -184,24 +192,26 @@ TR:
 
                 ' A missing value returns Nothing, which leaves the text box empty. This applies
                 ' to any of these fields, for example a connection saved without layout values.
-                frm.txt_connection_name.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("name")
-                frm.txt_server.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("server")
-                frm.txt_database.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("database")
-                frm.txt_user.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("user")
+                Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True), conn_key As Microsoft.Win32.RegistryKey = root_key.OpenSubKey(key, True)
+                frm.txt_connection_name.Text = conn_key.GetValue("name")
+                frm.txt_server.Text = conn_key.GetValue("server")
+                frm.txt_database.Text = conn_key.GetValue("database")
+                frm.txt_user.Text = conn_key.GetValue("user")
                 ' Reverses the MySecurity.Crypt applied when the password was saved.
-                frm.txt_pass.Text = MySecurity.DeCrypt(CType(My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("pass"), String))
-                frm.txt_printer_name.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("printername")
+                frm.txt_pass.Text = MySecurity.DeCrypt(CType(conn_key.GetValue("pass"), String))
+                frm.txt_printer_name.Text = conn_key.GetValue("printername")
 
-                frm.txt_barcode_l.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("barcodeleft")
-                frm.txt_barcode_T.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("barcodetop")
-                frm.descr1left.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("descr1left")
-                frm.descr1top.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("descr1top")
-                frm.descr2left.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("descr2left")
-                frm.descr2top.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("descr2top")
-                frm.descr3left.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("descr3left")
-                frm.descr3top.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("descr3top")
-                frm.txt_standtype.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("standtype")
-                frm.txt_barcode_h.Text = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).GetValue("barcodeh")
+                frm.txt_barcode_l.Text = conn_key.GetValue("barcodeleft")
+                frm.txt_barcode_T.Text = conn_key.GetValue("barcodetop")
+                frm.descr1left.Text = conn_key.GetValue("descr1left")
+                frm.descr1top.Text = conn_key.GetValue("descr1top")
+                frm.descr2left.Text = conn_key.GetValue("descr2left")
+                frm.descr2top.Text = conn_key.GetValue("descr2top")
+                frm.descr3left.Text = conn_key.GetValue("descr3left")
+                frm.descr3top.Text = conn_key.GetValue("descr3top")
+                frm.txt_standtype.Text = conn_key.GetValue("standtype")
+                frm.txt_barcode_h.Text = conn_key.GetValue("barcodeh")
+                End Using
 
                 If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
 
@@ -209,51 +219,54 @@ TR:
                     ' recreates it with the edited values.
                     If check_key(key) = True Then
 
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("name", frm.txt_connection_name.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("server", frm.txt_server.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("database", frm.txt_database.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("user", frm.txt_user.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("printername", frm.txt_printer_name.Text)
+                        Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True), conn_key As Microsoft.Win32.RegistryKey = root_key.OpenSubKey(key, True)
+                        conn_key.SetValue("name", frm.txt_connection_name.Text)
+                        conn_key.SetValue("server", frm.txt_server.Text)
+                        conn_key.SetValue("database", frm.txt_database.Text)
+                        conn_key.SetValue("user", frm.txt_user.Text)
+                        conn_key.SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
+                        conn_key.SetValue("printername", frm.txt_printer_name.Text)
 
 
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodeleft", frm.txt_barcode_l.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodetop", frm.txt_barcode_T.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr1left", frm.descr1left.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr1top", frm.descr1top.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr2left", frm.descr2left.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr2top", frm.descr2top.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr3left", frm.descr3left.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr3top", frm.descr3top.Text)
+                        conn_key.SetValue("barcodeleft", frm.txt_barcode_l.Text)
+                        conn_key.SetValue("barcodetop", frm.txt_barcode_T.Text)
+                        conn_key.SetValue("descr1left", frm.descr1left.Text)
+                        conn_key.SetValue("descr1top", frm.descr1top.Text)
+                        conn_key.SetValue("descr2left", frm.descr2left.Text)
+                        conn_key.SetValue("descr2top", frm.descr2top.Text)
+                        conn_key.SetValue("descr3left", frm.descr3left.Text)
+                        conn_key.SetValue("descr3top", frm.descr3top.Text)
 
 
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("standtype", frm.txt_standtype.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodeh", frm.txt_barcode_h.Text)
+                        conn_key.SetValue("standtype", frm.txt_standtype.Text)
+                        conn_key.SetValue("barcodeh", frm.txt_barcode_h.Text)
+                        End Using
 
                         ' The list is also reloaded after the If block, so this call refreshes it
                         ' a second time.
                         load_connection_list()
                     Else
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).CreateSubKey(key)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("name", frm.txt_connection_name.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("server", frm.txt_server.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("database", frm.txt_database.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("user", frm.txt_user.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("printername", frm.txt_printer_name.Text)
+                        Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True), conn_key As Microsoft.Win32.RegistryKey = root_key.CreateSubKey(key)
+                        conn_key.SetValue("name", frm.txt_connection_name.Text)
+                        conn_key.SetValue("server", frm.txt_server.Text)
+                        conn_key.SetValue("database", frm.txt_database.Text)
+                        conn_key.SetValue("user", frm.txt_user.Text)
+                        conn_key.SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
+                        conn_key.SetValue("printername", frm.txt_printer_name.Text)
 
 
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodeleft", frm.txt_barcode_l.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodetop", frm.txt_barcode_T.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr1left", frm.descr1left.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr1top", frm.descr1top.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr2left", frm.descr2left.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr2top", frm.descr2top.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr3left", frm.descr3left.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("descr3top", frm.descr3top.Text)
+                        conn_key.SetValue("barcodeleft", frm.txt_barcode_l.Text)
+                        conn_key.SetValue("barcodetop", frm.txt_barcode_T.Text)
+                        conn_key.SetValue("descr1left", frm.descr1left.Text)
+                        conn_key.SetValue("descr1top", frm.descr1top.Text)
+                        conn_key.SetValue("descr2left", frm.descr2left.Text)
+                        conn_key.SetValue("descr2top", frm.descr2top.Text)
+                        conn_key.SetValue("descr3left", frm.descr3left.Text)
+                        conn_key.SetValue("descr3top", frm.descr3top.Text)
 
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("standtype", frm.txt_standtype.Text)
-                        My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True).OpenSubKey(key, True).SetValue("barcodeh", frm.txt_barcode_h.Text)
+                        conn_key.SetValue("standtype", frm.txt_standtype.Text)
+                        conn_key.SetValue("barcodeh", frm.txt_barcode_h.Text)
+                        End Using
 
                         load_connection_list()
                     End If
