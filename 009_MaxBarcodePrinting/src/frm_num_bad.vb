@@ -122,6 +122,6 @@ Public Class frm_num_bad
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        write(".")
+        ncom_Click(sender, e)
     End Sub
 End Class

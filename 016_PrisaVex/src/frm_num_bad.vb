@@ -92,6 +92,6 @@ Public Class frm_num_bad
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        write(".")
+        If Control.FromHandle(txthnd).Text.IndexOf(".") = -1 Then write(".")
     End Sub
 End Class
