@@ -12,7 +12,7 @@ Public Class frm_print_barcode
         Try
             ' Find Barcode Information
             Using conn = GetConnection()
-                Dim query As String = "Select TOP 1 SC_MAST.code, SC_MAST.name, SC_MAST.on_hand, SC_BAR_CODE.bar_code, SO_sALES_DETAIL.cur_price As [Sell Price], SC_MAST.taxHeaderID, SC_MAST.stock_type FROM SC_BAR_CODE INNER JOIN SC_MAST ON SC_BAR_CODE.item_code = SC_MAST.code INNER JOIN SO_sALES_DETAIL ON SC_BAR_CODE.item_code = SO_sALES_DETAIL.item_code AND SC_BAR_CODE.bar_code = SO_sALES_DETAIL.barcode WHERE SC_BAR_CODE.bar_code = @barcode"
+                Dim query As String = "Select TOP 1 SC_MAST.code, SC_MAST.name, SC_MAST.on_hand, SC_BAR_CODE.bar_code, SO_sALES_DETAIL.cur_price As [Sell Price], SC_MAST.taxHeaderID, SC_MAST.stock_type FROM SC_BAR_CODE INNER JOIN SC_MAST ON SC_BAR_CODE.item_code = SC_MAST.code INNER JOIN SO_sALES_DETAIL ON SC_BAR_CODE.item_code = SO_sALES_DETAIL.item_code AND SC_BAR_CODE.bar_code = SO_sALES_DETAIL.barcode WHERE SC_BAR_CODE.bar_code = @barcode and SO_sALES_DETAIL.price_code='RTL'"
                 Using cmd As New SqlClient.SqlCommand(query, conn)
                     cmd.Parameters.AddWithValue("@barcode", barcode)
                     Using reader As SqlDataReader = cmd.ExecuteReader()
@@ -236,8 +236,9 @@ Public Class frm_print_barcode
                                 ' Show 2-decimals
                                 txt_price.Text = finalPrice.ToString("0.00")
 
-                            Catch
+                            Catch ex As Exception
                                 txt_price.Text = "0"
+                                MsgBox("Error: " & ex.Message)
                             End Try
 
                         Else
@@ -302,6 +303,7 @@ Public Class frm_print_barcode
 
     Private Sub txt_barcode_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles txt_barcode.KeyDown
         If e.KeyCode = Keys.Enter Then
+            Try
             Dim query As String = "SELECT SD.barcode, M.name, SD.cur_price FROM SC_MAST M INNER JOIN SO_sALES_DETAIL SD ON M.code = SD.item_code WHERE SD.barcode = @barcode"
             Using conn = GetConnection()
                 Using cmd As New SqlClient.SqlCommand(query, conn)
@@ -309,12 +311,16 @@ Public Class frm_print_barcode
                     Using reader As SqlDataReader = cmd.ExecuteReader()
                         If reader.Read() Then
                             txt_name.Text = reader("name").ToString()
-                            txt_price.Text = reader("cur_price").ToString()
+                            Dim info As BarcodeInfo = FindBarCodeInfo(txt_barcode.Text.Trim())
+                            txt_price.Text = If(info Is Nothing, "0", info.Price.ToString("0.00"))
                             txt_qty.Focus()
                         End If
                     End Using
                 End Using
             End Using
+            Catch ex As Exception
+                MsgBox(ex.Message)
+            End Try
         End If
 
 
@@ -346,11 +352,13 @@ Public Class frm_print_barcode
     End Sub
 
     Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles ToolStripButton1.Click
-        Dim f As New frm_barcode_settings
-        f.Barcode = BarcodeFile
-        f.ShowDialog()
-        BarcodeFile = f.Barcode
-        LoadBarcodeTemplates()
+        Using f As New frm_barcode_settings
+            f.Barcode = BarcodeFile
+            f.ShowDialog()
+            ' The reload loads the first template; the dialog's configuration is taken after it.
+            LoadBarcodeTemplates()
+            BarcodeFile = f.Barcode
+        End Using
     End Sub
 
     Private Sub txt_batch_ref_DoubleClick(sender As Object, e As EventArgs) Handles txt_batch_ref.DoubleClick
@@ -362,28 +370,30 @@ Public Class frm_print_barcode
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim con As New pop_choose_batch_ref
-        con.item_code = txt_item_code.Text
+        Using con As New pop_choose_batch_ref
+            con.item_code = txt_item_code.Text
 
-        If con.ShowDialog = DialogResult.OK Then
+            If con.ShowDialog = DialogResult.OK Then
 
-            txt_batch_ref.Text = con.DataGridView1.SelectedRows(0).Cells("batch_ref").Value
-            Find_Batch_Ref(txt_batch_ref.Text, txt_item_code.Text)
-        End If
+                txt_batch_ref.Text = con.DataGridView1.SelectedRows(0).Cells("batch_ref").Value
+                Find_Batch_Ref(txt_batch_ref.Text, txt_item_code.Text)
+            End If
+        End Using
 
     End Sub
 
     Private Sub Button2_Click_1(sender As Object, e As EventArgs) Handles Button2.Click
-        Dim con As New frm_choose_bulk
-        con.qty = CDbl(txt_qty.Text)
+        Using con As New frm_choose_bulk
+            con.qty = CDbl(txt_qty.Text)
 
-        If con.ShowDialog = DialogResult.OK Then
-            For Each itm In con.Items
-                Find_Barcode_Info(itm.barcode)
-                Print_Barcode(itm.barcode, txt_name.Text, txt_price.Text, itm.Qty)
-            Next
+            If con.ShowDialog = DialogResult.OK Then
+                For Each itm In con.Items
+                    Find_Barcode_Info(itm.barcode)
+                    Print_Barcode(itm.barcode, txt_name.Text, txt_price.Text, itm.Qty)
+                Next
 
-        End If
+            End If
+        End Using
 
     End Sub
 
