@@ -4,17 +4,19 @@ Public Class pop_choose_batch_ref
     Public item_code As String
     Public dst_batches As New DataSet
     Public Sub load_batches()
+        Dim cn As SqlConnection = Nothing
+        Dim cm As SqlCommand = Nothing
+        Dim da As SqlDataAdapter = Nothing
         Try
 
             Dim sSql As String
             sSql = "SELECT  expire_date,batch_ref , on_hand ,convert(decimal(18,3),0.0) as Qty FROM   sc_batch_item_master "
             sSql = sSql & " WHERE sc_batch_item_master.item_code=@ITEM_CODE  "
             sSql = sSql & " order by sc_batch_item_master.expire_date,on_hand  "
-            Dim cn As SqlConnection
             cn = GetConnection()
-            Dim cm As New SqlCommand(sSql, cn)
+            cm = New SqlCommand(sSql, cn)
             cm.Parameters.Add("@ITEM_CODE", item_code)
-            Dim da As New SqlDataAdapter(cm)
+            da = New SqlDataAdapter(cm)
             da.Fill(dst_batches, "batches")
             DataGridView1.DataSource = dst_batches
             DataGridView1.DataMember = "batches"
@@ -37,6 +39,13 @@ Public Class pop_choose_batch_ref
             cm.Dispose()
         Catch ex As Exception
             MsgBox(ex)
+        Finally
+            If da IsNot Nothing Then da.Dispose()
+            If cm IsNot Nothing Then cm.Dispose()
+            If cn IsNot Nothing Then
+                cn.Close()
+                cn.Dispose()
+            End If
         End Try
     End Sub
     Private Sub pop_choose_batch_ref_Load(sender As Object, e As EventArgs) Handles MyBase.Load
