@@ -89,17 +89,24 @@ Public NotInheritable Class PosSalesPosting
                 Return True
             End If
 
+            Dim accByShift As New Dictionary(Of Integer, PosAccounts)
+            For Each st In totalsByShift.Values
+                accByShift(st.ShiftId) = If(LoadPosAccounts(con, st.ShiftId, Nothing, Nothing), posAcc)
+            Next
+
             ' Every shift in the range shares one transaction, so an exception for any shift rolls
             ' back all of them.
             Using trn As SqlTransaction = con.BeginTransaction()
                 Try
+                    Dim allPosted As Boolean = True
                     For Each t In totalsByShift.Values
                         Dim header As New DoubleEntery()
 
                         BuildHeader(header, t)
-                        BuildLines(header, t, posAcc)
+                        BuildLines(header, t, accByShift(t.ShiftId))
 
                         ' Remove previous accounting for this shift (re-post protection)
+                        trn.Save("shiftPost")
                         DeleteOldTranIfAny(t.ShiftId, con, trn)
 
                         Dim ok As Boolean = Transactions.Update_Tran(
@@ -115,8 +122,10 @@ Public NotInheritable Class PosSalesPosting
                         If ok AndAlso header.tran_ref > 0 Then
                             UpdateShiftTranRef(t.ShiftId, header.tran_ref, con, trn)
                         Else
-                            ' A false result here is only logged; the loop goes on and the other
-                            ' shifts are still committed.
+                            ' A false result undoes this shift's changes and is logged; the loop goes on
+                            ' and the other shifts are still committed, but the method returns False.
+                            trn.Rollback("shiftPost")
+                            allPosted = False
                             GreenTechEvent.Message(
                             "Update_Tran failed for shift " & t.ShiftId,
                             EventLogEntryType.Error,
@@ -125,7 +134,7 @@ Public NotInheritable Class PosSalesPosting
                     Next
 
                     trn.Commit()
-                    Return True
+                    Return allPosted
 
                 Catch
                     ' A failed rollback is swallowed so that the original exception is the one
@@ -489,7 +498,7 @@ INNER JOIN Bill_Mast b
             cmd.Connection = con
             cmd.CommandTimeout = 0
 
-            ' The sign comes from each payment row, and amounts are grouped per location account
+            ' The sign comes from each bill's summed payments, and amounts are grouped per location account
             ' so that inventory can be reduced location by location.
             Dim sql As String =
             "SELECT
@@ -500,14 +509,17 @@ INNER JOIN Bill_Mast b
             WHEN p.PAYMENTGIVEN < 0 THEN -b.bill_cost
             ELSE 0
         END) AS CostOfGoods
-FROM pos_bill_payment p WITH (NOLOCK)
+FROM (SELECT shift_id, branch_code, BILL_NO, SUM(PAYMENTGIVEN) AS PAYMENTGIVEN
+        FROM pos_bill_payment WITH (NOLOCK)
+       WHERE PAYMENTGIVEN <> 0
+         AND PAYTYPE IS NULL
+       GROUP BY shift_id, branch_code, BILL_NO) p
 INNER JOIN Bill_Mast b WITH (NOLOCK)
        ON  p.BILL_NO     = b.bill_no
        AND p.branch_code = b.branch_code
 INNER JOIN SC_LOC sc WITH (NOLOCK)
        ON  b.loc_code = sc.code
-WHERE p.PAYMENTGIVEN <> 0
-  AND p.PAYTYPE IS NULL"
+WHERE p.PAYMENTGIVEN <> 0"
             If shiftId.HasValue Then
                 sql &= " AND p.shift_id = @shiftid"
                 cmd.Parameters.AddWithValue("@shiftid", shiftId.Value)
@@ -578,7 +590,7 @@ WHERE p.PAYMENTGIVEN <> 0
 
     ''' <summary>
     ''' Positive amounts are debits and negative amounts are credits. Receipts are added whatever
-    ''' their sign. Every other line is added only when its amount is positive and its account ref
+    ''' their sign. Every other line is added only when its amount is positive (cost lines when non-zero) and its account ref
     ''' is not empty, so a missing mapping drops that line without any error.
     ''' </summary>
     Private Shared Sub BuildLines(
@@ -651,7 +663,7 @@ WHERE p.PAYMENTGIVEN <> 0
         ' COST OF GOODS SOLD
         Dim totalCost As Decimal = t.InventoryByAcc.Values.Sum()
 
-        If totalCost > 0 AndAlso
+        If totalCost <> 0 AndAlso
            Not String.IsNullOrEmpty(posAcc.CostOfGoodsAccRef) Then
 
             header.Enteries.Add(New AccountEntery With {
@@ -666,8 +678,8 @@ WHERE p.PAYMENTGIVEN <> 0
             Dim invAcc As String = kvp.Key
             Dim amt As Decimal = kvp.Value
 
-            ' Locations with a zero or negative net cost produce no reduction line.
-            If amt <= 0 Then Continue For
+            ' Locations with a zero net cost produce no line; a negative net cost is posted back to inventory.
+            If amt = 0 Then Continue For
 
             header.Enteries.Add(New AccountEntery With {
             .acc_ref = invAcc,
