@@ -100,7 +100,7 @@ Namespace Accounts
 				' transaction is rolled back.
 				header.tran_ref = tranRef
 
-				If screenMode = EnteryMode.OpenBalance Then
+				If screenMode = EnteryMode.OpenBalance AndAlso header.Enteries IsNot Nothing AndAlso header.Enteries.Count > 0 Then
 					If Not CleanupOpenBalance(tranRef, cmd) Then Return False
 				End If
 
