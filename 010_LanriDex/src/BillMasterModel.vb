@@ -498,7 +498,7 @@ Public Class BillMasterModel
                     row("voucher_note") = .VoucherNote
                     row("bill_mode_ref") = .BillModeRef
                     row("orderMode") = .orderMode.ToString
-                    row("bill_mode_en_name") = "orderMode"
+                    row("bill_mode_en_name") = .orderModeEnName
                     row("vat_perc") = .VatPerc
                     row("condition_en_details") = .ConditionEnDetails
                     row("condition_ar_details") = .ConditionArDetails
