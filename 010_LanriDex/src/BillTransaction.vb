@@ -108,12 +108,14 @@ Public Class BillTransaction
 
     Public Property PackageGroupName As String
     'Item_AR_NAME
+    <JsonProperty("ItemArName")>
     Dim _itemArName As String
+    <JsonIgnore>
     Public Property ItemArName As String
         Get
-            ' Falls back to the English name when the Arabic one is blank. JSON output then stores
-            ' the English name under ItemArName, so a clone or a round trip keeps it as a real
-            ' Arabic value.
+            ' Falls back to the English name when the Arabic one is blank. JSON output stores
+            ' the stored Arabic value under ItemArName, so a clone or a round trip keeps it
+            ' blank.
             Return If(String.IsNullOrWhiteSpace(_itemArName), ItemEnName, _itemArName)
         End Get
         Set(value As String)
