@@ -228,7 +228,7 @@ WHERE doc_ref = '" & SqlSafe(doc_ref) & "';")
                 ' "POS-123" giving "123", identifies the POS payment rows to zero.
                 If Not String.IsNullOrWhiteSpace(supp_ref) AndAlso
                    supp_ref.StartsWith("POS-", StringComparison.OrdinalIgnoreCase) Then
-                    Dim doc_id As String = supp_ref.Replace("POS-", "")
+                    Dim doc_id As String = supp_ref.Substring("POS-".Length)
                     sql2.AppendLine("
 UPDATE pos_pay_trans SET amt = 0 WHERE doc_id = " & SqlSafeNumber(doc_id) & ";
 UPDATE pos_bill_payment
