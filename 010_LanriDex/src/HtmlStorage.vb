@@ -21,7 +21,7 @@ Public Module HtmlStorage
         html = Regex.Replace(html, ">\s+<", "><")
 
         ' 3) Normalize attribute spacing around '=' (optional)
-        html = Regex.Replace(html, "\s*=\s*", "=")
+        html = Regex.Replace(html, "(?<=<[^<>]*)\s*=\s*(?=[^<>]*>)", "=")
 
         ' 4) Trim multiple spaces to a single space
         html = Regex.Replace(html, "\s{2,}", " ")
