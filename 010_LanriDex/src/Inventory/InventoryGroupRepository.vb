@@ -94,11 +94,11 @@ Namespace Inventory
             ' that the group exists. Such a name is never looked up or created.
             If IsNumeric(value) Then Return value
 
-            ' If several rows share the name, the lowest code wins. NOLOCK lets this read see rows
-            ' from other uncommitted transactions.
+            ' If several rows share the name, the lowest code wins. UPDLOCK and HOLDLOCK keep the
+            ' name range locked until the transaction ends, so a concurrent caller waits here.
             Using selCmd As New SqlCommand(
             "SELECT TOP (1) code 
- FROM sc_groups WITH (NOLOCK) 
+ FROM sc_groups WITH (UPDLOCK, HOLDLOCK) 
  WHERE name = @name 
  ORDER BY code;",
             con, tran)
@@ -121,7 +121,7 @@ Namespace Inventory
             "DECLARE @newCode varchar(50);
 DECLARE @dt datetime = GETDATE();
 
-SET @newCode = CAST(ISNULL((SELECT MAX(TRN) FROM sc_groups),0) + 1 AS varchar(50));
+SET @newCode = CAST(ISNULL((SELECT MAX(TRN) FROM sc_groups WITH (UPDLOCK, HOLDLOCK)),0) + 1 AS varchar(50));
 
 INSERT INTO sc_groups(code, name, parent, create_date, display_in_pos, group_style)
 VALUES(@newCode, @name, NULL, @dt, 1, @group_style);
