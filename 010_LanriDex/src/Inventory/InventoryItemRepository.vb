@@ -75,6 +75,7 @@ Public Class InventoryItemRepository
 
                     model.Code = LanriDex.Auto_Generate(ag, "IM", branchCode)
                 End Using
+                exists = False
             End If
 
             '-----------------------------------------------------------------
@@ -316,10 +317,10 @@ modifiy_date=getdate()
             ' 1) Group price lists by price code
             Dim groups = model.PriceList _
             .Where(Function(x) x IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(x.PriceListCode)) _
-            .GroupBy(Function(x) x.PriceListCode)
+            .GroupBy(Function(x) x.PriceListCode, StringComparer.OrdinalIgnoreCase)
 
-            ' GroupBy uses the default string comparison, so price codes that differ only in case
-            ' form separate groups.
+            ' GroupBy ignores case, so price codes that differ only in case share one
+            ' group.
             For Each grp In groups
                 Dim priceCode = grp.Key
 
@@ -856,6 +857,7 @@ modifiy_date=getdate()
                 '----------------------------------------------------------
                 Dim chunkCounter As Integer = 0
                 Dim lastReport As Long = Environment.TickCount
+                Dim chunkRows As New List(Of KeyValuePair(Of DataRow, Object))
 
                 Try
 
@@ -870,6 +872,7 @@ modifiy_date=getdate()
 
                         Dim hasRows = rowsByItem.ContainsKey(model.Code)
                         Dim rows = If(hasRows, rowsByItem(model.Code), Nothing)
+                        Dim prior = If(rows Is Nothing, Nothing, rows.Select(Function(r) New KeyValuePair(Of DataRow, Object)(r, r("status"))).ToList())
 
                         Dim ok = SaveInventoryItemMasterFast(
                         model,
@@ -879,6 +882,7 @@ modifiy_date=getdate()
                     )
 
                         If ok Then
+                            If prior IsNot Nothing Then chunkRows.AddRange(prior)
                             sb.AppendLine("OK  " & model.Code)
                         Else
                             hasErrors = True
@@ -893,6 +897,7 @@ modifiy_date=getdate()
                             tran.Dispose()
                             tran = conn.BeginTransaction(IsolationLevel.ReadCommitted)
                             chunkCounter = 0
+                            chunkRows.Clear()
                         End If
 
                         ' Report progress every ~120 ms
@@ -911,6 +916,9 @@ modifiy_date=getdate()
                     ' A failing rollback is swallowed so the original exception is the one
                     ' rethrown.
                     Try : tran.Rollback() : Catch : End Try
+                    For Each p In chunkRows
+                        p.Key("status") = p.Value
+                    Next
                     Throw
                 Finally
                     ' Disposes whichever transaction is current, including one started after the
