@@ -48,7 +48,11 @@ Public Class InventoryStockProcess
                     Catch ex As Exception
                         ' Rolling back undoes the SC_TRAN rows, sc_qty and sc_stat together.
                         ' Rethrowing lets the caller see the failure.
-                        transx.Rollback()
+                        Try
+                            transx.Rollback()
+                        Catch rbEx As Exception
+                            ' The server may already have ended the transaction; the original error is kept.
+                        End Try
                         GreenTechEventViewer.GreenTechEvent.Message(
                         "InventoryStockProcess.ProcessStock " & ex.Message,
                         EventLogEntryType.Error,

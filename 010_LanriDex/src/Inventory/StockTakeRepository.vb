@@ -451,7 +451,7 @@ VALUES
                         Return True
 
                     Catch ex As Exception
-                        tran.Rollback()
+                        Try : tran.Rollback() : Catch : End Try
                         Message("StockTakeRepository: " & ex.Message, EventLogEntryType.Error, MethodBase.GetCurrentMethod.DeclaringType.FullName)
                         Return False
                     End Try
@@ -898,7 +898,7 @@ DELETE from sc_batch_item_trans where doc_ref=@docRef and doc_type='ST';
                         Return result
 
                     Catch ex As Exception
-                        tran.Rollback()
+                        Try : tran.Rollback() : Catch : End Try
                         result.Message = ex.Message
 
                         Message("StockTakeRepository.ReverseStockAndProcessDocument " & ex.Message,
