@@ -135,6 +135,12 @@ WHERE sc_mast.code IN
                         End If
                         ' ================= STOCK POSTING (POSTED ONLY) =================
 
+                        If Not result.Result Then
+                            Try : tran.Rollback() : Catch : End Try
+                            Message("SaveDocument ROLLBACK | " & result.Message, EventLogEntryType.Error, MethodBase.GetCurrentMethod.DeclaringType.FullName)
+                            Return result
+                        End If
+
                         tran.Commit()
                         Message("SaveDocument COMMIT | docRef=" & model.docRef, EventLogEntryType.Information, MethodBase.GetCurrentMethod.DeclaringType.FullName)
 
@@ -226,9 +232,10 @@ END
 
                     If String.IsNullOrWhiteSpace(batchRef) AndAlso it.expDate IsNot Nothing Then
                         ' An item without a batch reference is keyed by its expiry date instead.
-                        ' For example, 5 March 2025 becomes "05-Mar-2025", and the invariant
-                        ' culture keeps the month name the same on every machine.
-                        batchRef = it.expDate.Value.ToString("dd-MMM-yyyy", Globalization.CultureInfo.InvariantCulture)
+                        ' For example, 5 March 2025 becomes "EXP20250305", the same form that
+                        ' InsertDetails stores, and the invariant culture keeps the date the same
+                        ' on every machine.
+                        batchRef = "EXP" & it.expDate.Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture)
                     End If
 
                     cmd.Parameters.Add("@batch_ref", SqlDbType.VarChar).Value = batchRef
@@ -504,11 +511,10 @@ VALUES
                     Dim batchRef As String = d.BatchRef
 
                     If d.expDate.HasValue AndAlso String.IsNullOrWhiteSpace(batchRef) Then
-                        ' This builds "EXP" plus yyyyMMdd, for example "EXP20250305". It differs
-                        ' from the "05-Mar-2025" form that ProcessBatchItems writes for the same
-                        ' expiry, so the detail table and the batch tables can hold different
-                        ' references for one item.
-                        batchRef = "EXP" & d.expDate.Value.ToString("yyyyMMdd")
+                        ' This builds "EXP" plus yyyyMMdd, for example "EXP20250305". It matches
+                        ' the form that ProcessBatchItems writes for the same expiry, so the
+                        ' detail table and the batch tables hold the same reference for one item.
+                        batchRef = "EXP" & d.expDate.Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture)
                     End If
 
                     cmd.Parameters("@expDate").Value =
@@ -666,7 +672,7 @@ ORDER BY itemCode;
                     .DOC_TYPE = model.docType,
                     .DOC_REF = model.docRef,
                     .DOC_DATE = model.docDate,
-                    .QTY = Math.Abs(diffQty),
+                    .QTY = diffQty,
                     .COST = CDbl(it.Cost),
                     .PRICE = it.Cost,
                     .ModuleCode = "SC",
