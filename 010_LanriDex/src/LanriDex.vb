@@ -65,11 +65,15 @@ Public Class LanriDex
             If Not String.IsNullOrWhiteSpace(value.Server_Name) AndAlso
                Not String.IsNullOrWhiteSpace(value.Database_Name) AndAlso
                Not String.IsNullOrWhiteSpace(value.User) Then
-                _connString = $"Data Source={value.Server_Name};" &
-                              $"Initial Catalog={value.Database_Name};" &
-                              $"User Id={value.User};" &
-                              $"Password={value.Password};" &
-                              "MultipleActiveResultSets=True;Connection Timeout=60;"
+                Dim csb As New SqlConnectionStringBuilder With {
+                    .DataSource = value.Server_Name,
+                    .InitialCatalog = value.Database_Name,
+                    .UserID = value.User,
+                    .Password = If(value.Password, ""),
+                    .MultipleActiveResultSets = True,
+                    .ConnectTimeout = 60
+                }
+                _connString = csb.ConnectionString
             Else
                 _connString = Nothing
             End If
@@ -453,8 +457,9 @@ re_generate:
             cmd.ExecuteNonQuery()
 
             q = "
-            UPDATE CODE_G SET NCODE = NCODE + 1 WHERE CODE = @type AND branch_code = @branch_code;
-            SELECT NCODE AS code,
+            DECLARE @code INT;
+            UPDATE CODE_G SET @code = NCODE = NCODE + 1 WHERE CODE = @type AND branch_code = @branch_code;
+            SELECT @code AS code,
                    (SELECT item_master_code FROM sys_branch_master WHERE Branch_Code = @branch_code) AS item_master_code
             FROM CODE_G WHERE CODE = @type AND branch_code = @branch_code;"
 
@@ -565,9 +570,9 @@ re_generate:
             End Using
         Catch ex As Exception
             MsgBox("ItemCodeExists: " & ex.Message, MsgBoxStyle.Critical, "ItemCodeExists")
-            ' Any failure, or a missing connection, reports the code as taken, so the caller never
-            ' accepts a code that was not checked.
-            Return True
+            ' A missing connection reports the code as taken and any other failure is raised, so
+            ' the caller never accepts a code that was not checked.
+            Throw
         End Try
     End Function
 
@@ -579,9 +584,11 @@ re_generate:
         Try
             Dim q1 As String
             ' UPDATE with OUTPUT increments and returns NCODE in one statement, so two callers
-            ' cannot receive the same number. This overload does not create the CODE_G row. With
-            ' no row, ExecuteScalar yields Nothing and CInt gives 0, so the code is built from 0.
+            ' cannot receive the same number. A missing CODE_G row is first seeded with 0, so the
+            ' first code issued is 1.
             q1 = "
+                    IF NOT EXISTS (SELECT 1 FROM CODE_G WHERE CODE = @TYPE AND branch_code = @branch_code)
+                        INSERT INTO CODE_G (code, ncode, form_name, branch_code) VALUES (@TYPE, 0, '', @branch_code);
                     UPDATE CODE_G 
                     SET NCODE = NCODE + 1 
                     OUTPUT inserted.NCODE
