@@ -25,7 +25,7 @@ Public Class ModifierService
                                 .ModifierGroupId = reader("modifire_group_id"),
                                 .EnglishName = reader("modifire_group_en_name").ToString(),
                                 .ArabicName = reader("modifire_group_ar_name").ToString(),
-                                .ModifiedDate = reader("modifiy_date"),
+                                .ModifiedDate = If(IsDBNull(reader("modifiy_date")), Nothing, reader("modifiy_date")),
                                 .AutoPopup = Convert.ToBoolean(reader("auto_popup"))
                             }
                             groups.Add(group)
@@ -58,7 +58,7 @@ Public Class ModifierService
                             .ArabicName = reader("pos_modifier_ar_name").ToString(),
                             .PrintEnglishName = reader("pos_modifier_print_en_name").ToString(),
                             .PrintArabicName = reader("pos_modifier_print_ar_name").ToString(),
-                            .ModifiedDate = reader("modifiy_date"),
+                            .ModifiedDate = If(IsDBNull(reader("modifiy_date")), Nothing, reader("modifiy_date")),
                             .ModifierGroupId = Convert.ToInt32(reader("modifire_group_id"))
                         }
                             headers.Add(header)
@@ -86,12 +86,12 @@ Public Class ModifierService
                             .ModifierItemId = reader("pos_modifier_item_id"),
                             .ModifierId = reader("pos_modifier_id"),
                             .ItemCode = reader("itemCode").ToString(),
-                            .Qty = IsNull(reader("qty"), 0),
+                            .Qty = IsNull(reader("qty"), Nothing),
                             .Barcode = reader("barcode").ToString(),
-                            .Factor = IsNull(reader("factor"), 0),
-                            .MinQty = IsNull(reader("min_qty"), 0),
-                            .MaxQty = IsNull(reader("max_qty"), 0),
-                            .Price = IsNull(reader("price"), 0),
+                            .Factor = IsNull(reader("factor"), Nothing),
+                            .MinQty = IsNull(reader("min_qty"), Nothing),
+                            .MaxQty = IsNull(reader("max_qty"), Nothing),
+                            .Price = IsNull(reader("price"), Nothing),
                             .ModifiedDate = IsNull(reader("modifiy_date"), Nothing),
                             .CaptionEnglishName = reader("caption_en_name").ToString(),
                             .CaptionArabicName = reader("caption_ar_name").ToString()
@@ -209,12 +209,12 @@ Public Class ModifierService
                 Using cmd As New SqlCommand(query, conn)
                     cmd.Parameters.AddWithValue("@modid", detail.ModifierId)
                     cmd.Parameters.AddWithValue("@item", detail.ItemCode)
-                    cmd.Parameters.AddWithValue("@qty", detail.Qty)
+                    cmd.Parameters.AddWithValue("@qty", If(CObj(detail.Qty), DBNull.Value))
                     cmd.Parameters.AddWithValue("@barcode", detail.Barcode)
-                    cmd.Parameters.AddWithValue("@factor", detail.Factor)
-                    cmd.Parameters.AddWithValue("@min", detail.MinQty)
-                    cmd.Parameters.AddWithValue("@max", detail.MaxQty)
-                    cmd.Parameters.AddWithValue("@price", detail.Price)
+                    cmd.Parameters.AddWithValue("@factor", If(CObj(detail.Factor), DBNull.Value))
+                    cmd.Parameters.AddWithValue("@min", If(CObj(detail.MinQty), DBNull.Value))
+                    cmd.Parameters.AddWithValue("@max", If(CObj(detail.MaxQty), DBNull.Value))
+                    cmd.Parameters.AddWithValue("@price", If(CObj(detail.Price), DBNull.Value))
                     cmd.Parameters.AddWithValue("@cen", detail.CaptionEnglishName)
                     cmd.Parameters.AddWithValue("@car", detail.CaptionArabicName)
                     If detail.ModifierItemId > 0 Then cmd.Parameters.AddWithValue("@id", detail.ModifierItemId)
