@@ -133,9 +133,9 @@ Public Class NahraRepository
                     Using tx = cn.BeginTransaction()
                         ' Rows are matched on registration number plus medicine name. A blank key
                         ' is sent as NULL, and under default ANSI_NULLS, NULL = NULL is never
-                        ' true, so such rows always take the INSERT branch.
+                        ' true, so a NULL key is matched to a NULL column with IS NULL instead.
                         Using cmd As New SqlCommand(
-"IF EXISTS (SELECT 1 FROM nahraItemsDetail WHERE DRUG_REGISTRATION_NUMBER = @DRUG_REGISTRATION_NUMBER AND MEDICINE_NAME = @MEDICINE_NAME)
+"IF EXISTS (SELECT 1 FROM nahraItemsDetail WHERE (DRUG_REGISTRATION_NUMBER = @DRUG_REGISTRATION_NUMBER OR (DRUG_REGISTRATION_NUMBER IS NULL AND @DRUG_REGISTRATION_NUMBER IS NULL)) AND (MEDICINE_NAME = @MEDICINE_NAME OR (MEDICINE_NAME IS NULL AND @MEDICINE_NAME IS NULL)))
 BEGIN
     UPDATE nahraItemsDetail SET
         SR                             = @SR,
@@ -156,8 +156,8 @@ BEGIN
         INVOICING_COMPANY_CODE         = @INVOICING_COMPANY_CODE,
         INVOICING_COMPANY_NAME_COUNTRY = @INVOICING_COMPANY_NAME_COUNTRY,
         STORAGE_CONDITIONS             = @STORAGE_CONDITIONS
-    WHERE DRUG_REGISTRATION_NUMBER = @DRUG_REGISTRATION_NUMBER
-      AND MEDICINE_NAME            = @MEDICINE_NAME
+    WHERE (DRUG_REGISTRATION_NUMBER = @DRUG_REGISTRATION_NUMBER OR (DRUG_REGISTRATION_NUMBER IS NULL AND @DRUG_REGISTRATION_NUMBER IS NULL))
+      AND (MEDICINE_NAME            = @MEDICINE_NAME OR (MEDICINE_NAME IS NULL AND @MEDICINE_NAME IS NULL))
 END
 ELSE
 BEGIN
