@@ -271,10 +271,10 @@ WHERE code = @mode;", conn)
             If String.IsNullOrWhiteSpace(methodType) Then Return 0D
 
             Dim baseAmt As Decimal = lamt
-            ' The base is cut to the amount still due only when the tender exceeds the whole bill.
-            ' For example, tender 120, due 100, paid 30 gives a base of 70. A tender of 80 stays
-            ' 80.
-            If lamt > amtp Then
+            ' The base is cut to the amount still due when the tender exceeds that amount.
+            ' For example, tender 120, due 100, paid 30 gives a base of 70. A tender of 50 stays
+            ' 50.
+            If lamt > amtp - totdb Then
                 baseAmt = amtp - totdb
                 If baseAmt < 0D Then baseAmt = 0D
             End If
