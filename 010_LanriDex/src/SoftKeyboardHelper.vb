@@ -24,12 +24,16 @@ Public Class SoftKeyboardHelper
                 Try
                     p.Kill()
                 Catch
+                Finally
+                    p.Dispose()
                 End Try
             Next
             For Each p In Process.GetProcessesByName("osk")
                 Try
                     p.Kill()
                 Catch
+                Finally
+                    p.Dispose()
                 End Try
             Next
 
@@ -38,7 +42,11 @@ Public Class SoftKeyboardHelper
 
             '' Step 3: Detect correct keyboard path
             If osVersion.Major = 6 AndAlso osVersion.Minor <= 1 Then
-                keyboardPath = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.System), "osk.exe")
+                ' A 32-bit process on 64-bit Windows reaches the 64-bit system folder through Sysnative.
+                Dim sysPath = If(Environment.Is64BitOperatingSystem AndAlso Not Environment.Is64BitProcess,
+                                 IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Windows), "Sysnative"),
+                                 Environment.GetFolderPath(Environment.SpecialFolder.System))
+                keyboardPath = IO.Path.Combine(sysPath, "osk.exe")
             Else
                 ' On 64-bit Windows, CommonProgramW6432 points at the 64-bit Common Files folder
                 ' even from a 32-bit process. CommonProgramFiles would give the x86 folder there.
