@@ -43,7 +43,7 @@ Public Module DbValueHelper
         Dim d As Decimal
         ' Invariant culture with NumberStyles.Any, so "1,234.50" gives 1234.50. Unparsable
         ' input gives 0, the same as a real zero.
-        If Decimal.TryParse(v.ToString(), NumberStyles.Any, CultureInfo.InvariantCulture, d) Then Return d
+        If Decimal.TryParse(Convert.ToString(v, CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, d) Then Return d
         Return 0D
     End Function
 
