@@ -327,7 +327,7 @@ VALUES
                     .CUS_SUPP = ctx.CustCode,
                     .QTY = item.Qty,
                     .ITEM = item.ItemCode,
-                    .LOCN_CODE = If(String.IsNullOrWhiteSpace(ctx.DefaultLocationCode), locationCode, ctx.DefaultLocationCode),
+                    .LOCN_CODE = locationCode,
                     .PRICE = item.UnitPrice,
                     .COST = CDbl(item.Cost),
                     .UNIT = item.Unit
@@ -529,7 +529,7 @@ FROM COMPANY_MASTER;",
 
                 ' UnitPrice reads local_price and falls back to item_price only when local_price
                 ' is null or empty. Cost does the same with item_cost and total_cost. SalesRep is
-                ' read as an integer with a 0 default and then turned into text.
+                ' read as text with an empty default.
                 Dim item As New BillTransaction With {
                     .TranId = ValueParse.ToInt(ColValue(dr, "trn"), 0),
                     .ItemCode = ValueParse.ToStr(ColValue(dr, "item_code"), ""),
@@ -549,7 +549,7 @@ FROM COMPANY_MASTER;",
                     .fromDocRef = ValueParse.ToStr(ColValue(dr, "from_doc_ref"), ""),
                     .fromTranID = ValueParse.ToInt(ColValue(dr, "from_trn"), 0),
                     .itemNote = ValueParse.ToStr(ColValue(dr, "comment"), ""),
-                    .SalesRep = ValueParse.ToInt(ColValue(dr, "sales_man_code"), 0).ToString
+                    .SalesRep = ValueParse.ToStr(ColValue(dr, "sales_man_code"), "")
                 }
 
                 items.Add(item)
