@@ -45,7 +45,7 @@ Public Class Form1
             Dim stringsplit() As String
             stringsplit = flname.Split("\")
             Dim filename = stringsplit(stringsplit.Length - 1)
-            flname = flname.Replace(filename, "")
+            flname = flname.Substring(0, flname.Length - filename.Length)
             stringsplit = flname.Split("\")
             Return Join(stringsplit, "\")
         Catch ex As Exception
