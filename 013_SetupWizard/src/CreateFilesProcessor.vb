@@ -143,7 +143,7 @@ Public NotInheritable Class CreateFilesProcessor
             Return
         End If
 
-        Report(progressCallback, "Closing running PrisaVex instance...", 0, 0)
+        Report(progressCallback, "Closing running PrisaVex instance...", 0, 6)
         runningProcess.Kill()
         ' This waits up to 10 seconds and carries on even if the process has not exited by then.
         runningProcess.WaitForExit(10000)
@@ -468,7 +468,8 @@ Public NotInheritable Class CreateFilesProcessor
         Dim uninstallString = If(String.IsNullOrWhiteSpace(uninstallerPath), "", """" & uninstallerPath & """")
         ' The key is named after the product, so reinstalling overwrites the same entry. Writing
         ' under HKLM needs administrator rights, and any failure here ends up as a warning.
-        Dim subKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall", True).CreateSubKey(productName)
+        Using uninstallKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall", True)
+        Using subKey = uninstallKey.CreateSubKey(productName)
 
         subKey.SetValue("DisplayName", productName, Microsoft.Win32.RegistryValueKind.String)
         subKey.SetValue("DisplayVersion", mycon.IsNull(applicationVersion, ""), Microsoft.Win32.RegistryValueKind.String)
@@ -483,6 +484,8 @@ Public NotInheritable Class CreateFilesProcessor
             subKey.SetValue("NoModify", 1, Microsoft.Win32.RegistryValueKind.DWord)
             subKey.SetValue("NoRepair", 1, Microsoft.Win32.RegistryValueKind.DWord)
         End If
+        End Using
+        End Using
     End Sub
 
     ''' <summary>
