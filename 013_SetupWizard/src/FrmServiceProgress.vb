@@ -36,11 +36,15 @@ Public Class FrmServiceProgress
     ''' </summary>
     Private Sub RunWork(token As CancellationToken)
         Dim counter As Integer = 0
+        Dim result As DialogResult = DialogResult.OK
         Try
             For Each _sv In ServiceInstallerHelper.ServiceList
                 ' Checked only between services, so an install already under way finishes before
                 ' cancelling takes effect.
-                If token.IsCancellationRequested Then Exit For
+                If token.IsCancellationRequested Then
+                    result = DialogResult.Cancel
+                    Exit For
+                End If
                 Dim _fullpth = Path.Combine(_filePath, _sv(0))
                 Dim _sername = _sv(1)
                 Dim _dispname = _sv(2)
@@ -52,20 +56,26 @@ Public Class FrmServiceProgress
                 UpdateProgress(counter)
                 If Not ok Then
                     UpdateStatus($"Failed: {_dispname}")
+                    MsgBox($"Failed: {_dispname}", MsgBoxStyle.Critical, "FrmServiceProgress.RunWork")
+                    result = DialogResult.Abort
                     Exit For
                 End If
             Next
-            ' Completion, cancel and failure all reach this point and close with OK.
-            BeginInvoke(New Action(Sub()
-                                       Me.DialogResult = DialogResult.OK
-                                       Me.Close()
-                                   End Sub))
+            ' Completion closes with OK, cancel with Cancel and failure with Abort.
+            If Me.IsHandleCreated Then
+                BeginInvoke(New Action(Sub()
+                                           Me.DialogResult = result
+                                           Me.Close()
+                                       End Sub))
+            End If
         Catch ex As Exception
             MsgBox("FrmServiceProgress.RunWork: " & ex.Message, MsgBoxStyle.Critical, "FrmServiceProgress.RunWork")
-            BeginInvoke(New Action(Sub()
-                                       Me.DialogResult = DialogResult.Abort
-                                       Me.Close()
-                                   End Sub))
+            If Me.IsHandleCreated Then
+                BeginInvoke(New Action(Sub()
+                                           Me.DialogResult = DialogResult.Abort
+                                           Me.Close()
+                                       End Sub))
+            End If
         End Try
     End Sub
 
@@ -89,6 +99,10 @@ Public Class FrmServiceProgress
         Catch ex As Exception
             MsgBox("FrmServiceProgress.UpdateProgress: " & ex.Message, MsgBoxStyle.Critical, "FrmServiceProgress.UpdateProgress")
         End Try
+    End Sub
+
+    Private Sub FrmServiceProgress_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        _cts.Cancel()
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
