@@ -9,15 +9,24 @@ Public Class StartupContext
         Try
             ' Declining closes the context, so Application.Run returns without any form shown.
             If Not EnsureSingleInstance() Then
-                ExitThread()
+                ExitWhenRunning()
                 Exit Sub
             End If
 
             InitializeConnectionScreens()
         Catch ex As Exception
             MsgBox("StartupContext.New: " & ex.Message, MsgBoxStyle.Critical)
-            ExitThread()
+            ExitWhenRunning()
         End Try
+    End Sub
+
+    Private Sub ExitWhenRunning()
+        Dim handler As EventHandler = Nothing
+        handler = Sub(s As Object, e As EventArgs)
+                      RemoveHandler Application.Idle, handler
+                      ExitThread()
+                  End Sub
+        AddHandler Application.Idle, handler
     End Sub
 
     Private Shared Function EnsureSingleInstance() As Boolean
@@ -34,6 +43,9 @@ Public Class StartupContext
                 ' Failures such as an already exited process are ignored, and Kill does not wait
                 ' for the exit.
                 p.Kill()
+            Catch ex As System.ComponentModel.Win32Exception
+                MsgBox("Could not close running PrisaVex: " & ex.Message, MsgBoxStyle.Critical)
+                Return False
             Catch
             End Try
             Return True
@@ -62,6 +74,7 @@ Public Class StartupContext
             End If
         Catch ex As Exception
             MsgBox("InitializeConnectionScreens: " & ex.Message, MsgBoxStyle.Critical)
+            End
         End Try
     End Sub
 
