@@ -52,6 +52,8 @@ Public NotInheritable Class UpgradeDatabaseProcessor
 
             Using cn As New SqlClient.SqlConnection(options.ConnectionString)
                 cn.Open()
+                Dim targetDatabaseName As String = GetTargetDatabaseName(options)
+                If Not String.IsNullOrWhiteSpace(targetDatabaseName) Then cn.ChangeDatabase(targetDatabaseName)
                 ' Order matters: tables exist before the queries, views, procedures, functions
                 ' and triggers that may reference them. Each name must equal a file_type value
                 ' and a Select Case label in ProcessFileTypeWithProgress.
@@ -418,7 +420,8 @@ Public NotInheritable Class UpgradeDatabaseProcessor
     End Sub
 
     Private Shared Function FilterQuery(ByVal queryText As String, ByVal options As UpgradeProcessOptions) As String
-        ' Rewire USE statements and strip non-portable SET commands before execution.
+        ' Drop the source databases' USE statements and strip non-portable SET commands before
+        ' execution.
         Dim databaseName As String = GetTargetDatabaseName(options)
         ' With no target or fallback name the script runs unchanged, keeping its USE, GO and
         ' SET lines.
@@ -426,10 +429,10 @@ Public NotInheritable Class UpgradeDatabaseProcessor
             Return queryText
         End If
 
-        ' Scripts written against either source database name are redirected to the target
-        ' database.
-        queryText = queryText.Replace("USE [ait2]", "USE " & QuoteIdentifier(databaseName) & vbCrLf)
-        queryText = queryText.Replace("USE [ait_erp]", "USE " & QuoteIdentifier(databaseName) & vbCrLf)
+        ' USE lines naming either source database are removed; Run has already switched the
+        ' connection to the target database.
+        queryText = queryText.Replace("USE [ait2]", vbCrLf)
+        queryText = queryText.Replace("USE [ait_erp]", vbCrLf)
         ' GO is a client-side batch separator that SqlCommand cannot run, so it becomes a line
         ' break. Replace is case-sensitive: only upper-case GO at a line start, or after one
         ' space, is removed.
