@@ -1,6 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.IO
 Imports System.IO.Compression
+Imports System.Text.RegularExpressions
 
 
 Public Class frm_apply_wizard
@@ -34,9 +35,13 @@ Public Class frm_apply_wizard
     ''' </summary>
     Sub drop_database()
         On Error Resume Next
+        SqlConnection.ClearAllPools()
         Dim sqlcon As SqlClient.SqlConnection = frmserver.connect(True)
-        Dim cmd As New SqlClient.SqlCommand("drop database " & frmserver.Selected_Database, sqlcon)
+        Dim cmd As New SqlClient.SqlCommand("drop database [" & Replace(frmserver.Selected_Database, "]", "]]") & "]", sqlcon)
         cmd.ExecuteNonQuery()
+        cmd.Dispose()
+        sqlcon.Close()
+        sqlcon.Dispose()
 
     End Sub
     ''' <summary>
@@ -137,8 +142,8 @@ Public Class frm_apply_wizard
                     file = dr("file_name")
                     cmd = New SqlCommand(dr("file_data"), sqlcon)
                     cmd.CommandType = CommandType.Text
-                    ' Each script runs as one batch on the shared connection.
-                    cmd.ExecuteNonQuery()
+                    ' Each script runs batch by batch on the shared connection.
+                    RunBatches(cmd)
                     dr("state") = True
                     ds.AcceptChanges()
 
@@ -160,7 +165,7 @@ Public Class frm_apply_wizard
                     file = dr("file_name")
                     cmd = New SqlCommand(dr("file_data"), sqlcon)
                     cmd.CommandType = CommandType.Text
-                    cmd.ExecuteNonQuery()
+                    RunBatches(cmd)
                     dr("state") = True
                     ds.AcceptChanges()
 
@@ -182,7 +187,7 @@ Public Class frm_apply_wizard
                     file = dr("file_name")
                     cmd = New SqlCommand(dr("file_data"), sqlcon)
                     cmd.CommandType = CommandType.Text
-                    cmd.ExecuteNonQuery()
+                    RunBatches(cmd)
                     dr("state") = True
                     ds.AcceptChanges()
 
@@ -214,7 +219,7 @@ Public Class frm_apply_wizard
                     cmd.ExecuteNonQuery()
                     cmd = New SqlCommand(dr("file_data"), sqlcon)
                     cmd.CommandType = CommandType.Text
-                    cmd.ExecuteNonQuery()
+                    RunBatches(cmd)
                     dr("state") = True
                     ds.AcceptChanges()
 
@@ -247,7 +252,7 @@ Public Class frm_apply_wizard
 
                     cmd = New SqlCommand(dr("file_data"), sqlcon)
                     cmd.CommandType = CommandType.Text
-                    cmd.ExecuteNonQuery()
+                    RunBatches(cmd)
                     dr("state") = True
                     ds.AcceptChanges()
 
@@ -277,7 +282,7 @@ Public Class frm_apply_wizard
                     cmd.ExecuteNonQuery()
                     cmd = New SqlCommand(dr("file_data"), sqlcon)
                     cmd.CommandType = CommandType.Text
-                    cmd.ExecuteNonQuery()
+                    RunBatches(cmd)
                     dr("state") = True
                     ds.AcceptChanges()
 
@@ -332,6 +337,8 @@ Public Class frm_apply_wizard
                     End Try
                     ' A fresh connection is opened because the previous one was switched to
                     ' master.
+                    sqlcon.Close()
+                    sqlcon.Dispose()
                     sqlcon = frmserver.connect(False)
                     cmd = New SqlCommand("update  so_sales set curr=@curr", sqlcon)
                     cmd.CommandType = CommandType.Text
@@ -530,11 +537,10 @@ Public Class frm_apply_wizard
         i = i.Replace("USE [ait2]", "USE [" + frmserver.Selected_Database + "]" & vbNewLine)
         i = i.Replace("USE [ait_erp]", "USE [" + frmserver.Selected_Database + "]" & vbNewLine)
 
-        ' SqlCommand cannot run the GO batch separator, so a GO at the start of a line becomes a
-        ' line break. For example "...END\r\nGO\r\n" becomes "...END\r\n\r\n\r\n" and the whole
-        ' file runs as one batch.
-        i = i.Replace(Chr(10) & "GO", vbNewLine)
-        i = i.Replace(Chr(10) & " GO", vbNewLine)
+        ' SqlCommand cannot run the GO batch separator, so GO lines are kept here and RunBatches
+        ' runs the text between them as separate batches. A GO after one leading space is moved
+        ' to the start of its line.
+        i = i.Replace(Chr(10) & " GO", Chr(10) & "GO")
         ' These SET lines are stripped, so objects are created under the connection's own session
         ' settings rather than the ones in the script.
         i = i.Replace("SET ANSI_NULLS ON", "")
@@ -543,6 +549,15 @@ Public Class frm_apply_wizard
         i = i.Replace("SET ANSI_NULLS OFF", "")
         Return i
     End Function
+
+    Private Sub RunBatches(ByVal cmd As SqlCommand)
+        For Each batch As String In Regex.Split(cmd.CommandText, "^[ \t]*GO[ \t]*\r?$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
+            If batch.Trim() <> "" Then
+                cmd.CommandText = batch
+                cmd.ExecuteNonQuery()
+            End If
+        Next
+    End Sub
 
     ''' <summary>
     ''' Back drops the new database and returns to the server step.
