@@ -254,6 +254,8 @@ Public NotInheritable Class CreateFilesProcessor
                 End If
 
                 Dim resourceData = CType(resourceDataObj, Byte())
+                ' Programs are written under their own names by ExtractEmbeddedFiles.
+                If IsExecutableImage(resourceData) Then Continue For
 
                 Using stream = New MemoryStream(resourceData)
                     ' The resource key maps to a file name by turning underscores into dots, e.g.
@@ -289,6 +291,14 @@ Public NotInheritable Class CreateFilesProcessor
             End Try
         Next
     End Sub
+
+    ' A PE image whose header lacks the DLL flag is a program, not a library.
+    Private Shared Function IsExecutableImage(data As Byte()) As Boolean
+        If data.Length < 64 OrElse data(0) <> &H4D OrElse data(1) <> &H5A Then Return False
+        Dim peOffset As Integer = BitConverter.ToInt32(data, &H3C)
+        If peOffset < 0 OrElse peOffset + 24 > data.Length Then Return False
+        Return (BitConverter.ToUInt16(data, peOffset + 22) And &H2000) = 0
+    End Function
 
     Private Shared Sub EnsureFileUnlocked(filePath As String, Optional retries As Integer = 3, Optional delayMs As Integer = 1000)
         ' With the defaults this is at most three checks, each followed by a 1000 ms sleep, then

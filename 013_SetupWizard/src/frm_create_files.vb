@@ -133,9 +133,13 @@ Public Class frm_create_files
                     Dim pathName As String = svc("PathName").ToString()
                     If Not String.IsNullOrEmpty(pathName) Then
                         ' Extract the executable path (it might be enclosed in quotes and have args)
-                        Dim exePath As String = pathName.Trim().Trim(""""c)
-                        If exePath.Contains(" ") Then
-                            exePath = exePath.Split(" "c)(0).Trim(""""c)
+                        Dim exePath As String = pathName.Trim()
+                        If exePath.StartsWith("""") Then
+                            exePath = exePath.Substring(1).Split(""""c)(0)
+                        ElseIf exePath.IndexOf(".exe", StringComparison.OrdinalIgnoreCase) >= 0 Then
+                            exePath = exePath.Substring(0, exePath.IndexOf(".exe", StringComparison.OrdinalIgnoreCase) + 4)
+                        ElseIf exePath.Contains(" ") Then
+                            exePath = exePath.Split(" "c)(0)
                         End If
 
                         ' Kill processes matching the EXE name
@@ -159,6 +163,7 @@ Public Class frm_create_files
         CreateFiles()
     End Sub
     Public Sub CreateFiles()
+        Dim setupFailed As Boolean = False
         Try
             Dim runningProcess As Process
             ' Setup cannot continue while the main program runs. Answering No checks again and
@@ -227,18 +232,23 @@ Public Class frm_create_files
 
         Catch ex As Exception
             MsgBox("Setup Error: " & ex.Message)
+            setupFailed = True
         Finally
 
-            ' This Finally block runs even after a failed step. Services are installed and
-            ' restarted and the uninstall entry is written either way.
-            InstallAndStartServices(filepth)
+            ' This Finally block runs even after a failed step. The stopped services are restarted
+            ' either way; install, uninstall entry and finish page only follow a successful setup.
+            If Not setupFailed Then
+                InstallAndStartServices(filepth)
 
 
-            Createinstaller()
+                Createinstaller()
+            End If
             ServiceInstallerHelper.StartAllSolviLorServices()
-            frm_finish.Show()
-            frm_finish.BringToFront()
-            frm_finish.Activate()
+            If Not setupFailed Then
+                frm_finish.Show()
+                frm_finish.BringToFront()
+                frm_finish.Activate()
+            End If
         End Try
     End Sub
 
@@ -299,6 +309,10 @@ Public Class frm_create_files
                 Dim resourceObj As Object = My.Resources.rs_dll_files.ResourceManager.GetObject(resourceKey)
                 If resourceObj Is Nothing Then
                     ProgressBar1.Value += 1
+                    Continue While
+                End If
+
+                If Not TypeOf resourceObj Is Byte() OrElse IsExecutableImage(DirectCast(resourceObj, Byte())) Then
                     Continue While
                 End If
 
@@ -387,6 +401,14 @@ Public Class frm_create_files
         End Try
     End Function
 
+    ' A PE image whose header lacks the DLL flag is a program, not a library.
+    Private Function IsExecutableImage(data As Byte()) As Boolean
+        If data.Length < 64 OrElse data(0) <> &H4D OrElse data(1) <> &H5A Then Return False
+        Dim peOffset As Integer = BitConverter.ToInt32(data, &H3C)
+        If peOffset < 0 OrElse peOffset + 24 > data.Length Then Return False
+        Return (BitConverter.ToUInt16(data, peOffset + 22) And &H2000) = 0
+    End Function
+
     Public Sub ExtractFile(resourceData As Byte(), fileName As String, Optional overwrite As Boolean = True)
         ' This uses the filepth field, not a parameter. CreateFiles must set it before this is
         ' called.
@@ -409,8 +431,9 @@ Public Class frm_create_files
                 End Using
             End Using
         Catch ex As Exception
-            ' Write failures are only logged to the console, and setup carries on.
+            ' Write failures are logged to the console and passed on to the caller.
             Console.WriteLine($"❌ Failed to write {fileName}: {ex.Message}")
+            Throw
         End Try
     End Sub
 
@@ -507,10 +530,10 @@ Public Class frm_create_files
         Dim downbuffer = New Byte(inputStream.Length) {}
         Dim s As New IO.MemoryStream
 
-        Dim bytes As Integer = inputStream.Length
-        Do While inputStream.Read(downbuffer, 0, downbuffer.Length) > 0
+        Dim bytes As Integer = inputStream.Read(downbuffer, 0, downbuffer.Length)
+        Do While bytes > 0
             s.Write(downbuffer, 0, bytes)
-            bytes -= 1
+            bytes = inputStream.Read(downbuffer, 0, downbuffer.Length)
         Loop
 
         s.Flush()
