@@ -35,6 +35,7 @@ Public Class frm_upgrade_wizard
     End Function
 
     Public Sub Run()
+        Dim failed As Boolean = False
         Try
             ' Load the embedded dataset
             Dim dst_query As New DataSet
@@ -58,6 +59,8 @@ Public Class frm_upgrade_wizard
             ProgressBar1.Value = 0
 
             ' Begin database operations
+            ' The connection opens the upgrade screen's database, so scripts whose USE lines
+            ' Filter_Query removed run there.
             Using cn As SqlConnection = frmupgradeprocess.connect()
                 ' Tables and queries run before views, procedures, functions and triggers, so that
                 ' later objects find the tables they reference. Triggers need their table to
@@ -66,6 +69,7 @@ Public Class frm_upgrade_wizard
                 For Each fileType As String In fileTypes
                     ProcessFileTypeWithProgress(fileType, dst_updates, cn)
                 Next
+                If stop_install Then Exit Sub
                 ' Apply database settings
                 UpdateDatabaseSettings(cn)
             End Using
@@ -74,9 +78,11 @@ Public Class frm_upgrade_wizard
             btn_next.Enabled = True
             btn_cancel.Enabled = True
         Catch ex As Exception
+            failed = True
+            RichTextBox1.AppendText(Environment.NewLine & "Update failed : " & ex.Message)
         Finally
-            ' Next is enabled even when Run fails, so the wizard can go on to file creation.
-            btn_next.Enabled = True
+            ' Next is enabled only when Run does not fail.
+            btn_next.Enabled = Not failed
         End Try
     End Sub
 
@@ -155,7 +161,7 @@ Public Class frm_upgrade_wizard
             Return dst_updates
         Catch ex As Exception
             MsgBox("PrepareQueryData failed : " & ex.Message)
-            Return dst_updates
+            Throw
         End Try
     End Function
 
@@ -278,9 +284,8 @@ Public Class frm_upgrade_wizard
     End Sub
 
     Public Function Filter_Query(ByVal i As String) As String
-        Dim databaseName As String = Replace(frmserver.Selected_Database, "]", "]]")
-        i = i.Replace("USE [ait2]", "USE [" & databaseName & "]" & vbCrLf)
-        i = i.Replace("USE [ait_erp]", "USE [" & databaseName & "]" & vbCrLf)
+        i = i.Replace("USE [ait2]", vbCrLf)
+        i = i.Replace("USE [ait_erp]", vbCrLf)
 
         ' GO is a client-side batch separator, not T-SQL. Removing it from the start of a line
         ' lets the whole script run as one command.
