@@ -1,12 +1,14 @@
 Imports System.Collections.Concurrent
+Imports System.Collections.Generic
 Imports System.Threading
 
 ''' <summary>
 ''' Checks enabled devices once a minute. It runs backups for devices whose schedule lists the
-''' current local HH:mm.
+''' current local HH:mm or a minute passed since the previous check.
 ''' </summary>
 Public Class BackupScheduler
     Private Shared lastRunMinute As String
+    Private Shared lastCheckedMinute As DateTime?
 
     Private ReadOnly repository As BackupDeviceRepository
     Private ReadOnly jobService As BackupJobService
@@ -26,6 +28,17 @@ Public Class BackupScheduler
             Return
         End If
 
+        Dim checkTime = DateTime.Now
+        Dim thisMinute As New DateTime(checkTime.Year, checkTime.Month, checkTime.Day, checkTime.Hour, checkTime.Minute, 0)
+        Dim firstMinute = If(lastCheckedMinute.HasValue AndAlso lastCheckedMinute.Value < thisMinute, lastCheckedMinute.Value.AddMinutes(1), thisMinute)
+        lastCheckedMinute = thisMinute
+        Dim dueMinutes As New HashSet(Of String)(StringComparer.Ordinal)
+        Dim checkMinute = firstMinute
+        While checkMinute <= thisMinute
+            dueMinutes.Add(checkMinute.ToString("HH:mm"))
+            checkMinute = checkMinute.AddMinutes(1)
+        End While
+
         Dim enabledDevices = repository.GetEnabledDevices()
         If enabledDevices Is Nothing OrElse enabledDevices.Count = 0 Then
             Return
@@ -33,9 +46,9 @@ Public Class BackupScheduler
 
         ' Local 24-hour time, such as 14:05. Schedule entries must match this form exactly
         ' after trimming.
-        Dim currentMinute = DateTime.Now.ToString("HH:mm")
+        Dim currentMinute = thisMinute.ToString("HH:mm")
         BackupLogger.Info("Backup loop checking enabled devices. Current minute=" & currentMinute & " Count=" & enabledDevices.Count)
-        Dim dueDevices = enabledDevices.Where(Function(device) IsDue(device, currentMinute)).ToList()
+        Dim dueDevices = enabledDevices.Where(Function(device) dueMinutes.Any(Function(m) IsDue(device, m))).ToList()
         If dueDevices Is Nothing OrElse dueDevices.Count = 0 Then
             Return
         End If
