@@ -213,22 +213,6 @@ Public Class SqlRestoreService
 
                 ExecuteNonQuery(restoreConnection, detachSql)
 
-                ' This must follow the detach, because the server holds the files open while the
-                ' database is attached.
-                If File.Exists(mdfPath) Then File.Delete(mdfPath)
-                If File.Exists(ldfPath) Then File.Delete(ldfPath)
-
-                ' The copies run in this process using the server's data folder path, so that path
-                ' must also be valid on this machine.
-                File.Copy(mdfFiles(0), mdfPath, True)
-                File.Copy(ldfFiles(0), ldfPath, True)
-
-                If progress IsNot Nothing Then
-                    progress.Report(New BackupProgressInfo() With {
-                        .Message = "Attaching restored database..."
-                    })
-                End If
-
                 ' The files are named explicitly because their new names follow targetDb rather
                 ' than the source names.
                 Dim attachSql As String =
@@ -238,7 +222,58 @@ Public Class SqlRestoreService
                     "FOR ATTACH;" & vbLf &
                     "ALTER DATABASE " & quotedTargetDb & " SET MULTI_USER;"
 
-                ExecuteNonQuery(restoreConnection, attachSql)
+                Dim asideSuffix As String = "." & Guid.NewGuid().ToString("N") & ".old"
+                Dim mdfAsidePath As String = Nothing
+                Dim ldfAsidePath As String = Nothing
+
+                Try
+                    ' This must follow the detach, because the server holds the files open while the
+                    ' database is attached. The old files are moved aside so they can be put back.
+                    If File.Exists(mdfPath) Then
+                        File.Move(mdfPath, mdfPath & asideSuffix)
+                        mdfAsidePath = mdfPath & asideSuffix
+                    End If
+                    If File.Exists(ldfPath) Then
+                        File.Move(ldfPath, ldfPath & asideSuffix)
+                        ldfAsidePath = ldfPath & asideSuffix
+                    End If
+
+                    ' The copies run in this process using the server's data folder path, so that path
+                    ' must also be valid on this machine.
+                    File.Copy(mdfFiles(0), mdfPath, True)
+                    File.Copy(ldfFiles(0), ldfPath, True)
+
+                    If progress IsNot Nothing Then
+                        progress.Report(New BackupProgressInfo() With {
+                            .Message = "Attaching restored database..."
+                        })
+                    End If
+
+                    ExecuteNonQuery(restoreConnection, attachSql)
+                Catch ex As Exception
+                    Try
+                        If mdfAsidePath IsNot Nothing Then
+                            If File.Exists(mdfPath) Then File.Delete(mdfPath)
+                            File.Move(mdfAsidePath, mdfPath)
+                        End If
+                        If ldfAsidePath IsNot Nothing Then
+                            If File.Exists(ldfPath) Then File.Delete(ldfPath)
+                            File.Move(ldfAsidePath, ldfPath)
+                        End If
+                        If mdfAsidePath IsNot Nothing Then
+                            ExecuteNonQuery(restoreConnection, attachSql)
+                        End If
+                    Catch rollbackEx As Exception
+                        BackupLogger.Error("SqlRestoreService.RestoreMdfLdf", rollbackEx)
+                    End Try
+                    Throw
+                End Try
+
+                Try
+                    If mdfAsidePath IsNot Nothing AndAlso File.Exists(mdfAsidePath) Then File.Delete(mdfAsidePath)
+                    If ldfAsidePath IsNot Nothing AndAlso File.Exists(ldfAsidePath) Then File.Delete(ldfAsidePath)
+                Catch
+                End Try
             End Using
 
             Return BackupOperationResult.Ok("Restore completed.")
