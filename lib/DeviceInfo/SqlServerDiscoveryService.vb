@@ -43,14 +43,28 @@ Public Class SqlServerDiscoveryService
         discovered.Columns.Add("InstanceName", GetType(String))
         discovered.Columns.Add("DisplayName", GetType(String))
 
-        For Each service As ServiceController In ServiceController.GetServices()
+        Dim services As ServiceController() = ServiceController.GetServices()
+        Dim hasDefaultEngine As Boolean = Array.Exists(services, Function(s) String.Equals(s.ServiceName, "MSSQLSERVER", StringComparison.OrdinalIgnoreCase))
+        For Each service As ServiceController In services
             If IsRelevantService(service.ServiceName) Then
                 Dim instanceName As String = ServiceToInstance(service.ServiceName)
+                Dim isEngine As Boolean = ServiceToDisplay(service.ServiceName) = "SQL Server"
                 ' SQLSERVERAGENT and SQLBROWSER have no "$", so they map to the bare machine
-                ' name just like MSSQLSERVER. Only the first service seen for each instance
-                ' name is kept.
+                ' name just like MSSQLSERVER; that name is only listed when MSSQLSERVER exists.
+                ' One row is kept per instance name, and an engine service takes over a row
+                ' added earlier by another service.
+                If Not hasDefaultEngine AndAlso String.Equals(instanceName, machineName, StringComparison.OrdinalIgnoreCase) Then
+                    Continue For
+                End If
                 If Not ContainsInstance(discovered, instanceName) Then
                     discovered.Rows.Add(service.ServiceName, instanceName, ServiceToDisplay(service.ServiceName))
+                ElseIf isEngine Then
+                    For Each row As DataRow In discovered.Rows
+                        If String.Equals(Convert.ToString(row("InstanceName")), instanceName, StringComparison.OrdinalIgnoreCase) Then
+                            row("ServiceName") = service.ServiceName
+                            row("DisplayName") = ServiceToDisplay(service.ServiceName)
+                        End If
+                    Next
                 End If
             End If
         Next
