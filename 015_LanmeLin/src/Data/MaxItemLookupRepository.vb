@@ -97,6 +97,9 @@ Namespace Data
                 Dim arabicSearchLine = If(String.Equals(arabicExpression, "N''", StringComparison.OrdinalIgnoreCase),
                                           "",
                                           "   OR " & arabicExpression & " LIKE @LikeText " & vbCrLf)
+                Dim arDescrSearchLine = If(ColumnExists(cn, "SC_MAST", "ar_descr"),
+                                           "   OR m.ar_descr LIKE @LikeText " & vbCrLf,
+                                           "")
 
                 ' The joins return one row per barcode, price row and supplier row. An item can
                 ' therefore appear more than once, and the TOP limit counts rows, not items.
@@ -123,7 +126,7 @@ Namespace Data
                           "WHERE ISNULL(@SearchText, N'') = N'' " & vbCrLf &
                           "   OR m.code LIKE @LikeText " & vbCrLf &
                           "   OR m.name LIKE @LikeText " & vbCrLf &
-                          "   OR m.ar_descr LIKE @LikeText " & vbCrLf &
+                          arDescrSearchLine &
                           arabicSearchLine &
                           "   OR ISNULL(b.bar_code, N'') LIKE @LikeText " & vbCrLf &
                           "   OR ISNULL(p.supp_item_code, N'') LIKE @LikeText " & vbCrLf &
