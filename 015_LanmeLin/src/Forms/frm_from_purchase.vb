@@ -316,7 +316,9 @@ ORDER BY d.trn;"
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         If _loadingPriceLists Then Return
 
-        Load_Document()
+        ' The document list does not depend on the price list, so only the selected document's
+        ' items are reloaded with the new prices.
+        DataGridView1_SelectionChanged(DataGridView1, EventArgs.Empty)
     End Sub
 
     Private Sub frm_from_purchase_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
