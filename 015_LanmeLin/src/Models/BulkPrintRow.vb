@@ -236,12 +236,13 @@ Namespace Models
 
         Private Shared Function TryReadDecimal(text As String, ByRef value As Decimal) As Boolean
             Dim trimmed As String = Clean(text)
-            ' The current culture is tried first. In a culture that uses a comma as the decimal
-            ' separator, "1,500" reads as 1.5, while the invariant culture would read it as 1500.
-            ' NumberStyles.Any also accepts currency symbols, thousands separators and
-            ' parentheses.
-            Return Decimal.TryParse(trimmed, NumberStyles.Any, CultureInfo.CurrentCulture, value) OrElse
-                   Decimal.TryParse(trimmed, NumberStyles.Any, CultureInfo.InvariantCulture, value)
+            ' The current culture is tried first, without thousands separators. In a culture that
+            ' uses a comma as the decimal separator, "1,500" reads as 1.5, while the invariant
+            ' culture would read it as 1500. NumberStyles.Any also accepts currency symbols,
+            ' thousands separators and parentheses.
+            Return Decimal.TryParse(trimmed, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.CurrentCulture, value) OrElse
+                   Decimal.TryParse(trimmed, NumberStyles.Any, CultureInfo.InvariantCulture, value) OrElse
+                   Decimal.TryParse(trimmed, NumberStyles.Any, CultureInfo.CurrentCulture, value)
         End Function
 
         Private Shared Function TryGetOptionalDate(text As String, ByRef hasValue As Boolean, ByRef value As Date) As Boolean
