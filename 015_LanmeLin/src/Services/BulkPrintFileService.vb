@@ -257,7 +257,7 @@ Public Class BulkPrintFileService
         For Each dr As DataRow In table.Rows
             If IsBlankDataRow(dr) Then Continue For
             result.Add(New BulkPrintRow() With {
-                .SourceRowNumber = result.Count + 2,
+                .SourceRowNumber = table.Rows.IndexOf(dr) + 2,
                 .Print = ValueByName(dr, "Print", "Y"),
                 .Barcode = ValueByName(dr, "Barcode", ""),
                 .ItemCode = ValueByName(dr, "ItemCode", ""),
