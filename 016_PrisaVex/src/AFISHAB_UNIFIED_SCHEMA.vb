@@ -12,13 +12,12 @@ Public NotInheritable Class FinancialCloseText
     ''' </summary>
     Public Shared Function IsArabicUi() As Boolean
         Try
-            If Code.Selected_language = LanriDex.LanriDex.Language.Arabic Then Return True
+            Return Code.Selected_language = LanriDex.LanriDex.Language.Arabic
         Catch
         End Try
 
         Try
-            ' Compares the default language id against 2 only when the first check threw or did
-            ' not match Arabic.
+            ' Compares the default language id against 2 only when the first check threw.
             Return Code.default_language_master_id = 2
         Catch
             Return False
