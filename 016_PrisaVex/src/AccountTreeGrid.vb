@@ -226,7 +226,6 @@ Public Class AccountTreeGrid
                 EnsureRowVisible(_selectedRow)
                 Me.Invalidate()
                 e.Handled = True
-                RaiseSelectionChanged()
             End If
 
         Catch ex As Exception
@@ -701,13 +700,11 @@ Public Class AccountTreeGrid
                     .AccType = Convert.ToString(dr("acc_type")),
                     .DrAmt = If(hasDr AndAlso Not dr.IsNull("TotalDr"), Convert.ToDecimal(dr("TotalDr")), 0D),
                     .CrAmt = If(hasCr AndAlso Not dr.IsNull("TotalCr"), Convert.ToDecimal(dr("TotalCr")), 0D),
-                    .Balance = If(hasBal AndAlso Not dr.IsNull("Balance"), Convert.ToDecimal(dr("Balance")), If(hasDr OrElse hasCr, If(hasDr, Convert.ToDecimal(dr("TotalDr")), 0D) - If(hasCr, Convert.ToDecimal(dr("TotalCr")), 0D), 0D))
+                    .Balance = If(hasBal AndAlso Not dr.IsNull("Balance"), Convert.ToDecimal(dr("Balance")), If(hasDr OrElse hasCr, If(hasDr AndAlso Not dr.IsNull("TotalDr"), Convert.ToDecimal(dr("TotalDr")), 0D) - If(hasCr AndAlso Not dr.IsNull("TotalCr"), Convert.ToDecimal(dr("TotalCr")), 0D), 0D))
                 }
 
-                ' The balance shown is always the absolute difference of debit and credit,
-                ' whatever the Balance column held. For example, Dr 150.000 and Cr 200.000 shows
-                ' 50.000, with no sign to tell which side is larger.
-                n.Balance = Math.Abs(n.DrAmt - n.CrAmt)
+                ' The balance shown is the Balance column when it holds a value, else debit minus
+                ' credit with its sign.
 
                 ' AccRef keys compare case-insensitively. For a duplicate key the first row wins
                 ' and later rows are dropped without notice.
@@ -760,6 +757,8 @@ Public Class AccountTreeGrid
             Invalidate()
 
         Catch ex As Exception
+            RebuildFlat()
+            Invalidate()
             Code.MsgBox("Failed to bind AccountTreeGrid: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Sub
@@ -809,6 +808,7 @@ Public Class AccountTreeGrid
             ' A Nothing searchText throws here and is caught below, so the caller gets an empty
             ' list. With no roots loaded the result is Nothing rather than an empty list.
             Dim term As String = searchText.Trim()
+            _searchTerm = term
             ' After trimming, an empty or all-blank term is found at index 0 of every string, so
             ' every node matches. The whitespace check below is what turns that case into "show
             ' the full tree".
