@@ -48,16 +48,24 @@ Namespace Accounts
                     ' no transaction is opened.
                     If totals Is Nothing OrElse totals.Count = 0 Then Return True
 
+                    ' Accounts are read per shift, since shifts in a date range may come from
+                    ' different POS terminals.
+                    Dim posByShift As New Dictionary(Of Integer, PosAccounts)
+                    For Each st In totals.Values
+                        posByShift(st.ShiftId) = If(LoadPosAccounts(con, st.ShiftId, Nothing, Nothing), pos)
+                    Next
+
                     Using tx = con.BeginTransaction()
                         Try
                             For Each t In totals.Values
                                 Dim header As New DoubleEntery
                                 BuildHeader(header, t)
-                                BuildLines(header, t, pos)
+                                BuildLines(header, t, posByShift(t.ShiftId))
 
                                 ' The old journal is deleted before the new one is written, inside
                                 ' the same transaction. A rollback therefore restores the previous
                                 ' posting.
+                                tx.Save("PostShift")
                                 DeleteOldTranIfAny(t.ShiftId, con, tx)
                                 ' The shift is linked only when the header comes back from
                                 ' Update_Tran with a positive tran_ref, which is why tran_ref is
@@ -67,7 +75,8 @@ Namespace Accounts
                                 Else
                                     ' A failed shift is reported and logged, and the loop goes on
                                     ' to the next shift. The commit below still runs for
-                                    ' everything done so far, including the delete for this shift.
+                                    ' everything done so far; this shift's delete is undone first.
+                                    tx.Rollback("PostShift")
                                     MsgBox("Update_Tran failed for shift " & t.ShiftId, Nothing, Nothing, MsgBoxStyle.Information)
                                     SolviLorEvent.Message("Update_Tran failed for shift " & t.ShiftId, EventLogEntryType.Error, "Max Accounts")
                                 End If
@@ -157,8 +166,8 @@ Namespace Accounts
         Private Shared Function LoadPosAccounts(con As SqlConnection, shiftId As Integer?, fromDate As Date?, toDate As Date?) As PosAccounts
             Dim acc As PosAccounts = Nothing
             Using cmd As New SqlCommand With {.Connection = con, .CommandTimeout = 0}
-                ' TOP 1 has no ORDER BY. In date range mode, one POS's account set is applied to
-                ' every shift in the range.
+                ' TOP 1 has no ORDER BY. In date range mode, the row only shows that some shift
+                ' matches; PostCore loads each shift's accounts by shift id.
                 Dim sql = "SELECT TOP 1" & vbCrLf &
                     "        pm.sales_acc_ref," & vbCrLf &
                     "        pm.pos_vat_acc_ref," & vbCrLf &
@@ -390,28 +399,38 @@ Namespace Accounts
 
             ' Inventory by account
             Using invCmd As New SqlCommand With {.Connection = con, .CommandTimeout = 0}
-                ' Here the cost sign follows each payment row's PAYMENTGIVEN, not the bill total.
-                ' The inventory account comes from the sc.acc_ref of the bill's location in
-                ' SC_LOC.
-                Dim invSql = "SELECT" & vbCrLf &
-                    "    p.shift_id," & vbCrLf &
+                ' As in the sales query, the cost sign follows the bill's summed PAYMENTGIVEN, and
+                ' each bill counts once per shift. The inventory account comes from the sc.acc_ref
+                ' of the bill's location in SC_LOC.
+                Dim invSql = ";WITH payAgg AS (" & vbCrLf &
+                    "    SELECT" & vbCrLf &
+                    "        p.shift_id," & vbCrLf &
+                    "        p.branch_code," & vbCrLf &
+                    "        p.BILL_NO," & vbCrLf &
+                    "        SUM(p.PAYMENTGIVEN) AS TotalGiven" & vbCrLf &
+                    "    FROM pos_bill_payment p WITH (NOLOCK)" & vbCrLf &
+                    "    WHERE p.PAYMENTGIVEN <> 0" & vbCrLf &
+                    "      AND p.PAYTYPE IS NULL" & vbCrLf &
+                    "    GROUP BY p.shift_id, p.branch_code, p.BILL_NO" & vbCrLf &
+                    ")" & vbCrLf &
+                    "SELECT" & vbCrLf &
+                    "    pa.shift_id," & vbCrLf &
                     "    sc.acc_ref AS InventoryAccRef," & vbCrLf &
                     "    SUM(CASE " & vbCrLf &
-                    "            WHEN p.PAYMENTGIVEN > 0 THEN b.bill_cost" & vbCrLf &
-                    "            WHEN p.PAYMENTGIVEN < 0 THEN -b.bill_cost" & vbCrLf &
+                    "            WHEN pa.TotalGiven > 0 THEN b.bill_cost" & vbCrLf &
+                    "            WHEN pa.TotalGiven < 0 THEN -b.bill_cost" & vbCrLf &
                     "            ELSE 0" & vbCrLf &
                     "        END) AS CostOfGoods" & vbCrLf &
-                    "FROM pos_bill_payment p WITH (NOLOCK)" & vbCrLf &
+                    "FROM payAgg pa" & vbCrLf &
                     "INNER JOIN Bill_Mast b WITH (NOLOCK)" & vbCrLf &
-                    "       ON  p.BILL_NO     = b.bill_no" & vbCrLf &
-                    "       AND p.branch_code = b.branch_code" & vbCrLf &
+                    "       ON  pa.BILL_NO     = b.bill_no" & vbCrLf &
+                    "       AND pa.branch_code = b.branch_code" & vbCrLf &
                     "INNER JOIN SC_LOC sc WITH (NOLOCK)" & vbCrLf &
                     "       ON  b.loc_code = sc.code" & vbCrLf &
-                    "WHERE p.PAYMENTGIVEN <> 0" & vbCrLf &
-                    "  AND p.PAYTYPE IS NULL"
+                    "WHERE 1=1"
 
                 If shiftId.HasValue Then
-                    invSql &= " AND p.shift_id = @shiftid"
+                    invSql &= " AND pa.shift_id = @shiftid"
                     invCmd.Parameters.AddWithValue("@shiftid", shiftId.Value)
                 Else
                     invSql &= " AND b.sales_date BETWEEN @from_date AND @to_date"
@@ -419,7 +438,7 @@ Namespace Accounts
                     invCmd.Parameters.AddWithValue("@to_date", toDate.Value.Date)
                 End If
 
-                invSql &= " GROUP BY p.shift_id, sc.acc_ref"
+                invSql &= " GROUP BY pa.shift_id, sc.acc_ref"
 
                 invCmd.CommandText = invSql
 
@@ -530,7 +549,7 @@ Namespace Accounts
             ' The cost of sales debit is the net of all InventoryByAcc values, with return entries
             ' counted as negatives. It is not t.CostOfGoods, which is loaded but not used for any
             ' line.
-            If totalCogs > 0 AndAlso Not String.IsNullOrEmpty(posAcc.CostOfGoodsAccRef) Then
+            If totalCogs <> 0 AndAlso Not String.IsNullOrEmpty(posAcc.CostOfGoodsAccRef) Then
                 header.Enteries.Add(New AccountEntery With {
                 .acc_ref = posAcc.CostOfGoodsAccRef,
                 .amt = totalCogs,
@@ -542,9 +561,9 @@ Namespace Accounts
             For Each kvp In t.InventoryByAcc
                 Dim accRef = kvp.Key
                 Dim amt = kvp.Value
-                ' Only accounts with a positive net cost are credited. An account whose returns
-                ' outweigh its sales gets no inventory line here.
-                If amt > 0 Then
+                ' Accounts with a positive net cost are credited. An account whose returns
+                ' outweigh its sales is debited instead.
+                If amt <> 0 Then
                     header.Enteries.Add(New AccountEntery With {
                    .acc_ref = accRef,
                    .amt = -amt,
