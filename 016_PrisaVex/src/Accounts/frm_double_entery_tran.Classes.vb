@@ -8,18 +8,19 @@ Namespace Accounts
     cn As SqlClient.SqlConnection,
     Optional ScreenMode As frm_double_entery_tran.EnteryMode = frm_double_entery_tran.EnteryMode.NormalEntery) As Boolean
 
+            Dim conn As SqlClient.SqlConnection = cn
+            Dim opened As Boolean = False
+
             Try
-                Dim conn As SqlClient.SqlConnection = cn
-                Dim opened As Boolean = False
 
                 ' When the caller's connection is missing or closed, a new one is opened here.
                 If conn Is Nothing OrElse conn.State <> ConnectionState.Open Then
                     conn = GetConnection(60)
+                    opened = True
                     If conn Is Nothing OrElse conn.State <> ConnectionState.Open Then
                         MsgBox("Update_Tran failed: SQL connection not available.", Nothing, Nothing, MsgBoxStyle.Critical)
                         Return False
                     End If
-                    opened = True
                 End If
 
                 ' This overload owns the transaction and commits only when DoUpdate succeeds. An
@@ -42,6 +43,8 @@ Namespace Accounts
             Catch ex As Exception
                 MsgBox("Update_Tran failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical)
                 Return False
+            Finally
+                If opened AndAlso conn IsNot Nothing Then conn.Dispose()
             End Try
         End Function
 
