@@ -94,6 +94,7 @@ Public Class AdjustDay_End
             End If
         Catch myerror As SqlClient.SqlException
             MsgBox(myerror.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+            Return True
         End Try
     End Function
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
