@@ -81,17 +81,18 @@ Public Class All_Help
         End Try
     End Sub
     Private Sub DataGridView1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataGridView1.DoubleClick
+        If DataGridView1.CurrentRow Is Nothing OrElse DataGridView1.CurrentRow.DataBoundItem Is Nothing Then Exit Sub
         On Error Resume Next
 
 
         ' Column 0 is taken as the code and column 1 as the name, so clname must list them in that
         ' order.
         If dset.Tables(currentTableMember).Rows.Count > 0 Then
-            ' The grid row index is used directly as the DataTable row index, which holds only
-            ' while the grid shows the rows in table order.
-            If IsDBNull(dset.Tables(currentTableMember).Rows(DataGridView1.CurrentRow.Index)(0)) = False Then
+            ' The values are read from the row bound to the current grid row, so the grid's sort
+            ' order does not matter.
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(0)) = False Then
 
-                supp_code = dset.Tables(currentTableMember).Rows(DataGridView1.CurrentRow.Index)(0)
+                supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(0)
                 DialogResult = Windows.Forms.DialogResult.OK
                 Me.Close()
 
@@ -99,8 +100,8 @@ Public Class All_Help
         End If
         ' Code and name are set separately; a null in either leaves that caller value as it was.
         If dset.Tables(currentTableMember).Rows.Count > 0 Then
-            If IsDBNull(dset.Tables(currentTableMember).Rows(DataGridView1.CurrentRow.Index)(1)) = False Then
-                supp_name = dset.Tables(currentTableMember).Rows(DataGridView1.CurrentRow.Index)(1)
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(1)) = False Then
+                supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(1)
                 DialogResult = Windows.Forms.DialogResult.OK
                 Me.Close()
 
@@ -111,18 +112,19 @@ Public Class All_Help
     Private Sub DataGridView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
+                If DataGridView1.CurrentRow Is Nothing OrElse DataGridView1.CurrentRow.DataBoundItem Is Nothing Then Exit Sub
                 On Error Resume Next
                 If dset.Tables(currentTableMember).Rows.Count > 0 Then
 
-                    If IsDBNull(dset.Tables(currentTableMember).Rows(DataGridView1.CurrentRow.Index)(0)) = False Then
+                    If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(0)) = False Then
 
-                        supp_code = dset.Tables(currentTableMember).Rows(DataGridView1.CurrentRow.Index)(0)
+                        supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(0)
                         DialogResult = Windows.Forms.DialogResult.OK
                         Me.Close()
 
                     End If
-                    If IsDBNull(dset.Tables(currentTableMember).Rows(DataGridView1.CurrentRow.Index)(1)) = False Then
-                        supp_name = dset.Tables(currentTableMember).Rows(DataGridView1.CurrentRow.Index)(1)
+                    If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(1)) = False Then
+                        supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(1)
                         DialogResult = Windows.Forms.DialogResult.OK
                         Me.Close()
 

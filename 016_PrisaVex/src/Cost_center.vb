@@ -309,18 +309,18 @@ Public Class Cost_center
         On Error Resume Next
         If dset.Tables("cost_center").Rows.Count > 0 Then
             clearall()
-            ' The grid row index is used as the table row index. This holds while the grid shows
-            ' rows in their loaded order.
-            If Not IsDBNull(dset.Tables("cost_center").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
+            ' The values are read from the row bound to the current grid row, so the grid's sort
+            ' order does not matter.
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
                 cost_code = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
 
 
-            If Not IsDBNull(dset.Tables("cost_center").Rows(DataGridView1.CurrentRow.Index).Item(1)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) Then
                 TextBox2.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
             End If
 
-            If Not IsDBNull(dset.Tables("cost_center").Rows(DataGridView1.CurrentRow.Index).Item(2)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) Then
                 cmb_currency.SelectedValue = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
             End If
             ' This keeps the binding position on the double-clicked row, so refreshdata and the

@@ -171,18 +171,18 @@ Public Class Denom_Master
         If dset.Tables("DENOM_MASTER").Rows.Count > 0 Then
             clearall()
 
-            ' The grid row index is used as the table row index, which holds only while the grid
-            ' shows rows in table order.
-            If Not IsDBNull(dset.Tables("DENOM_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
+            ' The values are read from the row bound to the current grid row, so the grid's sort
+            ' order does not matter.
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
                 TextBox1.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
-            If Not IsDBNull(dset.Tables("DENOM_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(1)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) Then
                 TextBox2.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
             End If
-            If Not IsDBNull(dset.Tables("DENOM_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(2)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) Then
                 TextBox4.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
             End If
-            If Not IsDBNull(dset.Tables("DENOM_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(3)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(3)) Then
                 trn = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(3).Value
             End If
 

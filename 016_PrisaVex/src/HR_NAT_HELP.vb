@@ -48,9 +48,9 @@ Public Class HR_NAT_HELP
             ' Item 0 is CODE and item 1 is NAME, in the order of the select list. The form closes
             ' whether or not a row was picked; with no pick, supp_code and supp_name keep their
             ' old values.
-            If IsDBNull(dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index)(0)) = False Then
-                supp_code = dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index)(0)
-                supp_name = dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index)(1)
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)) = False Then
+                supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)
+                supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(1)
             End If
         End If
         Me.Close()
@@ -61,9 +61,9 @@ Public Class HR_NAT_HELP
 
                 On Error Resume Next
                 If dset.Tables(TAB_NAME).Rows.Count > 0 Then
-                    If IsDBNull(dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index)(0)) = False Then
-                        supp_code = dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index)(0)
-                        supp_name = dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index)(1)
+                    If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)) = False Then
+                        supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)
+                        supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(1)
                     End If
                 End If
                 Me.Close()

@@ -37,11 +37,12 @@ Partial Public Class HR_Step_HELP
         On Error Resume Next
         If dset.Tables(TAB_NAME).Rows.Count > 0 Then
             ' Item(0) and Item(1) are the first two selected columns of whichever query filled the
-            ' table last. The row is picked by grid position, so grid order and table order must
-            ' agree. Any error, such as no current row, is skipped and the form still closes.
-            If Not IsDBNull(dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
-                supp_code = dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index).Item(0)
-                supp_name = dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index).Item(1)
+            ' table last, read from the row bound to the current grid row, so the grid's sort order
+            ' does not matter. Any error, such as no current row, is skipped and the form still
+            ' closes.
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
+                supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)
+                supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)
             End If
         End If
         Me.Close()
@@ -53,9 +54,9 @@ Partial Public Class HR_Step_HELP
 
                 On Error Resume Next
                 If dset.Tables(TAB_NAME).Rows.Count > 0 Then
-                    If Not IsDBNull(dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
-                        supp_code = dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index).Item(0)
-                        supp_name = dset.Tables(TAB_NAME).Rows(DataGridView1.CurrentRow.Index).Item(1)
+                    If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
+                        supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)
+                        supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)
                     End If
                 End If
                 Me.Close()

@@ -348,18 +348,18 @@ Public Class Location_center
         If dset.Tables("sc_loc").Rows.Count > 0 Then
             clearall()
             ' With On Error Resume Next, a failing assignment is skipped and the rest still run.
-            ' The grid row index is used as a table row index, which lines up only while the grid
-            ' lists rows in table order.
-            If Not IsDBNull(dset.Tables("sc_loc").Rows(DataGridView1.CurrentRow.Index)(0)) Then
+            ' The values are read from the row bound to the current grid row, so the grid's sort
+            ' order does not matter.
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)) Then
                 txt_code.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
-            If Not IsDBNull(dset.Tables("sc_loc").Rows(DataGridView1.CurrentRow.Index)(1)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(1)) Then
                 TextBox2.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
             End If
-            If Not IsDBNull(dset.Tables("sc_loc").Rows(DataGridView1.CurrentRow.Index)(2)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(2)) Then
                 cmb_currency.SelectedValue = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
             End If
-            If Not IsDBNull(dset.Tables("sc_loc").Rows(DataGridView1.CurrentRow.Index)(3)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(3)) Then
                 cmb_cost_center.SelectedValue = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(3).Value
             End If
             cmb_account_type.SelectedValue = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("acc_ref").Value

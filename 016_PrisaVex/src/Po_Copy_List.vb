@@ -132,9 +132,9 @@ Public Class Po_Copy_List
     End Sub
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         If DSET.Tables("so_so_header").Rows.Count > 0 Then
-            If Not IsDBNull(DSET.Tables("so_so_header").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
                 Dim frm As New So_Show_Items
-                frm.from_doc_ref = DSET.Tables("so_so_header").Rows(DataGridView1.CurrentRow.Index).Item(0)
+                frm.from_doc_ref = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)
                 frm.tablename = tablename
                 frm.filldata()
                 Select Case Business_type
@@ -183,8 +183,8 @@ Public Class Po_Copy_List
             Case Keys.Enter
                 On Error Resume Next
                 If DSET.Tables("so_so_header").Rows.Count > 0 Then
-                    If Not IsDBNull(DSET.Tables("so_so_header").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
-                        from_doc_ref = DSET.Tables("so_so_header").Rows(DataGridView1.CurrentRow.Index).Item(0)
+                    If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
+                        from_doc_ref = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)
                     End If
                 End If
                 ' Closes without setting DialogResult. The chosen reference is left in

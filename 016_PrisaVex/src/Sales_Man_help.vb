@@ -43,12 +43,13 @@ Public Class Sales_Man_help
     End Sub
     Private Sub DataGridView1_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataGridView1.DoubleClick
         On Error Resume Next
-        ' The grid row index is used as the table row index, so the two must stay in the same
-        ' order. The form closes even when nothing is picked, leaving supp_code unchanged.
+        ' The values are read from the row bound to the current grid row, so the grid's sort
+        ' order does not matter. The form closes even when nothing is picked, leaving supp_code
+        ' unchanged.
         If dset.Tables("Sales_Repr").Rows.Count > 0 Then
-            If Not IsDBNull(dset.Tables("Sales_Repr").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
-                supp_code = dset.Tables("Sales_Repr").Rows(DataGridView1.CurrentRow.Index).Item(0).ToString
-                supp_name = dset.Tables("Sales_Repr").Rows(DataGridView1.CurrentRow.Index).Item(1).ToString
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
+                supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0).ToString
+                supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1).ToString
             End If
         End If
         Me.Close()
@@ -58,9 +59,9 @@ Public Class Sales_Man_help
             Case Keys.Enter
                 On Error Resume Next
                 If dset.Tables("Sales_Repr").Rows.Count > 0 Then
-                    If Not IsDBNull(dset.Tables("Sales_Repr").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
-                        supp_code = dset.Tables("Sales_Repr").Rows(DataGridView1.CurrentRow.Index).Item(0).ToString
-                        supp_name = dset.Tables("Sales_Repr").Rows(DataGridView1.CurrentRow.Index).Item(1).ToString
+                    If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
+                        supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0).ToString
+                        supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1).ToString
                     End If
                 End If
                 Me.Close()

@@ -59,9 +59,9 @@ Public Class Supp_help
 
         If dset.Tables(SupplierPartyTableName).Rows.Count > 0 Then
             ' A null code leaves supp_code and supp_name as they were, but the form still closes.
-            If Not (IsDBNull((dset.Tables(SupplierPartyTableName).Rows(DataGridView1.CurrentRow.Index).Item(0)))) Then
-                supp_code = CType(dset.Tables(SupplierPartyTableName).Rows(DataGridView1.CurrentRow.Index).Item(0), String)
-                supp_name = CType(dset.Tables(SupplierPartyTableName).Rows(DataGridView1.CurrentRow.Index).Item(1), String)
+            If Not (IsDBNull((CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)))) Then
+                supp_code = CType(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0), String)
+                supp_name = CType(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1), String)
 
             End If
         End If
@@ -75,9 +75,9 @@ Public Class Supp_help
                 On Error Resume Next
 
                 If dset.Tables(SupplierPartyTableName).Rows.Count > 0 Then
-                    If Not (IsDBNull((dset.Tables(SupplierPartyTableName).Rows(DataGridView1.CurrentRow.Index).Item(0)))) Then
-                        supp_code = CType(dset.Tables(SupplierPartyTableName).Rows(DataGridView1.CurrentRow.Index).Item(0), String)
-                        supp_name = CType(dset.Tables(SupplierPartyTableName).Rows(DataGridView1.CurrentRow.Index).Item(1), String)
+                    If Not (IsDBNull((CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)))) Then
+                        supp_code = CType(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0), String)
+                        supp_name = CType(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1), String)
 
                     End If
                 End If

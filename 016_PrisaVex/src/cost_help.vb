@@ -40,14 +40,14 @@ Public Class cost_help
     Private Sub DataGridView1_DoubleClick(sender As Object, e As EventArgs) Handles DataGridView1.DoubleClick
         On Error Resume Next
 
-        ' The grid row index is used as the row index into the cost_center table, so this relies
-        ' on the grid showing rows in table order. If nothing is selected or the code is null,
-        ' supp_code and supp_name keep their earlier values and the form still closes.
+        ' The values are read from the row bound to the current grid row, so the grid's sort
+        ' order does not matter. If nothing is selected or the code is null, supp_code and
+        ' supp_name keep their earlier values and the form still closes.
         If dset.Tables("cost_center").Rows.Count > 0 Then
-            If Not IsDBNull(dset.Tables("cost_center").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
 
-                supp_code = dset.Tables("cost_center").Rows(DataGridView1.CurrentRow.Index).Item(0)
-                supp_name = dset.Tables("cost_center").Rows(DataGridView1.CurrentRow.Index).Item(1)
+                supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)
+                supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)
 
 
             End If
@@ -63,10 +63,10 @@ Public Class cost_help
             Case Keys.Enter
                 On Error Resume Next
                 If dset.Tables("cost_center").Rows.Count > 0 Then
-                    If Not IsDBNull(dset.Tables("cost_center").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
+                    If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
 
-                        supp_code = dset.Tables("cost_center").Rows(DataGridView1.CurrentRow.Index).Item(0)
-                        supp_name = dset.Tables("cost_center").Rows(DataGridView1.CurrentRow.Index).Item(1)
+                        supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)
+                        supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)
 
 
                     End If

@@ -345,15 +345,15 @@ Public Class frmDeductionMstr
         On Error Resume Next
         If dset.Tables("HR_DEDUCT_MASTER").Rows.Count > 0 Then
             CLEARALL()
-            ' The null test uses the table row at the grid index, while the value comes from the
-            ' grid cell. The two match only while the grid order equals the table order.
-            If Not IsDBNull(dset.Tables("HR_DEDUCT_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
+            ' The null test uses the row bound to the current grid row, and the value comes from
+            ' that grid row's cell, so the grid's sort order does not matter.
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
                 txtDedCode.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
-            If Not IsDBNull(dset.Tables("HR_DEDUCT_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(1)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) Then
                 txtDesc.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
             End If
-            If Not IsDBNull(dset.Tables("HR_DEDUCT_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(2)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) Then
                 trn = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
             End If
 

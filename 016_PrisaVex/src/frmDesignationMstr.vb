@@ -221,15 +221,15 @@ Public Class frmDesignationMstr
         On Error Resume Next
         If dset.Tables("HR_DESG_MASTER").Rows.Count > 0 Then
             CLEARALL()
-            ' The grid's row index is used to index the DataTable, so both must keep the same row
-            ' order.
-            If IsDBNull(dset.Tables("HR_DESG_MASTER").Rows(DataGridView1.CurrentRow.Index)(0)) = False Then
+            ' The values are read from the row bound to the current grid row, so the grid's sort
+            ' order does not matter.
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)) = False Then
                 txtDesigCode.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
-            If IsDBNull(dset.Tables("HR_DESG_MASTER").Rows(DataGridView1.CurrentRow.Index)(1)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(1)) = False Then
                 txtDesigDesc.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
             End If
-            If IsDBNull(dset.Tables("HR_DESG_MASTER").Rows(DataGridView1.CurrentRow.Index)(2)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(2)) = False Then
                 ' A non-zero trn makes Save update this row and lets Delete act on it.
                 trn = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
             End If

@@ -201,10 +201,10 @@ Public Class frmDevisionMstr
         With dset.Tables("HR_Devision_Master")
             If .Rows.Count > 0 Then
                 CLEARALL()
-                If IsDBNull(.Rows(DataGridView1.CurrentRow.Index)("Code")) = False Then txtDevCode.Text = CType(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("Code").Value, String)
-                If IsDBNull(.Rows(DataGridView1.CurrentRow.Index)("Name")) = False Then txtDevDesc.Text = CType(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("Name").Value, String)
-                If IsDBNull(.Rows(DataGridView1.CurrentRow.Index)("Dept_Code")) = False Then cmb_department.SelectedValue = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("Dept_Code").Value
-                If IsDBNull(.Rows(DataGridView1.CurrentRow.Index)("trn")) = False Then trn = CType(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("trn").Value, Integer)
+                If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row("Code")) = False Then txtDevCode.Text = CType(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("Code").Value, String)
+                If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row("Name")) = False Then txtDevDesc.Text = CType(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("Name").Value, String)
+                If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row("Dept_Code")) = False Then cmb_department.SelectedValue = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("Dept_Code").Value
+                If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row("trn")) = False Then trn = CType(DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells("trn").Value, Integer)
             End If
         End With
     End Sub

@@ -233,16 +233,15 @@ Public Class frmDocumentMstr
         On Error Resume Next
         If dset.Tables("HR_DOC_Master").Rows.Count > 0 Then
             Call CLEARALL()
-            ' The current row index is used both on the DataSet table and on the grid. The two
-            ' must stay in the same row order, or the fields would mix values from different
-            ' records.
-            If Not IsDBNull(dset.Tables("HR_DOC_Master").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
+            ' The null tests use the row bound to the current grid row, and the values come from
+            ' that grid row's cells, so the grid's sort order does not matter.
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
                 txtDocCode.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
-            If Not IsDBNull(dset.Tables("HR_DOC_Master").Rows(DataGridView1.CurrentRow.Index).Item(1)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) Then
                 txtDocDesc.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
             End If
-            If Not IsDBNull(dset.Tables("HR_DOC_Master").Rows(DataGridView1.CurrentRow.Index).Item(2)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) Then
                 ' A non-zero trn makes the next save an update and enables Delete.
                 trn = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
             End If

@@ -267,11 +267,12 @@ Public Class frmEmployeeTypeMstr
         If (dset.Tables("HR_EMP_TYPE").Rows.Count > 0) Then
             CLEARALL()
 
-            ' The grid's current row index is used as the DataTable row index. The hidden trn
-            ' fills trn, and a positive trn makes Save update and lets Delete run.
-            If Not IsDBNull(dset.Tables("HR_EMP_TYPE").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then txtETypeCode.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
-            If Not IsDBNull(dset.Tables("HR_EMP_TYPE").Rows(DataGridView1.CurrentRow.Index).Item(1)) Then txtETypeDesc.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
-            If Not IsDBNull(dset.Tables("HR_EMP_TYPE").Rows(DataGridView1.CurrentRow.Index).Item(2)) Then trn = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
+            ' The null tests use the row bound to the current grid row, so the grid's sort order
+            ' does not matter. The hidden trn fills trn, and a positive trn makes Save update and
+            ' lets Delete run.
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then txtETypeCode.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) Then txtETypeDesc.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) Then trn = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
 
         End If
 

@@ -270,13 +270,13 @@ Public Class frmExperienceMstr
         If dset.Tables("HR_EXPER_MASTER").Rows.Count > 0 Then
             CLEARALL()
 
-            If Not IsDBNull(dset.Tables("HR_EXPER_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
                 txtCode.Text = DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
-            If Not IsDBNull(dset.Tables("HR_EXPER_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(1)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) Then
                 txtName.Text = DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells(1).Value
             End If
-            If Not IsDBNull(dset.Tables("HR_EXPER_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(2)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) Then
                 trn = DataGridView1.Rows.Item(DataGridView1.CurrentRow.Index).Cells(2).Value
 
             End If

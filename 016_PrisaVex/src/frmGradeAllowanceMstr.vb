@@ -159,19 +159,19 @@ Public Class frmGradeAllowanceMstr
         On Error Resume Next
         If (Me.dset.Tables("HR_grade_allow").Rows.Count > 0) Then
             CLEARALL()
-            ' The DataTable is read by the grid's row index, so this relies on grid rows staying
-            ' in table order.
-            If Not IsDBNull(dset.Tables("HR_grade_allow").Rows(DataGridView1.CurrentRow.Index)(0)) = True Then
+            ' The values are read from the row bound to the current grid row, so the grid's sort
+            ' order does not matter.
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)) = True Then
                 Me.TextBox1.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
                 ' Setting Text raises TextChanged, which blanks the name box, but not Validated.
                 ' This call re-checks the code and refills the name.
                 TextBox1_Validated(TextBox1, New System.EventArgs())
             End If
-            If Not IsDBNull(dset.Tables("HR_grade_allow").Rows(DataGridView1.CurrentRow.Index)(1)) = True Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(1)) = True Then
                 Me.TextBox3.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
                 TextBox3_Validated(TextBox3, New System.EventArgs())
             End If
-            If Not IsDBNull(dset.Tables("HR_grade_allow").Rows(DataGridView1.CurrentRow.Index)(2)) = True Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(2)) = True Then
                 ' A non-zero trn here turns the next save into an update.
                 trn = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
             End If

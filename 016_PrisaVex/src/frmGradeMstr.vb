@@ -263,30 +263,30 @@ Public Class frmGradeMstr
         If dset.Tables("HR_GRADE_MASTER").Rows.Count > 0 Then
             CLEARALL()
 
-            If IsDBNull(dset.Tables("HR_GRADE_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(0)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) = False Then
                 txtGCode.Text = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
-            If IsDBNull(dset.Tables("HR_GRADE_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(1)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) = False Then
                 txtGName.Text = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(1).Value
 
             End If
-            If IsDBNull(dset.Tables("HR_GRADE_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(2)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) = False Then
                 txtNumOfSteps.Text = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(2).Value
 
             End If
-            If IsDBNull(dset.Tables("HR_GRADE_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(3)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(3)) = False Then
                 txtBasic.Text = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(3).Value
 
             End If
-            If IsDBNull(dset.Tables("HR_GRADE_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(4)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(4)) = False Then
                 txtPerc.Text = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(4).Value
 
             End If
-            If IsDBNull(dset.Tables("HR_GRADE_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(5)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(5)) = False Then
                 txtAmount.Text = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(5).Value
 
             End If
-            If IsDBNull(dset.Tables("HR_GRADE_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(6)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(6)) = False Then
                 ' A nonzero trn from the hidden column makes the next Save report an update and
                 ' enables Delete.
                 trn = DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(6).Value

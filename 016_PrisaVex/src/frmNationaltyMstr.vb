@@ -274,15 +274,15 @@ Public Class frmNationaltyMstr
         On Error Resume Next
         If dset.Tables("HR_NAT_MASTER").Rows.Count > 0 Then
             Call CLEARALL()
-            ' Table rows are indexed by grid row position, which assumes the grid shows rows in
-            ' table order.
-            If Not IsDBNull(dset.Tables("HR_NAT_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(0)) Then
+            ' The values are read from the row bound to the current grid row, so the grid's sort
+            ' order does not matter.
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) Then
                 txtNCode.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
-            If Not IsDBNull(dset.Tables("HR_NAT_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(1)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) Then
                 txtNDesc.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
             End If
-            If Not IsDBNull(dset.Tables("HR_NAT_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(2)) Then
+            If Not IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) Then
                 trn = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value
             End If
         End If

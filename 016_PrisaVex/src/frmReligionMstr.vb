@@ -292,15 +292,15 @@ Public Class frmReligionMstr
 
         If dset.Tables("HR_REL_MASTER").Rows.Count > 0 Then
             CLEARALL()
-            ' The null check reads the table row at the grid's index while the value comes from
-            ' the grid cell, so the two agree only while the grid lists rows in table order.
-            If IsDBNull(dset.Tables("HR_REL_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(0)) = False Then
+            ' The null check reads the row bound to the current grid row and the value comes from
+            ' that grid row's cell, so the grid's sort order does not matter.
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) = False Then
                 txtRelCode.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(0).Value
             End If
-            If IsDBNull(dset.Tables("HR_REL_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(1)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) = False Then
                 txtRelName.Text = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(1).Value
             End If
-            If IsDBNull(dset.Tables("HR_REL_MASTER").Rows(DataGridView1.CurrentRow.Index).Item(2)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) = False Then
                 ' trn comes from the hidden third column. A null there leaves the previous trn in
                 ' place, because CLEARALL clears only the two text boxes.
                 trn = DataGridView1.Rows(DataGridView1.CurrentRow.Index).Cells(2).Value

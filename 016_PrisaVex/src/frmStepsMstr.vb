@@ -210,20 +210,20 @@ Public Class frmStepsMstr
             Call CLEARALL()
             ' Cells 0 to 3 follow the select order Grade, Step, Step_Name, trn, so changing that
             ' query's column order changes what lands in each box.
-            If IsDBNull(dset.Tables("HR_STEPS_DETAIL").Rows(DataGridView1.CurrentRow.Index).Item(0)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(0)) = False Then
                 Me.txtGCode.Text = CType(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(0).Value,  _
                                                       System.String)
             End If
-            If IsDBNull(dset.Tables("HR_STEPS_DETAIL").Rows(DataGridView1.CurrentRow.Index).Item(1)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(1)) = False Then
                 Me.txtIncrement.Text = CType(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(1).Value,  _
                                                       System.String)
             End If
-            If IsDBNull(dset.Tables("HR_STEPS_DETAIL").Rows(DataGridView1.CurrentRow.Index).Item(2)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(2)) = False Then
                 Me.txtIncName.Text = CType(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(2).Value,  _
                                                       System.String)
             End If
 
-            If IsDBNull(dset.Tables("HR_STEPS_DETAIL").Rows(DataGridView1.CurrentRow.Index).Item(3)) = False Then
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row.Item(3)) = False Then
                 ' Setting trn here makes the next Save an update and enables Delete for this row.
                 Me.trn = CType(Me.DataGridView1.Rows(Me.DataGridView1.CurrentRow.Index).Cells(3).Value,  _
                                                       System.Int32)
