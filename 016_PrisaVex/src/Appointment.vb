@@ -70,7 +70,10 @@ Public Class Appointment
                     End If
                     MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 Catch exx As Exception
-                    SqlTran.Rollback()
+                    Try
+                        SqlTran.Rollback()
+                    Catch
+                    End Try
                     MsgBox(exx.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 End Try
             End Try
@@ -86,10 +89,13 @@ Public Class Appointment
     Function Cancel_appointment(ByVal doc_ref As String) As Boolean
         Try
             Dim sql As String = "update  app_header set status = 'c' where doc_ref=@doc_ref;"
-            Dim cmd As New SqlCommand(sql, GetConnection(60))
-            cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
-            cmd.ExecuteNonQuery()
-            User_Log(GetConnection(60), User_Logs.Cancel_Appointment, doc_ref)
+            Using con As SqlConnection = GetConnection(60)
+                Using cmd As New SqlCommand(sql, con)
+                    cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
+                    cmd.ExecuteNonQuery()
+                End Using
+                User_Log(con, User_Logs.Cancel_Appointment, doc_ref)
+            End Using
             Return True
         Catch ex As Exception
             MsgBox(ex, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
