@@ -302,7 +302,7 @@ Public Class AppointmentDetailRow
     ' keep discount within base (qty * unit_price)
     Private Sub ClampDiscountToBase()
         Dim baseAmt As Decimal = RoundMoney(_qty * _unit_price)
-        If _discountAmt > baseAmt Then _discountAmt = baseAmt
+        If _discountAmt > baseAmt Then _discountAmt = baseAmt : OnChanged("discount_amount")
     End Sub
 
     Private Shared Function CurrencyDecimals() As Integer
@@ -351,6 +351,9 @@ Public Module AppointmentDetailsRepo
             dg.Columns.Add(New DataGridViewTextBoxColumn() With {.Name = "vat_mode", .HeaderText = "VAT billModel", .Width = 70})
             dg.Columns.Add(New DataGridViewTextBoxColumn() With {.Name = "vat_amt", .HeaderText = "VAT Amt", .Width = 80, .DefaultCellStyle = New DataGridViewCellStyle() With {.Format = "0.###"}})
             dg.Columns.Add(New DataGridViewTextBoxColumn() With {.Name = "amt_before_vat", .HeaderText = "Net Before VAT", .Width = 110, .DefaultCellStyle = New DataGridViewCellStyle() With {.Format = "0.###"}})
+            For Each c As DataGridViewColumn In dg.Columns
+                c.DataPropertyName = c.Name
+            Next
 
             Dim btn As New DataGridViewButtonColumn() With {.Name = "Remove", .HeaderText = "", .Text = "Remove", .UseColumnTextForButtonValue = True, .Width = 70}
             dg.Columns.Add(btn)
