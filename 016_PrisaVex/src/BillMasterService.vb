@@ -358,7 +358,7 @@ Public Class BillMasterService
                     model.RestaurantTableTran.tableStatusID = RestaurantTableTranModel.TableStatus.Available
                 End If
                 ' If this returns False, after showing its own message, the upsert below is
-                ' skipped and the method still returns True.
+                ' skipped and the method fails through the Catch.
                 If UpdateTableStatusAndHistory(cmd, model.RestaurantTableTran) Then
                     '4.1 update or insert table tran
                     cmd.Parameters.Clear()
@@ -387,9 +387,8 @@ Public Class BillMasterService
                     cmd.Parameters.Add("@branchCode", SqlDbType.VarChar, 50).Value = branchCode
                     cmd.Parameters.Add("@userID", SqlDbType.VarChar, 50).Value = userID
                     cmd.Parameters.Add("@shiftID", SqlDbType.Int).Value = shiftID
-                    ' salesDate here is the client machine's current date, not the day returned by
-                    ' the stored procedure.
-                    cmd.Parameters.Add("@salesDate", SqlDbType.Date).Value = Date.Today
+                    ' salesDate here is the business day returned by the stored procedure.
+                    cmd.Parameters.Add("@salesDate", SqlDbType.Date).Value = model.Bill.SalesDate
 
                     ' WHERE params
                     cmd.Parameters.Add("@tableID", SqlDbType.Int).Value = restauranTabledMastTran.tableID
@@ -401,6 +400,8 @@ Public Class BillMasterService
 
                     cmd.ExecuteNonQuery()
 
+                Else
+                    Throw New Exception("UpdateTableStatusAndHistory failed")
                 End If
 
                 If ownsTran Then
@@ -936,6 +937,8 @@ VALUES
                     cmd.Parameters.AddWithValue("@userID", mycon.IsNull(item.userID, Session.UsrId))
                     cmd.ExecuteNonQuery()
                 Next
+                ' Later steps link to this line by TranId, so it now carries the database tranid.
+                tr.TranId = subTranid
             Next
 
             Return True
@@ -1358,8 +1361,8 @@ VALUES (
                         (bill_no, tranid, return_from_bill, branch_code, from_branch_code, from_tranid) 
                         VALUES (@bill_no, @tranid, @return_from_bill, @branch_code, @from_branch_code, @from_tranid);"
                         cmd.Parameters.AddWithValue("@bill_no", newBillNo)
-                        ' This is the model's TranId; the id returned by the insert step is not
-                        ' written back into the model.
+                        ' For new lines this is the database tranid that the insert step wrote
+                        ' back into the model.
                         cmd.Parameters.AddWithValue("@tranid", tr.TranId)
                         cmd.Parameters.AddWithValue("@return_from_bill", parts(0))
                         cmd.Parameters.AddWithValue("@branch_code", Session.BranchCode)
