@@ -706,6 +706,9 @@ Public NotInheritable Class BillPaymentProcessor
                 TracePayBill("HandlePositiveBill", "APPLY_PROMOTIONS_CANCELLED", "elapsedMs=" & positiveBillSw.ElapsedMilliseconds.ToString())
                 Return False
             End If
+            Dim paymentBillType As String = paymentBill?.Bill?.BillType
+            paymentBill = ctx.CurrentBill.Clone()
+            If paymentBill.Bill IsNot Nothing AndAlso paymentBillType IsNot Nothing Then paymentBill.Bill.BillType = paymentBillType
             TracePayBill("HandlePositiveBill", "APPLY_PROMOTIONS_END", "elapsedMs=" & positiveBillSw.ElapsedMilliseconds.ToString() & "; " & BuildPayBillTraceState(ctx, paymentBill, Submit_Mode))
             If ctx.DisplayPaymentScreen Then
                 TracePayBill("HandlePositiveBill", "PAYMENT_SCREEN_BEGIN", "elapsedMs=" & positiveBillSw.ElapsedMilliseconds.ToString() & "; " & BuildPayBillTraceState(ctx, paymentBill, Submit_Mode))
@@ -882,8 +885,8 @@ Public NotInheritable Class BillPaymentProcessor
                 TracePayBill("SubmitAndFinalize", "FILL_BILL_MODEL_EMPTY", "elapsedMs=" & submitSw.ElapsedMilliseconds.ToString())
                 Return False
             End If
-            ' Insurance claims are the only post-submit step whose failure stops the rest: no SMS,
-            ' print or clear follows.
+            ' Insurance claims are the only post-submit step whose failure stops the rest: no SMS
+            ' or print follows, but the saved bill is cleared from the screen.
             Try
                 Dim insuranceClaimSw As Stopwatch = Stopwatch.StartNew()
                 TracePayBill("SubmitAndFinalize", "INSURANCE_CLAIMS_BEGIN", "elapsedMs=" & submitSw.ElapsedMilliseconds.ToString() & "; " & BuildPayBillTraceState(ctx, bill, Submit_Mode))
@@ -892,6 +895,7 @@ Public NotInheritable Class BillPaymentProcessor
             Catch ex As Exception
                 TracePayBill("SubmitAndFinalize", "INSURANCE_CLAIMS_ERROR", "elapsedMs=" & submitSw.ElapsedMilliseconds.ToString() & "; " & CleanPayBillTraceText(ex.ToString()))
                 Code.MsgBox(New ApplicationException("Insurance claim creation failed for bill " & bill.Bill.BillNo & ": " & ex.Message, ex), Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+                If ctx.Clear_New_Bill IsNot Nothing Then ctx.Clear_New_Bill.Invoke()
                 Return False
             End Try
 
