@@ -162,7 +162,7 @@ Public Class BillSummarySurface
         Dim thumbRect As Rectangle = GetThumbRect(scrollBarRect, totalContentHeight)
         ' Track clicks are handled only when the content overflows. The early Return stops a click
         ' on the track from also selecting a row.
-        If scrollBarRect.Contains(e.Location) AndAlso totalContentHeight > viewportRect.Height Then
+        If scrollBarRect.Contains(e.Location) AndAlso totalContentHeight > GetBodyRect().Height Then
             If thumbRect.Contains(e.Location) Then
                 _draggingThumb = True
                 _thumbDragOriginY = e.Y
@@ -317,17 +317,19 @@ Public Class BillSummarySurface
 
     Private Function GetThumbRect(scrollBarRect As Rectangle, totalContentHeight As Integer) As Rectangle
         ' When there is nothing to scroll, the thumb fills the track, inset by 4 px.
-        If totalContentHeight <= scrollBarRect.Height OrElse totalContentHeight <= 0 Then
+        Dim bodyHeight As Integer = GetBodyRect().Height
+        If totalContentHeight <= bodyHeight OrElse totalContentHeight <= 0 Then
             Return New Rectangle(scrollBarRect.X + 4, scrollBarRect.Y + 4, scrollBarRect.Width - 8, scrollBarRect.Height - 8)
         End If
 
         Dim trackHeight As Integer = Math.Max(1, scrollBarRect.Height)
         ' The thumb height is proportional to the visible fraction. For example, a 516 px track
-        ' over 886 px of content gives about 301 px, never below 54 or above the track.
-        Dim thumbHeight As Integer = Math.Max(MinimumThumbHeight, CInt(trackHeight * (trackHeight / CDbl(totalContentHeight))))
+        ' with a 474 px body over 886 px of content gives about 276 px, never below 54 or above
+        ' the track.
+        Dim thumbHeight As Integer = Math.Max(MinimumThumbHeight, CInt(trackHeight * (bodyHeight / CDbl(totalContentHeight))))
         thumbHeight = Math.Min(trackHeight, thumbHeight)
         ' Math.Max(1, ...) prevents division by zero in the position ratio.
-        Dim maxScroll As Integer = Math.Max(1, totalContentHeight - trackHeight)
+        Dim maxScroll As Integer = Math.Max(1, totalContentHeight - bodyHeight)
         Dim maxThumbTravel As Integer = Math.Max(1, trackHeight - thumbHeight)
         Dim thumbY As Integer = scrollBarRect.Y + CInt((_scrollOffset / CDbl(maxScroll)) * maxThumbTravel)
         ' The thumb is inset 4 px horizontally and 3 px vertically and drawn at least 22 px tall.
@@ -388,11 +390,12 @@ Public Class BillSummarySurface
         End If
 
         Dim subtitle As String = BuildSubtitle()
-        Dim textFont As New Font(Font.FontFamily, 13.5F, FontStyle.Bold)
-        Dim subtitleFont As New Font(Font.FontFamily, 9.0F, FontStyle.Regular)
-
-        TextRenderer.DrawText(g, title, textFont, New Rectangle(OuterPadding, 10, Me.ClientSize.Width - 28, 24), Color.White, TextFormatFlags.VerticalCenter)
-        TextRenderer.DrawText(g, subtitle, subtitleFont, New Rectangle(OuterPadding, 34, Me.ClientSize.Width - 28, 18), Color.FromArgb(228, 240, 248), TextFormatFlags.VerticalCenter)
+        Using textFont As New Font(Font.FontFamily, 13.5F, FontStyle.Bold)
+            Using subtitleFont As New Font(Font.FontFamily, 9.0F, FontStyle.Regular)
+                TextRenderer.DrawText(g, title, textFont, New Rectangle(OuterPadding, 10, Me.ClientSize.Width - 28, 24), Color.White, TextFormatFlags.VerticalCenter)
+                TextRenderer.DrawText(g, subtitle, subtitleFont, New Rectangle(OuterPadding, 34, Me.ClientSize.Width - 28, 18), Color.FromArgb(228, 240, 248), TextFormatFlags.VerticalCenter)
+            End Using
+        End Using
     End Sub
 
     Private Function BuildSubtitle() As String
@@ -586,8 +589,9 @@ Public Class BillSummarySurface
 
     Private Sub DrawCenteredMessage(g As Graphics, message As String)
         Dim textRect As New Rectangle(OuterPadding, 96, Me.ClientSize.Width - 28, Me.ClientSize.Height - CaptionHeight - 80)
-        Dim messageFont As New Font(Font.FontFamily, 11.0F, FontStyle.Regular)
-        TextRenderer.DrawText(g, message, messageFont, textRect, Color.FromArgb(70, 84, 102), TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.WordBreak)
+        Using messageFont As New Font(Font.FontFamily, 11.0F, FontStyle.Regular)
+            TextRenderer.DrawText(g, message, messageFont, textRect, Color.FromArgb(70, 84, 102), TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.WordBreak)
+        End Using
     End Sub
 
     Private Sub DrawCellText(g As Graphics, rect As Rectangle, text As String, style As FontStyle, foreColor As Color, kind As SummaryColumnKind)
