@@ -316,8 +316,8 @@ Public Class BillTranCardList
 
         ' Clamp value within scrollbar range
         If newValue < _vScrollBar.Minimum Then newValue = _vScrollBar.Minimum
-        ' Value is clamped to Maximum - LargeChange, the top offset for the range OnPaint sets up.
-        Dim maxVal As Integer = Math.Max(_vScrollBar.Minimum, _vScrollBar.Maximum - _vScrollBar.LargeChange)
+        ' Value is clamped to Maximum - LargeChange + 1, the top offset for the range OnPaint sets up.
+        Dim maxVal As Integer = Math.Max(_vScrollBar.Minimum, _vScrollBar.Maximum - _vScrollBar.LargeChange + 1)
         If newValue > maxVal Then newValue = maxVal
 
         _vScrollBar.Value = newValue
@@ -661,6 +661,7 @@ Public Class BillTranCardList
     Public Sub AddItem(item As LanriDex.BillTransaction)
         Try
             If item Is Nothing Then Return
+            If _bill Is Nothing Then _bill = New LanriDex.BillMasterModel()
             ' The current selection index is kept. Row heights are rebuilt on the next paint.
             Bill.TranList.Add(item)
             MarkRowHeightsDirty()
