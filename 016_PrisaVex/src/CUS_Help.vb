@@ -42,7 +42,7 @@ Public Class CUS_Help
             conn.Close()
 
         Catch ex As SqlClient.SqlException
-
+            MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 

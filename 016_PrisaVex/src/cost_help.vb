@@ -33,7 +33,7 @@ Public Class cost_help
             ' Column 1 is NAME because of the select order.
             DataGridView1.Columns(1).Width = 180
         Catch ex As SqlClient.SqlException
-
+            MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
 
     End Sub
