@@ -541,7 +541,7 @@ Public Class CashMainCustomerDisplayController
             If value Is Nothing OrElse Convert.IsDBNull(value) Then Return 0D
             ' Val reads only the leading numeric part, so "12abc" gives 12 and text without
             ' leading digits gives 0.
-            Return CDec(Val(Convert.ToString(value)))
+            Return CDec(Val(Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)))
         Catch
             Return 0D
         End Try
