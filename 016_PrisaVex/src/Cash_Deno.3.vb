@@ -217,7 +217,7 @@ Partial Public Class Cash_Deno
                 ' the POS. A report is offered only for a positive total.
                 If From_Pos = True Then
                     Code.MsgBox("Successfully Updated", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
-                    If CDec(txt_total_amt.Text) > 0 Then
+                    If IsNumeric(txt_total_amt.Text) AndAlso CDec(txt_total_amt.Text) > 0 Then
                         If Code.MsgBox("Do You Want to print report?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
                             PRINT_REPORT()
                         End If
@@ -245,7 +245,7 @@ Partial Public Class Cash_Deno
 
                 cmd.CommandType = CommandType.StoredProcedure
 
-                If pDataset.Tables("CURR_MASTER").Rows.Count > 0 Then
+                If pDataset.Tables.Contains("CURR_MASTER") AndAlso pDataset.Tables("CURR_MASTER").Rows.Count > 0 Then
 
                     For i As Integer = 0 To pDataset.Tables("CURR_MASTER").Rows.Count - 1
 
@@ -319,7 +319,7 @@ Partial Public Class Cash_Deno
                     SaveOrUpdateDefaultLocalFloat()
                 End If
 
-                If otherdataset.Tables("payment_method").Rows.Count > 0 Then
+                If otherdataset.Tables.Contains("payment_method") AndAlso otherdataset.Tables("payment_method").Rows.Count > 0 Then
 
                     For i As Integer = 0 To otherdataset.Tables("payment_method").Rows.Count - 1
 
@@ -357,7 +357,7 @@ Partial Public Class Cash_Deno
                 Code.conn.Close()
                 If From_Pos = True Then
                     Code.MsgBox("Successfully Updated", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
-                    If CDec(txt_total_amt.Text) > 0 Then
+                    If IsNumeric(txt_total_amt.Text) AndAlso CDec(txt_total_amt.Text) > 0 Then
                         If Code.MsgBox("Do You Want to print report?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
 
                             PRINT_REPORT()
@@ -468,7 +468,7 @@ Partial Public Class Cash_Deno
     Sub CLEARCNTRL1()
 
         For i As Integer = 0 To ParentControl.Controls.Count - 1
-            Code.MsgBox(ParentControl.Controls("FTXT" & i.ToString).Text & ParentControl.Controls.Count - 1, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            If Not ParentControl.Controls.ContainsKey("FTXT" & i.ToString) Then Continue For
             ParentControl.Controls("FTXT" & i.ToString).Text = 0
             TextBox9.Text = Code.Currency(0, False)
         Next
