@@ -15,7 +15,8 @@ Partial Public Class Cash_Deno
                 ' 17). Those names are looked up again here to put each value back into the same
                 ' box.
                 Dim sql3 As String = "select * from float_master where Float_Id=@float_id"
-                cmd3 = New SqlCommand(sql3, GetConnection(60))
+                Using con3 As SqlConnection = GetConnection(60)
+                cmd3 = New SqlCommand(sql3, con3)
                 cmd3.Parameters.AddWithValue("@float_id", Float_ID)
                 ' Cleared first so rows from an earlier shift are not merged into this fill.
                 filldataset.Clear()
@@ -25,6 +26,7 @@ Partial Public Class Cash_Deno
                 cmd3.Connection.Close()
                 cmd3.Dispose()
                 da3.Dispose()
+                End Using
 
                 If filldataset.Tables("float_master").Rows.Count > 0 Then
 
@@ -258,8 +260,9 @@ Partial Public Class Cash_Deno
             ' The form is disabled while the Post dialog is shown, and the connection stays open
             ' until it closes.
             Enabled = False
-            Dim pop_up As New Post("DENOM")
-            pop_up.ShowDialog()
+            Using pop_up As New Post("DENOM")
+                pop_up.ShowDialog()
+            End Using
             Enabled = True
             UPDATESTATUS()
             conn.Close()
@@ -268,7 +271,11 @@ Partial Public Class Cash_Deno
             Float_ID = ""
         Catch ex As SqlException
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
-
+        Catch ex As Exception
+            Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            Enabled = True
+            If conn IsNot Nothing Then conn.Close()
         End Try
 
     End Sub
