@@ -26,8 +26,8 @@ Partial Public Class Cash_Deno
     ''' </summary>
     Public Function init_shift(ByVal can_open_new_shift As Boolean) As Boolean
 
+        Dim cn As SqlConnection = Nothing
         Try
-            Dim cn As SqlConnection
 
             Dim shift_cmd As SqlCommand
             Dim shift_dataset As DataSet
@@ -36,11 +36,13 @@ Partial Public Class Cash_Deno
 
             Dim shift_roww As DataRow
             Dim shift_opened_for_branch As Boolean = False
+            Dim day_opened As Boolean = False
 
             ' Each pass reads the open day and shift again, so a day or shift made by Generate_Day
             ' or Generate_New_Shift is picked up from the database on the next pass.
             Do
 
+                If cn IsNot Nothing Then cn.Dispose()
 1:              cn = GetConnection(60)
 
                 ' Holds multi_user_per_shift from Posmaster. When it is 0, the shift lookup is
@@ -82,6 +84,7 @@ Partial Public Class Cash_Deno
                         Else
                             If can_open_new_shift Then
 
+                                If shift_opened_for_branch Then Return False
                                 Generate_New_Shift(cn, usr_id, pos_id, shift_date, Now)
                                 shift_opened_for_branch = True
                                 Continue Do
@@ -95,7 +98,9 @@ Partial Public Class Cash_Deno
 
                     Else
                         If can_open_new_shift Then
+                            If day_opened Then Return False
                             Generate_Day(cn, usr_id, pos_id)
+                            day_opened = True
                         Else
                             ' With no open day and no right to open one, this returns True and
                             ' leaves the shift fields unchanged.
@@ -122,6 +127,8 @@ Partial Public Class Cash_Deno
             Return True
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
     End Function
     Function Generate_New_Shift(ByVal cn As SqlClient.SqlConnection, ByVal userid As String, ByVal posid As String, ByVal shiftdate As Object, ByVal shifttime As String) As Boolean
@@ -620,6 +627,7 @@ Partial Public Class Cash_Deno
     Private Sub Cash_Deno_ControlAdded(sender As Object, e As ControlEventArgs) Handles Me.ControlAdded
         If DesignMode Then Exit Sub
         For Each tb As TabPage In TabControl1.TabPages
+            RemoveHandler tb.ControlAdded, AddressOf TabPage1_ControlAdded
             AddHandler tb.ControlAdded, AddressOf TabPage1_ControlAdded
         Next
     End Sub
