@@ -120,7 +120,7 @@ Partial Public Class Cash_Main
             txtbarcode.Focus()
             TracePosStartup("Submit_Order", "END", "elapsedMs=" & totalSw.ElapsedMilliseconds.ToString() & "; submitStatus=" & submitStatus.ToString() & "; " & BuildBillTraceState())
         End Try
-        Return True
+        Return submitStatus
     End Function
 
     Public Sub Cancel_Bill()
@@ -254,6 +254,7 @@ EXEC dbo.POS_CN_CancelIssuedByBill
                 Exit Sub
             End If
 
+            If GetRights(Rights.ret, True) = False Then Exit Sub
             ' Check if there are items in the current bill
             If CurrentBill IsNot Nothing AndAlso CurrentBill.TranList IsNot Nothing AndAlso CurrentBill.TranList.Count > 0 Then
                 ' Answering Yes discards the current lines before the held-bill list opens.
@@ -264,7 +265,6 @@ EXEC dbo.POS_CN_CancelIssuedByBill
                     Exit Sub
                 End If
             End If
-            If GetRights(Rights.ret, True) = False Then Exit Sub
 
             Using frm As New Form_HeldBills(shift_id, shift_date)
                 If frm.ShowDialog() = DialogResult.OK Then
@@ -412,17 +412,19 @@ EXEC dbo.POS_CN_CancelIssuedByBill
             Dim ss = NetBill()
             ShowCustomerDisplayMessage("Total Bill", Format(ss, Code.Currency_Format).ToString)
             BillPaymentProcessor.Pay_Bill(_payCtx, Submit_Mode, CashCollect)
-
-            ' The processor may replace the bill and the customer fields on the context, so they
-            ' are copied back here. The copy-back happens only when Pay_Bill returns without
-            ' throwing.
-            Me.CurrentBill = _payCtx.CurrentBill
-            Me.Promotion_Query = _payCtx.Promotion_Query
-            Me.serial_customer_code = _payCtx.serial_customer_code
-            Me.advacne_customer_code = _payCtx.advacne_customer_code
-            Me.advacne_customer_name = _payCtx.advacne_customer_name
-            Me.Auto_Customer_Discount_Perc = _payCtx.Auto_Customer_Discount_Perc
         Catch ex As Exception
+            MsgBox("Pay_Bill: " & ex.Message, "Pay_Bill", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
+            ' The processor may replace the bill and the customer fields on the context, so they
+            ' are copied back here, whether or not Pay_Bill throws.
+            If _payCtx IsNot Nothing Then
+                Me.CurrentBill = _payCtx.CurrentBill
+                Me.Promotion_Query = _payCtx.Promotion_Query
+                Me.serial_customer_code = _payCtx.serial_customer_code
+                Me.advacne_customer_code = _payCtx.advacne_customer_code
+                Me.advacne_customer_name = _payCtx.advacne_customer_name
+                Me.Auto_Customer_Discount_Perc = _payCtx.Auto_Customer_Discount_Perc
+            End If
         End Try
 
     End Sub
