@@ -332,7 +332,7 @@ ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @bill_no THEN 0 ELSE 1 END
                     If frm.last_bill Then
                         Dim lastBillNo As Integer = Get_Last_Bill()
                         If lastBillNo > 0 Then
-                            Print_Reprint(CStr(lastBillNo), 1, True)
+                            Print_Reprint(CStr(lastBillNo), 1)
                         Else
                             Code.MsgBox("No last bill found.", MsgBoxStyle.Information, , MsgBoxStyle.Exclamation)
                         End If
@@ -351,7 +351,7 @@ ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @bill_no THEN 0 ELSE 1 END
                         If IsDBNull(row.Cells("Select").Value) = False AndAlso CBool(row.Cells("Select").Value) Then
                             ' CInt throws on a non-numeric bill number. The outer Catch then ends
                             ' the loop, and the remaining selected rows are not printed.
-                            Print_Reprint(CStr(CInt(row.Cells("bill_no").Value)), 1, True)
+                            Print_Reprint(CStr(CInt(row.Cells("bill_no").Value)), 1)
                         End If
                     Next
 
@@ -401,6 +401,7 @@ ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @bill_no THEN 0 ELSE 1 END
                             If System.IO.File.Exists(rpt_path) Then
                                 rpt.Load(rpt_path, CrystalDecisions.Shared.OpenReportMethod.OpenReportByDefault)
                             Else
+                                rpt.Dispose()
                                 rpt = New rpt_bill_a4_en()
                             End If
                             rpt.PrintOptions.PrinterName = A4_Printer_name
@@ -410,6 +411,7 @@ ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @bill_no THEN 0 ELSE 1 END
                             If System.IO.File.Exists(rpt_path) Then
                                 rpt.Load(rpt_path, CrystalDecisions.Shared.OpenReportMethod.OpenReportByDefault)
                             Else
+                                rpt.Dispose()
                                 rpt = New rpt_bill_a4_ar()
                             End If
                             rpt.PrintOptions.PrinterName = A4_Printer_name
@@ -419,6 +421,7 @@ ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @bill_no THEN 0 ELSE 1 END
                             If System.IO.File.Exists(rpt_path) Then
                                 rpt.Load(rpt_path, CrystalDecisions.Shared.OpenReportMethod.OpenReportByDefault)
                             Else
+                                rpt.Dispose()
                                 rpt = New rpt_bill_a4_en()
                             End If
                             rpt.PrintOptions.PrinterName = A4_Printer_name
@@ -432,6 +435,7 @@ ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @bill_no THEN 0 ELSE 1 END
                             If System.IO.File.Exists(rpt_path) Then
                                 rpt.Load(rpt_path, CrystalDecisions.Shared.OpenReportMethod.OpenReportByDefault)
                             Else
+                                rpt.Dispose()
                                 rpt = New rpt_bill_roll_en()
                             End If
                             rpt.PrintOptions.PrinterName = Roll_Printer_name
@@ -444,6 +448,7 @@ ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @bill_no THEN 0 ELSE 1 END
                                 ' others.
                                 rpt.Load(rpt_path)
                             Else
+                                rpt.Dispose()
                                 rpt = New rpt_bill_roll_ar()
                             End If
                             rpt.PrintOptions.PrinterName = Roll_Printer_name
@@ -454,6 +459,7 @@ ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @bill_no THEN 0 ELSE 1 END
                             If System.IO.File.Exists(rpt_path) Then
                                 rpt.Load(rpt_path, CrystalDecisions.Shared.OpenReportMethod.OpenReportByDefault)
                             Else
+                                rpt.Dispose()
                                 rpt = New rpt_bill_roll_en()
                             End If
                             rpt.PrintOptions.PrinterName = Roll_Printer_name
@@ -461,6 +467,7 @@ ORDER BY CASE WHEN CONVERT(NVARCHAR(80), receiptNo) = @bill_no THEN 0 ELSE 1 END
                     End Select
 
             End Select
+            rpt.Dispose()
 
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical)
