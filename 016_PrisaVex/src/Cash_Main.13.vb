@@ -43,7 +43,8 @@ Partial Public Class Cash_Main
                     If f.ShowDialog() <> DialogResult.OK Then Exit Sub
                     TracePosStartup("Sales_Return.SelectBillDialog", "END", Nothing)
                     ' BillType is set before the row checks below, so the early exits that follow
-                    ' leave the bill marked CN with no lines.
+                    ' put back the previous type.
+                    Dim previousBillType = CurrentBill.Bill.BillType
                     CurrentBill.Bill.BillType = "CN"
                     txtbarcode.Focus()
 
@@ -53,6 +54,7 @@ Partial Public Class Cash_Main
                     If row Is Nothing Then
                         TracePosStartup("Sales_Return", "BLOCKED_NO_SELECTED_BILL", Nothing)
                         MsgBox("No bill selected.", "Sales_Return", MsgBoxStyle.Exclamation, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                        CurrentBill.Bill.BillType = previousBillType
                         Exit Sub
                     End If
 
@@ -68,6 +70,7 @@ Partial Public Class Cash_Main
                     If f.Mode = "one" AndAlso returnRequiresFullInvoice Then
                         MsgBox("This invoice contains a promotion. Return the full invoice instead.",
                                "Sales_Return", MsgBoxStyle.Exclamation, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                        CurrentBill.Bill.BillType = previousBillType
                         Exit Sub
                     End If
                     Dim selectedRows As New List(Of DataGridViewRow)()
@@ -137,7 +140,10 @@ Partial Public Class Cash_Main
                             Next
                     End Select
                     TracePosStartup("Sales_Return.CollectRows", "END", $"selectedRows={selectedRows.Count.ToString()}")
-                    If selectedRows.Count = 0 Then Exit Sub
+                    If selectedRows.Count = 0 Then
+                        CurrentBill.Bill.BillType = previousBillType
+                        Exit Sub
+                    End If
 
                     TracePosStartup("Sales_Return.ProcessReturnLines", "BEGIN", $"rows={selectedRows.Count.ToString()}")
                     For Each row_g As DataGridViewRow In selectedRows
