@@ -268,7 +268,7 @@ EndSub:
             ElseIf shortcutMatches.Count > 1 Then
                 ' With several items sharing the code the cashier picks one. Cancelling adds
                 ' nothing.
-                Dim frm As New Frm_ItemSelector(shortcutMatches)
+                Using frm As New Frm_ItemSelector(shortcutMatches)
                 If frm.ShowDialog() = DialogResult.OK AndAlso frm.SelectedItem IsNot Nothing Then
                     Dim MyItem As ItemMasterModel = frm.SelectedItem
                     Usr_pos_shortcut1.price_list = SelectedPriceListCode
@@ -276,6 +276,7 @@ EndSub:
                     Me.txtbarcode.Text = MyItem.Barcode
                     Tran(txtbarcode.Text, True)
                 End If
+                End Using
             End If
 
             Me.txtbarcode.Focus()
