@@ -556,7 +556,7 @@ Partial Public Class Cash_Main
     Private Sub ApplyBootstrapPosShell(compact As Boolean)
         Dim pageSurface As System.Drawing.Color = System.Drawing.Color.FromArgb(241, 245, 249)
         Dim cardSurface As System.Drawing.Color = System.Drawing.Color.White
-        Dim functionSurface As System.Drawing.Color = System.Drawing.Color.FromArgb(236, 241, PosSummaryCompactWidth)
+        Dim functionSurface As System.Drawing.Color = System.Drawing.Color.FromArgb(236, 241, 248)
         Dim cardBorder As System.Drawing.Color = System.Drawing.Color.FromArgb(226, 232, 240)
 
         Me.BackColor = pageSurface
