@@ -37,8 +37,8 @@ Partial Public Class Cash_Main
         If button Is Nothing Then Exit Sub
         button.Width = width
         button.Height = height
-        ' The minimum width is always the normal button width, even in compact mode.
-        button.MinimumSize = New Size(PosSearchNormalButtonWidth, 40)
+        ' The minimum width is the normal button width, or the requested width when that is smaller.
+        button.MinimumSize = New Size(Math.Min(width, PosSearchNormalButtonWidth), 40)
         button.Margin = New Padding(0, 0, 0, If(compact, 5, 8))
         button.ImageAlign = ContentAlignment.TopCenter
         button.TextAlign = ContentAlignment.BottomCenter
