@@ -463,8 +463,8 @@ Partial Public Class Cash_Main
             Dim groupingPromotionDocRef = GroupingText(promotion_doc_ref)
             ' An incoming line merges into an existing one only when every key matches: type,
             ' sub-line, tax header, the trimmed codes, the promotion key, the unit price and the
-            ' complimentary flag. Text keys are trimmed and treat Nothing or DBNull as "", so " A
-            ' " and "A" group together.
+            ' leasing flag; complimentary lines take no merge. Text keys are trimmed and treat
+            ' Nothing or DBNull as "", so " A " and "A" group together.
             Dim sourceTran = CurrentBill.TranList.FirstOrDefault(Function(o) o.TranType = Tran_Type AndAlso
                                                                   o.SubTranId = sub_tranid AndAlso
                                                                   o.TaxHeaderId = taxHeaderID AndAlso
@@ -476,11 +476,19 @@ Partial Public Class Cash_Main
                                                                    GroupingText(o.BookRef) = groupingBookRef AndAlso
                                                                    PromotionGroupingKeyMatches(o.PromotionDocRef, groupingPromotionDocRef) AndAlso
                                                                    GroupingUnitPriceMatches(o, Unit_Price, displayed_price, Tax_Header, taxPercentage) AndAlso
-                                                                   o.IsComplimentary = leasing)
+                                                                   o.Leasing = leasing AndAlso
+                                                                   Not o.IsComplimentary)
             ' Merging happens only when Grouping_Items is on. Quantity and discount are added to
             ' the existing line, its commission is recomputed, and its TranId is returned instead
             ' of a new one.
             If sourceTran IsNot Nothing AndAlso Grouping_Items Then
+                If sourceTran.SubTranId = 0 Then
+                    ' The check already counts the lines on the bill, this one included, so only
+                    ' the incoming quantity is passed, as for a new line.
+                    If Not ValidateAvailableStockQty(sourceTran, Qty, onHand) Then
+                        Return New LineResult()
+                    End If
+                End If
                 sourceTran.Qty += Qty
                 sourceTran.Discount += discount
                 sourceTran.isUpdated = True
@@ -528,6 +536,7 @@ Partial Public Class Cash_Main
              .enUnitName = enUnitName,
              .arUnitName = arUnitName,
              .BatchRef = batch_ref,
+             .Leasing = leasing,
              .Promoted = Not String.IsNullOrWhiteSpace(mycon.IsNull(promotion_doc_ref, "").ToString())
              }
 
@@ -589,8 +598,8 @@ Partial Public Class Cash_Main
 
         ' The prices match first on equal rounded stored unit prices. With VAT included, the
         ' existing net price grossed up is then compared with the incoming displayed price, e.g.
-        ' 100.00 at 15% against 115.00. Last, the existing stored price is compared with what
-        ' CalculateGrossFromNet derives from the incoming displayed price.
+        ' 100.00 at 15% against 115.00. Last, the existing stored price is compared with the net
+        ' price derived from the incoming displayed price.
         Dim existingUnitPrice = RoundCurrencyAmount(Val(mycon.IsNull(existingTran.UnitPrice, 0)))
         Dim incomingUnitPrice = RoundCurrencyAmount(incomingStoredUnitPrice)
 
@@ -610,7 +619,7 @@ Partial Public Class Cash_Main
             Return True
         End If
 
-        Dim existingNetAmount = CalculateGrossFromNet(incomingGrossAmount, incomingTaxPercentage)
+        Dim existingNetAmount = RoundCurrencyAmount(CDec(incomingGrossAmount) / (1D + CDec(incomingTaxPercentage) / 100D))
         Return existingUnitPrice = existingNetAmount
     End Function
 
