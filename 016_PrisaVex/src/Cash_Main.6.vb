@@ -548,7 +548,7 @@ Partial Public Class Cash_Main
             _tran.CommissionAmt = CalculateCommissionAmount(_tran)
             Dim totalFactorQty As Decimal = _tran.Qty * _tran.Factor
             ' A zero qty × factor gives 0 instead of dividing by zero.
-            _tran.FactorPrice = If(totalFactorQty <> 0, _tran.UnitPrice / totalFactorQty, 0)
+            _tran.FactorPrice = If(totalFactorQty <> 0, (_tran.UnitPrice * _tran.Qty) / totalFactorQty, 0)
 
             ' This is the gap between the stored net and qty × price - discount + VAT. It is
             ' non-zero when a kept net or a back-derived unit price does not reproduce exactly.
