@@ -463,7 +463,8 @@ Partial Public Class Cash_Main
 
     ''' <summary>
     ''' Adds one line per selected serial, each with qty 1 and factor 1. Price and discount come
-    ''' from the popup and are the same for every serial. The English and Arabic names get the same
+    ''' from the popup, except that an open-price item takes the overridden price, and are the same
+    ''' for every serial. The English and Arabic names get the same
     ''' text.
     ''' </summary>
     Private Sub HandleSpecificID(ByVal sn As Integer,
@@ -487,7 +488,7 @@ Partial Public Class Cash_Main
                     Dim itemName As String = $"{frm.item_name}{vbCrLf}S.N.: {serial}"
                     If warranty <> "0" Then itemName += $"{vbCrLf}Warranty: {warranty} Days"
                     Dim qty As Double = 1
-                    Dim lineUnitPrice As Double = Val(frm.txt_unit_price.Text)
+                    Dim lineUnitPrice As Double = If(is_open_price, Unit_Price, Val(frm.txt_unit_price.Text))
                     Dim discount As Double = Val(frm.txt_disc_amt.Text)
                     Add_Line(itemName, itemName, item_code, barcode, item_type, Tran_Type, Unit, lineUnitPrice, qty, 1, lineUnitPrice, discount, 0, "", 0, "", 0, serial, 0, cost, buy_price, taxHeaderID, promotion_doc_ref, is_open_price, "", leasing, "", taxPercentage, taxList, taxValues, vatCategory, enUnitName, arUnitName, onHand)
                 Next
