@@ -291,11 +291,13 @@ Partial Public Class Cash_Main
                 End If
                 CurrentBill = POSBillReader.FillBillModel(conn, billno, BranchCode)
             End Using
+            ' A bill that is not found gives no model; the screen then shows a new empty bill.
+            If CurrentBill Is Nothing Then CurrentBill = CreateNewBill()
 
             If CurrentBill.SchedualBillDetails IsNot Nothing Then
                 If CurrentBill.SchedualBillDetails.ReceiveDate.HasValue Then btnAddSchedual.Text = CurrentBill.SchedualBillDetails.ReceiveDate.Value.ToString("g")
             End If
-            CurrentOrderMode = LanriDex.LanriDex.FindOrderModeByCode(CurrentBill.Bill.orderMode)
+            If CurrentBill.Bill IsNot Nothing Then CurrentOrderMode = LanriDex.LanriDex.FindOrderModeByCode(CurrentBill.Bill.orderMode)
 
             ' The auto discount is only looked up for a loaded bill with a customer code.
             ' Otherwise the previous Auto_Customer_Discount_Perc is kept.
