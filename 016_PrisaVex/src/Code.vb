@@ -136,12 +136,13 @@ Module Code
             End With
             wr.Format = BarcodeFormat.CODE_128
             wr.Options = options
-            Dim bm As Bitmap = wr.Write(barcode)
-            ' GetTempFileName creates an empty temp file that the PNG then overwrites. Deleting
-            ' the file is left to the caller.
-            Dim result As String = My.Computer.FileSystem.GetTempFileName()
-            bm.Save(result, ImageFormat.Png)
-            Return result
+            Using bm As Bitmap = wr.Write(barcode)
+                ' GetTempFileName creates an empty temp file that the PNG then overwrites. Deleting
+                ' the file is left to the caller.
+                Dim result As String = My.Computer.FileSystem.GetTempFileName()
+                bm.Save(result, ImageFormat.Png)
+                Return result
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation)
         End Try
@@ -150,7 +151,7 @@ Module Code
     Public Function SetDefaultPrinter(ByVal Name As String) As Boolean
         ' Embedded quotes are removed so the name stays a single quoted /n argument. Shell starts
         ' rundll32 and does not wait for it to finish.
-        Shell(String.Format("rundll32 printui.dll,PrintUIEntry /y /n ""{0}""", Replace(Name, """", "")), AppWinStyle.MinimizedFocus)
+        Return Shell(String.Format("rundll32 printui.dll,PrintUIEntry /y /n ""{0}""", Replace(Name, """", "")), AppWinStyle.MinimizedFocus) <> 0
     End Function
     Sub Load_insurance_company(ByVal cmb_insurance As ComboBox)
 
@@ -341,9 +342,10 @@ OUTER APPLY (
     ''' Copies any Image into a Bitmap so the Bitmap overload can read its pixel format and size.
     ''' </summary>
     Public Function ResizeImage(SourceImage As Drawing.Image, TargetWidth As Integer, TargetHeight As Integer) As Bitmap
-        Dim bmSource As New Bitmap(SourceImage)
+        Using bmSource As New Bitmap(SourceImage)
 
-        Return ResizeImage(bmSource, TargetWidth, TargetHeight)
+            Return ResizeImage(bmSource, TargetWidth, TargetHeight)
+        End Using
 
     End Function
     ''' <summary>
@@ -402,14 +404,18 @@ OUTER APPLY (
     ''' </summary>
     Public Function Get_Customer_Info(ByVal cust_code As String) As DataRow
         Try
-            Dim cn As SqlClient.SqlConnection = GetConnection(60)
-            Dim str As String = "select *,(select balance from acc_master where acc_master.acc_ref=cust_master.acc_ref) as balance from cust_master " _
-                & " where code=@code;"
-            Dim cmd As New SqlClient.SqlCommand(str, cn)
-            cmd.Parameters.AddWithValue("@code", If(cust_code, String.Empty))
-            Dim dt As New DataTable
-            dt.Load(cmd.ExecuteReader)
-            If dt.Rows.Count > 0 Then Return dt.Rows(0)
+            Using cn As SqlClient.SqlConnection = GetConnection(60)
+                Dim str As String = "select *,(select balance from acc_master where acc_master.acc_ref=cust_master.acc_ref) as balance from cust_master " _
+                    & " where code=@code;"
+                Using cmd As New SqlClient.SqlCommand(str, cn)
+                    cmd.Parameters.AddWithValue("@code", If(cust_code, String.Empty))
+                    Dim dt As New DataTable
+                    Using dr As SqlClient.SqlDataReader = cmd.ExecuteReader
+                        dt.Load(dr)
+                    End Using
+                    If dt.Rows.Count > 0 Then Return dt.Rows(0)
+                End Using
+            End Using
 
         Catch ex As SqlClient.SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
@@ -560,7 +566,10 @@ OUTER APPLY (
             If mycon.IsNull(get_system_parameter_value("showreceiptlogo"), "No").ToString = "Yes" Then
                 If IO.File.Exists(company_logo_path) Then
                     Dim reader = New StreamReader(company_logo_path)
-                    Dim img = Image.FromStream(reader.BaseStream)
+                    Dim img As Image
+                    Using src = Image.FromStream(reader.BaseStream)
+                        img = New Bitmap(src)
+                    End Using
                     reader.Close()
                     reader.Dispose()
                     Return img
@@ -641,12 +650,12 @@ OUTER APPLY (
 
     Public Sub update_cust_master(ByVal cn As SqlClient.SqlConnection, ByVal Current_Customer_Acc_ref As String, ByVal cust_code As String, ByVal cust_name As String, ByVal cust_address As String, ByVal cust_mobile As String, ByVal cust_mail As String, ByVal remarks As String, ByVal price_list As String, ByVal loyality As Object, ByVal block_cr_limit As Boolean, ByVal credit_limit As Double, ByVal vat_ref As String, ByVal birthday As DateTime, ByVal gender As String, ByVal country As String, ByVal cust_points As Double)
         Try
-            ' Make sure the account reference is new and not already used
+            ' Make sure the account reference is new and not already used, unless this customer already owns it
             Do
                 If String.IsNullOrEmpty(Current_Customer_Acc_ref) Then
                     Current_Customer_Acc_ref = Auto_Generate("ACC")
                 End If
-                If Not AccountRefExists(cn, Current_Customer_Acc_ref) Then
+                If Not AccountRefExists(cn, Current_Customer_Acc_ref) OrElse CustomerOwnsAccountRef(cn, cust_code, Current_Customer_Acc_ref) Then
                     Exit Do
                 End If
                 Current_Customer_Acc_ref = ""
@@ -740,6 +749,15 @@ OUTER APPLY (
     Private Function AccountRefExists(ByVal cn As SqlClient.SqlConnection, ByVal acc_ref As String) As Boolean
         Dim sql As String = "SELECT COUNT(*) FROM acc_master WHERE acc_ref = @acc_ref"
         Using cmd As New SqlClient.SqlCommand(sql, cn)
+            cmd.Parameters.AddWithValue("@acc_ref", acc_ref)
+            Return Convert.ToInt32(cmd.ExecuteScalar()) > 0
+        End Using
+    End Function
+
+    Private Function CustomerOwnsAccountRef(ByVal cn As SqlClient.SqlConnection, ByVal cust_code As String, ByVal acc_ref As String) As Boolean
+        Dim sql As String = "SELECT COUNT(*) FROM cust_master WHERE code = @code AND acc_ref = @acc_ref"
+        Using cmd As New SqlClient.SqlCommand(sql, cn)
+            cmd.Parameters.AddWithValue("@code", cust_code)
             cmd.Parameters.AddWithValue("@acc_ref", acc_ref)
             Return Convert.ToInt32(cmd.ExecuteScalar()) > 0
         End Using
@@ -1827,14 +1845,17 @@ OUTER APPLY (
 
         msgForm.TopMost = True
 
+        Dim dlgResult As DialogResult
         If owner IsNot Nothing Then
-            ' DialogResult and MsgBoxResult share their numbers (OK=1, Cancel=2, Abort=3, Retry=4,
-            ' Ignore=5, Yes=6, No=7). So the cast gives callers the value they would get from the
-            ' standard MsgBox.
-            Return CType(msgForm.ShowDialog(owner), MsgBoxResult)
+            dlgResult = msgForm.ShowDialog(owner)
         Else
-            Return CType(msgForm.ShowDialog(), MsgBoxResult)
+            dlgResult = msgForm.ShowDialog()
         End If
+        msgForm.Dispose()
+        ' DialogResult and MsgBoxResult share their numbers (OK=1, Cancel=2, Abort=3, Retry=4,
+        ' Ignore=5, Yes=6, No=7). So the cast gives callers the value they would get from the
+        ' standard MsgBox.
+        Return CType(dlgResult, MsgBoxResult)
     End Function
 
     ''' <summary>
@@ -1956,7 +1977,7 @@ OUTER APPLY (
                             Case False
                                 If Ask_Login = True Then
                                     Dim loginForm As New Form1
-                                    loginForm.clmname = System.Enum.GetName(GetType(Rights), UserRights)
+                                    loginForm.clmname = UserRights
                                     If loginForm.ShowDialog = DialogResult.OK Then
                                         Return True
                                     End If
@@ -1995,7 +2016,7 @@ OUTER APPLY (
         Try
             Dim yest As String = Nothing
             Dim s As String = "select top(1) day_date from pos_day_dates where pos_id=@pos_id " _
-                                    & " and  status='o';select (getdate()) as Day_end_date"
+                                    & " and  status='o' order by day_date;select (getdate()) as Day_end_date"
             Dim Cmd As New SqlClient.SqlCommand(s, cn)
             Cmd.Parameters.AddWithValue("@pos_id", posid)
             Dim ds As New DataSet
