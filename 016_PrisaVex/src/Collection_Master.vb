@@ -1455,6 +1455,9 @@ Public Class Collection_Master
         TextBox1.Text = ""
         TextBox2.Text = ""
         TextBox3.Text = ""
+        TextBox19.Text = Currency(0, False)
+        TextBox9.Text = Currency(0, False)
+        TextBox11.Text = Currency(0, False)
     End Sub
 
     ''' <summary>
@@ -1480,7 +1483,7 @@ Public Class Collection_Master
     ''' <summary>
     ''' All three types are updated through one shared command, and the record is then posted in a
     ''' modal form while this form is disabled. Afterwards the collection is marked 'P' and FLAOT_ID
-    ''' is cleared, so the next save inserts a new collection. Only SqlException is caught here.
+    ''' is cleared, so the next save inserts a new collection. A failed row update stops the posting.
     ''' </summary>
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Try
@@ -1500,14 +1503,15 @@ Public Class Collection_Master
 
 
             Me.Enabled = False
-            Dim frp As New Post("COLLECTION")
-            frp.ShowDialog()
+            Using frp As New Post("COLLECTION")
+                frp.ShowDialog()
+            End Using
             Me.Enabled = True
             Call UPDATESTATUS()
             Call ClearTXT()
 
             FLAOT_ID = ""
-        Catch ex As SqlClient.SqlException
+        Catch ex As Exception
 
             MsgBox("Button4_Click: " & ex.Message, "Button4_Click", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
@@ -1528,6 +1532,7 @@ Public Class Collection_Master
             Next
         Catch ex As Exception
             MsgBox("UpdateForeignPayments: " & ex.Message, "UpdateForeignPayments", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
 
@@ -1545,6 +1550,7 @@ Public Class Collection_Master
             Next
         Catch ex As Exception
             MsgBox("UpdateCashPayments: " & ex.Message, "UpdateCashPayments", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
 
@@ -1560,6 +1566,7 @@ Public Class Collection_Master
             Next
         Catch ex As Exception
             MsgBox("UpdateOtherPayments: " & ex.Message, "UpdateOtherPayments", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
 
