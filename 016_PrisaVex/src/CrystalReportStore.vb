@@ -219,6 +219,12 @@ Public NotInheritable Class CrystalReportStore
                     "FROM dbo.sys_crystal_reports" & vbCrLf &
                     "ORDER BY report_name;"
 
+                ' The row count makes the progress a percentage of all reports.
+                Dim totalCount As Integer = 0
+                Using countCmd As New SqlCommand("SELECT COUNT(*) FROM dbo.sys_crystal_reports;", sqlConn)
+                    totalCount = CInt(Await countCmd.ExecuteScalarAsync(ct).ConfigureAwait(False))
+                End Using
+
                 Using cmd As SqlCommand = New SqlCommand(sql, sqlConn)
                     cmd.CommandTimeout = 120
                     Using rdr As SqlDataReader = Await cmd.ExecuteReaderAsync(ct).ConfigureAwait(False)
@@ -257,7 +263,7 @@ Public NotInheritable Class CrystalReportStore
                             processed += 1
                             If progress Is Nothing Then
                             Else
-                                progress.Report(Math.Min(100, processed Mod 100))
+                                progress.Report(CInt(Math.Min(100L, (CLng(processed) * 100L) \ CLng(Math.Max(1, totalCount)))))
                             End If
                         End While
                     End Using
