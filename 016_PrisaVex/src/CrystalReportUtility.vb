@@ -204,11 +204,13 @@ Public NotInheritable Class CrystalReportUtility
             r.SetDatabaseLogon("", "")
 
             For Each t As Table In r.Database.Tables
-                Dim li As CrystalDecisions.Shared.ConnectionInfo = t.LogOnInfo.ConnectionInfo
+                Dim tli As CrystalDecisions.Shared.TableLogOnInfo = t.LogOnInfo
+                Dim li As CrystalDecisions.Shared.ConnectionInfo = tli.ConnectionInfo
                 li.ServerName = ""
                 li.DatabaseName = ""
                 li.UserID = ""
                 li.Password = ""
+                t.ApplyLogOnInfo(tli)
                 li = Nothing
             Next t
 
@@ -216,11 +218,13 @@ Public NotInheritable Class CrystalReportUtility
                 sr.DataSourceConnections.Clear()
                 sr.SetDatabaseLogon("", "")
                 For Each t As Table In sr.Database.Tables
-                    Dim li As CrystalDecisions.Shared.ConnectionInfo = t.LogOnInfo.ConnectionInfo
+                    Dim tli As CrystalDecisions.Shared.TableLogOnInfo = t.LogOnInfo
+                    Dim li As CrystalDecisions.Shared.ConnectionInfo = tli.ConnectionInfo
                     li.ServerName = ""
                     li.DatabaseName = ""
                     li.UserID = ""
                     li.Password = ""
+                    t.ApplyLogOnInfo(tli)
                     li = Nothing
                 Next
             Next

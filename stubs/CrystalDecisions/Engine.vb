@@ -71,6 +71,10 @@ Namespace CrystalDecisions.CrystalReports.Engine
         Public Sub SetDataSource(val As Object)
             Data = val
         End Sub
+
+        Public Sub ApplyLogOnInfo(info As TableLogOnInfo)
+            LogOnInfo.ConnectionInfo = info.ConnectionInfo
+        End Sub
     End Class
 
     Public Class Tables
