@@ -177,17 +177,18 @@ WHERE code = @code;", cn)
 
                     cmd.ExecuteNonQuery()
                 End Using
-                ' This rewrites acc_ref on every currency whose account is no longer in
-                ' acc_master, not only on the one being saved. A failure here is reported but does
+                ' This rewrites acc_ref only on the currency being saved, and only when its account
+                ' is no longer in acc_master. A failure here is reported but does
                 ' not stop the success message.
                 Using cmdnew As New SqlCommand("
 UPDATE curr_master
 SET acc_ref = @acc_ref
-WHERE  acc_ref NOT IN (SELECT acc_ref FROM acc_master);", cn)
+WHERE  code = @code AND acc_ref NOT IN (SELECT acc_ref FROM acc_master);", cn)
                     cmdnew.CommandType = CommandType.Text
                     cmdnew.CommandTimeout = 0
 
                     cmdnew.Parameters.Add("@acc_ref", SqlDbType.VarChar).Value = txt_acc_name.Tag
+                    cmdnew.Parameters.Add("@code", SqlDbType.VarChar).Value = txt_code.Text
                     Try
                         cmdnew.ExecuteNonQuery()
                     Catch ex As Exception
@@ -199,10 +200,10 @@ WHERE  acc_ref NOT IN (SELECT acc_ref FROM acc_master);", cn)
             MsgBox("Record updated successfully.", Nothing, Nothing, MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
 
             ClearAll()
-            fillgrid()
-            ' The grid refresh has just set trn from whatever row it selected, so it is put back
-            ' to 0 here.
+            ' trn is put back to 0 before the grid refresh, which then sets it from whatever row
+            ' it selects.
             trn = 0
+            fillgrid()
             Old_Program.frmsplash.load_payment_methode()
 
         Catch ex As Exception
@@ -475,7 +476,9 @@ WHERE  acc_ref NOT IN (SELECT acc_ref FROM acc_master);", cn)
     End Sub
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = Nothing
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
@@ -483,7 +486,11 @@ WHERE  acc_ref NOT IN (SELECT acc_ref FROM acc_master);", cn)
             OpenFileDialog1.Filter = "Image Files|*.jpg;*.gif;*.png;*.bmp"
             If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
                 If OpenFileDialog1.FileName <> "" Then
-                    PictureBox1.Image = Image.FromFile(OpenFileDialog1.FileName)
+                    Dim oldImage As Image = PictureBox1.Image
+                    Using src As Image = Image.FromFile(OpenFileDialog1.FileName)
+                        PictureBox1.Image = New Bitmap(src)
+                    End Using
+                    If oldImage IsNot Nothing Then oldImage.Dispose()
                 End If
             End If
         Catch ex As Exception
