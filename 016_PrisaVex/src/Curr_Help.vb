@@ -31,6 +31,9 @@ Public Class Curr_Help
             ' Columns exist only after binding, so the width is set here; index 1 is NAME.
             DataGridView1.Columns(1).Width = 180
         Catch ex As SqlException
+            Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
     End Sub
     '*************************************
@@ -40,9 +43,9 @@ Public Class Curr_Help
         On Error Resume Next
         ' Column indexes follow the select list: 0 is CODE, 2 is RATE.
         If dset.Tables("Curr_MASTER").Rows.Count > 0 Then
-            If IsDBNull(dset.Tables("Curr_MASTER").Rows(DataGridView1.CurrentRow.Index)(0)) = False Then
-                supp_code = dset.Tables("Curr_MASTER").Rows(DataGridView1.CurrentRow.Index)(0)
-                supp_name = dset.Tables("Curr_MASTER").Rows(DataGridView1.CurrentRow.Index)(2)
+            If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(0)) = False Then
+                supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(0)
+                supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(2)
             End If
         End If
         Me.Close()
@@ -53,9 +56,9 @@ Public Class Curr_Help
             Case Keys.Enter
                 On Error Resume Next
                 If dset.Tables("Curr_MASTER").Rows.Count > 0 Then
-                    If IsDBNull(dset.Tables("Curr_MASTER").Rows(DataGridView1.CurrentRow.Index)(0)) = False Then
-                        supp_code = dset.Tables("Curr_MASTER").Rows(DataGridView1.CurrentRow.Index)(0)
-                        supp_name = dset.Tables("Curr_MASTER").Rows(DataGridView1.CurrentRow.Index)(2)
+                    If IsDBNull(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(0)) = False Then
+                        supp_code = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(0)
+                        supp_name = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView)(2)
                     End If
                 End If
                 Me.Close()
@@ -122,6 +125,8 @@ Public Class Curr_Help
             DataGridView1.Columns(1).Width = 180
         Catch ex As SqlException
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
     End Sub
     Enum SearchColumn
