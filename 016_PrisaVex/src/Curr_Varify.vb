@@ -27,6 +27,7 @@ Public Class Curr_Varify
             DataGridView1.Columns(2).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             conn.Close()
         Catch ex As SqlClient.SqlException
+            conn.Close()
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Sub
