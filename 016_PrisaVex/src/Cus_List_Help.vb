@@ -76,7 +76,7 @@ Public Class Cus_List_Help
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim FForm As New Form
+        Dim FForm As Form = Nothing
         Select Case code.Business_type
             Case LanriDex.LanriDex.BusinessType.Dental_Cinic
                 FForm = New frm_cust_master_dental
@@ -106,6 +106,7 @@ Public Class Cus_List_Help
 
         End Select
 
+        If FForm IsNot Nothing Then FForm.Dispose()
 
     End Sub
 
@@ -171,9 +172,9 @@ ORDER BY cm.code;"
                 If lconn Is Nothing Then Exit Sub
 
                 Using cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand(sql, lconn)
-                    ' A timeout of 0 means the query waits without limit. This runs on every
+                    ' 30 seconds is the platform's default command timeout. This runs on every
                     ' keystroke.
-                    cmd.CommandTimeout = 0
+                    cmd.CommandTimeout = 30
 
                     ' Only the parameter named in the chosen WHERE clause is added. Book Ref reads
                     ' @bookRef and all other modes read @term.
