@@ -90,6 +90,31 @@ Public Class CoreJobTests
     End Sub
 
     <Fact>
+    Public Sub Preflight_reports_on_an_image_template_without_a_page()
+        Dim png As String
+        Using bmp As New Bitmap(40, 20), stream As New MemoryStream()
+            bmp.Save(stream, Imaging.ImageFormat.Png)
+            png = Convert.ToBase64String(stream.ToArray())
+        End Using
+        Dim template As New LabelTemplate() With {.Page = Nothing}
+        template.Elements.Add(New ImageElement() With {.Name = "Logo", .ImageBase64 = png, .WidthMm = 10D, .HeightMm = 5D})
+
+        Dim report = New PreflightValidator().Run(template, Nothing)
+        Assert.False(report.Passed)
+        Assert.Contains(report.Issues, Function(i) i.Category = "Render")
+    End Sub
+
+    <Fact>
+    Public Sub Preflight_warns_when_text_is_too_long_for_its_box()
+        Dim template = SampleTemplateFactory.CreateRetail50x30()
+        Dim text = template.Elements.OfType(Of TextElement)().First()
+        text.TextExpression = String.Join(" ", Enumerable.Repeat("Fresh full cream milk", 12))
+
+        Dim report = New PreflightValidator().Run(template, Nothing)
+        Assert.Contains(report.Issues, Function(i) i.Category = "Text" AndAlso i.Message.StartsWith("Text may be clipped"))
+    End Sub
+
+    <Fact>
     Public Sub Barcode_validator_rejects_bad_check_digit_and_accepts_good_one()
         Dim element As New BarcodeElement() With {.Symbology = BarcodeType.EAN13, .AutoCheckDigit = False}
         Assert.False(New BarcodeValidator().Validate(element, New LabelData() With {.Barcode = "6291041500214"}).IsValid)
@@ -130,6 +155,18 @@ Public Class CoreJobTests
         End Using
 
         Assert.Throws(Of NotSupportedException)(Function() PrinterCommandExporter.Export(PrinterMode.WindowsBitmap, template, Data(), 1))
+    End Sub
+
+    <Fact>
+    Public Sub Raster_exports_send_only_the_bytes_they_declare()
+        ' Two rows of one byte, with a spare byte after them.
+        Dim raster As New MonochromeRaster() With {.Width = 8, .Height = 2, .BytesPerRow = 1, .Data = New Byte() {&HF0, &HF, &HAA}}
+        Assert.Equal("^GFA,2,2,1,F00F", MonochromeRasterConverter.RasterToZplGfa(raster))
+
+        Dim epl = PrinterCommandExporter.ExportEpl(raster, 1, Nothing).BytesCommand
+        Dim gw = Encoding.ASCII.GetString(epl).IndexOf("GW0,0,1,2,") + "GW0,0,1,2,".Length
+        Assert.Equal(New Byte() {&HF, &HF0}, epl.Skip(gw).Take(2).ToArray())
+        Assert.Equal(vbLf & "P1" & vbLf, Encoding.ASCII.GetString(epl, gw + 2, epl.Length - gw - 2))
     End Sub
 
     <Fact>
@@ -198,6 +235,20 @@ Public Class CoreJobTests
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", oldConfig)
             If Directory.Exists(home) Then Directory.Delete(home, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Calibration_profile_reads_a_comma_decimal_offset()
+        Dim oldCulture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim values As New Dictionary(Of String, String) From {{"XOffsetMm", "1,5"}, {"YOffsetMm", "-0.25"}}
+            Dim profile = PrinterCalibrationProfile.FromValues(values)
+            Assert.Equal(1.5D, profile.XOffsetMm)
+            Assert.Equal(-0.25D, profile.YOffsetMm)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oldCulture
         End Try
     End Sub
 End Class
