@@ -1,7 +1,9 @@
+Imports System.Drawing
 Imports System.IO
 Imports System.Reflection
 Imports BarcodeTemplate.Core.Models
 Imports BarcodeTemplate.Core.Serialization
+Imports BarcodeTemplate.Designer.WinForms.Controls
 Imports BarcodeTemplate.Designer.WinForms.Forms
 Imports BarcodeTemplate.Designer.WinForms.Services
 
@@ -132,5 +134,67 @@ Public Class DesignerJobTests
         Assert.IsType(Of LineElement)(restored.Elements.Last())
         DesignerAutoRecovery.DeleteSnapshot(snapshot)
         Assert.False(DesignerAutoRecovery.HasRecoverableSnapshots())
+    End Sub
+
+    ' The canvas takes the mouse as a user gives it: down, move, up at screen points of the elements.
+    Private Shared Function CanvasWith(ParamArray elements As LabelElement()) As LabelDesignerCanvas
+        Dim template As New LabelTemplate()
+        template.Elements.AddRange(elements)
+        Return New LabelDesignerCanvas() With {.Template = template, .Size = New Size(1200, 900)}
+    End Function
+
+    Private Shared Function ElementRect(canvas As LabelDesignerCanvas, element As LabelElement) As Rectangle
+        Return DirectCast(GetType(LabelDesignerCanvas).GetMethod("GetScaledElementRect", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(canvas, {element}), Rectangle)
+    End Function
+
+    Private Shared Sub Drag(canvas As LabelDesignerCanvas, fromPoint As Point, toPoint As Point)
+        For Each [step] In {Tuple.Create("OnMouseDown", fromPoint), Tuple.Create("OnMouseMove", toPoint), Tuple.Create("OnMouseUp", toPoint)}
+            GetType(Control).GetMethod([step].Item1, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(canvas, {New MouseEventArgs(MouseButtons.Left, 1, [step].Item2.X, [step].Item2.Y, 0)})
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub A_click_off_a_diagonal_line_selects_the_element_beneath()
+        Dim box As New RectangleElement() With {.Xmm = 10D, .Ymm = 5D, .WidthMm = 30D, .HeightMm = 20D, .FillColor = "#CCCCCC"}
+        Dim line As New LineElement() With {.Xmm = 10D, .Ymm = 5D, .WidthMm = 30D, .HeightMm = 20D}
+        Using canvas = CanvasWith(box, line)
+            Dim r = ElementRect(canvas, line)
+            Dim nearTopRight As New Point(r.Right - 10, r.Top + 10)
+            Drag(canvas, nearTopRight, nearTopRight)
+            Assert.Same(box, canvas.SelectedElement)
+
+            ' Turned 90 degrees, the line runs from the top-right corner, so the same click takes it.
+            line.Rotation = ElementRotation.Rotate90
+            canvas.ClearSelection()
+            Drag(canvas, nearTopRight, nearTopRight)
+            Assert.Same(line, canvas.SelectedElement)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Dragging_a_west_handle_past_the_east_edge_keeps_the_east_edge()
+        Dim box As New RectangleElement() With {.Xmm = 10D, .Ymm = 5D, .WidthMm = 20D, .HeightMm = 10D, .FillColor = "#CCCCCC"}
+        Using canvas = CanvasWith(box)
+            canvas.SelectSingleElement(box)
+            Dim r = ElementRect(canvas, box)
+            Drag(canvas, New Point(r.Left, r.Top + r.Height \ 2), New Point(r.Right + 40, r.Top + r.Height \ 2))
+            Assert.Equal(0.5D, box.WidthMm)
+            Assert.Equal(30D, box.Xmm + box.WidthMm)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub A_snapped_west_resize_keeps_an_east_edge_that_is_off_the_grid()
+        Dim box As New RectangleElement() With {.Xmm = 10D, .Ymm = 5D, .WidthMm = 20.3D, .HeightMm = 10D, .FillColor = "#CCCCCC"}
+        Using canvas = CanvasWith(box)
+            canvas.SnapToGrid = True
+            canvas.GridSizeMm = 1D
+            canvas.SelectSingleElement(box)
+            Dim r = ElementRect(canvas, box)
+            ' About 2 mm to the right: the west edge snaps to 12 mm, the east edge stays at 30.3 mm.
+            Drag(canvas, New Point(r.Left, r.Top + r.Height \ 2), New Point(r.Left + r.Width \ 10, r.Top + r.Height \ 2))
+            Assert.Equal(12D, box.Xmm)
+            Assert.Equal(30.3D, box.Xmm + box.WidthMm)
+        End Using
     End Sub
 End Class
