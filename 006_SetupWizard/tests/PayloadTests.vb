@@ -82,6 +82,19 @@ Public Class PayloadTests
     End Sub
 
     <Fact>
+    Public Sub TheZatcaServiceConfig_KeepsConfigSectionsFirstWhenAppSettingsIsAdded()
+        Directory.CreateDirectory(installPath)
+        Dim configPath = Path.Combine(installPath, "ObroVex.exe.config")
+        File.WriteAllText(configPath, "<configuration><configSections><section name=""x"" type=""System.Configuration.NameValueSectionHandler"" /></configSections><startup /></configuration>")
+
+        CallPrivate(GetType(CreateFilesProcessor), "UpdateMaxPlusZatcaServiceConfig", New CreateFilesProcessOptions() With {
+            .InstallPath = installPath, .ServerName = ".\SQLEXPRESS", .DatabaseName = "ait_erp", .UserId = "sa", .Password = "pw"}, installPath, Nothing)
+
+        Dim names = Xml.Linq.XDocument.Load(configPath).Root.Elements().Select(Function(e) e.Name.LocalName).ToArray()
+        Assert.Equal({"configSections", "appSettings", "startup"}, names)
+    End Sub
+
+    <Fact>
     Public Sub ARequiredFileWithAnotherChecksum_IsRefusedBeforeAnythingIsWritten()
         WritePayload(1,
             New Entry With {.Source = "PrisaVex.exe", .Target = "PrisaVex.exe", .Content = Text("main program")},
