@@ -104,4 +104,16 @@ Public Class UpgradePackageTests
 
         Assert.Equal({"CREATE TABLE a (x int)", "SELECT 'GO' AS go_text", "PRINT 1" & vbLf & "GOTO done"}, batches)
     End Sub
+
+    <Fact>
+    Public Sub ABatchThatAlsoAltersATable_IsNotTakenForADefaultAlone()
+        ' A batch holding only a DEFAULT may be skipped when its column already has one; a batch
+        ' that also adds a column must run.
+        Dim args As Object() = {"ALTER TABLE [dbo].[Items] ADD DEFAULT ((0)) FOR [Qty]", "", "", ""}
+        Assert.True(CBool(CallPrivate(GetType(UpgradePackageRunner), "TryExtractSingleDefaultConstraintTarget", args)))
+        Assert.Equal({"dbo", "Items", "Qty"}, {args(1), args(2), args(3)})
+
+        args(0) = "ALTER TABLE [dbo].[Items] ADD [Barcode2] nvarchar(50) NULL" & vbCrLf & args(0)
+        Assert.False(CBool(CallPrivate(GetType(UpgradePackageRunner), "TryExtractSingleDefaultConstraintTarget", args)))
+    End Sub
 End Class
