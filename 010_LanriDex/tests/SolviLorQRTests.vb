@@ -30,6 +30,33 @@ Public Class SolviLorQRTests
     End Sub
 
     <Fact>
+    Public Sub Bill_row_amounts_keep_their_value_under_a_comma_culture()
+        Dim dt As New Data.DataTable()
+        dt.Columns.Add("bill_no", GetType(String))
+        dt.Columns.Add("stampdatetime", GetType(DateTime))
+        dt.Columns.Add("net_amt", GetType(Decimal))
+        dt.Columns.Add("vat_amt", GetType(Decimal))
+        dt.Columns.Add("qr", GetType(String))
+        Dim row = dt.Rows.Add("1001", New DateTime(2024, 3, 5, 14, 7, 9), 1234.5D, 161.02D, Nothing)
+
+        Dim saved = Globalization.CultureInfo.CurrentCulture
+        Dim path As String
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            path = SolviLorQR.SetQR(row, SolviLorQR.Bill_Type.POS, "Shop", "300000000000003")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+
+        Dim tlv As String
+        Using bmp As New Bitmap(path)
+            tlv = Encoding.UTF8.GetString(Convert.FromBase64String(New ZXing.BarcodeReader().Decode(bmp).Text))
+        End Using
+        Assert.Contains("1234.50", tlv)
+        Assert.Contains("161.02", tlv)
+    End Sub
+
+    <Fact>
     Public Sub Blank_barcode_text_gives_an_empty_image()
         Assert.Equal("", SolviLorQR.Barcode_Base64(" "))
     End Sub
