@@ -24,6 +24,30 @@ Public Class BillMasterModelTests
     End Sub
 
     <Fact>
+    Public Sub Json_round_trip_keeps_a_blank_Arabic_name_blank()
+        Dim bill As New BillMasterModel()
+        bill.TranList.Add(New BillTransaction With {.ItemCode = "IT1", .ItemEnName = "Milk"})
+
+        Dim back = BillMasterModel.FromJson(bill.ToJson(False)).TranList(0)
+        back.ItemEnName = "Milk 1L"
+
+        Assert.Equal("Milk 1L", back.ItemArName)
+    End Sub
+
+    <Fact>
+    Public Sub Report_data_names_the_bill_order_mode()
+        Dim bill As New BillMasterModel()
+        bill.Bill.BillNo = "1001"
+        bill.Bill.PosId = "1"
+        bill.Bill.orderMode = 2
+        bill.Bill.orderModeEnName = "Take Away"
+
+        Dim row = bill.ToDataSet().Tables("bill").Rows(0)
+
+        Assert.Equal("Take Away", row("bill_mode_en_name"))
+    End Sub
+
+    <Fact>
     Public Sub FromJson_of_blank_text_is_Nothing()
         Assert.Null(BillMasterModel.FromJson("  "))
     End Sub
