@@ -190,4 +190,12 @@ Public Class PrintMainJobTests
         Assert.Equal({"2", "629,100", "Milk", "Y"}, {imported.Quantity, imported.Barcode, imported.ProductName, imported.Print})
         Assert.Throws(Of FileNotFoundException)(Function() bulkFiles.ImportExcel(Path.Combine(_home, "missing.xlsx")))
     End Sub
+
+    <Fact>
+    Public Sub BulkRowAfterAnEmptyRowKeepsItsLineNumber()
+        Dim csv = Path.Combine(_home, "bulk.csv")
+        IO.File.WriteAllText(csv, "Barcode,ProductName" & vbLf & "629100,Milk" & vbLf & "," & vbLf & "629200,Bread" & vbLf)
+        Dim rows = New BulkPrintFileService().ImportCsv(csv)
+        Assert.Equal({2, 4}, rows.Select(Function(r) r.SourceRowNumber).ToArray())
+    End Sub
 End Class
