@@ -198,4 +198,20 @@ Public Class PrintMainJobTests
         Dim rows = New BulkPrintFileService().ImportCsv(csv)
         Assert.Equal({2, 4}, rows.Select(Function(r) r.SourceRowNumber).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub TemplatePriceReadsAsDotDecimalWhereTheDotGroupsThousands()
+        Dim csv = Path.Combine(_home, "bulk.csv")
+        Call New BulkPrintFileService().ExportCsvTemplate(csv)
+        Dim row = Assert.Single(New BulkPrintFileService().ImportCsv(csv))
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim hasPrice As Boolean, price As Decimal, message As String = ""
+            Assert.True(row.TryGetOptionalPrice(hasPrice, price, message))
+            Assert.Equal(1.5D, price)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 End Class
