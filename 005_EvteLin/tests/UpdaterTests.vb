@@ -81,6 +81,20 @@ Public Class UpdaterTests
     End Sub
 
     <Fact>
+    Public Sub ConsoleRunEndsWithExitCodeOneWhenTheCheckOutputCannotBeWritten()
+        ' A file stands where the output file's folder should be.
+        Dim blocking = Path.Combine(releases.Folder, "blocking")
+        File.WriteAllText(blocking, "")
+        Dim main = GetType(UpdateLaunchContext).Assembly.GetType("EvteLin.Program").GetMethod("Main")
+        Try
+            main.Invoke(Nothing, {New String() {"--console", "--check-output", Path.Combine(blocking, "out.txt")}})
+            Assert.Equal(1, Environment.ExitCode)
+        Finally
+            Environment.ExitCode = 0
+        End Try
+    End Sub
+
+    <Fact>
     Public Async Function DownloadFetchesTheLatestPackageAsAZipOfItsFolder() As Task
         Dim response = Await MaxUpdaterApi.GetLatestVersionAsync("1.0.0.0")
         Dim decision = UpdateAvailabilityEvaluator.Evaluate(response.Data, "1.0.0.0")
