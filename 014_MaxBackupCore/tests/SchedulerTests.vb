@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Threading
 Imports DeviceInfo
 Imports Xunit
@@ -45,5 +46,20 @@ Public Class SchedulerTests
         Await New BackupScheduler(repository, jobs).RunOnceAsync(CancellationToken.None)
 
         Assert.Equal({"Throws", "Padded"}, jobs.Ran)
+    End Function
+
+    <Fact>
+    Public Async Function RunOnceAsync_AlsoRunsTheMinutesPassedDuringALongBackup() As Task
+        Dim now = DateTime.Now
+        ' The previous check was three minutes ago, and its backup ran until now.
+        Dim lastCheck = New DateTime(now.Year, now.Month, now.Day, now.Hour, now.Minute, 0).AddMinutes(-3)
+        GetType(BackupScheduler).GetField("lastCheckedMinute", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, lastCheck)
+        Dim repository As New ListRepository()
+        repository.Devices.AddRange({Device("AlreadyChecked", lastCheck.ToString("HH:mm")), Device("Skipped", lastCheck.AddMinutes(1).ToString("HH:mm"))})
+        Dim jobs As New RecordingJobService()
+
+        Await New BackupScheduler(repository, jobs).RunOnceAsync(CancellationToken.None)
+
+        Assert.Equal({"Skipped"}, jobs.Ran)
     End Function
 End Class
