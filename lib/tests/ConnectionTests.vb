@@ -41,6 +41,23 @@ Public Class ConnectionTests
     End Sub
 
     <Fact>
+    Public Sub A_stored_password_that_does_not_decrypt_reads_as_empty_not_as_a_password()
+        Dim name As String = "test-" & Guid.NewGuid().ToString("N")
+        SaveProfile(name, "RETA")
+        Try
+            Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(ConnectionsKey & "\" & name, True)
+                key.SetValue("Password", "p@ss;word")
+            End Using
+
+            Dim conn As GreenTechConnection = MyRegistryConnection.Get_Connection(False, "RETA", name)
+            Assert.Equal("srv\SQL1", conn.Server_Name)
+            Assert.Equal("", conn.Password)
+        Finally
+            Registry.LocalMachine.DeleteSubKeyTree(ConnectionsKey & "\" & name)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GetConnection_gives_Nothing_when_the_server_cannot_be_reached()
         Dim manager As New DatabaseManager(New GreenTechConnection With {.Server_Name = "127.0.0.1,1", .Database_Name = "shop", .User = "sa", .Password = "x"})
         Assert.Null(manager.GetConnection(1, 10, 0))
