@@ -43,12 +43,9 @@ Public Module MySecurity
             Return Convert.ToBase64String(output)
         End Function
         Public Function Decrypt(ByVal text As String) As String
-            Try
-                Dim input() As Byte = Convert.FromBase64String(text)
-                Dim output() As Byte = Transform(input, m_des.CreateDecryptor(m_key, m_iv))
-                Return m_utf8.GetString(output)
-            Catch e As Exception : Throw
-            End Try
+            Dim input() As Byte = Convert.FromBase64String(text)
+            Dim output() As Byte = Transform(input, m_des.CreateDecryptor(m_key, m_iv))
+            Return m_utf8.GetString(output)
         End Function
         Private Function Transform(ByVal input() As Byte, ByVal CryptoTransform As ICryptoTransform) As Byte()
             Dim memStream As MemoryStream = New MemoryStream
