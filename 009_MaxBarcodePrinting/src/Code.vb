@@ -702,7 +702,6 @@ Module Code
         Dim sb As New StringBuilder()
         Dim data As Imaging.BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format1bppIndexed)
         Try
-            Dim stride As Integer = data.Stride
             ' Each row contributes its data bytes only, not the padding that rounds the stride up
             ' to a multiple of 4 bytes. For example, a 203-pixel row gives 26 bytes, though its
             ' stride is 28. The clone's 0 bits are black and ZPL prints 1 bits, so each is inverted.
@@ -746,7 +745,6 @@ Module Code
         Dim sb As New StringBuilder()
         Dim data As Imaging.BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format1bppIndexed)
         Try
-            Dim stride As Integer = data.Stride
             Dim pixels As Byte() = New Byte((bmp.Width + 7) \ 8 - 1) {}
             For y As Integer = 0 To bmp.Height - 1
                 Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, pixels, 0, pixels.Length)

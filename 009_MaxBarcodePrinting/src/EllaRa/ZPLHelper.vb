@@ -93,7 +93,6 @@ Public Class ZPLHelper
         Dim bmpData As Imaging.BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadOnly, PixelFormat.Format1bppIndexed)
 
         Try
-            Dim stride As Integer = bmpData.Stride
             Dim row((bmp.Width + 7) \ 8 - 1) As Byte
             Dim ptr As IntPtr = bmpData.Scan0
 
