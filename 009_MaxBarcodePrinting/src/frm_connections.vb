@@ -118,50 +118,13 @@ TR:
             If check_key(key) = True Then
 
                 Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True), conn_key As Microsoft.Win32.RegistryKey = root_key.OpenSubKey(key, True)
-                conn_key.SetValue("name", frm.txt_connection_name.Text)
-                conn_key.SetValue("server", frm.txt_server.Text)
-                conn_key.SetValue("database", frm.txt_database.Text)
-                conn_key.SetValue("user", frm.txt_user.Text)
-                ' The password is stored only in its MySecurity.Crypt form. The edit path reverses
-                ' it with MySecurity.DeCrypt.
-                conn_key.SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
-                conn_key.SetValue("printername", frm.txt_printer_name.Text)
-
-                conn_key.SetValue("barcodeleft", frm.txt_barcode_l.Text)
-                conn_key.SetValue("barcodetop", frm.txt_barcode_T.Text)
-                conn_key.SetValue("descr1left", frm.descr1left.Text)
-                conn_key.SetValue("descr1top", frm.descr1top.Text)
-                conn_key.SetValue("descr2left", frm.descr2left.Text)
-                conn_key.SetValue("descr2top", frm.descr2top.Text)
-                conn_key.SetValue("descr3left", frm.descr3left.Text)
-                conn_key.SetValue("descr3top", frm.descr3top.Text)
-
-                conn_key.SetValue("standtype", frm.txt_standtype.Text)
-                conn_key.SetValue("barcodeh", frm.txt_barcode_h.Text)
+                    SaveConnectionValues(conn_key, frm)
                 End Using
 
             Else
                 ' CreateSubKey makes the subkey and returns it writable for the values below.
                 Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True), conn_key As Microsoft.Win32.RegistryKey = root_key.CreateSubKey(key)
-                conn_key.SetValue("name", frm.txt_connection_name.Text)
-                conn_key.SetValue("server", frm.txt_server.Text)
-                conn_key.SetValue("database", frm.txt_database.Text)
-                conn_key.SetValue("user", frm.txt_user.Text)
-                conn_key.SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
-                conn_key.SetValue("printername", frm.txt_printer_name.Text)
-
-
-                conn_key.SetValue("barcodeleft", frm.txt_barcode_l.Text)
-                conn_key.SetValue("barcodetop", frm.txt_barcode_T.Text)
-                conn_key.SetValue("descr1left", frm.descr1left.Text)
-                conn_key.SetValue("descr1top", frm.descr1top.Text)
-                conn_key.SetValue("descr2left", frm.descr2left.Text)
-                conn_key.SetValue("descr2top", frm.descr2top.Text)
-                conn_key.SetValue("descr3left", frm.descr3left.Text)
-                conn_key.SetValue("descr3top", frm.descr3top.Text)
-
-                conn_key.SetValue("standtype", frm.txt_standtype.Text)
-                conn_key.SetValue("barcodeh", frm.txt_barcode_h.Text)
+                    SaveConnectionValues(conn_key, frm)
                 End Using
 
             End If
@@ -220,26 +183,7 @@ TR:
                     If check_key(key) = True Then
 
                         Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True), conn_key As Microsoft.Win32.RegistryKey = root_key.OpenSubKey(key, True)
-                        conn_key.SetValue("name", frm.txt_connection_name.Text)
-                        conn_key.SetValue("server", frm.txt_server.Text)
-                        conn_key.SetValue("database", frm.txt_database.Text)
-                        conn_key.SetValue("user", frm.txt_user.Text)
-                        conn_key.SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
-                        conn_key.SetValue("printername", frm.txt_printer_name.Text)
-
-
-                        conn_key.SetValue("barcodeleft", frm.txt_barcode_l.Text)
-                        conn_key.SetValue("barcodetop", frm.txt_barcode_T.Text)
-                        conn_key.SetValue("descr1left", frm.descr1left.Text)
-                        conn_key.SetValue("descr1top", frm.descr1top.Text)
-                        conn_key.SetValue("descr2left", frm.descr2left.Text)
-                        conn_key.SetValue("descr2top", frm.descr2top.Text)
-                        conn_key.SetValue("descr3left", frm.descr3left.Text)
-                        conn_key.SetValue("descr3top", frm.descr3top.Text)
-
-
-                        conn_key.SetValue("standtype", frm.txt_standtype.Text)
-                        conn_key.SetValue("barcodeh", frm.txt_barcode_h.Text)
+                            SaveConnectionValues(conn_key, frm)
                         End Using
 
                         ' The list is also reloaded after the If block, so this call refreshes it
@@ -247,25 +191,7 @@ TR:
                         load_connection_list()
                     Else
                         Using root_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentConfig.OpenSubKey(filename, True), conn_key As Microsoft.Win32.RegistryKey = root_key.CreateSubKey(key)
-                        conn_key.SetValue("name", frm.txt_connection_name.Text)
-                        conn_key.SetValue("server", frm.txt_server.Text)
-                        conn_key.SetValue("database", frm.txt_database.Text)
-                        conn_key.SetValue("user", frm.txt_user.Text)
-                        conn_key.SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
-                        conn_key.SetValue("printername", frm.txt_printer_name.Text)
-
-
-                        conn_key.SetValue("barcodeleft", frm.txt_barcode_l.Text)
-                        conn_key.SetValue("barcodetop", frm.txt_barcode_T.Text)
-                        conn_key.SetValue("descr1left", frm.descr1left.Text)
-                        conn_key.SetValue("descr1top", frm.descr1top.Text)
-                        conn_key.SetValue("descr2left", frm.descr2left.Text)
-                        conn_key.SetValue("descr2top", frm.descr2top.Text)
-                        conn_key.SetValue("descr3left", frm.descr3left.Text)
-                        conn_key.SetValue("descr3top", frm.descr3top.Text)
-
-                        conn_key.SetValue("standtype", frm.txt_standtype.Text)
-                        conn_key.SetValue("barcodeh", frm.txt_barcode_h.Text)
+                            SaveConnectionValues(conn_key, frm)
                         End Using
 
                         load_connection_list()
@@ -279,6 +205,32 @@ TR:
             MsgBox(ex.Message)
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Writes the dialog's values into the connection's subkey.
+    ''' </summary>
+    Private Sub SaveConnectionValues(ByVal conn_key As Microsoft.Win32.RegistryKey, ByVal frm As frm_new_connection)
+        conn_key.SetValue("name", frm.txt_connection_name.Text)
+        conn_key.SetValue("server", frm.txt_server.Text)
+        conn_key.SetValue("database", frm.txt_database.Text)
+        conn_key.SetValue("user", frm.txt_user.Text)
+        ' The password is stored only in its MySecurity.Crypt form. The edit path reverses
+        ' it with MySecurity.DeCrypt.
+        conn_key.SetValue("pass", MySecurity.Crypt(frm.txt_pass.Text))
+        conn_key.SetValue("printername", frm.txt_printer_name.Text)
+
+        conn_key.SetValue("barcodeleft", frm.txt_barcode_l.Text)
+        conn_key.SetValue("barcodetop", frm.txt_barcode_T.Text)
+        conn_key.SetValue("descr1left", frm.descr1left.Text)
+        conn_key.SetValue("descr1top", frm.descr1top.Text)
+        conn_key.SetValue("descr2left", frm.descr2left.Text)
+        conn_key.SetValue("descr2top", frm.descr2top.Text)
+        conn_key.SetValue("descr3left", frm.descr3left.Text)
+        conn_key.SetValue("descr3top", frm.descr3top.Text)
+
+        conn_key.SetValue("standtype", frm.txt_standtype.Text)
+        conn_key.SetValue("barcodeh", frm.txt_barcode_h.Text)
     End Sub
 
     ''' <summary>
