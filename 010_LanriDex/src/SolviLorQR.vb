@@ -103,20 +103,20 @@ Public Class SolviLorQR
                     ' DateTime.MinValue. The date uses the current culture while amounts use the
                     ' invariant culture.
                     DateTime.TryParse(dr.Item("stampdatetime").ToString, stamp)
-                    ' NumberStyles.Any with the invariant culture accepts grouping and currency
-                    ' signs, so "1,234.50" gives 1234.5. A failed parse leaves 0.
-                    Double.TryParse(Convert.ToString(dr.Item("base_amt"), CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, net_amt)
-                    Double.TryParse(Convert.ToString(dr.Item("vat_amt"), CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, vat_amt)
+                    ' DbDec reads the amounts with the invariant culture, so "1,234.50" gives
+                    ' 1234.5 and a null or unparsable amount gives 0.
+                    net_amt = DbDec(dr.Item("base_amt"))
+                    vat_amt = DbDec(dr.Item("vat_amt"))
                 Case Bill_Type.Vehicle_invoice
                     doc_ref = dr.Item("doc_ref").ToString
                     DateTime.TryParse(dr.Item("stampdatetime").ToString, stamp)
-                    Double.TryParse(Convert.ToString(dr.Item("net_amt"), CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, net_amt)
-                    Double.TryParse(Convert.ToString(dr.Item("vat_amt"), CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, vat_amt)
+                    net_amt = DbDec(dr.Item("net_amt"))
+                    vat_amt = DbDec(dr.Item("vat_amt"))
                 Case Bill_Type.POS
                     doc_ref = dr.Item("bill_no").ToString
                     DateTime.TryParse(dr.Item("stampdatetime").ToString, stamp)
-                    Double.TryParse(Convert.ToString(dr.Item("net_amt"), CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, net_amt)
-                    Double.TryParse(Convert.ToString(dr.Item("vat_amt"), CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, vat_amt)
+                    net_amt = DbDec(dr.Item("net_amt"))
+                    vat_amt = DbDec(dr.Item("vat_amt"))
             End Select
             Try
                 Dim tempPath As String = System.IO.Path.GetTempPath()
