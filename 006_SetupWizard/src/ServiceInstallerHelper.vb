@@ -203,11 +203,7 @@ Public Class ServiceInstallerHelper
             Try
                 If String.IsNullOrWhiteSpace(exePath) Then Continue For
                 If IsServiceInstalled(serviceName) Then
-                    Try
-                        StopServiceIfRunning(serviceName, TimeSpan.FromSeconds(ServiceStopTimeoutSeconds))
-                    Catch ex As System.ServiceProcess.TimeoutException
-                        ' The service did not reach Stopped in time; its process is ended below.
-                    End Try
+                    StopServiceIfRunning(serviceName, TimeSpan.FromSeconds(ServiceStopTimeoutSeconds))
                 End If
                 ' Runs even when the service is not installed, so a leftover exe process is still
                 ' ended.
@@ -289,11 +285,7 @@ Public Class ServiceInstallerHelper
                 Return True
             End If
 
-            Try
-                StopServiceIfRunning(serviceName, wait)
-            Catch ex As System.ServiceProcess.TimeoutException
-                ' The service did not reach Stopped in time; its process is ended below.
-            End Try
+            StopServiceIfRunning(serviceName, wait)
 
             ' A PID of 0 means no process is left. A non-zero PID remains when the service is
             ' stopped but its process lives on, or when it does not accept a stop request.
@@ -319,9 +311,9 @@ Public Class ServiceInstallerHelper
     End Function
 
     ''' <summary>
-    ''' On a missing service, reading Status throws InvalidOperationException. WaitForStatus throws
-    ''' on timeout. Both propagate to the caller. A service that reports CanStop = False is left
-    ''' running.
+    ''' On a missing service, reading Status throws InvalidOperationException, which propagates to
+    ''' the caller. A service that does not reach Stopped in time is left to the caller, which ends
+    ''' its process. A service that reports CanStop = False is left running.
     ''' </summary>
     Private Shared Sub StopServiceIfRunning(serviceName As String, wait As TimeSpan)
         Using sc As New ServiceController(serviceName)
@@ -331,15 +323,19 @@ Public Class ServiceInstallerHelper
                 Return
             End If
 
-            If sc.Status = ServiceControllerStatus.StopPending Then
-                sc.WaitForStatus(ServiceControllerStatus.Stopped, wait)
-                Return
-            End If
+            Try
+                If sc.Status = ServiceControllerStatus.StopPending Then
+                    sc.WaitForStatus(ServiceControllerStatus.Stopped, wait)
+                    Return
+                End If
 
-            If sc.CanStop Then
-                sc.Stop()
-                sc.WaitForStatus(ServiceControllerStatus.Stopped, wait)
-            End If
+                If sc.CanStop Then
+                    sc.Stop()
+                    sc.WaitForStatus(ServiceControllerStatus.Stopped, wait)
+                End If
+            Catch ex As System.ServiceProcess.TimeoutException
+                ' The service did not reach Stopped in time; the caller ends its process.
+            End Try
         End Using
     End Sub
 
