@@ -293,7 +293,7 @@ Public NotInheritable Class CreateFilesProcessor
     End Sub
 
     ' A PE image whose header lacks the DLL flag is a program, not a library.
-    Private Shared Function IsExecutableImage(data As Byte()) As Boolean
+    Friend Shared Function IsExecutableImage(data As Byte()) As Boolean
         If data.Length < 64 OrElse data(0) <> &H4D OrElse data(1) <> &H5A Then Return False
         Dim peOffset As Integer = BitConverter.ToInt32(data, &H3C)
         If peOffset < 0 OrElse peOffset + 24 > data.Length Then Return False

@@ -312,7 +312,7 @@ Public Class frm_create_files
                     Continue While
                 End If
 
-                If Not TypeOf resourceObj Is Byte() OrElse IsExecutableImage(DirectCast(resourceObj, Byte())) Then
+                If Not TypeOf resourceObj Is Byte() OrElse CreateFilesProcessor.IsExecutableImage(DirectCast(resourceObj, Byte())) Then
                     Continue While
                 End If
 
@@ -399,14 +399,6 @@ Public Class frm_create_files
         Catch ex As UnauthorizedAccessException
             Return True ' Access denied
         End Try
-    End Function
-
-    ' A PE image whose header lacks the DLL flag is a program, not a library.
-    Private Function IsExecutableImage(data As Byte()) As Boolean
-        If data.Length < 64 OrElse data(0) <> &H4D OrElse data(1) <> &H5A Then Return False
-        Dim peOffset As Integer = BitConverter.ToInt32(data, &H3C)
-        If peOffset < 0 OrElse peOffset + 24 > data.Length Then Return False
-        Return (BitConverter.ToUInt16(data, peOffset + 22) And &H2000) = 0
     End Function
 
     Public Sub ExtractFile(resourceData As Byte(), fileName As String, Optional overwrite As Boolean = True)
