@@ -500,7 +500,7 @@ Namespace Controls
                     width = originalRight - x
             End Select
 
-            ApplyElementBounds(state.Element, x, y, width, height, False)
+            ApplyElementBounds(state.Element, x, y, width, height)
         End Sub
 
         Private Sub MoveElementsBy(elements As IEnumerable(Of LabelElement), dxMm As Decimal, dyMm As Decimal, snap As Boolean)
@@ -580,20 +580,13 @@ Namespace Controls
         End Sub
 
         ''' <summary>
-        ''' Applies bounds in a fixed order: snap, enforce minimum size, clip to the page, enforce
+        ''' Applies bounds in a fixed order: enforce minimum size, clip to the page, enforce
         ''' minimum size again, shift back inside, then round to 0.01 mm. Returns False and raises
         ''' nothing when the result equals the current bounds, so mouse moves with no real change
         ''' stay silent.
         ''' </summary>
-        Private Function ApplyElementBounds(element As LabelElement, x As Decimal, y As Decimal, width As Decimal, height As Decimal, snap As Boolean) As Boolean
+        Private Function ApplyElementBounds(element As LabelElement, x As Decimal, y As Decimal, width As Decimal, height As Decimal) As Boolean
             If element Is Nothing Then Return False
-
-            If snap AndAlso SnapToGrid Then
-                x = SnapMm(x)
-                y = SnapMm(y)
-                width = SnapMm(width)
-                height = SnapMm(height)
-            End If
 
             ' Lines may have zero width or height, so they can be horizontal or vertical. Every
             ' other element keeps at least MinimumElementSizeMm on both sides.

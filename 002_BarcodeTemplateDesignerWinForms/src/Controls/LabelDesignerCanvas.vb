@@ -722,7 +722,7 @@ Namespace Controls
                     newWidth = rightMm - x
             End Select
 
-            ApplyElementBounds(state.Element, x, y, newWidth, newHeight, False)
+            ApplyElementBounds(state.Element, x, y, newWidth, newHeight)
         End Sub
 
         Private Sub MoveElementsBy(ByVal elements As IEnumerable(Of LabelElement), ByVal dxMm As Decimal, ByVal dyMm As Decimal, ByVal snap As Boolean)
@@ -803,20 +803,13 @@ Namespace Controls
         End Sub
 
         ''' <summary>
-        ''' Order matters here: snap, enforce minimum size, clip to the page, enforce the minimum
-        ''' again, then shrink any oversized dimension and slide the element back inside. Returns
+        ''' Order matters here: enforce minimum size, clip to the page, enforce the minimum again,
+        ''' then shrink any oversized dimension and slide the element back inside. Returns
         ''' False and raises nothing when the rounded result equals the current bounds.
         ''' </summary>
-        Private Function ApplyElementBounds(ByVal element As LabelElement, ByVal x As Decimal, ByVal y As Decimal, ByVal newWidth As Decimal, ByVal newHeight As Decimal, ByVal snap As Boolean) As Boolean
+        Private Function ApplyElementBounds(ByVal element As LabelElement, ByVal x As Decimal, ByVal y As Decimal, ByVal newWidth As Decimal, ByVal newHeight As Decimal) As Boolean
             If element Is Nothing Then
                 Return False
-            End If
-
-            If snap AndAlso SnapToGrid Then
-                x = SnapMm(x)
-                y = SnapMm(y)
-                newWidth = SnapMm(newWidth)
-                newHeight = SnapMm(newHeight)
             End If
 
             ' Lines may be zero on one axis (a pure horizontal or vertical line), but not on both.
