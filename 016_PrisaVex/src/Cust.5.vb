@@ -445,7 +445,7 @@ END;"
             Dim emptyRow As DataRow = dt.NewRow()
             emptyRow("CountryID") = DBNull.Value
             emptyRow("NatCode") = DBNull.Value
-            emptyRow("Name") = If(selected_language = LanriDex.LanriDex.Language.English, "-- Select Country --", "-- اختر الدولة --")
+            emptyRow(dispField) = If(selected_language = LanriDex.LanriDex.Language.English, "-- Select Country --", "-- اختر الدولة --")
             dt.Rows.InsertAt(emptyRow, 0)
             cmbCountry.DataSource = dt
             cmbCountry.DisplayMember = dispField
