@@ -168,7 +168,7 @@ SELECT @salesDocs AS sales_docs, @posBills AS pos_bills, @subscriptions AS subsc
                 Exit Sub
             End If
 
-            Dim l2 As New Cus_List_Help
+            Using l2 As New Cus_List_Help
             If l2.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 clearall()
                 Load_Customer_Data(l2.Selected_Customer.Cells("code").Value.ToString)
@@ -179,6 +179,7 @@ SELECT @salesDocs AS sales_docs, @posBills AS pos_bills, @subscriptions AS subsc
                     txt_points.ReadOnly = True
                 End If
             End If
+            End Using
         Catch ex As SqlException
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
         End Try
@@ -381,15 +382,15 @@ SELECT @salesDocs AS sales_docs, @posBills AS pos_bills, @subscriptions AS subsc
                        "Please enter Customer CR number."), Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
                 txtCrno.Focus() : Return False
             End If
-            ' After trimming, the CR number must be exactly 10 digits. Fewer or more fail.
-            If Not Regex.IsMatch(txtCrno.Text.Trim(), "^\d{10}$") Then
+            ' After trimming, a CR number that is entered must be exactly 10 digits. Fewer or more fail.
+            If txtCrno.Text.Trim() <> "" AndAlso Not Regex.IsMatch(txtCrno.Text.Trim(), "^\d{10}$") Then
                 Code.MsgBox(If(Selected_language = LanriDex.LanriDex.Language.Arabic,
                        "رقم السجل التجاري غير صالح (10 أرقام).",
                        "Invalid CR number (10 digits)."), Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
                 txtCrno.Focus() : Return False
             End If
-            ' After trimming, the VAT number must be exactly 15 digits.
-            If Not Regex.IsMatch(txtVatRef.Text.Trim(), "^\d{15}$") Then
+            ' After trimming, a VAT number that is entered must be exactly 15 digits.
+            If txtVatRef.Text.Trim() <> "" AndAlso Not Regex.IsMatch(txtVatRef.Text.Trim(), "^\d{15}$") Then
                 Code.MsgBox(If(Selected_language = LanriDex.LanriDex.Language.Arabic,
                        "الرقم الضريبي غير صالح (15 رقمًا).",
                        "Invalid VAT number (15 digits)."), Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
