@@ -186,7 +186,7 @@ Partial Public Class Cust
         Try
 
             Using fb As New SaveFileDialog()
-                fb.Filter = "Excel File|*.xls"
+                fb.Filter = "Excel File|*.xlsx"
                 fb.Title = "Save an Excel File"
                 fb.AddExtension = True
                 fb.OverwritePrompt = True
@@ -221,8 +221,9 @@ LEFT JOIN acc_master AS am
                             ds.Tables.Add("customer_export")
                             da.Fill(ds.Tables("customer_export"))
 
-                            If ExportDataTableToExcel_OpenXml(ds.Tables("customer_export"), fb.FileName) Then
-                                MsgBox("Export completed successfully", , , MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
+                            If Not ExportDataTableToExcel_OpenXml(ds.Tables("customer_export"), fb.FileName) Then
+                                MsgBox("Export failed", MsgBoxStyle.Critical, "ToolStripButton1_Click_1")
+                                Exit Sub
                             End If
 
                         End Using
@@ -230,8 +231,8 @@ LEFT JOIN acc_master AS am
 
                 End Using
 
-                ' Shown whenever no exception occurs, whatever the exporter returned; if the
-                ' connection is Nothing the handler exits before this.
+                ' Shown only when the exporter succeeded; if the connection is Nothing or the
+                ' export failed the handler exits before this.
                 MsgBox("Export process completed successfully", MsgBoxStyle.Information, "ToolStripButton1_Click_1")
             End Using
 
