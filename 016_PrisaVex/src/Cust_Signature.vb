@@ -9,6 +9,7 @@ Public Class Cust_Signature
     Public Function Clear()
         graphObj = Graphics.FromImage(Me.Img)
         graphObj.Clear(Color.White)
+        graphObj.Dispose()
         Invalidate()
     End Function
     Private _Img As New Bitmap(350, 350)
@@ -25,7 +26,9 @@ Public Class Cust_Signature
         SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         SetStyle(ControlStyles.ResizeRedraw, True)
         SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
+        Dim oldImg As Bitmap = Img
         Img = New Bitmap(Me.Width, Me.Height)
+        oldImg.Dispose()
     End Sub
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
@@ -42,9 +45,11 @@ Public Class Cust_Signature
 
     Private _lastLoc As Point
     Private Sub paintCurrentPosition(ByVal loc As Point, ByVal thickness As Integer, ByVal colorPen As Color)
-        Dim sBrush As SolidBrush = New SolidBrush(colorPen)
-        graphObj = Graphics.FromImage(Me.Img)
-        graphObj.DrawLine(New Pen(sBrush, thickness), _lastLoc, loc)
+        Using sBrush As SolidBrush = New SolidBrush(colorPen), sPen As New Pen(sBrush, thickness)
+            graphObj = Graphics.FromImage(Me.Img)
+            graphObj.DrawLine(sPen, _lastLoc, loc)
+            graphObj.Dispose()
+        End Using
         _lastLoc = loc
     End Sub
     Private graphObj As Graphics
@@ -57,7 +62,11 @@ Public Class Cust_Signature
     Private Sub Cust_Signature_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
         ' Resizing discards the drawing, and the new bitmap starts transparent, so Clear fills it
         ' white.
-        Img = New Bitmap(Me.Width, Me.Height)
-        Clear()
+        If Me.Width > 0 AndAlso Me.Height > 0 Then
+            Dim oldImg As Bitmap = Img
+            Img = New Bitmap(Me.Width, Me.Height)
+            oldImg.Dispose()
+            Clear()
+        End If
     End Sub
 End Class

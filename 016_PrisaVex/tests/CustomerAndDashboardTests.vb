@@ -1,0 +1,18 @@
+Imports System.Drawing
+
+''' <summary>
+''' The customer signature pad, the jewellery dashboard's tiles, and dates as users type them.
+''' </summary>
+Public Class CustomerAndDashboardTests
+
+    <Fact>
+    Public Sub SignatureSurvivesShrinkingToNothing()
+        Using pad As New Cust_Signature With {.Size = New Size(100, 50)}
+            pad.Size = New Size(0, 50)
+            pad.Size = New Size(100, 50)
+            Assert.Equal(100, pad.Img.Width)
+            Assert.Equal(Color.White.ToArgb(), pad.Img.GetPixel(50, 25).ToArgb())
+        End Using
+    End Sub
+
+End Class
