@@ -140,12 +140,15 @@ Public Class Damage_issue
             cmd.Parameters.AddWithValue("@doc_ref", doc)
             cmd.Parameters.AddWithValue("@doc_type", doc_type)
             Dim da As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(cmd)
-            da.Fill(dst_doc, "SO_IN_HEADER")
-            SqlClient.SqlConnection.ClearAllPools()
-            con_temp.Close()
-            con_temp.Dispose()
-            cmd.Dispose()
-            da.Dispose()
+            Try
+                da.Fill(dst_doc, "SO_IN_HEADER")
+            Finally
+                SqlClient.SqlConnection.ClearAllPools()
+                con_temp.Close()
+                con_temp.Dispose()
+                cmd.Dispose()
+                da.Dispose()
+            End Try
             If dst_doc.Tables(0).Rows.Count > 0 Then
                 Dim r As DataRow =
                                      dst_doc.Tables(0).Rows(0)
@@ -159,6 +162,9 @@ Public Class Damage_issue
                         If GetRights("delete_posted_DI") Then
                             Button1.Enabled = True
                         End If
+                    Case Else
+                        Button10.Enabled = True
+                        Button1.Enabled = True
                 End Select
 
                 doc_trn = r("trn")
@@ -446,6 +452,10 @@ Public Class Damage_issue
             ' Runs on success and failure; the transaction is always released here.
             If Not IsNothing(doc_Transactions) Then
                 doc_Transactions.Dispose()
+            End If
+            If Not IsNothing(con) Then
+                con.Close()
+                con.Dispose()
             End If
 
             GC.Collect()

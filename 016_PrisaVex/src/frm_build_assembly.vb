@@ -236,6 +236,9 @@ Public Class frm_build_assembly
                             Me.Button10.Enabled = False
                             Me.Button1.Enabled = False
                             If GetRights("delete_posted_assembly_document", False) Then Me.Button1.Enabled = True
+                        Case Else
+                            Me.Button10.Enabled = True
+                            Me.Button1.Enabled = True
                     End Select
                     txt_doc_ref.Text = .Item("doc_ref")
                     txt_other_ref.Text = .Item("cust_ref")
