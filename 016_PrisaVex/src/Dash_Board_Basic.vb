@@ -111,16 +111,16 @@ END) as vat_amount,isnull(payment_acc_ref,'') as payment_acc_ref,isnull((select 
         If IsNumeric(vl) Then
 
             Select Case Abs(vl)
-                Case 1000 To 1000000
-                    If Abs(vl) > 1000 Then
-
-                        value = Fix(vl / 1000) & "K"
-                    End If
-
-                Case Is > 1000000
+                Case Is >= 1000000
                     If Abs(vl) > 1000 Then
 
                         value = Fix(vl / 1000000) & "M"
+                    End If
+
+                Case Is >= 1000
+                    If Abs(vl) >= 1000 Then
+
+                        value = Fix(vl / 1000) & "K"
                     End If
                 Case Else
                     value = Fix(vl)
@@ -221,13 +221,13 @@ END) as vat_amount from po_po_header where isnull(status,'P') ='P'  and doc_type
     End Sub
 
     Private Sub lbl_invoice_count_TextChanged(sender As Object, e As EventArgs) Handles lbl_sales_count.TextChanged
-        If IsNumeric(btn_total_sales.Text) Then
+        If IsNumeric(lbl_sales_count.Text) Then
 
-            If btn_total_sales.Text > 1000 Then
+            If lbl_sales_count.Text > 1000 Then
 
-                btn_total_sales.Text = "#" & Fix(btn_total_sales.Text / 1000) & "K"
+                lbl_sales_count.Text = "#" & Fix(lbl_sales_count.Text / 1000) & "K"
             Else
-                btn_total_sales.Text = "#" & btn_total_sales.Text
+                lbl_sales_count.Text = "#" & lbl_sales_count.Text
             End If
 
         End If
@@ -469,11 +469,12 @@ END) as vat_amount from po_po_header where isnull(status,'P') ='P'  and doc_type
     ''' screen.
     ''' </summary>
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
-        Dim bitMap As Bitmap = New Bitmap(e.PageBounds.Width, e.PageBounds.Height)
-        Me.DrawToBitmap(bitMap, e.PageBounds)
-        e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
-        e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-        e.Graphics.DrawImage(bitMap, e.PageBounds)
+        Using bitMap As Bitmap = New Bitmap(e.PageBounds.Width, e.PageBounds.Height)
+            Me.DrawToBitmap(bitMap, e.PageBounds)
+            e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
+            e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
+            e.Graphics.DrawImage(bitMap, e.PageBounds)
+        End Using
     End Sub
 
     Private Sub lbl_purchase_count_Click(sender As Object, e As EventArgs) Handles btn_purchase_amount.Click, lbl_purchase_count.Click

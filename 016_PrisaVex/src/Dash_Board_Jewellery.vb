@@ -212,11 +212,11 @@ WHERE SO_IN_HEADER.doc_type IN ('IN')
     End Sub
 
     Private Sub lbl_invoice_count_TextChanged(sender As Object, e As EventArgs) Handles lbl_sales_count.TextChanged
-        If IsNumeric(btn_total_sales.Text) Then
-            If btn_total_sales.Text > 1000 Then
-                btn_total_sales.Text = "#" & Fix(btn_total_sales.Text / 1000) & "K"
+        If IsNumeric(lbl_sales_count.Text) Then
+            If lbl_sales_count.Text > 1000 Then
+                lbl_sales_count.Text = "#" & Fix(lbl_sales_count.Text / 1000) & "K"
             Else
-                btn_total_sales.Text = "#" & btn_total_sales.Text
+                lbl_sales_count.Text = "#" & lbl_sales_count.Text
             End If
         End If
     End Sub

@@ -15,4 +15,12 @@ Public Class CustomerAndDashboardTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub JewelleryDashboardSalesAmountTileKeepsItsAmount()
+        Using dash As New Dash_Board_Jewellery
+            Assert.Equal("0", dash.btn_total_sales.Text)
+            Assert.Equal("#", dash.lbl_sales_count.Text)
+        End Using
+    End Sub
+
 End Class
