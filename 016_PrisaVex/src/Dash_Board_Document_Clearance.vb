@@ -1,8 +1,9 @@
 Imports System.Data.SqlClient
 Public Class Dash_Board_Document_Clearance
     Public Sub Load_status()
+        Dim cn As SqlConnection = Nothing
         Try
-            Dim cn As SqlConnection = GetConnection(60)
+            cn = GetConnection(60)
             Dim sql As String
             sql = "select * from dc_tran_status_master ;"
             Dim cmd As New SqlCommand(sql, cn)
@@ -23,6 +24,11 @@ Public Class Dash_Board_Document_Clearance
         Catch ex As Exception
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
 
+        Finally
+            If cn IsNot Nothing Then
+                cn.Close()
+                cn.Dispose()
+            End If
         End Try
     End Sub
     Public Sub load_history()
@@ -121,12 +127,13 @@ FROM     dc_tran_master INNER JOIN
         Get_Customer_Info(txt_cust_code.Text, True)
     End Sub
     Function Get_Customer_Info(ByVal codee As String, ByVal refill As Boolean) As Boolean
+        Dim cn As SqlConnection = Nothing
         Try
             ' Tag and name are cleared first, so a code that is not found leaves no customer row
             ' and a blank name. Tag holds the found DataRow, including balance.
             txt_cust_code.Tag = Nothing
             txt_cust_name.Text = ""
-            Dim cn As SqlConnection = GetConnection(60)
+            cn = GetConnection(60)
             Dim sql As String
             sql = "select *,(select balance from acc_master where acc_master.acc_ref=cust_master.acc_ref) as balance from cust_master  where code=@code;"
             Dim cmd As New SqlCommand(sql, cn)
@@ -145,6 +152,11 @@ FROM     dc_tran_master INNER JOIN
         Catch ex As SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
 
+        Finally
+            If cn IsNot Nothing Then
+                cn.Close()
+                cn.Dispose()
+            End If
         End Try
         Return False
     End Function
@@ -359,7 +371,7 @@ FROM     dc_tran_master INNER JOIN
                 ' The customer text shown in the track form comes from the first selected row
                 ' only.
                 Dim customer As String = r.Cells("cust_code").Value & " " & r.Cells("Customer").Value
-                Dim transactions As String
+                Dim transactions As String = Convert.ToString(r.Cells("Service").Value)
                 Dim tran_id As Integer
                 Dim form As New frm_dc_add_track
                 form.txt_customer.Text = customer
