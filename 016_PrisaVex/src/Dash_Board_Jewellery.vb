@@ -181,7 +181,7 @@ WHERE SO_IN_HEADER.doc_type IN ('IN')
                     End If
 
                     ' If same date then don`t show date in grid
-                    If FromDate() = ToDate() Then
+                    If Not blnvl AndAlso FromDate() = ToDate() Then
                         If DataGridView1.Columns.Contains("InvoiceDate") Then
                             DataGridView1.Columns("InvoiceDate").Visible = False
                         End If
@@ -310,11 +310,12 @@ WHERE SO_IN_HEADER.doc_type IN ('IN')
     ''' </summary>
     Private Sub PrintDocument1_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         ' Draw the control onto the page
-        Dim bmp As New Bitmap(e.PageBounds.Width, e.PageBounds.Height)
+        Using bmp As New Bitmap(e.PageBounds.Width, e.PageBounds.Height)
         Me.DrawToBitmap(bmp, e.PageBounds)
         e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
         e.Graphics.DrawImage(bmp, e.PageBounds)
+        End Using
     End Sub
 
     ''' <summary>
@@ -374,7 +375,12 @@ WHERE SO_IN_HEADER.doc_type IN ('IN')
             doc = DataGridView1.Rows(e.RowIndex).Cells("Invoice_No").Value
             Dim frm_new_invioce As New SalesInvoice2
             Call frm_new_invioce.Show()
-            Call frm_new_invioce.load_document(doc)
+            Try
+                Call frm_new_invioce.load_document(doc)
+            Catch ex As Exception
+                frm_new_invioce.Close()
+                MessageBox.Show(ex.Message)
+            End Try
         Catch
             Return
         End Try
@@ -385,13 +391,14 @@ WHERE SO_IN_HEADER.doc_type IN ('IN')
     ''' reruns Apply for that item.
     ''' </summary>
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        Dim frm As New frm_find_jewllery_item()
+        Using frm As New frm_find_jewllery_item()
         If frm.ShowDialog() = DialogResult.OK Then
             If frm.Grid.SelectedRows.Count > 0 Then
                 txt_item_code.Text = frm.Grid.SelectedRows(0).Cells("product_no").Value
                 txt_item_name.Text = mycon.IsNull(frm.Grid.SelectedRows(0).Cells("name").Value, "")
             End If
         End If
+        End Using
     End Sub
 
     ''' <summary>
