@@ -96,7 +96,8 @@ Public Module DateCultureHelper
         ' patterns.
         Dim normalized As String = raw.Replace("-", "/").Replace(".", "/").Trim()
         ' When the separators and spaces are removed, six or eight digits are read positionally as
-        ' ddMMyy or ddMMyyyy. Other lengths go on to the pattern list.
+        ' ddMMyy or ddMMyyyy. Other lengths, and digits that do not read that way, go on to the
+        ' pattern list.
         Dim digitsOnly As String = normalized.Replace("/", "").Replace(" ", "")
 
         If digitsOnly.Length = 6 AndAlso IsNumeric(digitsOnly) Then
@@ -106,32 +107,26 @@ Public Module DateCultureHelper
             Dim year As Integer
 
             ' Two-digit year pivot: 01-49 gives 2001-2049 and 50-99 gives 1950-1999. For example,
-            ' 050324 becomes 05/03/2024. A year of 00 is rejected.
+            ' 050324 becomes 05/03/2024. A year of 00 is not read this way.
             If yearShort > 0 AndAlso yearShort <= 49 Then
                 year = 2000 + yearShort
             ElseIf yearShort > 49 Then
                 year = 1900 + yearShort
-            Else
-                Return False
             End If
 
             ' Rebuilding the text and parsing it exactly checks the day and month ranges, so
             ' 310224 fails because 31/02 does not exist.
             Dim candidate As String = day.ToString("00") & "/" & month.ToString("00") & "/" & year.ToString("0000")
-            If Date.TryParseExact(candidate, InputDateFormat, EnglishGregorianCulture, DateTimeStyles.None, parsedDate) Then
+            If year > 0 AndAlso Date.TryParseExact(candidate, InputDateFormat, EnglishGregorianCulture, DateTimeStyles.None, parsedDate) Then
                 Return IsSqlDateSupported(parsedDate)
             End If
-
-            Return False
         End If
 
         If digitsOnly.Length = 8 AndAlso IsNumeric(digitsOnly) Then
             Dim candidate As String = digitsOnly.Substring(0, 2) & "/" & digitsOnly.Substring(2, 2) & "/" & digitsOnly.Substring(4, 4)
-            If Date.TryParseExact(candidate, InputDateFormat, EnglishGregorianCulture, DateTimeStyles.None, parsedDate) Then
-                Return IsSqlDateSupported(parsedDate)
+            If Date.TryParseExact(candidate, InputDateFormat, EnglishGregorianCulture, DateTimeStyles.None, parsedDate) AndAlso IsSqlDateSupported(parsedDate) Then
+                Return True
             End If
-
-            Return False
         End If
 
         Dim formats As String() = {
@@ -146,7 +141,7 @@ Public Module DateCultureHelper
             "dd MMMM yyyy",
             "d MMM yyyy",
             "d MMMM yyyy",
-            "yyyy-MM-dd"
+            "yyyy/MM/dd"
         }
 
         ' The time of day is dropped here and in the fallback below, so callers always get

@@ -23,4 +23,15 @@ Public Class CustomerAndDashboardTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UserDateReadsSingleDigitDayMonthAndYearFirstDates()
+        Dim d As Date
+        Assert.True(DateCultureHelper.TryParseUserDate("5/3/2024", d))
+        Assert.Equal(New Date(2024, 3, 5), d)
+        Assert.True(DateCultureHelper.TryParseUserDate("2024-03-05", d))
+        Assert.Equal(New Date(2024, 3, 5), d)
+        Assert.True(DateCultureHelper.TryParseUserDate("2011-03-05", d))
+        Assert.Equal(New Date(2011, 3, 5), d)
+    End Sub
+
 End Class
