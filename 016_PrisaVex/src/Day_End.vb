@@ -83,6 +83,7 @@ Public Class Day_End
         Dim err_no As Integer
         flg = False
 
+        Dim cn As SqlClient.SqlConnection = Nothing
         Try
             x = False
             flg = False
@@ -91,7 +92,7 @@ Public Class Day_End
             ' earlier call.
             shift_id = 0 : shift_date = Nothing : shift_time = Nothing
 
-            Dim cn As SqlClient.SqlConnection = GetConnection(60)
+            cn = GetConnection(60)
 
             Dim sql As String = "select * from DAY_END_MASTER where pos_id=@pos_id and status<>'C';"
             Dim cmd As New SqlClient.SqlCommand(sql, cn)
@@ -134,6 +135,7 @@ Public Class Day_End
             GC.Collect()
             Return x
         Catch ex As Exception
+            If cn IsNot Nothing Then cn.Dispose()
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             Exit Function
         End Try
@@ -196,6 +198,7 @@ Public Class Day_End
                 ' result is checked and before day_end_report runs.
                 current_shift_date = CDate(shift_date)
                 conn.Close()
+                dr1.Close() : dr1.Dispose()
 
                 If Not IsDBNull(cmd_pr3.Parameters(0).Value) Then
                     Select Case cmd_pr3.Parameters(0).Value
@@ -258,9 +261,10 @@ Public Class Day_End
     ''' from a list. If the user cancels the picker, only printing is skipped; the day stays closed.
     ''' </summary>
     Public Sub day_end_report()
+        Dim x As frm_pos_summary_sales_report = Nothing
         Try
 
-            Dim x As New frm_pos_summary_sales_report
+            x = New frm_pos_summary_sales_report
             ' From and to are both set to the closed day, so the summary covers exactly that day.
             x.MaskedTextBox1.Text = current_shift_date
             x.MaskedTextBox2.Text = current_shift_date
@@ -280,6 +284,7 @@ Public Class Day_End
                     prtSet.PrinterName = _frm_printer_list.ListBox1.SelectedItem
                 Else
                     MsgBox("Day Closed Successfully Without Printing, please Setup default printer parameter,there is no printer selected to print!", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                    x.Dispose()
                     Exit Sub
                 End If
             End If
@@ -302,6 +307,7 @@ Public Class Day_End
 
 
         Catch ex As Exception
+            If x IsNot Nothing Then x.Dispose()
             MsgBox(Convert.ToString(ex.Message), Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
