@@ -554,7 +554,7 @@ Public Class DeliveryCustomerDialog
                     filterText.Replace("'", "''"))
             Dim dtFiltered = v.ToTable()
             cmbCountry.DataSource = dtFiltered
-            cmbCountry.DisplayMember = "name"
+            cmbCountry.DisplayMember = If(default_language_master_id = 1, "name", "arName")
             cmbCountry.ValueMember = "code"
             cmbCountry.DroppedDown = True
             ' Rebinding replaces the text and the caret, so both are put back to let typing
@@ -704,12 +704,12 @@ Public Class DeliveryCustomerDialog
                     Else
                         txtMobile.Text = ""
                     End If
+                    Dim billCustomer As CustomerMaster = selectedBill.Customer
                     FindCustomer()
-                    ' When the mobile matched, FindCustomer has already replaced
-                    ' selectedBill.Customer, so this reads the database record's first address;
-                    ' otherwise it reads the bill's own.
-                    If selectedBill.Customer.Addresses IsNot Nothing AndAlso selectedBill.Customer.Addresses.Count > 0 Then
-                        Dim addr = selectedBill.Customer.Addresses(0)
+                    ' FindCustomer may replace selectedBill.Customer with the database record, so
+                    ' the bill's own customer is kept beforehand and its first address is read.
+                    If billCustomer.Addresses IsNot Nothing AndAlso billCustomer.Addresses.Count > 0 Then
+                        Dim addr = billCustomer.Addresses(0)
                         If addr IsNot Nothing Then
                             cmbFullAdress.SelectedValue = addr.AddressCode
                         End If
@@ -762,11 +762,13 @@ Public Class DeliveryCustomerDialog
                 Dim txt As String = combo.GetItemText(combo.Items(e.Index))
 
                 ' Define font with increased size
-                Dim itemFont As New Font("Segoe UI", 12, FontStyle.Regular) ' Increase size here
-                Dim textBrush As Brush = New SolidBrush(Color.Black)
+                Using itemFont As New Font("Segoe UI", 12, FontStyle.Regular) ' Increase size here
+                    Using textBrush As Brush = New SolidBrush(Color.Black)
 
-                ' Draw text
-                e.Graphics.DrawString(txt, itemFont, textBrush, e.Bounds)
+                        ' Draw text
+                        e.Graphics.DrawString(txt, itemFont, textBrush, e.Bounds)
+                    End Using
+                End Using
             End If
 
             ' Draw focus rectangle (optional)
@@ -787,10 +789,11 @@ Public Class DeliveryCustomerDialog
             Dim combo As ComboBox = DirectCast(sender, ComboBox)
             Dim txt As String = combo.GetItemText(combo.Items(e.Index))
 
-            Dim itemFont As New Font("Segoe UI", 12, FontStyle.Regular)
+            Using itemFont As New Font("Segoe UI", 12, FontStyle.Regular)
 
-            Using textBrush As Brush = New SolidBrush(e.ForeColor)
-                e.Graphics.DrawString(txt, itemFont, textBrush, e.Bounds)
+                Using textBrush As Brush = New SolidBrush(e.ForeColor)
+                    e.Graphics.DrawString(txt, itemFont, textBrush, e.Bounds)
+                End Using
             End Using
 
             e.DrawFocusRectangle()
