@@ -89,7 +89,7 @@ Public Class DeliveryNote
                 ClearCurrent = False
             End If
 
-            Dim cnSt As SqlConnection = Code.GetConnection(60)
+            Using cnSt As SqlConnection = Code.GetConnection(60)
             Dim cmSt As SqlCommand
             Dim strSt As String = "SELECT        a.EMAIL, a.price_list, a.NAME, a.ADDRESS, a.TEL, a.MOBILE, a.CURR, a.Payterm, b.Rate, a.Shipping, a.CODE FROM            cust_master AS a LEFT OUTER JOIN                          Curr_Master AS b ON a.CURR = b.Code WHERE   a.code=@code"
 
@@ -122,6 +122,7 @@ Public Class DeliveryNote
                     Return False
                 End If
             End If
+            End Using
         Catch ex As SqlException
 
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
@@ -248,6 +249,9 @@ Public Class DeliveryNote
                             If Code.GetRights("delete_posted_dt", False) Then
                                 Button1.Enabled = True
                             End If
+                        Case Else
+                            Button10.Enabled = True
+                            Button1.Enabled = True
                     End Select
 
                     ' Keeps the branch stored on the note, so saving it again writes to that
@@ -340,8 +344,8 @@ Public Class DeliveryNote
 
                 For Each rw2 In usr_sales1.dst_doc.Tables("items").Select("barcode<>''")
 
-                    ' Lines with no from_trn keep the prices already in the grid.
-                    If mycon.IsNull(rw2.Item("from_trn"), "") = "" Then
+                    ' Lines with no from_trn, or with no receipt details, keep the prices already in the grid.
+                    If mycon.IsNull(rw2.Item("from_trn"), "") = "" OrElse grn_gr Is Nothing Then
 
                     Else
                         rst = grn_gr.Select("trn=" & rw2.Item("from_trn"))
@@ -366,11 +370,13 @@ Public Class DeliveryNote
             ' The receipt's supp_ref holds the sales document ref whose so_so_detail lines are
             ' returned.
             Dim sqlQuery As String = "select * from so_so_detail where doc_ref = (select supp_ref from po_grn_header where po_grn_header.doc_ref=@doc_ref) ;"
-            Dim cmd As New SqlClient.SqlCommand(sqlQuery, Code.GetConnection(60))
-            cmd.Parameters.AddWithValue("@doc_ref", grn_ref)
-            Dim dt As New DataTable
-            dt.Load(cmd.ExecuteReader)
-            Return dt
+            Using cn As SqlConnection = Code.GetConnection(60)
+                Dim cmd As New SqlClient.SqlCommand(sqlQuery, cn)
+                cmd.Parameters.AddWithValue("@doc_ref", grn_ref)
+                Dim dt As New DataTable
+                dt.Load(cmd.ExecuteReader)
+                Return dt
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
@@ -430,17 +436,19 @@ Public Class DeliveryNote
     Public Function Get_Emp_name(ByVal empcode As String) As String
         Try
             Dim strSt As String = "select * from HR_EMPLOYEE where emp_no=@emp_no"
-            Dim cm As New SqlCommand(strSt, GetConnection(60))
-            cm.CommandType = CommandType.Text
-            cm.Parameters.AddWithValue("@emp_no", If(empcode, ""))
-            Dim dt As New DataTable
-            dt.Load(cm.ExecuteReader)
+            Using cn As SqlConnection = GetConnection(60)
+                Dim cm As New SqlCommand(strSt, cn)
+                cm.CommandType = CommandType.Text
+                cm.Parameters.AddWithValue("@emp_no", If(empcode, ""))
+                Dim dt As New DataTable
+                dt.Load(cm.ExecuteReader)
 
-            If dt.Rows.Count > 0 Then
-                Return dt.Rows(0)("fullname")
-            Else
-                Return Nothing
-            End If
+                If dt.Rows.Count > 0 Then
+                    Return dt.Rows(0)("fullname")
+                Else
+                    Return Nothing
+                End If
+            End Using
         Catch ex As Exception
             MsgBox(ex, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
