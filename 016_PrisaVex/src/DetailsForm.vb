@@ -29,11 +29,11 @@ Public Class DetailsForm
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        ' SetText throws on empty text, so with no invoice loaded this fails.
-        My.Computer.Clipboard.SetText(txtXml.Text)
+        ' SetText throws on empty text, so nothing is copied when no invoice is loaded.
+        If Not String.IsNullOrEmpty(txtXml.Text) Then My.Computer.Clipboard.SetText(txtXml.Text)
     End Sub
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        My.Computer.Clipboard.SetText(txtQrValue.Text)
+        If Not String.IsNullOrEmpty(txtQrValue.Text) Then My.Computer.Clipboard.SetText(txtQrValue.Text)
 
     End Sub
 
@@ -52,7 +52,7 @@ Public Class DetailsForm
             End If
         Catch ex As Exception
             RichTextBox1.Text = "خطأ أثناء تحليل JSON: " & ex.Message
-            RichTextBox1.Text = jsonString
+            RichTextBox1.AppendText(vbCrLf & jsonString)
         End Try
     End Sub
 
@@ -76,7 +76,7 @@ Public Class DetailsForm
                 For Each msg As Dictionary(Of String, Object) In validationResults("infoMessages")
                     ' Each message needs both category and message keys. A missing key jumps to
                     ' the fixed error RTF.
-                    formattedText &= "\tab \b " & msg("category") & ":\b0 " & msg("message") & "\par"
+                    formattedText &= "\tab \b " & EscapeRtf(msg("category")) & ":\b0 " & EscapeRtf(msg("message")) & "\par"
                 Next
             End If
 
@@ -84,7 +84,7 @@ Public Class DetailsForm
             If validationResults.ContainsKey("warningMessages") Then
                 formattedText &= "\cf3\b Warning Messages:\b0\par" ' اللون الأصفر (أكثر قتامة)
                 For Each msg As Dictionary(Of String, Object) In validationResults("warningMessages")
-                    formattedText &= "\tab \b " & msg("category") & ":\b0 " & msg("message") & "\par"
+                    formattedText &= "\tab \b " & EscapeRtf(msg("category")) & ":\b0 " & EscapeRtf(msg("message")) & "\par"
                 Next
             End If
 
@@ -92,7 +92,7 @@ Public Class DetailsForm
             If validationResults.ContainsKey("errorMessages") AndAlso validationResults("errorMessages").Count > 0 Then
                 formattedText &= "\cf4\b Error Messages:\b0\par" ' اللون الأحمر
                 For Each msg As Dictionary(Of String, Object) In validationResults("errorMessages")
-                    formattedText &= "\tab \b " & msg("category") & ":\b0 " & msg("message") & "\par"
+                    formattedText &= "\tab \b " & EscapeRtf(msg("category")) & ":\b0 " & EscapeRtf(msg("message")) & "\par"
                 Next
             Else
                 formattedText &= "\cf1\b No Errors Found\b0\par"
@@ -103,8 +103,24 @@ Public Class DetailsForm
             Return formattedText
         Catch ex As Exception
             ' إذا فشل التحويل، إرجاع رسالة خطأ
-            Return "{\rtf1\ansi\deff0\fs20 خطأ أثناء تحليل JSON}"
+            Return "{\rtf1\ansi\deff0\uc1\fs20 " & EscapeRtf("خطأ أثناء تحليل JSON") & "}"
         End Try
+    End Function
+
+    Friend Shared Function EscapeRtf(ByVal value As Object) As String
+        Dim sb As New System.Text.StringBuilder()
+        For Each c As Char In Convert.ToString(value)
+            Dim code As Integer = AscW(c)
+            If c = "\"c OrElse c = "{"c OrElse c = "}"c Then
+                sb.Append("\"c).Append(c)
+            ElseIf code > 127 Then
+                If code > 32767 Then code -= 65536
+                sb.Append("\u").Append(code).Append("?"c)
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString()
     End Function
 
     ''' <summary>

@@ -427,14 +427,14 @@ Public Class ZatcaLogDisplay
         If inv.response?.validationResults?.warningMessages IsNot Nothing Then
             rtf.AppendLine("\b\cf3 Warnings:\b0\par")
             For Each w In inv.response.validationResults.warningMessages
-                rtf.AppendLine($"- {w.message}\par")
+                rtf.AppendLine($"- {DetailsForm.EscapeRtf(w.message)}\par")
             Next
         End If
 
         If inv.response?.validationResults?.errorMessages IsNot Nothing Then
             rtf.AppendLine("\b\cf4 Errors:\b0\par")
             For Each er In inv.response.validationResults.errorMessages
-                rtf.AppendLine($"- {er.message}\par")
+                rtf.AppendLine($"- {DetailsForm.EscapeRtf(er.message)}\par")
             Next
         End If
 
