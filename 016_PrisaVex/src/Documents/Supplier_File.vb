@@ -102,6 +102,7 @@ Public Class Supplier_File
             Catch exx As SqlClient.SqlException
                 Code.MsgBox("Update_Supplier" & exx.StackTrace, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             End Try
+            Throw
         Finally
             Me.Finalize()
 
