@@ -19,6 +19,9 @@ Public Class EnqStock_in_Hand
 
     End Sub
     Sub load_locations()
+        Dim cn As SqlConnection = Nothing
+        Dim cmd As SqlCommand = Nothing
+        Dim da As SqlDataAdapter = Nothing
 
         Try
 
@@ -26,12 +29,12 @@ Public Class EnqStock_in_Hand
                 Exit Sub
             End If
             Dim ds As New DataSet
-            Dim cn As SqlConnection = GetConnection(60)
+            cn = GetConnection(60)
             Dim str As String = "select code,name from sc_loc where branch_code=@branch_code;"
-            Dim cmd As New SqlCommand(str, cn)
+            cmd = New SqlCommand(str, cn)
             cmd.Parameters.AddWithValue("@branch_code", cmb_branch.SelectedValue)
             cmd.CommandType = CommandType.Text
-            Dim da As New SqlDataAdapter(cmd)
+            da = New SqlDataAdapter(cmd)
             da.Fill(ds, "sc_loc")
             ' An empty branch means "All". An "All" row with an empty code is added so cmb_loc can
             ' offer it. Button2 turns that empty code into null, so the query matches every
@@ -53,6 +56,9 @@ Public Class EnqStock_in_Hand
             da.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            If cn IsNot Nothing Then cn.Dispose()
+            If cmd IsNot Nothing Then cmd.Dispose()
+            If da IsNot Nothing Then da.Dispose()
         End Try
 
     End Sub
@@ -161,7 +167,7 @@ Public Class EnqStock_in_Hand
 
             If val.validateall(sizename, "size_master", "name", "CODE='" & Replace(SSIZE.Text, "'", "''") & "'", "Wrong Size Code") = False Then
                 SSIZE.Text = ""
-                SSIZE.Text = ""
+                sizename.Text = ""
             End If
         Else
             sizename.Text = ""
@@ -199,6 +205,8 @@ Public Class EnqStock_in_Hand
 
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Dim cn As SqlConnection = Nothing
+        Dim cmd As SqlCommand = Nothing
         Try
 
             ' SelectedValue is Nothing when cmb_loc has no list or no selection. The query is not
@@ -207,7 +215,7 @@ Public Class EnqStock_in_Hand
                 MsgBox("Please,select inventoryModule", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
-            Dim cn As SqlConnection = GetConnection(60)
+            cn = GetConnection(60)
             Dim str1 As String
             ' Empty filters become null, so isnull(@x, column) compares the column with itself and
             ' the filter drops out. For example, @item = '' lists every item in the chosen
@@ -221,7 +229,7 @@ Public Class EnqStock_in_Hand
             str1 = str1 & " from sc_qty a,sc_mast b, sc_loc c where  a.item_code=b.code and a.locn=c.code and b.code=isnull(@item,b.code) and a.locn=isnull(@loc,a.locn) order by c.name "
 
 
-            Dim cmd As New SqlCommand(str1, cn)
+            cmd = New SqlCommand(str1, cn)
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@brand", brand.Text)
             cmd.Parameters.AddWithValue("@size", SSIZE.Text)
@@ -256,6 +264,9 @@ Public Class EnqStock_in_Hand
 
         Catch ex As SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
+            If cmd IsNot Nothing Then cmd.Dispose()
         End Try
     End Sub
     Private Sub DataGridView1_CellContentDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentDoubleClick
