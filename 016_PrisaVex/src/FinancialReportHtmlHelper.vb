@@ -70,8 +70,8 @@ Public Module FinancialReportHtmlHelper
         sb.AppendLine("<div class='band'>")
         sb.AppendLine("<div class='title'>" & HtmlEncode(companyName) & " - " & HtmlEncode(reportTitle) & "</div>")
         sb.AppendLine("<div class='meta'>" & HtmlEncode(L("Date Range", "الفترة")) & ": " &
-                      fromDate.ToString("yyyy-MM-dd") & " to " & toDate.ToString("yyyy-MM-dd") &
-                      " | " & HtmlEncode(L("Generated", "تاريخ الإصدار")) & ": " & Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & "</div>")
+                      fromDate.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) & " to " & toDate.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) &
+                      " | " & HtmlEncode(L("Generated", "تاريخ الإصدار")) & ": " & Date.Now.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "</div>")
         sb.AppendLine("</div>")
         ' Body HTML is inserted as given, so callers must encode their own text.
         sb.AppendLine(bodyHtml)
