@@ -729,7 +729,7 @@ ORDER BY sales_date DESC;"
                 End If
 
                 ' Assign bill with transactions to UI control
-                BillTranCardList1.Bill = billMaster.Clone()
+                BillTranCardList1.Bill = billMaster?.Clone()
             End Using
 
         Catch ex As Exception
@@ -894,6 +894,7 @@ ORDER BY sales_date DESC;"
             If selectedPayment Is Nothing Then Exit Sub
 
 
+            Me.Enabled = False
             frmProgress = CreateCollectProgressForm(heldBills.Count)
 
             Dim successCount As Integer = 0
@@ -927,6 +928,7 @@ ORDER BY sales_date DESC;"
             Code.MsgBox("btnCollectAll_Click failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         Finally
             ' Kept in Finally so the modeless progress form closes even when collection throws.
+            Me.Enabled = True
             CloseProgressForm(frmProgress)
         End Try
     End Sub
@@ -1217,6 +1219,7 @@ ORDER BY sales_date DESC;"
     Private Sub RefreshPayCtx(bill As BillMasterModel, PrinReceipt As Boolean)
         Try
             If _payCtx Is Nothing Then InitPayProcessor()
+            _payCtx.CurrentBill = Nothing
 
             ' The bill's own order mode wins over the mode button the user selected. It falls back
             ' to the selected mode, then to a blank mode that carries only the default price list.

@@ -810,6 +810,7 @@ ORDER BY bm.stampdatetime DESC;"
                 Exit Sub
             End If
 
+            Me.Enabled = False
             frmProgress = CreateCollectProgressForm(billsToCollect.Count)
 
             Dim successCount As Integer = 0
@@ -827,6 +828,7 @@ ORDER BY bm.stampdatetime DESC;"
             MsgBox("CollectProcess failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         Finally
             ' The Finally block closes the progress window on every path, including an exception.
+            Me.Enabled = True
             CloseProgressForm(frmProgress)
         End Try
     End Sub
@@ -1090,6 +1092,7 @@ ORDER BY bm.stampdatetime DESC;"
             If _payCtx Is Nothing Then
                 InitPayProcessor()
             End If
+            _payCtx.CurrentBill = Nothing
 
             Dim orderMode As LanriDex.OrderModeModel = LanriDex.LanriDex.FindOrderModeByCode(CInt(mycon.IsNull(bill.Bill.orderMode, 0)))
 
