@@ -4,7 +4,7 @@ Imports System.Runtime.CompilerServices
 Public Class FrmBillModelExplorer
 
     Private ReadOnly _root As Object
-    Private ReadOnly _visited As New HashSet(Of Integer)
+    Private ReadOnly _visited As New HashSet(Of Object)(New IdentityComparer())
     ''' <summary>
     ''' The root is at depth 0, so objects at depths 0 to 7 are expanded and depth 8 shows the limit
     ''' marker.
@@ -74,8 +74,7 @@ Public Class FrmBillModelExplorer
             ' Uses the identity hash rather than any GetHashCode override, so distinct objects
             ' that compare equal are tracked separately. The set persists for the whole load, so
             ' an object reached by a second path also shows as a circular reference.
-            Dim h = RuntimeHelpers.GetHashCode(obj)
-            If Not _visited.Add(h) Then
+            If Not _visited.Add(obj) Then
                 parent.Nodes.Add(New TreeNode("… circular reference") With {.Tag = path})
                 Exit Sub
             End If
@@ -191,4 +190,16 @@ Public Class FrmBillModelExplorer
             Return t.Name
         End Try
     End Function
+
+    Private NotInheritable Class IdentityComparer
+        Implements IEqualityComparer(Of Object)
+
+        Public Overloads Function Equals(x As Object, y As Object) As Boolean Implements IEqualityComparer(Of Object).Equals
+            Return ReferenceEquals(x, y)
+        End Function
+
+        Public Overloads Function GetHashCode(obj As Object) As Integer Implements IEqualityComparer(Of Object).GetHashCode
+            Return RuntimeHelpers.GetHashCode(obj)
+        End Function
+    End Class
 End Class
