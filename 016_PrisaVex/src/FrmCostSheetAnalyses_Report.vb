@@ -58,13 +58,12 @@ Public Class FrmCostSheetAnalyses_Report
                     sqlcmd.Parameters.AddWithValue("@date_to", SqlDbType.DateTime)
                     sqlcmd.Parameters("@date_to").Value = DateCultureHelper.FormatDisplay(dDateF2)
                 End If
-                ' These two checks do not trim. A box holding only spaces still adds the
-                ' parameter, and its value becomes empty after Trim.
-                If txtSupp_CodeFrom.Text <> "" Then
+                ' These two checks trim, so a box holding only spaces adds no parameter.
+                If txtSupp_CodeFrom.Text.Trim <> "" Then
                     sqlcmd.Parameters.AddWithValue("@supp_code_f", SqlDbType.VarChar)
                     sqlcmd.Parameters("@supp_code_f").Value = txtSupp_CodeFrom.Text.ToUpper.Trim
                 End If
-                If txtSupp_CodeTo.Text <> "" Then
+                If txtSupp_CodeTo.Text.Trim <> "" Then
                     sqlcmd.Parameters.AddWithValue("@supp_code_t", SqlDbType.VarChar)
                     sqlcmd.Parameters("@supp_code_t").Value = txtSupp_CodeTo.Text.ToUpper.Trim
                 End If
