@@ -53,6 +53,7 @@ Public Class FrmDeviceSettings
 
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         Dim f As FrmDeviceSettings.frmWait = Nothing
+        Dim serviceStopped As Boolean = False
         Try
             f = New frmWait("Saving ZATCA settings")
             f.Show(Me)
@@ -64,10 +65,11 @@ Public Class FrmDeviceSettings
             ' Errors while stopping are shown inside that method and not rethrown, so the save
             ' still goes on if the service could not be stopped.
             Stop_FendaVexService()
+            serviceStopped = True
 
             Using db = GetConnection(60)
-                ' Returning here skips the service restart below; the Finally block still closes
-                ' the wait form.
+                ' Returning here skips the write; the Finally block restarts the service and
+                ' closes the wait form.
                 If db Is Nothing Then Return
                 f.SetStatus("Writing to database...")
                 Application.DoEvents()
@@ -149,6 +151,7 @@ END
             Dim functionName As String = "frmfirst_Load"
             Old_Program.frmfirst.StartZatcaBackground()
             Start_FendaVexService()
+            serviceStopped = False
             f.SetStatus("Done")
             Application.DoEvents()
 
@@ -161,6 +164,7 @@ END
             MsgBox("btnSave_Click: " + ex.Message, MsgBoxStyle.Critical, "btnSave_Click", MsgBoxStyle.Exclamation)
             Return
         Finally
+            If serviceStopped Then Start_FendaVexService()
             ' f is Nothing if the wait form failed to construct. Close errors are swallowed so
             ' they do not replace the original exception.
             If f IsNot Nothing Then

@@ -1,7 +1,8 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The signed invoice's details screen as the e-invoicing management opens it.
+''' The signed invoice's details screen as the e-invoicing management opens it, and the device
+''' settings' save, which stops the device service while it writes.
 ''' </summary>
 Public Class ZatcaDetailsAndDeviceSettingsTests
 
@@ -20,6 +21,27 @@ Public Class ZatcaDetailsAndDeviceSettingsTests
             Assert.Contains("KSA:", f.RichTextBox1.Text)
             Assert.Contains("Path C:\inv {1} تحذير", f.RichTextBox1.Text)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeviceSettingsSaveStartsTheServiceAgainWhenTheWriteCannotRun()
+        Dim shown As New List(Of String)()
+        Using closer As New Timer With {.Interval = 100}
+            AddHandler closer.Tick, Sub()
+                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                                            shown.Add(If(TryCast(box, frmmsg)?.messageText.Text, box.Text))
+                                            box.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            Using f As New FrmDeviceSettings With {.Device = New FendaVex.ZatcaDeviceInfo()}
+                f.Show()
+                ' No database here: the save stops the service, gets no connection and returns.
+                f.btnSave.PerformClick()
+            End Using
+        End Using
+        Assert.Contains(shown, Function(s) s.StartsWith("Stop_FendaVexService"))
+        Assert.Contains(shown, Function(s) s.StartsWith("Start_FendaVexService"))
     End Sub
 
 End Class
