@@ -144,6 +144,7 @@ Public Class FrmHelp
         dst = dss
         DataGridView1.DataMember = System.Enum.GetName(GetType(Tables), TableName)
         DataGridView1.DataSource = dss
+        Return dst
     End Function
 
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
