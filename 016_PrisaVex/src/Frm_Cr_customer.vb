@@ -474,7 +474,7 @@ Public Class Frm_Cr_customer
         Try
             Dim payModes As String = String.Join(vbCrLf, bill.Select(Function(p) p.PaymentName))
             Dim totalAmount As Decimal = bill.Sum(Function(p) Val(mycon.IsNull(p.PaymentGiven, 0)))
-            Dim balansamount As Decimal = totalAmount - Val(TXTAMT.Text)
+            Dim balansamount As Decimal = totalAmount - CDec(TXTAMT.Text)
             Dim Sql As String = "
         INSERT INTO CUST_TRAN 
             (shift_id, code, name, amt_to_pay, amt, bal, sales_date, pay_mode, pay_code, descr, branch_code, total_collect, collect_balance)
@@ -591,7 +591,7 @@ Public Class Frm_Cr_customer
     ''' </summary>
     Private Sub ShowBalancePopup(bill As List(Of LanriDex.PaymentDetail))
         Dim totalPaid As Double = bill.Sum(Function(p) Val(mycon.IsNull(p.PaymentGiven, 0)))
-        Dim balance As Double = Val(TXTAMT.Text) - totalPaid
+        Dim balance As Double = CDbl(SafeDecimalText(TXTAMT.Text)) - totalPaid
         Dim newscreen As New frm_balance
         newscreen.lbl_net_bill.Text = Currency(TXTAMT.Text, False)
         newscreen.lbl_total_paid.Text = Currency(totalPaid, False)
@@ -1025,6 +1025,10 @@ Public Class Frm_Cr_customer
                                     cmd.Parameters.AddWithValue("@branch_code", branch_code)
                                     dt.Load(cmd.ExecuteReader)
                                 End Using
+                                Dim scLocn As Object = DBNull.Value
+                                Dim scPrd As Object = DBNull.Value
+                                Dim scYear As Object = DBNull.Value
+                                Dim scDocType As Object = DBNull.Value
                                 ' Matches sc_tran on OTH_REF alone, without branch.
                                 Using cmd As New SqlClient.SqlCommand("
                                 UPDATE sc_tran SET QTY=0,cost=0,PRICE=0 WHERE OTH_REF=@bill_no;
@@ -1032,17 +1036,25 @@ Public Class Frm_Cr_customer
                                 DECLARE @prd VARCHAR(50)=(SELECT TOP(1) prd FROM sc_tran WHERE oth_ref=@bill_no);
                                 DECLARE @year VARCHAR(50)=(SELECT TOP(1) [year] FROM sc_tran WHERE oth_ref=@bill_no);
                                 DECLARE @DOC_TYPE VARCHAR(50)=(SELECT TOP(1) doc_type FROM sc_tran WHERE oth_ref=@bill_no);
+                                SELECT @LOCN_CODE, @prd, @year, @DOC_TYPE;
                             ", dbCom, comm)
                                     cmd.Parameters.AddWithValue("@bill_no", billno)
-                                    cmd.ExecuteNonQuery()
+                                    Using rd = cmd.ExecuteReader()
+                                        If rd.Read() Then
+                                            scLocn = rd(0)
+                                            scPrd = rd(1)
+                                            scYear = rd(2)
+                                            scDocType = rd(3)
+                                        End If
+                                    End Using
                                 End Using
                                 For Each r As DataRow In dt.Rows
                                     Using cmd As New SqlClient.SqlCommand("exec Update_SC_STAT @LOCN_CODE,@prd,@year,@item_code,@DOC_TYPE,@user_id", dbCom, comm)
-                                        cmd.Parameters.AddWithValue("@LOCN_CODE", DBNull.Value)
-                                        cmd.Parameters.AddWithValue("@prd", DBNull.Value)
-                                        cmd.Parameters.AddWithValue("@year", DBNull.Value)
+                                        cmd.Parameters.AddWithValue("@LOCN_CODE", scLocn)
+                                        cmd.Parameters.AddWithValue("@prd", scPrd)
+                                        cmd.Parameters.AddWithValue("@year", scYear)
                                         cmd.Parameters.AddWithValue("@item_code", r("item_code"))
-                                        cmd.Parameters.AddWithValue("@DOC_TYPE", DBNull.Value)
+                                        cmd.Parameters.AddWithValue("@DOC_TYPE", scDocType)
                                         cmd.Parameters.AddWithValue("@user_id", usr_id)
                                         cmd.ExecuteNonQuery()
                                     End Using
