@@ -43,17 +43,23 @@ Public Class frm_export_item_master_wizard
 
 
     Public Sub fill_unit_master()
+        Dim con As SqlConnection = Nothing
+        Dim cmd As SqlCommand = Nothing
+        Dim dap As SqlDataAdapter = Nothing
         Try
             Dim dst As New DataSet
-            Dim con = Code.GetConnection(60)
+            con = Code.GetConnection(60)
             Dim str As String = "select * from so_sales;"
-            Dim cmd As New SqlCommand(str, con)
+            cmd = New SqlCommand(str, con)
             cmd.CommandType = CommandType.Text
-            Dim dap As New SqlDataAdapter(cmd)
+            dap = New SqlDataAdapter(cmd)
             dap.Fill(dst, "so_sales")
             cmb_price_list.DataSource = dst.Tables(0)
             cmb_price_list.DisplayMember = "name"
             cmb_price_list.ValueMember = "price_code"
+        Catch ex As Exception
+            Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
             If IsNothing(con) = False Then
                 If con.State() = ConnectionState.Open Then
                     SqlConnection.ClearAllPools()
@@ -61,10 +67,8 @@ Public Class frm_export_item_master_wizard
                 End If
                 con.Dispose()
             End If
-            cmd.Dispose()
-            dap.Dispose()
-        Catch ex As Exception
-            Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            If IsNothing(cmd) = False Then cmd.Dispose()
+            If IsNothing(dap) = False Then dap.Dispose()
         End Try
     End Sub
     Private dst_groups As DataSet
@@ -113,7 +117,7 @@ Public Class frm_export_item_master_wizard
 
                 ' Skips codes already in the table, so each group code is listed at most once and
                 ' the ListBox removal finds a single row.
-                If dst_groups.Tables(0).Select("code='" & n.Name & "'").Length = 0 Then
+                If dst_groups.Tables(0).Select("code='" & n.Name.Replace("'", "''") & "'").Length = 0 Then
                     dst_groups.Tables(0).Rows.Add(n.Name, n.Text)
                     dst_groups.AcceptChanges()
                 End If
@@ -127,7 +131,7 @@ Public Class frm_export_item_master_wizard
             For Each nd As TreeNode In f.TreeView1.Nodes
                 If nd.Checked = True Then
 
-                    If dst_groups.Tables(0).Select("code='" & nd.Name & "'").Length = 0 Then
+                    If dst_groups.Tables(0).Select("code='" & nd.Name.Replace("'", "''") & "'").Length = 0 Then
                         dst_groups.Tables(0).Rows.Add(nd.Name, nd.Text)
                         dst_groups.AcceptChanges()
                     End If
@@ -141,7 +145,7 @@ Public Class frm_export_item_master_wizard
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         If IsNothing(ListBox1.SelectedItem) = False Then
-            dst_groups.Tables(0).Rows.Remove(dst_groups.Tables(0).Select("code='" & ListBox1.SelectedValue & "'")(0))
+            dst_groups.Tables(0).Rows.Remove(dst_groups.Tables(0).Select("code='" & ListBox1.SelectedValue.ToString().Replace("'", "''") & "'")(0))
 
         End If
     End Sub
