@@ -283,7 +283,7 @@ Public Class Groups
 
                 For Each roW As DataRow In roots.OrderBy(Function(x) Convert.ToString(x("name")))
                     Dim rowCode As String = Convert.ToString(roW("code"))
-                    Dim rowName As String = Convert.ToString(If(roW("name"), rowCode))
+                    Dim rowName As String = If(roW.IsNull("name"), rowCode, Convert.ToString(roW("name")))
                     ' The node key and Name are the group code, which Nodes.Find, AfterSelect and
                     ' delete rely on. The Tag is the DataRow that editGroup_Click reads.
                     Dim rootNode As TreeNode = TreeView1.Nodes.Add(rowCode, rowName)
@@ -304,7 +304,7 @@ Public Class Groups
                             ' show sorted even though the stack expands them last-first.
                             For Each child As DataRow In kids.OrderBy(Function(x) Convert.ToString(x("name")))
                                 Dim childCode As String = Convert.ToString(child("code"))
-                                Dim childName As String = Convert.ToString(If(child("name"), childCode))
+                                Dim childName As String = If(child.IsNull("name"), childCode, Convert.ToString(child("name")))
                                 Dim childNode As TreeNode = curNode.Nodes.Add(childCode, childName)
                                 childNode.Tag = child
                                 childNode.Name = childCode
@@ -584,8 +584,8 @@ END
     ''' <summary>
     ''' Moves the direct child groups and the items of group_code to a group the user picks, in one
     ''' transaction. Deeper descendants move along with their parents. The group itself is not
-    ''' deleted here. Returns False on cancel, no selection, a blank code, picking the same group,
-    ''' or an error, and True only after commit.
+    ''' deleted here. Returns False on cancel, no selection, a blank code, picking the same group
+    ''' or one of its own sub-groups, or an error, and True only after commit.
     ''' </summary>
     Public Function Replace_Group(group_code As String) As Boolean
         Dim newCode As String = Nothing
@@ -604,6 +604,10 @@ END
         If String.IsNullOrWhiteSpace(group_code) OrElse String.IsNullOrWhiteSpace(newCode) Then Return False
 
         If String.Equals(group_code, newCode, StringComparison.OrdinalIgnoreCase) Then Return False
+
+        ' A descendant of the group cannot take over its contents.
+        Dim oldNodes() As TreeNode = TreeView1.Nodes.Find(group_code, True)
+        If oldNodes.Length > 0 AndAlso GetNodeAndDescendantCodes(oldNodes(0)).Contains(newCode) Then Return False
 
         Using con As SqlClient.SqlConnection = Code.GetConnection(60)
             If con Is Nothing Then Return False
@@ -677,8 +681,9 @@ UPDATE sc_mast   SET group_a = @new WHERE group_a = @old;", con, tx)
                 End Using
             End Using
 
-            ' Only the node is removed. dst_groups is not reloaded.
+            ' The node is removed and dst_groups is reloaded, so moved sub-groups show under their new parent.
             nd.Remove()
+            filldata()
             Code.MsgBox("The group was deleted successfully.", Nothing, Nothing, MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
 
         Catch ex As Exception

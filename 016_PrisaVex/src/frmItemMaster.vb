@@ -1035,8 +1035,9 @@ END
 
     ''' <summary>
     ''' Returns False, which cancels the delete, when the picker is closed, nothing is picked, or
-    ''' the picked group is the one being deleted. Moving children to the group being removed would
-    ''' leave them pointing at a deleted code.
+    ''' the picked group is the one being deleted or one of its sub-groups. Moving children to the
+    ''' group being removed would leave them pointing at a deleted code, and to one of its own
+    ''' sub-groups would make it its own parent, cut off from any root.
     ''' </summary>
     Private Function ReplaceGroup(groupCode As String) As Boolean
         Dim newGroupCode As String = Nothing
@@ -1052,6 +1053,8 @@ END
 
         If String.IsNullOrWhiteSpace(groupCode) OrElse String.IsNullOrWhiteSpace(newGroupCode) Then Return False
         If String.Equals(groupCode, newGroupCode, StringComparison.OrdinalIgnoreCase) Then Return False
+        Dim oldNodes() As TreeNode = TreeView1.Nodes.Find(groupCode, True)
+        If oldNodes.Length > 0 AndAlso GetNodeAndDescendantCodes(oldNodes(0)).Contains(newGroupCode) Then Return False
 
         Using cn = Code.GetConnection(60)
             If cn Is Nothing Then Return False
