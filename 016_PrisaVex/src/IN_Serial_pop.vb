@@ -89,7 +89,7 @@ Public Class IN_Serial_pop
     End Function
 
     Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
-        If Exist_Serial(txt_serial.Text) = False Then
+        If txt_serial.Text.Trim() <> "" AndAlso Exist_Serial(txt_serial.Text) = False Then
             If Not IsNothing(dst_serials) Then
                 Dim math As String
                 Select Case doc_ref

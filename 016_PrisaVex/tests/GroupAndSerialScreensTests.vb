@@ -27,4 +27,39 @@ Public Class GroupAndSerialScreensTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SerialEntryAddsNoRowForAnEmptyBox()
+        Dim ds As New DataSet
+        Dim serials = ds.Tables.Add("serial")
+        ' The columns of the document's serial query (usr_sales), in its order; item_code spelt as
+        ' the popup hides it, since Mono looks grid columns up by name with case.
+        serials.Columns.Add("Item_code", GetType(String))
+        serials.Columns.Add("Select", GetType(Boolean))
+        serials.Columns.Add("code", GetType(String))
+        serials.Columns.Add("status", GetType(String))
+        serials.Columns.Add("trn", GetType(Integer))
+        serials.Columns.Add("doc_ref", GetType(String))
+        Using closer As New Timer With {.Interval = 100}
+            ' A message box is closed, so that a failure cannot hang the run.
+            AddHandler closer.Tick, Sub()
+                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                                            box.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            Using f As New IN_Serial_pop
+                f.dst_serials = ds
+                f.tran_trn = 1
+                f.lblitem.Text = "1001"
+                f.LBLQTY.Text = "1"
+                f.Show()
+                f.txt_serial.Text = " "
+                f.Button1.PerformClick()
+                f.txt_serial.Text = "SN-1"
+                f.Button1.PerformClick()
+                Assert.Equal({"SN-1"}, serials.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("code"))).ToArray())
+            End Using
+        End Using
+    End Sub
+
 End Class
