@@ -405,7 +405,9 @@ Partial Public NotInheritable Class InsuranceService
             " WHERE claim_detail_id = @claim_detail_id;" & vbCrLf & vbCrLf &
             "UPDATE dbo.cl_insurance_claim_detail" & vbCrLf &
             " SET balance_amt = insurance_amt - ISNULL(paid_amt,0) - ISNULL(rejected_amt,0) - ISNULL(writeoff_amt,0)" & vbCrLf &
-            " WHERE claim_detail_id = @claim_detail_id;" & vbCrLf & vbCrLf &
+            " WHERE claim_detail_id = @claim_detail_id;" & vbCrLf & vbCrLf
+        If ColumnExists(con, trn, "cl_sales_invoice_insurance", "claim_status") Then
+            sql &=
             "UPDATE s" & vbCrLf &
             " SET claim_status = @new_status," & vbCrLf &
             "     accepted_amt = d.accepted_amt," & vbCrLf &
@@ -419,6 +421,7 @@ Partial Public NotInheritable Class InsuranceService
             " INNER JOIN dbo.cl_insurance_claim_detail d ON d.claim_detail_id = s.claim_detail_id" & vbCrLf &
             " WHERE d.claim_detail_id = @claim_detail_id" & vbCrLf &
             "   AND COL_LENGTH('dbo.cl_sales_invoice_insurance','claim_status') IS NOT NULL;"
+        End If
 
         Using cmd As New SqlCommand(sql, con, trn)
             cmd.CommandType = CommandType.Text
