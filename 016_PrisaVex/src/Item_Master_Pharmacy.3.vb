@@ -26,9 +26,10 @@ Partial Public Class Item_Master_Pharmacy
             ' throw.
             st.Add_Item(cmd, trans_flag, Format(Now, Code.GlobalDatedFromat), doc_no, "ST", item_code, qty, "PCS", 1, avg_code, item_name, "", item_code, 0, Code.Default_Location_Code, CDbl(mycon.IsNull(txt_avg_cost.Text, 0)), False)
         Catch ex As Exception
-            ' Errors are shown to the user and not rethrown, so the caller carries on whether or
-            ' not the stock-take was saved.
+            ' Errors are shown to the user and then rethrown, so the caller does not carry on
+            ' when the stock-take was not saved.
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
 
@@ -68,13 +69,14 @@ Partial Public Class Item_Master_Pharmacy
         Code.Set_OpenDialogFilter(OpenFileDialog3)
     End Sub
     Private Sub txt_group_code_DoubleClick(sender As Object, e As EventArgs) Handles txt_group_code.DoubleClick
-        Dim frm As New frm_select_item_group
-        If frm.ShowDialog = DialogResult.OK Then
-            ' This assumes the dialog only returns OK with a node selected. The node's Name is the
-            ' group code and its Text is the group name.
-            Me.txt_group_code.Text = frm.TreeView1.SelectedNode.Name
-            Me.txt_group_name.Text = frm.TreeView1.SelectedNode.Text
-            Valid_Group_Code(txt_group_code.Text)
-        End If
+        Using frm As New frm_select_item_group
+            If frm.ShowDialog = DialogResult.OK Then
+                ' This assumes the dialog only returns OK with a node selected. The node's Name is
+                ' the group code and its Text is the group name.
+                Me.txt_group_code.Text = frm.TreeView1.SelectedNode.Name
+                Me.txt_group_name.Text = frm.TreeView1.SelectedNode.Text
+                Valid_Group_Code(txt_group_code.Text)
+            End If
+        End Using
     End Sub
 End Class

@@ -244,13 +244,14 @@ ORDER BY m.pos_kitchen_printer_name;", con)
         End Try
     End Sub
     Private Sub txt_group_code_DoubleClick(sender As Object, e As EventArgs) Handles txt_group_code.DoubleClick
-        Dim FRM As New frm_select_item_group
-        If FRM.ShowDialog = Windows.Forms.DialogResult.OK Then
-            ' The selected node's Name is used as the group code and its Text as the group name.
-            txt_group_code.Text = FRM.TreeView1.SelectedNode.Name
-            txt_group_name.Text = FRM.TreeView1.SelectedNode.Text
-            Valid_Group_Code(txt_group_code.Text)
-        End If
+        Using FRM As New frm_select_item_group
+            If FRM.ShowDialog = Windows.Forms.DialogResult.OK Then
+                ' The selected node's Name is used as the group code and its Text as the group name.
+                txt_group_code.Text = FRM.TreeView1.SelectedNode.Name
+                txt_group_name.Text = FRM.TreeView1.SelectedNode.Text
+                Valid_Group_Code(txt_group_code.Text)
+            End If
+        End Using
     End Sub
     Private Sub TextBox15_Leave(sender As Object, e As EventArgs) Handles TextBox15.Leave
         ' An empty value is allowed. Non-numeric text is cleared, and focus is returned to the

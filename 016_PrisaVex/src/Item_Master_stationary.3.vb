@@ -8,8 +8,8 @@ Partial Public Class item_master_stationary
     Public Property Stock_Barcode_Length As Integer
     ''' <summary>
     ''' Writes the opening quantity as a stock-take header plus one line on the caller's command, in
-    ''' unit "PCS" with factor 1, at the default location. Errors are shown in a message box and not
-    ''' rethrown, so the caller carries on after a failure.
+    ''' unit "PCS" with factor 1, at the default location. Errors are shown in a message box and then
+    ''' rethrown, so the caller's save does not go on after a failure.
     ''' </summary>
     Sub Update_Open_Stock(cmd As SqlCommand, item_code As String, qty As Double, avg_code As Double, item_name As String)
         Try
@@ -24,6 +24,7 @@ Partial Public Class item_master_stationary
             dst.Add_Item(cmd, doctype, Format(Now, GlobalDatedFromat), docno, "ST", item_code, qty, "PCS", 1, avg_code, item_name, "", item_code, 0, Default_Location_Code, IsNull(txt_avg_cost.Text, 0), False)
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
 
