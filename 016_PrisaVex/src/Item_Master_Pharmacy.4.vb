@@ -65,6 +65,7 @@ Partial Public Class Item_Master_Pharmacy
         End If
         If Not IsNothing(dt_price_list) Then
             For Each rows As DataRow In dt_price_list.Rows
+                If rows.RowState = DataRowState.Deleted Then Continue For
                 If rows("barcode").ToString.Length > Weight_Barcode_Length Then
                     MsgBox("Can not update Weighed item barcode more than " & Weight_Barcode_Length & " CHAR,please re-generate barcode", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                     Return False
@@ -172,7 +173,7 @@ Partial Public Class Item_Master_Pharmacy
             For Each ROW As DataRow In dt_price_list.Rows
                 ' Set before the insert so the duplicate-barcode message in the Catch names the
                 ' row that was being written.
-                barcode = ROW("barcode")
+                barcode = ROW("barcode").ToString
                 ' Or evaluates both tests. A row missing either its barcode or its type is
                 ' skipped, so none of its prices are saved either.
                 If mycon.IsNull(ROW("barcode_type"), "") = "" Or mycon.IsNull(ROW("barcode"), "") = "" Then
@@ -275,7 +276,7 @@ Partial Public Class Item_Master_Pharmacy
                 mycmd.ExecuteNonQuery()
             End If
             ' Both calls use the same command, so their writes join this transaction.
-            ' Update_Package_Item shows its own errors and does not rethrow them, so they do not
+            ' Update_Package_Item shows its own errors and then rethrows them, so they also
             ' reach the Catch below.
             Update_Package_Item(mycmd)
             update_item_image(mycmd)
@@ -310,6 +311,7 @@ Partial Public Class Item_Master_Pharmacy
             ' This runs after Commit too. At that point the transaction has nothing left to roll
             ' back.
             If Not IsNothing(Items_Transactions) Then Items_Transactions.Dispose()
+            If Not IsNothing(mycn) Then mycn.Dispose()
             GC.Collect()
         End Try
     End Function
@@ -318,8 +320,8 @@ Partial Public Class Item_Master_Pharmacy
         ' EndEdit pushes a pending cell edit into the table, so the checks below see it.
         dg_price_list.Refresh()
         dg_price_list.EndEdit()
-        ' The weighed-barcode check runs before AcceptChanges, so it also sees rows that are
-        ' marked deleted but not yet removed.
+        ' The weighed-barcode check runs before AcceptChanges, so it also meets rows that are
+        ' marked deleted but not yet removed, and skips them.
         If Not check_Weighed_item() Then Return False
 
         If Not IsNothing(dt_price_list) Then
@@ -413,6 +415,7 @@ Partial Public Class Item_Master_Pharmacy
             End Select
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
 

@@ -307,6 +307,7 @@ ORDER BY m.pos_kitchen_printer_name;", con)
                 Case "Weighed", "Weighed Assembly"
                     If Not IsNothing(dt_price_list) Then
                         For Each dr As DataRow In dt_price_list.Rows
+                            If dr.RowState = DataRowState.Deleted Then Continue For
                             If dr.Item("barcode").ToString.Length > Weight_Barcode_Length Then
                                 MsgBox("Can not update Weighed item barcode more than " & Weight_Barcode_Length & " CHAR,please re-generate barcode")
                                 Return False

@@ -157,6 +157,7 @@ Partial Public Class item_master_stationary
             Case "Weighed", "Weighed Assembly"
                 If IsNothing(dt_price_list) = False Then
                     For Each row As DataRow In dt_price_list.Rows
+                        If row.RowState = DataRowState.Deleted Then Continue For
                         If row("barcode").ToString.Length > Weight_Barcode_Length Then
                             MsgBox("Can not update Weighed item barcode more than " & Weight_Barcode_Length & " CHAR,please re-generate barcode", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                             Return False

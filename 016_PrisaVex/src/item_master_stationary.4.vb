@@ -103,7 +103,7 @@ Partial Public Class item_master_stationary
             For Each row In dt_price_list.Rows
                 ' This is read before the blank check so the catch block can report the barcode
                 ' that hit a duplicate key.
-                barcode = row("barcode")
+                barcode = row("barcode").ToString
                 ' Rows with no barcode or no barcode type are skipped, so they get neither a
                 ' barcode row nor any price rows.
                 If IsNull(row("barcode_type"), "") = "" Or IsNull(row("barcode"), "") = "" Then Continue For
@@ -268,6 +268,7 @@ Partial Public Class item_master_stationary
             If IsNothing(Items_Transactions) = False Then
                 Items_Transactions.Dispose()
             End If
+            If IsNothing(cnn) = False Then cnn.Dispose()
             GC.Collect()
         End Try
     End Function
@@ -330,9 +331,10 @@ Partial Public Class item_master_stationary
                     cmd.ExecuteNonQuery()
             End Select
         Catch ex As Exception
-            ' Errors here are shown and swallowed, so Save_Item_Master carries on and commits the
-            ' rest of the save without the package rows.
+            ' Errors here are shown and then rethrown, so Save_Item_Master rolls back instead of
+            ' committing the rest of the save without the package rows.
             Code.MsgBox(ex.Message, "Error", vbCritical, MsgBoxStyle.Exclamation)
+            Throw
         End Try
     End Sub
     ''' <summary>
