@@ -31,19 +31,28 @@ Partial Public Class Item_Master_Pharmacy
                 txt_group_code.Text = dst_item.Tables("sc_mast").Rows(ind - 1).Item(4)
                 ' This fills the group name for the loaded code the same way leaving the box does.
                 TextBox18_Leave(txt_group_code, New System.EventArgs())
+            Else
+                txt_group_code.Text = ""
+                txt_group_name.Text = ""
             End If
 
             If Not IsDBNull(dst_item.Tables("sc_mast").Rows(ind - 1).Item(11)) Then
 
                 txt_stock_price.Text = dst_item.Tables("sc_mast").Rows(ind - 1).Item("stocking price")
+            Else
+                txt_stock_price.Text = ""
             End If
 
             If Not IsDBNull(dst_item.Tables("sc_mast").Rows(ind - 1).Item(21)) Then
                 TextBox15.Text = dst_item.Tables("sc_mast").Rows(ind - 1).Item(21)
+            Else
+                TextBox15.Text = ""
             End If
 
             If Not IsDBNull(dst_item.Tables("sc_mast").Rows(ind - 1).Item(25)) Then
                 chk_status.Checked = dst_item.Tables("sc_mast").Rows(ind - 1).Item(25)
+            Else
+                chk_status.Checked = False
             End If
 
             cmb_item_type.Text = mycon.IsNull(dst_item.Tables("sc_mast").Rows(ind - 1).Item("stock type"), "")
@@ -206,12 +215,14 @@ Partial Public Class Item_Master_Pharmacy
     End Sub
 
     Sub Valid_Group_Code(ByVal Group_Code As String)
+        Dim Conn As SqlConnection = Nothing
+        Dim Comm As SqlCommand = Nothing
         Try
             ' The name is cleared first, so a code with no match in sc_groups leaves it blank.
             txt_group_name.Text = ""
-            Dim Conn = GetConnection(60)
+            Conn = GetConnection(60)
             Dim Sql_Statment As String = "select name  from sc_groups where code=@code"
-            Dim Comm As New SqlCommand(Sql_Statment, Conn)
+            Comm = New SqlCommand(Sql_Statment, Conn)
             ' A Nothing code is sent as an empty string rather than an unset parameter.
             Comm.Parameters.AddWithValue("@code", If(Group_Code, ""))
             Dim Tb As New DataTable
@@ -227,6 +238,9 @@ Partial Public Class Item_Master_Pharmacy
             Tb.Dispose()
         Catch myerror As SqlException
             Code.MsgBox(myerror.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If Comm IsNot Nothing Then Comm.Dispose()
+            If Conn IsNot Nothing Then Conn.Dispose()
         End Try
     End Sub
 
@@ -281,7 +295,7 @@ Partial Public Class Item_Master_Pharmacy
             sql_str += "select count(*) as counter,'Purchase Return'  as used from po_pr_detail where item_code=@item_code;"
             '------------------------------------------------------------------------------
             sql_str += "select count(*) as counter,'Sales Order'  as used  from so_so_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_so_header where so_so_header.doc_ref=so_so_detail.doc_ref and  doc_type = 'SO');"
-            sql_str += "select count(*) as counter,'Sales Order'  as used  from so_so_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_so_header where so_so_header.doc_ref=so_so_detail.doc_ref and  doc_type = 'QU');"
+            sql_str += "select count(*) as counter,'Quotation'  as used  from so_so_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_so_header where so_so_header.doc_ref=so_so_detail.doc_ref and  doc_type = 'QU');"
 
             sql_str += "select count(*) as counter,'Sales Invoice'  as used  from so_in_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_in_header where so_in_header.doc_ref=so_in_detail.doc_ref and  doc_type = 'IN');"
             sql_str += "select count(*) as counter,'Cash Memo'  as used  from so_in_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_in_header where so_in_header.doc_ref=so_in_detail.doc_ref and  doc_type = 'CM');"
@@ -343,6 +357,7 @@ Partial Public Class Item_Master_Pharmacy
 
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return True
         End Try
     End Function
 

@@ -24,15 +24,24 @@ Partial Public Class item_master_stationary
                 ' Runs the group-code leave handler so the group name is looked up for the loaded
                 ' code.
                 TextBox18_Leave(txt_group_code, New System.EventArgs())
+            Else
+                txt_group_code.Text = ""
+                txt_group_name.Text = ""
             End If
             If IsDBNull(dst_item.Tables("sc_mast").Rows(no_row - 1)(11)) = False Then
                 txt_stock_price.Text = dst_item.Tables("sc_mast").Rows(no_row - 1)("stocking price")
+            Else
+                txt_stock_price.Text = ""
             End If
             If IsDBNull(dst_item.Tables("sc_mast").Rows(no_row - 1)(21)) = False Then
                 TextBox15.Text = dst_item.Tables("sc_mast").Rows(no_row - 1)(21)
+            Else
+                TextBox15.Text = ""
             End If
             If IsDBNull(dst_item.Tables("sc_mast").Rows(no_row - 1)(25)) = False Then
                 chk_status.Checked = dst_item.Tables("sc_mast").Rows(no_row - 1)(25)
+            Else
+                chk_status.Checked = False
             End If
 
             cmb_item_type.Text = mycon.IsNull(dst_item.Tables("sc_mast").Rows(no_row - 1)("stock type"), "")
@@ -228,14 +237,16 @@ Partial Public Class item_master_stationary
 
     Sub Valid_Group_Code(ByVal Group_Code As String)
         Dim sql As String
+        Dim con As SqlClient.SqlConnection = Nothing
+        Dim sc As SqlClient.SqlCommand = Nothing
         Try
 
             ' Cleared first so an unknown code leaves the name blank.
             txt_group_name.Text = ""
-            Dim con As SqlClient.SqlConnection = GetConnection(60)
+            con = GetConnection(60)
 
             sql = "select name  from sc_groups where code=@code"
-            Dim sc As New SqlClient.SqlCommand(sql, con)
+            sc = New SqlClient.SqlCommand(sql, con)
             ' A Nothing code is sent as an empty string.
             sc.Parameters.AddWithValue("@code", If(Group_Code, ""))
 
@@ -253,6 +264,9 @@ Partial Public Class item_master_stationary
             ' Only SqlException is caught here.
             MsgBox(sqlexc.Message, "error", vbOKOnly, vbCritical, vbOKOnly)
 
+        Finally
+            If sc IsNot Nothing Then sc.Dispose()
+            If con IsNot Nothing Then con.Dispose()
         End Try
     End Sub
     Private Sub txt_item_code_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_item_code.GotFocus
@@ -304,7 +318,7 @@ Partial Public Class item_master_stationary
             sql += "select count(*) as counter,'Goods Receipt Note' as used from po_grn_detail where item_code=@item_code;"
             sql += "select count(*) as counter,'Purchase Return'  as used from po_pr_detail where item_code=@item_code;"
             sql += "select count(*) as counter,'Sales Order'  as used  from so_so_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_so_header where so_so_header.doc_ref=so_so_detail.doc_ref and  doc_type = 'SO');"
-            sql += "select count(*) as counter,'Sales Order'  as used  from so_so_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_so_header where so_so_header.doc_ref=so_so_detail.doc_ref and  doc_type = 'QU');"
+            sql += "select count(*) as counter,'Quotation'  as used  from so_so_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_so_header where so_so_header.doc_ref=so_so_detail.doc_ref and  doc_type = 'QU');"
             sql += "select count(*) as counter,'Sales Invoice'  as used  from so_in_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_in_header where so_in_header.doc_ref=so_in_detail.doc_ref and  doc_type = 'IN');"
             sql += "select count(*) as counter,'Cash Memo'  as used  from so_in_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_in_header where so_in_header.doc_ref=so_in_detail.doc_ref and  doc_type = 'CM');"
             sql += "select count(*) as counter,'Cash Memo Return'  as used  from so_in_detail where item_code=@item_code and doc_ref in  (select doc_ref from so_in_header where so_in_header.doc_ref=so_in_detail.doc_ref and  doc_type = 'CR');"
@@ -360,9 +374,10 @@ Partial Public Class item_master_stationary
             End If
 
         Catch ex As Exception
-            ' After an exception the function falls through and returns False, which the caller
-            ' treats like an unused item.
+            ' After an exception the function returns True, so the caller stops as for a used
+            ' item.
             MsgBox(ex.Message, "Error", vbCritical, vbExclamation, vbOKOnly)
+            Return True
 
         End Try
     End Function
