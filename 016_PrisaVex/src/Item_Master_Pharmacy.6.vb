@@ -250,7 +250,7 @@ Partial Public Class Item_Master_Pharmacy
             txt_avg_cost.DataBindings.Add("Text", dst_item.Tables("sc_mast"), "stocking price", True, DataSourceUpdateMode.OnPropertyChanged)
             ' A zero cost removes the binding, so the box no longer follows or writes back the
             ' Stocking Price column.
-            If mycon.IsNull(txt_avg_cost.Text, "") = 0 Then txt_avg_cost.DataBindings.Clear()
+            If txt_avg_cost.Text <> "" AndAlso mycon.IsNull(txt_avg_cost.Text, "") = 0 Then txt_avg_cost.DataBindings.Clear()
             ' On hand is locked whenever CheckUsed_Accont returns True for the item code.
             If CheckUsed_Accont(txt_item_code.Text, False, False) = True Then
                 txt_on_hand.ReadOnly = True
@@ -341,7 +341,7 @@ Partial Public Class Item_Master_Pharmacy
             Case Else
 
                 For Each row As DataGridViewRow In Me.dg_price_list.Rows
-                    If mycon.IsNull(row.Cells("barcode").Value, "").ToString.Length <> Weight_Barcode_Length Then
+                    If mycon.IsNull(row.Cells("barcode").Value, "").ToString.Length <> Stock_Barcode_Length Then
                         If IsNumeric(row.Cells("barcode").Value) Then
                             Dim bar As Double = row.Cells("barcode").Value
                             row.Cells("barcode").Value = Format(bar, Length_Format(Stock_Barcode_Length))

@@ -399,7 +399,7 @@ Partial Public Class item_master_stationary
             ' While this binding stays in place, setting the text at the stock step writes back
             ' into the sc_mast row, because updates are pushed on property change.
             txt_avg_cost.DataBindings.Add("Text", dst_item.Tables("sc_mast"), "stocking price", True, DataSourceUpdateMode.OnPropertyChanged)
-            If mycon.IsNull(txt_avg_cost.Text, "") = 0 Then txt_avg_cost.DataBindings.Clear()
+            If txt_avg_cost.Text <> "" AndAlso mycon.IsNull(txt_avg_cost.Text, "") = 0 Then txt_avg_cost.DataBindings.Clear()
 
             If CheckUsed_Accont(txt_item_code.Text, False, False) Then
                 txt_on_hand.ReadOnly = True
@@ -481,7 +481,7 @@ Partial Public Class item_master_stationary
                 If Not TabControl1.TabPages.ContainsKey("tb_package") Then TabControl1.TabPages.Add(tb_package)
             Case Else
                 For Each v As DataGridViewRow In dg_price_list.Rows
-                    If mycon.IsNull(v.Cells("barcode").Value, "").ToString.Length <> Weight_Barcode_Length Then
+                    If mycon.IsNull(v.Cells("barcode").Value, "").ToString.Length <> Stock_Barcode_Length Then
                         If IsNumeric(v.Cells("barcode").Value) Then
                             Dim tst As Double = v.Cells("barcode").Value
                             v.Cells("barcode").Value = Format(tst, Length_Format(Stock_Barcode_Length))

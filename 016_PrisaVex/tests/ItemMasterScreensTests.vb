@@ -2,7 +2,8 @@ Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The item master's price grid: the weighed-barcode check before a save.
+''' The item master's price grid: the weighed-barcode check before a save and the barcode length
+''' a class change gives.
 ''' </summary>
 Public Class ItemMasterScreensTests
 
@@ -33,6 +34,25 @@ Public Class ItemMasterScreensTests
         Finally
             LanriDex.LanriDex.dstSystemParameter = parameters
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub StockClassPadsAWeighedBarcodeToTheStockLength()
+        Using f As New Item_Master_Pharmacy
+            GetType(Item_Master_Pharmacy).GetField("Weight_Barcode_Length", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, 5)
+            f.Stock_Barcode_Length = 13
+            Dim prices As New DataTable
+            prices.Columns.Add("barcode", GetType(String))
+            prices.Columns.Add("unit", GetType(String))
+            prices.Columns.Add("factor", GetType(Decimal))
+            prices.Columns.Add("buy_price", GetType(Decimal))
+            prices.Rows.Add("12345", "KG", 1D, 0D)
+            f.dt_price_list = prices
+            f.dg_price_list.BindingContext = New BindingContext()
+            f.dg_price_list.DataSource = prices
+            f.cmb_item_type.SelectedItem = "Stocking"
+            Assert.Equal("0000000012345", CStr(f.dg_price_list.Rows(0).Cells("barcode").Value))
+        End Using
     End Sub
 
 End Class
