@@ -16,9 +16,13 @@ Partial Public Class Item_Master_Pharmacy
                 frmt.LineAlignment = StringAlignment.Center
 
                 ' Colours are stored as strings in the row and converted back for drawing.
-                e.Graphics.FillRectangle(New SolidBrush(Get_color(CType(ListBox1.Items(e.Index)("btn_color"), String))), New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
+                Dim bg_brush As New SolidBrush(Get_color(CType(ListBox1.Items(e.Index)("btn_color"), String)))
+                e.Graphics.FillRectangle(bg_brush, New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
+                bg_brush.Dispose()
 
-                e.Graphics.DrawString(mycon.IsNull(ListBox1.Items(e.Index)("package_name"), ""), ListBox1.Font, New SolidBrush(Get_color(ListBox1.Items(e.Index)("fnt_color"))), New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                Dim fnt_brush As New SolidBrush(Get_color(ListBox1.Items(e.Index)("fnt_color")))
+                e.Graphics.DrawString(mycon.IsNull(ListBox1.Items(e.Index)("package_name"), ""), ListBox1.Font, fnt_brush, New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                fnt_brush.Dispose()
 
             End If
 
@@ -26,7 +30,9 @@ Partial Public Class Item_Master_Pharmacy
             ' fills the whole background.
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                 ' Draw thick border to show selection
-                e.Graphics.DrawRectangle(New Pen(Brushes.Blue, 2), New Rectangle(e.Bounds.Left + 4, e.Bounds.Top + 4, e.Bounds.Width - 8, e.Bounds.Height - 8))
+                Dim sel_pen As New Pen(Brushes.Blue, 2)
+                e.Graphics.DrawRectangle(sel_pen, New Rectangle(e.Bounds.Left + 4, e.Bounds.Top + 4, e.Bounds.Width - 8, e.Bounds.Height - 8))
+                sel_pen.Dispose()
             End If
 
         End If
@@ -192,6 +198,7 @@ Partial Public Class Item_Master_Pharmacy
             ' The last entry is selected after the list is rebuilt.
             ListBox1.SelectedIndex = ListBox1.Items.Count - 1
         End If
+        pop.Dispose()
 
     End Sub
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles btn_pck_edit_group.Click
@@ -313,10 +320,12 @@ Partial Public Class Item_Master_Pharmacy
                         Add_Temp_Package_Item(txt_item_code.Text, 0, r("name"), package_id, r("code"), r("bar_code"), New Drawing.Color, New Drawing.Color, mycon.IsNull(dr_selected_package("change_package_price"), 0), mycon.IsNull(dr_selected_package("asksalesman"), 0), r("Sell Price"), mycon.IsNull(dr_selected_package("allow_change_qty"), 0))
                     Next
 
+                    f.dst_items.Dispose()
                     Load_All()
                     load_groups(False)
                     ListBox1.SelectedIndex = currentIndex
                 End If
+                f.Dispose()
             End If
 
 
@@ -504,7 +513,7 @@ Partial Public Class Item_Master_Pharmacy
                     ' again for the buy_price column.
                     Dim dr() As DataRow = dt_price_list.Select("factor<>" & dg_price_list.Rows(e.RowIndex).Cells("factor").Value, "factor")
                     If dr.Length > 0 Then
-                        dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value = (dr(0)("buy_price") * dg_price_list.Rows(e.RowIndex).Cells("factor").Value)
+                        dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value = (dr(0)("buy_price") / dr(0)("factor") * dg_price_list.Rows(e.RowIndex).Cells("factor").Value)
                     End If
 
                 Case dg_price_list.Columns("buy_price").Index
@@ -541,6 +550,7 @@ Partial Public Class Item_Master_Pharmacy
             End If
         Next
 
+        If IsNothing(Ar) Then Return New String() {}
         Return Ar.Split(",")
     End Function
 End Class

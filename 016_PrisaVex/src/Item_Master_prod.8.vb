@@ -291,6 +291,7 @@ Partial Public Class Item_Master_prod
             ListBox1.SelectedIndex = ListBox1.Items.Count - 1
 
         End If
+        drag.Dispose()
     End Sub
 
     Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_pck_edit_group.Click
@@ -402,6 +403,7 @@ Partial Public Class Item_Master_prod
                     Call load_groups(False)
                     ListBox1.SelectedIndex = pos
                 End If
+                dra.Dispose()
 
             End If
         Catch ex As Exception

@@ -130,14 +130,20 @@ Partial Public Class item_master_stationary
         If ListBox1.Items.Count > 0 Then
             If TypeOf (ListBox1.Items(e.Index)) Is DataRow Then
                 frmt.LineAlignment = StringAlignment.Center
-                e.Graphics.FillRectangle(New SolidBrush(Get_color(DirectCast(ListBox1.Items(e.Index), DataRow).Item("btn_color"))), New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
-                e.Graphics.DrawString(mycon.IsNull(ListBox1.Items(e.Index).Item("package_name"), ""), ListBox1.Font, New SolidBrush(Get_color(ListBox1.Items(e.Index).Item("fnt_color"))), New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                Dim bg_brush As New SolidBrush(Get_color(DirectCast(ListBox1.Items(e.Index), DataRow).Item("btn_color")))
+                e.Graphics.FillRectangle(bg_brush, New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
+                bg_brush.Dispose()
+                Dim fnt_brush As New SolidBrush(Get_color(ListBox1.Items(e.Index).Item("fnt_color")))
+                e.Graphics.DrawString(mycon.IsNull(ListBox1.Items(e.Index).Item("package_name"), ""), ListBox1.Font, fnt_brush, New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                fnt_brush.Dispose()
             End If
 
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                 ' The selected group gets a blue frame 2 pixels wide, inset 4 pixels from the item
                 ' edges.
-                e.Graphics.DrawRectangle(New Pen(Brushes.Blue, 2), New Rectangle(e.Bounds.Left + 4, e.Bounds.Top + 4, e.Bounds.Width - 8, e.Bounds.Height - 8))
+                Dim sel_pen As New Pen(Brushes.Blue, 2)
+                e.Graphics.DrawRectangle(sel_pen, New Rectangle(e.Bounds.Left + 4, e.Bounds.Top + 4, e.Bounds.Width - 8, e.Bounds.Height - 8))
+                sel_pen.Dispose()
             End If
         End If
 
@@ -281,6 +287,7 @@ Partial Public Class item_master_stationary
             ' This expects the new group to be listed last.
             ListBox1.SelectedIndex = ListBox1.Items.Count - 1
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub Button14_Click(sender As Object, e As EventArgs) Handles btn_pck_edit_group.Click
@@ -378,6 +385,7 @@ Partial Public Class item_master_stationary
                     load_groups(False)
                     ListBox1.SelectedIndex = indx
                 End If
+                frm.Dispose()
             End If
         Catch ex As Exception
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)

@@ -72,13 +72,13 @@ Partial Public Class item_master_stationary
                                 ' row unchanged, so row state cannot show which rows were edited.
                                 dt_price_list.AcceptChanges()
                                 Factor_Changed(e)
-                                ' Takes the row with the smallest other factor and scales its buy
-                                ' price by the new factor, e.g. 2.00 × 12 = 24.00. Assigning
+                                ' Takes the row with the smallest other factor and scales its price
+                                ' per piece by the new factor, e.g. 2.00 × 12 = 24.00. Assigning
                                 ' buy_price raises this handler again through the buy_price case,
                                 ' so Factor_Changed runs a second time with the new price.
                                 Dim rows() As DataRow = dt_price_list.Select("factor<>" & dg_price_list.Rows(e.RowIndex).Cells("factor").Value, "factor")
                                 If rows.Length > 0 Then
-                                    dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value = (rows(0).Item("buy_price") * dg_price_list.Rows(e.RowIndex).Cells("factor").Value)
+                                    dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value = (rows(0).Item("buy_price") / rows(0).Item("factor") * dg_price_list.Rows(e.RowIndex).Cells("factor").Value)
                                 End If
 
                             Case dg_price_list.Columns("buy_price").Index
@@ -115,6 +115,7 @@ Partial Public Class item_master_stationary
                 End If
             End If
         Next
+        If IsNothing(Columns) Then Return New String() {}
         Return Columns.Split(",")
     End Function
     ''' <summary>
