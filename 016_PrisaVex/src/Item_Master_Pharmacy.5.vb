@@ -264,7 +264,7 @@ Partial Public Class Item_Master_Pharmacy
             If GetRights(Rights.allow_delete_item_master_Permanently, True) = False Then
                 Exit Sub
             End If
-            Delete_Item(txt_item_code.Text)
+            If Not Delete_Item(txt_item_code.Text) Then Exit Sub
 
             clearall()
             find_item_by_item_code("0", False)

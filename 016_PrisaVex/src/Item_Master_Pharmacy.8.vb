@@ -184,7 +184,9 @@ Partial Public Class Item_Master_Pharmacy
             If OpenFileDialog3.ShowDialog = Windows.Forms.DialogResult.OK Then
                 If OpenFileDialog3.FileName <> "" Then
                     ' Image.FromFile keeps the file locked for as long as the image is held.
+                    Dim old_image As Image = pic_logo.Image
                     pic_logo.Image = Image.FromFile(OpenFileDialog3.FileName)
+                    If old_image IsNot Nothing Then old_image.Dispose()
                 End If
             End If
         Catch ex As Exception
@@ -193,7 +195,9 @@ Partial Public Class Item_Master_Pharmacy
     End Sub
 
     Private Sub Button14_Click_1(sender As Object, e As EventArgs) Handles btn_reset.Click
+        Dim old_image As Image = pic_logo.Image
         pic_logo.Image = Nothing
+        If old_image IsNot Nothing Then old_image.Dispose()
     End Sub
 
     Private Sub txt_group_code_TextChanged(sender As Object, e As EventArgs) Handles txt_group_code.TextChanged
@@ -236,7 +240,8 @@ Partial Public Class Item_Master_Pharmacy
         fr.txt_item_name.Text = txt_item_name.Text
         fr.ShowDialog()
     End Sub
-    Public Sub Delete_Item(ByVal item_code As String)
+    Public Function Delete_Item(ByVal item_code As String) As Boolean
+        Dim tr As SqlClient.SqlTransaction = Nothing
         Try
             Dim cn As SqlClient.SqlConnection = Connect()
             Dim Sqlupd As String
@@ -251,19 +256,26 @@ Partial Public Class Item_Master_Pharmacy
             Sqlupd &= "DELETE FROM SC_TRAN WHERE ITEM=@ITEM_CODE;"
             Sqlupd &= "delete FROM SC_STAT  WHERE item=@ITEM_CODE;"
             Sqlupd &= "delete FROM SC_Qty  WHERE item_code=@ITEM_CODE;"
-            Dim Cmd As New SqlClient.SqlCommand(Sqlupd, cn)
+            tr = cn.BeginTransaction()
+            Dim Cmd As New SqlClient.SqlCommand(Sqlupd, cn, tr)
             Cmd.CommandType = CommandType.Text
 
             Cmd.Parameters.AddWithValue("@ITEM_CODE", item_code)
             Cmd.ExecuteNonQuery()
+            tr.Commit()
 
             Cmd.Dispose()
+            Return True
         Catch ex As Exception
+            If tr IsNot Nothing AndAlso tr.Connection IsNot Nothing Then
+                tr.Rollback()
+            End If
 
-            ' Errors are shown here and not rethrown, so the caller carries on either way.
+            ' Errors are shown here and not rethrown; False tells the caller nothing was deleted.
             Code.MsgBox(ex, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return False
         End Try
-    End Sub
+    End Function
 
     Public Function Copy_From(from_item_code As String) As DataSet
         Try
@@ -293,6 +305,9 @@ Partial Public Class Item_Master_Pharmacy
 
             ' This needs a selected row in the help grid.
             Dim ds As DataSet = Copy_From(helpSC_MAST.DataGridView1.SelectedRows(0).Cells("code").Value)
+            If IsNothing(ds) Then
+                Exit Sub
+            End If
             For Each row As DataRow In ds.Tables("copy").Rows
                 ' The copied rows are re-pointed at the current item before they are merged.
                 row("main_item_code") = txt_item_code.Text
@@ -349,7 +364,7 @@ Partial Public Class Item_Master_Pharmacy
             End If
             If Code.MsgBox("Are You Sure You Want Delete This Record?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
 
-                Delete_Item(txt_item_code.Text)
+                If Not Delete_Item(txt_item_code.Text) Then Exit Sub
                 ' The database rows are removed, but the loaded data stays. It is re-keyed to a
                 ' new auto code so that saving recreates the item under that code.
                 txt_item_code.Text = Code.Auto_Generate("IM")
@@ -384,9 +399,9 @@ Partial Public Class Item_Master_Pharmacy
                 If dst_item.Tables.Count > 0 Then
                     If dst_item.Tables(1).Rows.Count > 0 Then
                         Dim row As DataGridViewRow = dg_package_items.Rows(e.RowIndex)
-                        ' Tables(1) is taken as the package table. Unlike the removal handler, the
-                        ' match here ignores item_code.
-                        Dim rows() As DataRow = dst_item.Tables(1).Select("package_id='" & row.Cells("package_id").Value & "' and price_list='" & row.Cells("price_list").Value & "'")
+                        ' Tables(1) is taken as the package table. As in the removal handler, the
+                        ' match includes item_code.
+                        Dim rows() As DataRow = dst_item.Tables(1).Select("package_id='" & row.Cells("package_id").Value & "' and item_code='" & row.Cells("item_code").Value & "' and price_list='" & row.Cells("price_list").Value & "'")
                         If rows.Length > 0 Then
                             rows(0)("qty") = row.Cells("qty").Value
                             rows(0)("item_price") = row.Cells("item_price").Value
@@ -417,9 +432,9 @@ Partial Public Class Item_Master_Pharmacy
             Dim cmd As New SqlClient.SqlCommand("", Connect)
             For Each line As String In fr.RichTextBox1.Lines
                 Dim arr() As String = line.Split(vbTab)
-                ' Only tab-separated lines with exactly three fields are used. The third field is
+                ' Only tab-separated lines with two or three fields are used. A third field is
                 ' ignored.
-                If arr.Length <> 3 Then
+                If arr.Length < 2 OrElse arr.Length > 3 Then
                     Continue For
                 End If
                 Dim barcode As String = arr(0)

@@ -92,10 +92,10 @@ Partial Public Class Item_Master_prod
 
             For Each line As String In frm.RichTextBox1.Lines
                 Dim Parts = line.Split(vbTab)
-                ' Each line must split into exactly three tab-separated parts, or it is skipped.
-                ' Only the first two are used: "123<TAB>Cake<TAB>" gives barcode "123" and name
+                ' Each line must split into two or three tab-separated parts, or it is skipped.
+                ' Only the first two are used: "123<TAB>Cake" gives barcode "123" and name
                 ' "Cake".
-                If Parts.Length <> 3 Then Continue For
+                If Parts.Length < 2 OrElse Parts.Length > 3 Then Continue For
 
                 Generated_Barcode = Parts(0)
                 Name = Parts(1)

@@ -290,7 +290,7 @@ Partial Public Class item_master_stationary
                 ' CheckUsed_Accont asked nothing.
                 If GetRights(Rights.allow_delete_item_master_Permanently, True) = True Then
 
-                    Delete_Item(txt_item_code.Text)
+                    If Not Delete_Item(txt_item_code.Text) Then Exit Sub
                     clearall()
                     find_item_by_item_code("0", False)
                     MsgBox("One Record Deleted Successfully", "Delete", MessageBoxButtons.OK, vbExclamation, vbOKOnly)

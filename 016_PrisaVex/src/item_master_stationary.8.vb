@@ -291,7 +291,9 @@ Partial Public Class item_master_stationary
             If result = DialogResult.OK Then
                 If Me.OpenFileDialog3.FileName <> "" Then
                     ' Image.FromFile keeps the file open for as long as the image is in use.
+                    Dim old_image As Image = pic_logo.Image
                     pic_logo.Image = Image.FromFile(Me.OpenFileDialog3.FileName)
+                    If old_image IsNot Nothing Then old_image.Dispose()
                 End If
 
 
@@ -301,7 +303,9 @@ Partial Public Class item_master_stationary
         End Try
     End Sub
     Private Sub Button14_Click_1(sender As Object, e As EventArgs) Handles btn_reset.Click
+        Dim old_image As Image = pic_logo.Image
         pic_logo.Image = Nothing
+        If old_image IsNot Nothing Then old_image.Dispose()
     End Sub
     Private Sub txt_group_code_TextChanged(sender As Object, e As EventArgs) Handles txt_group_code.TextChanged
         Valid_Group_Code(txt_group_code.Text)
@@ -349,10 +353,11 @@ Partial Public Class item_master_stationary
         ffrm.ShowDialog()
     End Sub
     ''' <summary>
-    ''' All deletes go in one batch, including SC_TRAN, SC_STAT and SC_Qty history. There is no
-    ''' transaction, so deletes that ran before a failing statement stay done.
+    ''' All deletes go in one batch, including SC_TRAN, SC_STAT and SC_Qty history, under one
+    ''' transaction, so a failing statement rolls back the ones before it. Returns False on failure.
     ''' </summary>
-    Public Sub Delete_Item(ByVal item_code As String)
+    Public Function Delete_Item(ByVal item_code As String) As Boolean
+        Dim tr As SqlClient.SqlTransaction = Nothing
         Try
             Dim cmd_sqlcommand As SqlClient.SqlCommand
             Dim cn As SqlClient.SqlConnection = Connect()
@@ -365,16 +370,21 @@ Partial Public Class item_master_stationary
             sqls &= "DELETE FROM SC_TRAN WHERE ITEM=@ITEM_CODE;"
             sqls &= "delete FROM SC_STAT  WHERE item=@ITEM_CODE;"
             sqls &= "delete FROM SC_Qty  WHERE item_code=@ITEM_CODE;"
-            cmd_sqlcommand = New SqlClient.SqlCommand(sqls, cn)
+            tr = cn.BeginTransaction()
+            cmd_sqlcommand = New SqlClient.SqlCommand(sqls, cn, tr)
             cmd_sqlcommand.CommandType = CommandType.Text
             cmd_sqlcommand.Parameters.AddWithValue("@ITEM_CODE", item_code)
 
             cmd_sqlcommand.ExecuteNonQuery()
+            tr.Commit()
             cmd_sqlcommand.Dispose()
+            Return True
         Catch ex As Exception
+            If tr IsNot Nothing AndAlso tr.Connection IsNot Nothing Then tr.Rollback()
             Code.MsgBox(ex, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return False
         End Try
-    End Sub
+    End Function
     ''' <summary>
     ''' Copies another item's package lines into a table named "copy", with item_name looked up from
     ''' sc_mast. On error it shows the message and returns Nothing.
@@ -406,6 +416,7 @@ Partial Public Class item_master_stationary
             ' Uses the first selected row of the help grid, so a row must be selected when the
             ' dialog returns OK.
             Dim Ds As DataSet = Copy_From(Itemhelp.DataGridView1.SelectedRows(0).Cells("code").Value)
+            If IsNothing(Ds) Then Exit Sub
             For Each r As DataRow In Ds.Tables("copy").Rows
                 r("main_item_code") = txt_item_code.Text
                 ' A copied line is skipped when its package_id already exists, whatever its
@@ -452,9 +463,9 @@ Partial Public Class item_master_stationary
                         , "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
 
 
-                ' Delete_Item catches and shows its own errors, so the code below still runs and a
-                ' new code is assigned even when the delete failed.
-                Delete_Item(txt_item_code.Text)
+                ' Delete_Item catches and shows its own errors; when the delete failed it returns
+                ' False and nothing below runs.
+                If Not Delete_Item(txt_item_code.Text) Then Exit Sub
                 ' The loaded dataset is moved to the new code, so saving afterwards recreates the
                 ' item under that code. Package rows are not renumbered here.
                 txt_item_code.Text = Code.Auto_Generate("IM")

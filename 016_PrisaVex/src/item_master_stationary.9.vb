@@ -27,9 +27,9 @@ Partial Public Class item_master_stationary
 
             For Each line In frm.RichTextBox1.Lines
                 Dim arr = line.Split(vbTab)
-                ' Only lines with exactly three tab-separated fields are imported. Any other line
-                ' is skipped without notice, and the third field is ignored.
-                If arr.Length <> 3 Then Continue For
+                ' Only lines with two or three tab-separated fields are imported. Any other line
+                ' is skipped without notice, and a third field is ignored.
+                If arr.Length < 2 OrElse arr.Length > 3 Then Continue For
 
                 Dim barcode = arr(0)
                 name = arr(1)
