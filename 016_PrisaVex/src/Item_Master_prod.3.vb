@@ -36,9 +36,10 @@ Partial Public Class Item_Master_prod
             ' is posted in PCS with a factor of 1 at the default location.
             mycls.Add_Item(cmd, _doc_type, Format(Now, Code.GlobalDatedFromat), _doc_no, "ST", item_code, qty, "PCS", 1, avg_code, item_name, "", item_code, 0, Code.Default_Location_Code, Avg_Cost, False)
         Catch ex As Exception
-            ' The error is shown but not rethrown, so the caller's save goes on without knowing
-            ' the posting failed.
+            ' The error is shown and then rethrown, so the caller's save does not go on as if
+            ' the posting had succeeded.
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
     Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles closebutton.Click
