@@ -121,7 +121,7 @@ Partial Public Class Item_Master_prod
                 For Each row As DataRow In dt_price_list.Rows
                     ' This is assigned before the skip check so that the duplicate-barcode message
                     ' in Catch can name the barcode being inserted when the key clash happened.
-                    l_barcode = row("barcode")
+                    l_barcode = IsNull(row("barcode"), "")
                     ' A row missing either its barcode type or its barcode gets no barcode, no
                     ' sc_qty row and no prices.
                     If IsNull(row("barcode_type"), "") = "" Or IsNull(row("barcode"), "") = "" Then GoTo next_row
@@ -223,8 +223,8 @@ next_row:
                     .ExecuteNonQuery()
                 Next
 
-                ' Errors inside are caught and shown there without being rethrown, so this method
-                ' goes on to the next steps and the commit.
+                ' Update_Package_Item shows its error and rethrows it, so the save rolls back
+                ' instead of going on to the commit.
                 Update_Package_Item(cmsave)
                 update_item_image(cmsave)
                 ' Existing barcode state rows are removed before the opening stock is written
@@ -286,6 +286,8 @@ next_row:
             End Try
         Finally
             If Not IsNothing(Items_Transactions) Then Items_Transactions.Dispose()
+            If Not IsNothing(cmsave) Then cmsave.Dispose()
+            If Not IsNothing(cnsave) Then cnsave.Dispose()
             GC.Collect()
         End Try
 
@@ -424,6 +426,7 @@ ELSE
         Catch ex As Exception
 
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
 
         End Try
     End Sub
