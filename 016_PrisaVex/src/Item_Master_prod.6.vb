@@ -139,14 +139,15 @@ Partial Public Class Item_Master_prod
                 ' 3) سعر الشراء الوحدوي
                 Dim itemcost As Decimal = 0D
 
-                ' Unit cost comes from the row with the largest factor, as buy_price / factor. For
-                ' example, a factor 12 row with buy_price 60 gives 5. A zero factor gives 0.
+                ' Unit cost comes from the row with the largest factor, as buy_price / factor, and
+                ' the new row costs that times its own factor. For example, a factor 12 row with
+                ' buy_price 60 gives 5, so 10 for a new factor 2 row. A zero factor gives 0.
                 If dt_price_list.Rows.Count > 0 Then
                     Dim rows As DataRow() = dt_price_list.Select("", "factor DESC")
                     If rows IsNot Nothing AndAlso rows.Length > 0 Then
                         Dim lastFactor As Decimal = If(IsDBNull(rows(0)("factor")), 1D, CDec(rows(0)("factor")))
                         Dim lastBuyPrice As Decimal = If(IsDBNull(rows(0)("buy_price")), 0D, CDec(rows(0)("buy_price")))
-                        itemcost = If(lastFactor = 0D, 0D, lastBuyPrice / lastFactor)
+                        itemcost = If(lastFactor = 0D, 0D, lastBuyPrice / lastFactor * factorX)
                     End If
                 Else
                     ' The buy_price argument is used only when the price list is still empty.
@@ -338,18 +339,22 @@ Partial Public Class Item_Master_prod
             ' The name is cleared first, so an unknown group code leaves it blank.
             txt_group_name.Text = ""
             SqlCn = Code.GetConnection(60)
-            StrSql = "select name  from sc_groups where code=@code"
-            SqlCm = New SqlCommand(StrSql, SqlCn)
-            SqlCm.Parameters.AddWithValue("@code", If(Group_Code, String.Empty))
-            TS = New DataTable
-            TS.Load(SqlCm.ExecuteReader)
-            If TS.Rows.Count > 0 Then
-                txt_group_name.Text = TS.Rows(0).Item("name")
-            End If
-            SqlCn.Close()
-            SqlCn.Dispose()
-            SqlCm.Dispose()
-            TS.Dispose()
+            Using SqlCn
+                StrSql = "select name  from sc_groups where code=@code"
+                SqlCm = New SqlCommand(StrSql, SqlCn)
+                Using SqlCm
+                    SqlCm.Parameters.AddWithValue("@code", If(Group_Code, String.Empty))
+                    TS = New DataTable
+                    TS.Load(SqlCm.ExecuteReader)
+                    If TS.Rows.Count > 0 Then
+                        txt_group_name.Text = TS.Rows(0).Item("name")
+                    End If
+                    SqlCn.Close()
+                    SqlCn.Dispose()
+                    SqlCm.Dispose()
+                    TS.Dispose()
+                End Using
+            End Using
         Catch ex As SqlException
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
 
