@@ -186,7 +186,7 @@ Partial Public Class Item_Master_prod
                 If Not IsDBNull(dr("selling_price")) Then
                     ' Parsed with the invariant culture. An unparseable value leaves the price at
                     ' 0.
-                    Double.TryParse(dr("selling_price").ToString(), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, sellingPrice)
+                    Double.TryParse(Convert.ToString(dr("selling_price"), Globalization.CultureInfo.InvariantCulture), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, sellingPrice)
                 End If
                 priceLookup(key) = sellingPrice
             Next
@@ -330,7 +330,7 @@ GROUP BY item_code;"
 
             txt_avg_cost.DataBindings.Add("Text", dst_item.Tables("sc_mast"), "stocking price", True, DataSourceUpdateMode.OnPropertyChanged)
             ' With a zero stocking price the text box is left unbound.
-            If CDbl(mycon.IsNull(txt_avg_cost.Text, "")) = 0 Then
+            If mycon.IsNull(txt_avg_cost.Text, "") = "" OrElse CDbl(mycon.IsNull(txt_avg_cost.Text, "")) = 0 Then
                 txt_avg_cost.DataBindings.Clear()
             End If
             txt_on_hand.ReadOnly = CheckUsed_Accont(txt_item_code.Text, False, False)
