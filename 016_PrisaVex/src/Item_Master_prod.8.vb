@@ -123,14 +123,20 @@ Partial Public Class Item_Master_prod
             If ListBox1.Items.Count > 0 Then
                 If TypeOf ListBox1.Items(e.Index) Is DataRow Then
                     frmt.LineAlignment = StringAlignment.Center
-                    e.Graphics.FillRectangle(New SolidBrush(Get_color(DirectCast(ListBox1.Items(e.Index), DataRow)("btn_color"))), New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
-                    e.Graphics.DrawString(mycon.IsNull(ListBox1.Items(e.Index)("package_name"), ""), ListBox1.Font, New SolidBrush(Get_color(ListBox1.Items(e.Index)("fnt_color"))), New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                    Dim bgBrush As New SolidBrush(Get_color(DirectCast(ListBox1.Items(e.Index), DataRow)("btn_color")))
+                    e.Graphics.FillRectangle(bgBrush, New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
+                    bgBrush.Dispose()
+                    Dim fgBrush As New SolidBrush(Get_color(ListBox1.Items(e.Index)("fnt_color")))
+                    e.Graphics.DrawString(mycon.IsNull(ListBox1.Items(e.Index)("package_name"), ""), ListBox1.Font, fgBrush, New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                    fgBrush.Dispose()
                 End If
                 'Draw the selection rectangle if selected
                 If ((e.State And DrawItemState.Selected) = DrawItemState.Selected) Then
                     ' The selected group is marked with a 2-pixel blue frame set 4 pixels inside
                     ' its bounds, so the group's own fill colour stays visible.
-                    e.Graphics.DrawRectangle(New Pen(Brushes.Blue, 2), New Rectangle(e.Bounds.Left + 4, e.Bounds.Top + 4, e.Bounds.Width - 8, e.Bounds.Height - 8))
+                    Dim selPen As New Pen(Brushes.Blue, 2)
+                    e.Graphics.DrawRectangle(selPen, New Rectangle(e.Bounds.Left + 4, e.Bounds.Top + 4, e.Bounds.Width - 8, e.Bounds.Height - 8))
+                    selPen.Dispose()
                 End If
             End If
         End If
