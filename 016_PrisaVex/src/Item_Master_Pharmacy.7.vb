@@ -429,7 +429,7 @@ Partial Public Class Item_Master_Pharmacy
 
         If dg_price_list.Columns(e.ColumnIndex).Name.Contains("PR/") Then
 
-            If mycon.IsNull(e.Value, "0").ToString.Contains("%") Then
+            If mycon.IsNull(e.Value, "0").ToString.Contains("%") AndAlso IsNumeric(Replace(mycon.IsNull(e.Value, "0").ToString, "%", "")) Then
 
                 ' A value ending in "%" is a markup on the row's buy price. Example: buy price 10
                 ' and input "25%" give 2.5 + 10 = 12.5.

@@ -174,6 +174,7 @@ Partial Public Class Item_Master_Pharmacy
         Catch ex As SqlException
 
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+            Throw
         End Try
 
     End Sub

@@ -371,7 +371,7 @@ Partial Public Class Item_Master_prod
             Else
                 If Code.MsgBox("Are You Sure You Want Delete This Record?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
                     If Code.GetRights(Code.Rights.allow_delete_item_master_Permanently, True) = True Then
-                        Delete_Item(Me.txt_item_code.Text)
+                        If Not Delete_Item(Me.txt_item_code.Text) Then Exit Sub
                         clearall()
                         find_item_by_item_code("0", False)
                         Code.MsgBox("One Record Deleted Successfully", "Delete", MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)

@@ -25,7 +25,7 @@ Partial Public Class Item_Master_prod
             Dim Profit_percent As Object
             ' A PR/ entry containing % is a markup on the row's buy price. Buy 10.00 and "25%"
             ' give 10 + 2.50 = 12.50, passed through Code.Currency.
-            If mycon.IsNull(e.Value, "0").ToString.Contains("%") Then
+            If mycon.IsNull(e.Value, "0").ToString.Contains("%") AndAlso IsNumeric(Replace(mycon.IsNull(e.Value, "0").ToString, "%", "")) Then
                 Profit_percent = CDbl((mycon.IsNull((dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value), 0) * Replace(mycon.IsNull(e.Value, "0"), "%", "")) / 100)
                 e.Value = CDbl(Code.Currency(Profit_percent + mycon.IsNull((dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value), 0), False))
             End If
@@ -94,8 +94,8 @@ Partial Public Class Item_Master_prod
                     ' price. Setting this cell raises CellValueChanged again for buy_price, which
                     ' runs Factor_Changed a second time.
                     Dim dr() As DataRow = dt_price_list.Select("factor<>" & dg_price_list.Rows(e.RowIndex).Cells("factor").Value, "factor")
-                    If dr.Length > 0 Then
-                        dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value = dr(0)("buy_price") * dg_price_list.Rows(e.RowIndex).Cells("factor").Value
+                    If dr.Length > 0 AndAlso mycon.IsNull(dr(0)("factor"), 0) <> 0 Then
+                        dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value = dr(0)("buy_price") / dr(0)("factor") * dg_price_list.Rows(e.RowIndex).Cells("factor").Value
                     End If
                 Case dg_price_list.Columns("buy_price").Index
                     dt_price_list.AcceptChanges()
@@ -124,6 +124,7 @@ Partial Public Class Item_Master_prod
                 End If
             End If
         Next
+        If IsNothing(str_columns) Then Return New String() {}
         Return str_columns.Split(",")
     End Function
 
@@ -217,8 +218,8 @@ Partial Public Class Item_Master_prod
     End Sub
 
     Public Sub update_item_image(ByVal cmd As SqlClient.SqlCommand)
-        ' Runs on the caller's command, with its connection and transaction. Only SqlException is
-        ' caught here, so other failures reach the caller.
+        ' Runs on the caller's command, with its connection and transaction. A SqlException is
+        ' shown here and then passed on, so every failure reaches the caller.
         Try
 
 
@@ -245,6 +246,7 @@ Partial Public Class Item_Master_prod
             End If
         Catch ex As SqlException
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
 
@@ -532,7 +534,7 @@ WHERE main_item_code = @item_code;"
             ' Stops before any confirmation when CheckUsed_Accont(code, True, True) returns True.
             If CheckUsed_Accont(txt_item_code.Text, True, True) Then Exit Sub
             If Code.MsgBox("Are You Sure You Want Delete This Record?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
-                Delete_Item(txt_item_code.Text)
+                If Not Delete_Item(txt_item_code.Text) Then Exit Sub
                 ' Assigning the code raises txt_item_code_TextChanged. The settings below then
                 ' make on-hand editable whatever that handler decided.
                 txt_item_code.Text = Code.Auto_Generate("IM")

@@ -6,7 +6,7 @@ Partial Public Class item_master_stationary
 
         If dg_price_list.Columns(e.ColumnIndex).Name.Contains("PR/") Then
             Dim Precent, Single_Value, Precent_value As Double
-            If IsNull(e.Value, "0").ToString.Contains("%") Then
+            If IsNull(e.Value, "0").ToString.Contains("%") AndAlso IsNumeric(Replace(IsNull(e.Value, "0").ToString, "%", "")) Then
                 ' A "%" entry is a markup on buy_price. With buy_price 10 and "25%", this gives 10
                 ' × 25 / 100 = 2.5, and the price becomes 12.5 after Code.Currency.
                 Precent_value = ((IsNull(dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value, 0) * Replace(IsNull(e.Value, "0"), "%", "") / 100))
@@ -281,6 +281,7 @@ Partial Public Class item_master_stationary
             End If
         Catch ex As SqlClient.SqlException
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
     Private Sub Button22_Click(sender As Object, e As EventArgs) Handles btn_Browse.Click
