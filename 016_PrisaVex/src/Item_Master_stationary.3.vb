@@ -90,13 +90,14 @@ Partial Public Class item_master_stationary
         Set_OpenDialogFilter(OpenFileDialog3)
     End Sub
     Private Sub txt_group_code_DoubleClick(sender As Object, e As System.EventArgs) Handles txt_group_code.DoubleClick
-        Dim dd As New frm_select_item_group
-        ' The group fields change only when the picker returns OK.
-        If dd.ShowDialog = Windows.Forms.DialogResult.OK Then
-            txt_group_code.Text = dd.TreeView1.SelectedNode.Name
-            txt_group_name.Text = dd.TreeView1.SelectedNode.Text
-            Valid_Group_Code(txt_group_code.Text)
-        End If
+        Using dd As New frm_select_item_group
+            ' The group fields change only when the picker returns OK.
+            If dd.ShowDialog = Windows.Forms.DialogResult.OK Then
+                txt_group_code.Text = dd.TreeView1.SelectedNode.Name
+                txt_group_name.Text = dd.TreeView1.SelectedNode.Text
+                Valid_Group_Code(txt_group_code.Text)
+            End If
+        End Using
     End Sub
 
     Private Sub TextBox15_Leave(sender As Object, e As EventArgs) Handles TextBox15.Leave
