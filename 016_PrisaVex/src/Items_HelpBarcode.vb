@@ -330,6 +330,14 @@ Public Class Items_HelpBarcode
             String.Format("ISNULL(CONVERT(NVARCHAR(MAX), SC_MAST.ar_long_descr), N'') LIKE N'%{0}%')", searchText)
     End Function
 
+    Private Function BuildExactItemTextClause(ByVal searchText As String) As String
+        Return "(" & _
+            String.Format("CONVERT(NVARCHAR(MAX), SC_MAST.[NAME]) = N'{0}' OR ", searchText) & _
+            String.Format("CONVERT(NVARCHAR(MAX), SC_MAST.[DESCR]) = N'{0}' OR ", searchText) & _
+            String.Format("CONVERT(NVARCHAR(MAX), SC_MAST.ar_descr) = N'{0}' OR ", searchText) & _
+            String.Format("CONVERT(NVARCHAR(MAX), SC_MAST.ar_long_descr) = N'{0}')", searchText)
+    End Function
+
     Public dst_items As New DataSet
     Public Find_Item_Master As Boolean = False
     Public Sub Find_Items(Optional ByVal Group_code As String = Nothing)
@@ -425,14 +433,14 @@ Public Class Items_HelpBarcode
                 Else
                     Dim searchText = TXTFIND.Text.Trim().Replace("'", "''")
                     If Exactly_Value Then
-                        If SelectedFilter.ItemCode Then Where_Clauses.Add($"SC_MAST.code LIKE N'%{searchText}%'")
-                        If SelectedFilter.Item_Name Then Where_Clauses.Add(BuildItemTextSearchClause(searchText))
-                        If SelectedFilter.Barcode Then Where_Clauses.Add($"SO_sALES_DETAIL.barcode LIKE N'%{searchText}%'")
-                        If SelectedFilter.ListOfSupplierCode Then Where_Clauses.Add($"PO_SUPP_ITEM.SUPP_ITEM_CODE LIKE N'%{searchText}%'")
-                        If SelectedFilter.Any Then Where_Clauses.Add($"({$"SO_sALES_DETAIL.barcode LIKE N'%{searchText}%'"} OR {BuildItemTextSearchClause(searchText)} OR {$"SC_MAST.code LIKE N'%{searchText}%'"} OR {$"PO_SUPP_ITEM.SUPP_ITEM_CODE LIKE N'%{searchText}%'"})")
+                        If SelectedFilter.ItemCode Then Where_Clauses.Add($"SC_MAST.code = N'{searchText}'")
+                        If SelectedFilter.Item_Name Then Where_Clauses.Add(BuildExactItemTextClause(searchText))
+                        If SelectedFilter.Barcode Then Where_Clauses.Add($"SO_sALES_DETAIL.barcode = N'{searchText}'")
+                        If SelectedFilter.ListOfSupplierCode Then Where_Clauses.Add($"PO_SUPP_ITEM.SUPP_ITEM_CODE = N'{searchText}'")
+                        If SelectedFilter.Any Then Where_Clauses.Add($"(SO_sALES_DETAIL.barcode = N'{searchText}' OR {BuildExactItemTextClause(searchText)} OR SC_MAST.code = N'{searchText}' OR PO_SUPP_ITEM.SUPP_ITEM_CODE = N'{searchText}')")
                         ' Matches any barcode of the item in SC_BAR_CODE, so every unit row of
                         ' that item is returned, not only the one whose barcode matched.
-                        If SelectedFilter.ListOfBarcode Then Where_Clauses.Add($"SC_MAST.code IN (SELECT item_code FROM SC_BAR_CODE WHERE bar_code LIKE N'%{searchText}%' OR item_code LIKE N'%{searchText}%')")
+                        If SelectedFilter.ListOfBarcode Then Where_Clauses.Add($"SC_MAST.code IN (SELECT item_code FROM SC_BAR_CODE WHERE bar_code = N'{searchText}' OR item_code = N'{searchText}')")
                     Else
                         If SelectedFilter.ItemCode Then Where_Clauses.Add($"SC_MAST.code LIKE N'%{searchText}%'")
                         If SelectedFilter.Item_Name Then Where_Clauses.Add(BuildItemTextSearchClause(searchText))
@@ -499,6 +507,7 @@ Public Class Items_HelpBarcode
                 DataGridView1.Columns("buy_price").Visible = False
                 DataGridView1.Columns("AVG_COST").Visible = False
                 DataGridView1.Columns("Last_Buy_Price").Visible = False
+                If Find_Item_Master Then DataGridView1.Columns("Buy Price").Visible = False
             End If
 
             DataGridView1.Columns("force_batch_ref").Visible = False
