@@ -39,6 +39,7 @@ Class JeweleryItems
             ' Only the first detail row whose name contains "Gold " is checked, and the loop stops
             ' there even when the rest of the name is not a number. For a row named "Gold 21" the
             ' remaining text is "21", so carat becomes 21 and replaces the carat argument.
+            If Not dr_detail Is Nothing Then
             For Each dr As DataRow In dr_detail
                 Dim nam As String = dr.Item("name")
                 If dr.Item("name").ToString.Contains("Gold ") Then
@@ -54,6 +55,7 @@ Class JeweleryItems
                     Exit For
                 End If
             Next
+            End If
 
             '----------------------------------sc_jewelery_specifications----------------------------------
             strSQL = "declare @counter int ; set @counter =(Select count(*) from sc_jewelery_specifications where product_no=@product_no) ;"
@@ -315,6 +317,7 @@ Class JeweleryItems
             End Try
         Finally
             If Not IsNothing(doc_Transactions) Then doc_Transactions.Dispose()
+            If Not IsNothing(vcon) Then vcon.Dispose()
             GC.Collect()
         End Try
         Return res
