@@ -396,7 +396,7 @@ WHERE pos_kitchen_printer_id = @printerId;", Connection, tx)
         Try
             ' IsNewRow cannot occur while AllowUserToAddRows is False, but a null CurrentRow can,
             ' for example on an empty branch.
-            If DataGridView1.CurrentRow Is Nothing OrElse DataGridView1.CurrentRow.IsNewRow Then Return
+            If DataGridView1.CurrentRow Is Nothing OrElse DataGridView1.CurrentRow.IsNewRow Then DataGridView2.DataSource = Nothing : Return
 
             ' Get the pos_kitchen_printer_id from the selected row
             Dim idValue = DataGridView1.CurrentRow.Cells("pos_kitchen_printer_id").Value
