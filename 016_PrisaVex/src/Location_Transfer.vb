@@ -205,6 +205,9 @@ Public Class Location_Transfer
                             If GetRights("delete_posted_LT", False) Then
                                 Button1.Enabled = True
                             End If
+                        Case Else
+                            Button10.Enabled = True
+                            Button1.Enabled = True
                     End Select
                     doc_trn = .Item("trn")
                     txt_doc_ref.Text = .Item("doc_ref").ToString
@@ -359,8 +362,11 @@ Public Class Location_Transfer
                 Dim matchedRows = stockTable.Select(filter)
 
                 ' The requirement is in base units, so qty is multiplied by factor. 3 units with
-                ' factor 12 need 36. A null qty counts as 0 and a null factor as 1.
-                Dim requiredQty = CDbl(IsNull(row("qty"), 0)) * CDbl(IsNull(row("factor"), 1))
+                ' factor 12 need 36. A null qty counts as 0 and a null factor as 1. It is summed
+                ' over all lines of the same item.
+                Dim requiredQty = detailsTable.AsEnumerable().
+                    Where(Function(r) r("item_code").ToString() = row("item_code").ToString()).
+                    Sum(Function(r) CDbl(IsNull(r("qty"), 0)) * CDbl(IsNull(r("factor"), 1)))
 
                 ' An item with no sc_qty row at the source location counts as no stock and fails
                 ' the check. Only the first matching stock row is compared.
@@ -467,8 +473,9 @@ Public Class Location_Transfer
             End Using
 
             ' Serial location movements out of the source and into the destination are written
-            ' only on post. A saved draft keeps just the So_IN_serials rows.
-            If doc_status = "P" Then
+            ' only on post and only for selected serials. A saved draft keeps just the
+            ' So_IN_serials rows.
+            If doc_status = "P" AndAlso CBool(IsNull(d("Select"), False)) Then
                 mdl_serial_item.Insert(New SqlCommand() With {.Connection = con, .Transaction = tran}, itemCode,
                                        d("code"), txt_doc_ref.Text, "LO", "", cmb_loc_from.SelectedValue)
                 mdl_serial_item.Insert(New SqlCommand() With {.Connection = con, .Transaction = tran}, itemCode,

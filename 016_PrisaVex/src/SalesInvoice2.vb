@@ -603,6 +603,9 @@ Public Class SalesInvoice2
                             If GetRights("delete_posted_IN", False) Then
                                 Me.Button1.Enabled = True
                             End If
+                        Case Else
+                            Me.Button10.Enabled = True
+                            Me.Button1.Enabled = True
                     End Select
                     doc_trn = .Item("trn")
                     txt_doc_ref.Text = .Item("doc_ref")

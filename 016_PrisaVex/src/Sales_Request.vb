@@ -349,8 +349,7 @@ Public Class Sales_Request
             If dst_doc.Tables(0).Rows.Count > 0 Then
                 With dst_doc.Tables(0).Rows(0)
                     ' Posted and delivered documents lock Save and Delete, with Delete reopened
-                    ' for users holding delete_posted_so. Any other status leaves both buttons as
-                    ' they were.
+                    ' for users holding delete_posted_so. Any other status enables both.
                     Select Case .Item("status")
                         Case "P", "D" 'posted 'Delivered
                             Button10.Enabled = False
@@ -358,7 +357,9 @@ Public Class Sales_Request
                             If Code.GetRights("delete_posted_so", False) = True Then
                                 Button1.Enabled = True
                             End If
-
+                        Case Else
+                            Button10.Enabled = True
+                            Button1.Enabled = True
                     End Select
 
                     doc_trn = .Item("trn")

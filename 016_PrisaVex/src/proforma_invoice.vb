@@ -296,7 +296,9 @@ Public Class proforma_invoice
                         If Code.GetRights("delete_posted_po", False) Then
                             Me.Button1.Enabled = True
                         End If
-
+                    Case Else
+                        Me.Button10.Enabled = True
+                        Me.Button1.Enabled = True
                 End Select
 
                 doc_trn = dr("trn")

@@ -147,6 +147,8 @@ Partial Public Class sales_invoice_optical
                     Case "P", "D"
                         Me.Button10.Enabled = False : Me.Button1.Enabled = False
                         If GetRights("delete_posted_IN", False) = True Then Me.Button1.Enabled = True
+                    Case Else
+                        Me.Button10.Enabled = True : Me.Button1.Enabled = True
                 End Select
                 ' A null branch on the saved invoice falls back to the current Branch_Code.
                 Current_Branch_Code = mycon.IsNull(dr1("branch_code"), Branch_Code)
