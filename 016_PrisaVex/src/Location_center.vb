@@ -231,7 +231,13 @@ Public Class Location_center
                 ' value.
                 cmdviews.Parameters.AddWithValue("@COMPANY", mycon.IsNull(companyid, "01"))
 
-                cmdviews.ExecuteNonQuery()
+                Try
+                    cmdviews.ExecuteNonQuery()
+                Catch
+                    conviews.Dispose()
+                    cmdviews.Dispose()
+                    Throw
+                End Try
                 MsgBox("One Record Updated Sucessfully", "Update", MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 SqlConnection.ClearAllPools()
                 conviews.Close()
@@ -399,7 +405,13 @@ Public Class Location_center
             cmd.Parameters.AddWithValue("@locn_code", locn_code)
             Dim nds As New DataSet
             Dim da As New SqlDataAdapter(cmd)
-            da.Fill(nds)
+            Try
+                da.Fill(nds)
+            Finally
+                con.Dispose()
+                cmd.Dispose()
+                da.Dispose()
+            End Try
 
             ' This folds every result table into table 0, including table 0 merged with itself.
             ' Each row carries a count and a label, so two goods receipts become "Goods Receipt
