@@ -56,7 +56,8 @@ Public Class MaskBox_Rep
             Dim normalizedText As String = inputText.Replace("-", "/")
 
             ' Exact day-first formats, so "03/05/2024" is 3 May, never 5 March.
-            If Date.TryParseExact(normalizedText, AcceptedFormats, ReportCulture, DateTimeStyles.None, resultDate) Then
+            If Date.TryParseExact(inputText, AcceptedFormats, ReportCulture, DateTimeStyles.None, resultDate) OrElse
+               Date.TryParseExact(normalizedText, AcceptedFormats, ReportCulture, DateTimeStyles.None, resultDate) Then
                 Return True
             End If
 
