@@ -62,6 +62,11 @@ Public Class MaskedBoX
     End Sub
 
     Private Sub DateTimePicker11_MouseCaptureChanged(sender As Object, e As EventArgs) Handles DateTimePicker11.MouseCaptureChanged
+        Dim typedDate As DateTime
+        If TryParseDate(MaskedTextBox1.Text, typedDate) AndAlso typedDate.Date <> DateTimePicker11.Value.Date _
+            AndAlso typedDate >= DateTimePicker11.MinDate AndAlso typedDate <= DateTimePicker11.MaxDate Then
+            DateTimePicker11.Value = typedDate
+        End If
         UpdateFromPicker()
         RaiseEvent MouseCaptureChanged(DateCultureHelper.FormatDisplay(DateTimePicker11.Value))
     End Sub
