@@ -242,6 +242,7 @@ Public Class OutboxCardListControl
         _sortColumnKey = GetNormalizedSortColumn(columnKey)
         _sortAscending = sortAscending
         _items.Sort(AddressOf CompareItemsForSort)
+        _selectedIndexes.Clear()
         _hoverCardIndex = -1
         _hoverAction = ""
         _hoverItemExtra = ""
@@ -266,6 +267,7 @@ Public Class OutboxCardListControl
             _currentPage = pageCount
         End If
 
+        UpdateScroll()
         If _showGridPager Then
             Invalidate()
         End If
@@ -578,9 +580,9 @@ Public Class OutboxCardListControl
         For Each headerEntry As KeyValuePair(Of String, Rectangle) In gridColumnsLayout
             _gridHeaderLayout(headerEntry.Key) = headerEntry.Value
         Next
-        Me.DrawGridHeader(g, viewport.Width)
 
         If _items.Count = 0 Then
+            Me.DrawGridHeader(g, viewport.Width)
             Dim emptyRect As New Rectangle(ScrollBarWidth, 62, viewport.Width - 40, viewport.Height - GridHeaderHeight - 40)
             TextRenderer.DrawText(g, "No items match current filters.", New Font("Segoe UI", 10F, FontStyle.Italic), emptyRect, Color.DimGray, TextFormatFlags.Default)
 
@@ -605,6 +607,7 @@ Public Class OutboxCardListControl
 
             DrawGridRow(g, rowRect, _items(i), i)
         Next
+        Me.DrawGridHeader(g, viewport.Width)
 
         If hasPager Then
             Dim pagerRect As New Rectangle(0, viewport.Height, viewport.Width, pagerHeight)
@@ -638,8 +641,12 @@ Public Class OutboxCardListControl
                 label &= If(_sortAscending, " ▲", " ▼")
             End If
 
-            TextRenderer.DrawText(g, label, New Font("Segoe UI", 9.0F, FontStyle.Bold), labelRect, Color.FromArgb(32, 52, 74), TextFormatFlags.EndEllipsis)
-            g.DrawString("⟱", New Font("Segoe UI", 7.0F), Brushes.Transparent, rect.Right - 12, 12)
+            Using labelFont As New Font("Segoe UI", 9.0F, FontStyle.Bold)
+                TextRenderer.DrawText(g, label, labelFont, labelRect, Color.FromArgb(32, 52, 74), TextFormatFlags.EndEllipsis)
+            End Using
+            Using glyphFont As New Font("Segoe UI", 7.0F)
+                g.DrawString("⟱", glyphFont, Brushes.Transparent, rect.Right - 12, 12)
+            End Using
 
             columnIndex += 1
         Next
@@ -753,6 +760,8 @@ Public Class OutboxCardListControl
         DrawSelectionDot(g, rowLayout.SelectRect, isSelected, isHoverRow)
         ' This row becomes hit-testable only after it has been drawn.
         _gridLayout(index) = rowLayout
+        fontMain.Dispose()
+        fontMeta.Dispose()
     End Sub
 
     Private Sub DrawGridStatusBadge(g As Graphics, badgeRect As Rectangle, statusText As String)
@@ -767,7 +776,9 @@ Public Class OutboxCardListControl
             End Using
         End Using
 
-        TextRenderer.DrawText(g, statusText.ToUpperInvariant(), New Font("Segoe UI", 8.0F, FontStyle.Bold), badgeRect, textColor, TextFormatFlags.EndEllipsis Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        Using badgeFont As New Font("Segoe UI", 8.0F, FontStyle.Bold)
+            TextRenderer.DrawText(g, statusText.ToUpperInvariant(), badgeFont, badgeRect, textColor, TextFormatFlags.EndEllipsis Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        End Using
     End Sub
 
     Private Sub DrawGridButton(g As Graphics, rect As Rectangle, caption As String, isDisabled As Boolean, hover As Boolean)
@@ -784,7 +795,9 @@ Public Class OutboxCardListControl
                 g.DrawPath(bd, path)
             End Using
         End Using
-        TextRenderer.DrawText(g, caption, New Font("Segoe UI", 8.0F, FontStyle.Bold), rect, effectiveTextColor, TextFormatFlags.EndEllipsis Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        Using captionFont As New Font("Segoe UI", 8.0F, FontStyle.Bold)
+            TextRenderer.DrawText(g, caption, captionFont, rect, effectiveTextColor, TextFormatFlags.EndEllipsis Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        End Using
     End Sub
 
     Private Sub DrawButtonStateLock(g As Graphics, rect As Rectangle)
@@ -1135,6 +1148,7 @@ Public Class OutboxCardListControl
         Using p As New Pen(fillBorder, borderWidth)
             g.DrawPath(p, card)
         End Using
+        card.Dispose()
 
         Dim cardData As New CardLayoutData()
         cardData.CardRect = cardBounds
@@ -1193,7 +1207,9 @@ Public Class OutboxCardListControl
         Using b As New SolidBrush(base)
             g.FillEllipse(b, rect)
         End Using
-        g.DrawEllipse(New Pen(Color.White, 1.3F), rect)
+        Using ringPen As New Pen(Color.White, 1.3F)
+            g.DrawEllipse(ringPen, rect)
+        End Using
 
         If isSelected Then
             Dim checkRect As New Rectangle(rect.X + 4, rect.Y + 4, rect.Width - 8, rect.Height - 8)
@@ -1262,6 +1278,9 @@ Public Class OutboxCardListControl
         ' The last error text wraps and gets at least 42 pixels of height.
         Dim metaRect As New Rectangle(x, metaY, textWidth, Math.Max(GridHeaderHeight, textBounds.Bottom - metaY - 4))
         TextRenderer.DrawText(g, meta, meta2, metaRect, Color.FromArgb(123, 34, 42), TextFormatFlags.EndEllipsis Or TextFormatFlags.WordBreak)
+        hdr.Dispose()
+        meta1.Dispose()
+        meta2.Dispose()
     End Sub
 
     Private Sub DrawButton(g As Graphics, rect As Rectangle, caption As String, actionKey As String, item As OutboxCardListItem, hover As Boolean)
