@@ -134,11 +134,13 @@ Public NotInheritable Class MaxPlusZatcaManagementLauncher
 
         Dim firstResultDelivered As Integer = 0
         Dim terminalResultDelivered As Integer = 0
+        Dim publishGate As New Object()
         ' The callback fires at most twice: once for the first non-terminal result, and once for
         ' the terminal result. The submit task and the status watcher both call this, so the
         ' Interlocked flags stop either of them from repeating a delivery. A non-terminal result
         ' that arrives after a terminal one is dropped.
         Dim publishResult As Action(Of Global.MaxPlusZatca.Core.ProcessingResult) = Sub(result)
+                                                                                        SyncLock publishGate
                                                                                         If IsTerminalResult(result) Then
                                                                                             ' Only the first terminal result reaches the
                                                                                             ' callback. A later terminal result from the other
@@ -156,6 +158,7 @@ Public NotInheritable Class MaxPlusZatcaManagementLauncher
                                                                                         If Volatile.Read(terminalResultDelivered) = 0 AndAlso Interlocked.Exchange(firstResultDelivered, 1) = 0 Then
                                                                                             NotifyResultCallback(resultCallback, result)
                                                                                         End If
+                                                                                        End SyncLock
                                                                                     End Sub
 
         If WaitForTerminalStatusInBackground Then
