@@ -8,7 +8,7 @@ Public NotInheritable Class MedicalSignatureDocumentPolicy
   ''' </summary>
   Private Const MaximumDocumentBytes As Integer = 4 * 1024 * 1024
   Private Shared ReadOnly ActiveContentPattern As New Regex(
-    "javascript\s*:|expression\s*\(|@import|url\s*\(\s*['""]?\s*(?:https?:)?//",
+    "javascript\s*:|expression\s*\(|@import|url\s*\(\s*['""]?\s*(?:https?:)?//|http-equiv\s*=\s*['""]?\s*refresh",
     RegexOptions.IgnoreCase Or RegexOptions.CultureInvariant)
   Private Shared ReadOnly ForbiddenTagPattern As New Regex(
     "<\s*(?:script|iframe|object|embed|form|input|button|textarea|select|link|base|video|audio|source)\b",
@@ -17,7 +17,7 @@ Public NotInheritable Class MedicalSignatureDocumentPolicy
     "\s(?:on[a-z0-9_-]+|srcdoc)\s*=",
     RegexOptions.IgnoreCase Or RegexOptions.CultureInvariant)
   Private Shared ReadOnly ResourceAttributePattern As New Regex(
-    "\s(?:src|href|xlink:href)\s*=\s*(?:""(?<double>[^""]*)""|'(?<single>[^']*)'|(?<plain>[^\s>]+))",
+    "\s(?<name>src|srcset|href|xlink:href)\s*=\s*(?:""(?<double>[^""]*)""|'(?<single>[^']*)'|(?<plain>[^\s>]+))",
     RegexOptions.IgnoreCase Or RegexOptions.CultureInvariant)
   Private Shared ReadOnly AllowedImageDataPattern As New Regex(
     "^data:image/(?:png|jpeg|gif|webp);base64,[A-Za-z0-9+/=\r\n]+$",
@@ -40,17 +40,31 @@ Public NotInheritable Class MedicalSignatureDocumentPolicy
     End If
 
     ' Every src, href or xlink:href value must be an in-page fragment or a base64 PNG, JPEG, GIF
-    ' or WebP data URI. Relative paths and absolute URLs are both rejected.
+    ' or WebP data URI, and every srcset candidate must be such a data URI. Relative paths and
+    ' absolute URLs are both rejected.
     For Each match As Match In ResourceAttributePattern.Matches(html)
       ' Groups that did not match yield empty strings. An empty attribute value therefore becomes
       ' "", which neither rule allows.
       Dim target = FirstValue(match.Groups("double").Value, match.Groups("single").Value, match.Groups("plain").Value).Trim()
-      If target.StartsWith("#", StringComparison.Ordinal) OrElse AllowedImageDataPattern.IsMatch(target) Then
+      If match.Groups("name").Value.Equals("srcset", StringComparison.OrdinalIgnoreCase) Then
+        If IsAllowedSrcset(target) Then Continue For
+      ElseIf target.StartsWith("#", StringComparison.Ordinal) OrElse AllowedImageDataPattern.IsMatch(target) Then
         Continue For
       End If
       Throw New MedicalSignatureDocumentException("UNSAFE_DOCUMENT", "The medical document template contains an unsupported link or image. Use an embedded PNG, JPEG, GIF, or WebP image.")
     Next
   End Sub
+
+  Private Shared Function IsAllowedSrcset(value As String) As Boolean
+    Dim hasImage = False
+    For Each token In value.Split(New Char() {" "c, ControlChars.Tab, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+      Dim candidate = token.TrimEnd(","c)
+      If candidate.Length = 0 OrElse Regex.IsMatch(candidate, "^\d+(?:\.\d+)?[wx]$") Then Continue For
+      If Not AllowedImageDataPattern.IsMatch(candidate) Then Return False
+      hasImage = True
+    Next
+    Return hasImage
+  End Function
 
   Private Shared Function FirstValue(ParamArray values As String()) As String
     For Each item In values
