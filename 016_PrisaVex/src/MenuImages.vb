@@ -42,17 +42,19 @@ Public NotInheritable Class MenuImages
             If conn Is Nothing Then Exit Sub
 
             Dim lastItemCode As String = ""
+            Dim firstPage As Boolean = True
 
             While True
                 Dim readBatchCount As Integer = 0
 
-                ' Keyset paging: an empty @last_item_code reads the first page, and each later
-                ' page starts after the last code kept.
-                Using cmd As New SqlCommand("SELECT TOP (@batch_size) item_code, item_image FROM sc_mast_images WITH (NOLOCK) WHERE (@last_item_code = '' OR item_code > @last_item_code) ORDER BY item_code;", conn)
+                ' Keyset paging: @first_page reads the first page, and each later
+                ' page starts after the last code read.
+                Using cmd As New SqlCommand("SELECT TOP (@batch_size) item_code, item_image FROM sc_mast_images WITH (NOLOCK) WHERE (@first_page = 1 OR item_code > @last_item_code) ORDER BY item_code;", conn)
                     ' Zero means the command has no time limit.
                     cmd.CommandTimeout = 0
                     cmd.Parameters.AddWithValue("@batch_size", batchSize)
                     cmd.Parameters.AddWithValue("@last_item_code", lastItemCode)
+                    cmd.Parameters.AddWithValue("@first_page", firstPage)
 
                     ' SequentialAccess requires the columns to be read in order, so column 0 must
                     ' be read before column 1.
@@ -64,10 +66,10 @@ Public NotInheritable Class MenuImages
                                 Continue While
                             End If
 
-                            Dim rawItemCode As String = Convert.ToString(reader.GetValue(0)).Trim()
+                            lastItemCode = Convert.ToString(reader.GetValue(0))
+                            Dim rawItemCode As String = lastItemCode.Trim()
                             Dim itemCode As String = SafeFileName(rawItemCode)
                             If String.IsNullOrWhiteSpace(itemCode) Then Continue While
-                            lastItemCode = rawItemCode
 
                             If reader.IsDBNull(1) Then Continue While
 
@@ -97,6 +99,7 @@ Public NotInheritable Class MenuImages
 
                 ' A batch shorter than batchSize means the table is exhausted, while a full batch
                 ' may have more rows.
+                firstPage = False
                 If readBatchCount < batchSize Then Exit While
                 If pauseMsBetweenBatches > 0 Then Threading.Thread.Sleep(pauseMsBetweenBatches)
             End While
@@ -106,7 +109,10 @@ Public NotInheritable Class MenuImages
     Private Shared Sub ClearOutputFolder(outputFolder As String)
         Try
             For Each f In System.IO.Directory.GetFiles(outputFolder)
-                System.IO.File.Delete(f)
+                Try
+                    System.IO.File.Delete(f)
+                Catch
+                End Try
             Next
         Catch
         End Try
@@ -140,6 +146,8 @@ Public Class ControlsCollection
 
     Private m_ControlsCollection As ControlsCollection
 
+    Private m_myControls As Collection
+
     Private ReadOnly Property MyControls() As Collection
         Get
             Return m_ControlsCollection.Controls
@@ -147,15 +155,16 @@ Public Class ControlsCollection
     End Property
 
     Public Sub New(myForm As Object)
-        ' The list is Shared, so each new instance replaces the list of any earlier one.
+        ' The Shared list is filled by the walker, then kept by this instance.
         m_controls = New Collection
 
         Dim cWalk As ControlWalker = New ControlWalker(myForm)
+        m_myControls = m_controls
     End Sub
 
     Public ReadOnly Property Controls() As Collection
         Get
-            Return m_controls
+            Return m_myControls
         End Get
     End Property
 
