@@ -496,6 +496,7 @@ WHERE (dbo.SC_GROUPS.display_in_pos = 1)"
         ' The folder is named after requestId, so separate runs never share temp files.
         Dim tempImageFolder = CreateTempImageFolder(requestId)
 
+        Try
         Using conn As SqlConnection = Code.GetConnection(60)
             If conn Is Nothing Then Throw New Exception("DB_CONNECTION_NULL")
 
@@ -685,6 +686,9 @@ WHERE (dbo.SC_GROUPS.display_in_pos = 1)"
                 End Using
             End Using
         End Using
+        Finally
+            TryDeleteDirectory(tempImageFolder)
+        End Try
     End Function
 
     Private Shared Async Function PostChunkWithRetryAsync(
@@ -743,7 +747,8 @@ WHERE (dbo.SC_GROUPS.display_in_pos = 1)"
     End Function
 
     ''' <summary>
-    ''' Cancellation is rethrown at once and never retried. Other errors are retried. With three
+    ''' Cancellation through ct is rethrown at once and never retried. Other errors, a request
+    ''' timeout among them, are retried. With three
     ''' attempts the waits are 1000 ms and then 2000 ms before the last try, after which the last
     ''' error is wrapped and thrown. The 5000 ms entry is used only when maxAttempts is above 3, and
     ''' it is then reused for every later gap.
@@ -767,7 +772,7 @@ WHERE (dbo.SC_GROUPS.display_in_pos = 1)"
                 ' file streams are disposed after each try, so they cannot be sent twice.
                 Await operation().ConfigureAwait(False)
                 Return
-            Catch ex As OperationCanceledException
+            Catch ex As OperationCanceledException When ct.IsCancellationRequested
                 Throw
             Catch ex As Exception
                 lastError = ex
