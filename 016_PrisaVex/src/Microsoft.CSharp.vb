@@ -148,11 +148,11 @@ Public Class cls_delete_document
                                     Select Case doc_type
                                         Case "IN"
                                             str &= " update sc_jewelery_specifications set sold_out=0,sales_invoice='' where product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
-                                            str &= " update sc_jewelery_specifications set sold_amount=(select top(1) LOC_TOT_AMT from SO_IN_DETAIL where SO_IN_DETAIL.item_code=product_no and   doc_ref=@doc_ref);"
+                                            str &= " update sc_jewelery_specifications set sold_amount=(select top(1) LOC_TOT_AMT from SO_IN_DETAIL where SO_IN_DETAIL.item_code=product_no and   doc_ref=@doc_ref) where product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
                                         Case "SR"
                                             str &= " update sc_jewelery_specifications set sold_out=1 where product_no in (SELECT SO_IN_DETAIL.ITEM_CODE FROM  SO_IN_HEADER INNER JOIN SO_IN_DETAIL ON SO_IN_HEADER.DOC_REF = SO_IN_DETAIL.DOC_REF Where SO_IN_HEADER.status='P') and product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
-                                            str &= " update sc_jewelery_specifications set sales_invoice=(SELECT top(1) SO_IN_DETAIL.doc_ref FROM  SO_IN_HEADER INNER JOIN SO_IN_DETAIL ON SO_IN_HEADER.DOC_REF = SO_IN_DETAIL.DOC_REF Where SO_IN_HEADER.status='P') where product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
-                                            str &= " update sc_jewelery_specifications set sales_invoice=(SELECT top(1) SO_IN_DETAIL.sales_amoun FROM  SO_IN_HEADER INNER JOIN SO_IN_DETAIL ON SO_IN_HEADER.DOC_REF = SO_IN_DETAIL.DOC_REF Where SO_IN_HEADER.status='P') where product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
+                                            str &= " update sc_jewelery_specifications set sales_invoice=(SELECT top(1) SO_IN_DETAIL.doc_ref FROM  SO_IN_HEADER INNER JOIN SO_IN_DETAIL ON SO_IN_HEADER.DOC_REF = SO_IN_DETAIL.DOC_REF Where SO_IN_HEADER.status='P' and SO_IN_DETAIL.item_code=product_no) where product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
+                                            str &= " update sc_jewelery_specifications set sold_amount=(SELECT top(1) SO_IN_DETAIL.sales_amoun FROM  SO_IN_HEADER INNER JOIN SO_IN_DETAIL ON SO_IN_HEADER.DOC_REF = SO_IN_DETAIL.DOC_REF Where SO_IN_HEADER.status='P' and SO_IN_DETAIL.item_code=product_no) where product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
                                     End Select
 
                                 End If
@@ -191,7 +191,7 @@ Public Class cls_delete_document
                         Dim Note As String = Convert.ToString(dst_full_doc.Tables(0).Rows(0)("supp_ref")).Trim()
                         If Not String.IsNullOrWhiteSpace(Note) Then
                             If Note.StartsWith("POS-", StringComparison.OrdinalIgnoreCase) Then
-                                Note = Note.Replace("POS-", "")
+                                Note = Note.Substring(4)
                                 str += "update  pos_pay_trans   set amt=0 where doc_id=" & AddParameter(cmd, "@pos_note", Note) & ";"
                                 str += "update pos_bill_payment  set PAYFCAMT=0, PAYamt=0, PAYMENTGIVEN=0 where PAYTYPE='Cash Out' and card_no=@pos_note "
 
@@ -212,9 +212,9 @@ Public Class cls_delete_document
                         End If
                     Case "RV"
                         If Re_Open = True Then
-                            str = "update acc_payment_voucher_header set modify_date=GETDATE(), status = 'O' where doc_ref=@doc_ref;"
+                            str = "update acc_receipt_voucher_header set modify_date=GETDATE(), status = 'O' where doc_ref=@doc_ref;"
                         Else
-                            str = "update acc_payment_voucher_header set modify_date=GETDATE(), status = 'D' where doc_ref=@doc_ref;"
+                            str = "update acc_receipt_voucher_header set modify_date=GETDATE(), status = 'D' where doc_ref=@doc_ref;"
                         End If
 
                     Case "MN"
@@ -259,6 +259,9 @@ Public Class cls_delete_document
 
                         Select Case doc_type
                             Case "IN", "PINV"
+                                str = ""
+                                cmd.Parameters.Clear()
+                                loc_code = IsNull(row("locn_code"), "")
                                 Select Case Business_type
                                     Case BusinessType.Jewellery
                                         loc_code = IsNull(row("locn_code"), "")
@@ -464,11 +467,11 @@ exit_routine:
                     ' give "B1|45". The subquery must yield at most one CUST_TRAN row, or the
                     ' batch fails. The amount has to be read before the following statements
                     ' delete the detail rows it joins through.
-                    str &= "set @credit_amt = (select amt from CUST_TRAN where CUST_TRAN.branch_code+ '|' + convert(varchar(50),CUST_TRAN.recipt_no) in (SELECT        CUST_TRAN_DETAILS.branch_code+ '|' + convert(varchar(50),CUST_TRAN_DETAILS.recipt_no) FROM            acc_receipt_voucher_details INNER JOIN   CUST_TRAN_DETAILS ON acc_receipt_voucher_details.collect_from_doc_ref = CUST_TRAN_DETAILS.bill_no AND  acc_receipt_voucher_details.branch_code = CUST_TRAN_DETAILS.branch_code WHERE        (acc_receipt_voucher_details.collect_from_doc_type = 'BILL') and (acc_receipt_voucher_details.doc_ref=@doc_ref)))"
-                    str &= "delete CUST_TRAN_DETAILS where CUST_TRAN_DETAILS.branch_code+ '|' + convert(varchar(50),CUST_TRAN_DETAILS.recipt_no) in (	SELECT        CUST_TRAN_DETAILS.branch_code+ '|' + convert(varchar(50),CUST_TRAN_DETAILS.recipt_no) FROM            acc_receipt_voucher_details INNER JOIN  CUST_TRAN_DETAILS ON acc_receipt_voucher_details.collect_from_doc_ref = CUST_TRAN_DETAILS.bill_no AND   acc_receipt_voucher_details.branch_code = CUST_TRAN_DETAILS.branch_code WHERE        (acc_receipt_voucher_details.collect_from_doc_type = 'BILL') and (acc_receipt_voucher_details.doc_ref=@doc_ref));"
+                    str &= "set @credit_amt = isnull((select amt from CUST_TRAN where CUST_TRAN.branch_code+ '|' + convert(varchar(50),CUST_TRAN.recipt_no) in (SELECT        CUST_TRAN_DETAILS.branch_code+ '|' + convert(varchar(50),CUST_TRAN_DETAILS.recipt_no) FROM            acc_receipt_voucher_details INNER JOIN   CUST_TRAN_DETAILS ON acc_receipt_voucher_details.collect_from_doc_ref = CUST_TRAN_DETAILS.bill_no AND  acc_receipt_voucher_details.branch_code = CUST_TRAN_DETAILS.branch_code WHERE        (acc_receipt_voucher_details.collect_from_doc_type = 'BILL') and (acc_receipt_voucher_details.doc_ref=@doc_ref))),0)"
                     str &= "update CUST_STAT set cridit=(cridit+@credit_amt),modifiy_date=(getdate()) where code=@cust_code ;"
                     str &= "delete CUST_TRAN where " &
                                "			CUST_TRAN.branch_code+ '|' + convert(varchar(50),CUST_TRAN.recipt_no) in (SELECT        CUST_TRAN_DETAILS.branch_code+ '|' + convert(varchar(50),CUST_TRAN_DETAILS.recipt_no) FROM            acc_receipt_voucher_details INNER JOIN  CUST_TRAN_DETAILS ON acc_receipt_voucher_details.collect_from_doc_ref = CUST_TRAN_DETAILS.bill_no AND   acc_receipt_voucher_details.branch_code = CUST_TRAN_DETAILS.branch_code WHERE        (acc_receipt_voucher_details.collect_from_doc_type = 'BILL') and (acc_receipt_voucher_details.doc_ref=@doc_ref));"
+                    str &= "delete CUST_TRAN_DETAILS where CUST_TRAN_DETAILS.branch_code+ '|' + convert(varchar(50),CUST_TRAN_DETAILS.recipt_no) in (	SELECT        CUST_TRAN_DETAILS.branch_code+ '|' + convert(varchar(50),CUST_TRAN_DETAILS.recipt_no) FROM            acc_receipt_voucher_details INNER JOIN  CUST_TRAN_DETAILS ON acc_receipt_voucher_details.collect_from_doc_ref = CUST_TRAN_DETAILS.bill_no AND   acc_receipt_voucher_details.branch_code = CUST_TRAN_DETAILS.branch_code WHERE        (acc_receipt_voucher_details.collect_from_doc_type = 'BILL') and (acc_receipt_voucher_details.doc_ref=@doc_ref));"
                     str &= "update acc_trans_master set amt = 0, drAmt = 0, crAmt = 0 where tran_ref in(select tran_ref from acc_tran_header where from_doc_ref=@doc_ref and from_doc_type='RV') ;"
                     ' Transaction headers are kept but renamed to "Deleted Receipt Voucher No."
                     ' followed by the reference, after their lines are zeroed.
@@ -523,14 +526,8 @@ exit_routine:
             Return True
 exit_routine:
         Catch ex As Exception
-            Try
-
-                MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
-            Catch ex1 As Exception
-
-                MsgBox(ex1.Message)
-
-            End Try
+            ' The callers roll back and show the message.
+            Throw
         End Try
 
     End Function
@@ -616,7 +613,7 @@ exit_routine:
                 cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
                 cmd.ExecuteNonQuery()
                 cmd.Parameters.Clear()
-                str = "Select doc_ref from acc_receipt_voucher_details where collect_from_doc_ref =@doc_ref ; "
+                str = "Select distinct doc_ref from acc_receipt_voucher_details where collect_from_doc_ref =@doc_ref ; "
 
                 cmd.CommandText = str
                 cmd.CommandType = CommandType.Text
