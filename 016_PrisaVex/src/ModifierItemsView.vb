@@ -364,7 +364,7 @@ Public Class ModifierItemsView
 
         Using nb As New SolidBrush(nameFg)
             Using sf As New StringFormat With {
-            .Alignment = If(isArabic, StringAlignment.Far, StringAlignment.Near),
+            .Alignment = StringAlignment.Near,
             .LineAlignment = StringAlignment.Center,
             .Trimming = StringTrimming.EllipsisCharacter,
             .FormatFlags = If(isArabic, StringFormatFlags.DirectionRightToLeft Or StringFormatFlags.NoWrap, StringFormatFlags.NoWrap)
