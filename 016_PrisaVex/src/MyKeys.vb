@@ -1,5 +1,7 @@
 Public Class MyKeys
     Private _activeTextBox As TextBox
+    Private _allowOK As Boolean?
+    Private _allowCancel As Boolean?
 
     ' ================================
     ' Propiedades de UI
@@ -11,6 +13,7 @@ Public Class MyKeys
         End Get
         Set(value As Boolean)
             btnOK.Visible = value
+            _allowOK = value
             UpdateActionRowVisibility()
         End Set
     End Property
@@ -21,6 +24,7 @@ Public Class MyKeys
         End Get
         Set(value As Boolean)
             btnCancel.Visible = value
+            _allowCancel = value
             UpdateActionRowVisibility()
         End Set
     End Property
@@ -127,7 +131,7 @@ Public Class MyKeys
     Private Sub UpdateActionRowVisibility()
         If TableLayoutPanel2 Is Nothing OrElse TableLayoutPanel3 Is Nothing Then Return
 
-        Dim hasAction As Boolean = btnOK.Visible OrElse btnCancel.Visible
+        Dim hasAction As Boolean = If(_allowOK, btnOK.Visible) OrElse If(_allowCancel, btnCancel.Visible)
         TableLayoutPanel2.Visible = hasAction
 
         If TableLayoutPanel3.RowStyles.Count > 1 Then
