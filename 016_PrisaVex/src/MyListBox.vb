@@ -21,8 +21,9 @@ Public Class MyListBox
     End Property
 
     Protected Overrides Sub WndProc(ByRef m As Message)
-        ' Vertical scroll messages are dropped here and never reach the base ListBox.
-        If m.Msg = WM_VSCROLL Then
+        ' While the scrollbar is hidden, vertical scroll messages are dropped here and never
+        ' reach the base ListBox.
+        If m.Msg = WM_VSCROLL AndAlso Not Me.mShowScroll Then
             Return
         End If
         MyBase.WndProc(m)
@@ -31,9 +32,11 @@ Public Class MyListBox
     Protected Overrides ReadOnly Property CreateParams() As CreateParams
         Get
             Dim params As CreateParams = MyBase.CreateParams
-            ' Clears one bit from the base window style. CreateParams is only read when the handle
+            ' Clears one bit from the base window style when the scrollbar is hidden. CreateParams is only read when the handle
             ' is created, so a change needs RecreateHandle to apply.
-            params.Style = params.Style And Not 2097152
+            If Not Me.mShowScroll Then
+                params.Style = params.Style And Not 2097152
+            End If
             Return params
         End Get
     End Property
