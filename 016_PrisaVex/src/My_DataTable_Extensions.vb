@@ -121,13 +121,14 @@ Public Class My_DataTable_Extensions
     ''' <param name="excelFilePath">if value is given then file is saved else visible excel is shown</param>
     Public Sub Dataset_To_Excel(tbl As DataTable, Optional excelFilePath As String = Nothing)
 
+        Dim excelApp As Excel.Application = Nothing
         Try
             If tbl Is Nothing OrElse tbl.Columns.Count = 0 Then
                 Throw New Exception("ExportToExcel: Null or empty input table!" & Chr(10))
             End If
 
             ' load excel, and create a new workbook
-            Dim excelApp As New Excel.Application
+            excelApp = New Excel.Application
             excelApp.Workbooks.Add()
 
             'single worksheet
@@ -169,6 +170,10 @@ Public Class My_DataTable_Extensions
         Catch ex As Exception
             ' Every failure, including the checks above, is rethrown with the ExportToExcel
             ' prefix.
+            If excelApp IsNot Nothing Then
+                excelApp.DisplayAlerts = False
+                excelApp.Quit()
+            End If
             Throw New Exception("ExportToExcel: " & Chr(10) + ex.Message)
         End Try
 
