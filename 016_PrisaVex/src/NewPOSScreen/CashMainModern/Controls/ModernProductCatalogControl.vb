@@ -889,11 +889,11 @@ Namespace NewPOSScreen.CashMainModern.Controls
         Private Sub DrawTileShell(g As Graphics, rect As Rectangle, fill As Color, border As Color, index As Integer)
             Dim shadeFill As Color = fill
 
-            If index = pressedIndex Then
+            If index >= 0 AndAlso index = pressedIndex Then
                 ' A pressed tile darkens by 6% and a hovered one lightens by 18%. Pressed wins
                 ' when a tile is both.
                 shadeFill = Blend(fill, Color.Black, 0.06F)
-            ElseIf index = hoverIndex Then
+            ElseIf index >= 0 AndAlso index = hoverIndex Then
                 shadeFill = Blend(fill, Color.White, 0.18F)
             End If
 
