@@ -119,7 +119,7 @@ Namespace NewPOSScreen.CashMainModern.Dialogs
 
         Public ReadOnly Property Factor As Decimal
             Get
-                Return ParseDecimal(factorBox.Text, Decimal.One)
+                Return ParseDecimal(factorBox.Text, Decimal.Zero)
             End Get
         End Property
 
@@ -264,8 +264,8 @@ Namespace NewPOSScreen.CashMainModern.Dialogs
 
         ''' <summary>
         ''' Tries the current culture first and the invariant culture only if that fails, then falls
-        ''' back to defaultValue. An unreadable quantity therefore becomes 0 and fails validation,
-        ''' but an unreadable factor becomes 1 and passes.
+        ''' back to defaultValue. An unreadable quantity or factor therefore becomes 0 and fails
+        ''' validation.
         ''' </summary>
         Private Shared Function ParseDecimal(text As String, defaultValue As Decimal) As Decimal
             Dim parsed As Decimal
