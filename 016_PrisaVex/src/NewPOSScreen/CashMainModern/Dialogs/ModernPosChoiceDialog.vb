@@ -77,8 +77,9 @@ Namespace NewPOSScreen.CashMainModern.Dialogs
         End Sub
 
         Private Sub ChoiceListMouseDoubleClick(sender As Object, e As MouseEventArgs)
-            ' Without a selection, a double click must not close the dialog as OK.
-            If choiceList.SelectedIndex < 0 Then Return
+            ' Without a selection, or away from any item, a double click must not close the dialog as OK.
+            Dim index = choiceList.IndexFromPoint(e.Location)
+            If index = ListBox.NoMatches OrElse choiceList.SelectedIndex < 0 Then Return
 
             DialogResult = DialogResult.OK
             Close()
