@@ -166,6 +166,7 @@ Namespace NewPOSScreen.CashMainModern.Dialogs
             If grid.Rows.Count > 0 Then
                 grid.Rows(0).Selected = True
                 grid.CurrentCell = grid.Rows(0).Cells("BillNo")
+                selectedBillValue = TryCast(grid.Rows(0).Tag, ModernPosHeldBillSummaryModel)
             End If
         End Sub
 
