@@ -78,13 +78,18 @@ Namespace NewPOSScreen.CashMainModern.Dialogs
         Public ReadOnly Property DecimalValue As Decimal
             Get
                 Dim value As Decimal = 0D
-                ' The current culture is tried first and the invariant culture only if that fails.
-                ' When both fail, TryParse leaves value at 0, so empty or unparseable input reads
-                ' the same as a typed "0".
-                If Decimal.TryParse(InputText, NumberStyles.Any, CultureInfo.CurrentCulture, value) Then
+                ' The current culture is tried first and the invariant culture only if that fails,
+                ' both without group separators. Group separators in the current culture are
+                ' accepted only after that. When all fail, TryParse leaves value at 0, so empty or
+                ' unparseable input reads the same as a typed "0".
+                Dim noGroups = NumberStyles.Any And Not NumberStyles.AllowThousands
+                If Decimal.TryParse(InputText, noGroups, CultureInfo.CurrentCulture, value) Then
                     Return value
                 End If
-                Decimal.TryParse(InputText, NumberStyles.Any, CultureInfo.InvariantCulture, value)
+                If Decimal.TryParse(InputText, noGroups, CultureInfo.InvariantCulture, value) Then
+                    Return value
+                End If
+                Decimal.TryParse(InputText, NumberStyles.Any, CultureInfo.CurrentCulture, value)
                 Return value
             End Get
         End Property
