@@ -278,9 +278,11 @@ Namespace NewPOSScreen.CashMainModern.Dialogs
 
             Dim query = If(searchBox.Text, "").Trim()
             Dim results As List(Of ModernPosItemModel)
+            Dim searchFailed As Boolean = False
             Try
                 results = searchProvider(query)
             Catch ex As Exception
+                searchFailed = True
                 statusLabel.Text = "Search failed: " & ex.Message
                 results = New List(Of ModernPosItemModel)()
             End Try
@@ -306,7 +308,9 @@ Namespace NewPOSScreen.CashMainModern.Dialogs
             End If
             grid.ResumeLayout()
 
-            If grid.Rows.Count = 0 Then
+            If searchFailed Then
+                ' The search error message stays in the status label.
+            ElseIf grid.Rows.Count = 0 Then
                 statusLabel.Text = "No items found. Check item sync, location, or price list."
             Else
                 statusLabel.Text = grid.Rows.Count.ToString("N0") & " item(s). Enter/double-click to add selected item."
