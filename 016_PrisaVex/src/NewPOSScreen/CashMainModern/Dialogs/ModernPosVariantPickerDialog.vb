@@ -427,6 +427,15 @@ Public Class ModernPosVariantPickerDialog
             MyBase.OnLostFocus(e)
         End Sub
 
+        Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
+            ' Arrow keys go to KeyDown so the dialog moves between cards itself.
+            Select Case keyData
+                Case Keys.Up, Keys.Down, Keys.Left, Keys.Right
+                    Return True
+            End Select
+            Return MyBase.IsInputKey(keyData)
+        End Function
+
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             ' A card this small would give outerBounds a width or height of zero or below.
             If Width <= 1 OrElse Height <= 1 Then
