@@ -1,5 +1,5 @@
 Namespace NewPOSScreen.CashMainModern.Models
-    Public Class ModernPosScanResult
+    Partial Public Class ModernPosScanResult
         Public Property HasValue As Boolean
         Public Property LookupKind As String = ""
         Public Property ResolvedItem As ModernPosItemModel
