@@ -157,7 +157,9 @@ Namespace NewPOSScreen.CashMainModern.Processing
             If regions.ProductCatalogControl IsNot Nothing Then
                 regions.ProductCatalogControl.LoadTiles(New List(Of Models.ModernPosCatalogTileModel)())
             End If
-            regions.FunctionListPanel.Controls.Clear()
+            If regions.FunctionListPanel IsNot Nothing Then
+                regions.FunctionListPanel.Controls.Clear()
+            End If
             Dim categories As List(Of Models.ModernPosCategoryModel) = catalogService.LoadCategories()
             ' With no categories loaded, a single "All Items" entry is added so the list is never
             ' empty.
@@ -1103,8 +1105,7 @@ Namespace NewPOSScreen.CashMainModern.Processing
             If line Is Nothing Then Return False
             Dim quantityResult As Models.PosDialogResult = router.Execute(TryCast(view, IWin32Window), Models.PosCommandKind.Quantity)
             If quantityResult IsNot Nothing AndAlso quantityResult.Accepted Then
-                ApplyQuantity(line, quantityResult.DecimalValue)
-                view.SetStatus("Updated " & line.DisplayName)
+                If ApplyQuantity(line, quantityResult.DecimalValue) Then view.SetStatus("Updated " & line.DisplayName)
                 Return True
             End If
             Return False
