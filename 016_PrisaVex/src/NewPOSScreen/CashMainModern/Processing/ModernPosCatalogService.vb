@@ -77,7 +77,7 @@ Public Class ModernPosCatalogService
         ' caption starts with the query, then the rest by display name.
         Return sourceItems _
             .Where(Function(item) item IsNot Nothing) _
-            .OrderByDescending(Function(item) String.Equals(SafeText(item.Barcode), cleanQuery, StringComparison.OrdinalIgnoreCase)) _
+            .OrderByDescending(Function(item) Not String.IsNullOrWhiteSpace(cleanQuery) AndAlso String.Equals(SafeText(item.Barcode), cleanQuery, StringComparison.OrdinalIgnoreCase)) _
             .ThenByDescending(Function(item) StartsWithAny(item, cleanQuery)) _
             .ThenBy(Function(item) ResolveLocalizedItemName(item)) _
             .Take(Math.Max(1, limit)) _
