@@ -284,7 +284,7 @@ ORDER BY pf.sort, pm.function_id"
 
                 Dim namedColor = Color.FromName(text)
                 ' Unknown names, and any parse error, give Color.Empty.
-                If namedColor.IsKnownColor OrElse namedColor.IsNamedColor Then Return namedColor
+                If namedColor.IsKnownColor Then Return namedColor
             Catch
             End Try
 
