@@ -68,9 +68,14 @@ Namespace NewPOSScreen.CashMainModern.Processing
                 End If
 
                 Dim billNo = SafeText(submitResult.billModel.Bill.BillNo)
-                ' This runs after the bill is already stored. An exception here reaches the catch
-                ' below and reports failure even though the bill is saved as held.
-                SaveHoldRemark(billNo, holdRemark, session)
+                ' This runs after the bill is already stored. An exception here is kept out of the
+                ' catch below, because the bill is saved as held either way.
+                Dim remarkSaved = True
+                Try
+                    SaveHoldRemark(billNo, holdRemark, session)
+                Catch
+                    remarkSaved = False
+                End Try
 
                 ' The remark is trimmed here as well, so it matches the value written to
                 ' hold_trans.
@@ -79,7 +84,7 @@ Namespace NewPOSScreen.CashMainModern.Processing
                     .HoldRemark = If(holdRemark, "").Trim(),
                     .ReceiptCopies = ResolveHoldReceiptCopies(session),
                     .HeldBill = submitResult.billModel,
-                    .Message = "Held bill #" & billNo & " saved."
+                    .Message = "Held bill #" & billNo & " saved." & If(remarkSaved, "", " The hold remark could not be saved.")
                 }
 
                 Return Models.ModernPosOperationResult.Ok(payload.Message, payload, True)
