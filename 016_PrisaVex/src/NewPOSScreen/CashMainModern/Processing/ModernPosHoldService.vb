@@ -171,13 +171,12 @@ ELSE
         End Function
 
         ''' <summary>
-        ''' The fallback is used only when the global format throws. A blank global format does not
-        ''' throw and gives the general date pattern, whereas SafeGlobalDateFormat treats blank as
-        ''' missing.
+        ''' A blank global format falls back to the fixed format, as SafeGlobalDateFormat does. An
+        ''' invalid one makes ToString throw, and the fixed format is used instead.
         ''' </summary>
         Private Shared Function FormatShiftDate(value As Date) As String
             Try
-                Return value.ToString(Code.GlobalDatedFromat)
+                Return value.ToString(SafeGlobalDateFormat())
             Catch
                 Return value.ToString("dd/MMM/yyyy")
             End Try

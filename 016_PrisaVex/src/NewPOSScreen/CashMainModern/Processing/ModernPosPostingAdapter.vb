@@ -407,7 +407,7 @@ Namespace NewPOSScreen.CashMainModern.Processing
         ''' </summary>
         Private Shared Function FormatShiftDate(value As Date) As String
             Try
-                Return value.ToString(Code.GlobalDatedFromat)
+                Return value.ToString(SafeGlobalDateFormat())
             Catch
                 Return value.ToString("dd/MMM/yyyy")
             End Try
