@@ -592,11 +592,11 @@ WHERE ROUND(rn.RandomNumber * 10000000000, 0) NOT IN (SELECT cn_no FROM POS_CN_M
     End Sub
 
     ''' <summary>
-    ''' An invalid or null global format makes ToString throw, and the fixed format is used instead.
+    ''' A blank global format falls back to the fixed format. An invalid one makes ToString throw, and the fixed format is used instead.
     ''' </summary>
     Private Shared Function FormatShiftDate(value As DateTime) As String
         Try
-            Return value.ToString(Code.GlobalDatedFromat)
+            Return value.ToString(SafeGlobalDateFormat())
         Catch
             Return value.ToString("dd/MMM/yyyy")
         End Try
