@@ -43,6 +43,7 @@ Public Class ModernPosTransactionService
         If bill Is Nothing OrElse bill.Bill Is Nothing Then Return ModernPosOperationResult.Fail("Held bill model is not available.", True)
         If session Is Nothing OrElse Not session.IsShiftOpen Then Return ModernPosOperationResult.Fail("No open POS shift. Held bill import is blocked.", True)
         If bill.TranList Is Nothing OrElse bill.TranList.Count = 0 Then Return ModernPosOperationResult.Fail("Held bill has no transaction lines.", True)
+        If Not bill.TranList.Any(Function(tran) ShouldImportTransaction(tran)) Then Return ModernPosOperationResult.Fail("Held bill has no payable transaction lines.", True)
 
         billState.Session = session
         ' The state should not share the caller's model, because payments are cleared and lines
@@ -70,10 +71,15 @@ Public Class ModernPosTransactionService
             ' highest one. Otherwise a line added later could reuse an id. For example, imported
             ' ids 3 and 7 leave NextLineId at 8.
             If line.LineId >= billState.NextLineId Then billState.NextLineId = line.LineId + 1
+            If line.PackageComponents IsNot Nothing Then
+                For Each child In line.PackageComponents
+                    If child IsNot Nothing AndAlso child.TranId >= billState.NextLineId Then billState.NextLineId = child.TranId + 1
+                Next
+            End If
         Next
 
-        ' On this failure the bill, session, notes and counter have already been replaced, and the
-        ' cart is left empty.
+        ' Payable lines were checked before the state was replaced, so this failure is not
+        ' expected here.
         If billState.Lines.Count = 0 Then Return ModernPosOperationResult.Fail("Held bill has no payable transaction lines.", True)
 
         Dim lineDiscount = billState.Lines.Sum(Function(item) item.DiscountAmount)
@@ -292,6 +298,7 @@ Public Class ModernPosTransactionService
         Dim promotionDocRef = If(item.PromotionDocRef, "")
         Return billState.Lines.FirstOrDefault(Function(line) _
             line.Item IsNot Nothing AndAlso _
+            Not IsReturnLine(line) AndAlso _
             String.Equals(line.Item.Code, item.Code, StringComparison.OrdinalIgnoreCase) AndAlso _
             String.Equals(line.Barcode, item.Barcode, StringComparison.OrdinalIgnoreCase) AndAlso _
             line.UnitPrice = unitPrice AndAlso _
