@@ -1,9 +1,12 @@
+Imports System.IO
 Imports LanriDex
 Imports PrisaVex.NewPOSScreen.CashMainModern.Models
 Imports PrisaVex.NewPOSScreen.CashMainModern.Processing
+Imports PrisaVex.NewPOSScreen.CashMainModern.Zatca
 
 ''' <summary>
-''' The modern POS's cart as the till fills it: a held bill reopened, a return draft.
+''' The modern POS's cart as the till fills it (a held bill reopened, a return draft), and the
+''' e-invoice log it reads.
 ''' </summary>
 Public Class ModernPosTests
 
@@ -57,6 +60,18 @@ Public Class ModernPosTests
         cart.AddItem(item, 1D)
         Assert.Equal(2, cart.State.Lines.Count)
         Assert.Equal(-1D, cart.State.Lines(0).Quantity)
+    End Sub
+
+    <Fact>
+    Public Sub UnreadableInvoiceLogArchiveIsAnError()
+        Dim archive = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".zip")
+        File.WriteAllText(archive, "not an archive")
+        Try
+            Dim snapshot = New ModernZatcaLogParser().ParseZip(archive)
+            Assert.Equal(ZatcaStatusKind.Error, snapshot.StatusKind)
+        Finally
+            File.Delete(archive)
+        End Try
     End Sub
 
 End Class

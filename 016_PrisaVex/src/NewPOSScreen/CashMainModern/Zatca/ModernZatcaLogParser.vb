@@ -13,8 +13,8 @@ Namespace NewPOSScreen.CashMainModern.Zatca
 Public Class ModernZatcaLogParser
 
     Public Function ParseZip(ByVal zipPath As String) As ZatcaStatusSnapshot
-        ' Outcomes: a blank path gives Waiting, and a missing file or missing entry gives Warning.
-        ' Every other result comes from ParseJson.
+        ' Outcomes: a blank path gives Waiting, a missing file or missing entry gives Warning, and
+        ' an archive that cannot be read gives Error. Every other result comes from ParseJson.
         If String.IsNullOrWhiteSpace(zipPath) Then
             Return ZatcaStatusSnapshot.Waiting("No ZATCA ZIP path was provided.")
         End If
@@ -28,9 +28,18 @@ Public Class ModernZatcaLogParser
         End If
 
         ' Matches by file-name suffix, so an entry like "INV1_log.json" counts, and the first
-        ' match in archive order wins. Also blank when the archive could not be read after all
+        ' match in archive order wins. Throws when the archive could not be read after all
         ' retries.
-        Dim jsonText As String = ReadEntryFromZip(zipPath, "_log.json")
+        Dim jsonText As String = ""
+        Try
+            jsonText = ReadEntryFromZip(zipPath, "_log.json")
+        Catch ex As Exception
+            Return New ZatcaStatusSnapshot() With {
+                .StatusKind = ZatcaStatusKind.Error,
+                .SourceZipPath = zipPath,
+                .Message = "Unable to read ZATCA ZIP: " & ex.Message
+            }
+        End Try
         If String.IsNullOrWhiteSpace(jsonText) Then
             Return New ZatcaStatusSnapshot() With {
                 .StatusKind = ZatcaStatusKind.Warning,
@@ -74,8 +83,9 @@ Public Class ModernZatcaLogParser
     End Function
 
     Private Shared Function ReadEntryFromZip(ByVal zipPath As String, ByVal entrySuffix As String) As String
-        ' Up to six attempts; each open or read failure sleeps 250 ms, blocking the calling thread
-        ' for up to about 1.5 s. An archive without a matching entry is reopened each attempt with
+        ' Up to six attempts; each open or read failure before the last sleeps 250 ms, and the
+        ' last failure is rethrown, blocking the calling thread
+        ' for up to about 1.25 s. An archive without a matching entry is reopened each attempt with
         ' no wait.
         For attempt As Integer = 1 To 6
             Try
@@ -89,6 +99,7 @@ Public Class ModernZatcaLogParser
                     Next
                 End Using
             Catch
+                If attempt = 6 Then Throw
                 System.Threading.Thread.Sleep(250)
             End Try
         Next
