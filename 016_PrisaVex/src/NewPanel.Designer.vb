@@ -8,6 +8,11 @@ Partial Class NewPanel
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        If disposing Then
+            Pen.Dispose()
+            CaptionStringFormat.Dispose()
+            OwnedFnt.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 

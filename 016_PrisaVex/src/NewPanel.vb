@@ -18,6 +18,7 @@ Public Class NewPanel
     ''' </summary>
     Dim CaptionStringFormat As New StringFormat(StringFormatFlags.NoWrap, StringTrimming.Character)
     Dim Fnt As New System.Drawing.Font("Impact", 20, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(1, Byte))
+    Dim OwnedFnt As Font = Fnt
     Dim FColor As Color = Color.RoyalBlue
     Dim ShoCaption As Boolean = True
     Dim ShoLine As Boolean = True
