@@ -250,7 +250,7 @@ Public Class POSHotKeyGroupsControl
         End Get
     End Property
 
-    <DefaultValue(170)>
+    <DefaultValue(190)>
     Public Property TileWidth As Integer
         Get
             Return _tileWidth
@@ -282,7 +282,7 @@ Public Class POSHotKeyGroupsControl
         End Set
     End Property
 
-    <DefaultValue(10)>
+    <DefaultValue(5)>
     Public Property TileGap As Integer
         Get
             Return _tileGap
@@ -297,7 +297,7 @@ Public Class POSHotKeyGroupsControl
         End Set
     End Property
 
-    <DefaultValue(16)>
+    <DefaultValue(3)>
     Public Property TileRadius As Integer
         Get
             Return _tileRadius
@@ -1254,8 +1254,8 @@ Public Class POSHotKeyGroupsControl
 
             Dim area As Rectangle = GetGridBounds()
 
-            Dim cols As Integer = Math.Max(1, (area.Width + _tileGap) \ (_tileWidth + _tileGap))
-            Dim rows As Integer = Math.Max(1, (area.Height + _tileGap) \ (_tileHeight + _tileGap))
+            Dim cols As Integer = Math.Max(1, GetColumnCount())
+            Dim rows As Integer = Math.Max(1, GetRowCount())
 
             Return Math.Max(1, cols * rows)
         Catch
