@@ -934,6 +934,7 @@ Partial Public Class POSHotKeyMenuItemsControl
             End If
 
             Dim formatter As New BinaryFormatter()
+            formatter.Binder = New ShortcutStyleBinder()
 
             Using ms As New MemoryStream(rawBytes)
                 Dim obj As Object = formatter.Deserialize(ms)
@@ -945,6 +946,23 @@ Partial Public Class POSHotKeyMenuItemsControl
         End Try
 
     End Function
+
+    Private NotInheritable Class ShortcutStyleBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim simpleName As String = New System.Reflection.AssemblyName(assemblyName).Name
+            For Each asm As System.Reflection.Assembly In New System.Reflection.Assembly() {GetType(cl_shortcut).Assembly, GetType(Color).Assembly, GetType(Integer).Assembly}
+                If String.Equals(asm.GetName().Name, simpleName, StringComparison.OrdinalIgnoreCase) Then
+                    Dim t As Type = asm.GetType(typeName, False)
+                    If t IsNot Nothing AndAlso (asm IsNot GetType(Integer).Assembly OrElse t.IsPrimitive OrElse t.IsEnum OrElse t Is GetType(Decimal) OrElse t Is GetType(DateTime)) Then
+                        Return t
+                    End If
+                End If
+            Next
+            Throw New System.Runtime.Serialization.SerializationException("Type not permitted: " & typeName)
+        End Function
+    End Class
 
 #End Region
 
