@@ -5,6 +5,7 @@
 Public Class POSScreen
     Private ReadOnly _view As IPOSScreenView
     Private _layoutMode As POSLayoutMode
+    Private _currentLayout As Control
 
     Public Event LayoutModeChanged(mode As POSLayoutMode)
     Public Event ActionRequested(actionKey As String)
@@ -54,19 +55,38 @@ Public Class POSScreen
         ' half-built panel.
         _view.HostPanel.SuspendLayout()
         _view.HostPanel.Controls.Clear()
+        If _currentLayout IsNot Nothing Then
+            DisposeLayout(_currentLayout)
+            _currentLayout = Nothing
+        End If
 
         ' A mode other than Retail or Restaurant leaves the host panel empty, yet still raises
         ' LayoutModeChanged.
         Select Case mode
             Case POSLayoutMode.Retail
-                _view.HostPanel.Controls.Add(BuildRetailLayout())
+                _currentLayout = BuildRetailLayout()
+                _view.HostPanel.Controls.Add(_currentLayout)
             Case POSLayoutMode.Restaurant
-                _view.HostPanel.Controls.Add(BuildRestaurantLayout())
+                _currentLayout = BuildRestaurantLayout()
+                _view.HostPanel.Controls.Add(_currentLayout)
         End Select
 
         _view.HostPanel.ResumeLayout(True)
         ' Raised only after layout resumes, so handlers see the finished controls.
         RaiseEvent LayoutModeChanged(mode)
+    End Sub
+
+    Private Sub DisposeLayout(target As Control)
+        Dim children(target.Controls.Count - 1) As Control
+        target.Controls.CopyTo(children, 0)
+        For Each child As Control In children
+            DisposeLayout(child)
+        Next
+        Dim ownFont As Font = If(TypeOf target Is Label OrElse TypeOf target Is Button, target.Font, Nothing)
+        target.Dispose()
+        If ownFont IsNot Nothing Then
+            ownFont.Dispose()
+        End If
     End Sub
 
     Private Function BuildRetailLayout() As Control
