@@ -223,7 +223,7 @@ Partial Public Class Parameters
         Return New MedicalSignatureDiagnosticResult() With {
             .Success = False,
             .HealthPassed = False,
-            .EncryptionInteropPassed = True,
+            .EncryptionInteropPassed = Not String.Equals(diagnosticCode, "LOCAL_ENCRYPTION_CHECK_FAILED", StringComparison.Ordinal),
             .AuthenticationPassed = False,
             .EncryptedResponsePassed = False,
             .CompanyCrBackendPassed = False,
