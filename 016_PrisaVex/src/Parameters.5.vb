@@ -36,7 +36,7 @@ Partial Public Class Parameters
             Try
                 ' Every selection starts from a plain, enabled, empty text editor. Each case below
                 ' then changes only what it needs, so nothing is left over from the previously
-                ' selected setting. The reset does not touch Visible.
+                ' selected setting. The reset also shows the value editor again.
                 clearall()
                 btn_find_acc.Visible = False
                 ' Keep this call ahead of any use of btn_shift_report_settings, here or in the
@@ -307,8 +307,8 @@ Partial Public Class Parameters
                                 txt_item_name.Text = Find_Item_Name(cmb_values.Text)
 
                             Case "posroundingsystem"
-                                ' The reset at the top does not restore Visible, so this case
-                                ' shows the combo again in case an item setting hid it.
+                                ' The reset at the top already restores Visible; this case
+                                ' also shows the combo.
                                 cmb_values.Visible = True
                                 cmb_values.Items.Clear()
                                 cmb_values.DropDownStyle = ComboBoxStyle.DropDownList
@@ -358,7 +358,7 @@ Partial Public Class Parameters
 
                                 ' The rights picker opens as soon as the setting is clicked.
                                 ' Cancelling leaves the editor empty and skips Button10_Click.
-                                Dim rh = New pop_user_rights
+                                Using rh As New pop_user_rights
                                 If rh.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
                                     cmb_values.Visible = True
@@ -383,10 +383,11 @@ Partial Public Class Parameters
                                     ' cmb_values.
                                     Button10_Click(sender, New EventArgs)
                                 End If
+                                End Using
 
                             Case Else
 
-                                cmb_values.Text = DataGridView1.Item("value", DataGridView1.CurrentRow.Index).Value
+                                cmb_values.Text = mycon.IsNull(DataGridView1.Item("value", DataGridView1.CurrentRow.Index).Value, "")
 
                         End Select
 
