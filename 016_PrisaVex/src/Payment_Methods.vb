@@ -178,7 +178,7 @@ Public Class Payment_Methods
 
                         ' Both trn and code must match, so an edit only reaches the row while the
                         ' code box still holds the saved code. If the code has been changed, no
-                        ' row matches, zero rows are affected and the success message still shows.
+                        ' row matches and the save is rolled back with a message.
                         Dim stmtSql As String = If(isInsert,
                             "INSERT INTO payment_method (charge_perc,acc_ref,code,acc_code,act_code,act_type,name,pay_type,usr,img,ORD,assign_to,active,requirecardref)
                             VALUES (@charge_perc,@acc_ref,@code,@acc_code,@act_code,@act_type,@name,@pay_type,@usr,@img,'P',@assign_to,@active,@requirecardref)",
@@ -211,8 +211,8 @@ Public Class Payment_Methods
                             End If
 
                             ' The image is re-encoded as PNG from a fresh Bitmap copy, so any
-                            ' loaded format is stored the same way. If encoding throws, NULL is
-                            ' stored and the save goes on. On update, an empty picture box also
+                            ' loaded format is stored the same way. If encoding throws, the save
+                            ' is rolled back. On update, an empty picture box also
                             ' clears the stored image.
                             If PictureBox1 IsNot Nothing AndAlso PictureBox1.Image IsNot Nothing Then
                                 Try
@@ -224,13 +224,16 @@ Public Class Payment_Methods
                                         stmt.Parameters.Add("@img", SqlDbType.VarBinary, -1).Value = ms.ToArray()
                                     End Using
                                 Catch
-                                    stmt.Parameters.Add("@img", SqlDbType.VarBinary, -1).Value = DBNull.Value
+                                    Throw
                                 End Try
                             Else
                                 stmt.Parameters.Add("@img", SqlDbType.VarBinary, -1).Value = DBNull.Value
                             End If
 
-                            stmt.ExecuteNonQuery()
+                            Dim affected As Integer = stmt.ExecuteNonQuery()
+                            If isInsert = False AndAlso affected = 0 Then
+                                Throw New ApplicationException("The record was not updated. The code of an existing payment method cannot be changed.")
+                            End If
                         End Using
 
                         transaction.Commit()
@@ -346,10 +349,10 @@ Public Class Payment_Methods
             If input Is Nothing Then Return def
 
             Dim result As Decimal
-            ' The invariant culture is tried first, with NumberStyles.Any. "2.5" gives 2.5 and
-            ' "abc" gives 0. "1,5" parses as 15, because the comma is read as a thousands
-            ' separator, so the current-culture attempt is never reached for it.
-            If Decimal.TryParse(CStr(input), NumberStyles.Any, CultureInfo.InvariantCulture, result) Then Return result
+            ' The invariant culture is tried first, with NumberStyles.Any but no thousands
+            ' separator. "2.5" gives 2.5 and "abc" gives 0. "1,5" fails there, so the
+            ' current-culture attempt reads it.
+            If Decimal.TryParse(CStr(input), NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, result) Then Return result
             If Decimal.TryParse(CStr(input), NumberStyles.Any, CultureInfo.CurrentCulture, result) Then Return result
 
             Return def
@@ -663,7 +666,9 @@ Public Class Payment_Methods
                     End If
 
                     Using ms As New MemoryStream(bytes, writable:=False)
-                        PictureBox1.Image = New Bitmap(ms)
+                        Using loaded As New Bitmap(ms)
+                            PictureBox1.Image = New Bitmap(loaded)
+                        End Using
                     End Using
                 Else
                     If PictureBox1.Image IsNot Nothing Then
@@ -710,7 +715,7 @@ Public Class Payment_Methods
         Catch ex As Exception
             MsgBox("checkdublicate failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
-        Return True
+        Return False
     End Function
 
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
@@ -731,7 +736,9 @@ Public Class Payment_Methods
                     ' The image is copied into a new Bitmap and the original is disposed, so the
                     ' file is not held open after browsing.
                     Using original As Image = Image.FromFile(OpenFileDialog1.FileName)
+                        Dim previous As Image = PictureBox1.Image
                         PictureBox1.Image = New Bitmap(original)
+                        If previous IsNot Nothing Then previous.Dispose()
                     End Using
 
                 End If
