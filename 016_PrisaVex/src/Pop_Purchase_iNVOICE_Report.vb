@@ -175,7 +175,13 @@ Public Class Pop_Purchase_iNVOICE_Report
 
                     Dim pageSettings As New System.Drawing.Printing.PageSettings(printerSettings)
                     ' A single copy with collation off, sent with no print dialog.
-                    myreport.PrintToPrinter(printerSettings, pageSettings, False)
+                    Try
+                        myreport.PrintToPrinter(printerSettings, pageSettings, False)
+                    Finally
+                        frm.Dispose()
+                        myreport.Close()
+                        myreport.Dispose()
+                    End Try
 
 
                 Else

@@ -367,7 +367,13 @@ FROM     cl_sales_invoice_payment INNER JOIN
                 Dim MyPageSettings As New System.Drawing.Printing.PageSettings(MyPrinterSettings)
                 MyPageSettings.PrinterSettings.PrinterName = pos_printer_name
                 ' Prints one copy, uncollated, to the named A4 printer without opening the viewer.
-                report.PrintToPrinter(MyPrinterSettings, MyPageSettings, False)
+                Try
+                    report.PrintToPrinter(MyPrinterSettings, MyPageSettings, False)
+                Finally
+                    report_viewer.Dispose()
+                    report.Close()
+                    report.Dispose()
+                End Try
             Else
                 report_viewer.Show()
             End If

@@ -406,7 +406,13 @@ FROM     cl_sales_invoice_payment INNER JOIN
                 printerSettings.Copies = 1
                 Dim pageSettings As New System.Drawing.Printing.PageSettings(printerSettings)
                 pageSettings.PrinterSettings.PrinterName = name
-                doc.PrintToPrinter(printerSettings, pageSettings, False)
+                Try
+                    doc.PrintToPrinter(printerSettings, pageSettings, False)
+                Finally
+                    w.Dispose()
+                    doc.Close()
+                    doc.Dispose()
+                End Try
             Else
 
                 w.Show()
