@@ -44,11 +44,11 @@ Public Class Pop_Purchase_Order_Report
     End Function
 
     Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
+        Dim con As SqlClient.SqlConnection = Nothing
 
 
         Try
 
-            Dim con As SqlClient.SqlConnection
             con = GetConnection(60)
 
             ' When this runs from anything but the Print button, both dates are cleared, so no
@@ -146,6 +146,8 @@ Public Class Pop_Purchase_Order_Report
 
         Catch ex As Exception
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If con IsNot Nothing Then con.Dispose()
         End Try
     End Sub
     ''' <summary>

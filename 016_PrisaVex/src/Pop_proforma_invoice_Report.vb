@@ -45,12 +45,13 @@ Public Class Pop_proforma_invoice_Report
     End Function
 
     Public Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
+        Dim calcon As SqlClient.SqlConnection = Nothing
 
 
         Try
 
 
-            Dim calcon As SqlClient.SqlConnection = GetConnection(60)
+            calcon = GetConnection(60)
             ' Any caller other than the Show Report button clears both dates. Empty text fails
             ' IsDate, is sent as '', and so leaves the date range unlimited.
             If sender IsNot Me.btnPrint Then
@@ -150,6 +151,8 @@ Public Class Pop_proforma_invoice_Report
 
         Catch ex As Exception
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If calcon IsNot Nothing Then calcon.Dispose()
         End Try
 
     End Sub
