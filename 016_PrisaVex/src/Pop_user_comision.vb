@@ -18,8 +18,8 @@ Public Class Pop_user_comision
     ''' <summary>
     ''' This builds the User-mode batch: clear this terminal's rows, insert POS sales, POS returns,
     ''' back-office invoices and back-office returns, set the balance, then select. Rows are keyed
-    ''' by Code.pos_id so each terminal works on its own rows. If an exception occurs the function
-    ''' returns Nothing.
+    ''' by Code.pos_id so each terminal works on its own rows. If an exception occurs it is
+    ''' passed on to the caller.
     ''' </summary>
     Function Get_Sql_UserMode() As String
         Try
@@ -48,8 +48,7 @@ Public Class Pop_user_comision
             sql += " Where (Transactions.tran_type='SA')  and (Bill_Mast.sales_date between isnull(convert(datetime,@fromdate),Bill_Mast.sales_date) and  	 isnull(convert(datetime,@todate),Bill_Mast.sales_date)) and (isnull(Bill_Mast.Cancled,'N') <> 'Y') and (isnull(Bill_Mast.status,'P')='P') "
             sql += " and Transactions.branch_code=isnull(@branch_code,Transactions.branch_code) "
             ' When no item class is ticked the list is (''), which no stock_type matches, so no
-            ' POS rows are inserted. The back-office inserts below apply no class filter and no
-            ' branch filter.
+            ' POS rows are inserted. The back-office inserts below apply no class filter.
             sql += " and (sc_mast.stock_type in " & Get_Selected_class() & ") "
             ' "0" is the All Employee row that Load_Data adds. @fuser_id is added in Print_Report
             ' under the same test, so this condition and that one must stay identical.
@@ -83,6 +82,7 @@ Public Class Pop_user_comision
 " SC_LOC ON SO_IN_DETAIL.LOCN_CODE = SC_LOC.Code ON SO_IN_HEADER.DOC_REF = SO_IN_DETAIL.DOC_REF "
 
             sql += " where    (SO_IN_HEADER.doc_date between isnull(convert(datetime,@fromdate),SO_IN_HEADER.doc_date) and  	 isnull(convert(datetime,@todate),SO_IN_HEADER.doc_date)) and (isnull(SO_IN_HEADER.status,'O') = 'P') and SO_IN_HEADER.doc_type in ('IN','CM') "
+            sql += " and SO_IN_HEADER.branch_code=isnull(@branch_code,SO_IN_HEADER.branch_code) "
 
             If cmb_users.SelectedValue <> "0" Then sql += " and (isnull(SO_IN_HEADER.USR,'')=@fuser_id)  "
             sql += ";"
@@ -101,6 +101,7 @@ Public Class Pop_user_comision
        " SC_LOC ON SO_IN_DETAIL.LOCN_CODE = SC_LOC.Code ON SO_IN_HEADER.DOC_REF = SO_IN_DETAIL.DOC_REF "
 
             sql += " where     (SO_IN_HEADER.doc_date between isnull(convert(datetime,@fromdate),SO_IN_HEADER.doc_date) and  	 isnull(convert(datetime,@todate),SO_IN_HEADER.doc_date)) and (isnull(SO_IN_HEADER.status,'O') = 'P') and SO_IN_HEADER.doc_type in ('SR','CR')"
+            sql += " and SO_IN_HEADER.branch_code=isnull(@branch_code,SO_IN_HEADER.branch_code) "
             If cmb_users.SelectedValue <> "0" Then sql += " and (isnull(SO_IN_HEADER.USR,'')=@fuser_id)  "
             sql += ";"
 
@@ -120,6 +121,7 @@ Public Class Pop_user_comision
             Return str_sql_report
 
         Catch ex As Exception
+            Throw
 
         End Try
     End Function
@@ -181,6 +183,7 @@ Public Class Pop_user_comision
         ' The header is on the outer side of the RIGHT JOIN, but this test on the detail drops
         ' headers with no detail line that has a salesman.
         sql += " where  (isnull(SO_IN_DETAIL.sales_man_code,'') <> '') and  (SO_IN_HEADER.doc_date between isnull(convert(datetime,@fromdate),SO_IN_HEADER.doc_date) and  	 isnull(convert(datetime,@todate),SO_IN_HEADER.doc_date)) and (isnull(SO_IN_HEADER.status,'O') = 'P') and SO_IN_HEADER.doc_type in ('IN','CM') "
+        sql += " and SO_IN_HEADER.branch_code=isnull(@branch_code,SO_IN_HEADER.branch_code) "
 
         If cmb_users.SelectedValue <> "0" Then sql += " and (isnull(SO_IN_DETAIL.sales_man_code,'')=@fuser_id)  "
         sql += ";"
@@ -194,6 +197,7 @@ Public Class Pop_user_comision
     "   SO_IN_HEADER AS SO_IN_HEADER ON SO_IN_DETAIL.DOC_REF = SO_IN_HEADER.DOC_REF "
 
         sql += " where    (isnull(SO_IN_DETAIL.sales_man_code,'') <> '') and  (SO_IN_HEADER.doc_date between isnull(convert(datetime,@fromdate),SO_IN_HEADER.doc_date) and  	 isnull(convert(datetime,@todate),SO_IN_HEADER.doc_date)) and (isnull(SO_IN_HEADER.status,'O') = 'P') and SO_IN_HEADER.doc_type in ('SR','CR')"
+        sql += " and SO_IN_HEADER.branch_code=isnull(@branch_code,SO_IN_HEADER.branch_code) "
 
         If cmb_users.SelectedValue <> "0" Then sql += " and (isnull(SO_IN_DETAIL.sales_man_code,'')=@fuser_id)  "
         sql += ";"
@@ -203,7 +207,7 @@ Public Class Pop_user_comision
         sql += "update rpt_user_commision set paid = (SELECT        SUM(pos_bill_payment.PAYMENTGIVEN)  FROM  pos_bill_payment LEFT OUTER JOIN   payment_method ON  pos_bill_payment.PAYMODE = payment_method.Code  " & vbCrLf &
        "WHERE        (pos_bill_payment.PAYTYPE IS NULL) and  (isnull(payment_method.pay_type ,'')<> 'CUSTOMER') " & vbCrLf &
        "and convert(varchar(50),pos_bill_payment.bill_no)= convert(varchar(50),rpt_user_commision.bill_no )" & vbCrLf &
-       "and pos_bill_payment.branch_code=rpt_user_commision.branch_code) ;"
+       "and pos_bill_payment.branch_code=rpt_user_commision.branch_code) where rpt_user_commision.pos_id='" & Code.pos_id & "' ;"
 
         '----------- paid sales for sales invoices in credit customers
         sql += "update rpt_user_commision set paid=isnull(paid,0)+ isnull((SELECT  SUM(CUST_TRAN_DETAILS.amt)  FROM  CUST_TRAN_DETAILS where     convert(varchar(50),CUST_TRAN_DETAILS.bill_no)=convert(varchar(50),rpt_user_commision.bill_no)  and CUST_TRAN_DETAILS.branch_code=rpt_user_commision.branch_code ),0) where rpt_user_commision.pos_id='" & Code.pos_id & "' "
@@ -323,6 +327,8 @@ Public Class Pop_user_comision
 
             Next
             str_rpt = HTMLReport(ds)
+            rpt.Close()
+            rpt.Dispose()
 
             Dim preview = New frm_html_preview
             preview.btn_action.Visible = True
@@ -427,9 +433,8 @@ Public Class Pop_user_comision
                     Dim borderStyle = If(i = 0 AndAlso billno <> "", "border-top:3px double black;", "")
                     billno = billNumber.ToString()
                     ' Unit rate is recovered from the line amount, for example 7.50 / 3 = 2.50. A
-                    ' zero qty throws DivideByZeroException and a null Amt fails the conversion;
-                    ' either one ends the whole table through the Catch below.
-                    Price = Convert.ToDecimal(row("Amt")) / Convert.ToDecimal(row("qty"))
+                    ' zero or null qty gives a rate of 0, and a null Amt counts as 0.
+                    Price = If(Convert.ToDecimal(mycon.IsNull(row("qty"), 0)) = 0, 0D, Convert.ToDecimal(mycon.IsNull(row("Amt"), 0)) / Convert.ToDecimal(row("qty")))
                     sb.AppendLine($"<tr style='{borderStyle}'>")
 
                     ' Employee Name
@@ -455,21 +460,21 @@ Public Class Pop_user_comision
                     sb.AppendLine($"<td>{Price.ToString(currencyFormat)}</td>")
 
                     ' Taxable Amount
-                    sb.AppendLine($"<td>{Convert.ToDecimal(row("Amt")).ToString(currencyFormat)}</td>")
+                    sb.AppendLine($"<td>{Convert.ToDecimal(mycon.IsNull(row("Amt"), 0)).ToString(currencyFormat)}</td>")
 
                     ' Discount %
                     sb.AppendLine($"<td></td>")
 
                     ' Discount
-                    sb.AppendLine($"<td>{Convert.ToDecimal(row("Disc_amt")).ToString(currencyFormat)}</td>")
+                    sb.AppendLine($"<td>{Convert.ToDecimal(mycon.IsNull(row("Disc_amt"), 0)).ToString(currencyFormat)}</td>")
 
                     ' Net Taxable Amount
-                    sb.AppendLine($"<td>{Convert.ToDecimal(row("Amt")).ToString(currencyFormat)}</td>")
+                    sb.AppendLine($"<td>{(Convert.ToDecimal(mycon.IsNull(row("Amt"), 0)) - Convert.ToDecimal(mycon.IsNull(row("Disc_amt"), 0))).ToString(currencyFormat)}</td>")
                     ' VAT
-                    sb.AppendLine($"<td>{Convert.ToDecimal(row("vat_amt")).ToString(currencyFormat)}</td>")
+                    sb.AppendLine($"<td>{Convert.ToDecimal(mycon.IsNull(row("vat_amt"), 0)).ToString(currencyFormat)}</td>")
 
                     ' Incl VAT
-                    sb.AppendLine($"<td>{Convert.ToDecimal(row("Net_Amt")).ToString(currencyFormat)}</td>")
+                    sb.AppendLine($"<td>{Convert.ToDecimal(mycon.IsNull(row("Net_Amt"), 0)).ToString(currencyFormat)}</td>")
 
                     ' Rep Perc (If NULL, then 0)
                     sb.AppendLine($"<td>{mycon.IsNull(row("waiter_perc"), 0)}</td>")
@@ -618,8 +623,10 @@ Public Class Pop_user_comision
     ''' Code.Branch_Code when no branch is selected.
     ''' </summary>
     Sub Load_Data()
+        Dim con As SqlConnection = Nothing
+        Dim cmd As SqlCommand = Nothing
         Try
-            Dim con As SqlConnection = Code.GetConnection(60)
+            con = Code.GetConnection(60)
             Dim str As String
 
             Select Case cmb_sale_mode.SelectedIndex
@@ -633,7 +640,7 @@ Public Class Pop_user_comision
             End Select
 
 
-            Dim cmd As SqlCommand = New SqlCommand(str, con)
+            cmd = New SqlCommand(str, con)
             If cmb_sale_mode.SelectedIndex = 1 Then cmd.Parameters.AddWithValue("@branch_code", CStr("" & mycon.IsNull(cmb_branch.SelectedValue, Code.Branch_Code)))
 
             Dim ds As New DataSet
@@ -655,6 +662,8 @@ Public Class Pop_user_comision
             con.Dispose()
             cmd.Dispose()
         Catch ex As SqlException
+            If cmd IsNot Nothing Then cmd.Dispose()
+            If con IsNot Nothing Then con.Dispose()
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
             Exit Sub
         End Try
