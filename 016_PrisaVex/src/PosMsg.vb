@@ -20,18 +20,19 @@ Public Class PosMsg
             Dim data As New SqlDataAdapter(pro)
 
 
-            data.Fill(fset, "msg")
-
-
-            If Not IsNothing(connection) Then
-                If connection.State = ConnectionState.Open Then
-                    SqlConnection.ClearAllPools()
-                    connection.Close()
+            Try
+                data.Fill(fset, "msg")
+            Finally
+                If Not IsNothing(connection) Then
+                    If connection.State = ConnectionState.Open Then
+                        SqlConnection.ClearAllPools()
+                        connection.Close()
+                    End If
+                    connection.Dispose()
                 End If
-                connection.Dispose()
-            End If
-            pro.Dispose()
-            data.Dispose()
+                pro.Dispose()
+                data.Dispose()
+            End Try
             If Not IsNothing(fset) Then
                 ' Only the first matching row is shown.
                 If fset.Tables(0).Rows.Count > 0 Then
@@ -62,7 +63,7 @@ Public Class PosMsg
             If CopyMode Then
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             Else
-                    Dim connect As SqlConnection = GetConnection(60)
+                    Using connect As SqlConnection = GetConnection(60)
 
 
                     ' The row count for the branch chooses the path: 0 inserts a new row, anything
@@ -72,7 +73,7 @@ Public Class PosMsg
                     str += "if @counter > 0 begin update posmsg set Loc_name=@Loc_name, HdLine1=@HdLine1, HdLine2=@HdLine2, HdLine3=@HdLine3, HdLine4=@HdLine4, Dline1=@Dline1, Dline2=@Dline2, Dline3=@Dline3, Dline4=@Dline4  ,modifiy_date=getdate()  where loc_id=@loc_id end ;"
 
 
-                    Dim com As New SqlCommand(str, connect)
+                    Using com As New SqlCommand(str, connect)
 
                     com.CommandType = CommandType.Text
 
@@ -92,6 +93,8 @@ Public Class PosMsg
 
                     com.ExecuteNonQuery()
                     MsgBox("One Record Updated Successfully", "Update", MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                    End Using
+                    End Using
 
             End If
 
