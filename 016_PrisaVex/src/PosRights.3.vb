@@ -185,7 +185,7 @@ Partial Public Class PosRights
             cmd.Parameters.AddWithValue("@roll_code", txt_code.Text)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
     Sub clearall()
