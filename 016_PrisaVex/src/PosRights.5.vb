@@ -3,6 +3,8 @@ Imports System.Data.SqlClient
 Partial Public Class PosRights
     Inherits PrisaVex.MyFrmStyle
 
+    Private desktopSaveFailed As Boolean
+
     ''' <summary>
     ''' This loads every desktop report with a choose flag. The flag is ticked for each report
     ''' already assigned to role_code.
@@ -86,6 +88,7 @@ Partial Public Class PosRights
     ''' up with no reports.
     ''' </summary>
     Public Sub update_desktop()
+        desktopSaveFailed = False
         Try
             Using Conn = Code.GetConnection(60)
                 If Conn Is Nothing Then Exit Sub
@@ -154,8 +157,9 @@ Partial Public Class PosRights
                 End Using
             End Using
         Catch ex As Exception
-            ' Errors are shown here and not rethrown, so a caller cannot tell that the save
-            ' failed.
+            ' Errors are shown here and not rethrown. desktopSaveFailed tells the form's save
+            ' handler that the save failed.
+            desktopSaveFailed = True
             Code.MsgBox("update_desktop failed: " & ex.Message, Nothing, Nothing, vbCritical, vbOKOnly)
         End Try
     End Sub
@@ -374,8 +378,9 @@ Partial Public Class PosRights
                 ' This runs only after the rights connection is disposed, on its own connection
                 ' and transaction. The rights row is therefore already committed whether or not
                 ' the report assignments save. update_desktop reports its own errors and does not
-                ' rethrow, so the success message below still follows.
+                ' rethrow. On failure the handler stops here, without the success message.
                 update_desktop()
+                If desktopSaveFailed Then Exit Sub
                 Code.MsgBox("Record updated successfully.", Nothing, Nothing, vbInformation, vbOKOnly)
                 ' update_desktop reads txt_code.Text and dg_desktop. Keep it ahead of clearall()
                 ' and fillgrid(), which come after it here.
