@@ -1516,7 +1516,7 @@ Friend NotInheritable Class PosSummaryReportHtmlBuilder
     ''' </summary>
     Private Shared Function GetBrandMark(companyName As String, branchName As String) As String
         Dim source = If(String.IsNullOrWhiteSpace(companyName), branchName, companyName)
-        Dim compact = New String(source.Where(Function(ch) Char.IsLetterOrDigit(ch)).ToArray())
+        Dim compact = New String(If(source, String.Empty).Where(Function(ch) Char.IsLetterOrDigit(ch)).ToArray())
         ' When nothing usable remains, for example a name made only of punctuation, a fixed
         ' two-letter mark is returned.
         If String.IsNullOrWhiteSpace(compact) Then

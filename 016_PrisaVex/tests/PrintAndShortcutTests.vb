@@ -69,4 +69,12 @@ Public Class PrintAndShortcutTests
         Assert.Equal("Esc", POSFunctionKeys.NormalizeShortcutKey("escape"))
         Assert.Equal("", POSFunctionKeys.NormalizeShortcutKey("  "))
     End Sub
+
+    <Fact>
+    Public Sub PosSummaryReportBuildsWithoutACompanyRow()
+        Dim model = PosSummaryReportService.BuildModel(New DataSet(), Date.Today, Date.Today, "01", "", Nothing)
+        Dim html = PosSummaryReportHtmlBuilder.BuildHtml(model, PosSummaryLayout.A4, PosSummaryLanguage.English)
+        Assert.Contains(">MR<", html)
+    End Sub
+
 End Class
