@@ -1817,7 +1817,7 @@ Friend NotInheritable Class PosSummaryReportService
 
         ' First try invariant parsing, then fall back to the current culture.
         Dim invariantValue As Decimal
-        If Decimal.TryParse(Convert.ToString(row(columnName)), NumberStyles.Any, CultureInfo.InvariantCulture, invariantValue) Then
+        If Decimal.TryParse(Convert.ToString(row(columnName), CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, invariantValue) Then
             Return invariantValue
         End If
 
