@@ -167,6 +167,7 @@ Public Class PosTransactionGrid
             End If
 
             _useArabicText = value
+            ApplyCurrentSort()
             InvalidateRowMetrics()
             ClampScrollOffset()
             NotifyPreferredContentHeightChanged()
@@ -421,6 +422,7 @@ Public Class PosTransactionGrid
             Return
         End If
 
+        _pressTimer.Stop()
         _mouseDownPoint = e.Location
         _mouseDownScrollOffset = _scrollOffset
         _isDragging = False
@@ -563,6 +565,15 @@ Public Class PosTransactionGrid
         Dim scrollDelta As Integer = If(e.Delta > 0, -scrollLines * _rowHeight, scrollLines * _rowHeight)
         SetScrollOffset(_scrollOffset + scrollDelta)
     End Sub
+
+    Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
+        Select Case keyData And Keys.KeyCode
+            Case Keys.Up, Keys.Down
+                Return True
+        End Select
+
+        Return MyBase.IsInputKey(keyData)
+    End Function
 
     Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
         MyBase.OnKeyDown(e)
