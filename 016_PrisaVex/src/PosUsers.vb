@@ -63,7 +63,7 @@ Public Class PosUsers
                 sql &= "SET @sales_code = (SELECT code FROM Sales_Repr WHERE from_users = @user_id);" & vbCrLf
                 sql &= "DELETE FROM USERMAST WHERE user_id = @user_id;" & vbCrLf
 
-                If Not Check_Used_Sales_Man(txt_user_id.Text, False, False) Then
+                If Check_Used_Sales_Man(If(Get_Sales_Man_Code(txt_user_id.Text), ""), False, False) Then
                     sql &= "UPDATE Sales_Repr" & vbCrLf &
                    "SET active = 0, modifiy_date = GETDATE()" & vbCrLf &
                    "WHERE code = @sales_code;" & vbCrLf
@@ -99,16 +99,18 @@ Public Class PosUsers
 
         Try
             Dim msg1 As String
-            Dim conn As SqlConnection
-            conn = GetConnection(60)
-            Dim sql As String = "select count(*) as counter,'POS Bill' as used from Transactions where sales_rep=@Sales_Man_Code;"
-            sql = sql & "select count(*) as counter,'Sales Invoice'  as used  from so_in_header where Sales_Man=@Sales_Man_Code and  doc_type in ('IN','SR','CM','CR');"
-            Dim cmd As New SqlCommand(sql, conn)
-            cmd.Parameters.AddWithValue("@Sales_Man_Code", Sales_Man_Code)
-
             Dim ds As New DataSet
-            Dim da As New SqlClient.SqlDataAdapter(cmd)
-            da.Fill(ds)
+            Using conn As SqlConnection = GetConnection(60)
+                Dim sql As String = "select count(*) as counter,'POS Bill' as used from Transactions where sales_rep=@Sales_Man_Code;"
+                sql = sql & "select count(*) as counter,'Sales Invoice'  as used  from so_in_header where Sales_Man=@Sales_Man_Code and  doc_type in ('IN','SR','CM','CR');"
+                Using cmd As New SqlCommand(sql, conn)
+                    cmd.Parameters.AddWithValue("@Sales_Man_Code", Sales_Man_Code)
+
+                    Using da As New SqlClient.SqlDataAdapter(cmd)
+                        da.Fill(ds)
+                    End Using
+                End Using
+            End Using
             For Each tb As DataTable In ds.Tables
                 ds.Tables(0).Merge(tb, True)
             Next
@@ -146,7 +148,7 @@ Public Class PosUsers
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
         End Try
-        Return False
+        Return True
     End Function
     Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
         Try
@@ -448,7 +450,7 @@ Public Class PosUsers
                 PictureBox1.Image.Save(My.Computer.FileSystem.SpecialDirectories.Temp & "\img.png", Imaging.ImageFormat.Png)
                 Dim fs As New System.IO.FileStream(My.Computer.FileSystem.SpecialDirectories.Temp & "\img.png", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
                 Dim br As New System.IO.BinaryReader(fs)
-                Dim imageBinaryBuffer As Byte() = New Byte(fs.Length) {}
+                Dim imageBinaryBuffer As Byte() = New Byte(fs.Length - 1) {}
                 br.Read(imageBinaryBuffer, 0, fs.Length)
                 fs.Close()
                 cmd.Parameters.AddWithValue("@img", imageBinaryBuffer)
@@ -651,7 +653,7 @@ Public Class PosUsers
             Dim idx As Integer = DataGridView1.CurrentRow.Index
             If idx < 0 OrElse idx >= dset.Tables("usermast").Rows.Count Then Return
 
-            Dim drow As DataRow = dset.Tables("usermast").Rows(idx)
+            Dim drow As DataRow = CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row
 
             ' Default to 0 if NULL
             NumericUpDown1.Value = CDec(IsNull(drow("comision"), 0D))
@@ -734,8 +736,9 @@ Public Class PosUsers
                                 ' draw image from a clone
                                 Using ms As New MemoryStream(data, False)
                                     Using bmp As New Bitmap(ms)
-                                        Dim bmpClone As Bitmap = CType(bmp.Clone(), Bitmap)
-                                        DrawToScale(bmpClone)
+                                        Using bmpClone As Bitmap = CType(bmp.Clone(), Bitmap)
+                                            DrawToScale(bmpClone)
+                                        End Using
                                     End Using
                                 End Using
                             End If
@@ -943,9 +946,11 @@ Public Class PosUsers
 
                     Dim Loadimg As New Bitmap(200, 200)
 
-                    Dim Canvas As Graphics = Graphics.FromImage(Loadimg)
-
-                    Canvas.DrawImage(Image.FromFile(OpenFileDialog1.FileName), 0, 0, 200, 200)
+                    Using Canvas As Graphics = Graphics.FromImage(Loadimg)
+                        Using srcImg As Image = Image.FromFile(OpenFileDialog1.FileName)
+                            Canvas.DrawImage(srcImg, 0, 0, 200, 200)
+                        End Using
+                    End Using
                     PictureBox1.Image = Loadimg
                 Else
                     PictureBox1.Image = Nothing
