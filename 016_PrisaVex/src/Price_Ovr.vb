@@ -58,16 +58,16 @@ Public Class Price_Ovr
                 txtFind.Text = ""
                 txtFind.Focus()
             Else
-                If txtFind.Text.Length > 7 Then
-                    Code.MsgBox("Renter Quantity", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                If txtFind.Text.Length > 9 Then
+                    Code.MsgBox("Renter Price", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                     txtFind.Focus()
                     Exit Sub
                 End If
-
+                Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
-
+        Else
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End If
-        Me.DialogResult = Windows.Forms.DialogResult.OK
 
     End Sub
 

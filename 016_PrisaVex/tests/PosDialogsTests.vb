@@ -53,4 +53,15 @@ Public Class PosDialogsTests
         Assert.Empty(errors)
     End Sub
 
+    <Fact>
+    Public Sub PriceOverrideOkOnAnEmptyBoxCancels()
+        Using f As New Price_Ovr
+            f.Show()
+            f.txtFind.Text = ""
+            f.MyKeys1.btnOK.PerformClick()
+            ' OK would hand the till an empty price, which it reads as 0.
+            Assert.NotEqual(DialogResult.OK, f.DialogResult)
+        End Using
+    End Sub
+
 End Class
