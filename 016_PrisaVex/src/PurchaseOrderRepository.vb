@@ -68,6 +68,9 @@ Public NotInheritable Class PurchaseOrderRepository
                 If headerRows.Rows.Count = 0 Then
                     Return Nothing
                 End If
+                If String.IsNullOrWhiteSpace(branchCode) Then
+                    cleanBranch = LanriDex.ValueParse.ToStr(ColumnValue(headerRows.Rows(0), "branch_code", cleanBranch), cleanBranch)
+                End If
 
                 Using command As SqlCommand = connection.CreateCommand()
                     command.CommandTimeout = 0
@@ -87,24 +90,17 @@ Public NotInheritable Class PurchaseOrderRepository
                                           "       d.comment, d.local_price, d.from_doc_ref, d.from_trn," & vbLf &
                                           "       d.order_qty, d.can_qty, d.reserved, d.pending," & vbLf &
                                           "       u.enName AS unit_en_name, u.arName AS unit_ar_name," & vbLf &
-                                          "       ISNULL((SELECT TOP (1) bt.batch_ref" & vbLf &
-                                          "                 FROM [dbo].[sc_batch_item_trans] AS bt" & vbLf &
-                                          "                WHERE bt.tranid = d.TRN" & vbLf &
-                                          "                  AND bt.doc_ref = d.DOC_REF" & vbLf &
-                                          "                  AND bt.doc_type = @DOC_TYPE), '') AS batch_ref," & vbLf &
-                                          "       (SELECT TOP (1) bt.expire_date" & vbLf &
-                                          "          FROM [dbo].[sc_batch_item_trans] AS bt" & vbLf &
-                                          "         WHERE bt.tranid = d.TRN" & vbLf &
-                                          "           AND bt.doc_ref = d.DOC_REF" & vbLf &
-                                          "           AND bt.doc_type = @DOC_TYPE) AS expire_date," & vbLf &
-                                          "       (SELECT TOP (1) bt.product_date" & vbLf &
-                                          "          FROM [dbo].[sc_batch_item_trans] AS bt" & vbLf &
-                                          "         WHERE bt.tranid = d.TRN" & vbLf &
-                                          "           AND bt.doc_ref = d.DOC_REF" & vbLf &
-                                          "           AND bt.doc_type = @DOC_TYPE) AS production_date" & vbLf &
+                                          "       ISNULL(b.batch_ref, '') AS batch_ref," & vbLf &
+                                          "       b.expire_date AS expire_date," & vbLf &
+                                          "       b.product_date AS production_date" & vbLf &
                                           "FROM [dbo].[PO_PO_DETAIL] AS d" & vbLf &
                                           "LEFT OUTER JOIN [dbo].[SC_MAST] AS m ON m.code = d.ITEM_CODE" & vbLf &
                                           "LEFT OUTER JOIN [dbo].[SC_UNIT] AS u ON u.code = d.ITEM_UNIT" & vbLf &
+                                          "OUTER APPLY (SELECT TOP (1) bt.batch_ref, bt.expire_date, bt.product_date" & vbLf &
+                                          "               FROM [dbo].[sc_batch_item_trans] AS bt" & vbLf &
+                                          "              WHERE bt.tranid = d.TRN" & vbLf &
+                                          "                AND bt.doc_ref = d.DOC_REF" & vbLf &
+                                          "                AND bt.doc_type = @DOC_TYPE) AS b" & vbLf &
                                           "WHERE d.DOC_REF = @DOC_REF" & vbLf &
                                           "ORDER BY d.TRN;"
                     command.Parameters.Add("@DOC_REF", SqlDbType.VarChar, 50).Value = cleanDocRef
@@ -129,7 +125,7 @@ Public NotInheritable Class PurchaseOrderRepository
                                           "ORDER BY name;"
                     command.Parameters.Add("@DOC_REF", SqlDbType.VarChar, 50).Value = cleanDocRef
                     command.Parameters.Add("@DOC_TYPE", SqlDbType.VarChar, 10).Value = DefaultDocType
-                    ' A null branch argument was replaced by Code.Branch_Code above.
+                    ' A blank branch argument was replaced by the header branch above.
                     command.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = cleanBranch
                     Try
                         Using adapter As New SqlDataAdapter(command)
