@@ -257,12 +257,13 @@ Public NotInheritable Class PurchaseReplacementRepository
                     If Not String.IsNullOrWhiteSpace(savedDocRef) Then
                         Dim existingStatus As String = LoadCurrentStatus(con, tran, savedDocRef)
                         ' A status other than draft means the document is already posted,
-                        ' completed or reversed. In that case the reference is dropped and a new
-                        ' draft is created from the same input, so the posted document is never
-                        ' overwritten. A reference that has no header yet reads back as draft, so
-                        ' it is kept and inserted under that reference.
+                        ' completed or reversed. In that case the save is refused, so the posted
+                        ' document is never overwritten or copied. A reference that has no header
+                        ' yet reads back as draft, so it is kept and inserted under that reference.
                         If Not IsDraftStatus(existingStatus) Then
-                            savedDocRef = ""
+                            message = "Outgoing items were already posted."
+                            tran.Rollback()
+                            Return False
                         End If
                     End If
 
@@ -1187,7 +1188,7 @@ Public NotInheritable Class PurchaseReplacementRepository
             ' Stock is compared in base units, summed per item across all lines. For example,
             ' lines of qty 2 factor 6 and qty 1 factor 1 for the same item need 13 units in SC_QTY
             ' at the location. Item keys are compared case-insensitively.
-            Dim qtyStock As Decimal = NzDec(dr("qty"), 0D) * NzDec(dr("factor"), 1D)
+            Dim qtyStock As Decimal = NzDec(dr("qty"), 0D) * If(NzDec(dr("factor"), 1D) = 0D, 1D, NzDec(dr("factor"), 1D))
             If itemNeeded.ContainsKey(itemCode) Then
                 itemNeeded(itemCode) += qtyStock
             Else
