@@ -33,9 +33,9 @@ Partial Public Class SALES_INVOICE
 
             txt_doc_ref.Text = DocumentMaster.docRef
             txt_doc_date.Text = DocumentMaster.docDate.ToString(Code.GlobalDatedFromat)
-            txt_cust_code.Text = DocumentMaster.entityMaster.CustomerCode
-            txt_cust_name.Text = DocumentMaster.entityMaster.Name
-            txt_mobile.Text = DocumentMaster.entityMaster.Mobile
+            txt_cust_code.Text = DocumentMaster.entityMaster?.CustomerCode
+            txt_cust_name.Text = DocumentMaster.entityMaster?.Name
+            txt_mobile.Text = DocumentMaster.entityMaster?.Mobile
             txtOtherRef.Text = DocumentMaster.otherRef
             ' The currency list must already be loaded, or the saved code has no item to match.
             cmb_currency.SelectedValue = DocumentMaster.currencyCode
