@@ -42,7 +42,7 @@ Partial Public Class SALES_INVOICE
         Try
             ' The batch returns three result sets in statement order: header, detail lines ordered
             ' by TRN, then address rows for the header's address_code. A detail line with more
-            ' than one matching sc_batch_item_trans row comes back once per batch row. The city
+            ' than one matching sc_batch_item_trans row comes back once, with one batch row. The city
             ' name is joined only when a.city is numeric; otherwise cityEnName and cityArName fall
             ' back to the raw city text. Example full_address2 for address_name "Home",
             ' non-numeric city "X", block 1, road 2, building 3: "HOME X - BLOCK 1 - ROAD 2 -
@@ -100,9 +100,13 @@ SELECT
     b.product_date
 
 FROM dbo.SO_IN_Detail d
-LEFT JOIN dbo.sc_batch_item_trans b
-       ON b.tranid  = d.TRN
-      AND b.doc_ref = d.DOC_REF
+OUTER APPLY (
+        SELECT TOP (1) bt.batch_ref, bt.expire_date, bt.product_date
+        FROM dbo.sc_batch_item_trans bt
+        WHERE bt.tranid  = d.TRN
+          AND bt.doc_ref = d.DOC_REF
+        ORDER BY bt.batch_ref
+      ) b
 LEFT JOIN dbo.SC_MAST m
        ON m.code = d.ITEM_CODE
 LEFT JOIN dbo.SC_UNIT u
@@ -124,7 +128,7 @@ SELECT  a.*,
 FROM cust_address_master a WITH (NOLOCK)
 LEFT JOIN sysCityMaster c WITH (NOLOCK)
        ON ISNUMERIC(a.city) = 1
-      AND c.cityID = CAST(a.city AS INT)
+      AND c.cityID = TRY_CAST(a.city AS INT)
 WHERE a.address_code = (
         SELECT TOP (1) address_code
         FROM so_in_header WITH (NOLOCK)
@@ -218,7 +222,7 @@ WHERE a.address_code = (
                 .otherRef = otherRef
                 .PriceListCode = LanriDex.ValueParse.ToStr(h("Price_code"), "")
                 .Remarks = LanriDex.ValueParse.ToStr(h("ANAL1"), "")
-                .InvCode = LanriDex.ValueParse.ToStr(h("locn_code"), "")
+                .InvCode = LanriDex.ValueParse.ToStr(h("locn_code"), Code.Default_Location_Code)
                 .delivery_method_id = LanriDex.ValueParse.ToInt(h("delivery_method_id"), 0)
 
             End With
@@ -258,7 +262,7 @@ WHERE a.address_code = (
                     .Discount = NzDec(d("DISC_AMT"), 0)
                     .VatAmt = NzDec(d("vat_amt"), 0)
                     .NetPrice = NzDec(d("FOR_TOT_AMT"), 0)
-                    .NetPrice = NzDec(d("LOC_TOT_AMT"), 0)
+                    .NetPrice = If(IsDBNull(d("FOR_TOT_AMT")), NzDec(d("LOC_TOT_AMT"), 0), .NetPrice)
 
                     .Cost = NzDec(d("ITEM_COST"), 0)
                     .Cost = NzDec(d("total_cost"), 0)
@@ -274,7 +278,7 @@ WHERE a.address_code = (
                     .ItemType = LanriDex.DbValueHelper.DbStr(d("ItemType"), "Stocking").ToString()
                     .BatchRef = LanriDex.DbValueHelper.DbStr(d("batch_ref"), String.Empty).ToString()
                     ' A Date is assigned only when the column actually holds one. A line with no
-                    ' batch row gets DBNull from the LEFT JOIN and leaves the date as Nothing.
+                    ' batch row gets DBNull from the OUTER APPLY and leaves the date as Nothing.
                     .expDate = If(TypeOf d("expire_date") Is Date, CType(d("expire_date"), Date?), Nothing)
                     .proDate = If(TypeOf d("product_date") Is Date, CType(d("product_date"), Date?), Nothing)
                 End With

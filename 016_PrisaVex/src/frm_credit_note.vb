@@ -193,9 +193,13 @@ SELECT
     b.product_date
 
 FROM dbo.SO_IN_Detail d
-LEFT JOIN dbo.sc_batch_item_trans b
-       ON b.tranid  = d.TRN
-      AND b.doc_ref = d.DOC_REF
+OUTER APPLY (
+        SELECT TOP (1) bt.batch_ref, bt.expire_date, bt.product_date
+        FROM dbo.sc_batch_item_trans bt
+        WHERE bt.tranid  = d.TRN
+          AND bt.doc_ref = d.DOC_REF
+        ORDER BY bt.batch_ref
+      ) b
 LEFT JOIN dbo.SC_MAST m
        ON m.code = d.ITEM_CODE
 LEFT JOIN dbo.SC_UNIT u
@@ -217,7 +221,7 @@ SELECT  a.*,
 FROM cust_address_master a WITH (NOLOCK)
 LEFT JOIN sysCityMaster c WITH (NOLOCK)
        ON ISNUMERIC(a.city) = 1
-      AND c.cityID = CAST(a.city AS INT)
+      AND c.cityID = TRY_CAST(a.city AS INT)
 WHERE a.address_code = (
         SELECT TOP (1) address_code
         FROM so_in_header WITH (NOLOCK)

@@ -201,9 +201,13 @@ SELECT
     b.product_date
 
 FROM dbo.SO_IN_Detail d
-LEFT JOIN dbo.sc_batch_item_trans b
-       ON b.tranid  = d.TRN
-      AND b.doc_ref = d.DOC_REF
+OUTER APPLY (
+        SELECT TOP (1) bt.batch_ref, bt.expire_date, bt.product_date
+        FROM dbo.sc_batch_item_trans bt
+        WHERE bt.tranid  = d.TRN
+          AND bt.doc_ref = d.DOC_REF
+        ORDER BY bt.batch_ref
+      ) b
 LEFT JOIN dbo.SC_MAST m
        ON m.code = d.ITEM_CODE
 LEFT JOIN dbo.SC_UNIT u
@@ -225,7 +229,7 @@ SELECT  a.*,
 FROM cust_address_master a WITH (NOLOCK)
 LEFT JOIN sysCityMaster c WITH (NOLOCK)
        ON ISNUMERIC(a.city) = 1
-      AND c.cityID = CAST(a.city AS INT)
+      AND c.cityID = TRY_CAST(a.city AS INT)
 WHERE a.address_code = (
         SELECT TOP (1) address_code
         FROM so_in_header WITH (NOLOCK)
@@ -385,9 +389,9 @@ WHERE a.address_code = (
 
             po.items = New List(Of BillTransaction)
 
-            ' Each detail row becomes one item. The batch join is a LEFT JOIN, so a line with no
-            ' batch still appears with an empty BatchRef. A line with several matching batch rows
-            ' yields one item per batch row.
+            ' Each detail row becomes one item. The batch is an OUTER APPLY of one row, so a line
+            ' with no batch still appears with an empty BatchRef, and a line with several matching
+            ' batch rows comes once, with one of them.
             For Each r As DataRow In dtDetails.Rows
 
                 ' نخزن السعر قبل الضريبة كـ الأساس الأدق لمنع تكرار الضريبة على السطر
