@@ -499,7 +499,7 @@ WHERE ISNULL(active,0)=1
     ''' is off, the user is asked, and answering Yes prints with AutoPrint set to False.
     ''' </summary>
     Public Sub Print_Invoice(st As String)
-        Dim fm As New Print_Msg
+        Using fm As New Print_Msg
         Dim auto_print_sales As String = CStr(mycon.IsNull(Code.get_system_parameter_value("auto_print_sales"), "No"))
         Dim auto_print_Open_sales As String = CStr(mycon.IsNull(Code.get_system_parameter_value("auto_print_open_sales_invoice"), "No"))
         Select Case st
@@ -521,6 +521,7 @@ WHERE ISNULL(active,0)=1
                     End If
                 End If
         End Select
+        End Using
     End Sub
 
     ''' <summary>

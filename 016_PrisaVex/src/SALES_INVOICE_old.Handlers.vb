@@ -493,7 +493,7 @@ Partial Public Class SALES_INVOICE_old
     End Sub
 
     Public Sub Print_Invoice(st As String)
-        Dim frm As New Print_Msg
+        Using frm As New Print_Msg
         Dim auto_print_sales As String = mycon.IsNull(Code.get_system_parameter_value("auto_print_sales"), "No")
         Dim auto_print_open_sales_invoice As String = mycon.IsNull(Code.get_system_parameter_value("auto_print_open_sales_invoice"), "No")
         ' "O" is controlled by the open-invoice auto-print setting and "P" by the posted one. Any
@@ -516,6 +516,7 @@ Partial Public Class SALES_INVOICE_old
                     End If
                 End If
         End Select
+        End Using
     End Sub
 
     Public Sub PrintInvoice(Optional ByVal AutoPrint As Boolean = False)
