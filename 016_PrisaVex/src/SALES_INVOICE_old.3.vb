@@ -50,8 +50,8 @@ Partial Public Class SALES_INVOICE_old
                 dtAdp.Fill(dst_doc)
             End Using
 
-            ' With no matching header row the header fields keep their previous values, but the
-            ' lines and customer info still load.
+            ' With no matching header row for a given reference a message is shown and neither the
+            ' lines nor the customer info are loaded. A blank reference (a new document) goes on.
             If dst_doc.Tables.Count > 0 AndAlso dst_doc.Tables(0).Rows.Count > 0 Then
                 With dst_doc.Tables(0).Rows(0)
                     Dim status As String = Convert.ToString(mycon.IsNull(.Item("status"), ""))
@@ -122,6 +122,9 @@ Partial Public Class SALES_INVOICE_old
                     End If
                 End With
 
+            ElseIf Not String.IsNullOrWhiteSpace(doc) Then
+                Code.MsgBox("load_document: document " & Convert.ToString(doc) & " was not found", MsgBoxStyle.Critical, "load_document", MsgBoxStyle.Exclamation)
+                Exit Sub
             End If
 
             If dst_doc.Tables.Count > 1 AndAlso dst_doc.Tables(1).Rows.Count > 0 Then
