@@ -49,7 +49,7 @@ Partial Public Class SALES_INVOICE_old
 
             ' Terms are rewritten on every save: existing rows go first, then at most one row is
             ' inserted.
-            lsql = lsql & "delete from sc_doc_terms where doc_ref=@doc_ref and doc_type=doc_type and branch_code=@branch_code;"
+            lsql = lsql & "delete from sc_doc_terms where doc_ref=@doc_ref and doc_type=@doc_type and branch_code=@branch_code;"
 
             ' This test must match the one before the @condition parameters. Only row 0 of
             ' Tables(1) is stored. When the insert is left out, the DBNull parameters are added
@@ -410,7 +410,7 @@ Partial Public Class SALES_INVOICE_old
                     Case BusinessType.Jewellery
                         If doc_status = "P" Then
                             lsql = " update sc_jewelery_specifications set sold_out=1,sales_invoice=@doc_ref where product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
-                            lsql = lsql & "update sc_jewelery_specifications set sold_amount=(select top(1) LOC_TOT_AMT from SO_IN_DETAIL where SO_IN_DETAIL.item_code=product_no and   doc_ref=@doc_ref);"
+                            lsql = lsql & "update sc_jewelery_specifications set sold_amount=(select top(1) LOC_TOT_AMT from SO_IN_DETAIL where SO_IN_DETAIL.item_code=product_no and   doc_ref=@doc_ref) where product_no in (select item_code from SO_IN_DETAIL where doc_ref=@doc_ref);"
                             cmd.Parameters.Clear()
                             cmd.CommandText = lsql
                             cmd.CommandType = CommandType.Text
@@ -558,14 +558,20 @@ Partial Public Class SALES_INVOICE_old
                                              .descr = Remark})
                 End If
 
-                ' The discount entry is added only for a positive combined discount with a
-                ' discount account set.
+                ' The discount entry and its offsetting sales credit are added only for a
+                ' positive combined discount with a discount account set.
                 If Cash_Amt > 0 AndAlso Discount_Acc_Ref <> "" Then
                     PCN.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id,
                          .curr_code = CurrencyCode,
                          .rate = ExchangeRate,
                          .amt = Cash_Amt,
                          .acc_ref = Discount_Acc_Ref,
+                         .descr = Remark})
+                    PCN.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id,
+                         .curr_code = CurrencyCode,
+                         .rate = ExchangeRate,
+                         .amt = -Cash_Amt,
+                         .acc_ref = Selling_Acc_Ref,
                          .descr = Remark})
                 End If
 

@@ -598,7 +598,7 @@ FROM     cust_master LEFT OUTER JOIN
                 " Where  " &
                 "    DOC_REF = @DOC_REF end ;"
 
-            str += "delete from sc_doc_terms where doc_ref=@doc_ref and doc_type=doc_type and branch_code=@branch_code;"
+            str += "delete from sc_doc_terms where doc_ref=@doc_ref and doc_type=@doc_type and branch_code=@branch_code;"
             ' Only the first terms row is saved. This check and the one before the parameters must
             ' stay in step, because the INSERT only appears when parameters for it exist.
             If dst_doc.Tables(1).Rows.Count > 0 Then

@@ -85,7 +85,7 @@ Partial Public Class sales_invoice_optical
 
             ' Terms are replaced, not updated. Only the first row of dst_doc.Tables(1) is written
             ' back.
-            sql = sql & "delete from sc_doc_terms where doc_ref=@doc_ref and doc_type=doc_type and branch_code=@branch_code;"
+            sql = sql & "delete from sc_doc_terms where doc_ref=@doc_ref and doc_type=@doc_type and branch_code=@branch_code;"
             If dst_doc.Tables(1).Rows.Count > 0 Then
                 sql = sql & "insert into sc_doc_terms  (doc_ref, doc_type, condition_en_details, condition_ar_details, name, branch_code) values (@doc_ref, @doc_type, @condition_en_details, @condition_ar_details, @name, @branch_code) ;"
             End If
