@@ -80,8 +80,8 @@ Partial Public Class HR_Step_HELP
             Dim drow As DataRow()
             Dim idField, nameField, TabName As String
             connect()
-            idField = "code"
-            nameField = "name"
+            idField = "step"
+            nameField = "step_name"
             TabName = TAB_NAME
             Dim SortField As String
             Select Case Scolumn
@@ -92,26 +92,26 @@ Partial Public Class HR_Step_HELP
                             ' The wildcards are added around the parameter in SQL. With "ab",
                             ' Begining matches "abc", End matches "xab", and middle matches both.
                             ' A typed % or _ still acts as a wildcard.
-                            SQL = "select code,name from " & TabName & " where " & idField & " like @find + '%'"
+                            SQL = "select Step,step_name as [Name],salary from " & TabName & " where " & idField & " like @find + '%'"
 
                         Case Searcher._Middle
-                            SQL = "select code,name from " & TabName & " where " & idField & " like '%' + @find + '%'"
+                            SQL = "select Step,step_name as [Name],salary from " & TabName & " where " & idField & " like '%' + @find + '%'"
 
                         Case Searcher._End
-                            SQL = "select code,name from " & TabName & " where " & idField & " like '%' + @find"
+                            SQL = "select Step,step_name as [Name],salary from " & TabName & " where " & idField & " like '%' + @find"
                     End Select
 
                 Case SearchColumn._Name
                     SortField = "name"
                     Select Case SSearcher
                         Case Searcher._Begining
-                            SQL = "select code,name from " & TabName & " where " & nameField & " like @find + '%'"
+                            SQL = "select Step,step_name as [Name],salary from " & TabName & " where " & nameField & " like @find + '%'"
 
                         Case Searcher._Middle
-                            SQL = "select code,name from " & TabName & " where " & nameField & " like '%' + @find + '%'"
+                            SQL = "select Step,step_name as [Name],salary from " & TabName & " where " & nameField & " like '%' + @find + '%'"
 
                         Case Searcher._End
-                            SQL = "select code,name from " & TabName & " where " & nameField & " like '%' + @find"
+                            SQL = "select Step,step_name as [Name],salary from " & TabName & " where " & nameField & " like '%' + @find"
 
                     End Select
             End Select
