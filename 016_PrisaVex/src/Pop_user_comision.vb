@@ -207,7 +207,7 @@ Public Class Pop_user_comision
         sql += "update rpt_user_commision set paid = (SELECT        SUM(pos_bill_payment.PAYMENTGIVEN)  FROM  pos_bill_payment LEFT OUTER JOIN   payment_method ON  pos_bill_payment.PAYMODE = payment_method.Code  " & vbCrLf &
        "WHERE        (pos_bill_payment.PAYTYPE IS NULL) and  (isnull(payment_method.pay_type ,'')<> 'CUSTOMER') " & vbCrLf &
        "and convert(varchar(50),pos_bill_payment.bill_no)= convert(varchar(50),rpt_user_commision.bill_no )" & vbCrLf &
-       "and pos_bill_payment.branch_code=rpt_user_commision.branch_code) where rpt_user_commision.pos_id='" & Code.pos_id & "' ;"
+       "and pos_bill_payment.branch_code=rpt_user_commision.branch_code) where rpt_user_commision.pos_id=@pos_id ;"
 
         '----------- paid sales for sales invoices in credit customers
         sql += "update rpt_user_commision set paid=isnull(paid,0)+ isnull((SELECT  SUM(CUST_TRAN_DETAILS.amt)  FROM  CUST_TRAN_DETAILS where     convert(varchar(50),CUST_TRAN_DETAILS.bill_no)=convert(varchar(50),rpt_user_commision.bill_no)  and CUST_TRAN_DETAILS.branch_code=rpt_user_commision.branch_code ),0) where rpt_user_commision.pos_id='" & Code.pos_id & "' "
@@ -254,6 +254,7 @@ Public Class Pop_user_comision
                     ' filters the SQL builders add.
                     If cmb_users.SelectedValue <> "0" Then cmd.Parameters.AddWithValue("@fuser_id", cmb_users.SelectedValue)
                     cmd.Parameters.AddWithValue("@branch_code", cmb_branch.SelectedValue)
+                    cmd.Parameters.AddWithValue("@pos_id", If(Code.pos_id, ""))
 
                     Using da As New SqlDataAdapter(cmd)
                         ' BuildSummaryTableHTML looks this table up by this exact name.
