@@ -215,17 +215,13 @@ Public Class Payment_Methods
                             ' is rolled back. On update, an empty picture box also
                             ' clears the stored image.
                             If PictureBox1 IsNot Nothing AndAlso PictureBox1.Image IsNot Nothing Then
-                                Try
-                                    Using ms As New MemoryStream()
-                                        Using bmp As New Bitmap(PictureBox1.Image)
-                                            bmp.Save(ms, Imaging.ImageFormat.Png)
-                                        End Using
-
-                                        stmt.Parameters.Add("@img", SqlDbType.VarBinary, -1).Value = ms.ToArray()
+                                Using ms As New MemoryStream()
+                                    Using bmp As New Bitmap(PictureBox1.Image)
+                                        bmp.Save(ms, Imaging.ImageFormat.Png)
                                     End Using
-                                Catch
-                                    Throw
-                                End Try
+
+                                    stmt.Parameters.Add("@img", SqlDbType.VarBinary, -1).Value = ms.ToArray()
+                                End Using
                             Else
                                 stmt.Parameters.Add("@img", SqlDbType.VarBinary, -1).Value = DBNull.Value
                             End If
