@@ -349,9 +349,6 @@ Partial Public Class Item_Master_prod
                     If TS.Rows.Count > 0 Then
                         txt_group_name.Text = TS.Rows(0).Item("name")
                     End If
-                    SqlCn.Close()
-                    SqlCn.Dispose()
-                    SqlCm.Dispose()
                     TS.Dispose()
                 End Using
             End Using
