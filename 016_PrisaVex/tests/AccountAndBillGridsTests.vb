@@ -8,14 +8,7 @@ Public Class AccountAndBillGridsTests
     <Fact>
     Public Sub AccountTreeShowsBalancesWithTheirSign()
         Dim messages As New List(Of String)()
-        Using closer As New Timer With {.Interval = 100}
-            AddHandler closer.Tick, Sub()
-                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                            messages.Add(If(TryCast(box, frmmsg)?.messageText.Text, box.Text))
-                                            box.Close()
-                                        Next
-                                    End Sub
-            closer.Start()
+        Using New ModalBoxCloser(messages)
             ' The columns the accounts screen's query returns: no Balance column.
             Dim dt As New DataTable()
             For Each name In {"acc_ref", "parent_acc_ref", "acc_name", "acc_type"}

@@ -7,14 +7,8 @@ Public Class GroupAndSerialScreensTests
 
     <Fact>
     Public Sub ExportWizardListsAGroupWhoseCodeHoldsAnApostrophe()
-        Using closer As New Timer With {.Interval = 100}
+        Using New ModalBoxCloser()
             ' The price lists' load shows the connection message where no server answers.
-            AddHandler closer.Tick, Sub()
-                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                            box.Close()
-                                        Next
-                                    End Sub
-            closer.Start()
             Using f As New frm_export_item_master_wizard
                 f.Show()
                 Application.DoEvents()
@@ -39,14 +33,7 @@ Public Class GroupAndSerialScreensTests
         serials.Columns.Add("status", GetType(String))
         serials.Columns.Add("trn", GetType(Integer))
         serials.Columns.Add("doc_ref", GetType(String))
-        Using closer As New Timer With {.Interval = 100}
-            ' A message box is closed, so that a failure cannot hang the run.
-            AddHandler closer.Tick, Sub()
-                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                            box.Close()
-                                        Next
-                                    End Sub
-            closer.Start()
+        Using New ModalBoxCloser()
             Using f As New IN_Serial_pop
                 f.dst_serials = ds
                 f.tran_trn = 1

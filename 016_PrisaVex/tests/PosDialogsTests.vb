@@ -17,13 +17,7 @@ Public Class PosDialogsTests
 
     <Fact>
     Public Sub AppointmentServicesGridGetsItsSalesmanColumns()
-        Using closer As New Windows.Forms.Timer With {.Interval = 100}
-            AddHandler closer.Tick, Sub()
-                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                            box.Close()
-                                        Next
-                                    End Sub
-            closer.Start()
+        Using New ModalBoxCloser()
             Using f As New frmSalonNewAppointment
                 f.Show()
                 Dim names = f.dgServices.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Name).ToList()

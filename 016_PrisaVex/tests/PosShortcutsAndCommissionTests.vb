@@ -18,14 +18,7 @@ Public Class PosShortcutsAndCommissionTests
     <Fact>
     Public Sub CommissionReportTakesTheDiscountOffTheNetTaxableAmount()
         Dim messages As New List(Of String)()
-        Using closer As New Timer With {.Interval = 100}
-            AddHandler closer.Tick, Sub()
-                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                            messages.Add(If(TryCast(box, frmmsg)?.messageText.Text, box.Text))
-                                            box.Close()
-                                        Next
-                                    End Sub
-            closer.Start()
+        Using New ModalBoxCloser(messages)
             Dim ds As New DataSet()
             Dim lines = ds.Tables.Add("load_sales_comision_report")
             For Each name In {"sales_rep", "Bill_no", "branch_code", "item_code", "Unit_Name"}

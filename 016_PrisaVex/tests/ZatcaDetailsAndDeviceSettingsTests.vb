@@ -26,14 +26,7 @@ Public Class ZatcaDetailsAndDeviceSettingsTests
     <Fact>
     Public Sub DeviceSettingsSaveStartsTheServiceAgainWhenTheWriteCannotRun()
         Dim shown As New List(Of String)()
-        Using closer As New Timer With {.Interval = 100}
-            AddHandler closer.Tick, Sub()
-                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
-                                            shown.Add(If(TryCast(box, frmmsg)?.messageText.Text, box.Text))
-                                            box.Close()
-                                        Next
-                                    End Sub
-            closer.Start()
+        Using New ModalBoxCloser(shown)
             Using f As New FrmDeviceSettings With {.Device = New FendaVex.ZatcaDeviceInfo()}
                 f.Show()
                 ' No database here: the save stops the service, gets no connection and returns.
