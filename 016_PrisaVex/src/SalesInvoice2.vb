@@ -63,13 +63,14 @@ Public Class SalesInvoice2
         Dim command As String = "Select isnull(sum (base_amt),0) from nl_act_tran where act_type='CUS' and act_code=@cust_code"
         Dim cmd As New SqlCommand(command, cn_pos)
         cmd.Parameters.AddWithValue("@cust_code", If(Cust_code, ""))
-        Dim dat As SqlClient.SqlDataReader = cmd.ExecuteReader
-        If dat.HasRows Then
-            dat.Read()
-            Return dat(0)
-        Else
-            Return 0
-        End If
+        Using dat As SqlClient.SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            If dat.HasRows Then
+                dat.Read()
+                Return dat(0)
+            Else
+                Return 0
+            End If
+        End Using
 
     End Function
     ''' <summary>
@@ -81,13 +82,14 @@ Public Class SalesInvoice2
         Dim command As String = "Select isnull(crlimit,0)  from Cust_master where code =@cust_code"
         Dim cmd As New SqlCommand(command, cn_pos)
         cmd.Parameters.AddWithValue("@cust_code", If(Cust_code, ""))
-        Dim dat As SqlClient.SqlDataReader = cmd.ExecuteReader
-        If dat.HasRows Then
-            dat.Read()
-            Return dat(0)
-        Else
-            Return 0
-        End If
+        Using dat As SqlClient.SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            If dat.HasRows Then
+                dat.Read()
+                Return dat(0)
+            Else
+                Return 0
+            End If
+        End Using
     End Function
     ''' <summary>
     ''' Save flow: validate, ask for status, save, offer print. For posted documents it then offers
@@ -226,6 +228,7 @@ Public Class SalesInvoice2
 
             Dim da As New SqlDataAdapter(pos_cmd)
             da.Fill(ds, "info")
+            pos_con.Dispose()
             If ds.Tables.Count > 0 Then
                 If ds.Tables(0).Rows.Count > 0 Then
                     Dim dr As DataRow = ds.Tables(0).Rows(0)
@@ -270,6 +273,7 @@ Public Class SalesInvoice2
         txt_rate.Text = ""
         txt_customer_balance.Text = 0
         Me.Get_Customer_Info(txt_cust_code.Text, True)
+        If txt_rate.Text = "" Then cmb_currency_SelectedValueChanged(cmb_currency, EventArgs.Empty)
     End Sub
 
     ''' <summary>
@@ -874,17 +878,17 @@ Public Class SalesInvoice2
                     ' Package rows merged into items still carry this line's client TRN in
                     ' package_trn. They are repointed here to the identity just returned, so each
                     ' parent must be written before the package rows that point at it.
+                    Dim line_trn As Object = row("trn")
                     Dim rowselect() As DataRow = usr_sales1.dst_doc.Tables("items").Select("package_trn=" & row("TRN"), "TRN asc")
                     For Each rowtrn As DataRow In rowselect
 
                         rowtrn("package_trn") = tran_trn
                         ' row trn changes only when the line has package children. The serial
-                        ' lookup below then matches on the new identity rather than the client
-                        ' value.
+                        ' lookup below still matches on the client value kept in line_trn.
                         row("trn") = tran_trn
 
                     Next
-                    Dim sel_serial() As DataRow = usr_sales1.dst_doc.Tables("serial").Select("trn=" & IsNull(row("trn"), 0))
+                    Dim sel_serial() As DataRow = usr_sales1.dst_doc.Tables("serial").Select("trn=" & IsNull(line_trn, 0))
 
                     If sel_serial.Length > 0 Then
                         ' Select = 1 marks the serial Sold against this document, and Select = 0
@@ -1055,17 +1059,19 @@ Public Class SalesInvoice2
                 Dim IN_curr_code As String = cmb_currency.SelectedValue
                 Dim IN_rate_val As Decimal = IN_rate
 
-                ' The customer account is debited and the receivable account credited with the
-                ' same base amount. For example, base 1150 gives +1150 and −1150. All entries
-                ' carry the document currency and rate.
+                ' The customer account is debited with the base amount and the receivable account
+                ' credited with it less any VAT posted below. For example, base 1150 with VAT 150
+                ' gives +1150 and −1000. All entries carry the document currency and rate.
                 IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = IN_total_amt_loc, .acc_ref = sup_acc_ref, .descr = IN_tran_desc})
 
-                IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = -IN_total_amt_loc, .acc_ref = rec_acc_ref, .descr = IN_tran_desc})
+                Dim IN_sales_amt As Decimal = IN_total_amt_loc
+                If IN_vat_amt > 0 AndAlso vat_acc_ref <> "" Then IN_sales_amt -= IN_vat_amt
+                IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = -IN_sales_amt, .acc_ref = rec_acc_ref, .descr = IN_tran_desc})
 
                 ' The VAT entry is added only for a positive VAT amount with a configured account,
-                ' for example +150 on a 1150 invoice.
+                ' for example −150 on a 1150 invoice.
                 If IN_vat_amt > 0 AndAlso vat_acc_ref <> "" Then
-                    IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = IN_vat_amt, .acc_ref = vat_acc_ref, .descr = IN_tran_desc})
+                    IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = -IN_vat_amt, .acc_ref = vat_acc_ref, .descr = IN_tran_desc})
                 End If
                 ' The discount entry is added only when line discounts exceed 0 and a discount
                 ' account is set, for example +20.
@@ -1130,6 +1136,8 @@ Public Class SalesInvoice2
         Finally
 
             If Not IsNothing(doc_Transactions) Then doc_Transactions.Dispose()
+            cmd.Dispose()
+            cn.Dispose()
             GC.Collect()
         End Try
     End Function

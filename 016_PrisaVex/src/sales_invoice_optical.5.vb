@@ -282,6 +282,7 @@ Partial Public Class sales_invoice_optical
                     trans_ref = cmd.Parameters("@tran_trn").Value
 
                     Dim dt() As DataRow
+                    Dim line_trn As Object = row("trn")
                     ' Lines whose package_trn held this row's grid TRN are repointed to the new
                     ' so_IN_detail identity. They are inserted later in this loop, so they store
                     ' the database key instead of the grid number.
@@ -292,7 +293,7 @@ Partial Public Class sales_invoice_optical
                     Next
 
                     Dim sr() As DataRow
-                    sr = usr_sales1.dst_doc.Tables("serial").Select("trn=" & row("trn"))
+                    sr = usr_sales1.dst_doc.Tables("serial").Select("trn=" & line_trn)
                     If sr.Length > 0 Then
                         For Each row2 As DataRow In sr
                             sql = "INSERT INTO So_IN_serials (DOC_rEF,CODE,ITEM_CODE,STATUS,TR_TRN) values (@doc_ref,@code,@item_code,@status,@tr_trn);"
@@ -483,7 +484,8 @@ Partial Public Class sales_invoice_optical
 
 
                     ' Positive amt is a debit and negative amt a credit, as the receivable entry
-                    ' below marks. Both lines carry base_amt.
+                    ' below marks. The customer is debited base_amt and the receivable account
+                    ' credited base_amt less any VAT credited below.
                     db.Enteries.Add(New LanriDex.Accounts.AccountEntery With {
                         .user_id = usr_id,
                         .curr_code = post_currency,
@@ -498,7 +500,7 @@ Partial Public Class sales_invoice_optical
                         .user_id = usr_id,
                         .curr_code = post_currency,
                         .rate = CDbl(post_rate),
-                        .amt = -debit, ' credit
+                        .amt = -(debit - If(vat_amt > 0 AndAlso Not String.IsNullOrWhiteSpace(vat_acc), vat_amt, 0D)), ' credit
                         .acc_ref = recv_acc,
                         .descr = description
                     })
@@ -509,7 +511,7 @@ Partial Public Class sales_invoice_optical
                             .user_id = usr_id,
                             .curr_code = post_currency,
                             .rate = CDbl(post_rate),
-                            .amt = vat_amt,
+                            .amt = -vat_amt,
                             .acc_ref = vat_acc,
                             .descr = description
                         })
