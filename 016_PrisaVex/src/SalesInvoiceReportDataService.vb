@@ -484,6 +484,8 @@ FROM     cl_sales_invoice_payment INNER JOIN
     Private Sub Load_sys_delivery_method(con As SqlClient.SqlConnection, dst As DataSet, docRefs As List(Of String))
         Try
             If con Is Nothing Then Return
+            ' The Jewellery extras may already have loaded this table with decoded images.
+            If dst.Tables.Contains("sys_delivery_method") Then Return
             If docRefs Is Nothing OrElse docRefs.Count = 0 Then Return
 
             Dim inParams As String = BuildInListParameters("d", docRefs)
