@@ -702,8 +702,8 @@ SELECT SCOPE_IDENTITY();"
     End Sub
 
     ''' <summary>
-    ''' This replaces the stored payment rows for the document. The delete is scoped to the
-    ''' document's branch, while each inserted row takes the allocation's own branch when one is
+    ''' This replaces the stored payment rows for the document. The delete covers every branch,
+    ''' while each inserted row takes the allocation's own branch when one is
     ''' set.
     ''' </summary>
     Private Shared Sub SavePaymentAllocations(con As SqlConnection,
@@ -719,7 +719,7 @@ SELECT SCOPE_IDENTITY();"
 
             cmd.CommandText =
                 "DELETE FROM cl_sales_invoice_payment " &
-                "WHERE doc_ref=@doc_ref AND branch_code=@branch_code;"
+                "WHERE doc_ref=@doc_ref;"
             cmd.Parameters.Add("@doc_ref", SqlDbType.VarChar, 50).Value = doc.docRef
             cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = ValueParse.ToStr(doc.branchCode, Branch_Code)
             cmd.ExecuteNonQuery()
@@ -1106,7 +1106,7 @@ SELECT SCOPE_IDENTITY();"
 
     ''' <summary>
     ''' This posts a credit note. The customer or payment account is credited the header base, sales
-    ''' return is debited the base divided by rate less VAT plus any discount, VAT is debited, and
+    ''' return is debited the base less VAT plus any discount, VAT is debited, and
     ''' the discount account is credited. Example at rate 1: base 115, VAT 15, discount 10 gives
     ''' -115, +110, +15 and -10.
     ''' </summary>
@@ -1144,7 +1144,7 @@ SELECT SCOPE_IDENTITY();"
                     HeaderDisc = ValueParse.ToDec(r(3), 0D)
                 End If
             End Using
-            ' A null or zero header rate becomes 1 before it is used as a divisor in salesamt.
+            ' A null or zero header rate becomes 1 before it is used as the fallback entry rate.
             If Rate = 0 Then Rate = 1
 
             Dim lineDiscountTotal As Decimal = 0D
@@ -1159,7 +1159,7 @@ SELECT SCOPE_IDENTITY();"
             End If
 
             Dim creditamt As Decimal = HeaderDisc + lineDiscountTotal
-            Dim salesamt As Decimal = (BaseNetAmt / Rate) - VatAmt
+            Dim salesamt As Decimal = BaseNetAmt - VatAmt
             Dim totamt As Decimal = BaseNetAmt
 
             Dim SalesAccRef As String = ""
@@ -1268,7 +1268,7 @@ SELECT SCOPE_IDENTITY();"
 
     ''' <summary>
     ''' This posts a debit note. The customer or payment account is debited the header base, the
-    ''' otherRevenue parameter account is credited the base divided by rate less VAT plus discount,
+    ''' otherRevenue parameter account is credited the base less VAT plus discount,
     ''' VAT is credited, and discount is debited. Example at rate 1: base 115, VAT 15 gives +115,
     ''' -100 and -15.
     ''' </summary>
@@ -1302,7 +1302,7 @@ SELECT SCOPE_IDENTITY();"
                     End If
                 End Using
 
-                ' A null or zero rate becomes 1 before division.
+                ' A null or zero rate becomes 1 before it is used as the fallback rate.
                 If headerRate = 0 Then headerRate = 1D
 
                 Dim lineDiscountTotal As Decimal = 0D
@@ -1315,7 +1315,7 @@ SELECT SCOPE_IDENTITY();"
                 End If
 
                 Dim creditAmount As Decimal = headerDisc + lineDiscountTotal
-                Dim salesAmount As Decimal = (baseNetAmt / headerRate) - vatAmt
+                Dim salesAmount As Decimal = baseNetAmt - vatAmt
                 Dim totalPosted As Decimal = baseNetAmt
 
                 Dim discountAccRef As String = ""
