@@ -369,7 +369,7 @@ WHERE a.code = @code", Sqlconn1)
 
                     Dim row As DataRow = dt.Rows(0)
                     ' The row is cached for CustomerAccountRefFromTag. Only this method sets the
-                    ' Tag and ClearCustomerFields clears it.
+                    ' Tag; ClearCustomerFields and BindDocumentToForm clear it.
                     txt_cust_code.Tag = row
                     Dim addresses = GetAddressesByCustomerCode(customerCode, Sqlconn1)
                     If Reset Then
@@ -653,6 +653,8 @@ WHERE a.code = @code", Sqlconn1)
                 doc.entityMaster = New LanriDex.CustomerMaster()
             End If
             txt_cust_code.Text = ValueParse.ToStr(doc.entityMaster.CustomerCode, "")
+            txt_cust_code.Tag = Nothing
+            txt_country.Text = ""
             txt_cust_name.Text = ValueParse.ToStr(doc.entityMaster.Name, "")
             txt_phone.Text = ValueParse.ToStr(doc.entityMaster.Tel, "")
             txt_mobile.Text = ValueParse.ToStr(doc.entityMaster.Mobile, "")

@@ -373,7 +373,7 @@ WHERE a.code = @code",
 
                     Dim row = customerTable.Rows(0)
                     ' The master row is kept in the Tag. CustomerAccountRefFromTag reads acc_ref
-                    ' from it, and ClearCustomerFields clears it.
+                    ' from it, and ClearCustomerFields and BindDocumentToForm clear it.
                     txt_cust_code.Tag = row
                     Dim addresses = CustomerMasterService.GetAddressesByCustomerCode(customerCode, conn)
 
@@ -722,6 +722,7 @@ WHERE a.code = @code",
 
             If doc.entityMaster Is Nothing Then doc.entityMaster = New CustomerMaster()
             txt_cust_code.Text = ValueParse.ToStr(doc.entityMaster.CustomerCode, "")
+            txt_cust_code.Tag = Nothing
             txt_cust_name.Text = ValueParse.ToStr(doc.entityMaster.Name, "")
             txt_phone.Text = ValueParse.ToStr(doc.entityMaster.Tel, "")
             txt_mobile.Text = ValueParse.ToStr(doc.entityMaster.Mobile, "")
