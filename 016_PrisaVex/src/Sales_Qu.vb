@@ -212,7 +212,7 @@ Partial Public Class Sales_Qu
     End Sub
 
     Private Sub lbl_add_new_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lbl_add_new.LinkClicked
-        Dim form As New Cust()
+        Using form As New Cust()
         form.Load_From_Another = True
         form.Load_From_Another_Clear = True
         form.ShowDialog()
@@ -221,6 +221,7 @@ Partial Public Class Sales_Qu
             txt_cust_code.Text() = form.txt_code.Text
             Get_Customer_Info(txt_cust_code.Text(), True)
         End If
+        End Using
     End Sub
 
     Private Sub lbl_edit_customer_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lbl_edit_customer.LinkClicked
@@ -403,6 +404,8 @@ WHERE a.code = @code",
         txt_cust_code.ReadOnly = False
         btn_find_customer.Enabled = True
         btn_terms.Text = "..."
+        txt_lpo.Text = ""
+        txt_country.Text = ""
         dst_doc = CreateQuotationDataSet()
         DocumentMaster = CreateBlankDocument()
         BindDocumentToForm(DocumentMaster)
