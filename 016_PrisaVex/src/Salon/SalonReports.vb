@@ -14,9 +14,10 @@ Namespace Salon
 
         Public Shared Sub ShowPreview(owner As IWin32Window, fromDate As Date, toDate As Date)
             Try
-                Dim f As New frm_html_preview
-                f.WebBrowser1.DocumentText = BuildSummaryHtml(LoadSummary(fromDate, toDate), fromDate, toDate)
-                f.ShowDialog(owner)
+                Using f As New frm_html_preview
+                    f.WebBrowser1.DocumentText = BuildSummaryHtml(LoadSummary(fromDate, toDate), fromDate, toDate)
+                    f.ShowDialog(owner)
+                End Using
             Catch ex As Exception
                 Code.MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             End Try

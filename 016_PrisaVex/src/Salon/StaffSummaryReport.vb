@@ -40,9 +40,10 @@ Public NotInheritable Class StaffSummaryReport
             ' On a build failure the error has already been shown and an empty page is still
             ' previewed.
             Dim html = BuildThermalStaffSummaryHtml(fromDate, toDate, branchCode)
-            Dim f As New frm_html_preview
-            f.WebBrowser1.DocumentText = html
-            f.ShowDialog(owner)
+            Using f As New frm_html_preview
+                f.WebBrowser1.DocumentText = html
+                f.ShowDialog(owner)
+            End Using
         Catch ex As Exception
             Code.MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
