@@ -151,8 +151,8 @@ Public Class SalonScheduleView
     Private Sub VScroll_Scroll(sender As Object, e As ScrollEventArgs)
         Try
             Dim maxValue As Integer = Math.Max(0, _vScroll.Maximum - _vScroll.LargeChange + 1)
-            If _vScroll.Value > maxValue Then _vScroll.Value = maxValue
-            _firstVisibleSlot = _vScroll.Value
+            If e.NewValue > maxValue Then e.NewValue = maxValue
+            _firstVisibleSlot = e.NewValue
             Invalidate()
         Catch ex As Exception
             Code.MsgBox("VScroll_Scroll failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
@@ -361,6 +361,7 @@ Public Class SalonScheduleView
             Using pen As New Pen(borderBrush, 2)
                 g.DrawRectangle(pen, cardRect)
             End Using
+            borderBrush.Dispose()
 
 
             ' Edit button rectangle in top-right corner
@@ -378,12 +379,13 @@ Public Class SalonScheduleView
 
             ' Any failure loading or drawing the icon is swallowed and the circle stays empty.
             Try
-                Dim editIcon As Bitmap = My.Resources.editline
-                ' Center the icon inside the 18x18 circle
-                Dim iconRect As New Rectangle(editRect.Left + (editRect.Width - EditButtonSize) \ 2,
-                                              editRect.Top + (editRect.Height - EditButtonSize) \ 2,
-                                              EditButtonSize, EditButtonSize)
-                g.DrawImage(editIcon, iconRect)
+                Using editIcon As Bitmap = My.Resources.editline
+                    ' Center the icon inside the 18x18 circle
+                    Dim iconRect As New Rectangle(editRect.Left + (editRect.Width - EditButtonSize) \ 2,
+                                                  editRect.Top + (editRect.Height - EditButtonSize) \ 2,
+                                                  EditButtonSize, EditButtonSize)
+                    g.DrawImage(editIcon, iconRect)
+                End Using
             Catch
                 ' If icon resource is missing, keep the circle without an icon
             End Try
