@@ -45,9 +45,9 @@ Partial Public Class Cash_Main
 
                             If frm.ShowDialog() = DialogResult.OK Then
                                 Dim SQty As String = mycon.IsNull(frm.txtFind.Text, "0")
-                                ' Only a parse failure is rejected here. Zero or negative
-                                ' quantities pass on, unlike the short-barcode path below.
-                                If Not Double.TryParse(SQty, qty) Then
+                                ' A parse failure, zero or a negative quantity is rejected here,
+                                ' as on the short-barcode path below.
+                                If Not Double.TryParse(SQty, qty) OrElse qty <= 0 Then
                                     Code.MsgBox("Invalid quantity: " & SQty, MsgBoxStyle.Critical, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                                     Exit Sub
                                 End If
@@ -100,8 +100,8 @@ Partial Public Class Cash_Main
                 frm.CUrrentBill = CurrentBill
                 frm.Price_List = Code.Default_Price_List_code
                 If frm.ShowDialog() = DialogResult.OK Then
+                    Dim total_price As Double = Unit_Price * Qty
                     If is_open_price = True Then
-                        Dim total_price As Double = Unit_Price * Qty
                         If OverridePrice(Unit_Price, Qty, total_price) = False Then Exit Sub
                     End If
                     Dim item_name As String = SafeControlText(frm.Controls, "txt_item_name")
@@ -109,7 +109,7 @@ Partial Public Class Cash_Main
                     ' If the label is missing, SafeControlText returns "" and Val turns it into 0.
                     Dim netPrice As Double = Val(SafeControlText(frm.Controls, "lbl_unit_price"))
                     Dim book_ref As String = SafeControlText(frm.Controls, "txt_book_ref")
-                    Dim NewTransaction As LineResult = Add_Line(item_name, ar_name, txt_item_code, barcode, item_type, "SA", Unit, netPrice, Qty, factor, netPrice, 0, 0, "", 0, "", 0, "", 0, cost, buy_price, taxHeaderID, promotion_doc_ref, is_open_price, "", leasing, book_ref, taxPercentage, taxList, taxValues, vatCategory, enUnitName, arUnitName, onHand)
+                    Dim NewTransaction As LineResult = Add_Line(item_name, ar_name, txt_item_code, barcode, item_type, "SA", Unit, If(is_open_price, Unit_Price, netPrice), Qty, factor, If(is_open_price, total_price, netPrice), 0, 0, "", 0, "", 0, "", 0, cost, buy_price, taxHeaderID, promotion_doc_ref, is_open_price, "", leasing, book_ref, taxPercentage, taxList, taxValues, vatCategory, enUnitName, arUnitName, onHand)
                     ' A BillNo of -1 means the parent line was not added. Component lines are then
                     ' skipped, so none of them are left without a parent.
                     If NewTransaction.BillNo = -1 Then Exit Sub
@@ -192,10 +192,9 @@ Partial Public Class Cash_Main
         Try
             ' First try to use the bill number from CurrentBill if already set
             If CurrentBill IsNot Nothing AndAlso CurrentBill.Bill IsNot Nothing Then
-                ' Numbers from GenerateBillNo are negative, so they never pass this check. Only a
-                ' positive number set elsewhere is reused; otherwise a new number is generated on
-                ' every call.
-                If Val(CurrentBill.Bill.BillNo) > 0 Then
+                ' Any number already set, including a negative one from GenerateBillNo, is reused;
+                ' a new number is only generated when none is set.
+                If Val(CurrentBill.Bill.BillNo) <> 0 Then
                     Return CurrentBill.Bill.BillNo
                 End If
             End If
@@ -219,19 +218,24 @@ Partial Public Class Cash_Main
 
 
     Public Function GenerateBillNo() As String
-        ' The pieces are joined as text with no padding and then negated. For example, pos_id 3 at
-        ' 09:05:07 gives "3957", which becomes -3957.
-        Return (CInt(pos_id) & Now.Hour & Now.Minute & Now.Second) * -1
+        ' The pieces are joined as text with two-digit time parts and then negated. For example,
+        ' pos_id 3 at 09:05:07 gives "3090507", which becomes -3090507.
+        Return (CInt(pos_id) & Now.ToString("HHmmss")) * -1
     End Function
 
     Public Function Get_Logo_Photo() As Image
         Try
             If File.Exists(company_logo_path) Then
                 Dim myfilestream As New StreamReader(company_logo_path)
-                Dim result = System.Drawing.Image.FromStream(myfilestream.BaseStream)
-                myfilestream.Close()
-                myfilestream.Dispose()
-                Return result
+                Try
+                    Using img = System.Drawing.Image.FromStream(myfilestream.BaseStream)
+                        Dim result As Image = New Bitmap(img)
+                        Return result
+                    End Using
+                Finally
+                    myfilestream.Close()
+                    myfilestream.Dispose()
+                End Try
             Else
                 ' When the logo file is missing, the embedded logo is used. Any error returns
                 ' Nothing.
