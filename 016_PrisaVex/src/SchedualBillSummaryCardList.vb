@@ -276,6 +276,16 @@ Public Class SchedualBillSummaryCardList
         Invalidate(GetScrollBarPaintBounds())
     End Sub
 
+    Protected Overrides Sub OnMouseCaptureChanged(e As EventArgs)
+        MyBase.OnMouseCaptureChanged(e)
+
+        ' Losing capture ends any drag in progress, even when no MouseUp arrives.
+        If _draggingScrollThumb AndAlso Not Capture Then
+            _draggingScrollThumb = False
+            Invalidate(GetScrollBarPaintBounds())
+        End If
+    End Sub
+
     Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
         MyBase.OnMouseMove(e)
 
@@ -361,6 +371,12 @@ Public Class SchedualBillSummaryCardList
 
         ' Focus lets the paging keys reach OnKeyDown after a click.
         Focus()
+
+        ' MouseClick is raised before MouseUp, so a release that ends a thumb drag is still
+        ' flagged here and never selects or triggers actions.
+        If _draggingScrollThumb Then
+            Return
+        End If
 
         ' Clicks on the scroll bar, including 4 px on each side of the track, never select or
         ' trigger actions.
@@ -749,6 +765,11 @@ Public Class SchedualBillSummaryCardList
 
             Dim item As SchedualBillSummaryCardItem = _items(i)
             Dim layout As CardLayout = GetCardLayout(cardBounds, item)
+            ' Buttons narrower than 64 px are not drawn, so they are not hit either.
+            If layout.ReadyButtonRect.Width < 64 Then
+                Exit For
+            End If
+
             If layout.ReadyButtonRect.Contains(contentPoint) Then
                 Return New CardActionHitInfo() With {.Index = i, .ActionType = CardActionType.Ready, .Enabled = Not item.MarkedReadyTime.HasValue}
             End If
