@@ -1412,7 +1412,7 @@ BEGIN
        AND branch_code IS NULL;
 END
 
-IF NOT EXISTS (SELECT 1 FROM dbo.pos_bill_status WHERE bill_no = @bill_no AND branch_code = @branch_code)
+IF NOT EXISTS (SELECT 1 FROM dbo.pos_bill_status WHERE bill_no = @bill_no AND (branch_code = @branch_code OR (branch_code IS NULL AND @branch_code IS NULL)))
 BEGIN
     INSERT INTO dbo.pos_bill_status (bill_no, branch_code, status)
     VALUES (@bill_no, @branch_code, 'New');
@@ -1423,7 +1423,7 @@ UPDATE dbo.pos_bill_status
        __DATE_COLUMN__ = @gettm,
        __USER_COLUMN__ = @user_id
  WHERE bill_no = @bill_no
-   AND branch_code = @branch_code;]]>.Value
+   AND (branch_code = @branch_code OR (branch_code IS NULL AND @branch_code IS NULL));]]>.Value
             Return sql.Replace("__DATE_COLUMN__", dateColumn).Replace("__USER_COLUMN__", userColumn)
         Else
             ' Without a branch_code column, a bill number has one status row across all branches,
