@@ -122,9 +122,10 @@ Public NotInheritable Class ShiftCloseHelper
                 End Using
 
                 stage = "Post POS sales to accounting"
-                ' Runs on the same connection after close_shift. A failed posting still returns
-                ' Success = True, but an exception here returns a failure although close_shift has
-                ' already run.
+                ' Runs on the same connection after close_shift. A failed posting, or an exception
+                ' here, still returns Success = True with an accounting warning, since close_shift
+                ' has already run.
+                Try
                 Dim accountingResult = LanriDex.Accounts.PosSalesPosting.PostSalesByShiftDetailed(conn, shiftId, usr_id, Default_Currency_Code)
                 If accountingResult Is Nothing Then
                     Return SuccessResult("Shift close helper completed with accounting warning", shiftId, branchCode, False, "Shift was closed, but POS sales were not posted to accounting because posting returned no result.", BuildContext(stage, shiftId, branchCode))
@@ -135,6 +136,9 @@ Public NotInheritable Class ShiftCloseHelper
                 End If
 
                 Return SuccessResult("Shift close helper completed", shiftId, branchCode)
+                Catch postEx As Exception
+                    Return SuccessResult("Shift close helper completed with accounting warning", shiftId, branchCode, False, "Shift was closed, but POS sales were not posted to accounting because posting raised an error.", BuildExceptionDetails(stage, postEx, shiftId, branchCode))
+                End Try
             End Using
         Catch ex As Exception
             ' The raw exception message becomes the user message; full context goes to
