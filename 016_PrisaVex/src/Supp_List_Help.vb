@@ -36,6 +36,7 @@ Public Class Supp_List_Help
     End Sub
     Private Sub supp_List_Help_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         connection = GetConnection(60)
+        If txtFind.Text = "" Then find()
         txtFind.Text = ""
     End Sub
     Private Sub DataGridView1_DoubleClick(sender As Object, e As EventArgs) Handles DataGridView1.DoubleClick
@@ -70,6 +71,7 @@ Public Class Supp_List_Help
         ' text.
         txtFind.Text = ""
         txtFind.Text = f.txt_code.Text
+        f.Dispose()
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
