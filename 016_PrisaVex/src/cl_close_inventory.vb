@@ -147,9 +147,9 @@ Public Class cl_close_inventory
 
             End If
         Catch ex As Exception
-            ' Errors are shown and not rethrown, so the caller's transaction carries on without a
-            ' failure signal.
+            ' Errors are shown and then rethrown, so the caller's transaction can roll back.
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
 
     End Sub
@@ -235,14 +235,14 @@ Public Class cl_close_inventory
                 If Not Accounts.Transactions.Update_Tran(dob, cmd.Connection, cmd.Transaction,
                                                          Code.usr_id, Code.Default_Currency_Code,
                                                          Accounts.Transactions.EnteryMode.NormalEntery) Then
-                    ' This exception is caught below and only shown, so the caller is not told
-                    ' that the posting failed.
+                    ' This exception is caught below, shown and rethrown to the caller.
                     Throw New ApplicationException("Stock adjustment accounting failed to save.")
                 End If
             End If
 
         Catch ex As Exception
             MsgBox("Update_Account (stock adjustment) failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
     Function Delete_Document(ByVal cn As SqlClient.SqlConnection,
@@ -271,19 +271,22 @@ Public Class cl_close_inventory
                     cmd.Parameters.Clear()
                     cmd.CommandType = CommandType.Text
                     ' Reverses this document's summed qty_var for each item in the period derived
-                    ' from doc_date. It matches only doc_type 'CINV' and is not narrowed by
+                    ' from doc_date. It matches only doc_type 'CINV' and the document's header
                     ' location. If doc_date differs from the posting date, a different period is
                     ' adjusted.
                     cmd.CommandText = "UPDATE SC_STAT SET qty = ISNULL(qty,0) - " & _
                         " (SELECT ISNULL(SUM(qty_var),0) FROM SC_STDL WHERE doc_ref=@doc_ref AND item=@item)" & _
-                        " WHERE prd=@prd AND year=@yr AND item=@item AND doc_type='CINV';"
+                        " WHERE prd=@prd AND year=@yr AND item=@item AND doc_type='CINV'" & _
+                        " AND locn_code=(SELECT locn_code FROM SC_STHD WHERE doc_ref=@doc_ref);"
                     cmd.Parameters.Add("@doc_ref", SqlDbType.VarChar).Value = doc_ref
                     cmd.Parameters.Add("@prd", SqlDbType.VarChar).Value = prd
                     cmd.Parameters.Add("@yr", SqlDbType.VarChar).Value = yr
                     Dim p_item = cmd.Parameters.Add("@item", SqlDbType.VarChar)
-                    ' Each detail row runs one reversal. A code that appears twice is subtracted
-                    ' twice, and a null code throws, which rolls back everything.
+                    Dim done_items As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+                    ' Each distinct code runs one reversal, which sums all of that code's lines.
+                    ' A null code throws, which rolls back everything.
                     For Each det As DataRow In dst_.Tables("details").Rows
+                        If Not done_items.Add(CStr(det("code"))) Then Continue For
                         p_item.Value = CStr(det("code"))
                         cmd.ExecuteNonQuery()
                     Next
