@@ -100,18 +100,23 @@ Public Class Units
             ' parameter is never deleted from this button.
             If CheckUsed_Accont(txt_code.Text, True, False) Then Exit Sub
             If MsgBox("Are You Sure You Want Delete This Record?", Nothing, Nothing, MsgBoxStyle.YesNo, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
+                Dim affected As Integer = 0
                 Using conn As SqlConnection = GetConnection(60)
                     Dim sqltext As String = "DELETE FROM [SC_UNIT] WHERE code = @code"
                     Using cmd As New SqlCommand(sqltext, conn)
                         cmd.CommandType = CommandType.Text
                         cmd.Parameters.AddWithValue("@code", txt_code.Text)
-                        cmd.ExecuteNonQuery()
+                        affected = cmd.ExecuteNonQuery()
                     End Using
                 End Using
                 ' Clearing the code stops a second delete or save from acting on the removed row.
                 clearall()
                 fillgrid()
-                MsgBox("One Record Deleted Successfully", "Delete", MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                If affected = 0 Then
+                    MsgBox("No Record Was Deleted", "Delete", MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                Else
+                    MsgBox("One Record Deleted Successfully", "Delete", MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                End If
             End If
         Catch ex As SqlException
             MsgBox("Button1_Click: " & ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
@@ -252,6 +257,7 @@ Public Class Units
         txtArName.Clear()
         txtEnName.Clear()
         chActive.Checked = False
+        chActive.Enabled = True
         txt_code.Clear()
     End Sub
 #End Region
@@ -309,10 +315,12 @@ Public Class Units
             ' A click can arrive before the first successful load, when the table is not there
             ' yet.
             If dset Is Nothing OrElse Not dset.Tables.Contains("sc_unit") Then Exit Sub
-            ' Header clicks give a row index of -1. Larger indexes fall outside the table, so both
+            ' Header clicks give a row index of -1. Larger indexes fall outside the grid, so both
             ' are ignored.
-            If e.RowIndex < 0 OrElse e.RowIndex >= dset.Tables("sc_unit").Rows.Count Then Exit Sub
-            Dim row As DataRow = dset.Tables("sc_unit").Rows(e.RowIndex)
+            If e.RowIndex < 0 OrElse e.RowIndex >= DataGridView1.Rows.Count Then Exit Sub
+            Dim drv As DataRowView = TryCast(DataGridView1.Rows(e.RowIndex).DataBoundItem, DataRowView)
+            If drv Is Nothing Then Exit Sub
+            Dim row As DataRow = drv.Row
 
             ' This re-enables the checkbox, because a previous row may have been one of the locked
             ' system units.

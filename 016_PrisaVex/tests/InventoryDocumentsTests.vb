@@ -1,6 +1,11 @@
+Imports System.ComponentModel
+Imports System.Reflection
+Imports System.Windows.Forms
+
 ''' <summary>
 ''' Stock documents as their save buttons write them: a failed line write must reach the save,
-''' whose transaction then rolls back instead of committing part of the document.
+''' whose transaction then rolls back instead of committing part of the document. And the units
+''' screen, whose grid click loads the unit that a later save or delete acts on.
 ''' </summary>
 Public Class InventoryDocumentsTests
 
@@ -11,6 +16,44 @@ Public Class InventoryDocumentsTests
             Using cmd As New SqlClient.SqlCommand()
                 Assert.Throws(Of InvalidOperationException)(
                     Sub() Call New cl_close_inventory().Add_Item(cmd, "P", New Date(2024, 5, 1), "CI1", "CINV", "1001", 3, "PCS", 1, 2.5, "Milk", "", "6291041500213", 1, "01", 2.5))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StockAdjustmentLineFailureReachesTheSave()
+        Using New ModalBoxCloser()
+            ' A command on no connection fails at its first statement, as any database error does.
+            Using cmd As New SqlClient.SqlCommand()
+                Assert.Throws(Of InvalidOperationException)(
+                    Sub() Call New cl_stock_adjustment().Add_Item(cmd, "P", "01/May/2024", "SA1", "SA", "1001", 2, "PCS", 1, 1.5, "Milk", "", "6291041500213", 10, "01", 1.5))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnitsSortedGridClickLoadsTheClickedUnit()
+        Using New ModalBoxCloser()
+            ' The load's grid fill shows the connection message where no server answers.
+            Using f As New Units
+                f.Show()
+                Application.DoEvents()
+                Dim units = DirectCast(GetType(Units).GetField("dset", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet)
+                ' The columns of the screen's fill query, in its order.
+                Dim t = units.Tables.Add("sc_unit")
+                For Each name In {"code", "English Name", "Arabic Name", "factor"}
+                    t.Columns.Add(name, GetType(String))
+                Next
+                t.Columns.Add("trn", GetType(Integer))
+                t.Columns.Add("active", GetType(Boolean))
+                t.Rows.Add("U1", "Box", "B", "1", 1, True)
+                t.Rows.Add("U2", "Carton", "C", "1", 2, True)
+                f.DataGridView1.DataSource = units
+                f.DataGridView1.DataMember = "sc_unit"
+                f.DataGridView1.Sort(f.DataGridView1.Columns("English Name"), ListSortDirection.Descending)
+                GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.DataGridView1, {New DataGridViewCellEventArgs(0, 0)})
+                Assert.Equal("Carton", f.txtEnName.Text)
+                Assert.Equal("U2", f.txt_code.Text)
             End Using
         End Using
     End Sub
