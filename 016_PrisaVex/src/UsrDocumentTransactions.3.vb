@@ -340,7 +340,7 @@ Partial Public Class UsrDocumentTransactions
             _itemInsightSubTitle.Text = "Code: " & item.ItemCode & " | Barcode: " & If(String.IsNullOrWhiteSpace(item.Barcode), "-", item.Barcode)
 
             _itemInsightFlow.SuspendLayout()
-            _itemInsightFlow.Controls.Clear()
+            ClearItemInsightChips()
             Dim stockQty As Decimal = 0.0D
             ' This runs a database query on every refresh that gets past the key check. The key
             ' check is what stops repeat queries while the same line stays selected.
@@ -389,7 +389,7 @@ Partial Public Class UsrDocumentTransactions
         If _itemInsightSubTitle IsNot Nothing Then _itemInsightSubTitle.Text = "Select a grid line to view item details."
 
         If _itemInsightFlow IsNot Nothing Then
-            _itemInsightFlow.Controls.Clear()
+            ClearItemInsightChips()
             ' A placeholder chip keeps the panel from looking empty.
             AddItemInsightChip("Status", "Waiting")
         End If
@@ -437,6 +437,22 @@ Partial Public Class UsrDocumentTransactions
         chip.Controls.Add(valueLabel)
         chip.Controls.Add(titleLabel)
         _itemInsightFlow.Controls.Add(chip)
+    End Sub
+
+    Private Sub ClearItemInsightChips()
+        Dim chips(_itemInsightFlow.Controls.Count - 1) As Control
+        _itemInsightFlow.Controls.CopyTo(chips, 0)
+        _itemInsightFlow.Controls.Clear()
+        For Each chip As Control In chips
+            Dim fonts(chip.Controls.Count - 1) As Font
+            For i As Integer = 0 To chip.Controls.Count - 1
+                fonts(i) = chip.Controls(i).Font
+            Next
+            chip.Dispose()
+            For Each f As Font In fonts
+                f.Dispose()
+            Next
+        Next
     End Sub
 
     Private Function GetItemInsightChipWidth() As Integer
