@@ -517,10 +517,25 @@ Partial Public Class UsrDocumentTransactions
 
     Private Sub ApplyBatchRows(rowIndex As Integer, sourceRow As BillTransaction, selectedRows As List(Of DataRow), bs As BindingSource)
         Dim firstRow As Boolean = True
+        ' The line discount is shared across the batch lines by qty; the last line takes the remainder.
+        Dim totalDiscount As Decimal = sourceRow.Discount
+        Dim remainingDiscount As Decimal = totalDiscount
+        Dim totalQty As Decimal = 0D
+        For Each qtyRow As DataRow In selectedRows
+            totalQty += BatchQty(qtyRow)
+        Next
+        Dim lineIndex As Integer = 0
 
         For Each batchRow As DataRow In selectedRows
             Dim targetRow As BillTransaction = If(firstRow, sourceRow, CloneBatchLine(sourceRow))
             ApplyBatchData(targetRow, batchRow)
+            lineIndex += 1
+            If lineIndex = selectedRows.Count OrElse totalQty <= 0D Then
+                targetRow.Discount = remainingDiscount
+            Else
+                targetRow.Discount = RoundCurrencyAmount(totalDiscount * targetRow.Qty / totalQty)
+                remainingDiscount -= targetRow.Discount
+            End If
             CalculateRow(targetRow)
 
             If firstRow Then
