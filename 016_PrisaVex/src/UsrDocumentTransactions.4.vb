@@ -3,6 +3,8 @@ Imports LanriDex.DbValueHelper
 Partial Public Class UsrDocumentTransactions
     Inherits System.Windows.Forms.UserControl
 
+    Private _columnHeaderBoldFont As Font
+
 
 
     ''' <summary>
@@ -128,6 +130,7 @@ Partial Public Class UsrDocumentTransactions
                 AddNewRow(Nothing)
             End If
         Catch ex As Exception
+            MsgBox("RefreshAll failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
@@ -236,7 +239,10 @@ Partial Public Class UsrDocumentTransactions
                 .EnableHeadersVisualStyles = False
                 .ColumnHeadersDefaultCellStyle.BackColor = Color.FromArgb(232, 238, 247)
                 .ColumnHeadersDefaultCellStyle.ForeColor = Color.FromArgb(31, 41, 55)
-                .ColumnHeadersDefaultCellStyle.Font = New Font(.Font, FontStyle.Bold)
+                Dim previousHeaderFont = _columnHeaderBoldFont
+                _columnHeaderBoldFont = New Font(.Font, FontStyle.Bold)
+                .ColumnHeadersDefaultCellStyle.Font = _columnHeaderBoldFont
+                If previousHeaderFont IsNot Nothing Then previousHeaderFont.Dispose()
                 .DefaultCellStyle.BackColor = Color.White
                 .AlternatingRowsDefaultCellStyle.BackColor = If(UseAlternatingRowStyle, Color.FromArgb(250, 252, 255), Color.White)
                 .SelectionMode = DataGridViewSelectionMode.CellSelect
@@ -340,10 +346,10 @@ Partial Public Class UsrDocumentTransactions
                 GetValue(p, Nothing)).ToList()
             End If
 
-            ' The sorted result is a new List holding the same line objects, so from here the
-            ' BindingSource no longer points at DocumentMaster.items, and DocumentMaster.items
-            ' keeps its old order.
-            bs.DataSource = sorted
+            ' The sorted lines are written back into the same list, so the BindingSource keeps
+            ' pointing at DocumentMaster.items, which now holds the new order.
+            list.Clear()
+            list.AddRange(sorted)
             bs.ResetBindings(False)
 
             col.HeaderCell.SortGlyphDirection =

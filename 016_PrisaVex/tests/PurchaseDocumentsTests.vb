@@ -3,7 +3,8 @@ Imports System.Windows.Forms
 Imports LanriDex
 
 ''' <summary>
-''' The document lines grid of the purchase screens: a discounted line split into batches.
+''' The document lines grid of the purchase screens: a discounted line split into batches, and a
+''' line deleted from the grid after a sort by column.
 ''' </summary>
 Public Class PurchaseDocumentsTests
 
@@ -37,6 +38,22 @@ Public Class PurchaseDocumentsTests
             Dim lines = grid.DocumentMaster.items
             Assert.Equal({4D, 6D}, lines.Select(Function(t) t.Qty).ToArray())
             Assert.Equal(10D, lines.Sum(Function(t) t.Discount))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LineDeletedAfterASortLeavesTheDocument()
+        Using closer As New ModalBoxCloser(), grid As New UsrDocumentTransactions()
+            Dim bs = Bind(grid, New BillTransaction With {.ItemCode = "B"}, New BillTransaction With {.ItemCode = "A"})
+            Dim column = grid.DataGridView1.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.DataPropertyName = "ItemCode")
+
+            CallPrivate(grid, "DataGridView1_ColumnHeaderMouseClick", grid.DataGridView1,
+                        New DataGridViewCellMouseEventArgs(column.Index, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+            Assert.Equal("A", CType(bs(0), BillTransaction).ItemCode)
+            ' The grid's Delete key removes the row through its binding source.
+            bs.RemoveAt(0)
+
+            Assert.Equal({"B"}, grid.DocumentMaster.items.Select(Function(t) t.ItemCode).ToArray())
         End Using
     End Sub
 
