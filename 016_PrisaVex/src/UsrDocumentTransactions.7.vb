@@ -174,7 +174,7 @@ Partial Public Class UsrDocumentTransactions
             Dim target As BillTransaction = FindBlankTransactionRow(bsItems)
             Dim targetIdx As Integer = -1
             If target IsNot Nothing Then targetIdx = bsItems.IndexOf(target)
-            If target Is Nothing Then target = New BillTransaction()
+            If target Is Nothing Then target = New BillTransaction() With {.userID = usr_id}
 
             ApplyLegacyItemArguments(target, qty, barcode, item_code, item_name, unit, factor, sell_price, avg_cost, buy_price, last_buy_price, stock_type, taxHeaderID, force_batch_ref, line_type, batch_ref, expireDate)
 
