@@ -537,13 +537,11 @@ Partial Public Class UsrDocumentTransactions
                     'other doc types
             End Select
 
+            ' Set only after the menu is fully built, so a build that throws is retried on the next call.
+            iniatedCopyFrom = True
 
         Catch ex As Exception
-
-        Finally
-            ' Set in Finally, so a build that throws still counts as done. The exception is
-            ' swallowed, and the menu stays however far it got.
-            iniatedCopyFrom = True
+            Code.MsgBox("initiateCopyFrom: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
 
     End Sub
@@ -559,7 +557,7 @@ Partial Public Class UsrDocumentTransactions
 
     Public Sub ProcessCopyFrom(tag As String)
         If Not IsNothing(tag) Then
-            Dim frm As New Po_Copy_List
+            Using frm As New Po_Copy_List
 
             ' A tag with the "Any" prefix maps to the same document type without it. For example,
             ' "AnyPINV" becomes "PINV".
@@ -581,6 +579,7 @@ Partial Public Class UsrDocumentTransactions
                 Copy_From(IsNull(frm.DataGridView1.SelectedRows(0).Cells("Doc_Ref").Value, ""), doc, Nothing, "S")
 
             End If
+            End Using
         End If
     End Sub
 
