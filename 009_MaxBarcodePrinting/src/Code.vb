@@ -978,14 +978,14 @@ Module Code
             vNumDecimals = vArrayNum(1).Length
             If vNumDecimals > 2 Then
                 vNum = CLng(vNumStr_NoDec)
-                ' Acc mode: a last digit of 1–2 becomes 0 and 3–6 becomes 5. A last digit of 8–9
+                ' Acc mode: a last digit of 1–2 becomes 0 and 3–7 becomes 5. A last digit of 8–9
                 ' carries into the next digit, so 12.348 becomes "1234" + 1 = 1235, then "12350",
                 ' which is 12.350.
                 If pAccStatus = True Then
                     'Acc:
                     If (vNum Mod 10) < 3 And (vNum Mod 10) > 0 Then
                         vNumStr_NoDec = vNumStr_NoDec.Substring(0, vNumStr_NoDec.Length - 1) & "0"
-                    ElseIf (vNum Mod 10) < 7 And (vNum Mod 10) >= 3 Then
+                    ElseIf (vNum Mod 10) <= 7 And (vNum Mod 10) >= 3 Then
                         vNumStr_NoDec = vNumStr_NoDec.Substring(0, vNumStr_NoDec.Length - 1) & "5"
                     ElseIf (vNum Mod 10) <= 9 And (vNum Mod 10) > 7 Then
                         vNumStr_NoDec = (CLng(vNumStr_NoDec.Substring(0, vNumStr_NoDec.Length - 1)) + 1).ToString & "0"

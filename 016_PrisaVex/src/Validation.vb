@@ -409,6 +409,8 @@ Public Class Validation
 
         Catch x As SqlClient.SqlException
             Code.MsgBox(x.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            Code.conn.Close()
         End Try
     End Sub
 
@@ -447,7 +449,7 @@ Public Class Validation
             For t = 0 To n - ref.Length - 1
 
 
-                ref = "1" & ref
+                ref = "0" & ref
             Next
             Return ref
         End If
@@ -516,7 +518,7 @@ Public Class Validation
                     If pAccStatus Then ' Accounting Formate 
                         If ((NewNum Mod 10) < 3) And ((NewNum Mod 10) > 0) Then
                             NewStrNum = NewStrNum.Substring(0, NewStrNum.Length - 1) & "0"
-                        ElseIf ((NewNum Mod 10) < 7) And ((NewNum Mod 10) >= 3) Then
+                        ElseIf ((NewNum Mod 10) <= 7) And ((NewNum Mod 10) >= 3) Then
                             NewStrNum = NewStrNum.Substring(0, NewStrNum.Length - 1) & "5"
                         ElseIf ((NewNum Mod 10) <= 9) And ((NewNum Mod 10) > 7) Then
                             NewStrNum = (CLng(NewStrNum.Substring(0, NewStrNum.Length - 1)) + 1).ToString & "0"
@@ -541,7 +543,13 @@ Public Class Validation
     End Function
 
     Public Function SETPRIVDELETE(ByVal DEL As String)
-        Return True
+        Dim I As Integer
+        For I = 0 To Code.USRSET.Tables("ROLE_PRIV").Rows.Count - 1
+            If Code.USRSET.Tables("ROLE_PRIV").Rows(I).Item(0) = DEL Then
+                Return True
+            End If
+        Next
+        Return False
     End Function
     Public Function SETPRIVCHANGE(ByVal CHANGE As String)
         Dim I As Integer
@@ -553,10 +561,22 @@ Public Class Validation
         Return False
     End Function
     Public Function SETPRIVADD(ByVal ADD As String)
-        Return True
+        Dim I As Integer
+        For I = 0 To Code.USRSET.Tables("ROLE_PRIV").Rows.Count - 1
+            If Code.USRSET.Tables("ROLE_PRIV").Rows(I).Item(0) = ADD Then
+                Return True
+            End If
+        Next
+        Return False
     End Function
     Public Function SETPRIVUPDATE(ByVal UPD As String)
-        Return True
+        Dim I As Integer
+        For I = 0 To Code.USRSET.Tables("ROLE_PRIV").Rows.Count - 1
+            If Code.USRSET.Tables("ROLE_PRIV").Rows(I).Item(0) = UPD Then
+                Return True
+            End If
+        Next
+        Return False
     End Function
     Public Function SETPRIVPOST(ByVal POST As String)
         Dim I As Integer
