@@ -37,6 +37,7 @@ Public Class Vouch_Master
     Sub load_voucher(ByVal doc_ref As String)
         Try
             Dim con As SqlConnection = GetConnection(60)
+            Using con
             Dim query As String
             query = "select  * from vouch_master_header where doc_ref=@doc_ref;" _
                 & "select convert(int,voch_no) as voch_no,amt,used,status,used_amt " _
@@ -76,6 +77,7 @@ Public Class Vouch_Master
             End If
             DataGridView1.DataSource = ds1
             DataGridView1.DataMember = "details"
+            End Using
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
@@ -178,6 +180,7 @@ Public Class Vouch_Master
             Dim cmd As SqlCommand
             Dim con As New SqlConnection
             con = GetConnection(60)
+            Using con
 
             cmd = New SqlCommand(get_Vouch_Master_update(), con)
             cmd.CommandType = CommandType.Text
@@ -233,6 +236,7 @@ Public Class Vouch_Master
             cmd.Dispose()
             ' Reloads so the grid shows the vouchers just inserted.
             load_voucher(Me.txt_voucher_code.Text)
+            End Using
         Catch ex As SqlException
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
@@ -277,6 +281,8 @@ Public Class Vouch_Master
             End If
         Catch ex As Exception
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If con IsNot Nothing Then con.Dispose()
         End Try
     End Sub
 
@@ -303,6 +309,8 @@ Public Class Vouch_Master
             End If
         Catch ex As Exception
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If con IsNot Nothing Then con.Dispose()
         End Try
     End Sub
 
