@@ -47,25 +47,29 @@ Public Class Waiters
         ' and drawing carries on with the next one.
         On Error Resume Next
         Dim gp As New Drawing2D.GraphicsPath(Drawing2D.FillMode.Winding)
+        Dim card As Drawing2D.GraphicsPath = Me.DrawRoundRect(e.Bounds.Left + 5, e.Bounds.Top + 5, e.Bounds.Width - 10, e.Bounds.Height - 10, 20)
         frmt.Alignment = StringAlignment.Center
         frmt.FormatFlags = StringFormatFlags.NoWrap
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-            e.Graphics.FillPath(Brushes.LightGreen, Me.DrawRoundRect(e.Bounds.Left + 5, e.Bounds.Top + 5, e.Bounds.Width - 10, e.Bounds.Height - 10, 20))
+            e.Graphics.FillPath(Brushes.LightGreen, card)
             ' The caption box starts 20 px above the item's bottom edge, so the name stays on one
             ' centred line below the image.
             gp.AddString(Me.Get_Item(e.Index).name, Me.Font.FontFamily, CInt(Me.Font.Style), Me.Font.Size, New RectangleF(e.Bounds.Left + 10, e.Bounds.Bottom - 20, e.Bounds.Width - 10, e.Bounds.Height - 30), frmt)
             e.Graphics.FillPath(Brushes.Black, gp)
         Else
-            e.Graphics.FillPath(Brushes.White, Me.DrawRoundRect(e.Bounds.Left + 5, e.Bounds.Top + 5, e.Bounds.Width - 10, e.Bounds.Height - 10, 20))
+            e.Graphics.FillPath(Brushes.White, card)
             gp.AddString(Me.Get_Item(e.Index).name, Me.Font.FontFamily, CInt(Me.Font.Style), Me.Font.Size, New RectangleF(e.Bounds.Left + 10, e.Bounds.Bottom - 20, e.Bounds.Width - 10, e.Bounds.Height - 30), frmt)
-            e.Graphics.FillPath(New SolidBrush(Me.ForeColor), gp)
+            Dim br As New SolidBrush(Me.ForeColor)
+            e.Graphics.FillPath(br, gp)
+            br.Dispose()
         End If
         ' For an item 120 px high, the image runs from 12 to 97 px and the caption starts at 100
         ' px.
         e.Graphics.DrawImage(Me.Get_Item(e.Index).image, New RectangleF(e.Bounds.Left + 12, e.Bounds.Top + 12, e.Bounds.Width - 24, e.Bounds.Height - 35))
         ' The outline is drawn last so it lies over the fill and the image edges.
-        e.Graphics.DrawPath(p, Me.DrawRoundRect(e.Bounds.Left + 5, e.Bounds.Top + 5, e.Bounds.Width - 10, e.Bounds.Height - 10, 20))
+        e.Graphics.DrawPath(p, card)
         gp.Dispose()
+        card.Dispose()
     End Sub
 End Class
