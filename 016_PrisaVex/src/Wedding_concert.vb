@@ -143,6 +143,8 @@ Module Wedding_concert
 
             Dim dt As New DataTable
             dt.Load(cmd.ExecuteReader)
+            cmd.Dispose()
+            Concent_con.Dispose()
             Dim result As Boolean = False
             If dt.Rows.Count > 0 Then
                 If dt.Rows(0)("counter") > 0 Then
@@ -152,6 +154,7 @@ Module Wedding_concert
             Return result
         Catch ex As Exception
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation)
+            Return True
         End Try
 
     End Function
@@ -175,6 +178,8 @@ Module Wedding_concert
 
             Dim dt As New DataTable
             dt.Load(cmd.ExecuteReader)
+            cmd.Dispose()
+            Concent_con.Dispose()
             Dim result As Boolean = False
             If dt.Rows.Count > 0 Then
                 If dt.Rows(0)("counter") > 0 Then
@@ -184,6 +189,7 @@ Module Wedding_concert
             Return result
         Catch ex As Exception
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation)
+            Return True
         End Try
 
     End Function
@@ -204,7 +210,9 @@ Module Wedding_concert
         If System.IO.File.Exists(img_path) Then
 
 
-            img_path = LanriDex.LanriDex.ImageToBase64(System.Drawing.Image.FromFile(img_path), 90)
+            Using hall_img As System.Drawing.Image = System.Drawing.Image.FromFile(img_path)
+                img_path = LanriDex.LanriDex.ImageToBase64(hall_img, 90)
+            End Using
 
         Else
             Dim img As String = Get_Hall_Image_base64(mycon.IsNull(e.Tables("concert_master").Rows(0)("hall_code"), ""))
@@ -282,7 +290,7 @@ Module Wedding_concert
         html_content = html_content.Replace("|total_before_vat|", Format_Currency(to_check))
         html_content = html_content.Replace("|total_vat_amt|", Format_Currency(vat_amt))
         html_content = html_content.Replace("|total_after_vat|", Format_Currency(c_am_after_v))
-        html_content = html_content.Replace("|total_after_extras|", Format_Currency(c_am_after_v))
+        html_content = html_content.Replace("|total_after_extras|", Format_Currency(CDbl(c_am_after_v) + CDbl(total_extras)))
         ' The balance is base_amt less the advance. For example, base_amt 1050 and an advance of
         ' 300 give 750. A null on either side counts as 0.
         Dim remaining As Double = mycon.IsNull(e.Tables("SO_SO_HEADER").Rows(0)("base_amt"), 0) - mycon.IsNull(e.Tables("concert_master").Rows(0)("advance_payment"), 0)
@@ -325,7 +333,9 @@ Module Wedding_concert
         If System.IO.File.Exists(img_path) Then
 
 
-            img_path = LanriDex.LanriDex.ImageToBase64(System.Drawing.Image.FromFile(img_path), 90)
+            Using hall_img As System.Drawing.Image = System.Drawing.Image.FromFile(img_path)
+                img_path = LanriDex.LanriDex.ImageToBase64(hall_img, 90)
+            End Using
 
         Else
             Dim img As String = Get_Hall_Image_base64(mycon.IsNull(e.Tables("concert_master").Rows(0)("hall_code"), ""))
