@@ -15,7 +15,7 @@ Public Class WeighiedGroups
     Sub update_sc_weight_item_departments(department_code As String, department_name As String, barcode_format As String, price_format As String, adjust_price As Decimal)
         Try
             Dim sql As String
-            Dim con As SqlClient.SqlConnection = GetConnection(60)
+            Using con As SqlClient.SqlConnection = GetConnection(60)
             Dim ds As New DataSet
             ' Upsert keyed on department_code: inserts when no row has the code, otherwise updates
             ' every row with that code.
@@ -23,7 +23,7 @@ Public Class WeighiedGroups
             sql = sql & "if @counter =0 begin   insert into sc_weight_item_departments (department_code,department_name,barcode_format,price_format,adjust_price) values (@department_code,@department_name,@barcode_format,@price_format,@adjust_price)  end;"
             sql = sql & "if @counter >0 begin   update sc_weight_item_departments set department_name=@department_name,barcode_format=@barcode_format,price_format=@price_format,adjust_price=@adjust_price   where department_code=@department_code end ;"
 
-            Dim cmd As New SqlClient.SqlCommand(sql, con)
+            Using cmd As New SqlClient.SqlCommand(sql, con)
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@department_code", department_code)
             cmd.Parameters.AddWithValue("@department_name", department_name)
@@ -31,6 +31,8 @@ Public Class WeighiedGroups
             cmd.Parameters.AddWithValue("@price_format", price_format)
             cmd.Parameters.AddWithValue("@adjust_price", adjust_price)
             cmd.ExecuteNonQuery()
+            End Using
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
@@ -47,7 +49,7 @@ Public Class WeighiedGroups
     Sub fillgrid()
         Try
             Dim sql As String
-            Dim con As SqlClient.SqlConnection = GetConnection(60)
+            Using con As SqlClient.SqlConnection = GetConnection(60)
             Dim ds As New DataSet
             ' Edit and Delete read cells by column name, so the table must keep these column
             ' names.
@@ -63,6 +65,7 @@ Public Class WeighiedGroups
             ' DataMember must match the table name given to Fill.
             DataGridView1.DataSource = ds
             DataGridView1.DataMember = "sc_weight_item_departments"
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
@@ -93,8 +96,9 @@ Public Class WeighiedGroups
         ' With several rows selected, only the first selected row's department is deleted.
         If DataGridView1.SelectedRows.Count > 0 Then
             If MsgBox("Are you sure want to delete selected department ?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
+                Try
                 Dim sql As String
-                Dim con As SqlClient.SqlConnection = GetConnection(60)
+                Using con As SqlClient.SqlConnection = GetConnection(60)
                 sql = "delete  from sc_weight_item_departments where department_code=@department_code ;"
                 Dim cmd As New SqlClient.SqlCommand(sql, con)
                 cmd.CommandType = CommandType.Text
@@ -105,7 +109,11 @@ Public Class WeighiedGroups
                 con.Close()
                 con.Dispose()
                 cmd.Dispose()
+                End Using
                 fillgrid()
+                Catch ex As Exception
+                    MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                End Try
             End If
         End If
     End Sub
