@@ -410,6 +410,8 @@ Public Class ZatcaLogDisplay
 
         logForm.Controls.Add(logText)
         logForm.ShowDialog()
+        logForm.Dispose()
+        logText.Font.Dispose()
     End Sub
 
     Private Function ConvertInvoiceToRtf(inv As InvoiceResponse) As String
@@ -425,14 +427,14 @@ Public Class ZatcaLogDisplay
 
         ' A list that is present but empty still prints its heading.
         If inv.response?.validationResults?.warningMessages IsNot Nothing Then
-            rtf.AppendLine("\b\cf3 Warnings:\b0\par")
+            rtf.AppendLine("\b\cf2 Warnings:\b0\cf0\par")
             For Each w In inv.response.validationResults.warningMessages
                 rtf.AppendLine($"- {DetailsForm.EscapeRtf(w.message)}\par")
             Next
         End If
 
         If inv.response?.validationResults?.errorMessages IsNot Nothing Then
-            rtf.AppendLine("\b\cf4 Errors:\b0\par")
+            rtf.AppendLine("\b\cf3 Errors:\b0\cf0\par")
             For Each er In inv.response.validationResults.errorMessages
                 rtf.AppendLine($"- {DetailsForm.EscapeRtf(er.message)}\par")
             Next
