@@ -36,13 +36,18 @@ Public Class ZatcaLogItem
 
         ' Add hover highlight
         For Each ctrl As Control In Controls
-            ' Controls holds only direct children, here TableLayoutPanel2; the labels nested
-            ' inside it get no handlers.
+            ' Controls holds only direct children, here TableLayoutPanel2; the panel and labels
+            ' nested inside it are wired in the loop below.
             AddHandler ctrl.MouseEnter, AddressOf OnHoverEnter
             AddHandler ctrl.MouseLeave, AddressOf OnHoverLeave
             AddHandler ctrl.MouseHover, AddressOf OnMouseHover
             AddHandler ctrl.MouseMove, AddressOf OnMouseHover
             ctrl.ForeColor = Color.Black
+        Next
+        For Each lbl As Control In New Control() {TableLayoutPanel1, iconLabel, titleLabel, messageLabel}
+            AddHandler lbl.MouseEnter, AddressOf OnHoverEnter
+            AddHandler lbl.MouseLeave, AddressOf OnHoverLeave
+            AddHandler lbl.MouseMove, AddressOf OnMouseHover
         Next
         AddHandler Me.MouseEnter, AddressOf OnHoverEnter
         AddHandler Me.MouseLeave, AddressOf OnHoverLeave
@@ -93,6 +98,7 @@ Public Class ZatcaLogItem
     Private Sub ApplyStatusStyle(statusName As String, icon As String, backColor As Color, titleColor As Color)
         iconLabel.Text = icon
         titleLabel.Text = statusName
+        titleLabel.ForeColor = titleColor
         ' Me. is required here because the backColor parameter hides the control's BackColor
         ' property.
         Me.BackColor = backColor
