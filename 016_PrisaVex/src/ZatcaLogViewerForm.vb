@@ -39,7 +39,7 @@ Public Class ZatcaLogViewerForm
     End Sub
     Private Sub DgvLogs_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DgvLogs.CellFormatting
         ' Each row's colour is taken from its bound ZatcaLogRow on every formatting pass.
-        If DgvLogs.Rows(e.RowIndex).DataBoundItem IsNot Nothing Then
+        If e.RowIndex >= 0 AndAlso DgvLogs.Rows(e.RowIndex).DataBoundItem IsNot Nothing Then
             Dim row = CType(DgvLogs.Rows(e.RowIndex).DataBoundItem, ZatcaLogRow)
             DgvLogs.Rows(e.RowIndex).DefaultCellStyle.BackColor = row.BackColor
         End If
@@ -162,7 +162,19 @@ Public Class ZatcaLogViewerForm
             Sub()
                 ' AllDirectories means selecting a parent folder also lists every ZIP in its
                 ' subfolders.
-                Dim zipFiles = IO.Directory.GetFiles(folderPath, "*.zip", IO.SearchOption.AllDirectories)
+                Dim zipFiles As String()
+                Try
+                    zipFiles = IO.Directory.GetFiles(folderPath, "*.zip", IO.SearchOption.AllDirectories)
+                Catch ex As Exception
+                    Dim errorText = ex.Message
+                    SafeUiInvoke(Sub()
+                                     ProgressBar1.Visible = False
+                                     BtnCancel.Visible = False
+                                     BtnCancel.Enabled = True
+                                     LblStatus.Text = "Failed to read folder: " & errorText
+                                 End Sub)
+                    Exit Sub
+                End Try
                 ' Newest archives first, ordered by file creation time.
                 Dim sortedZipFiles = zipFiles.OrderByDescending(Function(f) IO.File.GetCreationTime(f)).ToArray()
                 Dim total = sortedZipFiles.Length
@@ -180,6 +192,7 @@ Public Class ZatcaLogViewerForm
                     Exit Sub
                 End If
 
+                Dim failedCount As Integer = 0
                 For i = 0 To total - 1
                     ' Cancellation is checked once per archive, so the archive being read is
                     ' finished first.
@@ -260,6 +273,7 @@ Public Class ZatcaLogViewerForm
                             Next
                         End Using
                     Catch
+                        failedCount += 1
                     End Try
 
                     ' Decimal division keeps the fraction before truncating. With 3 archives, i =
@@ -267,9 +281,10 @@ Public Class ZatcaLogViewerForm
                     Dim currentProgress = CInt(Math.Truncate(((i + 1D) / total) * 100))
                     If currentProgress < ProgressBar1.Minimum Then currentProgress = ProgressBar1.Minimum
                     If currentProgress > ProgressBar1.Maximum Then currentProgress = ProgressBar1.Maximum
+                    Dim processed = i + 1
                     SafeUiInvoke(Sub()
                                      ProgressBar1.Value = currentProgress
-                                     LblStatus.Text = "Processing " & (i + 1).ToString() & " of " & total.ToString() & "..."
+                                     LblStatus.Text = "Processing " & processed.ToString() & " of " & total.ToString() & "..."
                                  End Sub)
                 Next
 
@@ -284,14 +299,14 @@ Public Class ZatcaLogViewerForm
                                      ProgressBar1.Visible = False
                                      BtnCancel.Visible = False
                                      BtnCancel.Enabled = True
-                                     LblStatus.Text = "✔ Loaded " & total.ToString() & " ZIP files."
+                                     LblStatus.Text = "✔ Loaded " & total.ToString() & " ZIP files." & If(failedCount > 0, " " & failedCount.ToString() & " could not be read.", "")
                                  End Sub)
                 End If
 
             End Sub)
 
             ' Runs after the Await, back on the UI thread, once the worker has stopped.
-            If token.IsCancellationRequested Then
+            If token.IsCancellationRequested AndAlso (cancelSource Is Nothing OrElse cancelSource.Token = token) Then
                 SafeUiInvoke(Sub()
                                  ProgressBar1.Visible = False
                                  BtnCancel.Visible = False
