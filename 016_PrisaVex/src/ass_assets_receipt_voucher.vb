@@ -22,6 +22,7 @@ Public Class ass_assets_receipt_voucher
             Dim da_customer_all As SqlDataAdapter = New SqlDataAdapter(sqlComm_customerALL)
             ' Fill names the two result sets info and info1, read here as Tables(0) and Tables(1).
             da_customer_all.Fill(ds, "info")
+            sqlconn_custmoerAll.Dispose()
             If ds.Tables(0).Rows.Count > 0 Then
                 txt_cust_name.Text = ds.Tables(0).Rows(0).Item("name")
             Else
@@ -235,6 +236,7 @@ Public Class ass_assets_receipt_voucher
             Dim da As SqlDataAdapter
             da = New SqlDataAdapter(CMd)
             da.Fill(dst_cust, "cust_master")
+            sqlconn.Dispose()
             If Not IsNothing(dst_cust) Then
                 If dst_cust.Tables(0).Rows.Count > 0 Then
                     txt_cust_name.Text = dst_cust.Tables(0).Rows(0).Item("name")
@@ -334,10 +336,11 @@ Public Class ass_assets_receipt_voucher
         lbl_tot_amount.Text = 0
         If IsNumeric(mycon.IsNull(txt_rate.Text, 0)) Then
             For Each r As DataGridViewRow In DataGridView1.Rows
+                Dim oldBalance As Decimal = CDec(mycon.IsNull(r.Cells("Balance_Due").Value, 0))
                 r.Cells("Balance_Due").Value = (r.Cells("Local_Amt").Value - r.Cells("Paid").Value) * CDbl(mycon.IsNull(txt_rate.Text, 0))
                 lbl_tot_amount.Text = CDbl(mycon.IsNull(lbl_tot_amount.Text, 0)) + mycon.IsNull(r.Cells("Balance_Due").Value, 0)
-                If mycon.IsNull(r.Cells("Pay").Value, 0) > 0 Then
-                    r.Cells("Pay").Value = CDbl(mycon.IsNull(lbl_tot_amount.Text, 0)) * mycon.IsNull(r.Cells("Pay").Value, 0)
+                If mycon.IsNull(r.Cells("Pay").Value, 0) > 0 AndAlso oldBalance <> 0 Then
+                    r.Cells("Pay").Value = CDec(mycon.IsNull(r.Cells("Balance_Due").Value, 0)) / oldBalance * CDec(mycon.IsNull(r.Cells("Pay").Value, 0))
                 End If
             Next
         Else
@@ -447,7 +450,7 @@ Public Class ass_assets_receipt_voucher
             TextBox4_DoubleClick(Me, New EventArgs)
             Return False
         End If
-        If IsDBNull(cmb_assets.SelectedValue) Then
+        If IsNothing(cmb_assets.SelectedValue) OrElse IsDBNull(cmb_assets.SelectedValue) Then
             MsgBox("Please,select assets !", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             Return False
         End If
@@ -691,7 +694,7 @@ Public Class ass_assets_receipt_voucher
                 sqlComm.CommandText = "insert into acc_receipt_voucher_details (doc_ref, collect_from_doc_ref, amount, collect_from_doc_type,doc_amt_due,rate,doc_tran_amt,foriegn_tran_amt) values (@doc_ref, @collect_from_doc_ref, @amount, @collect_from_doc_type,@doc_amt_due,@rate,@doc_tran_amt,@foriegn_tran_amt)"
                 sqlComm.Parameters.AddWithValue("@doc_ref", doc_ref)
                 sqlComm.Parameters.AddWithValue("@collect_from_doc_ref", "Credit")
-                sqlComm.Parameters.AddWithValue("@amount", differentAmount)
+                sqlComm.Parameters.AddWithValue("@amount", differentAmount / daterate)
                 sqlComm.Parameters.AddWithValue("@collect_from_doc_type", "Credit")
                 sqlComm.Parameters.AddWithValue("@doc_amt_due", 0)
                 sqlComm.Parameters.AddWithValue("@rate", daterate)
@@ -871,11 +874,13 @@ Public Class ass_assets_receipt_voucher
 
             End Try
 
-            Console.WriteLine("An exception of type " & e.GetType().ToString() & _
+            Console.WriteLine("An exception of type " & ex.GetType().ToString() & _
                 "was encountered while inserting the data.")
             Console.WriteLine("Neither record was written to database.")
         Finally
             myTrans.Dispose()
+            sqlComm.Dispose()
+            sqlConnlocal.Dispose()
             GC.Collect()
         End Try
 
@@ -1156,6 +1161,7 @@ Public Class ass_assets_receipt_voucher
                 Dim cmd_company As SqlCommand = New SqlCommand(str, Code.GetConnection(60))
                 Dim da_company As SqlDataAdapter = New SqlDataAdapter(cmd_company)
                 da_company.Fill(Rptds, "COMPANY_MASTER")
+                cmd_company.Connection.Dispose()
 
                 Rptds.Tables(0).TableName = "doc_summary"
                 Rptds.Tables(1).TableName = "COMPANY_MASTER"

@@ -56,6 +56,7 @@ Public Class frm_receipt_voucher_dental
             Dim _dsr As DataSet = New DataSet
             Dim _da As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(cmd)
             _da.Fill(_dsr, "info")
+            cn.Dispose()
             If _dsr.Tables(0).Rows.Count > 0 Then
                 txt_cust_name.Text = _dsr.Tables(0).Rows(0)("name")
                 Return True
@@ -240,6 +241,7 @@ Public Class frm_receipt_voucher_dental
             cmd.Parameters.AddWithValue("@code", custcode)
             Dim da As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dst_cust, "cust_master")
+            cmd.Connection.Dispose()
             If Not IsNothing(dst_cust) Then
                 If dst_cust.Tables(0).Rows.Count > 0 Then
                     txt_cust_name.Text = dst_cust.Tables(0).Rows(0)("name")
@@ -337,10 +339,11 @@ Public Class frm_receipt_voucher_dental
         lbl_tot_amount.Text = 0
         If IsNumeric(mycon.IsNull(txt_rate.Text, 0)) Then
             For Each r As DataGridViewRow In DataGridView1.Rows
+                Dim oldBalance As Decimal = CDec(mycon.IsNull(r.Cells("Balance_Due").Value, 0))
                 r.Cells("Balance_Due").Value = (r.Cells("Local_Amt").Value - r.Cells("Paid").Value) * CDbl(mycon.IsNull(txt_rate.Text, 0))
                 lbl_tot_amount.Text = CDbl(mycon.IsNull(lbl_tot_amount.Text, 0)) + mycon.IsNull(r.Cells("Balance_Due").Value, 0)
-                If mycon.IsNull(r.Cells("Pay").Value, 0) > 0 Then
-                    r.Cells("Pay").Value = CDbl(mycon.IsNull(lbl_tot_amount.Text, 0)) * mycon.IsNull(r.Cells("Pay").Value, 0)
+                If mycon.IsNull(r.Cells("Pay").Value, 0) > 0 AndAlso oldBalance <> 0 Then
+                    r.Cells("Pay").Value = CDec(mycon.IsNull(r.Cells("Balance_Due").Value, 0)) / oldBalance * CDec(mycon.IsNull(r.Cells("Pay").Value, 0))
                 End If
             Next
         Else
@@ -699,7 +702,7 @@ Public Class frm_receipt_voucher_dental
                 cmd.CommandText = strupdatesql
                 cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
                 cmd.Parameters.AddWithValue("@collect_from_doc_ref", "Credit")
-                cmd.Parameters.AddWithValue("@amount", tot_credit)
+                cmd.Parameters.AddWithValue("@amount", tot_credit / rate)
                 cmd.Parameters.AddWithValue("@collect_from_doc_type", "Credit")
                 cmd.Parameters.AddWithValue("@doc_amt_due", 0)
                 cmd.Parameters.AddWithValue("@rate", rate)
@@ -852,11 +855,13 @@ Public Class frm_receipt_voucher_dental
                     Console.WriteLine("An exception of type " & ex2.GetType().ToString() & " was encountered while attempting to roll back the transaction.")
                 End If
             End Try
-            Console.WriteLine("An exception of type " & e.[GetType]().ToString() & "was encountered while inserting the data.")
+            Console.WriteLine("An exception of type " & ex.[GetType]().ToString() & "was encountered while inserting the data.")
             Console.WriteLine("Neither record was written to database.")
 
         Finally
             myTrans.Dispose()
+            cmd.Dispose()
+            _cn.Dispose()
             GC.Collect()
         End Try
     End Sub
@@ -1042,6 +1047,7 @@ Public Class frm_receipt_voucher_dental
                 Dim cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand(strsqlcommand, Code.GetConnection(60))
                 Dim da As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(cmd)
                 da.Fill(ds, "COMPANY_MASTER")
+                cmd.Connection.Dispose()
                 ' Table names must match the report's table names for the SetDataSource calls
                 ' below.
                 ds.Tables(0).TableName = "doc_summary"
