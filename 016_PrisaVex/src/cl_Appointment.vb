@@ -34,7 +34,7 @@ Module cl_Appointment
 
             cmd.CommandText = strSQL
             cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
-            cmd.Parameters.AddWithValue("@Branch_Code", Code.Branch_Code)
+            cmd.Parameters.AddWithValue("@Branch_Code", branch_code)
             cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception

@@ -1,5 +1,7 @@
+Imports System.Data.SqlClient
+
 ''' <summary>
-''' The concert hall's party date check.
+''' The concert hall's party date check and the clinic's appointment check-in.
 ''' </summary>
 Public Class SalonAndProjectsTests
 
@@ -12,6 +14,16 @@ Public Class SalonAndProjectsTests
             Assert.True(Wedding_concert.check_invoice_party_date_is_used("IN-1", New Date(2024, 5, 1).ToString(), "H1"))
         End Using
         Assert.NotEmpty(messages)
+    End Sub
+
+    <Fact>
+    Public Sub CheckInTargetsTheAppointmentsOwnBranch()
+        Using New ModalBoxCloser()
+            Using cmd As New SqlCommand()
+                cl_Appointment.Re_CheckIn(cmd, "APP-7", "B2")
+                Assert.Equal("B2", cmd.Parameters("@Branch_Code").Value)
+            End Using
+        End Using
     End Sub
 
 End Class
