@@ -8,7 +8,7 @@ Public Class cl_stock_adjustment
     ''' </summary>
     Public Sub Save_Header(ByVal cmd As SqlClient.SqlCommand, ByVal status As String, ByVal doc_ref As String, ByVal doc_date As String, ByVal doc_type As String, ByVal othr_ref As String, ByVal LOCN_CODe As String, ByVal ANAL1 As String, ByVal DETAIL As String, ByVal F_LOCN_NAME As String, ByVal USR As String)
         Dim Query As String
-        Query += "declare @counter int ;set @counter = (select count(*) from SC_STHD where doc_ref=@doc_ref);"
+        Query += "declare @counter int ;set @counter = (select count(*) from SC_TRHD where doc_ref=@doc_ref);"
         Query += "if @counter = 0 begin "
         Query += " INSERT INTO SC_TRHD    (doc_ref,doc_date,doc_type,othr_ref,f_locn ,ANAL1 ,DETAIL  ,F_LOCN_NAME ,USR,status )      "
         Query += " values (@doc_ref,@doc_date,@doc_type,@othr_ref,@F_LOCN ,@ANAL1 ,@DETAIL  ,@F_LOCN_NAME ,@USR,@status ) ;"
@@ -53,8 +53,7 @@ Public Class cl_stock_adjustment
                         ByVal old_qty As Double, _
                         ByVal loc_code As String, _
                         ByVal buy_price As Double)
-        ' Any failure is shown in a message box and not rethrown, so the caller carries on with
-        ' whatever statements already ran.
+        ' Any failure is shown in a message box and then rethrown to the caller.
         Try
 
             Dim UNIT_COST = COST_PER_UNIT
@@ -186,6 +185,7 @@ Public Class cl_stock_adjustment
 
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
     Public Sub Update_Account(ByVal cmd As SqlClient.SqlCommand,
@@ -199,7 +199,7 @@ Public Class cl_stock_adjustment
 
         ' Posts one accounting header tagged 'SA' for the document, then two lines: one against
         ' the stock adjustment account and one against the inventory account. Both lines carry the
-        ' same amount and the same debit/credit split.
+        ' same amount on opposite sides.
         Dim sql As String = "declare @tran_ref    int ; insert into acc_tran_header ( tran_date, from_doc_ref, from_doc_type, sub_code, sub_name, descr,user_id) values (@tran_date, @doc_ref, 'SA', @sub_code, @sub_name, @descr,@user_id);"
         ' The new header's tran_ref is found again as the highest one for this date and document
         ' reference, so that pair must identify the header just inserted.
@@ -209,9 +209,10 @@ Public Class cl_stock_adjustment
         ' and both debit and credit become 0.
         sql += "declare @amt decimal(18,3);set @amt = (select sum(isnull(item_tot,0)) from SC_TRLN where doc_ref=@doc_ref); "
 
-        ' The sign picks the side. A positive total goes to debit; a negative one goes to credit
-        ' as its absolute value, so -250.500 gives drAmt 0 and crAmt 250.500.
-        sql += "insert into acc_trans_master ( tran_ref,tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values ( @tran_ref,@tran_date, @user_id, @curr_code, @rate, @amt, CASE WHEN @amt > 0 THEN @amt ELSE 0 END, CASE WHEN @amt < 0 THEN @amt * -1 ELSE 0 END, @stock_adj_acc_ref)"
+        ' The sign picks the side. On the inventory account a positive total goes to debit and a
+        ' negative one to credit as its absolute value, so -250.500 gives drAmt 0 and crAmt
+        ' 250.500; the adjustment account takes the other side, with amt negated.
+        sql += "insert into acc_trans_master ( tran_ref,tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values ( @tran_ref,@tran_date, @user_id, @curr_code, @rate, @amt * -1, CASE WHEN @amt < 0 THEN @amt * -1 ELSE 0 END, CASE WHEN @amt > 0 THEN @amt ELSE 0 END, @stock_adj_acc_ref)"
 
         sql += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @amt, CASE WHEN @amt > 0 THEN @amt ELSE 0 END, CASE WHEN @amt < 0 THEN @amt * -1 ELSE 0 END, @inv_acc_ref)"
 
@@ -258,17 +259,19 @@ Public Class cl_stock_adjustment
                 Query += "delete from COST_TRAN where doc_ref=@doc_ref;"
                 ' The amounts come from the SC_TRLN lines, which stay in place, and are taken as
                 ' qty*factor to mirror what Add_Item added.
-                Query += "update sc_qty set qty=qty - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and sc_qty.item_code=SC_TRLN.item);"
-                Query += "update sc_mast set ON_HAND=isnull(ON_HAND,0) - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and sc_mast.code=SC_TRLN.item);"
-                Query += "delete SC_TRAN where doc_ref=@doc_ref;"
+                Query += "update sc_qty set qty=qty - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and sc_qty.item_code=SC_TRLN.item) where exists (select 1 from SC_TRAN where SC_TRAN.doc_ref=@doc_ref and SC_TRAN.item=sc_qty.item_code and SC_TRAN.locn_code=sc_qty.locn);"
+                Query += "update sc_mast set ON_HAND=isnull(ON_HAND,0) - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and sc_mast.code=SC_TRLN.item) where exists (select 1 from SC_TRLN where SC_TRLN.doc_ref=@doc_ref and sc_mast.code=SC_TRLN.item);"
                 Dim item_index As Integer = 0
+                Dim stat_items As New List(Of String)
                 For Each row As DataRow In dst_.Tables("details").Rows
-                    ' Adds one statement per row of the "details" table, each bound to its own
-                    ' @item_N parameter. The numbering here must match the loop that adds those
+                    ' Adds one statement per distinct item code of the "details" table, each bound
+                    ' to its own @item_N parameter. The numbering here must match the loop that adds those
                     ' parameters below.
-                    Query += "update SC_STAT set qty=isnull(SC_STAT.qty,0) - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and SC_STAT.item=SC_TRLN.item) where prd=@month_period and [year]=@year_period and SC_STAT.item=@item_" & item_index & ";"
+                    If Not stat_items.Contains(Convert.ToString(row("code"))) Then Query += "update SC_STAT set qty=isnull(SC_STAT.qty,0) - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and SC_STAT.item=SC_TRLN.item) where prd=@month_period and [year]=@year_period and SC_STAT.item=@item_" & item_index & " and exists (select 1 from SC_TRAN where SC_TRAN.doc_ref=@doc_ref and SC_TRAN.item=SC_STAT.item and SC_TRAN.locn_code=SC_STAT.locn_code and SC_TRAN.doc_type=SC_STAT.doc_type);"
+                    stat_items.Add(Convert.ToString(row("code")))
                     item_index += 1
                 Next
+                Query += "delete SC_TRAN where doc_ref=@doc_ref;"
                 cmd.Parameters.Clear()
                 cmd.CommandType = CommandType.Text
                 cmd.CommandText = Query
@@ -291,7 +294,6 @@ Public Class cl_stock_adjustment
                     tra.Rollback()
                     MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 Catch ex2 As Exception
-                    tra.Rollback()
                     MsgBox(ex2.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 End Try
             End Try

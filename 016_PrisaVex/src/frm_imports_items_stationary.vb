@@ -719,14 +719,14 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
                 ' When the chosen total is zero the jump skips the posting. No accounting header
                 ' or lines are written, and this second transaction is not committed.
                 If new_item_amount = 0 Then GoTo new_findings
-                ' The signed amount is split into debit and credit. 150 gives drAmt 150 and crAmt
-                ' 0; -150 gives drAmt 0 and crAmt 150.
-                sql_me += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @item_amount, CASE WHEN @item_amount > 0 THEN @item_amount ELSE 0 END, CASE WHEN @item_amount < 0 THEN (@item_amount * -1) ELSE 0 END, @item_acc_ref)"
+                ' The item line takes the side opposite the inventory line below, with amt
+                ' negated: 150 gives drAmt 0 and crAmt 150; -150 gives drAmt 150 and crAmt 0.
+                sql_me += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @item_amount * -1, CASE WHEN @item_amount < 0 THEN (@item_amount * -1) ELSE 0 END, CASE WHEN @item_amount > 0 THEN @item_amount ELSE 0 END, @item_acc_ref)"
                 cmd.Parameters.AddWithValue("@item_amount", new_item_amount)
                 cmd.Parameters.AddWithValue("@item_acc_ref", Capital_Account_Ref)
             Else
                 If adjusted_item_amount = 0 Then GoTo new_findings
-                sql_me += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @item_amount, CASE WHEN @item_amount > 0 THEN @item_amount ELSE 0 END, CASE WHEN @item_amount < 0 THEN (@item_amount * -1) ELSE 0 END, @item_acc_ref)"
+                sql_me += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @item_amount * -1, CASE WHEN @item_amount < 0 THEN (@item_amount * -1) ELSE 0 END, CASE WHEN @item_amount > 0 THEN @item_amount ELSE 0 END, @item_acc_ref)"
                 cmd.Parameters.AddWithValue("@item_amount", adjusted_item_amount)
                 cmd.Parameters.AddWithValue("@item_acc_ref", Stock_Adjustment_Acc_ref)
             End If
