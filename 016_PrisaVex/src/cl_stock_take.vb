@@ -189,10 +189,11 @@ Public Class cl_stock_take
         ' With no SC_STDL lines the sum is NULL. Both CASE expressions then give 0 while amt stays
         ' NULL. decimal(18,3) keeps three decimal places.
         str &= "declare @amt decimal(18,3);set @amt = (select sum(isnull(item_tot,0)) from SC_STDL where doc_ref=@doc_ref); "
-        ' A positive total goes to drAmt and a negative one to crAmt as its absolute value, e.g.
-        ' -150.5 gives crAmt 150.5.
+        ' On the inventory account a positive total goes to drAmt and a negative one to crAmt as
+        ' its absolute value, e.g. -150.5 gives crAmt 150.5. The adjustment account takes the other
+        ' side, with amt negated.
         str &= "insert into acc_trans_master ( tran_ref,tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) " _
-            & "values ( @tran_ref,@tran_date, @user_id, @curr_code, @rate, @amt, CASE WHEN @amt > 0 THEN @amt ELSE 0 END, CASE WHEN @amt < 0 THEN @amt * -1 ELSE 0 END, @stock_adj_acc_ref)"
+            & "values ( @tran_ref,@tran_date, @user_id, @curr_code, @rate, @amt * -1, CASE WHEN @amt < 0 THEN @amt * -1 ELSE 0 END, CASE WHEN @amt > 0 THEN @amt ELSE 0 END, @stock_adj_acc_ref)"
         str &= "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) " _
             & "values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @amt, CASE WHEN @amt > 0 THEN @amt ELSE 0 END, CASE WHEN @amt < 0 THEN @amt * -1 ELSE 0 END, @inv_acc_ref)"
 
