@@ -44,6 +44,7 @@ Public Class cls_Print_Day_End
     Dim dtformat As String = "dd-MMM-yyyy"
     Dim printvatamount As Boolean = False
     Public Sub Set_Font()
+        If fnt IsNot Nothing Then fnt.Dispose()
         fnt = New Font(Font_Name, Font_Size, FontStyle.Regular, GraphicsUnit.Pixel)
     End Sub
     <System.ComponentModel.TypeConverter(GetType(System.Drawing.FontConverter.FontNameConverter))>
@@ -175,6 +176,7 @@ Public Class cls_Print_Day_End
         ' X; X is always 0 here, so it equals the length.
         pnt.Y += 6
         e.Graphics.DrawLine(pn, pnt.X, pnt.Y, Line_Length, pnt.Y)
+        pn.Dispose()
         pnt.Y += 6
         Return pnt
     End Function
@@ -192,9 +194,9 @@ Public Class cls_Print_Day_End
                 ' The title is always drawn at Y = 0, whatever pnt holds.
                 e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, 0, Print_Width, sz.Height), strfmt)
                 pnt.Y += sz.Height 'start the items here
+                fnth.Dispose()
                 pnt = Get_Block("Sales Date", Format(CDate(dr("sales_date")), Date_Format), pnt, e)
-                ' Times are printed as stored. The Arabic header formats them with Date_Format
-                ' instead, which with the default format shows only the date.
+                ' Times are printed as stored, as in the Arabic header.
                 pnt = Get_Block("Start Time", mycon.IsNull(dr("tstart"), ""), pnt, e)
                 pnt = Get_Block("End Time", mycon.IsNull(dr("tend"), ""), pnt, e)
             End If
@@ -241,6 +243,7 @@ Public Class cls_Print_Day_End
         e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y += sz.Height + 2
+        fnth.Dispose()
         pnt = Get_Block("Cash Sales", Format(CDbl(mycon.IsNull(dr("Cash_Sales"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("Other Payment", Format(CDbl(mycon.IsNull(dr("Other_Sales"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("Discount", Format(CDbl(mycon.IsNull(dr("Discount"), 0)), Code.Currency_Format), pnt, e)
@@ -273,6 +276,7 @@ Public Class cls_Print_Day_End
         e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y += sz.Height + 2
+        fnth.Dispose()
         ' This amount is printed without the currency format, unlike the rows below it.
         pnt = Get_Block("Credit Collections", Format(CDbl(mycon.IsNull(dr("Credit_Customer"), 0)), ""), pnt, e)
         pnt = Get_Block("Cash_Out", Format(CDbl(mycon.IsNull(dr("Cash_Out"), 0)), Code.Currency_Format), pnt, e)
@@ -293,6 +297,7 @@ Public Class cls_Print_Day_End
             e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
             e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
             pnt.Y += sz.Height + 2
+            fnth.Dispose()
             pnt = Get_Block("Method Name", "Amount", pnt, e)
             ' A half-width line goes under the heading row.
             pnt = Draw_Line(pnt, e, Print_Width / 2)
@@ -310,6 +315,7 @@ Public Class cls_Print_Day_End
             Return pnt
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
+            Return pnt
         End Try
     End Function
     Private Function Draw_En_Gift_Card(pnt As Point, e As PrintPageEventArgs) As Point
@@ -323,6 +329,7 @@ Public Class cls_Print_Day_End
         e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y += sz.Height + 2
+        fnth.Dispose()
 
         pnt = Get_Block("Sold Gift Card", Format(dr("new_gift_card"), Code.Currency_Format), pnt, e)
         pnt = Get_Block("Recharge Gift Card", Format(CDbl(mycon.IsNull(dr("recharge_gift_card"), 0)), Code.Currency_Format), pnt, e)
@@ -342,9 +349,10 @@ Public Class cls_Print_Day_End
                 sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
                 e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, 0, Print_Width, sz.Height), strfmt)
                 pnt.Y += sz.Height 'start the items here
+                fnth.Dispose()
                 pnt = Get_Block("تاريخ المبيعات", Format(CDate(dr("sales_date")), Date_Format), pnt, e)
-                pnt = Get_Block("وقت الفتح", Format(CDate(dr("tstart")), Date_Format), pnt, e)
-                pnt = Get_Block("وقت الاغلاق", Format(CDate(dr("tend")), Date_Format), pnt, e)
+                pnt = Get_Block("وقت الفتح", mycon.IsNull(dr("tstart"), ""), pnt, e)
+                pnt = Get_Block("وقت الاغلاق", mycon.IsNull(dr("tend"), ""), pnt, e)
             End If
         End If
 
@@ -361,6 +369,7 @@ Public Class cls_Print_Day_End
         e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y += sz.Height + 2
+        fnth.Dispose()
         pnt = Get_Block("المبيعات النقدية", Format(CDbl(mycon.IsNull(dr("Cash_Sales"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("مبيعات بطرق دفع اخرى", Format(CDbl(mycon.IsNull(dr("Other_Sales"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("خصومات الفواتير", Format(CDbl(mycon.IsNull(dr("Discount"), 0)), Code.Currency_Format), pnt, e)
@@ -389,6 +398,7 @@ Public Class cls_Print_Day_End
         e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y += sz.Height + 2
+        fnth.Dispose()
         pnt = Get_Block("العملاء المدينون", Format(CDbl(mycon.IsNull(dr("Credit_Customer"), 0)), ""), pnt, e)
         pnt = Get_Block("نقدية خارجة", Format(CDbl(mycon.IsNull(dr("Cash_Out"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("نقدية داخلة", Format(CDbl(mycon.IsNull(dr("Cash_In"), 0)), Code.Currency_Format), pnt, e)
@@ -408,6 +418,7 @@ Public Class cls_Print_Day_End
             e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
             e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
             pnt.Y += sz.Height + 2
+            fnth.Dispose()
             pnt = Get_Block("اسم الطريقة", "المبلغ", pnt, e)
             pnt = Draw_Line(pnt, e, Print_Width / 2)
             Dim vd_user As DataTable = dst_shift.Tables("payment_method").DefaultView.ToTable(True, "Name")
@@ -419,6 +430,7 @@ Public Class cls_Print_Day_End
             Return pnt
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
+            Return pnt
         End Try
     End Function
     Private Function Draw_AR_Gift_Card(pnt As Point, e As PrintPageEventArgs) As Point
@@ -432,6 +444,7 @@ Public Class cls_Print_Day_End
         e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y += sz.Height + 2
+        fnth.Dispose()
 
         pnt = Get_Block("كوبونات مباعة", Format(dr("new_gift_card"), Code.Currency_Format), pnt, e)
         pnt = Get_Block("شحن كوبون هدايا", Format(CDbl(mycon.IsNull(dr("recharge_gift_card"), 0)), Code.Currency_Format), pnt, e)

@@ -10,6 +10,10 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class PosShiftAndDineInTests
 
+    Private Shared Function Run(target As Object, method As String, ParamArray args As Object()) As Object
+        Return target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
+    End Function
+
     <Fact>
     Public Sub UnsavedBillKeepsTheNumberItWasGiven()
         Dim oldPos = Code.pos_id
