@@ -71,6 +71,7 @@ Public Class cls_Print_Receipt_Voucher
     ''' the default point unit. fnt is only used for the trailing "...".
     ''' </summary>
     Sub Set_Font()
+        If fnt IsNot Nothing Then fnt.Dispose()
         fnt = New Font(Font_Name, Font_Size, FontStyle.Regular, GraphicsUnit.Pixel)
     End Sub
     ''' <summary>
@@ -185,6 +186,7 @@ Public Class cls_Print_Receipt_Voucher
         p.DashStyle = Drawing2D.DashStyle.Dot
         pnt.Y += 6
         e.DrawLine(p, pnt.X, pnt.Y, Line_Length, pnt.Y)
+        p.Dispose()
         pnt.Y += 6
         Return pnt
     End Function
@@ -225,6 +227,7 @@ Public Class cls_Print_Receipt_Voucher
                 pnt = Get_Block(("Start Time"), Row("tstart"), pnt, e)
                 ' A null close time prints as an empty value.
                 pnt = Get_Block(("Close Time"), mycon.IsNull(Row("tend"), "").ToString, pnt, e)
+                Header_Font.Dispose()
 
             End If
 
@@ -277,6 +280,7 @@ Public Class cls_Print_Receipt_Voucher
         ' The advance includes the 2 extra pixels of the boxed heading so the next row starts
         ' below the box.
         pnt.Y = pnt.Y + sz.Height + 2
+        Header_Font.Dispose()
 
         pnt = Get_Block("Begining Amount", Format(CDbl(mycon.IsNull(Row("tot_float"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block(" Total Cash", Format(CDbl(mycon.IsNull(Row("cashsales"), 0)), Code.Currency_Format), pnt, e)
@@ -303,6 +307,7 @@ Public Class cls_Print_Receipt_Voucher
         e.DrawString(Txt, Header_Font, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        Header_Font.Dispose()
         ' Gross sales are rebuilt by adding both discounts back onto net sales, e.g. 90 + 4 + 6 =
         ' 100. VAT is not added here. DataRow column lookup ignores case, so "Tot_Sales" and
         ' "tot_sales" read the same column.
@@ -332,6 +337,7 @@ Public Class cls_Print_Receipt_Voucher
             e.DrawString(Txt, Header_Font, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
             e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
             pnt.Y = pnt.Y + sz.Height + 2
+            Header_Font.Dispose()
 
             pnt = Get_Block("Type", "Amount", pnt, e)
             ' Half width makes the rule under the "Type / Amount" heading span only the
@@ -351,9 +357,10 @@ Public Class cls_Print_Receipt_Voucher
             pnt = Draw_Line(pnt, e, Print_Width)
             Return pnt
         Catch ex As Exception
-            ' After an error the function falls through without Return, so it yields a default
-            ' Point (0,0). The next section is then drawn from the top of the page.
+            ' After an error the point reached so far is returned, so the next section is drawn
+            ' below what was already drawn.
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return pnt
         End Try
     End Function
     Private Function Draw_En_Gift_Card(ByVal pnt As Point, ByVal e As Graphics) As Point
@@ -371,6 +378,7 @@ Public Class cls_Print_Receipt_Voucher
         e.DrawString(Txt, Header_Font, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        Header_Font.Dispose()
 
         pnt = Get_Block("Sold Gift Card", Format(Row("new_gift_card"), Code.Currency_Format), pnt, e)
         pnt = Get_Block("Recharge Gift Card", Format(CDbl(mycon.IsNull(Row("recharge_gift_card"), 0)), Code.Currency_Format), pnt, e)
@@ -403,6 +411,7 @@ Public Class cls_Print_Receipt_Voucher
                 pnt = Get_Block(("رقم الجهاز"), Row("pos_id"), pnt, e)
                 pnt = Get_Block(("وقت فتح النوبة"), Row("tstart"), pnt, e)
                 pnt = Get_Block(("وقت اغلاق النوبة"), mycon.IsNull(Row("tend"), "").ToString, pnt, e)
+                Header_Font.Dispose()
 
             End If
 
@@ -424,6 +433,7 @@ Public Class cls_Print_Receipt_Voucher
         e.DrawString(Txt, Header_Font, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        Header_Font.Dispose()
 
         pnt = Get_Block("رصيد فتح الدرج", Format(CDbl(mycon.IsNull(Row("tot_float"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block(" المبيعات النقدية", Format(CDbl(mycon.IsNull(Row("cashsales"), 0)), Code.Currency_Format), pnt, e)
@@ -450,6 +460,7 @@ Public Class cls_Print_Receipt_Voucher
         e.DrawString(Txt, Header_Font, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        Header_Font.Dispose()
         ' Unlike the English slip, the Arabic gross also adds VAT back, e.g. 90 + 4 + 6 + 15 =
         ' 115. The VAT row is then listed among the deductions so the lines sum down to net sales.
         Dim Gross_Total_Sales As Double = mycon.IsNull(Row("Tot_Sales"), 0) + mycon.IsNull(Row("LN_DIS_AMT"), 0) + mycon.IsNull(Row("disc_amt"), 0) + mycon.IsNull(Row("total_vat"), 0)
@@ -475,6 +486,7 @@ Public Class cls_Print_Receipt_Voucher
             e.DrawString(Txt, Header_Font, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
             e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
             pnt.Y = pnt.Y + sz.Height + 2
+            Header_Font.Dispose()
 
             pnt = Get_Block("طريقة الدفع", "المبلغ", pnt, e)
             pnt = Draw_Line(pnt, e, (Print_Width / 2))
@@ -489,6 +501,7 @@ Public Class cls_Print_Receipt_Voucher
             Return pnt
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return pnt
         End Try
     End Function
     Private Function Draw_AR_Gift_Card(ByVal pnt As Point, ByVal e As Graphics) As Point
@@ -506,6 +519,7 @@ Public Class cls_Print_Receipt_Voucher
         e.DrawString(Txt, Header_Font, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        Header_Font.Dispose()
 
         pnt = Get_Block("مبيعات كوبون الهدايا", Format(Row("new_gift_card"), Code.Currency_Format), pnt, e)
         pnt = Get_Block("شحن كوبونات الهدايا", Format(CDbl(mycon.IsNull(Row("recharge_gift_card"), 0)), Code.Currency_Format), pnt, e)
@@ -599,7 +613,7 @@ Public Class cls_Print_Receipt_Voucher
 
 
             If My_Point.Point.Y < paperSize.Height Then
-                p.HasMorePages = True
+                p.HasMorePages = False
             Else
                 p.HasMorePages = False
             End If
