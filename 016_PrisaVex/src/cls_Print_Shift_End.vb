@@ -78,6 +78,7 @@ Imports System.Data.SqlClient
     Public Sub Set_Font()
         ' This font is sized in pixels, while the column and title fonts use the Font default of
         ' points.
+        If fnt IsNot Nothing Then fnt.Dispose()
         fnt = New Font(Font_Name, Font_Size, FontStyle.Regular, GraphicsUnit.Pixel)
     End Sub
 
@@ -194,6 +195,7 @@ Imports System.Data.SqlClient
         Pn.DashStyle = Drawing2D.DashStyle.Dot
         pnt.Y = pnt.Y + 6
         e.DrawLine(Pn, pnt.X, pnt.Y, Line_Length, pnt.Y)
+        Pn.Dispose()
         pnt.Y = pnt.Y + 6
         Return pnt
     End Function
@@ -222,6 +224,7 @@ Imports System.Data.SqlClient
                 sz = e.MeasureString(st, fnt1, Print_Width)
                 e.DrawString(st, fnt1, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
                 pnt.Y = pnt.Y + sz.Height
+                fnt1.Dispose()
 
                 ' Row values without a mycon.IsNull wrap are passed to String parameters by
                 ' implicit conversion, which Option Strict Off allows.
@@ -282,6 +285,7 @@ Imports System.Data.SqlClient
         ' the first row starts below the box.
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        fnt1.Dispose()
 
 
         pnt = Get_Block("Begining Amount", Format(CDbl(mycon.IsNull(row("tot_float"), 0)), Code.Currency_Format), pnt, e)
@@ -308,6 +312,7 @@ Imports System.Data.SqlClient
         e.DrawString(st, fnt1, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        fnt1.Dispose()
 
         ' Gross adds back what Net Sales already had taken off, without VAT. With Tot_Sales 100,
         ' LN_DIS_AMT 5, disc_amt 10 and Complimentary_Amount 15 it prints 130.
@@ -336,6 +341,7 @@ Imports System.Data.SqlClient
             e.DrawString(st, fnt1, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
             e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
             pnt.Y = pnt.Y + sz.Height + 2
+            fnt1.Dispose()
 
             ' The header row goes through Get_Block, so it uses the same widths and fonts as the
             ' amounts below it.
@@ -357,6 +363,7 @@ Imports System.Data.SqlClient
             Return pnt
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return pnt
         End Try
     End Function
 
@@ -372,6 +379,7 @@ Imports System.Data.SqlClient
         e.DrawString(st, fnt1, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        fnt1.Dispose()
 
         ' The sold amount is formatted straight from the row, while the recharge amount maps a
         ' null to 0 first.
@@ -395,6 +403,7 @@ Imports System.Data.SqlClient
                 sz = e.MeasureString(st, fnt1, Print_Width)
                 e.DrawString(st, fnt1, Brushes.Black, New Rectangle(0, 0, Print_Width, sz.Height), strfmt)
                 pnt.Y = pnt.Y + sz.Height
+                fnt1.Dispose()
 
 
                 pnt = Get_Block("رقم نوبة العمل", row("shiftid"), pnt, e)
@@ -421,6 +430,7 @@ Imports System.Data.SqlClient
         e.DrawString(st, fnt1, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        fnt1.Dispose()
 
 
         pnt = Get_Block("رصيد فتح الدرج", Format(CDbl(mycon.IsNull(row("tot_float"), 0)), Code.Currency_Format), pnt, e)
@@ -447,6 +457,7 @@ Imports System.Data.SqlClient
         e.DrawString(st, fnt1, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        fnt1.Dispose()
 
         ' Here VAT is part of gross, unlike the English report. With the same 100, 5, 10 and 15
         ' and a total_vat of 14 it prints 144.
@@ -474,6 +485,7 @@ Imports System.Data.SqlClient
             e.DrawString(st, fnt1, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
             e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
             pnt.Y = pnt.Y + sz.Height + 2
+            fnt1.Dispose()
 
             pnt = Get_Block("طريقة الدفع", "المبلغ", pnt, e)
             pnt = Draw_Line(pnt, e, Print_Width / 2)
@@ -487,6 +499,7 @@ Imports System.Data.SqlClient
             Return pnt
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return pnt
         End Try
     End Function
 
@@ -502,6 +515,7 @@ Imports System.Data.SqlClient
         e.DrawString(st, fnt1, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
         e.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
         pnt.Y = pnt.Y + sz.Height + 2
+        fnt1.Dispose()
 
         pnt = Get_Block("مبيعات كوبون الهدايا", Format(row("new_gift_card"), Code.Currency_Format), pnt, e)
         pnt = Get_Block("شحن كوبونات الهدايا", Format(CDbl(mycon.IsNull(row("recharge_gift_card"), 0)), Code.Currency_Format), pnt, e)
@@ -593,7 +607,7 @@ Imports System.Data.SqlClient
                     New Rectangle(0, YPint, Print_Width, 50), _
                     strfmt)
 
-            If My_Point.Point.Y < paperSize.Height Then p.HasMorePages = True Else p.HasMorePages = False
+            p.HasMorePages = False
             GC.Collect()
 
         Catch ex As Exception
@@ -633,7 +647,7 @@ Imports System.Data.SqlClient
                     bmp.Save(ms, Drawing.Imaging.ImageFormat.Jpeg)
                 End Using
             End Using
-            Return ms.GetBuffer
+            Return ms.ToArray
 
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)

@@ -281,7 +281,7 @@ Partial Public Class frmEmployeeMstr
             Dim ms As New System.IO.MemoryStream
             If Not IsNothing(PicEmployee.Image) Then
                 PicEmployee.Image.Save(ms, PicEmployee.Image.RawFormat)
-                cmd.Parameters("@img").Value = ms.GetBuffer()
+                cmd.Parameters("@img").Value = ms.ToArray()
             End If
             cmd.ExecuteNonQuery()
             ms.Close()
