@@ -762,7 +762,7 @@ Public Class cls_Promotion
             Dim orderedTran = currentBill.TranList.
                 Where(Function(x) itemCodes.Contains(x.ItemCode) AndAlso x.SubTranId = 0).
                 OrderBy(Function(t)
-                            Dim orderRow = dstPromo.Tables(1).Select("item_code = '" & t.ItemCode & "'").FirstOrDefault
+                            Dim orderRow = dstPromo.Tables(1).Select("doc_ref = '" & promoDocRef.Replace("'", "''") & "' AND item_code = '" & mycon.IsNull(t.ItemCode, "").ToString.Replace("'", "''") & "'").FirstOrDefault
                             Return If(orderRow IsNot Nothing, Val(mycon.IsNull(orderRow("promotion_price"), 0)), Val(mycon.IsNull(t.FactorPrice, 0)))
                         End Function)
 
@@ -770,14 +770,14 @@ Public Class cls_Promotion
 
                 If qtyRemaining <= 0D Then Exit For
                 Dim tranQty As Decimal = CDec(Val(mycon.IsNull(tran.Qty, 0)) * Val(mycon.IsNull(tran.Factor, 1)))
-                Dim promoRow = dstPromo.Tables(1).Select("item_code = '" & tran.ItemCode & "'").FirstOrDefault
+                Dim promoRow = dstPromo.Tables(1).Select("doc_ref = '" & promoDocRef.Replace("'", "''") & "' AND item_code = '" & mycon.IsNull(tran.ItemCode, "").ToString.Replace("'", "''") & "'").FirstOrDefault
                 If promoRow Is Nothing Then Continue For
 
                 Dim promoPrice As Decimal = CDec(Val(mycon.IsNull(promoRow("promotion_price"), 0)))
                 ' Lines with no promotion_price, or priced below it already, are skipped.
-                If promoPrice <= 0D OrElse tran.UnitPrice < promoPrice Then Continue For
-
                 Dim regularUnitPrice As Decimal = CDec(Val(mycon.IsNull(tran.UnitPrice, 0)) / If(Val(mycon.IsNull(tran.Factor, 1)) = 0, 1, tran.Factor))
+                If promoPrice <= 0D OrElse regularUnitPrice < promoPrice Then Continue For
+
                 Dim applyQty As Decimal
                 Dim discountAmt As Decimal
                 Select Case tranQty
@@ -899,7 +899,7 @@ Public Class cls_Promotion
             Next
 
             If autoGenerateVouchers = False Then
-                If IsNothing(dst_voucher) Then
+                If IsNothing(dst_voucher) OrElse dst_voucher.Tables.Count = 0 Then
                     dst_voucher = New DataSet
                     dst_voucher.Tables.Add("list")
                     dst_voucher.Tables("list").Columns.Add("doc_ref", GetType(String))
