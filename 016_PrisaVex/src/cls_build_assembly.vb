@@ -255,7 +255,7 @@ Public Class cls_build_assembly
                         ' Quantity is passed in base units as qty times factor. For example, 3 of
                         ' a unit with factor 12 gives 36.
                         cls_exp.Update_Expiry_Item(cmd, dr("item_code"), dr("barcode"), dr("expire_date"), IsNull(dr("batch_ref"), ""),
-                                                    doc_ref, tran_trn, doc_type, dr("qty") * dr("factor"), store_code, doc_status, dr("production_date"))
+                                                    doc_ref, tran_trn, doc_type, dr("qty") * IsNull(dr("factor"), 1), store_code, doc_status, dr("production_date"))
                     End If
                 Next
                 cmd.Parameters.Clear()
@@ -310,10 +310,10 @@ Public Class cls_build_assembly
                     Dim dt_acc As New DataTable
                     dt_acc.Load(cmd.ExecuteReader())
 
-                    Dim pos_sales_acc_ref As String = dt_acc.Rows(0)("pos_sales_account")
-                    Dim inv_acc_ref As String = dt_acc.Rows(0)("inv_acc_ref")
-                    Dim pos_cos_ac_ref As String = dt_acc.Rows(0)("pos_cos_ac_ref")
-                    Dim receivable_Acc_ref As String = dt_acc.Rows(0)("receivable_Acc_ref")
+                    Dim pos_sales_acc_ref As String = IsNull(dt_acc.Rows(0)("pos_sales_account"), "")
+                    Dim inv_acc_ref As String = IsNull(dt_acc.Rows(0)("inv_acc_ref"), "")
+                    Dim pos_cos_ac_ref As String = IsNull(dt_acc.Rows(0)("pos_cos_ac_ref"), "")
+                    Dim receivable_Acc_ref As String = IsNull(dt_acc.Rows(0)("receivable_Acc_ref"), "")
 
                     ' 2. Validate accounts exist
                     If receivable_Acc_ref = "" Or pos_sales_acc_ref = "" Or pos_cos_ac_ref = "" Or inv_acc_ref = "" Then
