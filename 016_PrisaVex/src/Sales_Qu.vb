@@ -587,7 +587,7 @@ WHERE a.code = @code",
 
         If sourceItems IsNot Nothing Then
             ' The estimation's "Total" summary row is not copied as an item line.
-            For Each row As DataRow In sourceItems.Select("item_descr <> 'Total'", "")
+            For Each row As DataRow In sourceItems.Select("item_descr <> 'Total' OR item_descr IS NULL", "")
                 Dim itemCode = ValueParse.ToStr(RowValue(row, "item_code", ""), "")
                 Dim qty = ValueParse.ToDec(RowValue(row, "item_qty", 0D), 0D)
                 Dim price = ValueParse.ToDec(RowValue(row, "q_unit_price", 0D), 0D)

@@ -98,7 +98,7 @@ Public Class cls_estimation_document
 
                 ' The row described as 'Total' is not saved as a line. Lines are written in
                 ' ascending trn order.
-                For Each dr As DataRow In dst_doc.Tables("items").Select("ITEM_descr <> 'Total'", "trn asc")
+                For Each dr As DataRow In dst_doc.Tables("items").Select("ITEM_descr <> 'Total' OR ITEM_descr IS NULL", "trn asc")
 
 
                     ' trn is written explicitly, which requires IDENTITY_INSERT on. The same batch
@@ -197,7 +197,10 @@ Public Class cls_estimation_document
             ' transaction.
             cmd.Transaction = trans
             Try
-                Save(cmd, doc_ref, doc_status, doc_date, supp_code, supp_name, store_code, other_ref, net_amt, doc_amt, disc_amt, disc_perc, remarks, vat_amt, store_acc_ref, dst_doc, Posted_From_Doc_Ref, price_list, currenty_code, currency_rate, freight_amt, freight_perc, profit_margin)
+                If Not Save(cmd, doc_ref, doc_status, doc_date, supp_code, supp_name, store_code, other_ref, net_amt, doc_amt, disc_amt, disc_perc, remarks, vat_amt, store_acc_ref, dst_doc, Posted_From_Doc_Ref, price_list, currenty_code, currency_rate, freight_amt, freight_perc, profit_margin) Then
+                    trans.Rollback()
+                    Return False
+                End If
                 trans.Commit()
                 Return True
             Catch ex As Exception

@@ -496,7 +496,7 @@ Public Class frm_estimation_price
                 ' Rows are inserted in TRN order. from_doc_ref/from_trn point back to the source
                 ' PI line, which is what the detail query in GetPI_Documents joins on to reload
                 ' saved values.
-                For Each r As DataRow In usr.dst_Document.Tables("items").Select("item_descr<>'Total'", "TRN asc")
+                For Each r As DataRow In usr.dst_Document.Tables("items").Select("item_descr<>'Total' OR item_descr IS NULL", "TRN asc")
                     cmd.Parameters.Clear()
                     cmd.CommandText = insert_sql
                     cmd.CommandType = CommandType.Text
