@@ -221,7 +221,7 @@ Partial Public Class SALES_INVOICE_old
                     cmd.Parameters.AddWithValue("@ITEM_PRICE", row.Item("price"))
                     ' Per-unit discount is the line discount spread over qty. For example,
                     ' discount 10 on qty 4 stores 2.5, while total_line_discount keeps 10.
-                    cmd.Parameters.AddWithValue("@DISC_AMT", Code.Currency(IsNull(row.Item("discount"), 0) / IsNull(row.Item("qty"), 1), False))
+                    cmd.Parameters.AddWithValue("@DISC_AMT", Code.Currency(If(IsNull(row.Item("qty"), 1) = 0, 0, IsNull(row.Item("discount"), 0) / IsNull(row.Item("qty"), 1)), False))
                     cmd.Parameters.AddWithValue("@total_line_discount", Code.Currency(IsNull(row.Item("discount"), 0), False))
                     cmd.Parameters.AddWithValue("@DISC_PERC", 0)
                     Dim LOC_TOT_AMT As Double = Currency(IsNull(row.Item("Total"), 0), False)
@@ -248,7 +248,7 @@ Partial Public Class SALES_INVOICE_old
                     ' Jewelry lines with a total cost derive unit cost from it, e.g. 300 over qty
                     ' 3 gives 100. The stock call below repeats this rule, and the two must stay
                     ' in step.
-                    If Code.Business_type = BusinessType.Jewellery AndAlso IsNull(row.Item("total_cost"), 0) <> 0 Then
+                    If Code.Business_type = BusinessType.Jewellery AndAlso IsNull(row.Item("total_cost"), 0) <> 0 AndAlso IsNull(row.Item("qty"), 0) <> 0 Then
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row.Item("total_cost"), 0) / row.Item("qty"))
                     Else
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row.Item("item_cost"), 0))
@@ -297,7 +297,7 @@ Partial Public Class SALES_INVOICE_old
                         cmd.Parameters.AddWithValue("@USR", usr_id)
                         cmd.Parameters.AddWithValue("@fprice", Code.Currency(IsNull(row.Item("local_price"), 0), False))
                         cmd.Parameters.AddWithValue("@total_line_discount", Code.Currency(IsNull(row.Item("discount"), 0), False))
-                        If Code.Business_type = BusinessType.Jewellery AndAlso IsNull(row.Item("total_cost"), 0) <> 0 Then
+                        If Code.Business_type = BusinessType.Jewellery AndAlso IsNull(row.Item("total_cost"), 0) <> 0 AndAlso IsNull(row.Item("qty"), 0) <> 0 Then
                             cmd.Parameters.AddWithValue("@item_cost", IsNull(row.Item("total_cost"), 0) / row.Item("qty"))
                         Else
                             cmd.Parameters.AddWithValue("@item_cost", IsNull(row.Item("item_cost"), 0))

@@ -838,7 +838,7 @@ Public Class SalesInvoice2
                     ' The detail stores discount per unit, and the posting query multiplies it
                     ' back by quantity. For example, a line discount of 12 on qty 4 is stored as
                     ' 3, and 3 × 4 gives 12 again.
-                    cmd.Parameters.AddWithValue("@DISC_AMT", row("discount") / row("qty"))
+                    cmd.Parameters.AddWithValue("@DISC_AMT", If(IsNull(row("qty"), 1) = 0, 0, row("discount") / row("qty")))
 
                     cmd.Parameters.AddWithValue("@total_line_discount", row("discount"))
 

@@ -616,7 +616,7 @@ Public Class Sales_Request
                     ' Discount is stored both per unit and as a line total. For example, a
                     ' discount of 6 on a quantity of 3 stores DISC_AMT 2 and total_line_discount
                     ' 6.
-                    comm.Parameters.AddWithValue("@DISC_AMT", row("discount") / row("qty"))
+                    comm.Parameters.AddWithValue("@DISC_AMT", If(mycon.IsNull(row("qty"), 1) = 0, 0, row("discount") / row("qty")))
                     comm.Parameters.AddWithValue("@total_line_discount", row("discount"))
                     comm.Parameters.AddWithValue("@DISC_PERC", 0)
                     comm.Parameters.AddWithValue("@LOC_TOT_AMT", mycon.IsNull(row("Total"), 0))

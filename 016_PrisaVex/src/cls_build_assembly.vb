@@ -161,7 +161,7 @@ Public Class cls_build_assembly
                         ' The stored discount is per unit, while @total_line_discount keeps the
                         ' whole line discount. For example, a discount of 10 on a qty of 4 stores
                         ' 2.5.
-                        cmd.Parameters.AddWithValue("@DISC_AMT", IsNull(dr("discount"), 0) / dr("qty"))
+                        cmd.Parameters.AddWithValue("@DISC_AMT", If(IsNull(dr("qty"), 1) = 0, 0, IsNull(dr("discount"), 0) / dr("qty")))
                         cmd.Parameters.AddWithValue("@total_line_discount", IsNull(dr("discount"), 0))
                         cmd.Parameters.AddWithValue("@DISC_PERC", 0)
                         cmd.Parameters.AddWithValue("@LOC_TOT_AMT", IsNull(dr("Total"), 0))

@@ -164,7 +164,7 @@ Public Class cls_grn
                         cmd.Parameters.AddWithValue("@ITEM_PRICE", mycon.IsNull(row("price"), 0))
                         ' This is the discount per unit: a line discount of 10 over a qty of 4
                         ' gives 2.5. A null qty divides by 1.
-                        cmd.Parameters.AddWithValue("@DISC_AMT", mycon.IsNull(row("discount"), 0) / mycon.IsNull(row("qty"), 1))
+                        cmd.Parameters.AddWithValue("@DISC_AMT", If(mycon.IsNull(row("qty"), 1) = 0, 0, mycon.IsNull(row("discount"), 0) / mycon.IsNull(row("qty"), 1)))
                         cmd.Parameters.AddWithValue("@total_line_discount", mycon.IsNull(row("discount"), 0))
                         cmd.Parameters.AddWithValue("@DISC_PERC", 0)
                         cmd.Parameters.AddWithValue("@LOC_TOT_AMT", mycon.IsNull(row("Total"), 0))
@@ -180,9 +180,9 @@ Public Class cls_grn
                         cmd.Parameters.AddWithValue("@disc_amt_loc", 0)
                         cmd.Parameters.AddWithValue("@DOC_TYPE", doc_type)
                         cmd.Parameters.AddWithValue("@vat_amt", mycon.IsNull(row("vat_amt"), 0))
-                        ' This is computed as (price − discount) × qty: a price of 5, a discount
-                        ' of 1 and a qty of 3 give 12.
-                        cmd.Parameters.AddWithValue("@single_price", CDec((mycon.IsNull(row("price"), 0) - mycon.IsNull(row("discount"), 0)) * mycon.IsNull(row("qty"), 0)))
+                        ' This is computed as price × qty − line discount: a price of 5, a qty
+                        ' of 3 and a line discount of 1 give 14.
+                        cmd.Parameters.AddWithValue("@single_price", CDec(mycon.IsNull(row("price"), 0) * mycon.IsNull(row("qty"), 0) - mycon.IsNull(row("discount"), 0)))
                         cmd.Parameters.AddWithValue("@comment", row("comment"))
                         ' Price is converted to local currency at the note's rate: 10 × 3.75 gives
                         ' 37.5.
@@ -323,9 +323,9 @@ Public Class cls_grn
                         End If
                     End If
 
-                    ' Expiry handling sits outside the unit check above, so it runs for every item
-                    ' row.
-                    If Convert.ToString(row("stock_type")) = "ExpiryItem" Then
+                    ' Expiry handling sits outside the unit check above, so it repeats that check:
+                    ' a row with no unit has no detail line to link to.
+                    If Convert.ToString(row("stock_type")) = "ExpiryItem" AndAlso mycon.IsNull(row("unit"), "") <> "" Then
                         ' A null qty counts as 0 and a null factor as 1: 5 units with a factor of
                         ' 10 give 50.
                         Dim quantity = If(IsDBNull(row("qty")), 0, CDbl(row("qty"))) * If(IsDBNull(row("factor")), 1, CDbl(row("factor")))
@@ -335,10 +335,10 @@ Public Class cls_grn
                             expiry_item = New cls_expiry_item
                         End If
                         expiry_item.Update_Expiry_Item(cmd, Convert.ToString(row("item_code")), Convert.ToString(row("barcode")),
-                                                  New Date?(CDate(If(IsDBNull(row("expire_date")), Nothing, row("expire_date").ToString))),
+                                                  If(Convert.ToString(row("expire_date")) = "", New Date?(), New Date?(CDate(row("expire_date").ToString))),
                                                   If(IsDBNull(row("batch_ref")), String.Empty, row("batch_ref").ToString),
                                                   doc_ref, tr_trn, doc_type, quantity, store_code, doc_status,
-                                                  New Date?(CDate(If(IsDBNull(row("production_date")), Nothing, row("production_date").ToString))))
+                                                  If(Convert.ToString(row("production_date")) = "", New Date?(), New Date?(CDate(row("production_date").ToString))))
                     End If
                 Next
                 cmd.Parameters.Clear()

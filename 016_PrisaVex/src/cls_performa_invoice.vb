@@ -132,7 +132,7 @@ Public Class cls_performa_invoice
 
                         ' The stored discount is per unit. For example, a line discount of 12 on
                         ' qty 4 stores 3, while the full 12 goes to total_line_discount.
-                        cmd.Parameters.AddWithValue("@DISC_AMT", row("discount") / row.Item("qty"))
+                        cmd.Parameters.AddWithValue("@DISC_AMT", If(IsNull(row.Item("qty"), 1) = 0, 0, row("discount") / row.Item("qty")))
                         cmd.Parameters.AddWithValue("@total_line_discount", row("discount"))
                         cmd.Parameters.AddWithValue("@DISC_PERC", 0)
                         ' A missing total is stored as 0. The local and foreign totals get the

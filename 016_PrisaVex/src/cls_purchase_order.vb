@@ -196,7 +196,7 @@ Public Class cls_purchase_order
                         cmd.Parameters.AddWithValue("@ITEM_PRICE", dr.Item("price"))
                         ' This is the per-unit discount: a line discount of 30 over qty 6 gives 5.
                         ' A null qty divides by 1.
-                        cmd.Parameters.AddWithValue("@DISC_AMT", mycon.IsNull(dr.Item("discount"), 0) / mycon.IsNull(dr.Item("qty"), 1))
+                        cmd.Parameters.AddWithValue("@DISC_AMT", If(mycon.IsNull(dr.Item("qty"), 1) = 0, 0, mycon.IsNull(dr.Item("discount"), 0) / mycon.IsNull(dr.Item("qty"), 1)))
                         cmd.Parameters.AddWithValue("@total_line_discount", mycon.IsNull(dr.Item("discount"), 0))
                         cmd.Parameters.AddWithValue("@DISC_PERC", 0)
                         cmd.Parameters.AddWithValue("@LOC_TOT_AMT", mycon.IsNull(dr.Item("Total"), 0))

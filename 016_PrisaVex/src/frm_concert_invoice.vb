@@ -307,7 +307,7 @@ FROM     SC_MAST INNER JOIN SO_sALES_DETAIL ON SC_MAST.code = SO_sALES_DETAIL.it
                 ' DISC_AMT is per unit while total_line_discount keeps the line figure. For
                 ' example, a discount of 6 on qty 3 stores 2 here and 6 below. A null qty counts
                 ' as 1.
-                cm.Parameters.AddWithValue("@DISC_AMT", IsNull(m!discount, 0) / IsNull(m!qty, 1))
+                cm.Parameters.AddWithValue("@DISC_AMT", If(IsNull(m!qty, 1) = 0, 0, IsNull(m!discount, 0) / IsNull(m!qty, 1)))
                 cm.Parameters.AddWithValue("@total_line_discount", IsNull(m!discount, 0))
                 cm.Parameters.AddWithValue("@DISC_PERC", 0)
                 Currency(IsNull(m!Total, 0), False)
@@ -328,7 +328,7 @@ FROM     SC_MAST INNER JOIN SO_sALES_DETAIL ON SC_MAST.code = SO_sALES_DETAIL.it
                 ' For the Wholesale business type with a non-zero total_cost, the unit cost is
                 ' total_cost / qty, so 50 over qty 4 gives 12.5. Every other case stores item_cost
                 ' as it stands.
-                If Business_type = LanriDex.LanriDex.BusinessType.Wholesale AndAlso IsNull(m!total_cost, 0) <> 0 Then
+                If Business_type = LanriDex.LanriDex.BusinessType.Wholesale AndAlso IsNull(m!total_cost, 0) <> 0 AndAlso IsNull(m!qty, 0) <> 0 Then
                     cm.Parameters.AddWithValue("@item_cost", IsNull(m!total_cost, 0) / m!qty)
                 Else
                     cm.Parameters.AddWithValue("@item_cost", IsNull(m!item_cost, 0))

@@ -352,7 +352,7 @@ FROM     SC_MAST INNER JOIN SO_sALES_DETAIL ON SC_MAST.code = SO_sALES_DETAIL.it
                 cmd.Parameters.AddWithValue("@ITEM_PRICE", row!price)
                 ' This is the discount per unit; the full line discount goes into
                 ' total_line_discount. For example, a discount of 6 on a quantity of 3 gives 2.
-                cmd.Parameters.AddWithValue("@DISC_AMT", mycon.IsNull(row!discount, 0) / mycon.IsNull(row!qty, 1))
+                cmd.Parameters.AddWithValue("@DISC_AMT", If(mycon.IsNull(row!qty, 1) = 0, 0, mycon.IsNull(row!discount, 0) / mycon.IsNull(row!qty, 1)))
                 cmd.Parameters.AddWithValue("@total_line_discount", mycon.IsNull(row!discount, 0))
                 cmd.Parameters.AddWithValue("@DISC_PERC", 0)
                 Dim amt As Double = Code.Currency(mycon.IsNull(row!Total, 0), False)

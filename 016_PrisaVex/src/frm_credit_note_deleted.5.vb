@@ -212,7 +212,7 @@ Partial Public Class frm_credit_note_deleted
                     ' The per-unit discount is the line discount divided by qty, for example 30
                     ' over 3 gives 10. The full line discount is stored separately in
                     ' total_line_discount.
-                    cmd.Parameters.AddWithValue("@DISC_AMT", Currency(IsNull(ROW_DETAIL("discount"), 0) / IsNull(ROW_DETAIL("qty"), 1), False))
+                    cmd.Parameters.AddWithValue("@DISC_AMT", Currency(If(IsNull(ROW_DETAIL("qty"), 1) = 0, 0, IsNull(ROW_DETAIL("discount"), 0) / IsNull(ROW_DETAIL("qty"), 1)), False))
                     cmd.Parameters.AddWithValue("@total_line_discount", Currency(IsNull(ROW_DETAIL("discount"), 0), False))
                     cmd.Parameters.AddWithValue("@DISC_PERC", 0)
                     Dim total_amt As Double = Currency(IsNull(ROW_DETAIL("Total"), 0), False)
@@ -241,7 +241,7 @@ Partial Public Class frm_credit_note_deleted
                     cmd.Parameters.AddWithValue("@total_cost", IsNull(ROW_DETAIL("total_cost"), 0))
                     ' Jewellery lines with a total cost store a per-unit cost of total_cost / qty,
                     ' for example 900 over 3 gives 300. Other lines keep item_cost as entered.
-                    If Business_type = LanriDex.LanriDex.BusinessType.Jewellery AndAlso IsNull(ROW_DETAIL("total_cost"), 0) <> 0 Then
+                    If Business_type = LanriDex.LanriDex.BusinessType.Jewellery AndAlso IsNull(ROW_DETAIL("total_cost"), 0) <> 0 AndAlso IsNull(ROW_DETAIL("qty"), 0) <> 0 Then
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(ROW_DETAIL("total_cost"), 0) / ROW_DETAIL("qty"))
                     Else
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(ROW_DETAIL("item_cost"), 0))
@@ -286,7 +286,7 @@ Partial Public Class frm_credit_note_deleted
                         cmd.Parameters.AddWithValue("@USR", usr_id)
                         cmd.Parameters.AddWithValue("@fprice", Currency(IsNull(ROW_DETAIL("local_price"), 0), False))
                         cmd.Parameters.AddWithValue("@total_line_discount", Currency(IsNull(ROW_DETAIL("discount"), 0), False))
-                        If Business_type = LanriDex.LanriDex.BusinessType.Jewellery AndAlso IsNull(ROW_DETAIL("total_cost"), 0) <> 0 Then
+                        If Business_type = LanriDex.LanriDex.BusinessType.Jewellery AndAlso IsNull(ROW_DETAIL("total_cost"), 0) <> 0 AndAlso IsNull(ROW_DETAIL("qty"), 0) <> 0 Then
                             cmd.Parameters.AddWithValue("@item_cost", IsNull(ROW_DETAIL("total_cost"), 0) / ROW_DETAIL("qty"))
                         Else
                             cmd.Parameters.AddWithValue("@item_cost", IsNull(ROW_DETAIL("item_cost"), 0))

@@ -713,7 +713,7 @@ FROM     cust_master LEFT OUTER JOIN
                     cmd.Parameters.AddWithValue("@ITEM_PRICE", dr("price"))
                     ' The stored discount is per unit, taken from the line total: a discount of 30
                     ' on qty 3 stores 10. A null qty counts as 1.
-                    cmd.Parameters.AddWithValue("@DISC_AMT", IsNull(dr("discount"), 0) / IsNull(dr("qty"), 1))
+                    cmd.Parameters.AddWithValue("@DISC_AMT", If(IsNull(dr("qty"), 1) = 0, 0, IsNull(dr("discount"), 0) / IsNull(dr("qty"), 1)))
                     cmd.Parameters.AddWithValue("@total_line_discount", IsNull(dr("discount"), 0))
 
                     cmd.Parameters.AddWithValue("@DISC_PERC", 0)

@@ -233,7 +233,7 @@ Partial Public Class sales_invoice_optical
                     ' DISC_AMT is stored per unit and the line total goes to total_line_discount.
                     ' For example, a discount of 30 on qty 3 stores 10. The posting step
                     ' multiplies it back by ITEM_QTY.
-                    cmd.Parameters.AddWithValue("@DISC_AMT", IsNull(row("discount"), 0) / IsNull(row("qty"), 1))
+                    cmd.Parameters.AddWithValue("@DISC_AMT", If(IsNull(row("qty"), 1) = 0, 0, IsNull(row("discount"), 0) / IsNull(row("qty"), 1)))
                     cmd.Parameters.AddWithValue("@total_line_discount", IsNull(row("discount"), 0))
                     cmd.Parameters.AddWithValue("@DISC_PERC", 0)
                     Dim AMT_L As Double = Currency(IsNull(row("Total"), 0), False)
@@ -265,7 +265,7 @@ Partial Public Class sales_invoice_optical
 
                     ' For retail, when a total cost is present, unit cost is total_cost / qty, so
                     ' 120 over 4 units gives 30. Otherwise the row's item_cost is used as is.
-                    If Business_type = LanriDex.LanriDex.BusinessType.Retail AndAlso IsNull(row("total_cost"), 0) <> 0 Then
+                    If Business_type = LanriDex.LanriDex.BusinessType.Retail AndAlso IsNull(row("total_cost"), 0) <> 0 AndAlso IsNull(row("qty"), 0) <> 0 Then
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row("total_cost"), 0) / row("qty"))
                     Else
                         cmd.Parameters.AddWithValue("@item_cost", IsNull(row("item_cost"), 0))
