@@ -48,6 +48,15 @@ Public Class cls_item_master
                         End If
 
                         If String.IsNullOrWhiteSpace(barcode) Then
+                            ' An existing item keeps the barcode already on its retail price row.
+                            cmd.CommandText = "SELECT TOP 1 barcode FROM so_sales_detail WHERE item_code = @code AND price_code = 'RTL'"
+                            cmd.Parameters.Clear()
+                            cmd.Parameters.Add("@code", SqlDbType.NVarChar, 50).Value = item_code.Trim()
+                            barcode = Convert.ToString(cmd.ExecuteScalar())
+                            cmd.Parameters.Clear()
+                        End If
+
+                        If String.IsNullOrWhiteSpace(barcode) Then
                             barcode = Code.Auto_Generate(cmd, "Barcode")
                         End If
 
