@@ -49,6 +49,8 @@ Public Class cls_location_transfere
             End Try
         Finally
             If Not IsNothing(doc_Transactions) Then doc_Transactions.Dispose()
+            If Not IsNothing(cmd) Then cmd.Dispose()
+            If Not IsNothing(con) Then con.Dispose()
             GC.Collect()
         End Try
 
