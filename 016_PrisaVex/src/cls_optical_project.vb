@@ -12,7 +12,7 @@ Public Class cls_optical_project
     ''' <summary>
     ''' Opens its own connection and a single transaction, and passes the command to the overload
     ''' below so that every statement runs inside that transaction. The commit happens only if the
-    ''' overload returns without throwing.
+    ''' overload returns a True Status; otherwise the transaction is rolled back.
     ''' </summary>
     Public Function Save_Optical_project(ByVal doc_ref As String, ByVal other_ref As String, ByVal branch_code As String, ByVal DOC_DATE As String, ByVal cust_code As String, ByVal Process As String, ByVal lens_group As String, ByVal exepdite As String, ByVal lens_type_r As String, ByVal lens_type_r_item_code As String, ByVal lens_type_l As String, ByVal lens_type_l_item_code As String, ByVal Color As String, ByVal perc As String, ByVal spher_l As String, ByVal spher_r As String, ByVal cyl_l As String, ByVal cyl_r As String, ByVal axis_l As String, ByVal axis_r As String, ByVal add_l As String, ByVal add_r As String, ByVal dia_l As String, ByVal dia_r As String, ByVal far_pd_l As String, ByVal far_pd_r As String, ByVal near_pd_l As String, ByVal near_pd_r As String, ByVal prism_in_l As String, ByVal prism_in_r As String, ByVal prism_up_l As String, ByVal prism_up_r As String, ByVal decnt_l As String, ByVal decnt_r As String, ByVal pat_name As String, ByVal chk_treat As CheckedListBox.CheckedItemCollection, ByVal chk_addons As CheckedListBox.CheckedItemCollection) As DocumentStatus
         Using con = Code.GetConnection(60)
@@ -22,7 +22,7 @@ Public Class cls_optical_project
             cmd.Transaction = myTrans
             Try
                 Dim ret = Save_Optical_project(cmd, doc_ref, other_ref, branch_code, DOC_DATE, cust_code, Process, lens_group, exepdite, lens_type_r, lens_type_r_item_code, lens_type_l, lens_type_l_item_code, Color, perc, spher_l, spher_r, cyl_l, cyl_r, axis_l, axis_r, add_l, add_r, dia_l, dia_r, far_pd_l, far_pd_r, near_pd_l, near_pd_r, prism_in_l, prism_in_r, prism_up_l, prism_up_r, decnt_l, decnt_r, pat_name, chk_treat, chk_addons)
-                myTrans.Commit()
+                If ret.Status Then myTrans.Commit() Else myTrans.Rollback()
                 Return ret
             Catch ex As Exception
                 ' The error is shown before the rollback is tried. A failed rollback gets its own
@@ -60,7 +60,7 @@ Public Class cls_optical_project
 
                 ' The UPDATE never touches status, doc_ref or branch_code, so an existing order
                 ' keeps its current status.
-                sql += "if @counter > 0  begin  UPDATE g_projects SET  pat_name=@pat_name,   other_ref=@other_ref,doc_date=doc_date, cust_code=@cust_code, process=@process, lens_group=@lens_group, exepdite=@exepdite, lens_type_r=@lens_type_r, lens_type_l=@lens_type_l, color=@color, perc=@perc, spher_l=@spher_l, spher_r=@spher_r, cyl_l=@cyl_l, cyl_r=@cyl_r, axis_l=@axis_l, axis_r=@axis_r, add_l=@add_l, add_r=@add_r, dia_l=@dia_l, dia_r=@dia_r, far_pd_l=@far_pd_l, far_pd_r=@far_pd_r, near_pd_l=@near_pd_l, near_pd_r=@near_pd_r, prism_in_l=@prism_in_l, prism_in_r=@prism_in_r, prism_up_l=@prism_up_l, prism_up_r=@prism_up_r, decnt_l=@decnt_l, decnt_r=@decnt_r,lens_type_r_item_code=@lens_type_r_item_code,lens_type_l_item_code=@lens_type_l_item_code  Where      doc_ref = @DOC_REF  and branch_code=@branch_code end ; "
+                sql += "if @counter > 0  begin  UPDATE g_projects SET  pat_name=@pat_name,   other_ref=@other_ref,doc_date=@doc_date, cust_code=@cust_code, process=@process, lens_group=@lens_group, exepdite=@exepdite, lens_type_r=@lens_type_r, lens_type_l=@lens_type_l, color=@color, perc=@perc, spher_l=@spher_l, spher_r=@spher_r, cyl_l=@cyl_l, cyl_r=@cyl_r, axis_l=@axis_l, axis_r=@axis_r, add_l=@add_l, add_r=@add_r, dia_l=@dia_l, dia_r=@dia_r, far_pd_l=@far_pd_l, far_pd_r=@far_pd_r, near_pd_l=@near_pd_l, near_pd_r=@near_pd_r, prism_in_l=@prism_in_l, prism_in_r=@prism_in_r, prism_up_l=@prism_up_l, prism_up_r=@prism_up_r, decnt_l=@decnt_l, decnt_r=@decnt_r,lens_type_r_item_code=@lens_type_r_item_code,lens_type_l_item_code=@lens_type_l_item_code  Where      doc_ref = @DOC_REF  and branch_code=@branch_code end ; "
 
 
 
