@@ -40,7 +40,7 @@ Public Class cls_pages
                 ' The text is laid out inside the frame's bounds, so the alignments are measured
                 ' from the rounded rectangle and not from the item bounds.
                 FontGraphics.AddString(Me.Items.Item(e.Index).item("name").ToString(), MyBase.Font.FontFamily, MyBase.Font.Style, MyBase.Font.Size, BackgroundArea.GetBounds, Fmt)
-                Dim p As New Pen(New SolidBrush(Color.Black), 0.01)
+                Dim p As New Pen(Color.Black, 0.01)
                 If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                     e.Graphics.FillPath(Brushes.CornflowerBlue, BackgroundArea)
                     e.Graphics.DrawPath(p, BackgroundArea)
@@ -63,6 +63,7 @@ Public Class cls_pages
                 End If
                 p.Dispose()
                 FontGraphics.Dispose()
+                BackgroundArea.Dispose()
                 Fmt.Dispose()
                 If Not IsNothing(bmp) Then bmp.Dispose()
             End If
