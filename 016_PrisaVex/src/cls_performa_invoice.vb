@@ -102,17 +102,19 @@ Public Class cls_performa_invoice
                         ' The item's supplier code from sc_mast is written back into the row's
                         ' publisher column.
                         row.Item("publisher") = cmd.ExecuteScalar
+                        str = ""
                         Dim tran As Integer
                         ' A row that already has a trn reinserts it through identity insert, so
-                        ' the line keeps its number after the delete above.
+                        ' the line keeps its number after the delete above. A row without one
+                        ' leaves trn out and takes a new identity value.
                         If IsNull(row.Item("trn"), 0) <> 0 Then
                             str = "SET IDENTITY_INSERT [dbo].[po_po_detail] ON "
                         End If
 
-                        str &= "insert into po_po_detail (From_Doc_Ref,trn,barcode,item_cost,DOC_REF,LINE_TYPE,LOCN_CODE,ITEM_CODE,ITEM_DESCR,ITEM_UNIT,ITEM_QTY, ITEM_FACTOR,DISC_AMT,DISC_PERC,LOC_TOT_AMT,FOR_TOT_AMT,ITEM_PRICE_FOR,ITEM_PRICE,disc_amt_loc, single_price,vat_amt,comment,local_price,total_line_discount)  "
+                        str &= "insert into po_po_detail (From_Doc_Ref," & If(IsNull(row.Item("trn"), 0) <> 0, "trn,", "") & "barcode,item_cost,DOC_REF,LINE_TYPE,LOCN_CODE,ITEM_CODE,ITEM_DESCR,ITEM_UNIT,ITEM_QTY, ITEM_FACTOR,DISC_AMT,DISC_PERC,LOC_TOT_AMT,FOR_TOT_AMT,ITEM_PRICE_FOR,ITEM_PRICE,disc_amt_loc, single_price,vat_amt,comment,local_price,total_line_discount)  "
                         ' @tran_trn receives the highest trn in the whole table, not one limited
                         ' to this document.
-                        str &= "values(@From_Doc_Ref,@trn,@barcode,0,@DOC_REF,@LINE_TYPE,@LOCN_CODE,@ITEM_CODE,@ITEM_DESCR,@ITEM_UNIT,@ITEM_QTY, @factor,@DISC_AMT,@DISC_PERC,@LOC_TOT_AMT,@FOR_TOT_AMT,@ITEM_PRICE_FOR,@ITEM_PRICE,@disc_amt_loc, @LOC_TOT_AMT,@vat_amt,@comment,@local_price,@total_line_discount);set @tran_trn = (select max(trn) from  po_po_detail); "
+                        str &= "values(@From_Doc_Ref," & If(IsNull(row.Item("trn"), 0) <> 0, "@trn,", "") & "@barcode,0,@DOC_REF,@LINE_TYPE,@LOCN_CODE,@ITEM_CODE,@ITEM_DESCR,@ITEM_UNIT,@ITEM_QTY, @factor,@DISC_AMT,@DISC_PERC,@LOC_TOT_AMT,@FOR_TOT_AMT,@ITEM_PRICE_FOR,@ITEM_PRICE,@disc_amt_loc, @LOC_TOT_AMT,@vat_amt,@comment,@local_price,@total_line_discount);set @tran_trn = (select max(trn) from  po_po_detail); "
                         If IsNull(row.Item("trn"), 0) <> 0 Then
                             str &= "SET IDENTITY_INSERT [dbo].[po_po_detail] OFF "
                         End If
