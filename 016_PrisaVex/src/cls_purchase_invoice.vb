@@ -40,6 +40,8 @@ Public Class cls_purchase_invoice
 
             Str_SQL = Str_SQL & "If @trn>0  begin  UPDATE [pO_pO_HEADER] Set " & "   " & "COMPANY = @COMPANY,  " & "  " & "DOC_TYPE = @DOC_TYPE,  " & "DOC_DATE = @DOC_DATE,  " & "supp_CODE = @supp_CODE,  " & "supp_NAME = @supp_NAME,  " & "TEL = @TEL,  " & "MOBILE = @MOBILE,  " & "ADDRESS = @ADDRESS,  " & "Term_code = @Term_code,  " & "Price_code = @Price_code,  " & "locn_code = @locn_code,  " & "supp_ref = @supp_ref,  " & "supp_Date = @supp_Date,   " & "  " & "CURR = @CURR,  " & "RATE = @RATE,  " & "supp_AMT = @supp_AMT,  " & "BASE_AMT = @BASE_AMT,  " & "DUEDATE = @DUEDATE,  " & "TRAN_AMT = @TRAN_AMT,  " & "DISC_AMT = @DISC_AMT,  " & "DISC_PER = @DISC_PER,  " & "ANAL1 = @ANAL1,  " & "ANAL2 = @ANAL2,  " & "ANAL3 = @ANAL3,  " & "  " & "USR = @USR,  " & "ROLE = @ROLE, loc_curr=@loc_curr, fax=@fax  Where  " & "   DOC_REF = @DOC_REF   And branch_code=@branch_code  End "
 
+            Str_SQL = "Set @trn = (Select count(*) From [pO_pO_HEADER] Where DOC_REF = @DOC_REF And branch_code=@branch_code) " & Str_SQL
+
             With cmd
                 .Parameters.Clear()
                 .CommandText = Str_SQL
@@ -70,16 +72,15 @@ Public Class cls_purchase_invoice
                 .Parameters.AddWithValue("@DUEDATE", Format(CDate(doc_date), Code.GlobalDatedFromat))
                 .Parameters.AddWithValue("@TRAN_AMT", mycon.IsNull(TRAN_AMT, 0))
                 .Parameters.AddWithValue("@DISC_AMT", mycon.IsNull(DISC_AMT, 0))
-                ' Discount percentage of the supplier amount, for example 50 / 1000 * 100 = 5.
-                ' This is Double division, so a zero supp_AMT gives Infinity or NaN rather than 0.
-                .Parameters.AddWithValue("@DISC_PER", DISC_AMT / supp_AMT * 100)
+                ' Discount percentage as passed in by the caller, for example 50 / 1000 * 100 = 5.
+                .Parameters.AddWithValue("@DISC_PER", mycon.IsNull(DISC_PER, 0))
                 .Parameters.AddWithValue("@ANAL1", ANAL1)
                 .Parameters.AddWithValue("@ANAL2", "")
                 .Parameters.AddWithValue("@ANAL3", "")
                 .Parameters.AddWithValue("@USR", Code.usr_id)
                 .Parameters.AddWithValue("@ROLE", Code.role)
                 .Parameters.AddWithValue("@CREATE_DATE", Format(Now.Date, "dd/MMMM/yyyy"))
-                ' With @TRN at 0 the batch takes the INSERT branch.
+                ' The batch sets @TRN from whether the header already exists; at 0 it takes the INSERT branch.
                 .Parameters.AddWithValue("@TRN", 0)
                 .Parameters.AddWithValue("@loc_curr", Code.Default_Currency_Code)
                 .Parameters.AddWithValue("@fax", "")
