@@ -32,8 +32,10 @@ Public Class cls_purchase_order
                 End If
 
                 ' A header with this reference in any branch counts as existing. The UPDATE below
-                ' also filters on branch_code.
+                ' also filters on branch_code, so a reference held only by another branch stops
+                ' the batch with an error.
                 Dim str As String = "declare @counter int ;set @counter = (select count(*) from pO_pO_HEADER where doc_ref=@doc_ref);"
+                str += "if @counter>0 and not exists (select 1 from pO_pO_HEADER where doc_ref=@doc_ref and branch_code=@branch_code) begin raiserror('The document reference belongs to another branch.',16,1); return; end "
                 str += "if @counter=0  begin INSERT INTO [pO_pO_HEADER] " +
                     "(   branch_code, status, COMPANY,     DOC_REF,     DOC_TYPE,     DOC_DATE,     supp_CODE,     supp_NAME,     TEL,     MOBILE,     ADDRESS,     Term_code,     Price_code,     locn_code,     supp_ref,     supp_Date,          CURR,     RATE,     supp_AMT,     BASE_AMT,     DUEDATE,     TRAN_AMT,     DISC_AMT,     DISC_PER,     ANAL1,     ANAL2,     ANAL3,          USR,     ROLE,      loc_curr, fax ,Posted_From_Doc_Ref,deliver_method,freight_by,freight_detail)"
                 str += " VALUES (  @branch_code, @doc_status,  @COMPANY,      @DOC_REF,     @DOC_TYPE,     @DOC_DATE,     @supp_CODE,     @supp_NAME,     @TEL,     @MOBILE,     @ADDRESS,     @Term_code,     @Price_code,     @locn_code,     @supp_ref,     @supp_Date,          @CURR,     convert(decimal(20,6),@RATE),     convert(money,@supp_AMT),     convert(money,@BASE_AMT),     @DUEDATE,     convert(money,@TRAN_AMT),     convert(decimal(20,3),@DISC_AMT),     convert(decimal(20,3),@DISC_PER),     @ANAL1,     @ANAL2,     @ANAL3,          @USR,     @ROLE,      @loc_curr, @fax,@Posted_From_Doc_Ref,@deliver_method,@freight_by,@freight_detail) end "
@@ -235,10 +237,9 @@ Public Class cls_purchase_order
                         If doc_status = "P" Then
                             Dim current_stock As Double
                             current_stock = mycon.IsNull(cmd.Parameters("@current_stock").Value, 0)
-                            ' The reservation check runs only when stock is above zero. If stock
-                            ' is zero, or no sc_qty row exists for the item and location, the line
-                            ' is kept without any check.
-                            If current_stock > 0 Then
+                            ' The reservation check runs whenever a quantity is reserved. A
+                            ' missing sc_qty row for the item and location counts as zero stock.
+                            If mycon.IsNull(dr.Item("ReserveQty"), 0) > 0 Then
                                 If mycon.IsNull(dr.Item("ReserveQty"), 0) > current_stock Then
                                     MsgBox("Sorry,there is not enough stock to reserve for item code : " & dr.Item("item_code") & " and  item name " & dr.Item("Name"), Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                                     Return False
