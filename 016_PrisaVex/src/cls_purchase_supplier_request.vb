@@ -203,8 +203,8 @@ Public Class cls_purchase_supplier_request
                         ' within the same batch. A zero or null trn lets the identity column
                         ' assign a new value.
                         If mycon.IsNull(dr("trn"), 0) <> 0 Then sql = "SET IDENTITY_INSERT [dbo].[po_po_detail] ON "
-                        sql &= "insert into po_po_detail (trn,barcode,item_cost,DOC_REF,LINE_TYPE,LOCN_CODE,ITEM_CODE,ITEM_DESCR,ITEM_UNIT,ITEM_QTY, ITEM_FACTOR,DISC_AMT,DISC_PERC,LOC_TOT_AMT,FOR_TOT_AMT,ITEM_PRICE_FOR,ITEM_PRICE,disc_amt_loc, single_price,vat_amt,comment,local_price,from_doc_ref)  "
-                        sql &= "values(@trn,@barcode,0,@DOC_REF,@LINE_TYPE,@LOCN_CODE,@ITEM_CODE,@ITEM_DESCR,@ITEM_UNIT,@ITEM_QTY, @factor,@DISC_AMT,@DISC_PERC,@LOC_TOT_AMT,@FOR_TOT_AMT,@ITEM_PRICE_FOR,@ITEM_PRICE,@disc_amt_loc, @LOC_TOT_AMT,@vat_amt,@comment,@local_price,@from_doc_ref);set @tran_trn = (select max(trn) from  po_po_detail); "
+                        sql &= "insert into po_po_detail (" & If(mycon.IsNull(dr("trn"), 0) <> 0, "trn,", "") & "barcode,item_cost,DOC_REF,LINE_TYPE,LOCN_CODE,ITEM_CODE,ITEM_DESCR,ITEM_UNIT,ITEM_QTY, ITEM_FACTOR,DISC_AMT,DISC_PERC,LOC_TOT_AMT,FOR_TOT_AMT,ITEM_PRICE_FOR,ITEM_PRICE,disc_amt_loc, single_price,vat_amt,comment,local_price,from_doc_ref)  "
+                        sql &= "values(" & If(mycon.IsNull(dr("trn"), 0) <> 0, "@trn,", "") & "@barcode,0,@DOC_REF,@LINE_TYPE,@LOCN_CODE,@ITEM_CODE,@ITEM_DESCR,@ITEM_UNIT,@ITEM_QTY, @factor,@DISC_AMT,@DISC_PERC,@LOC_TOT_AMT,@FOR_TOT_AMT,@ITEM_PRICE_FOR,@ITEM_PRICE,@disc_amt_loc, @LOC_TOT_AMT,@vat_amt,@comment,@local_price,@from_doc_ref);set @tran_trn = (select max(trn) from  po_po_detail); "
                         If mycon.IsNull(dr("trn"), 0) <> 0 Then sql &= "SET IDENTITY_INSERT [dbo].[po_po_detail] OFF "
                         cmd.Parameters.Clear()
                         cmd.CommandText = sql
