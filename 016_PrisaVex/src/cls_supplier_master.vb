@@ -25,16 +25,16 @@ Public Class cls_supplier_master
             sql = "declare @counter int;set @counter = (select count(*) from cust_master where CODE=@code);"
             sql += "if @counter  = 0 begin    insert into cust_master (CODE,NAME,CON_NAME,ADDRESS,TEL,fax,EMAIL,MOBILE,Remark,CURR, city, country, Shipping,pobox,TEL2,MOBILE2,ID,crlimit,vat_ref,partyType,supplier_acc_ref,supplier_payterm,supp_group_code,modifiy_date)"
             sql += " values(@code,@name,@con_name,@address,@tel,@fax,@email,@mobile,@remark,@curr, @city, @country, @ship,@pobox,@TEL2,@MOBILE2,@ID,@crlimit,@vat_ref,N'2',@acc_ref,@payterm,@supp_group_code,getdate()) ;"
-            ' The ledger account is created only with a new supplier, under the parent from
-            ' Supplier_Acc_ref.
+            ' The ledger account is created with a new supplier, or on update when it is missing,
+            ' under the parent from Supplier_Acc_ref.
             sql += "insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@name,@parent_acc_ref,@curr) ;"
             sql += "end  "
             ' A row already marked '2' or 'Supplier' stays '2'. Any other existing party type
             ' becomes '3'.
             sql += "if @counter >0 begin update  cust_master  set NAME=@name,CON_NAME=@con_name,ADDRESS=@address,TEL=@tel,fax=@fax,EMAIL=@email ,MOBILE=@mobile,Remark=@remark,CURR=@curr,supplier_payterm=@payterm,supplier_acc_ref=@acc_ref, city=@city,country=@country,Shipping=@ship,pobox=@pobox,TEL2=@TEL2,MOBILE2=@MOBILE2,ID=@ID,crlimit=@crlimit,vat_ref=@vat_ref,modifiy_date = getdate() ,supp_group_code=@supp_group_code,partyType=case when ltrim(rtrim(isnull(convert(nvarchar(50),partyType),N''))) in (N'2',N'Supplier') then N'2' else N'3' end where CODE=@code;"
             ' On update only the account name follows the supplier name. Currency and parent are
-            ' left as first created.
-            sql += "update acc_master set acc_name=@name  where acc_ref=@acc_ref ;end "
+            ' left as first created, unless the account does not exist yet.
+            sql += "if not exists (select 1 from acc_master where acc_ref=@acc_ref) insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@name,@parent_acc_ref,@curr) else update acc_master set acc_name=@name  where acc_ref=@acc_ref ;end "
             cmd.Parameters.Clear()
             cmd.CommandText = sql
             cmd.CommandType = CommandType.Text
