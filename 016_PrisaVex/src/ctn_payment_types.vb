@@ -32,22 +32,28 @@ Public Class ctn_payment_types
         e.DrawFocusRectangle()
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
         ' The button background goes first so icon and name paint over it.
-        e.Graphics.DrawImage(My.Resources.buttoneff75x60, Textarea)
+        Using bg As Bitmap = My.Resources.buttoneff75x60
+            e.Graphics.DrawImage(bg, Textarea)
+        End Using
         If Me.Items.Count > 0 Then
             ' Items that are not DataRows get only the background.
             If TypeOf (Me.Items(e.Index)) Is DataRow Then
-                If Not IsDBNull(CType((Me.Items(e.Index)), DataRow)("img")) Then
+                If Not IsDBNull(CType((Me.Items(e.Index)), DataRow)("icon")) Then
                     ' Inset 5 px each side and 2 px at top, leaving 18 px below; a 75x60 item
                     ' gives a 65x40 icon.
                     e.Graphics.DrawImage(CType((Me.Items(e.Index)), DataRow)("icon"), New RectangleF(e.Bounds.Left + 5, e.Bounds.Top + 2, e.Bounds.Width - 10, e.Bounds.Height - 20))
                     frmt.LineAlignment = StringAlignment.Near
                     frmt.Trimming = StringTrimming.None
                     ' Drawn 15 px above the bottom, 2 points smaller than the control's font.
-                    e.Graphics.DrawString(CType((Me.Items(e.Index)), DataRow)("name"), New Font(System_Font_Name, MyBase.Font.Size - 2), New SolidBrush(Me.ForeColor), New RectangleF(e.Bounds.Left, e.Bounds.Bottom - 15, e.Bounds.Width, e.Bounds.Height), frmt)
+                    Using fnt As New Font(System_Font_Name, MyBase.Font.Size - 2), br As New SolidBrush(Me.ForeColor)
+                        e.Graphics.DrawString(CType((Me.Items(e.Index)), DataRow)("name"), fnt, br, New RectangleF(e.Bounds.Left, e.Bounds.Bottom - 15, e.Bounds.Width, e.Bounds.Height), frmt)
+                    End Using
                 Else
                     frmt.Trimming = StringTrimming.None
                     frmt.LineAlignment = StringAlignment.Center
-                    e.Graphics.DrawString(CType((Me.Items(e.Index)), DataRow)("name"), New Font(System_Font_Name, 8.25), New SolidBrush(Me.ForeColor), New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                    Using fnt As New Font(System_Font_Name, 8.25), br As New SolidBrush(Me.ForeColor)
+                        e.Graphics.DrawString(CType((Me.Items(e.Index)), DataRow)("name"), fnt, br, New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                    End Using
                 End If
             End If
 
