@@ -53,11 +53,11 @@ Public Class cust_buttons
             Return pgno
         End Get
         Set(ByVal value As Integer)
-            ' Page numbers wrap: a negative value goes to Total_Page() and a value above
-            ' Total_Page() goes to 0. With 25 rows and 12 per page, Total_Page() is 3.
+            ' Page numbers wrap: a negative value goes to the last page, Total_Page() - 1, and a
+            ' value past the last page goes to 0. With 25 rows and 12 per page, Total_Page() is 3.
             If value < 0 Then
-                value = Total_Page()
-            ElseIf value > Total_Page() Then
+                value = Math.Max(Total_Page() - 1, 0)
+            ElseIf value > Total_Page() - 1 Then
                 value = 0
             End If
             pgno = value
@@ -116,8 +116,7 @@ Public Class cust_buttons
 
     ''' <summary>
     ''' Binds the grid to the first table of dt_items and shows a page. A "rowid" column is added to
-    ''' the caller's table, so a DataSet that already has one fails on Add with a duplicate name,
-    ''' and the catch only shows the stack trace.
+    ''' the caller's table when missing; an existing one is renumbered.
     ''' </summary>
     Public Sub Set_DataSource(ByVal dt_items As DataSet, ByVal ValueMember As String, ByVal BcColor As SolidBrush, ByVal fntcolor As SolidBrush, ByVal mode As Browsmode)
         Try
@@ -126,7 +125,7 @@ Public Class cust_buttons
             ForeColor = fntcolor
             Value_Member = ValueMember
 
-            dt_items.Tables(0).Columns.Add("rowid", GetType(Integer))
+            If Not dt_items.Tables(0).Columns.Contains("rowid") Then dt_items.Tables(0).Columns.Add("rowid", GetType(Integer))
             dt_items.AcceptChanges()
             Dim i As Integer
             ' Numbers rows 0..n-1 in their current order. Paging filters on this column, so it
@@ -162,7 +161,8 @@ Public Class cust_buttons
                     ' Keeps rows from the page's first rowid onward, so page 2 with 12 per page
                     ' gives "rowid>=24". The loop below uses only the first Item_Count_Per_Page of
                     ' them.
-                    dv.Filter = "rowid>=" & Page_No * Item_Count_Per_Page
+                    Me.pgno = pgno
+                    dv.Filter = "rowid>=" & pgno * Item_Count_Per_Page
 
                     tb_page_items = CType(dv.List, DataView).ToTable()
                 End If
@@ -249,18 +249,23 @@ Public Class cust_buttons
 
     Dim backbrush As New SolidBrush(Color.White)
     Dim fontbrush As New SolidBrush(Color.Black)
+    Dim drawGen As Integer
     Public Sub Draw_Items()
         Try
             If Me.Height > 0 AndAlso Me.Width > 0 Then
                 string_format.Alignment = StringAlignment.Center
                 string_format.FormatFlags = StringFormatFlags.FitBlackBox
                 string_format.LineAlignment = StringAlignment.Center
+                If Not IsNothing(bit) Then bit.Dispose()
                 bit = New Bitmap(Me.Width, Me.Height)
+                drawGen += 1
+                Dim myGen As Integer = drawGen
                 Dim rec As New Rectangle
                 For i As Integer = 0 To Item_Count_Per_Page - 1
 
                     ' Lets queued messages, including paint and mouse input, run between cells.
                     Application.DoEvents()
+                    If myGen <> drawGen Then Exit For
 
 
                     If Not IsNothing(Group_BColor) Then
@@ -272,8 +277,10 @@ Public Class cust_buttons
                     End If
 
                     rec = Items(i).Rec
-                    Graphics.FromImage(bit).FillRectangle(backbrush, rec)
-                    Graphics.FromImage(bit).DrawRectangle(Pens.Gray, rec)
+                    Using g As Graphics = Graphics.FromImage(bit)
+                        g.FillRectangle(backbrush, rec)
+                        g.DrawRectangle(Pens.Gray, rec)
+                    End Using
 
                     If (Not Items(i).Item_Data Is Nothing) Then
                         Using gr As Graphics = Graphics.FromImage(bit)

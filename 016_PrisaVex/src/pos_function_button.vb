@@ -107,9 +107,8 @@ Public Class pos_function_button
                 BColor = BcColor
             End If
             Value_Member = ValueMember
-            ' Adding fails if the table already has a rowid column, so the same DataSet cannot be
-            ' passed twice. The Catch then reports it and dtItems keeps its previous value.
-            dt_items.Tables(0).Columns.Add("rowid", GetType(Integer))
+            ' The rowid column is added when missing; a DataSet passed again is renumbered.
+            If Not dt_items.Tables(0).Columns.Contains("rowid") Then dt_items.Tables(0).Columns.Add("rowid", GetType(Integer))
             dt_items.AcceptChanges()
             Dim i As Integer
             For Each x As DataRow In dt_items.Tables(0).Rows
@@ -119,7 +118,8 @@ Public Class pos_function_button
             Next
             dt_items.AcceptChanges()
             dtItems = dt_items
-            Load_Page(0)
+            ' New data starts on page 0, whatever page was shown before.
+            Page_No = 0
         Catch ex As Exception
             MsgBox(ex.StackTrace.ToString, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
