@@ -35,6 +35,7 @@ Public Class frmAllowanceMstr
     Sub CLEARALL()
         Dim cl As New Validation
         cl.ClearControls(Me.txtAllowCode, Me.txtAllowDesc)
+        Me.CheckBox1.Checked = False
     End Sub
 
     Sub fillgrid()
@@ -85,7 +86,7 @@ Public Class frmAllowanceMstr
                 If Me.txtAllowCode.Text.ToString().Contains("ALL") = False Then
                     Me.txtAllowCode.Text = "ALL" + Me.txtAllowCode.Text
                 End If
-                If Me.txtAllowCode.Text.ToString().Contains("DED") = False Then
+                If Me.txtAllowCode.Text.ToString().Contains("DED") = True Then
                     Me.txtAllowCode.Text = Me.txtAllowCode.Text.ToString().Replace("DED", "ALL")
                 End If
                 connect()
@@ -108,7 +109,12 @@ Public Class frmAllowanceMstr
                 ins.Parameters.AddWithValue("@COMPANY", "01")
                 ins.Parameters.AddWithValue("@allow_change_manual", CheckBox1.Checked)
 
-                ins.ExecuteNonQuery()
+                Dim iRows As Integer = ins.ExecuteNonQuery()
+                If trn = 0 And iRows <= 0 Then
+                    MsgBox("Sorry This Code Is Already In Use", "Dublicate", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
+                    Me.txtAllowCode.Focus()
+                    Exit Sub
+                End If
                 If trn = 0 Then
                     MsgBox("One Record Added Succesfully", "Add", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
                 Else
@@ -134,6 +140,8 @@ Public Class frmAllowanceMstr
 
         Catch exp As SqlClient.SqlException
             MsgBox(exp.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
+        Finally
+            conn.Close()
         End Try
     End Sub
 
@@ -210,6 +218,8 @@ Public Class frmAllowanceMstr
             conn.Close()
         Catch exp As SqlClient.SqlException
             MsgBox(exp.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
+        Finally
+            conn.Close()
         End Try
     End Sub
 
@@ -246,7 +256,10 @@ Public Class frmAllowanceMstr
         ' it already has.
         If Me.txtAllowCode.Text <> "" And trn = 0 And smode = False Then
             ' Single quotes are doubled so the code can be placed inside the SQL string literal.
-            sSql = " select code from HR_ALLO_MASTER   where code = '" & Me.txtAllowCode.Text.Replace("'", "''") & "'"
+            Dim sCode As String = Me.txtAllowCode.Text
+            If sCode.Contains("ALL") = False Then sCode = "ALL" + sCode
+            sCode = sCode.Replace("DED", "ALL")
+            sSql = " select code from HR_ALLO_MASTER   where code = '" & sCode.Replace("'", "''") & "'"
             Dim r As New Validation
             Value = r.RetuValue(sSql, "TEXT", conn)
             If Value <> "" Then
