@@ -11,12 +11,15 @@ Public Class frmBil_Report
             FRMBill_Report_help.shiftDate = CDate(Format(CDate(fromDate.Text), GlobalDatedFromat))
         End If
 
-        ' On cancel the box takes supp_code rather than keeping what was typed.
-        If FRMBill_Report_help.ShowDialog = DialogResult.OK Then
+        ' Enter in the help grid returns Yes with the row's code in supp_code; on cancel the box
+        ' keeps what was typed.
+        Dim result = FRMBill_Report_help.ShowDialog
+        If result = DialogResult.OK Then
             txtBillNo.Text = FRMBill_Report_help.DataGridView1.CurrentRow.Cells(0).Value
-        Else
+        ElseIf result = DialogResult.Yes Then
             txtBillNo.Text = supp_code
         End If
+        FRMBill_Report_help.Dispose()
     End Sub
 
     Private Sub txtPosNo_DoubleClick(sender As Object, e As EventArgs) Handles txtPosNo.DoubleClick
@@ -26,11 +29,13 @@ Public Class frmBil_Report
             FRMBill_Report_help.shiftDate = CDate(Format(CDate(fromDate.Text), GlobalDatedFromat))
         End If
 
-        If FRMBill_Report_help.ShowDialog = DialogResult.OK Then
+        Dim result = FRMBill_Report_help.ShowDialog
+        If result = DialogResult.OK Then
             txtPosNo.Text = FRMBill_Report_help.DataGridView1.CurrentRow.Cells(0).Value
-        Else
+        ElseIf result = DialogResult.Yes Then
             txtPosNo.Text = supp_code
         End If
+        FRMBill_Report_help.Dispose()
     End Sub
 
     Private Sub txtShiftNo_DoubleClick(sender As Object, e As EventArgs) Handles txtShiftNo.DoubleClick
@@ -41,11 +46,13 @@ Public Class frmBil_Report
         End If
         ' The current POS number goes to the help form along with the date.
         FRMBill_Report_help.PosNo = txtPosNo.Text
-        If FRMBill_Report_help.ShowDialog = DialogResult.OK Then
+        Dim result = FRMBill_Report_help.ShowDialog
+        If result = DialogResult.OK Then
             txtShiftNo.Text = FRMBill_Report_help.DataGridView1.CurrentRow.Cells(0).Value
-        Else
+        ElseIf result = DialogResult.Yes Then
             txtShiftNo.Text = supp_code
         End If
+        FRMBill_Report_help.Dispose()
     End Sub
 
     Private Sub txtUser_DoubleClick(sender As Object, e As EventArgs) Handles txtUser.DoubleClick
@@ -56,11 +63,13 @@ Public Class frmBil_Report
         End If
         ' The current shift number goes to the help form along with the date.
         FRMBill_Report_help.ShiftNo = txtShiftNo.Text
-        If FRMBill_Report_help.ShowDialog = DialogResult.OK Then
+        Dim result = FRMBill_Report_help.ShowDialog
+        If result = DialogResult.OK Then
             txtUser.Text = FRMBill_Report_help.DataGridView1.CurrentRow.Cells(0).Value
-        Else
+        ElseIf result = DialogResult.Yes Then
             txtUser.Text = supp_code
         End If
+        FRMBill_Report_help.Dispose()
     End Sub
 
     Private Sub txt_customer_DoubleClick(sender As Object, e As EventArgs) Handles txt_customer.DoubleClick
@@ -71,6 +80,7 @@ Public Class frmBil_Report
         Else
             FRMCus_List.Close()
         End If
+        FRMCus_List.Dispose()
     End Sub
 
     ''' <summary>
