@@ -291,7 +291,7 @@ Public Class BillTranCardList
 
     ' Handle scrollbar value changes
     Private Sub VScrollBar_Scroll(sender As Object, e As ScrollEventArgs)
-        _scrollOffset = _vScrollBar.Value
+        _scrollOffset = e.NewValue
         Invalidate()
     End Sub
 

@@ -43,6 +43,7 @@ Public Class frmBillSummaryViewer
     ''' -1 means no row is under the mouse.
     ''' </summary>
     Private _hoverRowIndex As Integer = -1
+    Private ReadOnly _footerFont As New Font("Segoe UI Semibold", 9.5, FontStyle.Bold)
 
     Public Sub New(fromDateText As String, toDateText As String, branchCode As String)
         ' Null arguments are stored as empty strings, so the service never receives Nothing.
@@ -874,7 +875,7 @@ Public Class frmBillSummaryViewer
         row.DefaultCellStyle.ForeColor = Color.FromArgb(31, 48, 67)
         row.DefaultCellStyle.SelectionBackColor = row.DefaultCellStyle.BackColor
         row.DefaultCellStyle.SelectionForeColor = row.DefaultCellStyle.ForeColor
-        row.DefaultCellStyle.Font = New Font("Segoe UI Semibold", 9.5, FontStyle.Bold)
+        row.DefaultCellStyle.Font = _footerFont
 
         If dgvFooter.Columns.Contains(ColumnAction) Then
             row.Cells(ColumnAction).Value = Nothing
@@ -986,7 +987,7 @@ Public Class frmBillSummaryViewer
 
         ' The scroll bar's range already caps Value at maxStart; clamping to the row count is a
         ' second bound.
-        Dim targetIndex = Math.Max(0, Math.Min(vSummaryScroll.Value, dgvSummary.Rows.Count - 1))
+        Dim targetIndex = Math.Max(0, Math.Min(e.NewValue, dgvSummary.Rows.Count - 1))
         Try
             dgvSummary.FirstDisplayedScrollingRowIndex = targetIndex
         Catch
