@@ -141,7 +141,7 @@ Public Class frmCarageProjectMaster_Edit
                             txtModel.Text = dr("model").ToString
                             txtColor.Text = dr("color").ToString
                             txtVehicleCustomerRef.Text = dr("customer_ref").ToString
-                            If Not IsDBNull(dr("model_year")) Then txtYear.Text = dr("model_year").ToString
+                            If Not IsDBNull(dr("model_year")) Then txtYear.Text = dr("model_year").ToString Else txtYear.Clear()
 
                             lblVehicleStatus.Text = "Existing vehicle"
                         Else
@@ -268,7 +268,7 @@ WHERE vehicle_id=@vid"
                 cmd.Parameters.AddWithValue("@vid", _vehicleId)
                 cmd.Parameters.AddWithValue("@brand", txtBrand.Text.Trim)
                 cmd.Parameters.AddWithValue("@model", txtModel.Text.Trim)
-                cmd.Parameters.AddWithValue("@year", CInt(IsNull(txtYear.Text, DBNull.Value)))
+                cmd.Parameters.AddWithValue("@year", If(String.IsNullOrWhiteSpace(txtYear.Text), CObj(DBNull.Value), CObj(CInt(txtYear.Text.Trim))))
                 cmd.Parameters.AddWithValue("@color", txtColor.Text.Trim)
                 cmd.Parameters.AddWithValue("@cust", txtVehicleCustomerRef.Text.Trim)
 
@@ -285,7 +285,7 @@ SELECT SCOPE_IDENTITY();"
                 cmd.Parameters.AddWithValue("@plate", txtPlateNo.Text.Trim)
                 cmd.Parameters.AddWithValue("@brand", txtBrand.Text.Trim)
                 cmd.Parameters.AddWithValue("@model", txtModel.Text.Trim)
-                cmd.Parameters.AddWithValue("@year", CInt(IsNull(txtYear.Text, DBNull.Value)))
+                cmd.Parameters.AddWithValue("@year", If(String.IsNullOrWhiteSpace(txtYear.Text), CObj(DBNull.Value), CObj(CInt(txtYear.Text.Trim))))
                 cmd.Parameters.AddWithValue("@color", txtColor.Text.Trim)
                 cmd.Parameters.AddWithValue("@cust", txtVehicleCustomerRef.Text.Trim)
 
