@@ -6,7 +6,7 @@ Public Class frmChooseBillNo
     ''' <summary>
     ''' When shown modally, picking any entry closes the dialog with OK.
     ''' </summary>
-    Private Sub ListBox1_SelectedValueChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedValueChanged
+    Private Sub ListBox1_SelectedValueChanged(sender As Object, e As EventArgs) Handles ListBox1.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
     End Sub
