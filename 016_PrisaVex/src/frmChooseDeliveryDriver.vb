@@ -32,6 +32,9 @@ Public Class frmChooseDeliveryDriver
     Private dtDrivers As DataTable
     Private _filterMode As DriverFilterMode = DriverFilterMode.AllDrivers
     Private _selectedDriver As DriverSelectResult
+    Private ReadOnly _buttonFont As New Font("Segoe UI Semibold", 9.5F)
+    Private ReadOnly _cellFont As New Font("Segoe UI", 10.5F)
+    Private ReadOnly _headerFont As New Font("Segoe UI", 10.5F, FontStyle.Bold)
 
     Public ReadOnly Property SelectedDriver As DriverSelectResult
         Get
@@ -41,6 +44,12 @@ Public Class frmChooseDeliveryDriver
 
     Private Sub frmChooseDeliveryDriver_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         LoadDrivers()
+    End Sub
+
+    Private Sub frmChooseDeliveryDriver_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        _buttonFont.Dispose()
+        _cellFont.Dispose()
+        _headerFont.Dispose()
     End Sub
 
     Private Sub LoadDrivers()
@@ -106,11 +115,11 @@ ORDER BY driver_en_name
             .EnableHeadersVisualStyles = False
             .ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
             .ColumnHeadersHeight = 48
-            .DefaultCellStyle.Font = New Font("Segoe UI", 10.5F)
+            .DefaultCellStyle.Font = _cellFont
             .DefaultCellStyle.SelectionBackColor = Color.FromArgb(17, 95, 156)
             .DefaultCellStyle.SelectionForeColor = Color.White
             .AlternatingRowsDefaultCellStyle.BackColor = Color.FromArgb(246, 249, 252)
-            .ColumnHeadersDefaultCellStyle.Font = New Font("Segoe UI", 10.5F, FontStyle.Bold)
+            .ColumnHeadersDefaultCellStyle.Font = _headerFont
             .ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             .RowsDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             .CellBorderStyle = DataGridViewCellBorderStyle.SingleHorizontal
@@ -245,7 +254,7 @@ ORDER BY driver_en_name
         btn.FlatStyle = FlatStyle.Flat
         btn.BackColor = backColor
         btn.ForeColor = foreColor
-        btn.Font = New Font("Segoe UI Semibold", 9.5F)
+        btn.Font = _buttonFont
         ApplyRoundedRegion(btn, 18)
     End Sub
 
