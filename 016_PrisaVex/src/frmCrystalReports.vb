@@ -358,6 +358,7 @@ Public Class frmCrystalReports
             Code.MsgBox("btnAddReport_Click failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         Finally
             btnAddReport.Enabled = True
+            ofd.Dispose()
         End Try
     End Sub
 
