@@ -102,8 +102,11 @@ Public Class frmDeductionMstr
                     txtDedCode.Text = "DED" & txtDedCode.Text
 
                 End If
-                If txtDedCode.Text.ToString.Contains("ALL") = False Then
+                If txtDedCode.Text.ToString.Contains("ALL") = True Then
                     txtDedCode.Text = txtDedCode.Text.ToString.Replace("ALL", "DED")
+                End If
+                If trn = 0 AndAlso Not ValidateData() Then
+                    Exit Sub
                 End If
                 connect()
                 Dim pvrTimeinsert As String = "HR_DEDUCT_Insert"
