@@ -156,7 +156,11 @@ Public Class frmDeliveryNote_Report
             ' In export mode the report is rendered to PDF and the viewer form is disposed without
             ' being shown.
             If Code.ExportMode Then
-                Code.ReadFully(rpt.ExportToStream(ExportFormatType.PortableDocFormat))
+                Using exportStream As System.IO.Stream = rpt.ExportToStream(ExportFormatType.PortableDocFormat)
+                    Code.ReadFully(exportStream)
+                End Using
+                rpt.Close()
+                rpt.Dispose()
                 frm.Dispose()
             Else
                 frm.CrystalReportViewer1.ReportSource = rpt
