@@ -129,7 +129,9 @@ Public Class frmAllowanceMstr
                 ' an update. trn is reset to 0 afterwards so the next save inserts.
                 If trn > 0 Then
                     Dim gr As New Validation
-                    gr.gridSELECTROW(DataGridView1, pROWTRN)
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then gr.gridSELECTROW(DataGridView1, row.Index)
+                    Next
 
 
                 End If

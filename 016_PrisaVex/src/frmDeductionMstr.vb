@@ -153,7 +153,9 @@ Public Class frmDeductionMstr
                 If trn > 0 Then
                     Dim Y As New Validation
                     ' This runs after fillgrid so the row is picked in the freshly rebound grid.
-                    Y.gridSELECTROW(DataGridView1, CInt(pROWTRN))
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then Y.gridSELECTROW(DataGridView1, row.Index)
+                    Next
 
                 End If
                 uflag = False

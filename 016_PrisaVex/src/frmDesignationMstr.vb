@@ -93,8 +93,10 @@ Public Class frmDesignationMstr
                 ' The date is sent as text in day/full month name/year form, not as a date value.
                 cmd.Parameters.AddWithValue("@CREATE_DATE", Format(Now.Date, "dd/MMMM/yyyy"))
                 cmd.Parameters.AddWithValue("@COMPANY", "01")
-                cmd.ExecuteNonQuery()
-                If trn = 0 Then
+                Dim iAffected As Integer = cmd.ExecuteNonQuery()
+                If trn = 0 And iAffected <= 0 Then
+                    MsgBox("Sorry This Code Is Already In Use", "Dublicate", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
+                ElseIf trn = 0 Then
                     MsgBox("One Record Added Succesfully", "Add", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
                 Else
                     MsgBox("Record Updated Successfully", "Update", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
@@ -106,7 +108,9 @@ Public Class frmDesignationMstr
                 ' this block.
                 If trn > 0 Then
                     Dim cls As New Validation
-                    cls.gridSELECTROW(DataGridView1, CInt(pROWTRN))
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then cls.gridSELECTROW(DataGridView1, row.Index)
+                    Next
                 End If
                 uflag = False
                 trn = 0

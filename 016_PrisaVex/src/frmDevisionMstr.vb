@@ -120,7 +120,9 @@ Public Class frmDevisionMstr
                 fillgrid()
                 If trn > 0 Then
                     Dim obj As New Validation
-                    obj.gridSELECTROW(DataGridView1, CInt(pROWTRN))
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then obj.gridSELECTROW(DataGridView1, row.Index)
+                    Next
                 End If
                 uflag = False
                 trn = 0

@@ -147,7 +147,9 @@ Public Class frmEmployeeTypeMstr
                 ' reset to 0 below.
                 If trn > 0 Then
                     Dim dd As New Validation
-                    dd.gridSELECTROW(DataGridView1, pROWTRN)
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then dd.gridSELECTROW(DataGridView1, row.Index)
+                    Next
                 End If
                 uflag = False
                 trn = 0

@@ -134,7 +134,9 @@ Public Class frmExperienceMstr
                 ' branch runs only after an update.
                 If trn > 0 Then
                     Dim val As New Validation
-                    val.gridSELECTROW(DataGridView1, pROWTRN)
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then val.gridSELECTROW(DataGridView1, row.Index)
+                    Next
                 End If
                 uflag = False
                 trn = 0

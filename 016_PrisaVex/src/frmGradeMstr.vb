@@ -136,7 +136,9 @@ Public Class frmGradeMstr
                 ' fresh data.
                 If trn > 0 Then
                     Dim SK As New Validation
-                    SK.gridSELECTROW(Me.DataGridView1, CInt(pROWTRN))
+                    For Each row As DataGridViewRow In Me.DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then SK.gridSELECTROW(Me.DataGridView1, row.Index)
+                    Next
                 End If
                 uflag = False
                 trn = 0

@@ -128,7 +128,9 @@ Public Class frmHRCalenderMstr
                 ' step.
                 If trn > 0 Then
                     Dim validate As New Validation
-                    validate.gridSELECTROW(dgvHRCalender, pROWTRN)
+                    For Each row As DataGridViewRow In dgvHRCalender.Rows
+                        If row.Cells("trn").Value = trn Then validate.gridSELECTROW(dgvHRCalender, row.Index)
+                    Next
                 End If
                 uflag = 0
                 trn = 0

@@ -157,7 +157,9 @@ Public Class frmNationaltyMstr
                 ' reset only afterwards.
                 If trn > 0 Then
                     Dim cls As New Validation
-                    cls.gridSELECTROW(DataGridView1, pROWTRN)
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then cls.gridSELECTROW(DataGridView1, row.Index)
+                    Next
                 End If
 
                 ' Return to new-record state so the next Save inserts.

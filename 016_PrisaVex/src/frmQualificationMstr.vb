@@ -145,7 +145,9 @@ Public Class frmQualificationMstr
                 fillgrid()
                 If trn > 0 Then
                     Dim dgrid As New Validation
-                    dgrid.gridSELECTROW(DataGridView1, pROWTRN)
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then dgrid.gridSELECTROW(DataGridView1, row.Index)
+                    Next
                 End If
                 uflag = False
                 trn = 0

@@ -153,7 +153,9 @@ Public Class frmReligionMstr
                 fillgrid()
                 If trn > 0 Then
                     Dim v As New Validation
-                    Call v.gridSELECTROW(DataGridView1, pROWTRN)
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then Call v.gridSELECTROW(DataGridView1, row.Index)
+                    Next
                 End If
 
                 uflag = False

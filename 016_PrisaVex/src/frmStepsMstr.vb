@@ -100,7 +100,9 @@ Public Class frmStepsMstr
                 '--------get the selected row from users privilage table
                 If trn > 0 Then
                     Dim v As New Validation
-                    v.gridSELECTROW(DataGridView1, pROWTRN)
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then v.gridSELECTROW(DataGridView1, row.Index)
+                    Next
                 End If
                 '------end get selected row
                 uflag = False
