@@ -151,9 +151,10 @@ Public Class frmDineInLayout
             Catch ex As Exception
                 Code.MsgBox("frmDineInLayout_Load: " & ex.Message, , , MsgBoxStyle.Critical)
             End Try
-            ' The first section's tables are loaded explicitly, because the handler was not
+            ' The first section's tables and background are loaded explicitly, because the handler was not
             ' attached when the combo was filled.
             LoadSectionTables(GetSelectedSectionID)
+            tblLayoutControl.SetSectionBackground(GetSectionBackgroundBytes(GetSelectedSectionID))
 
         Catch ex As Exception
             Code.MsgBox("frmDineInLayout_Load: " & ex.Message, , , MsgBoxStyle.Critical)
@@ -168,6 +169,7 @@ Public Class frmDineInLayout
     Private Sub ucLayout_TableDoubleClicked(tableInfo As RestaurantTableMaster)
         Try
             If tableInfo Is Nothing Then Return
+            Dim original As RestaurantTableMaster = tableInfo
 
             Dim frm As New frmTableDetails()
             frm.LoadForEdit(tableInfo)
@@ -175,10 +177,12 @@ Public Class frmDineInLayout
             frm.SetSelectedIconByKey(tableInfo.iconKey)
             Dim dr As DialogResult = frm.ShowDialog(Me)
             tableInfo = frm.ResultTable
+            frm.Dispose()
             If dr = DialogResult.OK Then
 
-                ' The match is by tableID, so the entry changed is the first with the same ID.
-                Dim lst = currentSetionTables.FirstOrDefault(Function(x) x.tableID = tableInfo.tableID)
+                ' The match is by the clicked instance, and by tableID only for saved tables.
+                Dim lst = currentSetionTables.FirstOrDefault(Function(x) x Is original)
+                If lst Is Nothing AndAlso tableInfo.tableID > 0 Then lst = currentSetionTables.FirstOrDefault(Function(x) x.tableID = tableInfo.tableID)
                 If lst IsNot Nothing Then
                     lst.tableCode = tableInfo.tableCode
                     lst.tableEnName = tableInfo.tableEnName
@@ -429,7 +433,7 @@ WHERE m.sectionID = @id;", cn)
                 Code.MsgBox("Select a section.", , , MsgBoxStyle.Exclamation)
                 Return
             End If
-            Dim frm As New frmTableDetails()
+            Using frm As New frmTableDetails()
             frm.LoadIconsFromTableIconResource()
             frm.LoadForNew(sectionID)
 ' On a duplicate code the same form instance is shown again, until the user cancels or enters a
@@ -454,6 +458,7 @@ Loop1:
                 currentSetionTables.Add(newTable)
                 RedrawTables()
             End If
+            End Using
         Catch ex As Exception
             Code.MsgBox("Button1_AddTable_Click: " & ex.Message, , , MsgBoxStyle.Critical)
         End Try
@@ -595,8 +600,9 @@ WHERE tableID=@tableID AND sectionID=@sectionID;", cn, tr)
             End If
 
             tblLayoutControl.RemoveSelected()
-            ' Reloading brings the layout back in line with the database after the delete.
-            LoadSectionTables(CInt(cmbSectionMaster.SelectedValue))
+            ' Only the deleted tables leave the list, so unsaved tables and edits stay.
+            currentSetionTables.RemoveAll(Function(x) selected.Contains(x))
+            RedrawTables()
 
         Catch ex As Exception
             Code.MsgBox("btnDeleteTables_Click: " & ex.Message, , , MsgBoxStyle.Critical)
@@ -630,6 +636,9 @@ WHERE tableID=@tableID AND sectionID=@sectionID;", cn, tr)
                             ' NULL rather than 0.
                             Dim reqVal As Object = If(t.requestGuestCount.HasValue,
                                                     CType(t.requestGuestCount.Value, Object),
+                                                    CType(DBNull.Value, Object))
+                            Dim seatsVal As Object = If(t.seatsCount.HasValue,
+                                                    CType(t.seatsCount.Value, Object),
                                                     CType(DBNull.Value, Object))
 
                             If t.tableID <= 0 Then
@@ -679,7 +688,7 @@ VALUES
                                     cmd.Parameters.Add("@tableCode", SqlDbType.NVarChar, 50).Value = If(t.tableCode, "").ToString.Trim()
                                     cmd.Parameters.Add("@tableEnName", SqlDbType.NVarChar, 200).Value = If(t.tableEnName, "").ToString.Trim()
                                     cmd.Parameters.Add("@tableArName", SqlDbType.NVarChar, 200).Value = If(t.tableArName, "").ToString.Trim()
-                                    cmd.Parameters.Add("@seatsCount", SqlDbType.Int).Value = t.seatsCount
+                                    cmd.Parameters.Add("@seatsCount", SqlDbType.Int).Value = seatsVal
 
                                     Dim p1 = cmd.Parameters.Add("@requestGuestCount", SqlDbType.Int)
                                     p1.Value = reqVal
@@ -740,7 +749,7 @@ WHERE tableID = @tableID
                                     cmd.Parameters.Add("@tableCode", SqlDbType.NVarChar, 50).Value = If(t.tableCode, "").ToString.Trim()
                                     cmd.Parameters.Add("@tableEnName", SqlDbType.NVarChar, 200).Value = If(t.tableEnName, "").ToString.Trim()
                                     cmd.Parameters.Add("@tableArName", SqlDbType.NVarChar, 200).Value = If(t.tableArName, "").ToString.Trim()
-                                    cmd.Parameters.Add("@seatsCount", SqlDbType.Int).Value = t.seatsCount
+                                    cmd.Parameters.Add("@seatsCount", SqlDbType.Int).Value = seatsVal
 
                                     Dim p2 = cmd.Parameters.Add("@requestGuestCount", SqlDbType.Int)
                                     p2.Value = reqVal
