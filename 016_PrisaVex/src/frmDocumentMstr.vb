@@ -58,6 +58,7 @@ Public Class frmDocumentMstr
             DataGridView1.Columns(2).Visible = False
 
         Catch ex As SqlException
+            If conn IsNot Nothing Then conn.Close()
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
 
         End Try
@@ -107,7 +108,9 @@ Public Class frmDocumentMstr
                 ' step. After an update, the edited row is selected again in the reloaded grid.
                 If trn > 0 Then
                     Dim b As New Validation
-                    Call b.gridSELECTROW(DataGridView1, pROWTRN)
+                    For Each row As DataGridViewRow In DataGridView1.Rows
+                        If row.Cells("trn").Value = trn Then Call b.gridSELECTROW(DataGridView1, row.Index)
+                    Next
                 End If
                 ' These resets must come after the message and reselect steps above, which both
                 ' read trn.
@@ -117,6 +120,7 @@ Public Class frmDocumentMstr
                 change = False
             End If
         Catch ex As SqlException
+            If conn IsNot Nothing Then conn.Close()
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
         End Try
     End Sub
