@@ -515,7 +515,7 @@ Partial Class frmEmployeeMstr
         '
         Me.txt_iban.BackColor = System.Drawing.SystemColors.ControlLightLight
         Me.txt_iban.Location = New System.Drawing.Point(447, 25)
-        Me.txt_iban.MaxLength = 12
+        Me.txt_iban.MaxLength = 34
         Me.txt_iban.Name = "txt_iban"
         Me.txt_iban.Size = New System.Drawing.Size(325, 20)
         Me.txt_iban.TabIndex = 1
