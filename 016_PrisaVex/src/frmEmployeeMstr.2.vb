@@ -180,40 +180,39 @@ Partial Public Class frmEmployeeMstr
                     txt_emp_code.Text = drh.Item("emp_no")
                     txt_first_name.Text = drh.Item("FNAME")
                     txt_full_name.Text = drh.Item("FULLNAME")
-                    ' Only LNAME, WorkingHr and FIX_OT go through mycon.IsNull. A DBNull in any
-                    ' other column raises here, and the Catch then leaves the remaining controls
-                    ' unfilled.
+                    ' Columns shown as text go through mycon.IsNull, so a DBNull there shows as
+                    ' empty instead of raising.
                     txt_last_name.Text = mycon.IsNull(drh.Item("LNAME"), "")
-                    txt_emp_id.Text = drh.Item("CPR")
-                    cmb_category.Text = drh.Item("EMP_CAT")
-                    cmb_status.Text = drh.Item("EMP_STAT")
-                    cmb_gender.Text = drh.Item("GENDER")
+                    txt_emp_id.Text = mycon.IsNull(drh.Item("CPR"), "")
+                    cmb_category.Text = mycon.IsNull(drh.Item("EMP_CAT"), "")
+                    cmb_status.Text = mycon.IsNull(drh.Item("EMP_STAT"), "")
+                    cmb_gender.Text = mycon.IsNull(drh.Item("GENDER"), "")
                     cmb_nationality.SelectedValue = drh.Item("NATI")
-                    dt_birth.Text = drh.Item("BIRTH_DATE")
-                    dt_join.Text = drh.Item("JOIN_DATE")
+                    dt_birth.Text = mycon.IsNull(drh.Item("BIRTH_DATE"), "")
+                    dt_join.Text = mycon.IsNull(drh.Item("JOIN_DATE"), "")
                     cmb_locations.SelectedValue = drh.Item("LOCATION")
-                    cmb_designation.Text = drh.Item("DESG")
+                    cmb_designation.Text = mycon.IsNull(drh.Item("DESG"), "")
                     cmb_employee_type.SelectedValue = drh.Item("EMP_TYPE")
-                    txt_bank_name.Text = drh.Item("BANK_CODE")
-                    txt_basic_salary.Text = Currency(CDec(drh.Item("BASIC_SAL")), False)
+                    txt_bank_name.Text = mycon.IsNull(drh.Item("BANK_CODE"), "")
+                    txt_basic_salary.Text = Currency(CDec(mycon.IsNull(drh.Item("BASIC_SAL"), 0)), False)
                     cmb_department.SelectedValue = drh.Item("DEPT_CODE")
                     cmb_division.SelectedValue = drh.Item("devi_code")
-                    cmb_active.Text = drh.Item("Emp_Status")
-                    txtArea.Text = drh.Item("Area")
-                    txtBlock.Text = drh.Item("Block")
-                    txtAvenue.Text = drh.Item("Avenue")
-                    txtBuilNo.Text = drh.Item("Buidling")
-                    txtFlatNo.Text = drh.Item("Flat")
-                    txtPh.Text = drh.Item("TEL")
-                    txtMob1.Text = drh.Item("Mobile")
-                    txtEmail1.Text = drh.Item("email")
-                    txtAddress1.Text = drh.Item("Address1")
-                    txtAddress2.Text = drh.Item("Address2")
-                    txtMob2.Text = drh.Item("Mobile2")
-                    txtEmail2.Text = drh.Item("email2")
-                    txtFax1.Text = drh.Item("Fax1")
-                    txtFax2.Text = drh.Item("Fax2")
-                    txt_iban.Text = drh.Item("iban")
+                    cmb_active.Text = mycon.IsNull(drh.Item("Emp_Status"), "")
+                    txtArea.Text = mycon.IsNull(drh.Item("Area"), "")
+                    txtBlock.Text = mycon.IsNull(drh.Item("Block"), "")
+                    txtAvenue.Text = mycon.IsNull(drh.Item("Avenue"), "")
+                    txtBuilNo.Text = mycon.IsNull(drh.Item("Buidling"), "")
+                    txtFlatNo.Text = mycon.IsNull(drh.Item("Flat"), "")
+                    txtPh.Text = mycon.IsNull(drh.Item("TEL"), "")
+                    txtMob1.Text = mycon.IsNull(drh.Item("Mobile"), "")
+                    txtEmail1.Text = mycon.IsNull(drh.Item("email"), "")
+                    txtAddress1.Text = mycon.IsNull(drh.Item("Address1"), "")
+                    txtAddress2.Text = mycon.IsNull(drh.Item("Address2"), "")
+                    txtMob2.Text = mycon.IsNull(drh.Item("Mobile2"), "")
+                    txtEmail2.Text = mycon.IsNull(drh.Item("email2"), "")
+                    txtFax1.Text = mycon.IsNull(drh.Item("Fax1"), "")
+                    txtFax2.Text = mycon.IsNull(drh.Item("Fax2"), "")
+                    txt_iban.Text = mycon.IsNull(drh.Item("iban"), "")
                     txtWorkingHr.Text = mycon.IsNull(drh.Item("WorkingHr"), 0)
                     txtFixedOTHr.Text = mycon.IsNull(drh.Item("FIX_OT"), 0)
                     cmb_acc_ref.SelectedValue = drh.Item("acc_ref")
@@ -463,9 +462,10 @@ Partial Public Class frmEmployeeMstr
                 cmd.Parameters.AddWithValue("@trn", Selected_Qualification_Trn)
                 cmd.ExecuteNonQuery()
 
-                conn.Close()
             Catch ex As SqlException
                 Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
+            Finally
+                If Not IsNothing(conn) Then conn.Close()
             End Try
         End If
     End Sub
@@ -490,9 +490,10 @@ Partial Public Class frmEmployeeMstr
                 cmd.Parameters.AddWithValue("@trn", Selected_Dependant_trn)
                 cmd.ExecuteNonQuery()
 
-                conn.Close()
             Catch ex As SqlException
                 Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
+            Finally
+                If Not IsNothing(conn) Then conn.Close()
             End Try
         End If
     End Sub

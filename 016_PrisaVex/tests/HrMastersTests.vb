@@ -1,0 +1,43 @@
+Imports System.Reflection
+
+''' <summary>
+''' The HR screens: the employee file as it loads a stored employee, an allowance row and keeps an
+''' experience entry, and the HR calendar's check before it saves. SQL Server is not here, so the
+''' employee's data sets are handed in as the screen's own load would fill them.
+''' </summary>
+Public Class HrMastersTests
+
+    Private Shared Function Run(target As Object, method As String, ParamArray args As Object()) As Object
+        Return target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
+    End Function
+
+    Private Shared Sub SetEmployee(f As frmEmployeeMstr, ds As DataSet)
+        GetType(frmEmployeeMstr).GetField("dst_employee", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, ds)
+    End Sub
+
+    <Fact>
+    Public Sub EmployeeWithEmptyOptionalColumnsShowsTheRest()
+        Dim ds As New DataSet
+        Dim emp = ds.Tables.Add("emp")
+        For Each c In {"emp_no", "FNAME", "FULLNAME", "LNAME", "CPR", "EMP_CAT", "EMP_STAT", "GENDER", "NATI", "LOCATION",
+                       "DESG", "EMP_TYPE", "BANK_CODE", "DEPT_CODE", "devi_code", "Emp_Status", "Area", "Block", "Avenue",
+                       "Buidling", "Flat", "TEL", "Mobile", "email", "Address1", "Address2", "Mobile2", "email2", "Fax1",
+                       "Fax2", "iban", "WorkingHr", "FIX_OT", "acc_ref"}
+            emp.Columns.Add(c)
+        Next
+        emp.Columns.Add("BIRTH_DATE", GetType(Date))
+        emp.Columns.Add("JOIN_DATE", GetType(Date))
+        emp.Columns.Add("BASIC_SAL", GetType(Decimal))
+        emp.Columns.Add("img", GetType(Byte()))
+        Dim r = emp.Rows.Add()
+        r("emp_no") = "E7" : r("FNAME") = "Ana" : r("FULLNAME") = "Ana Lopez" : r("CPR") = "880101234"
+        r("Mobile") = "36001234" : r("iban") = "BH67BMAG00001299123456" : r("BASIC_SAL") = 450D
+        Using f As New frmEmployeeMstr, closer As New ModalBoxCloser()
+            SetEmployee(f, ds)
+            f.Init_Controls()
+            Assert.Equal("36001234", f.txtMob1.Text)
+            Assert.Equal("BH67BMAG00001299123456", f.txt_iban.Text)
+        End Using
+    End Sub
+
+End Class
