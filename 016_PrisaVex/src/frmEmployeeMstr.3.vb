@@ -103,9 +103,12 @@ Partial Public Class frmEmployeeMstr
 
                 Dim br1 As New BinaryReader(fs1)
                 Dim photo1() As Byte
-                ReDim photo1(fs1.Length)
-                br1.Read(photo1, 0, fs1.Length)
-                fs1.Close()
+                Try
+                    ReDim photo1(fs1.Length - 1)
+                    br1.Read(photo1, 0, fs1.Length)
+                Finally
+                    fs1.Close()
+                End Try
 
                 Command1.Parameters.AddWithValue("@img", photo1)
                 Command1.Parameters.AddWithValue("@EMP_NO", Me.txt_emp_code.Text)
@@ -117,6 +120,8 @@ Partial Public Class frmEmployeeMstr
             Catch myerror As SqlException
                 MsgBox(myerror.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
                 Exit Sub
+            Finally
+                If conn IsNot Nothing Then conn.Close()
             End Try
         End If
 
@@ -138,7 +143,7 @@ Partial Public Class frmEmployeeMstr
 
                 Dim br1 As New BinaryReader(fs1)
                 Dim photo1() As Byte
-                ReDim photo1(fs1.Length)
+                ReDim photo1(fs1.Length - 1)
                 br1.Read(photo1, 0, fs1.Length)
                 fs1.Close()
 
