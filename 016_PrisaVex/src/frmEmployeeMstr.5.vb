@@ -37,7 +37,9 @@ Partial Public Class frmEmployeeMstr
                     ' A file larger than max_image_size bytes is refused before any image is
                     ' loaded. A file exactly at the limit is accepted.
                     If fi.Length <= max_image_size Then
-                        PicEmployee.Image = Image.FromFile(OpenFileEmpPic.FileName)
+                        Dim old_img As Image = PicEmployee.Image
+                        PicEmployee.Image = Image.FromStream(New MemoryStream(System.IO.File.ReadAllBytes(OpenFileEmpPic.FileName)))
+                        If old_img IsNot Nothing Then old_img.Dispose()
                     Else
                         ' max_image_size is in bytes and the division gives a Double. 102400 shows
                         ' "100 KB" and 150000 shows "146.484375 KB".
@@ -56,7 +58,9 @@ Partial Public Class frmEmployeeMstr
 
     End Sub
     Private Sub cmdPicEmpReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPicEmpReset.Click
+        Dim old_img As Image = PicEmployee.Image
         PicEmployee.Image = Nothing
+        If old_img IsNot Nothing Then old_img.Dispose()
 
     End Sub
     Private Sub cmdPicQualBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPicQualBrowse.Click
@@ -66,7 +70,7 @@ Partial Public Class frmEmployeeMstr
                 If OpenFileEmpPic.FileName <> "" Then
                     Dim fi As New System.IO.FileInfo(OpenFileEmpPic.FileName)
                     If fi.Length <= max_image_size Then
-                        PicQual.Image = Image.FromFile(OpenFileEmpPic.FileName)
+                        PicQual.Image = Image.FromStream(New MemoryStream(System.IO.File.ReadAllBytes(OpenFileEmpPic.FileName)))
                     Else
                         Code.MsgBox("Can not upload file more than " & (max_image_size / 1024) & " KB", , , MsgBoxStyle.Exclamation)
                         Exit Sub
@@ -89,7 +93,7 @@ Partial Public Class frmEmployeeMstr
                     Dim fi As New System.IO.FileInfo(OpenFileEmpPic.FileName)
                     If fi.Length <= max_image_size Then
 
-                        PicExper.Image = Image.FromFile(OpenFileEmpPic.FileName)
+                        PicExper.Image = Image.FromStream(New MemoryStream(System.IO.File.ReadAllBytes(OpenFileEmpPic.FileName)))
                     Else
                         Code.MsgBox("Can not upload file more than " & (max_image_size / 1024) & " KB", , , MsgBoxStyle.Exclamation)
                         Exit Sub
@@ -109,7 +113,7 @@ Partial Public Class frmEmployeeMstr
                     Dim fi As New System.IO.FileInfo(OpenFileEmpPic.FileName)
                     If fi.Length <= max_image_size Then
 
-                        PicDocument.Image = Image.FromFile(OpenFileEmpPic.FileName)
+                        PicDocument.Image = Image.FromStream(New MemoryStream(System.IO.File.ReadAllBytes(OpenFileEmpPic.FileName)))
                     Else
                         Code.MsgBox("Can not upload file more than " & (max_image_size / 1024) & " KB", , , MsgBoxStyle.Exclamation)
                         Exit Sub
@@ -146,6 +150,7 @@ Partial Public Class frmEmployeeMstr
     Private Sub dgvDependent_DoubleClick(sender As Object, e As System.EventArgs) Handles dgvDependent.DoubleClick
         ' Clearing first resets the trn and every field, so no value from the previously loaded
         ' dependant survives.
+        If IsNothing(dgvDependent.CurrentRow) Then Exit Sub
         Clear_Dependant()
         Selected_Dependant_trn = dgvDependent.Rows(dgvDependent.CurrentRow.Index).Cells("trn").Value
         txtDepdFName.Text = dgvDependent.Rows(dgvDependent.CurrentRow.Index).Cells("Fname").Value
@@ -264,8 +269,8 @@ Partial Public Class frmEmployeeMstr
             cmbType.Text = mycon.IsNull(selected_row.Cells("AllowType").Value, "")
             cmbFrequency.Text = mycon.IsNull(selected_row.Cells("Frequency").Value, "")
             cmbAllowActivate.Text = mycon.IsNull(selected_row.Cells("Active").Value, "")
-            dtpADStart.Value = mycon.IsNull(selected_row.Cells("StartDate").Value, "")
-            dtpADEnding.Value = mycon.IsNull(selected_row.Cells("EndDate").Value, "")
+            dtpADStart.Value = mycon.IsNull(selected_row.Cells("StartDate").Value, dtpADStart.Value)
+            dtpADEnding.Value = mycon.IsNull(selected_row.Cells("EndDate").Value, dtpADEnding.Value)
             cmb_allow_ded.SelectedValue = mycon.IsNull(selected_row.Cells("Code").Value, "")
             txt_allo_descr.Text = mycon.IsNull(selected_row.Cells("descr").Value, "")
             txt_allo_amt.Text = mycon.IsNull(selected_row.Cells("amt").Value, 0)
@@ -291,7 +296,7 @@ Partial Public Class frmEmployeeMstr
                 If OpenFileEmpPic.FileName <> "" Then
                     Dim fi As New System.IO.FileInfo(OpenFileEmpPic.FileName)
                     If fi.Length <= max_image_size Then
-                        PicDependent.Image = Image.FromFile(OpenFileEmpPic.FileName)
+                        PicDependent.Image = Image.FromStream(New MemoryStream(System.IO.File.ReadAllBytes(OpenFileEmpPic.FileName)))
                     Else
                         Code.MsgBox("Can not upload file more than " & (max_image_size / 1024) & " KB", , , MsgBoxStyle.Exclamation)
                         Exit Sub
@@ -437,46 +442,51 @@ Partial Public Class frmEmployeeMstr
     ''' </summary>
     Private Sub ZoomEmpPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomEmpPic.Click
         If PicEmployee.Image IsNot Nothing Then
-            Dim zoomfrm As New Pic_brows
-            zoomfrm.PicBoxToZoom.Image = PicEmployee.Image
-            zoomfrm.ShowDialog()
+            Using zoomfrm As New Pic_brows
+                zoomfrm.PicBoxToZoom.Image = PicEmployee.Image
+                zoomfrm.ShowDialog()
+            End Using
         End If
     End Sub
 
     Private Sub ZoomDependPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomDependPic.Click
         If PicDependent.Image IsNot Nothing Then
-            Dim zoomfrm As New Pic_brows
-            zoomfrm.PicBoxToZoom.Image = PicDependent.Image
-            zoomfrm.ShowDialog()
+            Using zoomfrm As New Pic_brows
+                zoomfrm.PicBoxToZoom.Image = PicDependent.Image
+                zoomfrm.ShowDialog()
+            End Using
         End If
     End Sub
 
     Private Sub ZoomQualPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomQualPic.Click
         If PicQual.Image IsNot Nothing Then
-            Dim zoomfrm As New Pic_brows
-            zoomfrm.PicBoxToZoom.Image = PicQual.Image
-            zoomfrm.ShowDialog()
+            Using zoomfrm As New Pic_brows
+                zoomfrm.PicBoxToZoom.Image = PicQual.Image
+                zoomfrm.ShowDialog()
+            End Using
         End If
     End Sub
 
     Private Sub ZoomExprPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomExprPic.Click
         If PicExper.Image IsNot Nothing Then
-            Dim zoomfrm As New Pic_brows
-            zoomfrm.PicBoxToZoom.Image = PicExper.Image
-            zoomfrm.ShowDialog()
+            Using zoomfrm As New Pic_brows
+                zoomfrm.PicBoxToZoom.Image = PicExper.Image
+                zoomfrm.ShowDialog()
+            End Using
         End If
     End Sub
 
     Private Sub ZoomDocPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomDocPic.Click
         If PicDocument.Image IsNot Nothing Then
-            Dim zoomfrm As New Pic_brows
-            zoomfrm.PicBoxToZoom.Image = PicDocument.Image
-            zoomfrm.ShowDialog()
+            Using zoomfrm As New Pic_brows
+                zoomfrm.PicBoxToZoom.Image = PicDocument.Image
+                zoomfrm.ShowDialog()
+            End Using
         End If
     End Sub
 
     Private Sub txtDMName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDMName.TextChanged
-        If txtDepdFName.Text <> "" And txtDMName.Text <> "" Then
+        If txtDepdFName.Text <> "" Then
             txtDFullName.Text = txtDepdFName.Text & " " & txtDMName.Text & " " & txtDLName.Text
         Else
             txtDFullName.Text = ""
@@ -626,7 +636,7 @@ Partial Public Class frmEmployeeMstr
             If Not IsNothing(PicDependent.Image) Then
                 Dim m As New MemoryStream()
                 PicDependent.Image.Save(m, PicDependent.Image.RawFormat)
-                selected_row("img") = m.GetBuffer()
+                selected_row("img") = m.ToArray()
                 m.Close()
                 m.Dispose()
             Else

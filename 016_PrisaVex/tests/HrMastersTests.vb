@@ -40,4 +40,30 @@ Public Class HrMastersTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub OpenEndedAllowanceLoadsIntoTheForm()
+        Dim master As New DataSet
+        For Each name In {"HR_ALLO_MASTER", "HR_DEDUCT_MASTER"}
+            master.Tables.Add(name).Columns.Add("code")
+            master.Tables(name).Columns.Add("name")
+        Next
+        master.Tables("HR_ALLO_MASTER").Rows.Add("ALLHRA", "HOUSING")
+        Dim t As New DataTable
+        For Each c In {"trn", "AllowType", "Frequency", "Active", "Code", "descr", "amt"}
+            t.Columns.Add(c)
+        Next
+        t.Columns.Add("StartDate", GetType(Date))
+        t.Columns.Add("EndDate", GetType(Date))
+        t.Rows.Add("1", "ALLOWANCE", "Monthly", "Active", "ALLHRA", "HOUSING", "120", New Date(2024, 1, 1))
+        Using f As New frmEmployeeMstr, closer As New ModalBoxCloser()
+            GetType(frmEmployeeMstr).GetField("dst_master", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, master)
+            f.dgvAllowance.BindingContext = New Windows.Forms.BindingContext()
+            f.dgvAllowance.DataSource = t
+            f.dgvAllowance.CurrentCell = f.dgvAllowance.Rows(0).Cells("descr")
+            Run(f, "dgvAllowance_DoubleClick", f, EventArgs.Empty)
+            Assert.Equal(New Date(2024, 1, 1), f.dtpADStart.Value.Date)
+            Assert.Equal("HOUSING", f.txt_allo_descr.Text)
+        End Using
+    End Sub
+
 End Class
