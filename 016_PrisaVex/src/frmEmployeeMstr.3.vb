@@ -277,8 +277,8 @@ Partial Public Class frmEmployeeMstr
             txtLeaveReason.Text = mycon.IsNull(row.Cells("LEAVE_R").Value, "")
             txtDesigPrev.Text = mycon.IsNull(row.Cells("DESG").Value, "")
             ' A NULL start or end date shows as the current date and time.
-            dtpADStart.Value = mycon.IsNull(row.Cells("DATEFROM").Value, Now)
-            dtpADEnding.Value = mycon.IsNull(row.Cells("DATETO").Value, Now)
+            dtpFromDate.Value = mycon.IsNull(row.Cells("DATEFROM").Value, Now)
+            dtpToDate.Value = mycon.IsNull(row.Cells("DATETO").Value, Now)
 
             Dim img_ As Object = row.Cells("img").Value
 

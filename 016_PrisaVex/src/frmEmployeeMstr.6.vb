@@ -84,7 +84,7 @@ Partial Public Class frmEmployeeMstr
                 ' The image is encoded in its own RawFormat, so the stored bytes keep the format
                 ' the image was loaded in.
                 PicQual.Image.Save(ms, PicQual.Image.RawFormat)
-                r("img") = ms.GetBuffer
+                r("img") = ms.ToArray
                 ms.Close()
                 ms.Dispose()
             Else
@@ -138,10 +138,8 @@ Partial Public Class frmEmployeeMstr
         txtWorkNature.Text = ""
         txtLeaveReason.Text = ""
         txtDesigPrev.Text = ""
-        ' dtpADStart and dtpADEnding are the same pickers Clear_Allowance resets, so clearing
-        ' either tab also resets those dates on the other.
-        dtpADStart.Value = Now()
-        dtpADEnding.Value = Now()
+        dtpFromDate.Value = Now()
+        dtpToDate.Value = Now()
         PicExper.Image = Nothing
     End Sub
     Private Sub Button7_Click(sender As Object, e As EventArgs) Handles btn_clear_exp.Click
@@ -178,8 +176,8 @@ Partial Public Class frmEmployeeMstr
             r("code") = mycon.IsNull(txtExper.Text, "")
             r("Company") = txtCompany.Text
 
-            r("DATEFROM") = Format(dtpADStart.Value, GlobalDatedFromat)
-            r("DATETO") = Format(dtpFromDate.Value, GlobalDatedFromat)
+            r("DATEFROM") = Format(dtpFromDate.Value, GlobalDatedFromat)
+            r("DATETO") = Format(dtpToDate.Value, GlobalDatedFromat)
             r("COUNTRY") = mycon.IsNull(txtCountry.Text, "")
 
             r("DESG") = mycon.IsNull(txtDesigPrev.Text, "")
@@ -192,7 +190,7 @@ Partial Public Class frmEmployeeMstr
             If Not IsNothing(PicExper.Image) Then
                 Dim ms As New MemoryStream
                 PicExper.Image.Save(ms, PicExper.Image.RawFormat)
-                r("img") = ms.GetBuffer
+                r("img") = ms.ToArray
                 ms.Close()
                 ms.Dispose()
             Else
@@ -298,7 +296,7 @@ Partial Public Class frmEmployeeMstr
             If Not IsNothing(PicDocument.Image) Then
                 Dim ms As New MemoryStream
                 PicDocument.Image.Save(ms, PicDocument.Image.RawFormat)
-                r("img") = ms.GetBuffer
+                r("img") = ms.ToArray
                 ms.Close()
                 ms.Dispose()
             Else
@@ -543,9 +541,10 @@ Partial Public Class frmEmployeeMstr
             Dim r As DataRow
             If rw.Length > 0 Then
                 r = rw(0)
-                ' Selectd_Allow_Trn is not reset after removal, so pressing remove again finds no
-                ' row and does nothing.
+                ' Selectd_Allow_Trn is reset after removal, so the next save adds a new row and
+                ' pressing remove again does nothing.
                 dst_employee.Tables("HR_AlloDed_TRAN").Rows.Remove(r)
+                Selectd_Allow_Trn = 0
                 dst_employee.AcceptChanges()
                 dgvAllowance.DataSource = dst_employee
                 dgvAllowance.DataMember = "HR_AlloDed_TRAN"

@@ -66,4 +66,23 @@ Public Class HrMastersTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ExperienceEntryKeepsTheDatesPickedOnItsTab()
+        Dim ds As New DataSet
+        Dim t = ds.Tables.Add("hr_exper_tran")
+        For Each c In {"Emp_No", "code", "Company", "DATEFROM", "DATETO", "COUNTRY", "DESG", "WORK_N", "LEAVE_R"}
+            t.Columns.Add(c)
+        Next
+        t.Columns.Add("trn", GetType(Integer))
+        t.Columns.Add("img", GetType(Byte()))
+        Using f As New frmEmployeeMstr, closer As New ModalBoxCloser()
+            SetEmployee(f, ds)
+            f.dtpFromDate.Value = New Date(2015, 2, 1)
+            f.dtpToDate.Value = New Date(2019, 8, 31)
+            Run(f, "btn_save_exp_Click", f, EventArgs.Empty)
+            Assert.Equal(Format(New Date(2015, 2, 1), GlobalDatedFromat), t.Rows(0)("DATEFROM"))
+            Assert.Equal(Format(New Date(2019, 8, 31), GlobalDatedFromat), t.Rows(0)("DATETO"))
+        End Using
+    End Sub
+
 End Class
