@@ -5,8 +5,8 @@ Partial Public Class frmEmployeeMstr
     Inherits MyFrmStyle
 
     ''' <summary>
-    ''' Returns True only when salary slips exist for emp_no; on an exception it shows the error and
-    ''' falls through to the default False, so the caller treats the employee as unused.
+    ''' Returns True when salary slips exist for emp_no; on an exception it shows the error and
+    ''' returns True, so the caller does not treat an unchecked employee as unused.
     ''' </summary>
     Public Function CheckUsed_Employee(ByVal emp_no As String) As Boolean
         Try
@@ -45,6 +45,7 @@ Partial Public Class frmEmployeeMstr
             End If
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
+            Return True
         End Try
     End Function
 
