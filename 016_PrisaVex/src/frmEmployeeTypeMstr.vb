@@ -133,7 +133,13 @@ Public Class frmEmployeeTypeMstr
                 cmd6.Parameters.AddWithValue("@CREATE_DATE", Format(Now.Date, "dd/MMMM/yyyy"))
                 cmd6.Parameters.AddWithValue("@COMPANY", "01")
 
-                cmd6.ExecuteNonQuery()
+                Dim affected As Integer = cmd6.ExecuteNonQuery()
+                If trn = 0 And affected <= 0 Then
+                    conn.Close()
+                    MsgBox("Sorry This Code Is Already In Use", "Dublicate", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
+                    txtETypeCode.Focus()
+                    Exit Sub
+                End If
                 If trn = 0 Then
                     MsgBox("One Record Added Succesfully", "Add", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
                 Else
@@ -239,8 +245,9 @@ Public Class frmEmployeeTypeMstr
             End If
             conn.Close()
             checkused = True
-        Catch
-
+        Catch ex As Exception
+            If conn IsNot Nothing Then conn.Close()
+            MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
         End Try
 
     End Function
