@@ -95,7 +95,13 @@ Public Class frmDocumentMstr
                 ' to parse it.
                 cmd.Parameters.AddWithValue("@CREATE_DATE", Format(Now.Date, "dd/MMMM/yyyy"))
                 cmd.Parameters.AddWithValue("@COMPANY", "01")
-                cmd.ExecuteNonQuery()
+                Dim rowsAffected As Integer = cmd.ExecuteNonQuery()
+                If trn = 0 And rowsAffected <= 0 Then
+                    conn.Close()
+                    MsgBox("Sorry This Code Is Already In Use", "Dublicate", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
+                    txtDocCode.Focus()
+                    Exit Sub
+                End If
                 If trn = 0 Then
                     MsgBox("One Record Added Succesfully", "Add", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
                 Else

@@ -120,7 +120,14 @@ Public Class frmExperienceMstr
                 ocmd.Parameters.AddWithValue("@ROLE", role)
                 ocmd.Parameters.AddWithValue("@CREATE_DATE", Format(Now.Date, "dd/MMMM/yyyy"))
                 ocmd.Parameters.AddWithValue("@COMPANY", "01")
-                ocmd.ExecuteNonQuery()
+                Dim rowsAffected As Integer = ocmd.ExecuteNonQuery()
+
+                If trn = 0 And rowsAffected <= 0 Then
+                    conn.Close()
+                    MsgBox("Sorry This Code Is Already In Use", "Dublicate", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
+                    txtCode.Focus()
+                    Exit Sub
+                End If
 
                 If trn = 0 Then
                     MsgBox("One Record Added Succesfully", "Add", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)

@@ -144,7 +144,13 @@ Public Class frmNationaltyMstr
                 ' found, Exit Function leaves the result False, so nothing is written.
                 If (ValidateData() = False) Then Exit Sub
 
-                cmd.ExecuteNonQuery()
+                Dim rowsAffected As Integer = cmd.ExecuteNonQuery()
+                If trn = 0 And rowsAffected <= 0 Then
+                    conn.Close()
+                    MsgBox("Sorry This Code Is Already In Use", "Dublicate", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
+                    txtNCode.Focus()
+                    Exit Sub
+                End If
                 If trn = 0 Then
                     MsgBox("One Record Added Succesfully", "Add", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
                 Else

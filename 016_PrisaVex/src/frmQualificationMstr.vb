@@ -132,7 +132,13 @@ Public Class frmQualificationMstr
                 ' The duplicate check runs only when neither smode nor Lock is set, and a
                 ' duplicate stops the save before the command runs.
                 If Not ValidateData() Then Exit Sub
-                cmd.ExecuteNonQuery()
+                Dim rowsAffected As Integer = cmd.ExecuteNonQuery()
+                If trn = 0 And rowsAffected <= 0 Then
+                    conn.Close()
+                    MsgBox("Sorry This Code Is Already In Use", "Dublicate", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
+                    txtCode.Focus()
+                    Exit Sub
+                End If
                 ' trn still holds the value the command used, so this tells an insert from an
                 ' update. It is reset to 0 further down.
                 If trn = 0 Then

@@ -141,7 +141,13 @@ Public Class frmReligionMstr
                 ' Runs after the parameters are built and before the batch executes; a False
                 ' result ends the save without writing.
                 If ValidateData() = False Then Exit Sub
-                command.ExecuteNonQuery()
+                Dim rowsAffected As Integer = command.ExecuteNonQuery()
+                If trn = 0 And rowsAffected <= 0 Then
+                    conn.Close()
+                    MsgBox("Sorry This Code Is Already In Use", "Dublicate", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
+                    txtRelCode.Focus()
+                    Exit Sub
+                End If
 
                 If trn = 0 Then
                     MsgBox("One Record Added Succesfully", "Add", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
