@@ -111,7 +111,7 @@ ORDER BY doc_date DESC;", cn)
                     End With
 
                     cmd.Parameters.Add("@from_date", SqlDbType.DateTime).Value = fromDt
-                    cmd.Parameters.Add("@to_date", SqlDbType.DateTime).Value = toDt
+                    cmd.Parameters.Add("@to_date", SqlDbType.DateTime2).Value = toDt
 
                     Dim dt As New DataTable()
                     Using da As New SqlDataAdapter(cmd)
@@ -131,7 +131,7 @@ ORDER BY doc_date DESC;", cn)
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs)
-        Dim OPD As New pop_dental_find_pateint
+        Using OPD As New pop_dental_find_pateint
         OPD.Backoffice_mode = True
         OPD.BringToFront()
         If OPD.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -141,6 +141,7 @@ ORDER BY doc_date DESC;", cn)
             Get_Customer_Info(txt_cust_code.Text, True)
             LoadDocs()
         End If
+        End Using
     End Sub
     Private Sub btnSelect_Click(sender As Object, e As EventArgs) Handles btnSelect.Click
         Try

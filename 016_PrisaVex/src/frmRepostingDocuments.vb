@@ -146,7 +146,7 @@ ORDER BY DOC_DATE, doc_ref;", cn)
                     ' date range cannot end in a timeout.
                     cmd.CommandTimeout = 0
                     cmd.Parameters.Add("@fromDate", SqlDbType.DateTime).Value = args.FromDate
-                    cmd.Parameters.Add("@toDate", SqlDbType.DateTime).Value = args.ToDate
+                    cmd.Parameters.Add("@toDate", SqlDbType.DateTime2).Value = args.ToDate
 
                     Using r = cmd.ExecuteReader()
                         While r.Read()
