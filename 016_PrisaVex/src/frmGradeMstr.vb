@@ -74,6 +74,8 @@ Public Class frmGradeMstr
 
         Catch ex As SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
+        Finally
+            conn.Close()
         End Try
 
     End Sub
@@ -149,6 +151,8 @@ Public Class frmGradeMstr
             End If
         Catch ex As SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
+        Finally
+            conn.Close()
         End Try
     End Sub
 
@@ -161,7 +165,7 @@ Public Class frmGradeMstr
 
             ' The duplicate check runs only when both smode and Lock are False.
             If smode = False And Lock = False Then
-                Dim sSql As String = " select code from HR_GRADE_MASTER   where code = '" & txtGCode.Text.Replace("'", "''") & "'"
+                Dim sSql As String = " select code from HR_GRADE_MASTER   where code = '" & txtGCode.Text.Replace("'", "''") & "' and trn <> " & trn
                 Dim word As New Validation
                 Dim code As String = word.RetuValue(sSql, "TEXT", conn)
                 If code <> "" Then
@@ -220,6 +224,8 @@ Public Class frmGradeMstr
                 End If
             Catch ex As SqlException
                 MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
+            Finally
+                conn.Close()
             End Try
         End If
     End Sub
