@@ -191,6 +191,7 @@ Public Class frmGroupHeader
             Next
         Catch ex As Exception
             MsgBox("SaveModifierDetails: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
     Private Sub LoadModifierHeaderAndDetails()
@@ -310,14 +311,14 @@ Public Class frmGroupHeader
             Dim grid = dg_pos_modifier_details
             If grid Is Nothing Then Exit Sub
 
-            ' اجمع الباركودات من الصفوف المحددة (RowSelect)
-            Dim toRemove As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+            ' اجمع الصفوف المحددة (RowSelect)
+            Dim toRemove As New HashSet(Of DataRow)()
             ' InitModifierDetailsGrid sets CellSelect, where SelectedRows stays empty, so the cell
             ' loop below is the path normally taken.
             For Each row As DataGridViewRow In grid.SelectedRows
                 If row Is Nothing OrElse row.IsNewRow Then Continue For
-                Dim bc = If(row.Cells("barcode")?.Value, "").ToString().Trim()
-                If bc <> "" Then toRemove.Add(bc)
+                Dim drv = TryCast(row.DataBoundItem, DataRowView)
+                If drv IsNot Nothing Then toRemove.Add(drv.Row)
             Next
 
             ' في حال استخدمت كليك داخل خلايا (CellSelect)
@@ -327,25 +328,16 @@ Public Class frmGroupHeader
                     If cell.RowIndex < 0 Then Continue For
                     Dim row = grid.Rows(cell.RowIndex)
                     If row Is Nothing OrElse row.IsNewRow Then Continue For
-                    Dim bc = If(row.Cells("barcode")?.Value, "").ToString().Trim()
-                    If bc <> "" Then toRemove.Add(bc)
+                    Dim drv = TryCast(row.DataBoundItem, DataRowView)
+                    If drv IsNot Nothing Then toRemove.Add(drv.Row)
                 Next
             End If
 
             If toRemove.Count = 0 Then Exit Sub
 
             Dim toDelete As New List(Of DataRow)()
-            ' Rows are matched by barcode, so every row sharing a selected barcode is removed. For
-            ' example, two rows with barcode "123" both go when either one is selected. A row with
-            ' an empty barcode cannot be removed here.
-            For Each bc In toRemove
-                Dim key = bc.Trim()
-                If key = "" Then Continue For
-                ' Single quotes are doubled because the key goes into a DataTable.Select filter
-                ' string.
-                key = key.Replace("'", "''")
-                toDelete.AddRange(_dtDetails.Select("barcode = '" & key & "'"))
-            Next
+            ' Only the table rows behind the selected grid rows are removed, whatever their barcode.
+            toDelete.AddRange(toRemove)
 
             ' Removing a row that is no longer in the table throws, so each row is removed once.
             For Each dr In toDelete.Distinct()

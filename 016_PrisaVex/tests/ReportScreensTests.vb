@@ -26,4 +26,26 @@ Public Class ReportScreensTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ModifierRemoveTakesOutTheSelectedItemThatHasNoBarcode()
+        ' The columns of the editor's details query; an item with no barcode is added with "".
+        Dim details As New DataTable
+        For Each name In {"caption_en_name", "caption_ar_name", "min_qty", "max_qty", "price", "itemCode", "qty", "barcode", "factor"}
+            details.Columns.Add(name)
+        Next
+        details.Rows.Add("Ketchup", "Ketchup", 1, 99, 0.5, "I-1", 1, "", 1)
+        details.Rows.Add("Mayo", "Mayo", 1, 99, 0.5, "I-2", 1, "6291041500213", 1)
+        ' The closer shuts the load's connection message.
+        Using New ModalBoxCloser()
+            Using f As New frmGroupHeader
+                f.Show()
+                GetType(frmGroupHeader).GetField("_dtDetails", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, details)
+                f.dg_pos_modifier_details.DataSource = details
+                f.dg_pos_modifier_details.CurrentCell = f.dg_pos_modifier_details.Rows(0).Cells("caption_en_name")
+                f.btnRemove.PerformClick()
+                Assert.Equal({"Mayo"}, details.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("caption_en_name"))).ToArray())
+            End Using
+        End Using
+    End Sub
+
 End Class
