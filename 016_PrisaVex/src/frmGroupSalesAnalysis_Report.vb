@@ -54,6 +54,7 @@ Public Class frmGroupSalesAnalysis_Report
                 addchild(parent("code"), TreeView1.Nodes.Item(parent("code")))
             Next
         Catch ex As Exception
+            Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Function
     Public Sub addchild(ByVal parent As String, ByVal nd As TreeNode)
@@ -69,6 +70,7 @@ Public Class frmGroupSalesAnalysis_Report
                 Next
             End If
         Catch ex As Exception
+            Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
        
     End Sub
@@ -120,13 +122,13 @@ Public Class frmGroupSalesAnalysis_Report
             cmd = New SqlCommand(get_sql, sqlconnection1)
             cmd.CommandType = CommandType.Text
             If IsDate(MaskedTextBox1.Text) Then
-                cmd.Parameters.AddWithValue("@DateFrom", MaskedTextBox1.Text)
+                cmd.Parameters.AddWithValue("@DateFrom", CDate(MaskedTextBox1.Text).ToString("yyyyMMdd", Format1))
             Else
                 cmd.Parameters.AddWithValue("@DateFrom", "")
             End If
 
             If IsDate(MaskedTextBox2.Text) Then
-                cmd.Parameters.AddWithValue("@DateTo", MaskedTextBox2.Text)
+                cmd.Parameters.AddWithValue("@DateTo", CDate(MaskedTextBox2.Text).ToString("yyyyMMdd", Format1))
             Else
                 cmd.Parameters.AddWithValue("@DateTo", "")
             End If
