@@ -157,6 +157,8 @@ FROM sc_groups;", dbCon)
     Private Sub TreeView1_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles TreeView1.NodeMouseClick
         Try
             Dim clickedNode = e.Node
+            If e.Button <> MouseButtons.Left Then Exit Sub
+            If TreeView1.HitTest(e.Location).Location = TreeViewHitTestLocations.PlusMinus Then Exit Sub
             ' Checked is left at its loaded value. Only ImageKey and SelectedImageKey record the
             ' user's choice.
             If clickedNode.ImageKey = "off" Then

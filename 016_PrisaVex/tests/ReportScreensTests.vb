@@ -48,4 +48,18 @@ Public Class ReportScreensTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub GroupPickerRightClickLeavesAGroupOff()
+        Using New ModalBoxCloser()
+            Using f As New frmGroupSelector
+                f.Show()
+                Dim drinks As New TreeNode("Drinks") With {.Tag = "D", .ImageKey = "off", .SelectedImageKey = "off"}
+                f.TreeView1.Nodes.Add(drinks)
+                Raise(f.TreeView1, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(drinks, MouseButtons.Right, 1, drinks.Bounds.X + 2, drinks.Bounds.Y + 2))
+                f.btnOK.PerformClick()
+                Assert.Empty(f.SelectedGroupCodes)
+            End Using
+        End Using
+    End Sub
+
 End Class
