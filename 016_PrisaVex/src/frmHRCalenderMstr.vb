@@ -145,7 +145,7 @@ Public Class frmHRCalenderMstr
             ValidateData = False
             'check transaction again before Insert and Update part some one maybe change it after display before in the form
 
-            If trn > 0 Then
+            If trn >= 0 Then
 
                 Dim sSql As String
                 ' The row's own trn is excluded so an update that keeps its description is not
@@ -281,8 +281,8 @@ Public Class frmHRCalenderMstr
     End Sub
 
     Private Sub dtpFromDate_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles dtpFromDate.Validating
-        ' A warning only: e.Cancel is never set, so focus may still leave. For a loaded record,
-        ' Save checks the dates again.
+        ' A warning only: e.Cancel is never set, so focus may still leave. Save checks the
+        ' dates again.
         If dtpFromDate.Value > dtpToDate.Value Then
             MsgBox("From: Date can't be greater than To: Date.", "Validation", MessageBoxButtons.OK, MsgBoxStyle.Exclamation)
             dtpFromDate.Focus()

@@ -85,4 +85,14 @@ Public Class HrMastersTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub HrCalendarRefusesANewEntryEndingBeforeItStarts()
+        Using f As New frmHRCalenderMstr, closer As New ModalBoxCloser()
+            f.txtDesc.Text = "EID HOLIDAY"
+            f.dtpFromDate.Value = New Date(2024, 4, 12)
+            f.dtpToDate.Value = New Date(2024, 4, 10)
+            Assert.False(CBool(Run(f, "ValidateData")))
+        End Using
+    End Sub
+
 End Class
