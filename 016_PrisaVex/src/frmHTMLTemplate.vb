@@ -13,6 +13,7 @@ Public Class frmHTMLTemplate
     ''' </summary>
     Private currentId As Integer = 0
     Private isLoading As Boolean = False
+    Private lastLoadFailed As Boolean = False
     ''' <summary>
     ''' The full unfiltered list from the last load. Filtering, the export button state and the
     ''' dialog's duplicate-name check all read it.
@@ -135,6 +136,7 @@ Public Class frmHTMLTemplate
     End Sub
 
     Private Sub LoadGrid(Optional preferredTemplateId As Integer = 0)
+        lastLoadFailed = False
         Try
             ' A null result becomes an empty list, so the filter loop and the counts below never
             ' see Nothing.
@@ -143,6 +145,7 @@ Public Class frmHTMLTemplate
             ApplyFilter(If(preferredTemplateId > 0, preferredTemplateId, currentId))
             UpdateActionState()
         Catch ex As Exception
+            lastLoadFailed = True
             ShowError("Load grid failed", ex)
         End Try
     End Sub
@@ -275,7 +278,7 @@ Public Class frmHTMLTemplate
     Private Sub OnReloadClick(sender As Object, e As EventArgs) Handles btnReload.Click
         Try
             LoadGrid(currentId)
-            lblStatus.Text = "Templates reloaded from the database."
+            If Not lastLoadFailed Then lblStatus.Text = "Templates reloaded from the database."
         Catch ex As Exception
             ShowError("Reload failed", ex)
         End Try
@@ -365,7 +368,13 @@ Public Class frmHTMLTemplate
             Return
         End If
 
-        Dim template As TemplateWithContent = TemplateRepository.LoadById(item.TemplateId)
+        Dim template As TemplateWithContent
+        Try
+            template = TemplateRepository.LoadById(item.TemplateId)
+        Catch ex As Exception
+            ShowError("Delete failed", ex)
+            Return
+        End Try
         If template Is Nothing Then
             MessageBox.Show("The selected template could not be loaded. Reload the list and try again.", "Template not found", MessageBoxButtons.OK, MessageBoxIcon.Information)
             LoadGrid()
