@@ -92,6 +92,7 @@ ORDER BY m.createdTime DESC"
 
             Using conn As SqlConnection = Code.GetConnection(60)
                 If conn Is Nothing Then Return items
+                Using tran As SqlTransaction = conn.BeginTransaction()
 
                 ' One parameter per session, e.g. three IDs give "@p0,@p1,@p2". The update further
                 ' down reuses these names and must bind the same values.
@@ -107,6 +108,7 @@ ORDER BY m.createdTime DESC"
                 Using cmd As New SqlCommand(sql, conn)
                     ' Zero means the command has no time limit.
                     cmd.CommandTimeout = 0
+                    cmd.Transaction = tran
 
                     For i As Integer = 0 To sessionIDs.Count - 1
                         cmd.Parameters.Add("@p" & i, SqlDbType.Int).Value = sessionIDs(i)
@@ -149,6 +151,7 @@ SELECT @c;
 ", conn)
 
                                 cmd2.CommandTimeout = 0
+                                cmd2.Transaction = tran
                                 cmd2.Parameters.Add("@barcode", SqlDbType.VarChar).Value = rdr("barcode").ToString()
                                 cmd2.Parameters.Add("@itemCode", SqlDbType.VarChar).Value = rdr("itemCode").ToString()
                                 cmd2.Parameters.Add("@itemName", SqlDbType.NVarChar).Value = rdr("itemName").ToString()
@@ -201,15 +204,19 @@ INNER JOIN (
 
                 Using cmdUpd As New SqlCommand(sqlUpd, conn)
                     cmdUpd.CommandTimeout = 0
+                    cmdUpd.Transaction = tran
                     For i As Integer = 0 To sessionIDs.Count - 1
                         cmdUpd.Parameters.Add("@p" & i, SqlDbType.Int).Value = sessionIDs(i)
                     Next
                     cmdUpd.ExecuteNonQuery()
                 End Using
+                tran.Commit()
+                End Using
             End Using
 
         Catch ex As Exception
-            ' On failure the message is shown and the items gathered so far are still returned.
+            ' On failure the message is shown, the database changes are rolled back and an empty list is returned.
+            items.Clear()
             Code.MsgBox("ImportSelectedSessions: " & ex.Message, , , Microsoft.VisualBasic.MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
 
