@@ -174,8 +174,10 @@ ORDER BY ia.acc_code, ia.acc_ref;", conn)
 
         Dim childMap As New Dictionary(Of String, List(Of IncomeNode))(StringComparer.OrdinalIgnoreCase)
         For Each n As IncomeNode In nodes.Values
-            ' Accounts with no parent are grouped under the empty key.
+            ' Accounts with no parent, or whose parent belongs to the other section, are grouped
+            ' under the empty key.
             Dim parent As String = If(n.ParentAccRef, String.Empty)
+            If parent.Length > 0 AndAlso nodes.ContainsKey(parent) AndAlso IsRevenueType(nodes(parent).AccType) <> IsRevenueType(n.AccType) Then parent = String.Empty
             If Not childMap.ContainsKey(parent) Then childMap.Add(parent, New List(Of IncomeNode)())
             childMap(parent).Add(n)
         Next
