@@ -293,10 +293,9 @@ Public Class frmItemMasterExpireItems
                 If dlg.ShowDialog() <> DialogResult.OK Then Return
                 If String.IsNullOrWhiteSpace(dlg.FileName) Then Return
 
-                Dim loadedImage As Image = Nothing
-                Using fs As New FileStream(dlg.FileName, FileMode.Open, FileAccess.Read)
-                    loadedImage = Image.FromStream(fs)
-                End Using
+                ' The image keeps its own copy of the file's bytes, as GDI+ reads its stream again
+                ' when the picture is encoded on save; the file itself is not held open.
+                Dim loadedImage As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(dlg.FileName)))
 
                 itemPicture.Image = loadedImage
             End Using
@@ -412,12 +411,13 @@ Public Class frmItemMasterExpireItems
     End Sub
 
     Private Sub btnCategory_Click(sender As Object, e As EventArgs) Handles btnCategory.Click
-        Dim s As New frm_select_item_group
-        If s.ShowDialog = Windows.Forms.DialogResult.OK Then
-            ' The selected node's Name holds the group code and its Text holds the display name.
-            txt_group_code.Text = s.TreeView1.SelectedNode.Name
-            txt_group_name.Text = s.TreeView1.SelectedNode.Text
-        End If
+        Using s As New frm_select_item_group
+            If s.ShowDialog = Windows.Forms.DialogResult.OK Then
+                ' The selected node's Name holds the group code and its Text holds the display name.
+                txt_group_code.Text = s.TreeView1.SelectedNode.Name
+                txt_group_name.Text = s.TreeView1.SelectedNode.Text
+            End If
+        End Using
     End Sub
     Private Sub lblSuppliers_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblSuppliers.LinkClicked
         Try
@@ -494,10 +494,11 @@ Public Class frmItemMasterExpireItems
     End Sub
 
     Private Sub itemPicture_Click(sender As Object, e As EventArgs) Handles itemPicture.Click
-        Dim f As New frm_preveiw_image
-        ' The preview receives the same Image instance as the picture box.
-        f.PictureBox1.Image = itemPicture.Image
-        f.ShowDialog()
+        Using f As New frm_preveiw_image
+            ' The preview receives the same Image instance as the picture box.
+            f.PictureBox1.Image = itemPicture.Image
+            f.ShowDialog()
+        End Using
     End Sub
     Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         itemPicture_Click(sender, New EventArgs())
