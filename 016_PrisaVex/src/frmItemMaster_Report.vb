@@ -84,9 +84,9 @@ Public Class frmItemMaster_Report
             cmd2.Parameters.AddWithValue("@to_item", txt_to_item_code.Text)
             ' The dates are sent as text in the global date format, so the server must be able to
             ' parse that format. For example, both ends of one picked day give a span from
-            ' 00:00:00.000 to 23:59:00.000.
+            ' 00:00:00.000 to 23:59:59.997.
             cmd2.Parameters.AddWithValue("@from_date", Format(dt_from.Value, Code.GlobalDatedFromat) & " 00:00:00.000")
-            cmd2.Parameters.AddWithValue("@to_date", Format(dt_to.Value, Code.GlobalDatedFromat) & " 23:59:00.000")
+            cmd2.Parameters.AddWithValue("@to_date", Format(dt_to.Value, Code.GlobalDatedFromat) & " 23:59:59.997")
 
 
             ' The report reads the data through the table name "item_master". Change it only
@@ -173,7 +173,7 @@ Public Class frmItemMaster_Report
             cmd2.Parameters.AddWithValue("@from_item", txt_from_item_code.Text)
             cmd2.Parameters.AddWithValue("@to_item", txt_to_item_code.Text)
             cmd2.Parameters.AddWithValue("@from_date", Format(dt_from.Value, Code.GlobalDatedFromat) & " 00:00:00.000")
-            cmd2.Parameters.AddWithValue("@to_date", Format(dt_to.Value, Code.GlobalDatedFromat) & " 23:59:00.000")
+            cmd2.Parameters.AddWithValue("@to_date", Format(dt_to.Value, Code.GlobalDatedFromat) & " 23:59:59.997")
 
 
             SDA.Fill(DS, "item_master")

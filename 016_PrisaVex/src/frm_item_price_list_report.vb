@@ -93,9 +93,9 @@ Public Class frm_item_price_list_report
             ' appended.
             cmd.Parameters.AddWithValue("@from_item", txt_from_item_code.Text)
             cmd.Parameters.AddWithValue("@to_item", txt_to_item_code.Text)
-            ' The range covers whole days, from the start of the From day to 23:59 of the To day.
+            ' The range covers whole days, from the start of the From day to 23:59:59.997 of the To day.
             cmd.Parameters.AddWithValue("@from_date", Format(dt_from.Value, GlobalDatedFromat) & " 00:00:00.000")
-            cmd.Parameters.AddWithValue("@to_date", Format(dt_to.Value, GlobalDatedFromat) & " 23:59:00.000")
+            cmd.Parameters.AddWithValue("@to_date", Format(dt_to.Value, GlobalDatedFromat) & " 23:59:59.997")
             da.Fill(ds, "item_master")
             Dim frmt As New frmReports_Viewer
             Dim rpt As New CrystalDecisions.CrystalReports.Engine.ReportDocument
