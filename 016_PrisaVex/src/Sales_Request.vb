@@ -225,6 +225,7 @@ Public Class Sales_Request
             Dim ds As New DataSet
             Dim da As New SqlDataAdapter(comm)
             da.Fill(ds, "info")
+            conn.Dispose()
             If ds.Tables.Count > 0 Then
                 If ds.Tables(0).Rows.Count > 0 Then
                     With ds.Tables(0).Rows(0)
@@ -726,6 +727,7 @@ Public Class Sales_Request
             If Not IsNothing(doc_Transactions) Then
                 doc_Transactions.Dispose()
             End If
+            cn.Dispose()
             GC.Collect()
         End Try
     End Function
