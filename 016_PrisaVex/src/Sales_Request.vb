@@ -286,6 +286,7 @@ Public Class Sales_Request
     Sub CLEARALL()
         txt_doc_ref.Text = ""
         doc_trn = 0
+        dst_doc.Tables(0).Rows.Clear()
         txt_address.Text = ""
         txt_country.Text = ""
         txt_cust_code.Text = ""
