@@ -51,6 +51,7 @@ Public Class Supp_help
             ' columns when it binds.
             DataGridView1.Columns(1).Width = 180
         Catch ex As SqlException
+            MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
