@@ -434,7 +434,14 @@ Public Class Validation
     End Function
 
     Public Function RetuValue(ByVal GenSql As String, ByVal RetType As String, ByVal pConn As SqlClient.SqlConnection) As Object
-
+        ' The first column of the first row: "" or 0 when there is none or it is NULL. Callers pass the
+        ' shared conn, often closed by then, so the query runs on a connection of its own.
+        Dim v As String
+        Using cn As SqlClient.SqlConnection = Code.GetConnection(60), cmd As New SqlClient.SqlCommand(GenSql, cn)
+            v = cmd.ExecuteScalar() & ""
+        End Using
+        If RetType = "TEXT" Then Return v
+        Return Val(v)
     End Function
 
     Public Sub CheckNumber(ByVal T1 As System.Windows.Forms.TextBox, ByVal e As System.Windows.Forms.KeyPressEventArgs, ByVal Dec As Integer)
