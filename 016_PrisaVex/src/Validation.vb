@@ -445,7 +445,16 @@ Public Class Validation
     End Function
 
     Public Sub CheckNumber(ByVal T1 As System.Windows.Forms.TextBox, ByVal e As System.Windows.Forms.KeyPressEventArgs, ByVal Dec As Integer)
-
+        ' Digits, control keys and one point get through, with at most Dec digits after the point.
+        If Char.IsControl(e.KeyChar) Then Exit Sub
+        Dim dot As Integer = T1.Text.IndexOf(".")
+        If e.KeyChar = "."c Then
+            e.Handled = dot >= 0 And Not T1.SelectedText.Contains(".")
+        ElseIf Char.IsDigit(e.KeyChar) Then
+            e.Handled = dot >= 0 And T1.SelectionStart > dot And T1.SelectionLength = 0 And T1.Text.Length - dot > Dec
+        Else
+            e.Handled = True
+        End If
     End Sub
 
     Public Function formatzeros(ByVal n As Integer, ByVal ref As String) As String

@@ -95,4 +95,20 @@ Public Class HrMastersTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub GradePercentTakesTwoDecimalsAndNoMore()
+        Using f As New frmGradeMstr
+            f.txtPerc.Text = "12.5"
+            f.txtPerc.SelectionStart = 4
+            Dim second As New Windows.Forms.KeyPressEventArgs("0"c)
+            Run(f, "txtPerc_KeyPress", f.txtPerc, second)
+            Assert.False(second.Handled)
+            f.txtPerc.Text = "12.50"
+            f.txtPerc.SelectionStart = 5
+            Dim third As New Windows.Forms.KeyPressEventArgs("7"c)
+            Run(f, "txtPerc_KeyPress", f.txtPerc, third)
+            Assert.True(third.Handled)
+        End Using
+    End Sub
+
 End Class
