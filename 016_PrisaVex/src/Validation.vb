@@ -509,7 +509,8 @@ Public Class Validation
 
 
     Public Function return_param(ByVal codee As String)
-
+        ' The param table's value for codee as text, "" when it is missing or NULL.
+        Return Code.get_system_parameter_value(codee) & ""
     End Function
 
     Public Function New_Round(ByVal pNumStr As String, Optional ByVal pAccStatus As Boolean = False) As Double
