@@ -560,13 +560,7 @@ Public Class Validation
     End Function
 
     Public Function SETPRIVDELETE(ByVal DEL As String)
-        Dim I As Integer
-        For I = 0 To Code.USRSET.Tables("ROLE_PRIV").Rows.Count - 1
-            If Code.USRSET.Tables("ROLE_PRIV").Rows(I).Item(0) = DEL Then
-                Return True
-            End If
-        Next
-        Return False
+        Return SETPRIVCHANGE(DEL)
     End Function
     Public Function SETPRIVCHANGE(ByVal CHANGE As String)
         Dim I As Integer
@@ -578,22 +572,10 @@ Public Class Validation
         Return False
     End Function
     Public Function SETPRIVADD(ByVal ADD As String)
-        Dim I As Integer
-        For I = 0 To Code.USRSET.Tables("ROLE_PRIV").Rows.Count - 1
-            If Code.USRSET.Tables("ROLE_PRIV").Rows(I).Item(0) = ADD Then
-                Return True
-            End If
-        Next
-        Return False
+        Return SETPRIVCHANGE(ADD)
     End Function
     Public Function SETPRIVUPDATE(ByVal UPD As String)
-        Dim I As Integer
-        For I = 0 To Code.USRSET.Tables("ROLE_PRIV").Rows.Count - 1
-            If Code.USRSET.Tables("ROLE_PRIV").Rows(I).Item(0) = UPD Then
-                Return True
-            End If
-        Next
-        Return False
+        Return SETPRIVCHANGE(UPD)
     End Function
     Public Function SETPRIVPOST(ByVal POST As String)
         Dim I As Integer
