@@ -48,7 +48,7 @@ Public Class SqlServerDiscoveryService
         For Each service As ServiceController In services
             If IsRelevantService(service.ServiceName) Then
                 Dim instanceName As String = ServiceToInstance(service.ServiceName)
-                Dim isEngine As Boolean = ServiceToDisplay(service.ServiceName) = "SQL Server"
+                Dim display As String = ServiceToDisplay(service.ServiceName)
                 ' SQLSERVERAGENT and SQLBROWSER have no "$", so they map to the bare machine
                 ' name just like MSSQLSERVER; that name is only listed when MSSQLSERVER exists.
                 ' One row is kept per instance name, and an engine service takes over a row
@@ -56,15 +56,12 @@ Public Class SqlServerDiscoveryService
                 If Not hasDefaultEngine AndAlso String.Equals(instanceName, machineName, StringComparison.OrdinalIgnoreCase) Then
                     Continue For
                 End If
-                If Not ContainsInstance(discovered, instanceName) Then
-                    discovered.Rows.Add(service.ServiceName, instanceName, ServiceToDisplay(service.ServiceName))
-                ElseIf isEngine Then
-                    For Each row As DataRow In discovered.Rows
-                        If String.Equals(Convert.ToString(row("InstanceName")), instanceName, StringComparison.OrdinalIgnoreCase) Then
-                            row("ServiceName") = service.ServiceName
-                            row("DisplayName") = ServiceToDisplay(service.ServiceName)
-                        End If
-                    Next
+                Dim row As DataRow = FindInstanceRow(discovered, instanceName)
+                If row Is Nothing Then
+                    discovered.Rows.Add(service.ServiceName, instanceName, display)
+                ElseIf display = "SQL Server" Then
+                    row("ServiceName") = service.ServiceName
+                    row("DisplayName") = display
                 End If
             End If
         Next
@@ -157,19 +154,19 @@ Public Class SqlServerDiscoveryService
     End Function
 
     ''' <summary>
-    ''' Checks whether the provided table already contains an entry for the specified instance name.
+    ''' Finds the provided table's entry for the specified instance name.
     ''' </summary>
     ''' <param name="table">The table to inspect.</param>
     ''' <param name="instanceName">The instance name to search for.</param>
-    ''' <returns>True if the instance is already present; otherwise, false.</returns>
-    Private Function ContainsInstance(table As DataTable, instanceName As String) As Boolean
+    ''' <returns>The instance's row if it is already present; otherwise, Nothing.</returns>
+    Private Function FindInstanceRow(table As DataTable, instanceName As String) As DataRow
         For Each row As DataRow In table.Rows
             If String.Equals(Convert.ToString(row("InstanceName")), instanceName, StringComparison.OrdinalIgnoreCase) Then
-                Return True
+                Return row
             End If
         Next
 
-        Return False
+        Return Nothing
     End Function
 
     ''' <summary>
