@@ -422,14 +422,14 @@ Partial Public Class UsrDocumentTransactions
             .AutoEllipsis = True,
             .Text = title,
             .ForeColor = Color.FromArgb(100, 116, 139),
-            .Font = New Font("Segoe UI", 7.25!, FontStyle.Regular)
+            .Font = ChipTitleFont
         }
         Dim valueLabel As New Label With {
             .Dock = DockStyle.Fill,
             .AutoEllipsis = True,
             .Text = If(String.IsNullOrWhiteSpace(value), "-", value),
             .ForeColor = Color.FromArgb(15, 23, 42),
-            .Font = New Font("Segoe UI", 8.25!, FontStyle.Bold)
+            .Font = ChipValueFont
         }
 
         ' Docking is applied from the last-added control, so the title added last claims the top
@@ -444,16 +444,13 @@ Partial Public Class UsrDocumentTransactions
         _itemInsightFlow.Controls.CopyTo(chips, 0)
         _itemInsightFlow.Controls.Clear()
         For Each chip As Control In chips
-            Dim fonts(chip.Controls.Count - 1) As Font
-            For i As Integer = 0 To chip.Controls.Count - 1
-                fonts(i) = chip.Controls(i).Font
-            Next
             chip.Dispose()
-            For Each f As Font In fonts
-                f.Dispose()
-            Next
         Next
     End Sub
+
+    ' Every chip shares these two fonts, so disposing a chip leaves them alone.
+    Private Shared ReadOnly ChipTitleFont As New Font("Segoe UI", 7.25!, FontStyle.Regular)
+    Private Shared ReadOnly ChipValueFont As New Font("Segoe UI", 8.25!, FontStyle.Bold)
 
     Private Function GetItemInsightChipWidth() As Integer
         ' Before the flow panel has a size, chips get a fixed 180 px.
