@@ -619,7 +619,7 @@ Partial Public Class Cash_Main
             Return True
         End If
 
-        Dim existingNetAmount = RoundCurrencyAmount(CDec(incomingGrossAmount) / (1D + CDec(incomingTaxPercentage) / 100D))
+        Dim existingNetAmount = CalculateGrossFromNet(incomingGrossAmount, incomingTaxPercentage)
         Return existingUnitPrice = existingNetAmount
     End Function
 
