@@ -49,10 +49,10 @@ Namespace Accounts
                     If totals Is Nothing OrElse totals.Count = 0 Then Return True
 
                     ' Accounts are read per shift, since shifts in a date range may come from
-                    ' different POS terminals.
+                    ' different POS terminals. A single shift already has its own in pos.
                     Dim posByShift As New Dictionary(Of Integer, PosAccounts)
                     For Each st In totals.Values
-                        posByShift(st.ShiftId) = If(LoadPosAccounts(con, st.ShiftId, Nothing, Nothing), pos)
+                        posByShift(st.ShiftId) = If(shiftId.HasValue, pos, If(LoadPosAccounts(con, st.ShiftId, Nothing, Nothing), pos))
                     Next
 
                     Using tx = con.BeginTransaction()
