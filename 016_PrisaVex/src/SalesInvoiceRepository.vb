@@ -721,7 +721,6 @@ SELECT SCOPE_IDENTITY();"
                 "DELETE FROM cl_sales_invoice_payment " &
                 "WHERE doc_ref=@doc_ref;"
             cmd.Parameters.Add("@doc_ref", SqlDbType.VarChar, 50).Value = doc.docRef
-            cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = ValueParse.ToStr(doc.branchCode, Branch_Code)
             cmd.ExecuteNonQuery()
 
             ' The COL_LENGTH check lets one statement work whether or not the table has a doc_date
