@@ -612,11 +612,7 @@ Public Class cls_Print_Receipt_Voucher
             e.DrawString("...", fnt, Brushes.Black, New Rectangle(0, y, Print_Width, 50), strfmt)
 
 
-            If My_Point.Point.Y < paperSize.Height Then
-                p.HasMorePages = False
-            Else
-                p.HasMorePages = False
-            End If
+            p.HasMorePages = False
 
 
             GC.Collect()
