@@ -262,13 +262,12 @@ Public Class cl_stock_adjustment
                 Query += "update sc_qty set qty=qty - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and sc_qty.item_code=SC_TRLN.item) where exists (select 1 from SC_TRAN where SC_TRAN.doc_ref=@doc_ref and SC_TRAN.item=sc_qty.item_code and SC_TRAN.locn_code=sc_qty.locn);"
                 Query += "update sc_mast set ON_HAND=isnull(ON_HAND,0) - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and sc_mast.code=SC_TRLN.item) where exists (select 1 from SC_TRLN where SC_TRLN.doc_ref=@doc_ref and sc_mast.code=SC_TRLN.item);"
                 Dim item_index As Integer = 0
-                Dim stat_items As New List(Of String)
+                Dim stat_items As New HashSet(Of String)
                 For Each row As DataRow In dst_.Tables("details").Rows
                     ' Adds one statement per distinct item code of the "details" table, each bound
                     ' to its own @item_N parameter. The numbering here must match the loop that adds those
                     ' parameters below.
-                    If Not stat_items.Contains(Convert.ToString(row("code"))) Then Query += "update SC_STAT set qty=isnull(SC_STAT.qty,0) - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and SC_STAT.item=SC_TRLN.item) where prd=@month_period and [year]=@year_period and SC_STAT.item=@item_" & item_index & " and exists (select 1 from SC_TRAN where SC_TRAN.doc_ref=@doc_ref and SC_TRAN.item=SC_STAT.item and SC_TRAN.locn_code=SC_STAT.locn_code and SC_TRAN.doc_type=SC_STAT.doc_type);"
-                    stat_items.Add(Convert.ToString(row("code")))
+                    If stat_items.Add(Convert.ToString(row("code"))) Then Query += "update SC_STAT set qty=isnull(SC_STAT.qty,0) - (select sum(qty*factor) from  SC_TRLN where doc_ref=@doc_ref and SC_STAT.item=SC_TRLN.item) where prd=@month_period and [year]=@year_period and SC_STAT.item=@item_" & item_index & " and exists (select 1 from SC_TRAN where SC_TRAN.doc_ref=@doc_ref and SC_TRAN.item=SC_STAT.item and SC_TRAN.locn_code=SC_STAT.locn_code and SC_TRAN.doc_type=SC_STAT.doc_type);"
                     item_index += 1
                 Next
                 Query += "delete SC_TRAN where doc_ref=@doc_ref;"
