@@ -91,7 +91,7 @@ Public NotInheritable Class PosSalesPosting
 
             Dim accByShift As New Dictionary(Of Integer, PosAccounts)
             For Each st In totalsByShift.Values
-                accByShift(st.ShiftId) = If(LoadPosAccounts(con, st.ShiftId, Nothing, Nothing), posAcc)
+                accByShift(st.ShiftId) = If(shiftId.HasValue, posAcc, If(LoadPosAccounts(con, st.ShiftId, Nothing, Nothing), posAcc))
             Next
 
             ' Every shift in the range shares one transaction, so an exception for any shift rolls
