@@ -90,23 +90,9 @@ Public Class ZPLHelper
         ' Each row is emitted as its (width + 7) \ 8 data bytes, one character per byte, with the
         ' stride padding left out. For example, width 203 needs 26 bytes, so each row gives 26
         ' characters.
-        Dim bmpData As Imaging.BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadOnly, PixelFormat.Format1bppIndexed)
-
-        Try
-            Dim row((bmp.Width + 7) \ 8 - 1) As Byte
-            Dim ptr As IntPtr = bmpData.Scan0
-
-            ' Convert image data to bytes in a String, one character per byte
-            For y As Integer = 0 To bmp.Height - 1
-                Runtime.InteropServices.Marshal.Copy(ptr + (y * bmpData.Stride), row, 0, row.Length)
-                For Each b As Byte In row
-                    sData.Append(ChrW(b))
-                Next
-            Next
-        Finally
-            ' Unlock in Finally so the bitmap is not left locked if the copy throws.
-            bmp.UnlockBits(bmpData)
-        End Try
+        For Each b As Byte In GetImageData(bmp)
+            sData.Append(ChrW(b))
+        Next
 
         Return sData.ToString()
     End Function
