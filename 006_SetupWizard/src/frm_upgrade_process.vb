@@ -124,9 +124,7 @@ Public Class frm_upgrade_process
 
             ' current_connection stays open after return, so callers share one connection across
             ' calls.
-            If current_connection.State <> ConnectionState.Open AndAlso current_connection.State <> ConnectionState.Connecting Then
-                current_connection.Open()
-            End If
+            current_connection.Open()
 
             Return current_connection
         Catch ex As SqlException
