@@ -18,6 +18,8 @@ Public Class Cust_Signature
             Return _Img
         End Get
         Set(value As Bitmap)
+            ' The bitmap replaced belongs to this control alone, so it is released here.
+            If _Img IsNot Nothing AndAlso _Img IsNot value Then _Img.Dispose()
             _Img = value
         End Set
     End Property
@@ -26,9 +28,7 @@ Public Class Cust_Signature
         SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         SetStyle(ControlStyles.ResizeRedraw, True)
         SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
-        Dim oldImg As Bitmap = Img
         Img = New Bitmap(Me.Width, Me.Height)
-        oldImg.Dispose()
     End Sub
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
@@ -63,9 +63,7 @@ Public Class Cust_Signature
         ' Resizing discards the drawing, and the new bitmap starts transparent, so Clear fills it
         ' white.
         If Me.Width > 0 AndAlso Me.Height > 0 Then
-            Dim oldImg As Bitmap = Img
             Img = New Bitmap(Me.Width, Me.Height)
-            oldImg.Dispose()
             Clear()
         End If
     End Sub
