@@ -1252,8 +1252,6 @@ Public Class POSHotKeyGroupsControl
                 Return Math.Max(1, _columnCount * _rowCount)
             End If
 
-            Dim area As Rectangle = GetGridBounds()
-
             Dim cols As Integer = Math.Max(1, GetColumnCount())
             Dim rows As Integer = Math.Max(1, GetRowCount())
 
