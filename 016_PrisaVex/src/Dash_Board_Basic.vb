@@ -112,16 +112,9 @@ END) as vat_amount,isnull(payment_acc_ref,'') as payment_acc_ref,isnull((select 
 
             Select Case Abs(vl)
                 Case Is >= 1000000
-                    If Abs(vl) > 1000 Then
-
-                        value = Fix(vl / 1000000) & "M"
-                    End If
-
+                    value = Fix(vl / 1000000) & "M"
                 Case Is >= 1000
-                    If Abs(vl) >= 1000 Then
-
-                        value = Fix(vl / 1000) & "K"
-                    End If
+                    value = Fix(vl / 1000) & "K"
                 Case Else
                     value = Fix(vl)
             End Select
