@@ -19,6 +19,7 @@ Namespace Data
         ''' text, so it must only ever be built from the fixed candidate names below.
         ''' </summary>
         Private _arabicNameExpression As String
+        Private _arDescrSearchLine As String
 
         ''' <summary>
         ''' taxService may be Nothing. Prices are then returned as stored, with no tax fields set.
@@ -97,9 +98,12 @@ Namespace Data
                 Dim arabicSearchLine = If(String.Equals(arabicExpression, "N''", StringComparison.OrdinalIgnoreCase),
                                           "",
                                           "   OR " & arabicExpression & " LIKE @LikeText " & vbCrLf)
-                Dim arDescrSearchLine = If(ColumnExists(cn, "SC_MAST", "ar_descr"),
-                                           "   OR m.ar_descr LIKE @LikeText " & vbCrLf,
-                                           "")
+                ' Like the Arabic name column, ar_descr is probed once per instance.
+                If _arDescrSearchLine Is Nothing Then
+                    _arDescrSearchLine = If(ColumnExists(cn, "SC_MAST", "ar_descr"),
+                                            "   OR m.ar_descr LIKE @LikeText " & vbCrLf,
+                                            "")
+                End If
 
                 ' The joins return one row per barcode, price row and supplier row. An item can
                 ' therefore appear more than once, and the TOP limit counts rows, not items.
@@ -126,7 +130,7 @@ Namespace Data
                           "WHERE ISNULL(@SearchText, N'') = N'' " & vbCrLf &
                           "   OR m.code LIKE @LikeText " & vbCrLf &
                           "   OR m.name LIKE @LikeText " & vbCrLf &
-                          arDescrSearchLine &
+                          _arDescrSearchLine &
                           arabicSearchLine &
                           "   OR ISNULL(b.bar_code, N'') LIKE @LikeText " & vbCrLf &
                           "   OR ISNULL(p.supp_item_code, N'') LIKE @LikeText " & vbCrLf &
