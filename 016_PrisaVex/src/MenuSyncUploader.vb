@@ -651,7 +651,6 @@ WHERE (dbo.SC_GROUPS.display_in_pos = 1)"
                         Dim imageList As New List(Of MenuImageCandidate)(imageCandidates.Values)
                         If imageList.Count = 0 Then
                             progress?.Invoke(100, "Menu upload completed. No images found to upload.")
-                            TryDeleteDirectory(tempImageFolder)
                             Return "Menu rows uploaded successfully. No images found to upload."
                         End If
 
@@ -680,7 +679,6 @@ WHERE (dbo.SC_GROUPS.display_in_pos = 1)"
                         Next
 
                         progress?.Invoke(100, "Menu and images uploaded successfully.")
-                        TryDeleteDirectory(tempImageFolder)
                         Return "Menu uploaded successfully. Rows: " & processedRows & ", Images: " & uploadedImages & "."
                     End Using
                 End Using
