@@ -1638,8 +1638,13 @@ Public Class Validation
         Next
     End Sub
     Public Sub gridSELECTROW(ByVal grid As DataGridView, ByVal ROWTRN As Integer)
-        grid.FirstDisplayedScrollingRowIndex = ROWTRN
-        grid.Rows(ROWTRN).Selected = True
+        ' ROWTRN is the record's trn: the grid row holding it is scrolled to and selected.
+        For Each row As DataGridViewRow In grid.Rows
+            If row.Cells("trn").Value = ROWTRN Then
+                grid.FirstDisplayedScrollingRowIndex = row.Index
+                row.Selected = True
+            End If
+        Next
     End Sub
     Public Function setcheck(ByVal val As String)
         If val = "Y" Then

@@ -129,9 +129,7 @@ Public Class frmAllowanceMstr
                 ' an update. trn is reset to 0 afterwards so the next save inserts.
                 If trn > 0 Then
                     Dim gr As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then gr.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    gr.gridSELECTROW(DataGridView1, trn)
 
 
                 End If

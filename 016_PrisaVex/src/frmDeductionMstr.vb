@@ -153,9 +153,7 @@ Public Class frmDeductionMstr
                 If trn > 0 Then
                     Dim Y As New Validation
                     ' This runs after fillgrid so the row is picked in the freshly rebound grid.
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then Y.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    Y.gridSELECTROW(DataGridView1, trn)
 
                 End If
                 uflag = False

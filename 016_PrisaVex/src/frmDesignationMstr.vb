@@ -108,9 +108,7 @@ Public Class frmDesignationMstr
                 ' this block.
                 If trn > 0 Then
                     Dim cls As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then cls.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    cls.gridSELECTROW(DataGridView1, trn)
                 End If
                 uflag = False
                 trn = 0

@@ -126,9 +126,7 @@ Public Class frmDevisionMstr
                 fillgrid()
                 If trn > 0 Then
                     Dim obj As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then obj.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    obj.gridSELECTROW(DataGridView1, trn)
                 End If
                 uflag = False
                 trn = 0

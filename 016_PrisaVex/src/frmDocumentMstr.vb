@@ -114,9 +114,7 @@ Public Class frmDocumentMstr
                 ' step. After an update, the edited row is selected again in the reloaded grid.
                 If trn > 0 Then
                     Dim b As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then Call b.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    Call b.gridSELECTROW(DataGridView1, trn)
                 End If
                 ' These resets must come after the message and reselect steps above, which both
                 ' read trn.

@@ -153,9 +153,7 @@ Public Class frmEmployeeTypeMstr
                 ' reset to 0 below.
                 If trn > 0 Then
                     Dim dd As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then dd.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    dd.gridSELECTROW(DataGridView1, trn)
                 End If
                 uflag = False
                 trn = 0

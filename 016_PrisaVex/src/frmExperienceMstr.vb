@@ -141,9 +141,7 @@ Public Class frmExperienceMstr
                 ' branch runs only after an update.
                 If trn > 0 Then
                     Dim val As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then val.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    val.gridSELECTROW(DataGridView1, trn)
                 End If
                 uflag = False
                 trn = 0

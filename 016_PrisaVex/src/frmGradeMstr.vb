@@ -138,9 +138,7 @@ Public Class frmGradeMstr
                 ' fresh data.
                 If trn > 0 Then
                     Dim SK As New Validation
-                    For Each row As DataGridViewRow In Me.DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then SK.gridSELECTROW(Me.DataGridView1, row.Index)
-                    Next
+                    SK.gridSELECTROW(Me.DataGridView1, trn)
                 End If
                 uflag = False
                 trn = 0

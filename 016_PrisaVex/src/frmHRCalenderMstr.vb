@@ -128,9 +128,7 @@ Public Class frmHRCalenderMstr
                 ' step.
                 If trn > 0 Then
                     Dim validate As New Validation
-                    For Each row As DataGridViewRow In dgvHRCalender.Rows
-                        If row.Cells("trn").Value = trn Then validate.gridSELECTROW(dgvHRCalender, row.Index)
-                    Next
+                    validate.gridSELECTROW(dgvHRCalender, trn)
                 End If
                 uflag = 0
                 trn = 0

@@ -163,9 +163,7 @@ Public Class frmNationaltyMstr
                 ' reset only afterwards.
                 If trn > 0 Then
                     Dim cls As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then cls.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    cls.gridSELECTROW(DataGridView1, trn)
                 End If
 
                 ' Return to new-record state so the next Save inserts.

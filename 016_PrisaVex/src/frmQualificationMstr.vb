@@ -151,9 +151,7 @@ Public Class frmQualificationMstr
                 fillgrid()
                 If trn > 0 Then
                     Dim dgrid As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then dgrid.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    dgrid.gridSELECTROW(DataGridView1, trn)
                 End If
                 uflag = False
                 trn = 0

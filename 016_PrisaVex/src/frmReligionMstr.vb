@@ -159,9 +159,7 @@ Public Class frmReligionMstr
                 fillgrid()
                 If trn > 0 Then
                     Dim v As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then Call v.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    Call v.gridSELECTROW(DataGridView1, trn)
                 End If
 
                 uflag = False

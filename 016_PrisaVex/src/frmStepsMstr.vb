@@ -100,9 +100,7 @@ Public Class frmStepsMstr
                 '--------get the selected row from users privilage table
                 If trn > 0 Then
                     Dim v As New Validation
-                    For Each row As DataGridViewRow In DataGridView1.Rows
-                        If row.Cells("trn").Value = trn Then v.gridSELECTROW(DataGridView1, row.Index)
-                    Next
+                    v.gridSELECTROW(DataGridView1, trn)
                 End If
                 '------end get selected row
                 uflag = False
