@@ -335,12 +335,9 @@ Public Class frmGroupHeader
 
             If toRemove.Count = 0 Then Exit Sub
 
-            Dim toDelete As New List(Of DataRow)()
             ' Only the table rows behind the selected grid rows are removed, whatever their barcode.
-            toDelete.AddRange(toRemove)
-
-            ' Removing a row that is no longer in the table throws, so each row is removed once.
-            For Each dr In toDelete.Distinct()
+            ' Removing a row that is no longer in the table throws; the set holds each row once.
+            For Each dr In toRemove
                 _dtDetails.Rows.Remove(dr)
             Next
 
