@@ -13,7 +13,6 @@ Public Class frmHTMLTemplate
     ''' </summary>
     Private currentId As Integer = 0
     Private isLoading As Boolean = False
-    Private lastLoadFailed As Boolean = False
     ''' <summary>
     ''' The full unfiltered list from the last load. Filtering, the export button state and the
     ''' dialog's duplicate-name check all read it.
@@ -135,8 +134,10 @@ Public Class frmHTMLTemplate
         End With
     End Sub
 
-    Private Sub LoadGrid(Optional preferredTemplateId As Integer = 0)
-        lastLoadFailed = False
+    ''' <summary>
+    ''' Returns False when the load failed and its error was shown.
+    ''' </summary>
+    Private Function LoadGrid(Optional preferredTemplateId As Integer = 0) As Boolean
         Try
             ' A null result becomes an empty list, so the filter loop and the counts below never
             ' see Nothing.
@@ -144,11 +145,12 @@ Public Class frmHTMLTemplate
             ' A positive argument wins. Otherwise the current selection is kept across the reload.
             ApplyFilter(If(preferredTemplateId > 0, preferredTemplateId, currentId))
             UpdateActionState()
+            Return True
         Catch ex As Exception
-            lastLoadFailed = True
             ShowError("Load grid failed", ex)
+            Return False
         End Try
-    End Sub
+    End Function
 
     Private Sub ApplyFilter(Optional preferredTemplateId As Integer = 0)
         ' Trimming makes a whitespace-only search show every row.
@@ -277,8 +279,7 @@ Public Class frmHTMLTemplate
 
     Private Sub OnReloadClick(sender As Object, e As EventArgs) Handles btnReload.Click
         Try
-            LoadGrid(currentId)
-            If Not lastLoadFailed Then lblStatus.Text = "Templates reloaded from the database."
+            If LoadGrid(currentId) Then lblStatus.Text = "Templates reloaded from the database."
         Catch ex As Exception
             ShowError("Reload failed", ex)
         End Try
