@@ -546,7 +546,7 @@ Public Class frmItemReceipe
         ' no lines for any barcode. Confirming it saves an empty recipe, which deletes all stored
         ' lines.
         If lineNumber = 0 Then
-            Dim result = MsgBox("No ingredients are defined for this item. Saving will clear its recipe. Continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Item Recipe", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Dim result = MsgBox("No ingredients are defined for this item. Saving will clear its recipe. Continue?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Item Recipe", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             Return result = MsgBoxResult.Yes
         End If
 
