@@ -57,6 +57,7 @@ Public Class frmItemSalesAnalysis_Report
         ' A NULL status is treated as 'P'.
         Get_Sql += " and (isnull(Bill_Mast.status,'P')='P')"
         Get_Sql += " and (Transactions.branch_code=isnull(@branch_code,Transactions.branch_code))"
+        Get_Sql += " and (@suppfrom is null or SC_MAST.SUPP_CODE >= @suppfrom) and (@suppto is null or SC_MAST.SUPP_CODE <= @suppto)"
         Get_Sql += " and (Bill_Mast.user_id =isnull(@user_id,Bill_Mast.user_id))"
         ' Index 0 ("Both") adds no filter. A zero-quantity line counts as a sale, not a return.
         Select Case cmb_sales_mode.SelectedIndex

@@ -56,6 +56,7 @@ Public Class frm_top_item_sold
         ' A NULL status counts as 'P'.
         sqlstr += " and (isnull(Bill_Mast.status,'P')='P')"
         sqlstr += " and (Transactions.branch_code=isnull(@branch_code,Transactions.branch_code))"
+        sqlstr += " and (@suppfrom is null or SC_MAST.SUPP_CODE >= @suppfrom) and (@suppto is null or SC_MAST.SUPP_CODE <= @suppto)"
         sqlstr += " and (Bill_Mast.user_id =isnull(@user_id,Bill_Mast.user_id))"
 
         ' These indexes follow the combo items: 0 Both adds no filter, 1 Sales keeps qty >= 0 and
