@@ -138,6 +138,10 @@ WHERE (@docRef = '' OR H.DOC_REF = @docRef)"
             End If
         Next
 
+        For Each gridCol As DataGridViewColumn In DataGridView1.Columns
+            gridCol.SortMode = DataGridViewColumnSortMode.NotSortable
+        Next
+
         DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.DisplayedCells
 
         If DataGridView1.Columns.Contains("ITEM_DESCR") Then
