@@ -166,10 +166,12 @@ Public Class frmItemSearch
         Try
             Dim q As String = If(txtSearch.Text, "").Trim()
 
-            ' Empty text with no category binds the whole _src, across every price list. Any other
-            ' case keeps only items of the selected price list.
+            ' Empty text with no category binds every item of the selected price list. Any other
+            ' case also keeps only items of the selected price list.
             If String.IsNullOrWhiteSpace(q) AndAlso groupCode Is Nothing Then
-                Bind(_src)
+                Bind(_src.Where(Function(x) x IsNot Nothing AndAlso
+                                    String.Equals(If(x.PriceCode, ""), Me.SelectedPriceCode,
+                                                  StringComparison.OrdinalIgnoreCase)).ToList())
                 searchDone = True
                 Exit Sub
             End If
@@ -408,8 +410,9 @@ Public Class frmItemSearch
     '---------------------------------------------------------------------------------------
     Private Sub DGV_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV.CellDoubleClick
         If _multiSelect Then
-            ' In triage mode, double-click toggles check instead of selecting single item
-            If e.RowIndex >= 0 Then ToggleRowChecked(e.RowIndex)
+            ' In triage mode, the first click of a double-click has already toggled the check,
+            ' so the double-click neither toggles again nor selects a single item
+            Exit Sub
         Else
             Pick()
         End If
@@ -463,9 +466,10 @@ Public Class frmItemSearch
                 e.SuppressKeyPress = True   ' swallow ding
                 e.Handled = True            ' don’t let focus-cycle move it
 
-                ' Enter searches immediately only if no search has completed yet; otherwise it
-                ' picks from the rows already shown.
-                If txtSearch.Focused And Not searchDone Then
+                ' Enter searches immediately if no search has completed yet or one is still
+                ' pending; otherwise it picks from the rows already shown.
+                If txtSearch.Focused And (Not searchDone OrElse _searchTimer.Enabled) Then
+                    _searchTimer.Stop()
                     DoSearch()
                 End If
                 If DGV.Rows.Count = 0 Then Exit Sub
@@ -497,9 +501,10 @@ Public Class frmItemSearch
     End Sub
 
     Private Sub btnAddNewItem_Click(sender As Object, e As EventArgs) Handles btnAddNewItem.Click
-        Dim addNewItem As New frmItemMaster
-        ' Nothing here adds the new item to _src or rebinds the grid.
-        addNewItem.ShowDialog()
+        Using addNewItem As New frmItemMaster
+            ' Nothing here adds the new item to _src or rebinds the grid.
+            addNewItem.ShowDialog()
+        End Using
 
     End Sub
 
@@ -657,7 +662,8 @@ Public Class frmItemSearch
     End Sub
 
     Private Sub DGV_CellClick_Select(sender As Object, e As DataGridViewCellEventArgs)
-        If e.RowIndex < 0 Then Exit Sub
+        ' Row-header clicks are toggled by DGV_RowHeaderMouseClick_Select
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
         ' The checkbox column is toggled by DGV_CellClick
         If e.ColumnIndex >= 0 AndAlso DGV.Columns(e.ColumnIndex).Name = SEL_COL Then Exit Sub
         ToggleRowChecked(e.RowIndex)
