@@ -41,7 +41,7 @@ Public Class frmItem_Purchased_From_Suppliers
             ' Each filter parameter is added only when its field has a value, so an empty field
             ' sends no parameter at all rather than an empty one.
             Dim cmd As New SqlCommand(report_name, GetConnection(60))
-            cmd.CommandType = CommandType.Text
+            cmd.CommandType = CommandType.StoredProcedure
             With cmd
                 If cmb_loc.SelectedValue <> "" Then
                     .Parameters.AddWithValue("@locn_code", cmb_loc.SelectedValue)
