@@ -260,7 +260,7 @@ FROM COMPANY_MASTER
             }
         }
 
-        Dim bmp As Bitmap = writer.Write(qrText)
+        Using bmp As Bitmap = writer.Write(qrText)
 
         Using frm As New frmscaneDevice()
             frm.Label1.Text = labelEn
@@ -268,6 +268,7 @@ FROM COMPANY_MASTER
             frm.picBox.BackgroundImage = bmp
             frm.picBox.BackgroundImageLayout = ImageLayout.Zoom
             frm.ShowDialog()
+        End Using
         End Using
     End Sub
 
