@@ -1023,7 +1023,7 @@ Public Class frmModifiers
             Dim id As Integer = Convert.ToInt32(row.Cells("modifire_group_id").Value)
             Dim en As String = row.Cells("modifire_group_en_name").Value.ToString()
             Dim ar As String = row.Cells("modifire_group_ar_name").Value.ToString()
-            Dim auto As Boolean = Convert.ToBoolean(row.Cells("auto_popup").Value)
+            Dim auto As Boolean = Not IsDBNull(row.Cells("auto_popup").Value) AndAlso Convert.ToBoolean(row.Cells("auto_popup").Value)
 
             Using frm As New frmModifireGroup()
                 frm.TextBox1.Text = id.ToString()
