@@ -26,9 +26,11 @@ Public Class frmOrderModeEdit
         Dim ofd As New OpenFileDialog()
         ofd.Filter = "Image files (*.jpg, *.jpeg, *.jpe, *.jfif, *.png) | *.jpg; *.jpeg; *.jpe; *.jfif; *.png"
         If ofd.ShowDialog() = DialogResult.OK Then
-            ' Image.FromFile keeps the file locked while the image is in use.
+            ' Image.FromFile keeps the file locked until the image is disposed.
             Dim img As Image = Image.FromFile(ofd.FileName)
+            Dim oldImg As Image = pbImage.Image
             pbImage.Image = img
+            If oldImg IsNot Nothing Then oldImg.Dispose()
         End If
     End Sub
 
@@ -150,7 +152,7 @@ Public Class frmOrderModeEdit
 
                     cmd.Parameters.AddWithValue("@orderModeEnName", txtEnName.Text)
                     cmd.Parameters.AddWithValue("@orderModeArname", txtArName.Text)
-                    cmd.Parameters.AddWithValue("@priceListCode", cmbPriceList.SelectedValue)
+                    cmd.Parameters.AddWithValue("@priceListCode", If(cmbPriceList.SelectedValue, DBNull.Value))
                     cmd.Parameters.AddWithValue("@modeRequireID", cmbAssignTo.SelectedIndex)
                     cmd.Parameters.AddWithValue("@askForWaiter", If(CheckBox1.Checked, 1, 0))
                     ' Val reads only leading digits and gives 0 for non-numeric text, so "12abc"
