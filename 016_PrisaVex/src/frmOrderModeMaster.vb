@@ -76,6 +76,7 @@ Public Class frmOrderModeMaster
         Dim frm As New frmOrderModeEdit(0)
         frm.ShowDialog()
         LoadOrderModes()
+        LanriDex.LanriDex.OrderModeMaster = LanriDex.LanriDex.LoadOrderModes(Code.GetConnection(60))
     End Sub
 
     Private Sub closebutton_Click(sender As Object, e As EventArgs) Handles closebutton.Click
