@@ -129,9 +129,12 @@ Public Class frmQualificationMstr
                 cmd.Parameters.AddWithValue("@CREATE_DATE", Format(Now.Date, "dd/MMMM/yyyy"))
                 cmd.Parameters.AddWithValue("@COMPANY", "01")
 
-                ' The duplicate check runs only when neither smode nor Lock is set, and a
-                ' duplicate stops the save before the command runs.
-                If Not ValidateData() Then Exit Sub
+                ' The duplicate check runs only for a new entry when neither smode nor Lock is
+                ' set, and a duplicate stops the save before the command runs.
+                If Not ValidateData() Then
+                    conn.Close()
+                    Exit Sub
+                End If
                 Dim rowsAffected As Integer = cmd.ExecuteNonQuery()
                 If trn = 0 And rowsAffected <= 0 Then
                     conn.Close()
@@ -167,7 +170,7 @@ Public Class frmQualificationMstr
         Try
             ValidateData = False
             connect()
-            If Not smode And Not Lock Then
+            If Not smode And Not Lock And trn = 0 Then
                 Dim sSql3 As String = " select code from HR_QUAL_MASTER   where code = '" & txtCode.Text.Replace("'", "''") & "'"
                 Dim qualcode As String
 
@@ -208,6 +211,7 @@ Public Class frmQualificationMstr
                     change = False
                 End If
             Catch ex As SqlClient.SqlException
+                conn.Close()
                 MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
             End Try
         End If
