@@ -140,7 +140,10 @@ Public Class frmReligionMstr
                 command.Parameters.AddWithValue("@COMPANY", "01")
                 ' Runs after the parameters are built and before the batch executes; a False
                 ' result ends the save without writing.
-                If ValidateData() = False Then Exit Sub
+                If ValidateData() = False Then
+                    conn.Close()
+                    Exit Sub
+                End If
                 Dim rowsAffected As Integer = command.ExecuteNonQuery()
                 If trn = 0 And rowsAffected <= 0 Then
                     conn.Close()
@@ -171,13 +174,14 @@ Public Class frmReligionMstr
             End If
 
         Catch ex As SqlClient.SqlException
+            conn.Close()
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
         End Try
 
     End Sub
 
     ''' <summary>
-    ''' The duplicate-code check runs only while smode and Lock are both False. Then any existing
+    ''' The duplicate-code check runs only for a new row (trn 0) while smode and Lock are both False. Then any existing
     ''' row with this code refuses the save.
     ''' </summary>
     Private Function ValidateData() As Boolean
@@ -185,7 +189,7 @@ Public Class frmReligionMstr
             ValidateData = False
             connect()
             ''''''''''''''''''''test dublicate name'''''''''''''''''''''''
-            If smode = False And Lock = False Then
+            If smode = False And Lock = False And trn = 0 Then
                 Dim qstr As String = " select code from HR_REL_MASTER   where code = '" & txtRelCode.Text.Replace("'", "''") & "'"
                 Dim x As New Validation
                 Dim c As String = x.RetuValue(qstr, "TEXT", conn)
