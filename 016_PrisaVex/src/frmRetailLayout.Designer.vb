@@ -73,7 +73,7 @@ Partial Class frmRetailLayout
         btnRestaurantMode.FlatStyle = FlatStyle.Flat
         btnRestaurantMode.Font = New Font("Segoe UI", 9F, FontStyle.Bold)
         btnRestaurantMode.ForeColor = Color.White
-        btnRestaurantMode.Location = New Point(2209, 33)
+        btnRestaurantMode.Location = New Point(996, 33)
         btnRestaurantMode.Name = "btnRestaurantMode"
         btnRestaurantMode.Size = New Size(118, 36)
         btnRestaurantMode.TabIndex = 4
@@ -86,7 +86,7 @@ Partial Class frmRetailLayout
         btnRetailMode.FlatStyle = FlatStyle.Flat
         btnRetailMode.Font = New Font("Segoe UI", 9F, FontStyle.Bold)
         btnRetailMode.ForeColor = Color.White
-        btnRetailMode.Location = New Point(2085, 33)
+        btnRetailMode.Location = New Point(872, 33)
         btnRetailMode.Name = "btnRetailMode"
         btnRetailMode.Size = New Size(118, 36)
         btnRetailMode.TabIndex = 3
