@@ -107,6 +107,7 @@ Public Class frmSalesOrder_Report
         Dim SQL As String = String.Empty
         Dim ParamText As String = String.Empty
         Dim StepName As String = "Start Sales Order report"
+        Dim connection As SqlConnection = Nothing
 
         Try
             ' When this handler is called from outside with another sender, the date boxes are
@@ -117,7 +118,7 @@ Public Class frmSalesOrder_Report
             End If
 
             StepName = "Open SQL connection"
-            Dim connection As SqlConnection = Code.GetConnection(60)
+            connection = Code.GetConnection(60)
 
             StepName = "Build Sales Order report SQL"
             SQL = GetSql()
@@ -229,6 +230,7 @@ Public Class frmSalesOrder_Report
         Catch ex As Exception
             ' StepName identifies the step that threw. SQL and ParamText stay empty if the failure
             ' happened before they were set.
+            If connection IsNot Nothing Then connection.Dispose()
             ShowSalesOrderReportError(ex, StepName, SQL, ParamText)
         End Try
     End Sub
