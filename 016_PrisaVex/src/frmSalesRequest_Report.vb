@@ -27,6 +27,7 @@ Public Class frmSalesRequest_Report
         Return str
     End Function
     Sub btnPrint_Click(sender As System.Object, e As System.EventArgs) Handles btnPrint.Click
+        Dim cn As SqlClient.SqlConnection = Nothing
         Try
             ' When this is called by anything other than the button, both dates are cleared, so
             ' the report covers every date.
@@ -36,7 +37,6 @@ Public Class frmSalesRequest_Report
                 Me.MaskedTextBox2.Text = ""
             End If
 
-            Dim cn As SqlClient.SqlConnection
             cn = Code.GetConnection(60)
             Dim sql = GetSql()
             Dim mycommand As New SqlClient.SqlCommand(sql, cn)
@@ -121,6 +121,10 @@ Public Class frmSalesRequest_Report
             End If
         Catch ex As Exception
             MessageBox.Show(Convert.ToString(ex.Message))
+        Finally
+            If Not IsNothing(cn) Then
+                cn.Dispose()
+            End If
         End Try
     End Sub
 
