@@ -40,7 +40,7 @@ Public Class frmSalesReturn_Report
         ' column) tests in the WHERE clause compare a column with itself and that filter is left
         ' open. For example, an empty @codef gives DOC_REF BETWEEN DOC_REF AND @codet, which has
         ' no lower bound.
-        Dim sqlstr As String = "if @codef='' set @codef=null;if @codet='' set @codet=null;if @datef='' set @datef=null;if @datet='' set @datet=null;if @custfrom='' set @custfrom=null;if @custto='' set @custto=null;if @itemf	=	''		set @itemf = null ;if @itemt	=	''		set @itemt = null;"
+        Dim sqlstr As String = "if @codef='' set @codef=null;if @codet='' set @codet=null;if @datef='' set @datef=null;if @datet='' set @datet=null;if @custfrom='' set @custfrom=null;if @custto='' set @custto=null;if @itemf	=	''		set @itemf = null ;if @itemt	=	''		set @itemt = null;if @branch_code='' set @branch_code=null;"
 
         ' The qr and arabicnum columns are returned empty on purpose; btnPrint_Click fills them
         ' for each row before binding. The Format column gives the report the currency decimal
@@ -49,7 +49,7 @@ Public Class frmSalesReturn_Report
 "(SELECT        ar_descr   FROM            SC_MAST   WHERE        (code = SO_IN_DETAIL.ITEM_CODE)) AS ITEM_DESCR_AR, N'' AS arabicnum, SO_IN_HEADER.status, SO_IN_DETAIL.ITEM_CODE, SO_IN_DETAIL.ITEM_UNIT, SO_IN_DETAIL.ITEM_FACTOR,  SO_IN_DETAIL.DISC_AMT AS DTL_DISC_AMT, SO_IN_DETAIL.FOR_TOT_AMT, SO_IN_DETAIL.ITEM_PRICE_FOR, SO_IN_HEADER.DOC_REF, SO_IN_HEADER.DOC_DATE, SO_IN_HEADER.CUST_CODE,   SO_IN_HEADER.TEL, SO_IN_HEADER.MOBILE, SO_IN_HEADER.TRAN_AMT, SO_IN_HEADER.DISC_AMT AS HDR_DISC_AMT, SO_IN_DETAIL.ITEM_QTY, SO_IN_DETAIL.ITEM_DESCR,   SO_IN_HEADER.CUST_NAME, SO_IN_HEADER.ADDRESS, SO_IN_HEADER.DOC_TYPE, SO_IN_HEADER.cust_ref, SO_IN_HEADER.LPO_NO, SO_IN_DETAIL.serv, SO_IN_HEADER.ANAL1,  cust_master.fax AS cust_fax, SO_IN_HEADER.Sales_man, SO_IN_HEADER.vat_amt, SO_IN_HEADER.BASE_AMT, SO_IN_DETAIL.vat_amt AS tran_vat_amt,  SO_IN_HEADER.sales_man_name AS [sales_man Name], cust_master.vat_ref, SO_IN_DETAIL.ITEM_PRICE, SO_IN_HEADER.customer_balance AS balance, Sales_Repr.Mobile AS sales_man_mobile,  SO_IN_DETAIL.barcode AS Bar_code, ISNULL(SO_IN_DETAIL.comment, '') AS comment, sc_batch_item_master.batch_ref, sc_batch_item_master.expire_date, (SELECT        TOP (1) CUR_PRICE   FROM            SO_sALES_DETAIL  WHERE        (Price_Code = 'RTL') AND (barcode = SO_IN_DETAIL.barcode)) AS other_price, SO_IN_HEADER.modifiy_date as stampdatetime , ISNULL(SO_IN_DETAIL.package_trn, 0) AS package_trn,    so_in_header_cargo.freight_code, so_in_header_cargo.from_cust_code, so_in_header_cargo.from_cust_mobile, so_in_header_cargo.from_cust_address, so_in_header_cargo.from_country,  so_in_header_cargo.to_cust_code, so_in_header_cargo.to_cust_mobile, so_in_header_cargo.to_cust_address, so_in_header_cargo.to_country, cust_master_1.NAME AS to_cust_name,  sys_freight_master.name AS freight_name, sys_freight_master.address AS freight_address, sys_freight_master.tel1 AS freight_tel1, sys_freight_master.tel2 AS freight_tel2,  sc_doc_terms.condition_en_details, sc_doc_terms.condition_ar_details, SO_IN_DETAIL.total_line_discount, SO_IN_DETAIL.total_cost, SO_IN_DETAIL.vat_mode, SO_IN_DETAIL.total,  SO_IN_DETAIL.local_price, cust_master.EMAIL AS cust_mail, SO_IN_HEADER.lpo_ref, ISNULL(SO_IN_HEADER.payment_acc_ref, N'0') AS payment_acc_ref,  acc_master.acc_name AS payment_acc_name FROM    acc_master RIGHT OUTER JOIN   SO_IN_DETAIL AS SO_IN_DETAIL INNER JOIN  cust_master INNER JOIN   SO_IN_HEADER AS SO_IN_HEADER ON cust_master.CODE = SO_IN_HEADER.CUST_CODE ON SO_IN_DETAIL.DOC_REF = SO_IN_HEADER.DOC_REF ON  acc_master.acc_ref = SO_IN_HEADER.payment_acc_ref LEFT OUTER JOIN   sc_doc_terms ON SO_IN_HEADER.DOC_REF = sc_doc_terms.doc_ref AND SO_IN_HEADER.DOC_TYPE = sc_doc_terms.doc_type AND   SO_IN_HEADER.branch_code = sc_doc_terms.branch_code LEFT OUTER JOIN   cust_master AS cust_master_1 RIGHT OUTER JOIN  sys_freight_master RIGHT OUTER JOIN  so_in_header_cargo ON sys_freight_master.freight_code = so_in_header_cargo.freight_code ON cust_master_1.CODE = so_in_header_cargo.to_cust_code ON    SO_IN_HEADER.DOC_REF = so_in_header_cargo.doc_ref LEFT OUTER JOIN  sc_batch_item_trans LEFT OUTER JOIN   sc_batch_item_master ON sc_batch_item_trans.batch_ref = sc_batch_item_master.batch_ref AND sc_batch_item_trans.item_code = sc_batch_item_master.item_code ON   SO_IN_DETAIL.DOC_REF = sc_batch_item_trans.doc_ref AND SO_IN_DETAIL.TRN = sc_batch_item_trans.tranid LEFT OUTER JOIN  Sales_Repr ON SO_IN_HEADER.Sales_man = Sales_Repr.Code "
         ' The dates are passed as text and turned into datetime on the server, so a value that
         ' CONVERT cannot parse fails the whole query.
-        sqlstr = sqlstr & " WHERE        (SO_IN_HEADER.DOC_TYPE = @doc_type) And (SO_IN_HEADER.DOC_REF BETWEEN ISNULL(@codef, SO_IN_HEADER.DOC_REF) And ISNULL(@codet, SO_IN_HEADER.DOC_REF)) And                           (SO_IN_HEADER.DOC_DATE BETWEEN ISNULL(CONVERT(datetime, @datef), SO_IN_HEADER.DOC_DATE) And ISNULL(CONVERT(datetime, @datet), SO_IN_HEADER.DOC_DATE)) And                           (SO_IN_HEADER.CUST_CODE = ISNULL(@custfrom, SO_IN_HEADER.CUST_CODE)) And (SO_IN_DETAIL.ITEM_CODE = ISNULL(@itemf,SO_IN_DETAIL.ITEM_CODE))    "
+        sqlstr = sqlstr & " WHERE        (SO_IN_HEADER.DOC_TYPE = @doc_type) And (SO_IN_HEADER.DOC_REF BETWEEN ISNULL(@codef, SO_IN_HEADER.DOC_REF) And ISNULL(@codet, SO_IN_HEADER.DOC_REF)) And                           (SO_IN_HEADER.DOC_DATE BETWEEN ISNULL(CONVERT(datetime, @datef), SO_IN_HEADER.DOC_DATE) And ISNULL(CONVERT(datetime, @datet), SO_IN_HEADER.DOC_DATE)) And                           (SO_IN_HEADER.CUST_CODE = ISNULL(@custfrom, SO_IN_HEADER.CUST_CODE)) And (SO_IN_DETAIL.ITEM_CODE = ISNULL(@itemf,SO_IN_DETAIL.ITEM_CODE)) And (@branch_code IS NULL OR SO_IN_HEADER.branch_code = @branch_code)    "
 
         ' The status list is put into the SQL as text rather than as a parameter, so Value() must
         ' return something that is valid inside IN ( ).
@@ -59,10 +59,11 @@ Public Class frmSalesReturn_Report
         Return sqlstr
     End Function
     Function get_dataset(ByVal sender As System.Object) As DataSet
+        Dim con As SqlConnection = Nothing
+        Dim Command As SqlCommand = Nothing
         Try
-            Dim con As SqlConnection = Code.GetConnection(60)
+            con = Code.GetConnection(60)
             Dim sqlstr As String
-            Dim Command As SqlCommand
             Dim Adapter As SqlDataAdapter
             Dim DS As DataSet
 
@@ -150,6 +151,8 @@ where acc_receipt_voucher_details.collect_from_doc_ref in (" & temp & ")  ;"
         Catch ex As Exception
             ' Any failure returns Nothing, so callers must check for Nothing before they read
             ' tables.
+            If Command IsNot Nothing Then Command.Dispose()
+            If con IsNot Nothing Then con.Dispose()
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             Return Nothing
         End Try
@@ -177,8 +180,9 @@ where acc_receipt_voucher_details.collect_from_doc_ref in (" & temp & ")  ;"
     End Function
 
     Sub btnPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPrint.Click
+        Dim dpc As ReportDocument = Nothing
         Try
-            Dim dpc As ReportDocument = Get_RPT()
+            dpc = Get_RPT()
 
             'TEST-APPLICATION SHEET هل التقرير يستخدم أعمدة الجدول الجديد؟
             Dim useNew As Boolean = dpc.Database.Tables.Cast(Of CrystalDecisions.CrystalReports.Engine.Table)().Any(Function(t) t.Name.Equals("SO_IN_HEADER", StringComparison.OrdinalIgnoreCase))
@@ -204,7 +208,7 @@ where acc_receipt_voucher_details.collect_from_doc_ref in (" & temp & ")  ;"
             BindDataSetToReportAndSubreports(dpc, ds_rpt)
             Dim header As String
             ' Every language id other than 1 gets the Arabic header.
-            If default_language_master_id <> 1 Then header = "فاتورة بيع" Else header = "Sales Invoice"
+            If default_language_master_id <> 1 Then header = "مرتجع مبيعات" Else header = "Sales Return"
             ' TrySetParameter skips parameters a report does not declare, so reports can define
             ' any subset of header, curr, username and user.
             TrySetParameter(dpc, "header", header)
@@ -232,6 +236,7 @@ where acc_receipt_voucher_details.collect_from_doc_ref in (" & temp & ")  ;"
                     If exportStream IsNot Nothing Then exportStream.Dispose()
                     dpc.Close()
                     dpc.Dispose()
+                    dpc = Nothing
                 End Try
                 Exit Sub
             Else
@@ -257,10 +262,12 @@ where acc_receipt_voucher_details.collect_from_doc_ref in (" & temp & ")  ;"
             End If
         Catch ex As SqlClient.SqlException
 
+            If dpc IsNot Nothing Then dpc.Close() : dpc.Dispose()
             MsgBox("btnPrint_Click: " & ex.Message, MsgBoxStyle.Critical, "btnPrint_Click", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
 
         Catch ex As Exception
 
+            If dpc IsNot Nothing Then dpc.Close() : dpc.Dispose()
             MsgBox("btnPrint_Click: " & ex.Message, MsgBoxStyle.Critical, "btnPrint_Click", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
 
         End Try

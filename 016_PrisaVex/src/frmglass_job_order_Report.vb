@@ -39,7 +39,7 @@ Public Class frmglass_job_order_Report
         ' With both dates given, BETWEEN includes both ends, so 01 to 31 covers both the 1st and
         ' the 31st.
         str += "WHERE  (g_projects.DOC_REF = ISNULL(@doc_ref, g_projects.doc_ref)) And " & _
-               "                          (g_projects.DOC_DATE BETWEEN ISNULL(CONVERT(datetime, @fromdate), g_projects.DOC_DATE) And ISNULL(CONVERT(datetime, @todate), g_projects.DOC_DATE)) "
+               "                          (g_projects.DOC_DATE BETWEEN ISNULL(CONVERT(datetime, @fromdate), g_projects.DOC_DATE) And ISNULL(CONVERT(datetime, @todate), g_projects.DOC_DATE)) And (@branch_code IS NULL OR g_projects.branch_code = @branch_code) "
 
         ' Value() must supply the whole parenthesised list, such as ('A','B'); the trailing ")"
         ' closes the outer bracket opened before g_projects.status.
