@@ -341,6 +341,9 @@ WHERE CAST(m.doc_date AS date) = @d;", conn)
                             .SlotSpan = 1
                         }
 
+                        byKey(key) = ap
+                    End If
+
                         ' ----- service line for this staff -----
                         Dim factor As Integer = CInt(mycon.IsNull(det("factor"), 1))
                         If factor <= 0 Then factor = 1
@@ -360,9 +363,6 @@ WHERE CAST(m.doc_date AS date) = @d;", conn)
                         ' above, so the grid height follows the per-staff service row.
                         ap.DurationMin = lineDur
                         ap.Services.Add(svc)
-
-                        byKey(key) = ap
-                    End If
                 Next
 
                 ' 4) Final: slots & return list
