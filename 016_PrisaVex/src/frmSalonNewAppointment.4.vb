@@ -514,7 +514,7 @@ WHERE doc_ref=@doc_ref;"
 SELECT TOP 1 code, name, ISNULL(mobile,'') AS mobile,acc_ref,birthday FROM cust_master  WHERE code = @code;"
                 Else
                     sql = "
-;WITH c AS (    SELECT TOP 1 code, name, ISNULL(mobile,'') AS mobile,acc_ref,birthday    FROM cust_master      WHERE (mobile = @m OR MOBILE2 = @m )
+;WITH c AS (    SELECT TOP 1 code, name, ISNULL(mobile,'') AS mobile,acc_ref,birthday    FROM cust_master      WHERE (mobile = @m OR MOBILE2 = @m OR mobile = @d OR MOBILE2 = @d)
     ORDER BY CASE WHEN mobile = @m OR MOBILE2 = @m  THEN 0 ELSE 1 END, code
 )SELECT code, name, mobile,birthday FROM c;"
                 End If
@@ -527,6 +527,7 @@ SELECT TOP 1 code, name, ISNULL(mobile,'') AS mobile,acc_ref,birthday FROM cust_
                         cmd.Parameters.Add("@code", SqlDbType.VarChar, 50).Value = IsNull(CustomerCode, "")
                     Else
                         cmd.Parameters.Add("@m", SqlDbType.VarChar, 50).Value = IsNull(MobileNo, "")
+                        cmd.Parameters.Add("@d", SqlDbType.VarChar, 50).Value = NormalizeDigits(If(MobileNo, ""))
                     End If
 
                     Using r As SqlDataReader = cmd.ExecuteReader()
