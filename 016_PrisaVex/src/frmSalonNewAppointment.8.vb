@@ -273,6 +273,7 @@ Partial Public Class frmSalonNewAppointment
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             Code.MsgBox(ex.Message)
+            Throw
         End Try
     End Sub
 
