@@ -73,6 +73,7 @@ Public Class frmSectionMaster
 
             ' The background is saved first because the section row stores its bgID.
             Dim newBgID As Integer? = SaveBackgroundIfNeeded()
+            If newBgID Is Nothing AndAlso _imageBytes IsNot Nothing AndAlso _imageBytes.Length > 0 Then Exit Sub
 
             Dim savedID As Integer = SaveSection(enName, arName, newBgID)
 
@@ -114,9 +115,7 @@ Public Class frmSectionMaster
                     Dim fileBytes As Byte() = File.ReadAllBytes(filePath)
 
                     Dim img As Image
-                    Using ms As New MemoryStream(fileBytes)
-                        img = Image.FromStream(ms)
-                    End Using
+                    img = Image.FromStream(New MemoryStream(fileBytes))
 
                     _imageBytes = fileBytes
                     _imageFileName = Path.GetFileName(filePath)
@@ -127,7 +126,9 @@ Public Class frmSectionMaster
                     ' file.
                     _bgID = Nothing
 
+                    Dim oldImg As Image = PictureBox1.Image
                     PictureBox1.Image = img
+                    If oldImg IsNot Nothing Then oldImg.Dispose()
                 End If
             End Using
         Catch ex As Exception
@@ -260,7 +261,7 @@ SET sectionEnName = @enName,
     bgID          = @bgID
 WHERE sectionID   = @sectionID
   AND branchCode  = @branchCode;
-SELECT @sectionID;"
+IF @@ROWCOUNT > 0 SELECT @sectionID ELSE SELECT 0;"
 
                             Using cmd As New SqlCommand(qUpdate, con, trx)
                                 cmd.CommandType = CommandType.Text
@@ -280,13 +281,16 @@ SELECT @sectionID;"
                                 If result IsNot Nothing AndAlso IsNumeric(result) Then
                                     savedSectionID = CType(result, Integer)
                                 End If
+                                If savedSectionID = 0 Then
+                                    MsgBox("Section not found.", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                                End If
                             End Using
                         End If
 
                         trx.Commit()
                         ' Keeping the id makes a second save from the same form update the row
                         ' instead of inserting a duplicate.
-                        _sectionID = savedSectionID
+                        If savedSectionID > 0 Then _sectionID = savedSectionID
                         Return savedSectionID
 
                     Catch
@@ -354,9 +358,9 @@ WHERE s.sectionID = @sectionID;"
                                 _imageWidth = SafeGetInt(rdr, "widthPx")
                                 _imageHeight = SafeGetInt(rdr, "heightPx")
 
-                                Using ms As New MemoryStream(_imageBytes)
-                                    PictureBox1.Image = Image.FromStream(ms)
-                                End Using
+                                Dim oldImg As Image = PictureBox1.Image
+                                PictureBox1.Image = Image.FromStream(New MemoryStream(_imageBytes))
+                                If oldImg IsNot Nothing Then oldImg.Dispose()
                             Else
                                 ClearImagePreview()
                             End If
@@ -430,7 +434,9 @@ WHERE sectionID  = @sectionID
     ''' </summary>
     Private Sub ClearImagePreview()
         Try
+            Dim oldImg As Image = PictureBox1.Image
             PictureBox1.Image = Nothing
+            If oldImg IsNot Nothing Then oldImg.Dispose()
             _imageBytes = Nothing
             _imageContentType = Nothing
             _imageFileName = Nothing
