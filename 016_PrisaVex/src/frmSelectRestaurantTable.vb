@@ -18,8 +18,8 @@ Public Class frmSelectRestaurantTable
 
     Private _currentMode As TableActionMode = TableActionMode.None
     ''' <summary>
-    ''' Set on the first Transfer click. It is cleared only after ProcessTransfer has been called,
-    ''' so a rejected same-table target keeps the source and the user can pick again.
+    ''' Set on the first Transfer click. It is cleared after ProcessTransfer succeeds or when a mode
+    ''' button is clicked, so a rejected same-table target keeps the source and the user can pick again.
     ''' </summary>
     Private SelectedSourceTable As TransfereSource = Nothing
 #Region "Fields"
@@ -70,6 +70,7 @@ Public Class frmSelectRestaurantTable
             For Each r In {btnSplit, tbnMerge, btnTransfere, btnGuest, btnCleanTable, btnPrint}
                 r.Checked = False
             Next
+            SelectedSourceTable = Nothing
 
             ' Clicking the active mode again leaves every button unchecked and returns to None.
             ' Clicking a different mode switches straight to it.
@@ -719,7 +720,7 @@ FROM RestaurantTableStatusMaster WITH (NOLOCK);"
             LoadSectionTables(Target.sectionID)
 
             ' Reset radio button state
-            btnTransfere.Checked = False
+            ResetButtons()
 
             MsgBox("Table transferred successfully.", Nothing, Nothing, vbInformation, MsgBoxStyle.OkOnly)
 
@@ -866,6 +867,7 @@ FROM RestaurantTableStatusMaster WITH (NOLOCK);"
             End Using
         Catch ex As Exception
             MsgBox("ProcessTransfer failed: " & ex.Message, Nothing, Nothing, vbCritical, MsgBoxStyle.OkOnly)
+            Throw
         End Try
     End Sub
 #End Region
