@@ -418,7 +418,7 @@ Public Class frmShiftEnd_Report
         Try
             Dim allRows As DataTable = Nothing
 
-            If dst_bill IsNot Nothing AndAlso dst_bill.Tables.Count > 0 Then
+            If dst_bill IsNot Nothing AndAlso dst_bill.Tables.Count > 0 AndAlso ReferenceEquals(DataGridView1.DataSource, dst_bill) Then
                 ' The dialog gets a copy, so changes it makes cannot alter the bound table.
                 allRows = dst_bill.Tables(0).Copy()
             ElseIf TypeOf DataGridView1.DataSource Is DataTable Then
