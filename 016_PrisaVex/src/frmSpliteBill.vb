@@ -116,6 +116,7 @@ Public Class frmSpliteBill
 
             Dim card As New ucSplitBillCard() With {.Dock = DockStyle.Fill}
             AddHandler card.BillNameChanged, AddressOf BillCard_BillNameChanged
+            AddHandler card.SelectedItemChanged, AddressOf SelectedItemChanged
             newPage.Controls.Add(card)
 
             TabControl1.TabPages.Add(newPage)
@@ -485,13 +486,14 @@ Public Class frmSpliteBill
                 g.DrawRectangle(pen, rect)
             End Using
 
-            Dim sf As New StringFormat() With {
+            Using sf As New StringFormat() With {
             .Alignment = StringAlignment.Center,
             .LineAlignment = StringAlignment.Center
         }
 
-            Using brFore As New SolidBrush(foreColor)
-                g.DrawString(page.Text, TabControl1.Font, brFore, rect, sf)
+                Using brFore As New SolidBrush(foreColor)
+                    g.DrawString(page.Text, TabControl1.Font, brFore, rect, sf)
+                End Using
             End Using
         Catch
         End Try
