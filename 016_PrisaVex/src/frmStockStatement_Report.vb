@@ -33,16 +33,18 @@ Public Class frmStockStatement_Report
             txtAcc_CodeFrom.Text = frm_help.DataGridView1.CurrentRow.Cells("code").Value
             txtDescFrom.Text = frm_help.DataGridView1.CurrentRow.Cells("name").Value
         End If
+        frm_help.Dispose()
     End Sub
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Close()
     End Sub
 
     Sub load_locations()
+        Dim con As SqlConnection = Nothing
         Try
 
             Dim dataSet As DataSet = New DataSet
-            Dim con As SqlConnection = GetConnection(60)
+            con = GetConnection(60)
 
             '' ### Load Locations
             Dim load_loc As String = "select * from sc_loc ;"
@@ -78,16 +80,19 @@ Public Class frmStockStatement_Report
             cmb_loc.SelectedValue = ""
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
+            If Not IsNothing(con) Then con.Dispose()
         End Try
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        Dim con1 As SqlConnection = Nothing
         Try
 
             ' Months are zero-padded to two digits, so March gives "03". The procedure and the
             ' report captions both get this text form.
             Dim mm As String = Format(dtfrom.Value.Month, "00")
             Dim mmto As String = Format(dtto.Value.Month, "00")
-            Dim con1 As SqlConnection = GetConnection(1000000)
+            con1 = GetConnection(1000000)
 
             Dim cmd As SqlCommand = New SqlCommand("rpt_stock_statment_report", con1)
             cmd.CommandType = CommandType.StoredProcedure
@@ -177,6 +182,8 @@ Public Class frmStockStatement_Report
 
         Catch ex As Exception
             MessageBox.Show(Convert.ToString(ex.Message))
+        Finally
+            If Not IsNothing(con1) Then con1.Dispose()
         End Try
     End Sub
 
