@@ -92,7 +92,7 @@ Public Class frmStock_take_Report
 
             Else
 
-                rptpach = mycon.con().Report_Path & "\StockAdustment_Report_en.rpt"
+                rptpach = mycon.con().Report_Path & "\StockTake_Report_en.rpt"
 
                 If System.IO.File.Exists(rptpach) = False Then
                     report = New StockTake_Report_en
