@@ -92,8 +92,8 @@ LEFT JOIN dbo.vw_supplier_party s ON s.code = h.supp_code
 WHERE h.doc_type='GRN'")
         End If
 
-        ' PO and PINV share PO_PO_header, so one branch reads both. The IN list returns both types
-        ' even when only one of them is ticked.
+        ' PO and PINV share PO_PO_header, so one branch reads both. The IN list holds only the
+        ' types that are ticked.
         If Usr_document_types1.Get_Selectd_Documents.Contains("'PINV'") OrElse Usr_document_types1.Get_Selectd_Documents.Contains("'PO'") Then
             query.Add("
 SELECT h.stampdatetime,h.status,h.doc_ref,h.doc_Date,h.doc_type,
@@ -102,7 +102,7 @@ s.name AS supp_name,s.vat_ref AS supp_vat_ref,
 h.locn_code,h.curr,h.rate,h.base_amt,h.disc_amt,h.vat_amt,h.branch_code
 FROM PO_PO_header h
 LEFT JOIN dbo.vw_supplier_party s ON s.code = h.supp_code
-WHERE h.doc_type IN ('PINV','PO')")
+WHERE h.doc_type IN (" & If(Usr_document_types1.Get_Selectd_Documents.Contains("'PINV'"), "'PINV'", "''") & "," & If(Usr_document_types1.Get_Selectd_Documents.Contains("'PO'"), "'PO'", "''") & ")")
         End If
 
         If Usr_document_types1.Get_Selectd_Documents.Contains("'PR'") Then
@@ -482,6 +482,9 @@ exitLine:
             End If
 
             Dim con As SqlConnection = GetConnection(60)
+            If con Is Nothing Then
+                Return False
+            End If
             Dim strsel As String = "select a.name,a.address,a.tel,a.mobile,a.curr,a.payterm,b.rate,a.code,a.acc_ref" _
                                  & ",(select balance from acc_master where acc_master.acc_ref=a.acc_ref) as balance " _
                                  & " from dbo.vw_supplier_party a,curr_master b where a.curr=b.code and a.code=@code"
