@@ -28,6 +28,9 @@ Public Class frmTransModifires
 
     Private _isApplyingResponsiveLayout As Boolean
 
+    Private _subTransFont As Font
+    Private _subTransHeaderFont As Font
+
     Private Sub SetupSubTranGridSingleColumn()
         ' This method runs on every rebind. Removing the handlers first keeps them attached once;
         ' a second attachment would paint and format every cell twice.
@@ -60,12 +63,14 @@ Public Class frmTransModifires
         dgSubTrans.CellBorderStyle = DataGridViewCellBorderStyle.SingleHorizontal
         dgSubTrans.GridColor = Color.FromArgb(230, 236, 244)
         dgSubTrans.BackgroundColor = SurfaceBackColor
-        dgSubTrans.Font = New Font("Segoe UI", 9.5!, FontStyle.Regular)
+        If _subTransFont Is Nothing Then _subTransFont = New Font("Segoe UI", 9.5!, FontStyle.Regular)
+        dgSubTrans.Font = _subTransFont
         dgSubTrans.EnableHeadersVisualStyles = False
         dgSubTrans.ColumnHeadersBorderStyle = DataGridViewHeaderBorderStyle.Single
         dgSubTrans.ColumnHeadersDefaultCellStyle.BackColor = Color.FromArgb(248, 250, 252)
         dgSubTrans.ColumnHeadersDefaultCellStyle.ForeColor = MutedTextColor
-        dgSubTrans.ColumnHeadersDefaultCellStyle.Font = New Font("Segoe UI Semibold", 9.25!, FontStyle.Bold)
+        If _subTransHeaderFont Is Nothing Then _subTransHeaderFont = New Font("Segoe UI Semibold", 9.25!, FontStyle.Bold)
+        dgSubTrans.ColumnHeadersDefaultCellStyle.Font = _subTransHeaderFont
         dgSubTrans.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
         dgSubTrans.DefaultCellStyle.BackColor = SurfaceBackColor
         dgSubTrans.DefaultCellStyle.ForeColor = TextColor
