@@ -160,7 +160,7 @@ ORDER BY a.acc_code, a.acc_ref;", connect)
         Next
 
         For Each kv In childMap
-            kv.Value.Sort(Function(a, b) String.Compare(If(a.AccCode, a.AccRef), If(b.AccCode, b.AccRef), StringComparison.OrdinalIgnoreCase))
+            kv.Value.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
         Next
 
         Dim topNodes As New List(Of TrialNode)
@@ -173,7 +173,7 @@ ORDER BY a.acc_code, a.acc_ref;", connect)
             End If
         Next
 
-        topNodes.Sort(Function(a, b) String.Compare(If(a.AccCode, a.AccRef), If(b.AccCode, b.AccRef), StringComparison.OrdinalIgnoreCase))
+        topNodes.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
 
         ' AggregateRollup changes each node it totals, so memo makes sure every node is rolled up
         ' only once. Without it, child sums would be added onto totals that already include them.
