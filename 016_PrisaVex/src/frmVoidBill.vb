@@ -142,6 +142,8 @@ Public Class frmVoidBill
                 Exit Sub
             End If
 
+            DialogResult = System.Windows.Forms.DialogResult.OK
+
             Using dbCon = GetConnection(60)
                 If dbCon Is Nothing Then
                     Exit Sub
