@@ -11,11 +11,12 @@ Public Class frm_acc_cheques_clearing
     ''' empty DataSet.
     ''' </summary>
     Public Sub Load_Sources()
+        Dim con As SqlConnection = Nothing
         Try
             ' The rate subquery must find at most one Curr_Master row per code, or the whole query
             ' fails.
             Dim sql_query As String = "select * ,(select rate from Curr_Master where code=curr_code) as rate from acc_bank_master;"
-            Dim con = GetConnection(60)
+            con = GetConnection(60)
             Dim cmd As New SqlCommand(sql_query, con)
             Dim da As New SqlDataAdapter(cmd)
             dst_sources = New DataSet
@@ -28,6 +29,8 @@ Public Class frm_acc_cheques_clearing
 
         Catch ex As Exception
             MsgBox(ex.Message, "error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
+            If Not IsNothing(con) Then con.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -118,6 +121,7 @@ Public Class frm_acc_cheques_clearing
     ''' </summary>
     Public Sub Load_Cheques()
         Dim sql_query As String
+        Dim con As SqlConnection = Nothing
         Try
             dst_cheques = New DataSet
             Load_Sources()
@@ -186,12 +190,14 @@ FROM            acc_pdc_master INNER JOIN
             End If
             sql_query += ";select * from company_master;"
 
-            Dim con = GetConnection(60)
+            con = GetConnection(60)
             Dim cmd As New SqlCommand(sql_query, con)
             DateCultureHelper.AddDateParameter(cmd, "@fromdate", DateCultureHelper.StartOfDay(dt_from.Value))
             DateCultureHelper.AddDateParameter(cmd, "@todate", DateCultureHelper.StartOfDay(dt_to.Value))
             Dim da As New SqlDataAdapter(cmd)
             da.Fill(dst_cheques, "clearing_pdc_payment")
+            da.Dispose()
+            cmd.Dispose()
             ' The report binds to these three table names. Keep them if the queries are reordered.
             dst_cheques.Tables(0).TableName = "clearing_pdc_payment"
             dst_cheques.Tables(1).TableName = "summary"
@@ -258,6 +264,8 @@ FROM            acc_pdc_master INNER JOIN
 
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
+            If Not IsNothing(con) Then con.Dispose()
         End Try
     End Sub
     Dim outpound_list As Hashtable
@@ -408,11 +416,11 @@ FROM            acc_pdc_master INNER JOIN
                             ' The copy swaps drAmt and crAmt and negates amt. A line with drAmt
                             ' 100 and crAmt 0 becomes drAmt 0, crAmt 100 and amt -100.
                             Sql_Statment &= "insert into acc_trans_master ( tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref, tran_ref) " &
-                            " select  distinct tran_date, user_id, curr_code, rate, (ISNULL(drAmt,0) - ISNULL(crAmt,0))*-1, ISNULL(crAmt,0), ISNULL(drAmt,0), acc_ref,  tran_ref from acc_trans_master where tran_ref=@acc_tran_ref;"
+                            " select  distinct tran_date, user_id, curr_code, rate, (ISNULL(drAmt,0) - ISNULL(crAmt,0))*-1, ISNULL(crAmt,0), ISNULL(drAmt,0), acc_ref,  tran_ref from acc_trans_master where tran_ref=@acc_tran_ref and not exists (select 1 from acc_pdc_history where acc_tran_id=@acc_tran_id and status='Returned');"
                             Sql_Statment &= "update acc_receipt_voucher_details set amount = 0 where doc_ref=@from_doc_ref; "
                         Case Is = "PV", "AOUT", "IN", "SR"
                             Sql_Statment &= "insert into acc_trans_master ( tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref, tran_ref) " &
-                            " select  distinct tran_date, user_id, curr_code, rate, (ISNULL(drAmt,0) - ISNULL(crAmt,0)), ISNULL(drAmt,0), ISNULL(crAmt,0), acc_ref,  tran_ref from acc_trans_master where tran_ref=@acc_tran_ref;"
+                            " select  distinct tran_date, user_id, curr_code, rate, (ISNULL(drAmt,0) - ISNULL(crAmt,0))*-1, ISNULL(crAmt,0), ISNULL(drAmt,0), acc_ref,  tran_ref from acc_trans_master where tran_ref=@acc_tran_ref and not exists (select 1 from acc_pdc_history where acc_tran_id=@acc_tran_id and status='Returned');"
                             Sql_Statment &= "update acc_receipt_voucher_details set amount = 0 where doc_ref=@from_doc_ref; "
 
                     End Select
@@ -498,6 +506,8 @@ FROM            acc_pdc_master INNER JOIN
             If Not IsNothing(Clearing_Cheques_Transactions) Then
                 Clearing_Cheques_Transactions.Dispose()
             End If
+            cmd.Dispose()
+            con.Dispose()
             GC.Collect()
         End Try
     End Function
