@@ -88,8 +88,8 @@ Public Class frm_account_journal_summary_report
                             openFromSp = True
                         End If
                     End If
-                    ' With no rows in the range, all three totals stay at the zeros set above,
-                    ' even when openBal is not zero.
+                    ' With no rows in the range, debit and credit stay at the zeros set above and
+                    ' the closing balance is openBal.
                     If dt.Rows.Count > 0 Then
                         ' Debit/Credit من الأعمدة المُوحّدة إن وُجدت (SP)، وإلا من amt.
                         Dim vDebit As Decimal, vCredit As Decimal
@@ -112,6 +112,7 @@ Public Class frm_account_journal_summary_report
                         txt_close_balance.Text = Format_Currency(vClose)
                     Else
                         ' No transactions in selected date range.
+                        txt_close_balance.Text = Format_Currency(openBal)
                     End If
                 End If
                 If default_language_master_id = 2 AndAlso dst_report.Tables.Count > 0 Then
@@ -202,9 +203,10 @@ Public Class frm_account_journal_summary_report
                 txt_code.Text = IsNull(row.Cells("code").Value, String.Empty).ToString()
                 txt_name.Text = IsNull(row.Cells("name").Value, String.Empty).ToString()
                 ' Assigning this raises TextChanged, which reloads the report. If the same account
-                ' is picked again the text does not change, so no reload happens and the totals
-                ' stay at zero.
-                txt_acc_ref.Text = IsNull(row.Cells("acc_ref").Value, String.Empty).ToString()
+                ' is picked again the text does not change, so the report is reloaded directly.
+                Dim newRef As String = IsNull(row.Cells("acc_ref").Value, String.Empty).ToString()
+                If txt_acc_ref.Text = newRef Then Load_report(newRef)
+                txt_acc_ref.Text = newRef
             End Using
         Catch ex As Exception
             MsgBox("Button3_Click: " & ex.Message, MsgBoxStyle.Critical, "Button3_Click", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
@@ -474,7 +476,7 @@ OUTER APPLY (
                     Dim pop As New pop_pos_receipt_voucher_report
                     pop.rd_details.Checked = True
                     pop.txt_bill_no.Text = docRef
-                    pop.dtfrom.Value = DateAdd(DateInterval.Year, 10, Now)
+                    pop.dtfrom.Value = DateAdd(DateInterval.Year, -10, Now)
                     pop.dtto.Value = Now
                     pop.btnPrint_Click(sender, EventArgs.Empty)
                 Case "IN"
@@ -589,14 +591,13 @@ OUTER APPLY (
                 sqlCmd1.Dispose()
                 sqlCmd1 = Nothing
 
-                ' Same per-account balance rewrite as in PrintReport. NOLOCK lets the sum include
-                ' uncommitted rows.
+                ' Same per-account balance rewrite as in PrintReport.
                 sqlCmd2 = New SqlClient.SqlCommand _
                         ("
                     UPDATE acc_master
                     SET balance = (
                         SELECT SUM(ISNULL(drAmt,0)-ISNULL(crAmt,0)) 
-                        FROM acc_trans_master WITH (NOLOCK)
+                        FROM acc_trans_master
                         WHERE acc_trans_master.acc_ref = acc_master.acc_ref
                     );",
                          newConnection) With {
