@@ -246,16 +246,17 @@ WHERE (parent_acc_ref = @parent_acc_ref)
         Try
             ' اختيار النود الجديد (الهدف) من الفورم
             Dim targetAcc As String
-            Using sg As New frm_select_item_group
+            Using sg As New frm_account_master
+                sg.SelectionMode = True
                 If sg.ShowDialog() <> DialogResult.OK Then
                     Return False
                 End If
 
-                If sg.TreeView1 Is Nothing OrElse sg.TreeView1.SelectedNode Is Nothing Then
+                If sg.SelectedAccount Is Nothing Then
                     Return False
                 End If
 
-                targetAcc = If(sg.TreeView1.SelectedNode.Name, "").Trim()
+                targetAcc = If(sg.SelectedAccount.AccRef, "").Trim()
                 If String.IsNullOrEmpty(targetAcc) Then Return False
 
                 ' لو المختار هو نفس المحذوف نفسه، لا فائدة من العملية
@@ -270,34 +271,21 @@ WHERE (parent_acc_ref = @parent_acc_ref)
                     Return False
                 End If
 
-                ' Both updates run in one ReadCommitted transaction, so either both tables move to
-                ' the new parent or neither does.
+                ' The update runs in one ReadCommitted transaction, so either every sub-account moves
+                ' to the new parent or none does.
                 Using tran As SqlTransaction = cn.BeginTransaction(System.Data.IsolationLevel.ReadCommitted)
                     Try
-                        ' 1) تحديث جدول sc_groups : parent من old إلى new
+                        ' 1) تحديث جدول acc_master : parent_acc_ref من old إلى new
                         Using cmdParent As New SqlCommand("
-UPDATE sc_groups
-SET parent = @new_parent
-WHERE parent = @old_parent;", cn, tran)
+UPDATE acc_master
+SET parent_acc_ref = @new_parent
+WHERE parent_acc_ref = @old_parent;", cn, tran)
 
                             cmdParent.CommandTimeout = 0
                             cmdParent.Parameters.Add("@new_parent", SqlDbType.NVarChar, 50).Value = targetAcc
                             cmdParent.Parameters.Add("@old_parent", SqlDbType.NVarChar, 50).Value = group_code
 
                             cmdParent.ExecuteNonQuery()
-                        End Using
-
-                        ' 2) تحديث جدول sc_mast : group_a من old إلى new
-                        Using cmdItems As New SqlCommand("
-UPDATE sc_mast
-SET group_a = @new_parent
-WHERE group_a = @old_parent;", cn, tran)
-
-                            cmdItems.CommandTimeout = 0
-                            cmdItems.Parameters.Add("@new_parent", SqlDbType.NVarChar, 50).Value = targetAcc
-                            cmdItems.Parameters.Add("@old_parent", SqlDbType.NVarChar, 50).Value = group_code
-
-                            cmdItems.ExecuteNonQuery()
                         End Using
 
                         tran.Commit()
@@ -328,7 +316,7 @@ WHERE group_a = @old_parent;", cn, tran)
 
 
             Dim str_used As String = Nothing
-            Dim Mycon As SqlConnection = Code.GetConnection(60)
+            Using Mycon As SqlConnection = Code.GetConnection(60)
             Dim Sql As String = ""
 
             ' Each statement returns one row (a count and a label), so the DataSet gets one table
@@ -357,11 +345,13 @@ WHERE group_a = @old_parent;", cn, tran)
             Sql = Sql & "select count(*) as counter,'Human Resource'  as used  from hr_employee where acc_ref=@acc_ref;"
 
             Sql = Sql & "select count(*) as counter,'Gift Card Master'  as used  from pos_gift_card_master where acc_ref=@acc_ref;"
-            Dim Myc As New SqlCommand(Sql, Mycon)
-            Myc.Parameters.AddWithValue("@acc_ref", acc_ref)
             Dim mydst As New DataSet
-            Dim myda As New SqlDataAdapter(Myc)
+            Using Myc As New SqlCommand(Sql, Mycon)
+            Myc.Parameters.AddWithValue("@acc_ref", acc_ref)
+            Using myda As New SqlDataAdapter(Myc)
             myda.Fill(mydst)
+            End Using
+            End Using
             ' All result tables are merged into Tables(0) so that a single loop can report every
             ' usage.
             For Each dts As DataTable In mydst.Tables
@@ -385,10 +375,12 @@ WHERE group_a = @old_parent;", cn, tran)
                 Code.MsgBox("Its Already Used :" & vbCrLf & str_used, , , MsgBoxStyle.Exclamation)
                 Return True
             End If
+            End Using
         Catch ex As Exception
-            ' After an exception the function ends without a Return, so it yields False, the same
-            ' result as an unused account.
+            ' After an exception the function returns True, so the account is treated as used
+            ' and is not deleted.
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
+            Return True
 
         End Try
     End Function
