@@ -45,7 +45,7 @@ Public Class frm_account_transfere
                         "                         acc_bank_master ON acc_master_1.acc_ref = acc_bank_master.acc_ref INNER JOIN " & _
                         "                         Curr_Master AS Curr_Master_1 ON acc_bank_master.curr_code = Curr_Master_1.Code ;"
 
-            Dim Ccon As SqlClient.SqlConnection = Code.GetConnection(60)
+            Using Ccon As SqlClient.SqlConnection = Code.GetConnection(60)
             Dim cmd As New SqlClient.SqlCommand(SQLSTR, Ccon)
             Dim da As New SqlClient.SqlDataAdapter(cmd)
             Dim ds As New DataSet
@@ -95,6 +95,7 @@ Public Class frm_account_transfere
                 cmb_to.DisplayMember = "name"
                 cmb_to.ValueMember = "acc_ref"
             End If
+            End Using
 
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
