@@ -6,9 +6,11 @@ Public Class frm_add_new_complain_record
     Dim Items_Transactions As SqlTransaction
 
     Public Function Save() As DialogResult
+        Dim dbCon As SqlConnection = Nothing
+        Dim cmd As SqlCommand = Nothing
         Try
-            Dim dbCon As SqlConnection = GetConnection(60)
-            Dim cmd As SqlCommand = dbCon.CreateCommand
+            dbCon = GetConnection(60)
+            cmd = dbCon.CreateCommand
             Items_Transactions = dbCon.BeginTransaction()
             cmd.Connection = dbCon
             cmd = dbCon.CreateCommand
@@ -34,7 +36,7 @@ Public Class frm_add_new_complain_record
             cmd.Parameters.AddWithValue("@cust_name", txt_cust_name.Text)
             cmd.Parameters.AddWithValue("@complain_descr", complain_descr.Text)
             cmd.Parameters.AddWithValue("@buy_date", Format(buy_date.Value, GlobalDatedFromat))
-            cmd.Parameters.AddWithValue("@item_descr", batch_no.Text)
+            cmd.Parameters.AddWithValue("@item_descr", item_descr.Text)
             cmd.Parameters.AddWithValue("@item_code", txt_item_code.Text)
             cmd.Parameters.AddWithValue("@batch_no", batch_no.Text)
             cmd.Parameters.AddWithValue("@item_manfactory", item_manfactory.Text)
@@ -78,6 +80,12 @@ Public Class frm_add_new_complain_record
             If Not IsNothing(Items_Transactions) Then
                 Items_Transactions.Dispose()
             End If
+            If Not IsNothing(cmd) Then
+                cmd.Dispose()
+            End If
+            If Not IsNothing(dbCon) Then
+                dbCon.Dispose()
+            End If
             GC.Collect()
         End Try
     End Function
@@ -93,7 +101,7 @@ Public Class frm_add_new_complain_record
 
     Public Function Get_Customer_Info(ByVal codee As String, ByVal refill As Boolean) As Boolean
         Try
-            Dim dbCon As SqlConnection = GetConnection(60)
+            Using dbCon As SqlConnection = GetConnection(60)
 
             Dim q As String = "select *,(select balance from acc_master where acc_master.acc_ref=cust_master.acc_ref) as balance " & _
                 " from cust_master  where code=@code;"
@@ -115,6 +123,7 @@ Public Class frm_add_new_complain_record
             ' Returns False when no customer row matches. After a SqlException it returns the
             ' default False once the message is shown.
             Return False
+            End Using
         Catch ex As SqlException
             MsgBox(ex.Message, MsgBoxStyle.Critical, "error")
         End Try
