@@ -160,7 +160,7 @@ Public Class frm_add_new_complain_record
 
     Private Sub btn_find_Click_1(sender As Object, e As EventArgs) Handles btn_find.Click
         Try
-            Dim fi As Items_HelpBarcode = New Items_HelpBarcode(True, Nothing, False)
+            Using fi As Items_HelpBarcode = New Items_HelpBarcode(True, Nothing, False)
             fi.Default_Price_List_code = Default_Price_List_code
             fi.BringToFront()
             fi.TXTFIND.Focus()
@@ -169,7 +169,7 @@ Public Class frm_add_new_complain_record
                 ' stays empty while the batch fields keep their earlier values.
                 txt_item_code.Text = ""
                 txt_item_name.Text = ""
-                Dim fx As pop_find_item_batches = New pop_find_item_batches
+                Using fx As pop_find_item_batches = New pop_find_item_batches
                 fx.TextBox1.Text = fi.DataGridView1.CurrentRow.Cells("name").Value
                 fx.item_code = fi.DataGridView1.CurrentRow.Cells("code").Value
                 fx.barcode = fi.DataGridView1.CurrentRow.Cells("bar_code").Value
@@ -183,8 +183,10 @@ Public Class frm_add_new_complain_record
                     txt_item_name.Text = fi.DataGridView1.CurrentRow.Cells("name").Value
 
                 End If
+                End Using
 
             End If
+            End Using
 
         Catch ex As Exception
             MsgBox(ex, vbExclamation)

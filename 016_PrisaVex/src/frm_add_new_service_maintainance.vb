@@ -34,7 +34,7 @@ Public Class frm_add_new_service_maintainance
     Private Sub btn_find_Click_1(sender As Object, e As EventArgs) Handles btn_find.Click
         Try
 
-                Dim F As New Items_HelpBarcode(True, Nothing, False)
+                Using F As New Items_HelpBarcode(True, Nothing, False)
                 F.Default_Price_List_code = Default_Price_List_code
                 F.BringToFront()
                 F.TXTFIND.Focus()
@@ -43,7 +43,7 @@ Public Class frm_add_new_service_maintainance
                     ' cancelling the batch picker leaves no product selected.
                     txt_item_code.Text = ""
                     txt_item_name.Text = ""
-                    Dim F2 As New pop_find_item_batches
+                    Using F2 As New pop_find_item_batches
                     F2.TextBox1.Text = F.DataGridView1.CurrentRow.Cells("name").Value
                     F2.item_code = F.DataGridView1.CurrentRow.Cells("code").Value
                     F2.barcode = F.DataGridView1.CurrentRow.Cells("bar_code").Value
@@ -57,7 +57,9 @@ Public Class frm_add_new_service_maintainance
                         txt_item_code.Text = F.DataGridView1.CurrentRow.Cells("code").Value
                         txt_item_name.Text = F.DataGridView1.CurrentRow.Cells("name").Value
                     End If
+                    End Using
                 End If
+                End Using
         Catch ex As Exception
             MsgBox(ex, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
