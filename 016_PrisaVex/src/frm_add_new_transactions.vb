@@ -97,14 +97,14 @@ FROM            dc_tran_master INNER JOIN
             ' customer's data behind. Only SqlException is caught here.
             txt_customer_balance.Text = 0
             txt_cust_code.Tag = Nothing
-            Dim cnn As SqlConnection = Code.GetConnection(60)
+            Using cnn As SqlConnection = Code.GetConnection(60)
             ' The balance is null when no account matches. More than one matching account makes
             ' the subquery fail with a SqlException.
             Dim qry As String = "select *,(select balance from acc_master where acc_master.acc_ref=cust_master.acc_ref) as balance from cust_master  where code=@code;"
-            Dim cmd As New SqlCommand(qry, cnn)
+            Using cmd As New SqlCommand(qry, cnn)
             cmd.Parameters.AddWithValue("@code", If(codee, ""))
             Dim ds As New DataSet
-            Dim da As New SqlDataAdapter(cmd)
+            Using da As New SqlDataAdapter(cmd)
             da.Fill(ds, "info")
             If ds.Tables.Count > 0 Then
                 If ds.Tables(0).Rows.Count > 0 Then
@@ -123,6 +123,9 @@ FROM            dc_tran_master INNER JOIN
                     Return False
                 End If
             End If
+            End Using
+            End Using
+            End Using
         Catch ex As SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
         End Try
@@ -154,7 +157,7 @@ FROM            dc_tran_master INNER JOIN
             myre.Show()
             myre.Load_report(myre.txt_acc_ref.Text)
         Catch ex As Exception
-
+            MsgBox(ex.Message, , , MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -341,10 +344,10 @@ END;"
                             If row.IsNewRow Then Continue For
 
                             Dim barcode As String = Convert.ToString(mycon.IsNull(row.Cells("barcode").Value, "")).Trim()
-                            ' Lines with an empty barcode are skipped and never saved. A service
+                            ' Lines with no item_code are skipped and never saved. A service
                             ' from Load_Services with no sales detail row has a null barcode, so
-                            ' picking it adds nothing on save.
-                            If barcode.Length = 0 Then Continue For
+                            ' it is saved with an empty barcode.
+                            If Convert.ToString(mycon.IsNull(row.Cells("item_code").Value, "")).Trim().Length = 0 Then Continue For
 
                             cmd.Parameters("@doc_ref").Value = documentRef
                             cmd.Parameters("@branch_code").Value = mycon.IsNull(branch_code, Code.Branch_Code)
