@@ -1,5 +1,6 @@
 Public Class frm_addons_selection
     Property dst_adds As New DataSet
+    Private db_failed As Boolean
     Sub Fill_adds()
         Try
             ' A fresh DataSet keeps a reload from appending rows onto the previous table.
@@ -19,22 +20,26 @@ Public Class frm_addons_selection
     End Sub
     Sub Insert_adds(item_code As String)
         Try
+            db_failed = False
             Dim str_cmd As String = "insert into g_sc_addons (item_code) values (@item_code);"
             Dim __cmd As New SqlClient.SqlCommand(str_cmd, Code.GetConnection(60))
             __cmd.Parameters.AddWithValue("@item_code", item_code)
             __cmd.ExecuteNonQuery()
         Catch ex As Exception
+            db_failed = True
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
 
     End Sub
     Sub delete_adds(item_code As String)
         Try
+            db_failed = False
             Dim str_cmd As String = "delete from   g_sc_addons where item_code=@item_code;"
             Dim __cmd As New SqlClient.SqlCommand(str_cmd, Code.GetConnection(60))
             __cmd.Parameters.AddWithValue("@item_code", item_code)
             __cmd.ExecuteNonQuery()
         Catch ex As Exception
+            db_failed = True
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
 
@@ -59,8 +64,9 @@ Public Class frm_addons_selection
             If x.ShowDialog() = DialogResult.OK Then
                 If Added(x.DataGridView1.CurrentRow.Cells("code").Value) = False Then
                     ' Values follow the column order of the Fill_adds query: item_code, then name.
-                    dst_adds.Tables(0).Rows.Add({x.DataGridView1.CurrentRow.Cells("code").Value, x.DataGridView1.CurrentRow.Cells("name").Value})
+                    Dim new_row As DataRow = dst_adds.Tables(0).Rows.Add({x.DataGridView1.CurrentRow.Cells("code").Value, x.DataGridView1.CurrentRow.Cells("name").Value})
                     Insert_adds(x.DataGridView1.CurrentRow.Cells("code").Value)
+                    If db_failed Then dst_adds.Tables(0).Rows.Remove(new_row)
                 End If
             End If
         Catch ex As Exception
@@ -77,7 +83,9 @@ Public Class frm_addons_selection
         ' nothing is deleted.
         On Error Resume Next
         ' The database delete runs first, while the selected row can still be read.
+        db_failed = False
         delete_adds(dg_addons.SelectedRows(0).Cells("item_code").Value)
+        If db_failed Then Exit Sub
         dg_addons.Rows.Remove(dg_addons.SelectedRows(0))
         dg_addons.EndEdit()
         ' Removes the deleted row from the table instead of leaving it pending.
