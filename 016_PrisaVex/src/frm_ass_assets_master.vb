@@ -8,6 +8,7 @@ Public Class frm_ass_assets_master
         txt_code.Text = ""
         txt_en_name.Text = ""
         txt_customer.Text = ""
+        txt_cust_name.Text = ""
 
 
         txt_address.Text = ""
