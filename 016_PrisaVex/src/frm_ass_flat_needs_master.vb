@@ -52,7 +52,7 @@ Public Class frm_ass_flat_needs_master
             ' empty code from New matches no row, so it inserts.
             sqlstr &= " set @counter = (select count(id) from ass_flat_needs_master where id=@id)"
             ' The insert leaves id out, so the table supplies the new id.
-            sqlstr &= "if @counter = 0 begin insert into  ass_flat_needs_master (en_name,ar_name,barcode) values (@en_name,@ar_name,@barcode)   ; end "
+            sqlstr &= "if @counter = 0 begin insert into  ass_flat_needs_master (en_name,ar_name,barcode) values (@en_name,@ar_name,@barcode)   ; select scope_identity(); end "
             sqlstr &= "if @counter  > 0 begin  update ass_flat_needs_master set en_name=@en_name,ar_name =@ar_name,barcode=@barcode  where id=@id; end  "
             Dim sqlcmd As New SqlClient.SqlCommand(sqlstr, Connect())
             sqlcmd.CommandType = CommandType.Text
@@ -60,7 +60,8 @@ Public Class frm_ass_flat_needs_master
             sqlcmd.Parameters.AddWithValue("@en_name", txt_en_name.Text)
             sqlcmd.Parameters.AddWithValue("@ar_name", txt_ar_name.Text)
             sqlcmd.Parameters.AddWithValue("@barcode", txt_item_code.Text)
-            sqlcmd.ExecuteNonQuery()
+            Dim new_id As Object = sqlcmd.ExecuteScalar()
+            If new_id IsNot Nothing AndAlso Not IsDBNull(new_id) Then item_code = new_id.ToString()
             Code.MsgBox("Record updated", Nothing, Nothing, vbExclamation, vbOKOnly)
             ' Reloads the saved values from the database so the form shows what was stored.
             FindStatus(item_code)
