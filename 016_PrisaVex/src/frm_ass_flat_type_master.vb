@@ -30,6 +30,7 @@ Public Class frm_ass_flat_type_master
                 txt_ar_name.Text = IsNull(adp.Rows(0)("flat_type_ar_name"), "")
             End If
             adp.Dispose()
+            cmd.Connection.Dispose()
             cmd.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
@@ -53,6 +54,8 @@ Public Class frm_ass_flat_type_master
             cmd.Parameters.AddWithValue("@flat_type_en_name", txt_en_name.Text)
             cmd.Parameters.AddWithValue("@flat_type_ar_name", txt_ar_name.Text)
             cmd.ExecuteNonQuery()
+            cmd.Connection.Dispose()
+            cmd.Dispose()
             ' After an insert the code is still blank, so this reload clears the fields rather
             ' than showing the new row.
             FindStatus(ccode)
@@ -78,6 +81,8 @@ Public Class frm_ass_flat_type_master
                 cmd.CommandType = CommandType.Text
                 cmd.Parameters.AddWithValue("@id", txt_code.Text)
                 cmd.ExecuteNonQuery()
+                cmd.Connection.Dispose()
+                cmd.Dispose()
                 ' A blank id matches nothing, so this only clears the fields.
                 FindStatus("")
             End If
