@@ -44,6 +44,7 @@ FROM            acc_expenses_trans INNER JOIN
     Private Sub Button16_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button16.Click
         Dim pop As New frm_needy_out
         pop.ShowDialog()
+        pop.Dispose()
         ' Reloads after the dialog closes so a newly added payment appears.
         Load_Trans()
     End Sub
@@ -64,10 +65,10 @@ FROM            acc_expenses_trans INNER JOIN
                     If Code.MsgBox("Are you sure want to delete selected document ?", "", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
                         ' Zeros the ledger amounts before marking the document 'D'; both
-                        ' statements run as one batch, and the 'D' status is what drops the row
+                        ' statements run as one batch in a single transaction, and the 'D' status is what drops the row
                         ' from the list.
-                        Dim strSQL As String = "update acc_trans_master set amt = 0, drAmt = 0, crAmt = 0 where tran_ref = (select tran_ref  from acc_expenses_trans where doc_ref=@doc_ref);"
-                        strSQL &= "update acc_expenses_trans set status = 'D' where doc_ref=@doc_ref ; "
+                        Dim strSQL As String = "set xact_abort on; begin tran; update acc_trans_master set amt = 0, drAmt = 0, crAmt = 0 where tran_ref = (select tran_ref  from acc_expenses_trans where doc_ref=@doc_ref);"
+                        strSQL &= "update acc_expenses_trans set status = 'D' where doc_ref=@doc_ref ; commit tran; "
                         Dim com As New SqlClient.SqlCommand(strSQL, Code.GetConnection(60))
                         com.CommandType = CommandType.Text
                         com.Parameters.AddWithValue("@doc_ref", doc_ref)

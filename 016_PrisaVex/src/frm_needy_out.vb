@@ -461,8 +461,8 @@ Find_Again:
                 If Code.MsgBox("Are you sure want to delete selected document ?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
                     ' Cancelling keeps the rows: the ledger amounts for the voucher's tran_ref are
                     ' set to zero and the voucher is marked with status 'D'.
-                    Dim sqlstr As String = "update acc_trans_master set amt = 0, drAmt = 0, crAmt = 0 where tran_ref = (select tran_ref  from acc_expenses_trans where doc_ref=@doc_ref);"
-                    sqlstr += "update acc_expenses_trans set status = 'D' where doc_ref=@doc_ref ; "
+                    Dim sqlstr As String = "set xact_abort on; begin tran; update acc_trans_master set amt = 0, drAmt = 0, crAmt = 0 where tran_ref = (select tran_ref  from acc_expenses_trans where doc_ref=@doc_ref);"
+                    sqlstr += "update acc_expenses_trans set status = 'D' where doc_ref=@doc_ref ; commit tran; "
                     Dim cmd As New SqlClient.SqlCommand(sqlstr, Connect)
                     cmd.CommandType = CommandType.Text
                     cmd.Parameters.AddWithValue("@doc_ref", txt_doc_ref.Text)
