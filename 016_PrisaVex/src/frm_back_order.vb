@@ -47,6 +47,7 @@ Public Class frm_back_order
         ' The customer test is added only when a code is entered. Otherwise, lines with no linked
         ' sales order, whose CUST_CODE is NULL, would fail the equality and disappear.
         If txt_cust_code.Text <> "" Then SQL += " and  (SO_SO_HEADER.CUST_CODE  =    isnull(@custf,SO_SO_HEADER.CUST_CODE) )"
+        If txt_item_code.Text <> "" Then SQL += " and  (PO_PO_DETAIL.ITEM_CODE  =    @itemf )"
         Return SQL
     End Function
     ''' <summary>
@@ -71,6 +72,7 @@ Public Class frm_back_order
             mycommand.Parameters.AddWithValue("@doct", "")
             ' An empty text box means no supplier filter.
             mycommand.Parameters.AddWithValue("@supf", txt_supp_code.Text)
+            mycommand.Parameters.AddWithValue("@itemf", txt_item_code.Text)
             mycommand.Parameters.AddWithValue("@custf", txt_cust_code.Text)
             mycommand.Parameters.AddWithValue("@type", 0)
             Dim da As New SqlClient.SqlDataAdapter
@@ -142,6 +144,7 @@ Public Class frm_back_order
             Dim SQL As String = Get_PO_Wise_SQL()
             Dim mycommand As New SqlClient.SqlCommand(SQL, mycon)
             mycommand.CommandType = CommandType.Text
+            mycommand.Parameters.AddWithValue("@itemf", txt_item_code.Text)
             mycommand.Parameters.AddWithValue("@datef", "")
             mycommand.Parameters.AddWithValue("@datet", "")
             mycommand.Parameters.AddWithValue("@docf", "")
@@ -207,6 +210,7 @@ Public Class frm_back_order
             Dim SQL As String = Get_PO_Wise_SQL()
             Dim mycommand As New SqlClient.SqlCommand(SQL, mycon)
             mycommand.CommandType = CommandType.Text
+            mycommand.Parameters.AddWithValue("@itemf", txt_item_code.Text)
             mycommand.Parameters.AddWithValue("@datef", "")
             mycommand.Parameters.AddWithValue("@datet", "")
             mycommand.Parameters.AddWithValue("@docf", "")
@@ -272,6 +276,7 @@ Public Class frm_back_order
             Dim SQL As String = Get_PO_Wise_SQL()
             Dim mycommand As New SqlClient.SqlCommand(SQL, mycon)
             mycommand.CommandType = CommandType.Text
+            mycommand.Parameters.AddWithValue("@itemf", txt_item_code.Text)
             mycommand.Parameters.AddWithValue("@datef", "")
             mycommand.Parameters.AddWithValue("@datet", "")
             mycommand.Parameters.AddWithValue("@docf", "")
