@@ -253,6 +253,14 @@ FROM         sc_packages_items LEFT OUTER JOIN
             ' current buttons stay.
             If TypeOf (Me.ListBox1.SelectedItem) Is DataRow Then
                 Dim pakage_row As DataRow = ListBox1.SelectedItem
+                For i As Integer = Me.flo_items.Controls.Count - 1 To 0 Step -1
+                    Dim old_ctl As Control = Me.flo_items.Controls(i)
+                    Dim old_font As Font = old_ctl.Font
+                    old_ctl.Dispose()
+                    If old_font IsNot Me.flo_items.Font Then
+                        old_font.Dispose()
+                    End If
+                Next
                 Me.flo_items.Controls.Clear()
                 If Not IsNothing(dst_item) Then
                     If dst_item.Tables.Count > 0 Then
@@ -386,11 +394,11 @@ FROM         sc_packages_items LEFT OUTER JOIN
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles btn_add_all.Click
+        Dim asp_man As String = Nothing
+        Dim asp_man_comm As Double
+        Dim asp_man_name As String = Nothing
         If Me.ListBox1.Items.Count > 0 Then
-            Dim asp_man As String
-            Dim asp_man_comm As Double
-            Dim asp_man_name As String
-            If mycon.IsNull(Me.ListBox1.SelectedItem.Item("asksalesman"), 0) Then
+            If TypeOf (Me.ListBox1.SelectedItem) Is DataRow AndAlso mycon.IsNull(Me.ListBox1.SelectedItem.Item("asksalesman"), 0) Then
                 Dim Waiters As New Selectwaiter
                 Waiters.Waiters1.SelectionMode = SelectionMode.One
                 Waiters.bill_id = 0
@@ -406,11 +414,16 @@ FROM         sc_packages_items LEFT OUTER JOIN
         For Each Btn As Button In Me.flo_items.Controls
             ' Adds the group's items in button order until the grid would pass the package level.
             ' For example, level 5 with 3 rows adds at most 2 items.
-            If Me.DataGridView1.Rows.Count + 1 > CInt(Me.lbl_package_level.Text) Then
+            If CInt(Me.lbl_package_level.Text) <> 0 AndAlso Me.DataGridView1.Rows.Count + 1 > CInt(Me.lbl_package_level.Text) Then
                 Exit For
             End If
             Dim r As DataRow = CType(Btn.Tag, DataRow)
             Dim ndr As DataRow = dst_doc.Tables("package").Rows.Add
+            If asp_man IsNot Nothing Then
+                ndr("sales_rep") = asp_man
+                ndr("rep_perc") = asp_man_comm
+                ndr("sales_man") = asp_man_name
+            End If
             ndr.Item("Price") = r.Item("item_Price")
             ndr.Item("name") = r.Item("item_name")
             ndr.Item("qty") = r.Item("qty")
@@ -423,6 +436,8 @@ FROM         sc_packages_items LEFT OUTER JOIN
             dst_doc.AcceptChanges()
 
         Next
+        Call Update_unit_Price()
+        Call Refresh_Qty()
     End Sub
 
     Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
@@ -549,8 +564,12 @@ FROM            SC_MAST INNER JOIN
         FRM_item.SelectedFilter.Change_Price_List = False
         FRM_item.Default_Price_List_code = Default_Price_List_code
         If FRM_item.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim nrw As DataRow = dst_doc.Tables("package").Rows.Add
             Dim rw As DataRow = Get_Barcode_Details(FRM_item.DataGridView1.SelectedRows(0).Cells("bar_code").Value)
+            If rw Is Nothing Then
+                MsgBox("Item price not find!", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                Exit Sub
+            End If
+            Dim nrw As DataRow = dst_doc.Tables("package").Rows.Add
             nrw.Item("Price") = rw.Item("unit_price")
             nrw.Item("name") = rw.Item("NAME")
             ' An item found by search is added as one unit at the default price-list price.

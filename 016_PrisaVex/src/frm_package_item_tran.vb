@@ -529,7 +529,7 @@ Public Class frm_package_item_tran
         Dim commission As Double
         If ListBox1.Items.Count > 0 Then
             ' One salesperson prompt covers every row this loop adds.
-            If CBool(mycon.IsNull(ListBox1.SelectedItem("asksalesman"), 0)) Then
+            If TypeOf ListBox1.SelectedItem Is DataRow AndAlso CBool(mycon.IsNull(ListBox1.SelectedItem("asksalesman"), 0)) Then
 
                 Dim mfrm As New Selectwaiter
                 mfrm.Waiters1.SelectionMode = SelectionMode.One
@@ -545,9 +545,8 @@ Public Class frm_package_item_tran
             End If
         End If
         For Each btn As Button In flo_items.Controls
-            ' Here the level must be positive, so a level of 0 adds no row. The loop stops at the
-            ' first button that no longer fits.
-            If DataGridView1.Rows.Count + 1 <= CInt(lbl_package_level.Text) Then
+            ' A level of 0 means no limit. The loop stops at the first button that no longer fits.
+            If DataGridView1.Rows.Count + 1 <= CInt(lbl_package_level.Text) Or CInt(lbl_package_level.Text) = 0 Then
                 Dim aRow As DataRow = btn.Tag
                 Dim mRow As DataRow
                 mRow = dst_selection.Tables(1).Rows.Add
