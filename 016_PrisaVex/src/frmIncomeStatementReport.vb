@@ -185,7 +185,7 @@ ORDER BY ia.acc_code, ia.acc_ref;", conn)
         For Each kvp In childMap
             ' This is an ordinal string sort, not a numeric one, so code "1000" comes before
             ' "200".
-            kvp.Value.Sort(Function(a, b) String.Compare(If(a.AccCode, a.AccRef), If(b.AccCode, b.AccRef), StringComparison.OrdinalIgnoreCase))
+            kvp.Value.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
         Next
 
         ' The memo ensures each subtree is summed only once, even though every node is visited as
@@ -350,7 +350,7 @@ ORDER BY ia.acc_code, ia.acc_ref;", conn)
             End If
         Next
 
-        result.Sort(Function(a, b) String.Compare(If(a.AccCode, a.AccRef), If(b.AccCode, b.AccRef), StringComparison.OrdinalIgnoreCase))
+        result.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
         Return result
     End Function
 

@@ -201,7 +201,7 @@ WHERE h.tran_date >= CASE WHEN @includePrior = 1 THEN CONVERT(DATETIME,'19000101
         Next
 
         For Each kvp In children
-            kvp.Value.Sort(Function(a, b) String.Compare(If(a.AccCode, a.AccRef), If(b.AccCode, b.AccRef), StringComparison.OrdinalIgnoreCase))
+            kvp.Value.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
         Next
 
         ' Holds every loaded account, so the visibility filters below never hide a row. Expand and
@@ -298,7 +298,7 @@ WHERE h.tran_date >= CASE WHEN @includePrior = 1 THEN CONVERT(DATETIME,'19000101
 
             result.Add(n)
         Next
-        result.Sort(Function(a, b) String.Compare(If(a.AccCode, a.AccRef), If(b.AccCode, b.AccRef), StringComparison.OrdinalIgnoreCase))
+        result.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
         Return result
     End Function
 
