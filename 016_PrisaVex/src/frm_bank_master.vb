@@ -143,19 +143,19 @@ Public Class frm_bank_master
                         new_Acc_number = txt_ref.Text
                     End If
 
-                    Dim con As SqlConnection = GetConnection(60)
+                    Using con As SqlConnection = GetConnection(60)
                     ' The batch decides insert or update by whether a bank with this code exists,
                     ' in one round trip. A new bank also gets a ledger account in acc_master under
-                    ' the parent from Bank_GL. An existing bank renames whichever ledger account
-                    ' has the current acc_ref, so picking another account with "..." renames that
-                    ' account instead.
+                    ' the parent from Bank_GL, unless the account picked with "..." exists. An
+                    ' existing bank renames whichever ledger account has the current acc_ref, so
+                    ' picking another account with "..." renames that account instead.
                     Dim sql = "declare @counter int ;set @counter = (select count (*) from acc_bank_master  where bank_ref=@bank_ref); "
                     sql &= "if @counter=0  begin  insert into acc_bank_master (bank_ref, bank_name, descr, bank_account_code, curr_code,acc_ref,acc_class) values (@bank_ref, @bank_name, @descr, @bank_account_code, @curr_code,@acc_ref,@acc_class)   ;"
-                    sql &= "insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@bank_name,@parent_acc_ref,@curr_code) "
+                    sql &= "if not exists (select * from acc_master where acc_ref=@acc_ref) insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@bank_name,@parent_acc_ref,@curr_code) "
                     sql &= "end  ;"
                     sql &= "if @counter> 0  begin  update acc_bank_master set acc_ref=@acc_ref, bank_name=@bank_name, descr=@descr, bank_account_code=@bank_account_code, curr_code=@curr_code,acc_class=@acc_class where bank_ref=@bank_ref ;"
                     sql &= "update acc_master set acc_name=@bank_name ,curr_code=@curr_code where acc_ref=@acc_ref end ;"
-                    Dim com As New SqlCommand(sql, con)
+                    Using com As New SqlCommand(sql, con)
                     com.Parameters.AddWithValue("@bank_ref", txt_code.Text)
                     com.Parameters.AddWithValue("@bank_name", txt_name.Text)
                     com.Parameters.AddWithValue("@descr", txt_description.Text)
@@ -169,6 +169,8 @@ Public Class frm_bank_master
                     com.Parameters.AddWithValue("@parent_acc_ref", If(Bank_GL, ""))
 
                     com.ExecuteNonQuery()
+                    End Using
+                    End Using
                     clear()
                     Fill_Grid()
                     load_acc_master()
@@ -215,14 +217,16 @@ Public Class frm_bank_master
             If result = MsgBoxResult.Yes Then
                 ' Is_Used always returns False, so the delete always runs after confirmation.
                 If Is_Used() = False Then
-                    Dim con As SqlConnection = GetConnection(60)
+                    Using con As SqlConnection = GetConnection(60)
                     Dim sql = "delete from  acc_bank_master  where bank_ref=@bank_ref ;"
-                    Dim com As New SqlCommand(sql, con)
+                    Using com As New SqlCommand(sql, con)
                     ' The code in the form is deleted, taken from the last double-clicked row, not
                     ' necessarily the highlighted one. Only the bank row goes; its acc_master
                     ' account stays.
                     com.Parameters.AddWithValue("@bank_ref", txt_code.Text)
                     com.ExecuteNonQuery()
+                    End Using
+                    End Using
                     clear()
                     Fill_Grid()
 
