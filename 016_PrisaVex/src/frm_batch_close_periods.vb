@@ -97,6 +97,7 @@ Public Class frm_batch_close_periods
             ' A missing or empty plan is rebuilt before checking. Rows count as blocking only when
             ' BlockingCount is above zero, so a plan with no such rows lets the wizard move on.
             If _plan Is Nothing OrElse _plan.Count = 0 Then LoadDryRun()
+            If _plan Is Nothing Then Return False
             If _plan.Any(Function(r) r.BlockingCount > 0) Then
                 MessageBox.Show(FinancialCloseText.T("Dry run has blocking rows. Execution is blocked.", "الفحص المبدئي يحتوي على صفوف مانعة. التنفيذ ممنوع."), Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return False
