@@ -20,6 +20,7 @@ Public Class frm_bill_details
     Public Property dst_bill As DataSet
     Public Property Branch_Code As String
     Private _htmlReady As Boolean = False
+    Private _printAllPrinter As String = Nothing
     ''' <summary>
     ''' Loads the template list, binds the grid to the first table of dst_bill, then applies the
     ''' till's bill_language as the template.
@@ -222,7 +223,7 @@ Public Class frm_bill_details
     End Sub
 
     ''' <summary>
-    ''' Prints every grid row through PrintBill, which picks its own printer from Posmaster. A
+    ''' Prints every grid row through PrintBill on the printer chosen in the dialog. A
     ''' failing row is reported and the loop continues, and the total counts only bills PrintBill
     ''' reported as printed.
     ''' </summary>
@@ -233,6 +234,7 @@ Public Class frm_bill_details
             Using dlg As New PrintDialog()
                 If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
                 Dim targetPrinter As String = dlg.PrinterSettings.PrinterName
+                _printAllPrinter = targetPrinter
                 Dim templateId As Integer = CInt(cmbTemplate.ComboBox.SelectedValue)
 
                 Dim eligibleRows As List(Of DataGridViewRow) = DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
@@ -268,6 +270,8 @@ Public Class frm_bill_details
 
         Catch ex As Exception
             MsgBox("btn_print_all_Click: " & ex.Message, MsgBoxStyle.Critical, "btn_print_all_Click", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
+            _printAllPrinter = Nothing
         End Try
     End Sub
 
@@ -709,8 +713,9 @@ Public Class frm_bill_details
                 If billModel Is Nothing Then Return False
 
                 ' "A4" in any case prints on a4_printer_name. Every other paper size, including
-                ' the "Roll" default, uses printer_name.
+                ' the "Roll" default, uses printer_name. A printer chosen in Print All takes precedence.
                 Dim targetPrinter As String = If(String.Equals(printFormat, "A4", StringComparison.OrdinalIgnoreCase), a4PrinterName, printerName)
+                If Not String.IsNullOrWhiteSpace(_printAllPrinter) Then targetPrinter = _printAllPrinter
                 bIsPrintok = Code.PrintBill(billModel, 1, targetPrinter, templateLocal, True)
             End Using
 
