@@ -8,7 +8,7 @@ Imports MaxBootstrapWinFormsControls
 Public Class frm_business_incubator_contract
     Inherits MyFrmStyle
 
-    Private ReadOnly _contractId As Integer
+    Private _contractId As Integer
 
     Public Sub New()
         Me.New(0)
@@ -250,6 +250,7 @@ Public Class frm_business_incubator_contract
             ' to.
             If _dtpEnd.Checked Then input.EndDate = _dtpEnd.Value.Date
             Dim contractId = BusinessIncubatorRepository.SaveSupplierContract(input, usr_id)
+            _contractId = contractId
             MsgBox("Incubator contract saved. Contract ID: " & contractId.ToString(), Nothing, Nothing, MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
             ' The invoice is offered only for a positive rent and after SaveSupplierContract has
             ' returned an id. An exception from ProcessShelfRent reaches the catch below, which
