@@ -280,8 +280,7 @@ Public Class frm_business_incubator_items
     Private Shared Function EscapeRowFilterValue(value As String) As String
         Dim result As String = If(value, String.Empty).Trim()
         result = result.Replace("'", "''")
-        result = result.Replace("[", "[[]")
-        result = result.Replace("]", "[]]")
+        result = System.Text.RegularExpressions.Regex.Replace(result, "[\[\]]", "[$0]")
         result = result.Replace("%", "[%]")
         result = result.Replace("*", "[*]")
         Return result
