@@ -113,6 +113,8 @@ Public Class frm_car_job_order
             ' inspection button is enabled here as well as through btn_save_EnabledChanged.
             btn_Inspection.Enabled = True
 
+            dst_doc = Nothing
+
             ' ===== إنشاء مستند جديد =====
             DocumentMaster = New VehicleCardDocumentMasterModel() With {
             .docType = Doc_Type,
@@ -361,6 +363,7 @@ Public Class frm_car_job_order
 
             ' ===== Header text fields =====
             txt_doc_ref.Text = m.docRef
+            txt_doc_date.Text = CDate(m.docDate).ToString(Code.GlobalDatedFromat)
             txt_car_no.Text = m.VehicleNo
             txt_board_no.Text = m.BoardNo
 
@@ -370,6 +373,7 @@ Public Class frm_car_job_order
             cmbColor.Text = m.VehicleColor
             txt_counter_km.Text = m.CounterKm.ToString()
             txt_cust_code.Text = m.entityMaster.CustomerCode
+            txt_cust_name.Text = m.entityMaster.Name
             txt_Note.Text = m.Note
 
             ' ===== Inspection List =====
@@ -432,6 +436,7 @@ Public Class frm_car_job_order
             writer.Close()
             pnl_image.BackgroundImage = frm.img
         End If
+        frm.Dispose()
 
     End Sub
 
@@ -511,11 +516,12 @@ Public Class frm_car_job_order
     Dim dst_doc As DataSet
     Private Sub btn_print_Click(sender As Object, e As EventArgs) Handles btn_print.Click
 
+        Dim rpt As ReportDocument = Nothing
         Try
             ' Printing does nothing until a document has been loaded.
             If dst_doc Is Nothing OrElse dst_doc.Tables.Count = 0 Then Exit Sub
 
-            Dim rpt As ReportDocument = New ReportDocument()
+            rpt = New ReportDocument()
 
             ' Any language id other than 1 selects the Arabic layout.
             Dim isArabic As Boolean = (Code.default_language_master_id <> 1)
@@ -572,6 +578,11 @@ Public Class frm_car_job_order
 
         Catch ex As Exception
             Code.MsgBox("Print failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If rpt IsNot Nothing Then
+                rpt.Close()
+                rpt.Dispose()
+            End If
         End Try
 
 
