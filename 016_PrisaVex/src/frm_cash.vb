@@ -237,7 +237,11 @@ Public Class frm_cash
                     txt_doc_id.Text = return_value.ToString
                     txt_amt.Text = FormatAmount(amount)
                     Button15.Enabled = True
-                    PrintCashTransaction(con, return_value)
+                    Try
+                        PrintCashTransaction(con, return_value)
+                    Catch printEx As Exception
+                        Code.MsgBox("Cash transaction saved, but printing failed: " & printEx.Message, Nothing, FormCaption, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                    End Try
                     Code.MsgBox("Cash transaction saved successfully.", Nothing, FormCaption, MsgBoxStyle.Information, MsgBoxStyle.OkOnly)
                 Else
                     btn_save.Enabled = True
