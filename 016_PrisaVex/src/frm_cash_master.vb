@@ -168,20 +168,21 @@ Public Class frm_cash_master
                 If check_values() Then
                     Dim qrystr As String
                     Dim sqlconn As SqlClient.SqlConnection
-                    Dim sqlcomm As SqlClient.SqlCommand
+                    Dim sqlcomm As SqlClient.SqlCommand = Nothing
                     Dim ac_ref As String
                     ' The value "0" is the None row added in load_acc_master, and choosing it
                     ' makes the save create a new ledger account ref instead of reusing an
                     ' existing one.
                     If cmb_account_type.SelectedValue = "0" Then ac_ref = Auto_Generate("ACC") Else ac_ref = cmb_account_type.SelectedValue
                     sqlconn = GetConnection(60)
+                    Try
                     ' A single batch decides between insert and update by counting rows with this
-                    ' cash_ref. A new cash account also creates its ledger account under
-                    ' @parent_acc_ref, so both rows go in together.
+                    ' cash_ref. A ledger ref missing from acc_master (None gives a new one) is created
+                    ' under @parent_acc_ref; an existing account chosen in the combo is linked as it is.
                     qrystr = "declare @counter int ;set @counter = (select count (*) from acc_cash_master  where cash_ref=@cash_ref); "
                     qrystr += "if @counter=0  begin  insert into acc_cash_master (cash_ref, cash_name, descr, curr_code,acc_ref) values (@cash_ref, @cash_name, @descr, @curr_code,@acc_ref)     ;"
 
-                    qrystr += "insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@cash_name,@parent_acc_ref,@curr_code) "
+                    qrystr += "if not exists (select * from acc_master where acc_ref=@acc_ref) insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@cash_name,@parent_acc_ref,@curr_code) "
                     qrystr &= " ; end  "
 
                     qrystr += " if @counter> 0  begin  update acc_cash_master set  acc_ref=@acc_ref,cash_name=@cash_name, descr=@descr, curr_code=@curr_code where cash_ref=@cash_ref  ;"
@@ -189,6 +190,7 @@ Public Class frm_cash_master
                     ' (@sel_acc_ref), while acc_cash_master stores @acc_ref. These are the same
                     ' unless the combo shows None, in which case @acc_ref is a newly generated
                     ' ref.
+                    qrystr += "if not exists (select * from acc_master where acc_ref=@acc_ref) insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@cash_name,@parent_acc_ref,@curr_code) ;"
                     qrystr += "update acc_master set acc_name=@cash_name ,curr_code=@curr_code where acc_ref=@sel_acc_ref end ;"
 
                     sqlcomm = New SqlClient.SqlCommand(qrystr, sqlconn)
@@ -201,6 +203,10 @@ Public Class frm_cash_master
                     ' Concatenating with "" turns a missing selection into an empty string.
                     sqlcomm.Parameters.AddWithValue("@sel_acc_ref", "" & cmb_account_type.SelectedValue)
                     sqlcomm.ExecuteNonQuery()
+                    Finally
+                        If Not IsNothing(sqlcomm) Then sqlcomm.Dispose()
+                        If Not IsNothing(sqlconn) Then sqlconn.Dispose()
+                    End Try
                     Fill_Grid()
                     load_acc_master()
                     clear()
@@ -240,12 +246,13 @@ Public Class frm_cash_master
 
                     Dim qrystr As String
                     Dim sqlconn As SqlClient.SqlConnection
-                    Dim sqlcomm As SqlClient.SqlCommand
+                    Dim sqlcomm As SqlClient.SqlCommand = Nothing
 
                     sqlconn = GetConnection(60)
-                    ' Deleting removes both the cash row and the ledger account currently selected
-                    ' in the combo.
-                    qrystr = "delete from  acc_cash_master  where cash_ref=@cash_ref ;delete from acc_master where acc_ref=@acc_ref"
+                    Try
+                    ' Deleting removes the cash row, and the ledger account selected in the combo
+                    ' only when it is this cash row's own account and nothing else uses it.
+                    qrystr = "delete from acc_master where acc_ref=@acc_ref and exists (select * from acc_cash_master where cash_ref=@cash_ref and acc_ref=@acc_ref) and not exists (select * from acc_cash_master where cash_ref<>@cash_ref and acc_ref=@acc_ref) and not exists (select * from acc_master where parent_acc_ref=@acc_ref) ;delete from  acc_cash_master  where cash_ref=@cash_ref"
 
                     sqlcomm = New SqlClient.SqlCommand(qrystr, sqlconn)
 
@@ -253,6 +260,10 @@ Public Class frm_cash_master
                     sqlcomm.Parameters.AddWithValue("@acc_ref", "" & cmb_account_type.SelectedValue)
 
                     sqlcomm.ExecuteNonQuery()
+                    Finally
+                        If Not IsNothing(sqlcomm) Then sqlcomm.Dispose()
+                        If Not IsNothing(sqlconn) Then sqlconn.Dispose()
+                    End Try
 
                     clear()
                     Fill_Grid()
