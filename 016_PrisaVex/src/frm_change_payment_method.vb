@@ -42,6 +42,7 @@ Public Class frm_change_payment_method
                 cn_ = GetConnection(60)
             End If
             If cn_.State <> ConnectionState.Open Then
+                cn_.Dispose()
                 cn_ = GetConnection(60)
             End If
             SqlConnection.ClearAllPools()
@@ -53,6 +54,9 @@ Public Class frm_change_payment_method
     End Property
 
     Private cn_ As SqlConnection
+    Private Sub frm_change_payment_method_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        If Not IsNothing(cn_) Then cn_.Dispose()
+    End Sub
     Public Property Payment As String
     Sub Load_payments()
         Try
@@ -99,6 +103,7 @@ Public Class frm_change_payment_method
             Me.txt_cust_name.Text = IsNull(f.Selected_Customer.Cells("name").Value, "")
             Me.txt_acc_ref.Text = IsNull(f.Selected_Customer.Cells("acc_ref").Value, "")
         End If
+        f.Dispose()
     End Sub
     Private Sub txt_cust_code_DoubleClick(sender As Object, e As EventArgs) Handles txt_cust_code.DoubleClick
         Button3_Click(sender, New EventArgs)
