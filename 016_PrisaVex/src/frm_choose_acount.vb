@@ -42,7 +42,7 @@ Public Class frm_choose_acount
                 Me.addchild(parent, TreeView1.Nodes.Item(row("acc_ref")))
             Next
         Catch ex As Exception
-
+            MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Function
 
@@ -61,7 +61,7 @@ Public Class frm_choose_acount
                 Next
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
 
         End Try
     End Sub
