@@ -9,11 +9,11 @@ Public Class frm_choose_location
             Me.FlowLayoutPanel1.Controls.Clear()
             Dim ds As New DataSet
 
-            Dim cn As SqlClient.SqlConnection = GetConnection(60)
+            Using cn As SqlClient.SqlConnection = GetConnection(60)
             Dim stquery As String = "select * from sc_loc;"
-            Dim com As New SqlClient.SqlCommand(stquery, cn)
+            Using com As New SqlClient.SqlCommand(stquery, cn)
             com.CommandType = CommandType.Text
-            Dim da As New SqlClient.SqlDataAdapter(com)
+            Using da As New SqlClient.SqlDataAdapter(com)
             da.Fill(ds, "sc_loc")
             ' Each button keeps the location Code in Tag and the Name in Text, because the click
             ' handler reads both back from the button.
@@ -34,6 +34,9 @@ Public Class frm_choose_location
             End If
             com.Dispose()
             da.Dispose()
+            End Using
+            End Using
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
