@@ -15,6 +15,7 @@ Public Class frm_choose_reservation
         Dim frm = New frm_reservation
         frm.BringToFront()
         frm.ShowDialog()
+        frm.Dispose()
         ' Ignore tells the caller a new booking was started here, and the Selected fields are left
         ' unset.
         Me.DialogResult = DialogResult.Ignore
@@ -31,5 +32,6 @@ Public Class frm_choose_reservation
             Selected_customer_code = frm.DataGridView1.SelectedRows(0).Cells("cust_code").Value
             Me.DialogResult = DialogResult.OK
         End If
+        frm.Dispose()
     End Sub
 End Class
