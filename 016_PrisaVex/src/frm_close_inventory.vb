@@ -2,12 +2,13 @@ Imports System.Data.SqlClient
 Public Class frm_close_inventory
 
     Private Sub frm_close_inventory_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim conn As SqlConnection = Nothing
         Try
 
             ' Takes the newest calendar row that is not closed (highest id). With no such row, or
             ' on any error, the pickers keep their defaults and the form still opens.
             Dim sql As String = "select top(1) * from  sc_inv_calender where  isnull(closed,0)=0 order by id desc"
-            Dim conn As SqlConnection = GetConnection(60)
+            conn = GetConnection(60)
             Dim cmd As New SqlCommand(sql, conn)
             Dim x As New DataTable
             x.Load(cmd.ExecuteReader)
@@ -21,6 +22,8 @@ Public Class frm_close_inventory
             x.Dispose()
         Catch ex As Exception
 
+        Finally
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
         ' Runs even when the lookup fails, so the new period always starts the day after whatever
         ' DateTimePicker2 shows.
@@ -142,12 +145,14 @@ Public Class frm_close_inventory
             ' VALIDATE selected location before proceeding
             If fr.cmb_inv.SelectedValue Is Nothing OrElse TypeOf fr.cmb_inv.SelectedValue Is DataRowView Then
                 MsgBox("Please select a valid location.", vbExclamation)
+                _conn.Close()
                 Exit Sub
             End If
 
             loc_code = fr.cmb_inv.SelectedValue.ToString.Trim
             If loc_code.Length = 0 Then
                 MsgBox("Please select a valid location.", vbExclamation)
+                _conn.Close()
                 Exit Sub
             End If
 
@@ -205,6 +210,7 @@ Public Class frm_close_inventory
                                 MsgBox("Import failed for item '" & xitem_code & "' at location '" & loc_code & "'. " & ex.Message, vbCritical, , vbExclamation)
                                 ' Nothing here rolls back the lines already sent to
                                 ' upload_open_stock.
+                                _conn.Close()
                                 Exit Sub
                             End Try
                         End Using
