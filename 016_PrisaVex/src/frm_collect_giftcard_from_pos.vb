@@ -15,7 +15,10 @@ Public Class frm_collect_giftcard_from_pos
             If IsNothing(cn_) Then cn_ = GetConnection(60)
             ' State 1 is ConnectionState.Open, so a closed or broken connection is replaced before
             ' use.
-            If Not cn_.State = 1 Then cn_ = GetConnection(60)
+            If Not cn_.State = 1 Then
+                cn_.Dispose()
+                cn_ = GetConnection(60)
+            End If
             SqlConnection.ClearAllPools()
             Return (cn_)
         End Get
@@ -195,6 +198,11 @@ Public Class frm_collect_giftcard_from_pos
 
     Private Sub btn_cancel_Click(sender As Object, e As EventArgs) Handles btn_cancel.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
+    End Sub
+
+    Private Sub frm_collect_giftcard_from_pos_FormClosed(sender As Object, e As Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If Not IsNothing(cn_) Then cn_.Dispose()
+        cn_ = Nothing
     End Sub
 
     Dim dst_order As DataSet
