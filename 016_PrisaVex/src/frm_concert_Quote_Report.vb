@@ -30,6 +30,8 @@ Public Class frm_concert_Quote_Report
     End Function
 
     Public Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
+        Dim cnn_report As SqlClient.SqlConnection = Nothing
+        Dim cmd_report As SqlClient.SqlCommand = Nothing
         Try
             ' A call from anything other than the Print button clears both dates, so the report
             ' covers every date.
@@ -38,13 +40,11 @@ Public Class frm_concert_Quote_Report
                 MaskedTextBox2.Text = ""
             End If
 
-            Dim cnn_report As SqlClient.SqlConnection
             cnn_report = GetConnection(60)
 
 
             Dim sql As String = GetSql()
 
-            Dim cmd_report As SqlClient.SqlCommand
             cmd_report = New SqlClient.SqlCommand(sql, cnn_report)
             cmd_report.CommandType = CommandType.Text
 
@@ -125,6 +125,8 @@ Public Class frm_concert_Quote_Report
             If ExportMode Then
                 Dim s = rpt_report.ExportToStream(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat)
                 ReadFully(s)
+                rpt_report.Close()
+                rpt_report.Dispose()
                 frm_report.Dispose()
                 Exit Sub
             End If
@@ -135,6 +137,8 @@ Public Class frm_concert_Quote_Report
             frm_report.Show()
 
         Catch ex As Exception
+            If Not IsNothing(cmd_report) Then cmd_report.Dispose()
+            If Not IsNothing(cnn_report) Then cnn_report.Dispose()
             MessageBox.Show(Convert.ToString(ex.Message))
         End Try
     End Sub
