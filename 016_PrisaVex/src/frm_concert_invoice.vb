@@ -3,6 +3,7 @@ Imports System.Data.SqlClient
 Public Class frm_concert_invoice
     Property VAT_Perc As Double
     Public Sub load_all()
+        Dim cn As SqlConnection = Nothing
         Try
             Dim sql_str As String
 
@@ -10,7 +11,7 @@ Public Class frm_concert_invoice
             ' Rows with supplier_type_id 3 fill the photographer list, 2 the restaurant list and 4
             ' the hall list. A supplier's sub_code picks its packages.
             sql_str = "select code,name,supplier_type_id,acc_ref,isnull(sub_code,0) as sub_code from supp_master  where supplier_type_id =3 ; "
-            Dim cn As SqlConnection = GetConnection(60)
+            cn = GetConnection(60)
             Dim cm As New SqlCommand(sql_str, cn)
             Dim dtb As New DataTable
             dtb.Load(cm.ExecuteReader)
@@ -48,6 +49,8 @@ Public Class frm_concert_invoice
 
         Catch ex As Exception
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation)
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
 
     End Sub
@@ -729,12 +732,13 @@ FROM     SC_MAST INNER JOIN SO_sALES_DETAIL ON SC_MAST.code = SO_sALES_DETAIL.it
     ''' False. On success Tag holds the whole customer row.
     ''' </summary>
     Public Function Get_Customer_Info(codee As String, Optional refill As Boolean = True) As Boolean
+        Dim cn As SqlConnection = Nothing
         Try
             Me.txt_cust_code.Tag = Nothing
             Me.txt_cust_name.Text = ""
             Me.txt_mobile.Text = ""
 
-            Dim cn As SqlConnection = GetConnection(60)
+            cn = GetConnection(60)
 
             Dim sql_str As String = "SELECT cust_master.CODE, cust_master.NAME, cust_master.CON_NAME AS [Contact Name], cust_master.DESG AS Desgnation, cust_master.TEL AS Phone, cust_master.MOBILE AS Mobile, cust_master.fax, 
                   cust_master.EMAIL AS [E-Mail], cust_master.ADDRESS, cust_master.Remark, cust_master.CURR AS Currancy, cust_master.Payterm AS [Pay Term], cust_master.trn, cust_master.AR_CODE AS [AR Code], 
@@ -767,6 +771,8 @@ FROM     cust_master LEFT OUTER JOIN
 
         Catch ex As SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
     End Function
 
