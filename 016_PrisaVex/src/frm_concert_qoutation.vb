@@ -745,6 +745,9 @@ FROM     cust_master LEFT OUTER JOIN
 
             Dim Table As New DataTable
             Table.Load(Command.ExecuteReader)
+            Connection.Close()
+            Connection.Dispose()
+            Command.Dispose()
             If Table.Rows.Count > 0 Then
                 With Table.Rows(0)
 
