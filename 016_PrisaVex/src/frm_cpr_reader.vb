@@ -125,7 +125,9 @@ Public Class frm_cpr_reader
             cmb_gender.SelectedIndex = -1
             dt_date_of_birth.Value = Date.Today
 
+            Dim oldPic = PictureBox3.Image
             PictureBox3.Image = Nothing
+            If oldPic IsNot Nothing Then oldPic.Dispose()
         Catch ex As Exception
             MsgBox("ClearForm: " & ex.Message, MsgBoxStyle.Critical, "ClearForm", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
@@ -185,10 +187,11 @@ Public Class frm_cpr_reader
 
                           ' Nationality
                           Try
-                              ' The Alpha3Code entry must be present. If it is missing, the lookup
-                              ' throws before IsoNationalityCode is even read, and the catch below
-                              ' logs the error and leaves nationality unselected.
-                              Dim alpha3Code = CType(data.MiscellaneousTextData, Dictionary(Of String, String))("Alpha3Code").ToString()
+                              ' A missing Alpha3Code entry leaves alpha3Code as Nothing, so the
+                              ' ISO code is still used when present.
+                              Dim misc = CType(data.MiscellaneousTextData, Dictionary(Of String, String))
+                              Dim alpha3Code As String = Nothing
+                              misc.TryGetValue("Alpha3Code", alpha3Code)
                               ' If() falls back to the Alpha-3 value only when IsoNationalityCode
                               ' is Nothing. An empty ISO code still wins, and SelectNationality
                               ' then does nothing.
