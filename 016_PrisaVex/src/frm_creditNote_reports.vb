@@ -382,7 +382,7 @@ FROM     sc_jewelery_specifications where convert(varchar(50),product_no) in (se
             ' Addresses are loaded for every customer on the listed documents. Because NULL fails
             ' both tests, only NULL address codes are left out. Empty strings pass the second
             ' test.
-            strSql2 = "select id, address_code, cust_code, city, block, road, building, flat, floor, note, full_address, loc_li, loc_it, google_map_address, address_name from cust_address_master where cust_code in (select distinct cust_code from so_in_header where doc_ref in (" & docs & ")  ) AND (address_code is not null or address_code <> '') ;"
+            strSql2 = "select id, address_code, cust_code, city, block, road, building, flat, floor, note, full_address, loc_li, loc_it, google_map_address, address_name from cust_address_master where cust_code in (select distinct cust_code from so_in_header where doc_ref in (" & docs & ")  ) AND (address_code is not null and address_code <> '') ;"
 
             cmd = New SqlClient.SqlCommand(strSql2, cn)
             cmd.CommandType = CommandType.Text
@@ -578,6 +578,8 @@ FROM     cl_sales_invoice_payment INNER JOIN
                                                       Company_Vat_Ref)
                     If qrResult.RequiresArtifact AndAlso Not qrResult.Success Then
                         MsgBox(qrResult.Message, MsgBoxStyle.Exclamation, "ZATCA QR")
+                        rpt.Close()
+                        rpt.Dispose()
                         Exit Sub
                     End If
                     Try
@@ -836,11 +838,12 @@ FROM     cl_sales_invoice_payment INNER JOIN
     End Sub
 
     ''' <summary>
-    ''' The result of get_collection_summary is passed on without a check. A failed load returns
-    ''' Nothing.
+    ''' The result of get_collection_summary is passed on only when it is not Nothing. A failed
+    ''' load returns Nothing.
     ''' </summary>
     Sub btn_summary_Click(sender As System.Object, e As System.EventArgs) Handles btn_summary.Click
         Dim dst As DataSet = get_collection_summary(sender)
+        If dst Is Nothing Then Exit Sub
         Print_Collection_summary_HTML_Report(dst)
     End Sub
     Sub Print_Collection_summary_HTML_Report(e As DataSet)
@@ -942,9 +945,9 @@ FROM     cl_sales_invoice_payment INNER JOIN
         ' are not counted.
         Dim dt1 As DataTable = e.Tables(0).DefaultView.ToTable(True, "doc_ref", "HDR_DISC_AMT", "vat_amt", "BASE_AMT", "DOC_TYPE", "total_paid", "doc_date", "cust_code", "CUST_NAME")
         dt1.DefaultView.Sort = "doc_date,doc_ref"
-        For Each dr2 As DataRow In dt1.Rows
+        For Each dr2 As DataRow In dt1.DefaultView.ToTable().Rows
             i = i + 1
-            doc_ref = dr2("doc_ref")
+            doc_ref = dr2("doc_ref").ToString().Replace("'", "''")
             disc_amt = IsNull(dr2("HDR_DISC_AMT"), 0)
             vat_amt = IsNull(dr2("vat_amt"), 0)
             u_amt = IsNull(dr2("BASE_AMT"), 0)

@@ -482,13 +482,13 @@ FROM         sc_doc_terms RIGHT OUTER JOIN
                     If counter = 0 Then
                         html &= "<tr><td rowspan = '" & count & "'><p>" & drd2.Item("doc_ref") & " </p><p>" & drd2.Item("DOC_DATE") & "</p>"
                     End If
-                    ' A NULL in vat_amt, DTL_DISC_AMT or FOR_TOT_AMT throws here, because DBNull
+                    ' A NULL in tran_vat_amt, DTL_DISC_AMT or FOR_TOT_AMT throws here, because DBNull
                     ' cannot be added to a Decimal.
-                    totalvat += drd3.Item("vat_amt")
+                    totalvat += drd3.Item("tran_vat_amt")
                     totalDisc += drd3.Item("DTL_DISC_AMT")
                     totalvatanbBAse += drd3.Item("FOR_TOT_AMT")
 
-                    html &= "</td><td>" & drd3.Item("ITEM_DESCR") & "</td><td>" & drd3.Item("ITEM_QTY") & "</td><td class='amount'>" & drd3.Item("ITEM_PRICE_FOR") & "</td><td class='amount'>" & drd3.Item("DTL_DISC_AMT") & "</td><td class='amount'>" & drd3.Item("vat_amt") & "</td><td class='amount'>" & drd3.Item("FOR_TOT_AMT") & "</td></tr> "
+                    html &= "</td><td>" & drd3.Item("ITEM_DESCR") & "</td><td>" & drd3.Item("ITEM_QTY") & "</td><td class='amount'>" & drd3.Item("ITEM_PRICE_FOR") & "</td><td class='amount'>" & drd3.Item("DTL_DISC_AMT") & "</td><td class='amount'>" & drd3.Item("tran_vat_amt") & "</td><td class='amount'>" & drd3.Item("FOR_TOT_AMT") & "</td></tr> "
                     counter = counter + 1
                 Next
 
