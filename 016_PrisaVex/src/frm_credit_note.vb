@@ -347,8 +347,8 @@ WHERE a.address_code = (
                     .UnitPrice = NzDec(priceValue, 0D)
                     .Discount = NzDec(r("DISC_AMT"), 0D)
                     .VatAmt = NzDec(r("vat_amt"), 0D)
-                    .NetPrice = NzDec(r("FOR_TOT_AMT"), 0D)
                     .NetPrice = NzDec(r("LOC_TOT_AMT"), 0D)
+                    If Not IsDBNull(r("FOR_TOT_AMT")) Then .NetPrice = NzDec(r("FOR_TOT_AMT"), 0D)
                     .Cost = NzDec(r("ITEM_COST"), 0D)
                     .Cost = NzDec(r("total_cost"), 0D)
                     .vatCategory = DbStr(r("vatCategory"), Nothing).ToString()
@@ -1044,10 +1044,10 @@ WHERE ISNULL(active,0)=1
                         Dim documentAdjustmentSummary =
                             DocumentAdjustmentService.CalculateSummary(documentAdjustments)
                         Dim netDueImpactLc =
-                            UsrDocumentTransactions2.NetAmount +
-                            documentAdjustmentSummary.NetDueImpactLc
+                            -(UsrDocumentTransactions2.NetAmount +
+                            documentAdjustmentSummary.NetDueImpactLc)
                         If status = "P" Then
-                            If currentBalance + netDueImpactLc > custLimit Then
+                            If netDueImpactLc > 0 AndAlso currentBalance + netDueImpactLc > custLimit Then
                                 Code.MsgBox("Credit limit exceeded. Cannot save credit note.", Nothing, Nothing, MsgBoxStyle.Critical)
                                 Exit Sub
                             End If
@@ -1476,6 +1476,7 @@ WHERE ISNULL(active,0)=1
             ck.Show()
             ck.Load_report(ck.txt_acc_ref.Text)
         Catch ex As Exception
+            Code.MsgBox("Customer report failed: " & ex.Message, Nothing, Nothing, vbCritical)
         End Try
     End Sub
 
