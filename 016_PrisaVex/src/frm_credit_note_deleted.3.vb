@@ -190,16 +190,20 @@ Partial Public Class frm_credit_note_deleted
         ' SUM over no rows still returns one row, and isnull turns its NULL into 0, so a customer
         ' with no transactions gives 0.
         Dim Sql_Str As String = "Select isnull(sum (base_amt),0) from nl_act_tran where act_type='CUS' and act_code=@code"
-        Dim sqlcmd As New SqlCommand(Sql_Str, conn)
-        sqlcmd.Parameters.AddWithValue("@code", If(Cust_code, ""))
-        Dim dr As SqlDataReader
-        dr = sqlcmd.ExecuteReader()
-        If dr.HasRows Then
-            dr.Read()
-            Return dr(0)
-        Else
-            Return 0
-        End If
+        Using conn
+            Dim sqlcmd As New SqlCommand(Sql_Str, conn)
+            sqlcmd.Parameters.AddWithValue("@code", If(Cust_code, ""))
+            Dim dr As SqlDataReader
+            dr = sqlcmd.ExecuteReader()
+            Using dr
+                If dr.HasRows Then
+                    dr.Read()
+                    Return dr(0)
+                Else
+                    Return 0
+                End If
+            End Using
+        End Using
     End Function
 
     Public Function Get_Cus_limit(ByVal Cust_code As String) As Decimal
@@ -208,16 +212,20 @@ Partial Public Class frm_credit_note_deleted
         conn = Code.GetConnection(60)
         ' Returns 0 both for an unknown customer and for a NULL limit.
         Dim Sql_Str As String = "Select isnull(crlimit,0)  from Cust_master where code =@code"
-        Dim sqlcmd As New SqlCommand(Sql_Str, conn)
-        sqlcmd.Parameters.AddWithValue("@code", If(Cust_code, ""))
-        Dim dr As SqlDataReader
-        dr = sqlcmd.ExecuteReader()
-        If dr.HasRows Then
-            dr.Read()
-            Return dr(0)
-        Else
-            Return 0
-        End If
+        Using conn
+            Dim sqlcmd As New SqlCommand(Sql_Str, conn)
+            sqlcmd.Parameters.AddWithValue("@code", If(Cust_code, ""))
+            Dim dr As SqlDataReader
+            dr = sqlcmd.ExecuteReader()
+            Using dr
+                If dr.HasRows Then
+                    dr.Read()
+                    Return dr(0)
+                Else
+                    Return 0
+                End If
+            End Using
+        End Using
 
     End Function
     Public Sub Print_Invoice(st As String)
@@ -391,7 +399,9 @@ Partial Public Class frm_credit_note_deleted
             cmd.Parameters.AddWithValue("@code", If(codee, ""))
             Dim ds_cust_info As New DataSet
             Dim da As New SqlDataAdapter(cmd)
-            da.Fill(ds_cust_info, "info")
+            Using conn
+                da.Fill(ds_cust_info, "info")
+            End Using
             If ds_cust_info.Tables.Count > 0 Then
                 If ds_cust_info.Tables(1).Rows.Count > 0 Then 'address
                     cmb_address.DataSource = ds_cust_info.Tables(1)
