@@ -181,7 +181,7 @@ Partial Public Class SALES_INVOICE_old
                 'get doc acc info
                 Dim row As DataRow = get_doc_acc_info(txt_doc_ref.Text, frm.old_receipt_voucher)
                 If IsNothing(row) = False Then
-                    Dim doc_tran_ref As String = row.Item("doc_tran_ref")
+                    Dim doc_tran_ref As String = row.Item("doc_tran_ref").ToString()
                     Dim cust_acc_ref As String = frm.cust_acc_ref
                     Dim old_payment_acc_ref As String
                     ' "0" stands for the customer's own account, so the customer account is the
@@ -616,8 +616,8 @@ Partial Public Class SALES_INVOICE_old
     End Property
 
     Public Function get_doc_acc_info(ByVal doc_ref As String, ByVal receipt_voucher As String) As DataRow
-        ' Both references are required. Blank input returns Nothing without touching the database.
-        If String.IsNullOrWhiteSpace(doc_ref) OrElse String.IsNullOrWhiteSpace(receipt_voucher) Then Return Nothing
+        ' The document reference is required. A blank one returns Nothing without touching the database.
+        If String.IsNullOrWhiteSpace(doc_ref) Then Return Nothing
         Try
             Using conn As SqlConnection = Code.GetConnection(60)
                 If conn Is Nothing Then Return Nothing
@@ -637,7 +637,7 @@ SELECT
                     cmd.CommandTimeout = 0
                     With cmd.Parameters
                         .Add("@doc_ref", SqlDbType.VarChar, 50).Value = doc_ref.Trim()
-                        .Add("@receipt_voucher", SqlDbType.VarChar, 50).Value = receipt_voucher.Trim()
+                        .Add("@receipt_voucher", SqlDbType.VarChar, 50).Value = If(receipt_voucher, "").Trim()
                     End With
                     Using dt As New DataTable
                         Using rdr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.SingleRow)
@@ -701,7 +701,7 @@ SELECT
                     cmd.Parameters.AddWithValue(codeParam, row("item_code").ToString())
                     If IsNothing(itemCodes) Then itemCodes = codeParam Else itemCodes = itemCodes & "," & codeParam
                 Next
-                sqlQuery = "select item_code,qty from sc_qty  where item_code in (" & itemCodes & ") and locn=@locn"
+                sqlQuery = "select item_code,qty from sc_qty  where item_code in (" & If(itemCodes, "''") & ") and locn=@locn"
                 cmd.Parameters.AddWithValue("@locn", usr_sales1.cmb_store.ComboBox.SelectedValue.ToString())
                 cmd.CommandText = sqlQuery
                 Dim dtSCQty As New DataTable
@@ -713,8 +713,8 @@ SELECT
                     If IsNull(rowItem("unit"), "").ToString() = "" Then Continue For
                     Dim rowSCQTY As DataRow() = dtSCQty.Select("item_code='" & rowItem("item_code").ToString().Replace("'", "''") & "'")
                     If rowSCQTY.Length > 0 Then
-                        rowItem("AvailableQty") = (IsNull(rowSCQTY(0)("qty"), 0) / IsNull(rowItem("factor"), 1)) - (IsNull(rowItem("qty"), 0) * IsNull(rowItem("factor"), 1))
-                        rowSCQTY(0)("qty") = rowItem("AvailableQty")
+                        rowItem("AvailableQty") = (IsNull(rowSCQTY(0)("qty"), 0) / IsNull(rowItem("factor"), 1)) - IsNull(rowItem("qty"), 0)
+                        rowSCQTY(0)("qty") = rowItem("AvailableQty") * IsNull(rowItem("factor"), 1)
                     Else
                         ' An item with no sc_qty row in the chosen store counts as zero stock, so
                         ' any quantity on it comes out negative.

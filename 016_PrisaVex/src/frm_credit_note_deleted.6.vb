@@ -246,7 +246,7 @@ Partial Public Class frm_credit_note_deleted
             f.Show()
             f.Load_report(f.txt_acc_ref.Text)
         Catch ex As Exception
-
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -286,8 +286,8 @@ Partial Public Class frm_credit_note_deleted
     End Sub
 
     Public Function get_doc_acc_info(ByVal doc_ref As String, ByVal receipt_voucher As String) As DataRow
-        ' Both references are required. Blank input returns Nothing without touching the database.
-        If String.IsNullOrWhiteSpace(doc_ref) OrElse String.IsNullOrWhiteSpace(receipt_voucher) Then Return Nothing
+        ' The document reference is required. A blank one returns Nothing without touching the database.
+        If String.IsNullOrWhiteSpace(doc_ref) Then Return Nothing
         Try
             Using conn As SqlConnection = Code.GetConnection(60)
                 If conn Is Nothing Then Return Nothing
@@ -297,7 +297,7 @@ Partial Public Class frm_credit_note_deleted
 SELECT
     (SELECT TOP (1) tran_ref
      FROM acc_tran_header WITH (NOLOCK)
-     WHERE from_doc_ref=@doc_ref AND from_doc_type='IN'
+     WHERE from_doc_ref=@doc_ref AND from_doc_type='CN'
      ORDER BY tran_ref DESC) AS doc_tran_ref,
     (SELECT TOP (1) tran_ref
      FROM acc_tran_header WITH (NOLOCK)
@@ -307,7 +307,7 @@ SELECT
                     cmd.CommandTimeout = 0
                     With cmd.Parameters
                         .Add("@doc_ref", SqlDbType.VarChar, 50).Value = doc_ref.Trim()
-                        .Add("@receipt_voucher", SqlDbType.VarChar, 50).Value = receipt_voucher.Trim()
+                        .Add("@receipt_voucher", SqlDbType.VarChar, 50).Value = If(receipt_voucher, "").Trim()
                     End With
                     Using dt As New DataTable
                         Using rdr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.SingleRow)
@@ -337,7 +337,7 @@ SELECT
                 'get doc acc info
                 Dim row As DataRow = get_doc_acc_info(txt_doc_ref.Text, frm.old_receipt_voucher)
                 If IsNothing(row) = False Then
-                    Dim doc_tran_ref As String = row.Item("doc_tran_ref")
+                    Dim doc_tran_ref As String = row.Item("doc_tran_ref").ToString()
                     Dim cust_acc_ref As String = frm.cust_acc_ref
                     Dim old_payment_acc_ref As String
                     ' "0" stands for the customer's own account, so the customer account is the
@@ -398,7 +398,7 @@ SELECT
                     Next
                     If IsNothing(itemCodes) Then itemCodes = "'" & row("item_code").ToString().Replace("'", "''") & "'" Else itemCodes = itemCodes.ToString() & ",'" & row("item_code").ToString().Replace("'", "''") & "'"
                 Next
-                sqlQuery = "select item_code,qty from sc_qty  where item_code in (" & itemCodes.ToString() & ") and locn='" & usr_sales1.cmb_store.ComboBox.SelectedValue.ToString.Replace("'", "''") & "'"
+                sqlQuery = "select item_code,qty from sc_qty  where item_code in (" & If(itemCodes, "''") & ") and locn='" & usr_sales1.cmb_store.ComboBox.SelectedValue.ToString.Replace("'", "''") & "'"
                 cmd.Parameters.Clear()
                 cmd.CommandText = sqlQuery
                 Dim dtSCQty As New DataTable
@@ -410,8 +410,8 @@ SELECT
                     If IsNull(rowItem("unit"), "").ToString() = "" Then Continue For
                     Dim rowSCQTY As DataRow() = dtSCQty.Select("item_code='" & rowItem("item_code").ToString().Replace("'", "''") & "'")
                     If rowSCQTY.Length > 0 Then
-                        rowItem("AvailableQty") = (IsNull(rowSCQTY(0)("qty"), 0) / IsNull(rowItem("factor"), 1)) - (IsNull(rowItem("qty"), 0) * IsNull(rowItem("factor"), 1))
-                        rowSCQTY(0)("qty") = rowItem("AvailableQty")
+                        rowItem("AvailableQty") = (IsNull(rowSCQTY(0)("qty"), 0) / IsNull(rowItem("factor"), 1)) - IsNull(rowItem("qty"), 0)
+                        rowSCQTY(0)("qty") = rowItem("AvailableQty") * IsNull(rowItem("factor"), 1)
                     Else
                         ' An item with no sc_qty row in the chosen store counts as zero stock, so
                         ' any quantity on it comes out negative.
