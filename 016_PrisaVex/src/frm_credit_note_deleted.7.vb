@@ -44,6 +44,9 @@ Partial Public Class frm_credit_note_deleted
         frmInfo.Controls.Clear()
         frmInfo.Controls.Add(infoLabel)
         frmInfo.ShowDialog()
+        Dim infoFont As Font = infoLabel.Font
+        frmInfo.Dispose()
+        infoFont.Dispose()
     End Sub
 
     Private Sub btn_find_invoice_Click(sender As Object, e As EventArgs) Handles btn_find_invoice.Click
