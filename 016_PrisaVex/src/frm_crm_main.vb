@@ -29,6 +29,7 @@ Public Class frm_crm_main
         End If
 
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
@@ -39,5 +40,6 @@ Public Class frm_crm_main
         End If
 
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 End Class
