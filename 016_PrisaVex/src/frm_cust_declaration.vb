@@ -52,6 +52,7 @@ Public Class frm_cust_declaration
     Sub btnPrint_Click(sender As Object, e As EventArgs) Handles btnPrint.Click
         Try
             Dim da As DataSet = Fill_Bill_DataSet()
+            If da Is Nothing Then Exit Sub
 
             Dim frm As New frmReports_Viewer
             frm.Text = "Customer Declaration"
