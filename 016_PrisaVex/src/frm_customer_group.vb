@@ -25,7 +25,7 @@ Public Class frm_customer_group
         Try
             Dim msg As String = vbNullString
             Dim sql As String
-            Dim conn As SqlClient.SqlConnection = GetConnection(60)
+            Using conn As SqlClient.SqlConnection = GetConnection(60)
             sql = ""
             sql = sql & "select count(*) as counter,'Customer Master' as used from cust_master where cust_group_code=@cust_group_code;"
 
@@ -71,9 +71,11 @@ Public Class frm_customer_group
 
 
             Return True
+            End Using
         Catch ex As Exception
 
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return True
         End Try
     End Function
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -118,6 +120,7 @@ Public Class frm_customer_group
 
                 Dim cmd As SqlCommand
                 conn = GetConnection(60)
+                Using conn
                 code = txt_code.Text
                 ' An empty code means a new group, so a code is generated only then. A code loaded
                 ' from the grid is kept, so saving updates that row.
@@ -151,6 +154,7 @@ Public Class frm_customer_group
                 conn.Close()
                 conn.Dispose()
                 cmd.Dispose()
+                End Using
 
                 Call clearall()
                 Call fillgrid()
