@@ -37,7 +37,8 @@ Public Class frm_customer_information
                     End If
                 End If
             Next
-            Dim cmd As New SqlClient.SqlCommand(sql, GetConnection(60))
+            Using cmd As New SqlClient.SqlCommand(sql, GetConnection(60))
+            Using cmd.Connection
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@code", cust_code)
             cmd.Parameters.AddWithValue("@mobile", txt_mobile.Text)
@@ -48,8 +49,10 @@ Public Class frm_customer_information
                 cmd.Parameters.AddWithValue("@kids_name" & i, kidNames(i))
             Next
             Cust_Signature1.Img.Save(img, Drawing.Imaging.ImageFormat.Jpeg)
-            cmd.Parameters.AddWithValue("@cust_sign", img.GetBuffer)
+            cmd.Parameters.AddWithValue("@cust_sign", img.ToArray)
             cmd.ExecuteNonQuery()
+            End Using
+            End Using
             Return True
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
@@ -97,7 +100,7 @@ Public Class frm_customer_information
             cmd.Connection.Dispose()
             cmd.Dispose()
             If Not IsNothing(ds) Then
-                ' When no record matches, cust_code and the typed fields are left as they are.
+                ' When no record matches, cust_code is cleared and the typed fields are left as they are.
                 If ds.Tables(0).Rows.Count > 0 Then
                     Dim row As DataRow = ds.Tables(0).Rows(0)
                     cust_code = row.Item("code")
@@ -120,11 +123,14 @@ Public Class frm_customer_information
                         If byteData.Length > 0 Then
                             Dim cust_output As New IO.MemoryStream(byteData, True)
                             cust_output.Write(byteData, 0, byteData.Length)
+                            cust_output.Position = 0
                             Cust_Signature1.Img = New Bitmap(cust_output)
                             Cust_Signature1.Invalidate()
                         End If
                         byteData = Nothing
                     End If
+                Else
+                    cust_code = ""
                 End If
             End If
         Catch ex As Exception
