@@ -113,7 +113,7 @@ Public Class frm_customer_outstanding
                 ' Any language id other than 1 uses the Arabic file. When a report file is
                 ' missing, the built-in English report is used.
                 If default_language_master_id <> 1 Then
-                    Dim Report_Path As String = mycon.con.Report_Path & "\rpt_sucustomer_outstanding_ar.rpt"
+                    Dim Report_Path As String = mycon.con.Report_Path & "\rpt_customer_outstanding_ar.rpt"
                     If System.IO.File.Exists(Report_Path) = True Then
                         rept.Load(Report_Path, CrystalDecisions.Shared.OpenReportMethod.OpenReportByTempCopy)
                     Else
