@@ -63,6 +63,7 @@ Public Class frm_customer_request
 
 
         End If
+        cust_list.Dispose()
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
