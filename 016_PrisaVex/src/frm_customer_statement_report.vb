@@ -467,7 +467,7 @@ Public Class frm_customer_statement_report
                     Using frm As New pop_pos_receipt_voucher_report()
                         frm.rd_details.Checked = True
                         frm.txt_bill_no.Text = docRef
-                        frm.dtfrom.Value = DateAdd(DateInterval.Year, 10, Now())
+                        frm.dtfrom.Value = DateAdd(DateInterval.Year, -10, Now())
                         frm.dtto.Value = Now()
                         frm.btnPrint_Click(Me, EventArgs.Empty)
                     End Using

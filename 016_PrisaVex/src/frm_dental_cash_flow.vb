@@ -529,7 +529,7 @@ Public Class frm_dental_cash_flow
                             Dim fr As New pop_pos_receipt_voucher_report
                             fr.rd_details.Checked = True
                             fr.txt_bill_no.Text = .Cells("doc_ref").Value
-                            fr.dtfrom.Value = DateAdd(DateInterval.Year, 10, Now)
+                            fr.dtfrom.Value = DateAdd(DateInterval.Year, -10, Now)
                             fr.dtto.Value = Now
                             fr.btnPrint_Click(sender, New System.EventArgs)
 

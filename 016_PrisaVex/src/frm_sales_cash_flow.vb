@@ -523,7 +523,7 @@ Public Class frm_sales_cash_flow
               f1.txt_bill_no.Text = .Cells("doc_ref").Value
 
 
-              f1.dtfrom.Value = DateAdd(DateInterval.Year, 10, Now)
+              f1.dtfrom.Value = DateAdd(DateInterval.Year, -10, Now)
               f1.dtto.Value = Now
               f1.btnPrint_Click(sender, New System.EventArgs)
 

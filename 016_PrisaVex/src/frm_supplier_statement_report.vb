@@ -351,7 +351,7 @@ Public Class frm_supplier_statement_report
                             Dim pos_rv_pop_Form As New pop_pos_receipt_voucher_report
                             pos_rv_pop_Form.rd_details.Checked = True
                             pos_rv_pop_Form.txt_bill_no.Text = .Cells("from_doc_ref").Value
-                            pos_rv_pop_Form.dtfrom.Value = DateAdd(DateInterval.Year, 10, Now)
+                            pos_rv_pop_Form.dtfrom.Value = DateAdd(DateInterval.Year, -10, Now)
                             pos_rv_pop_Form.dtto.Value = Now
 
 
