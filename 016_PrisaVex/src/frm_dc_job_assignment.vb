@@ -66,7 +66,7 @@ Public Class frm_dc_job_assignment
 
                 If Not IsNothing(s) Then
                     ' Keeps items the user already has, and open-price items, out of the lookup.
-                    _SelectedItem.Exception_Query &= "   ( sc_mast.code not in (" & s & ")) and (isnull(sc_mast.open_price,0) <> 1 )"
+                    _SelectedItem.Exception_Query &= "  and ( sc_mast.code not in (" & s & ")) and (isnull(sc_mast.open_price,0) <> 1 )"
 
                 End If
 
@@ -88,18 +88,18 @@ Public Class frm_dc_job_assignment
 
                         ' Skips items already cached for this user, so no duplicate insert is
                         ' sent.
-                        Dim ds As DataRow() = dst_doc.Tables(0).Select("item_code='" & R("code") & "' and user_id='" & selected_user_id & "'")
+                        Dim ds As DataRow() = dst_doc.Tables(0).Select("item_code='" & R("code").ToString().Replace("'", "''") & "' and user_id='" & selected_user_id & "'")
                         If ds.Length > 0 Then
                             Continue For
                         End If
 
+                        If Not add_service(R("code"), selected_user_id) Then Continue For
                         Dim dr As DataRow = dst_doc.Tables(0).Rows.Add()
                         dr("name") = R("name")
                         dr("item_code") = R("code")
                         dr("ar_descr") = R("ar_descr")
                         dr("user_id") = selected_user_id
 
-                        add_service(R("code"), selected_user_id)
                         ' The dataset is never written back through an adapter. Only add_service
                         ' and Delete_service change the database.
                         dst_doc.AcceptChanges()
@@ -115,9 +115,9 @@ Public Class frm_dc_job_assignment
     End Sub
 
     ''' <summary>
-    ''' Errors are shown here and swallowed, so the caller carries on as if the insert worked.
+    ''' Errors are shown here, and False tells the caller that nothing was stored.
     ''' </summary>
-    Public Sub add_service(item_code As String, user_id As String)
+    Public Function add_service(item_code As String, user_id As String) As Boolean
         Try
 
             Dim cnx_string As SqlClient.SqlConnection = GetConnection(60)
@@ -130,10 +130,12 @@ Public Class frm_dc_job_assignment
             cmd.Parameters.AddWithValue("@user_id", user_id)
 
             cmd.ExecuteNonQuery()
+            Return True
         Catch ex As Exception
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return False
         End Try
-    End Sub
+    End Function
     Public Sub Delete_service(item_code As String, user_id As String)
         Try
 
@@ -161,10 +163,10 @@ Public Class frm_dc_job_assignment
     Public Sub Load_User_services()
         Try
             ' Picks the rows for the user selected in the left grid and keeps one row per item.
-            ' CopyToDataTable throws when no row matches, and the empty Catch then leaves the
-            ' right grid showing its previous rows. The service counts on the left are also
-            ' refreshed here.
-            DataGridView2.DataSource = dst_doc.Tables(0).Select("user_id='" & DataGridView1.SelectedRows(0).Cells("user_id").Value & "'").CopyToDataTable().DefaultView.ToTable(True, {"item_code", "NAME", "ar_descr"})
+            ' When no row matches, an empty copy of the table is shown instead. The service
+            ' counts on the left are also refreshed here.
+            Dim user_rows As DataRow() = dst_doc.Tables(0).Select("user_id='" & DataGridView1.SelectedRows(0).Cells("user_id").Value & "'")
+            DataGridView2.DataSource = If(user_rows.Length > 0, user_rows.CopyToDataTable(), dst_doc.Tables(0).Clone()).DefaultView.ToTable(True, {"item_code", "NAME", "ar_descr"})
             For Each R As DataGridViewRow In DataGridView1.Rows
                 R.Cells("services").Value = dst_doc.Tables(0).Compute("count(item_code)", "user_id='" & R.Cells("user_id").Value & "'")
             Next
