@@ -553,7 +553,7 @@ WHERE address_code IN (
     SELECT DISTINCT address_code 
     FROM so_in_header 
     WHERE doc_ref IN ({docRefs}) 
-) AND (address_code is not null or address_code <> '') ;"
+) AND (address_code is not null and address_code <> '') ;"
 
                 ' City in the address query above holds either a numeric id into sysCityMaster or
                 ' free text. Non-numeric values skip the lookup, and COALESCE shows the raw text
@@ -1088,6 +1088,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
     ''' </summary>
     Public Sub btn_summary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_summary.Click, btn_collection_summary.Click
         Dim ds As DataSet = get_collection_summary(sender)
+        If ds Is Nothing Then Exit Sub
         Print_Collection_summary_HTML_Report(ds)
     End Sub
     ''' <summary>
@@ -1218,10 +1219,10 @@ FROM     cl_sales_invoice_payment INNER JOIN
 
         Dim i_row As DataRow
 
-        For Each i_row In dt.Rows
+        For Each i_row In dt.DefaultView.ToTable().Rows
             row_index = row_index + 1
 
-            doc_ref = i_row.Item("doc_ref")
+            doc_ref = i_row.Item("doc_ref").ToString().Replace("'", "''")
 
             disc_amt = mycon.IsNull(i_row.Item("HDR_DISC_AMT"), 0)
             dtax_amt = mycon.IsNull(i_row.Item("vat_amt"), 0)

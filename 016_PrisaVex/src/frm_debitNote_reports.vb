@@ -76,9 +76,10 @@ Public Class frm_debitNote_reports
         Return sql
     End Function
     Public Function get_collection_summary(ByVal sender As Object) As DataSet
+        Dim cn As SqlConnection = Nothing
         Try
 
-            Dim cn As SqlConnection = Code.GetConnection(60)
+            cn = Code.GetConnection(60)
             Dim sql As String
             Dim cmd As SqlCommand
             Dim reviewAdapter As SqlDataAdapter
@@ -181,6 +182,7 @@ Public Class frm_debitNote_reports
         Catch ex As Exception
             ' On any failure the message is shown and the function returns Nothing.
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
     End Function
     Public Function get_dataset(ByVal sender As Object) As DataSet
@@ -357,7 +359,7 @@ FROM     sc_jewelery_specifications where convert(varchar(50),product_no) in (se
 
                 Case BusinessType.Pharmacy_Medical
             End Select
-            sql = "select id, address_code, cust_code, city, block, road, building, flat, floor, note, full_address, loc_li, loc_it, google_map_address, address_name from cust_address_master where cust_code in (select distinct cust_code from so_in_header where doc_ref in (" & freferncelist & ")  ) AND (address_code is not null or address_code <> '') ;"
+            sql = "select id, address_code, cust_code, city, block, road, building, flat, floor, note, full_address, loc_li, loc_it, google_map_address, address_name from cust_address_master where cust_code in (select distinct cust_code from so_in_header where doc_ref in (" & freferncelist & ")  ) AND (address_code is not null and address_code <> '') ;"
 
             cmd = New SqlCommand(sql, cn)
             cmd.CommandType = CommandType.Text
@@ -702,6 +704,8 @@ FROM     cl_sales_invoice_payment INNER JOIN
                     ' print, and nothing is shown or printed.
                     If qx.RequiresArtifact AndAlso Not qx.Success Then
                         Code.MsgBox(qx.Message, MsgBoxStyle.Exclamation, "ZATCA QR", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                        dps.Close()
+                        dps.Dispose()
                         Exit Sub
                     End If
 
@@ -835,6 +839,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
     ''' </summary>
     Public Sub btn_summary_Click(sender As Object, e As EventArgs) Handles btn_summary.Click, btn_collection_summary.Click
         Dim r = get_collection_summary(sender)
+        If r Is Nothing Then Exit Sub
         Print_Collection_summary_HTML_Report(r)
     End Sub
     Public Sub Print_Collection_summary_HTML_Report(ByVal e As DataSet)
@@ -935,9 +940,9 @@ FROM     cl_sales_invoice_payment INNER JOIN
         Dim dt As DataTable = e.Tables(0).DefaultView.ToTable(True, "doc_ref", "HDR_DISC_AMT", "vat_amt", "BASE_AMT", "DOC_TYPE", "total_paid", "doc_date", "cust_code", "CUST_NAME")
         dt.DefaultView.Sort = "doc_date,doc_ref"
         Dim cnt As Integer
-        For Each r As DataRow In dt.Rows
+        For Each r As DataRow In dt.DefaultView.ToTable().Rows
             cnt += 1
-            doc_ref = r("doc_ref")
+            doc_ref = r("doc_ref").ToString().Replace("'", "''")
             hdr_disc = IsNull(r("HDR_DISC_AMT"), 0)
             vat_amt = IsNull(r("vat_amt"), 0)
             final_amt = IsNull(r("BASE_AMT"), 0)
