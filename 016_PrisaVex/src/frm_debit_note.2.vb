@@ -367,18 +367,19 @@ WHERE a.address_code = (
 
 
                 .Remarks = ValueParse.ToStr(h("ANAL1"), "")
-                .InvCode = ValueParse.ToStr(h("locn_code"), "")
+                .InvCode = ValueParse.ToStr(h("locn_code"), Code.Default_Location_Code)
 
                 ' ختم التوصيل
                 .delivery_method_id = ValueParse.ToInt(h("delivery_method_id"), 0)
 
 
             End With
-            ' Documents in status "P" get Button10 disabled. Nothing here enables it again for
-            ' other statuses.
+            ' Documents in status "P" get Button10 disabled. Other statuses enable it again when
+            ' the user may save (page 668), as ApplySalesInvoiceActionPermissions does.
             If po.status = "P" Then
                 Button10.Enabled = False
-
+            Else
+                Button10.Enabled = HasAnyPagePermission("668")
             End If
             cmb_payment.SelectedValue = po.PaymentAccRef
 
@@ -419,7 +420,7 @@ WHERE a.address_code = (
                     .Discount = NzDec(r("DISC_AMT"), 0D)
                     .VatAmt = NzDec(r("vat_amt"), 0D)
                     .NetPrice = NzDec(r("FOR_TOT_AMT"), 0D)
-                    .NetPrice = NzDec(r("LOC_TOT_AMT"), 0D)
+                    If IsDBNull(r("FOR_TOT_AMT")) Then .NetPrice = NzDec(r("LOC_TOT_AMT"), 0D)
                     .Cost = NzDec(r("ITEM_COST"), 0D)
                     .Cost = NzDec(r("total_cost"), 0D)
                     .vatCategory = DbStr(r("vatCategory"), Nothing).ToString()
