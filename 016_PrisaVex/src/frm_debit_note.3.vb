@@ -80,7 +80,10 @@ Partial Public Class frm_debit_note
                 Using con As SqlClient.SqlConnection = Code.GetConnection(60)
                     If con Is Nothing Then Exit Sub
                     Dim result = DocumentDeleteRepository.Delete(con, DocumentMaster, Code.usr_id, Code.Business_type, False)
-                    If result.Result = False Then Code.MsgBox(result.Message,,, MsgBoxStyle.Critical)
+                    If result.Result = False Then
+                        Code.MsgBox(result.Message,,, MsgBoxStyle.Critical)
+                        Exit Sub
+                    End If
                     ClearForm()
                     ' Re-enabled before the permission pass because that pass can only narrow what
                     ' is already enabled.
