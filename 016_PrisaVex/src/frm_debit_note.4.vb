@@ -372,13 +372,14 @@ WHERE ISNULL(active,0)=1
             If Information.IsNothing(cmb_currency.SelectedValue) Then cmb_currency.SelectedValue = Code.Default_Currency_Code
 
             If Check_Input() Then
-                Dim Post As New Post(doc_type)
                 Dim selected_status As String
-                If Post.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                    selected_status = Post.status
-                Else
-                    Exit Sub
-                End If
+                Using Post As New Post(doc_type)
+                    If Post.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                        selected_status = Post.status
+                    Else
+                        Exit Sub
+                    End If
+                End Using
 
                 ' The credit limit applies only to credit payment, only when the customer has
                 ' limitation_block set, and only for status "P". For example, with limit 10000,
