@@ -399,6 +399,7 @@ Partial Public Class frm_debit_note
             frm.Show()
             frm.Load_report(frm.txt_acc_ref.Text)
         Catch ex As Exception
+            MsgBox("Customer report failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
 
     End Sub
