@@ -151,9 +151,10 @@ Partial Public Class frm_debit_note
                             result2 = DocumentDeleteRepository.Delete(cn, DocumentMaster, usr_id, Business_type, False)
                             If Not result2.Result Then
                                 MsgBox(result2.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+                            Else
+                                ' Button10 is re-enabled only when the delete succeeds.
+                                Button10.Enabled = True
                             End If
-                            ' Button10 is re-enabled even when the delete reports failure.
-                            Button10.Enabled = True
                             ApplySalesInvoiceActionPermissions()
                         End Using
                     End If
