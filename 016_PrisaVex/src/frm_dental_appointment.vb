@@ -227,8 +227,8 @@ Public Class frm_dental_appointment
 
         ' NAME is aliased to NAME2 so the link column can own the name "NAME". Cancelled rows
         ' (status 'C') are hidden, and a null status counts as open. DATEDIFF(year) counts year
-        ' boundaries crossed, so age goes up on 1 January, not on the birthday.
-        Return " SELECT cl_appointment_master.app_time AS Time, cl_appointment_master.patient_code, cl_appointment_master.doc_ref, cust_master.NAME as NAME2, cust_master.gender, checked_in as [RE-CheckIn]," & doctorColumns & " inv_doc_ref as Invoice, branch_code, (SELECT DATEDIFF(year, cust_master.birthday, getdate())) as age FROM cl_appointment_master INNER JOIN cust_master ON cl_appointment_master.patient_code = cust_master.CODE where isnull(status,'O') <> 'C' and doctor_id=@doctor_id and app_time >= @from_app and app_time < @to_app"
+        ' boundaries crossed, so one year is taken off while this year's birthday is still ahead.
+        Return " SELECT cl_appointment_master.app_time AS Time, cl_appointment_master.patient_code, cl_appointment_master.doc_ref, cust_master.NAME as NAME2, cust_master.gender, checked_in as [RE-CheckIn]," & doctorColumns & " inv_doc_ref as Invoice, branch_code, (SELECT DATEDIFF(year, cust_master.birthday, getdate()) - CASE WHEN DATEADD(year, DATEDIFF(year, cust_master.birthday, getdate()), cust_master.birthday) > getdate() THEN 1 ELSE 0 END) as age FROM cl_appointment_master INNER JOIN cust_master ON cl_appointment_master.patient_code = cust_master.CODE where isnull(status,'O') <> 'C' and doctor_id=@doctor_id and app_time >= @from_app and app_time < @to_app"
     End Function
 
     Private Sub AddEmptyScheduleSlots(ByVal table As DataTable, ByVal selectedDate As Date)
@@ -527,6 +527,7 @@ Public Class frm_dental_appointment
                 SelectAppointmentInGrid(doc_ref)
             End If
         End If
+        frm.Dispose()
     End Sub
 
     Private Sub btn_find_patient_Click(sender As Object, e As EventArgs) Handles btn_find_patient.Click
