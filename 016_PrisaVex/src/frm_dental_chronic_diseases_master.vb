@@ -104,4 +104,9 @@ Public Class frm_dental_chronic_diseases_master
     Private Sub CloseBtn_Click(sender As Object, e As EventArgs) Handles CloseBtn.Click
         Me.Close()
     End Sub
+
+    Private Sub frm_dental_chronic_diseases_master_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        If cn_ IsNot Nothing Then cn_.Dispose()
+        cn_ = Nothing
+    End Sub
 End Class
