@@ -37,7 +37,7 @@ Public Class frm_customer_projects
 
 
             Dim z$
-            ' Empty date parameters become NULL, so isnull() in the date filter falls back to
+            ' Empty date parameters become NULL, so coalesce() in the date filter falls back to
             ' doc_date and that side of the range stops limiting anything.
             z = "if @fromdate = '' set @fromdate = null;if @todate = '' set @todate = null;"
             ' The constant [Select] bit column gives the grid its tick-box column, which CheckBox1
@@ -51,7 +51,7 @@ Public Class frm_customer_projects
             End If
             ' With only a from date of 01/03, this reads "doc_date between 01/03 and doc_date", an
             ' open-ended range. Rows whose doc_date is NULL never match.
-            z &= " and doc_date between isnull(@fromdate,doc_date) and isnull(@todate,doc_date) "
+            z &= " and doc_date between coalesce(@fromdate,doc_date) and coalesce(@todate,doc_date) "
 
 
 

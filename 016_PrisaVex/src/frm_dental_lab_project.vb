@@ -37,14 +37,14 @@ Public Class frm_dental_lab_project
 
 
             End If
-
+            .Dispose()
         End With
     End Sub
 
     Public Sub Load_Projects()
         If (Loaded) Then
             Try
-                ' Empty date texts become null, so isnull(@x, column) bounds the row by its own
+                ' Empty date texts become null, so coalesce(@x, column) bounds the row by its own
                 ' value and leaves that end of the range open. A row whose date column is null
                 ' never satisfies the between, even when both boxes are blank.
                 Dim sql As String = "if @fromdate = '' set @fromdate = null;if @todate = '' set @todate = null;"
@@ -71,9 +71,9 @@ Public Class frm_dental_lab_project
                 ' the close date.
                 Select Case ComboBox1.SelectedIndex
                     Case 0
-                        sql &= " and lab_job_order_status.closed_time between isnull(@fromdate,lab_job_order_status.closed_time) and isnull(@todate,lab_job_order_status.closed_time) "
+                        sql &= " and lab_job_order_status.closed_time between coalesce(@fromdate,lab_job_order_status.closed_time) and coalesce(@todate,lab_job_order_status.closed_time) "
                     Case 1
-                        sql &= " and doc_date between isnull(@fromdate,doc_date) and isnull(@todate,doc_date) "
+                        sql &= " and doc_date between coalesce(@fromdate,doc_date) and coalesce(@todate,doc_date) "
                 End Select
 
                 ' Each master row can join to several lab_job_order_status rows. The GROUP BY
@@ -145,7 +145,7 @@ Public Class frm_dental_lab_project
         Try
             ' This uses its own connection and closes it. A failure is swallowed and the previous
             ' doctor list stays.
-            Dim cn As SqlClient.SqlConnection = GetConnection(60)
+            Using cn As SqlClient.SqlConnection = GetConnection(60)
             Dim sql As String = "select distinct [doctor_name] from lab_job_order_master where cust_code=@cust_code"
             Dim cm As New SqlClient.SqlCommand(sql, cn)
             cm.Parameters.AddWithValue("@cust_code", txt_cust_code.Text)
@@ -157,6 +157,7 @@ Public Class frm_dental_lab_project
             cn.Close()
             cn.Dispose()
             cm.Dispose()
+            End Using
 
         Catch ex As Exception
 
