@@ -137,7 +137,7 @@ Public Class frm_dental_patient_check_out
             SQL = SQL & " if @counter = 0 begin "
             SQL = SQL & " insert into cl_patient_check_out (doc_ref, branch_code,doctor_id, patient_complain,doctor_plane ) values (@doc_ref, @branch_code, @doctor_id, @patient_complain,@doctor_plane)"
             SQL = SQL & " update  cl_appointment_master set dr_checked_out=getdate() where doc_ref=@doc_ref and branch_code=@branch_code and dr_checked_out is null;"
-            SQL = SQL & " set @id = (select IDENT_CURRENT('cl_patient_check_out')) ; "
+            SQL = SQL & " set @id = (select SCOPE_IDENTITY()) ; "
             SQL = SQL & " end  "
             SQL = SQL & " if @counter > 0 begin "
             SQL = SQL & " update  cl_patient_check_out  set  patient_complain=@patient_complain,doctor_plane=@doctor_plane    where id=@id and  branch_code=@branch_code"
@@ -176,7 +176,7 @@ Public Class frm_dental_patient_check_out
                     cmd.CommandText = SQL
                     cmd.CommandType = CommandType.Text
 
-                    cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
+                    cmd.Parameters.AddWithValue("@doc_ref", c.lbl_appointment.Text)
                     cmd.Parameters.AddWithValue("@id", c.ID)
                     cmd.Parameters.AddWithValue("@branch_code", branch_code)
                     cmd.Parameters.AddWithValue("@teeth_name", c1("teethname"))
