@@ -28,14 +28,14 @@ Public Class frm_dental_patient_historical
                 ' reordering or inserting a SELECT shifts every name. In the payment set, Paid
                 ' sums only payments whose payment_class is not 'Credit'. Balance is BASE_AMT
                 ' minus Paid: an invoice of 100 with 30 cash and 50 Credit shows Paid 30 and
-                ' Balance 70. DATEDIFF(YEAR) counts year boundaries crossed, so a birthday in
-                ' December 2000 gives an age of 1 in January 2001. The photo is the img row with
+                ' Balance 70. Age is the year difference less one when this year's birthday is
+                ' still to come, so December 2000 gives 0 in January 2001. The photo is the img row with
                 ' the highest id, read as a Base64 string.
                 Dim SQL As String = "/* 0) info */" & vbCrLf &
                                 "SELECT" & vbCrLf &
                                 "    nat.Name AS nation," & vbCrLf &
                                 "    c.CODE, c.NAME, c.TEL, c.MOBILE, c.birthday," & vbCrLf &
-                                "    DATEDIFF(YEAR, c.birthday, GETDATE()) AS age," & vbCrLf &
+                                "    DATEDIFF(YEAR, c.birthday, GETDATE()) - CASE WHEN DATEADD(YEAR, DATEDIFF(YEAR, c.birthday, GETDATE()), c.birthday) > GETDATE() THEN 1 ELSE 0 END AS age," & vbCrLf &
                                 "    (SELECT TOP (1) img FROM cust_master_images WHERE code = c.code ORDER BY id DESC) AS img" & vbCrLf &
                                 "FROM cust_master c" & vbCrLf &
                                 "LEFT JOIN cl_patient_details p ON p.cust_code = c.CODE" & vbCrLf &
