@@ -250,11 +250,11 @@ Public Class frm_dental_patient_history
             cmd.Transaction = doc_Transactions
 
 
-            ' Upsert keyed on the count of rows with this doc_ref alone. The first save inserts
+            ' Upsert keyed on the count of rows with this doc_ref and branch_code. The first save inserts
             ' the record and stamps dr_checked_in on the appointment, only while it is still null.
             ' Later saves update the row matching both doc_ref and branch_code.
             sql = "declare @counter int ;"
-            sql &= " set @counter = (select count(doc_ref) from cl_patient_medical_history where doc_ref=@doc_ref) "
+            sql &= " set @counter = (select count(doc_ref) from cl_patient_medical_history where doc_ref=@doc_ref and branch_code=@branch_code) "
             sql &= " if @counter = 0 begin "
             sql &= " insert into cl_patient_medical_history (doc_ref, branch_code,user_id,  past_sergery, fractures, family_history, drugs_allergy, chronic_use_of_drugs, blood_group, smooking, drink_alcohole, notes) values (@doc_ref, @branch_code, @user_id, @past_sergery, @fractures, @family_history, @drugs_allergy, @chronic_use_of_drugs, @blood_group, @smooking, @drink_alcohole, @notes)"
             sql &= " update  cl_appointment_master set dr_checked_in=getdate() where doc_ref=@doc_ref and branch_code=@branch_code and dr_checked_in is null;"
@@ -286,7 +286,7 @@ Public Class frm_dental_patient_history
 
             ' The disease list is replaced: old rows are deleted, then one row is inserted per
             ' checked item, all in the same transaction as the history row.
-            sql = "delete from cl_patient_chronic_diseases where doc_ref=@doc_ref and branch_code=@branch_code;"
+            sql = "delete from cl_patient_chronic_diseases where doc_ref=@doc_ref and (branch_code=@branch_code or branch_code is null);"
 
             cmd.Parameters.Clear()
 
@@ -300,13 +300,14 @@ Public Class frm_dental_patient_history
 
             For Each itm In lst_chronic.CheckedItems
 
-                sql = " insert into cl_patient_chronic_diseases (doc_ref, user_id, chronic_diseases_id) values (@doc_ref, @user_id, @chronic_diseases_id) ;"
+                sql = " insert into cl_patient_chronic_diseases (doc_ref, branch_code, user_id, chronic_diseases_id) values (@doc_ref, @branch_code, @user_id, @chronic_diseases_id) ;"
                 cmd.Parameters.Clear()
 
                 cmd.CommandText = sql
                 cmd.CommandType = CommandType.Text
                 cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
                 cmd.Parameters.AddWithValue("@user_id", usr_id)
+                cmd.Parameters.AddWithValue("@branch_code", branch_code)
                 cmd.Parameters.AddWithValue("@chronic_diseases_id", DirectCast(itm, DataRowView)("id"))
 
 
