@@ -19,12 +19,11 @@ Public Class frm_dental_prescription
         Dim cnn As SqlClient.SqlConnection = GetConnection(60)
         Try
             dst_doc = New DataSet
-            ' age is DATEDIFF in years, which counts calendar-year boundaries crossed rather than
-            ' completed years, so before this year's birthday it is one higher than the completed
-            ' years.
+            ' age is DATEDIFF in years, which counts calendar-year boundaries crossed, so one year
+            ' is taken off while this year's birthday is still ahead.
             Dim str As String = "SELECT        cl_prescription_details.doc_ref, cl_prescription_details.branch_code, cl_prescription_details.user_id, cl_prescription_details.doctor_id, cl_prescription_details.item_code, 
                          cl_prescription_details.stampdatetime, cl_prescription_details.trn, cl_prescription_details.barcode, SC_MAST.NAME, cl_prescription_details.note, cl_prescription_details.qty, 
-                         cust_master.NAME AS Patient_name,cust_master.code  as patient_code, cust_master.birthday,(SELECT DATEDIFF(year, cust_master.birthday, getdate()) ) as age 
+                         cust_master.NAME AS Patient_name,cust_master.code  as patient_code, cust_master.birthday,(SELECT DATEDIFF(year, cust_master.birthday, getdate()) - CASE WHEN DATEADD(year, DATEDIFF(year, cust_master.birthday, getdate()), cust_master.birthday) > getdate() THEN 1 ELSE 0 END) as age 
 FROM            cl_prescription_details INNER JOIN
                          SC_MAST ON cl_prescription_details.item_code = SC_MAST.code INNER JOIN
                          cl_appointment_master ON cl_prescription_details.doc_ref = cl_appointment_master.doc_ref INNER JOIN
@@ -84,6 +83,7 @@ FROM            cl_prescription_details INNER JOIN
             End If
 
             ' 3. Create filter form
+            If Filter IsNot Nothing Then Filter.Dispose()
             Filter = New frm_filter()
             Filter.Width = DataGridView1.Width
             Filter.Height = 300
@@ -288,6 +288,7 @@ FROM            cl_prescription_details INNER JOIN
                 ' With an empty table only the delete runs, so the document is saved with no
                 ' lines.
                 For Each rw In dst_doc.Tables(0).Rows
+                    If rw.RowState = DataRowState.Deleted Then Continue For
                     .Parameters.Clear()
                     sql = "insert into cl_prescription_details (doc_ref, branch_code, user_id, doctor_id, item_code, qty,barcode, note) " &
                         "values (@doc_ref, @branch_code, @user_id, @doctor_id, @item_code, @qty,  @barcode, @note)"
@@ -356,6 +357,7 @@ FROM            cl_prescription_details INNER JOIN
         End Try
     End Sub
     Public Function Print_PreScription(doc_ref As String)
+        Dim cn As SqlClient.SqlConnection = Nothing
         Try
 
             Dim str As String = "SELECT     SC_MAST.NAME AS item_name, cl_prescription_details.qty, cl_prescription_details.barcode, cl_prescription_details.note, cl_appointment_master.doctor_id, UserMast.User_Name AS created_user, UserMast_1.User_Name AS doctor_name, 
@@ -372,7 +374,7 @@ FROM        cl_appointment_master INNER JOIN
 
             str &= " where cl_appointment_master.doc_ref=@doc_ref"
 
-            Dim cn As SqlClient.SqlConnection = GetConnection(60)
+            cn = GetConnection(60)
             Dim ds1 As New DataSet
             Dim da1 As SqlClient.SqlDataAdapter
             Dim cm As New SqlClient.SqlCommand(str, cn)
@@ -429,7 +431,9 @@ FROM        cl_appointment_master INNER JOIN
             f.Show()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+        Finally
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
     End Function
 
