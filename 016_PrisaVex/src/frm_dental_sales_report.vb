@@ -61,8 +61,8 @@ Public Class frm_dental_sales_report
     Public Function get_collection_summary(sender) As DataSet
         Dim ds As DataSet
         Dim doc_ref_str As String
+        Dim mycon As SqlConnection = Nothing
         Try
-            Dim mycon As SqlConnection
             mycon = GetConnection(60)
 
             ' This query has no item filter, but the prefix still refers to @itemf and @itemt, so
@@ -146,6 +146,10 @@ Public Class frm_dental_sales_report
             Return ds
         Catch ex As System.Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
+            If Not IsNothing(mycon) Then
+                mycon.Dispose()
+            End If
         End Try
     End Function
     ''' <summary>
@@ -155,8 +159,8 @@ Public Class frm_dental_sales_report
     Public Function get_dataset(sender) As DataSet
         Dim ds As DataSet
         Dim doc_ref_str As String
+        Dim mycon As SqlConnection = Nothing
         Try
-            Dim mycon As SqlConnection
             mycon = GetConnection(60)
 
             ' sender.Name is read late-bound. Any other sender clears both dates, which removes
@@ -252,6 +256,10 @@ FROM     cl_sales_invoice_payment INNER JOIN
             Return ds
         Catch ex As System.Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
+            If Not IsNothing(mycon) Then
+                mycon.Dispose()
+            End If
         End Try
     End Function
     Public Function Get_RPT() As CrystalDecisions.CrystalReports.Engine.ReportDocument
@@ -426,6 +434,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
 
     Sub btn_summary_Click(sender As Object, e As EventArgs) Handles btn_summary.Click
         Dim ds As DataSet = get_collection_summary(sender)
+        If IsNothing(ds) Then Exit Sub
         Print_Collection_summary_HTML_Report(ds)
 
     End Sub
@@ -550,9 +559,9 @@ FROM     cl_sales_invoice_payment INNER JOIN
 
         Dim insurance As Double
         dt2.DefaultView.Sort = "doc_date,doc_ref"
-        For Each dr2 As DataRow In dt2.Rows
+        For Each dr2 As DataRow In dt2.DefaultView.ToTable().Rows
             i = i + 1
-            doc_ref = dr2("doc_ref")
+            doc_ref = dr2("doc_ref").ToString().Replace("'", "''")
             hdr_disc_amt = IsNull(dr2("HDR_DISC_AMT"), 0)
             vat_amt = IsNull(dr2("vat_amt"), 0)
             base_amt = IsNull(dr2("BASE_AMT"), 0)
