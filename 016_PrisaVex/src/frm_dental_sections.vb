@@ -99,4 +99,11 @@ Public Class frm_dental_sections
     Private Sub CloseBtn_Click(sender As Object, e As EventArgs) Handles CloseBtn.Click
         Me.Close()
     End Sub
+
+    Private Sub frm_dental_sections_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        If cn_ IsNot Nothing Then
+            cn_.Dispose()
+            cn_ = Nothing
+        End If
+    End Sub
 End Class
