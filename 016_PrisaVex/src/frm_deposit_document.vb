@@ -102,12 +102,13 @@ Public Class frm_deposit_document
 
     End Sub
     ''' <summary>
-    ''' Emptying txt_doc_id makes the next Save insert a new document. Type, source, cheque fields
-    ''' and txtTranRef are left as they are.
+    ''' Emptying txt_doc_id makes the next Save insert a new document. txtTranRef is emptied too.
+    ''' Type, source and cheque fields are left as they are.
     ''' </summary>
     Public Sub clear()
         txt_amt.Text = 0
         txt_doc_id.Text = ""
+        txtTranRef.Text = ""
         txt_description.Text = ""
         Button10.Enabled = True
 
@@ -529,9 +530,9 @@ Public Class frm_deposit_document
 
                 With fm.selectedRecord
 
-                    ' Save treats txt_doc_id as the transaction reference to replace, while Delete
-                    ' uses txtTranRef, filled below from acc_tran_ref.
-                    txt_doc_id.Text = mycon.IsNull(.Cells("doc_ref").Value, "")
+                    ' Save treats txt_doc_id as the transaction reference to replace, so it is
+                    ' filled from acc_tran_ref, as is txtTranRef below, which Delete uses.
+                    txt_doc_id.Text = mycon.IsNull(.Cells("acc_tran_ref").Value, "")
                     dt_doc_date.Value = IIf(IsDBNull(.Cells("doc_date").Value), Now, .Cells("doc_date").Value)
                     txt_description.Text = mycon.IsNull(.Cells("descr").Value, "")
                     ' Setting the type fires Load_Sources and rebinds the source list. It must
