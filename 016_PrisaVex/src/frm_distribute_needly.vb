@@ -163,8 +163,8 @@ FROM            associate_distribute_product_details INNER JOIN
 
         If cust_list.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-            ' Tables(1) is the detail table only while dst_data still comes from find_doc.
-            Dim rw As DataRow = dst_data.Tables(1).Rows.Add()
+            ' Tables(0) is the needy table bound to the grid and saved by Save_Document.
+            Dim rw As DataRow = dst_data.Tables(0).Rows.Add()
             rw("cust_code") = mycon.IsNull(cust_list.Selected_Customer.Cells("code").Value, "")
             rw("cust_name") = mycon.IsNull(cust_list.Selected_Customer.Cells("name").Value, "")
             rw("qty") = 1
@@ -296,6 +296,9 @@ FROM            associate_distribute_product_details INNER JOIN
         Finally
             If Not IsNothing(doc_Transactions) Then
                 doc_Transactions.Dispose()
+            End If
+            If Not IsNothing(CON) Then
+                CON.Dispose()
             End If
             System.GC.Collect()
         End Try
