@@ -58,6 +58,7 @@ Public Class frm_doctor_report_summary
             End If
             cmd.Dispose()
         Catch ex As Exception
+            dst_report = Nothing
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
