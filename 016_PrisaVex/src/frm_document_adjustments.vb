@@ -635,6 +635,8 @@ Public Class frm_document_adjustments
                 adj.EffectSign = 0
                 adj.CalcMode = ""
                 adj.AllocationMethod = ""
+                adj.PostingAccRef = ""
+                adj.ContraAccRef = ""
                 ApplyTypeDefaults(adj)
             End If
             If colName = "AdjustmentTypeCode" OrElse colName = "CalcMode" OrElse colName = "PercentValue" OrElse colName = "AmountLc" OrElse colName = "AmountFc" Then
