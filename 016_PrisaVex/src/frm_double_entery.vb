@@ -268,6 +268,9 @@ WHERE h.tran_date >= @from_date
             Dim dst_entery_report As New DataSet
 
             Dim report_connection As SqlConnection = mycon.Get_Connection()
+            Dim reportCmd As SqlCommand = Nothing
+            Dim reportAdp As SqlDataAdapter = Nothing
+            Try
             Dim Sql As String = "SELECT  acc_tran_header.tran_ref, acc_tran_header.tran_date, acc_trans_master.acc_ref, acc_master.acc_name, acc_tran_header.descr, acc_master.acc_code, acc_trans_master.tran_id,   (ISNULL(acc_trans_master.drAmt, 0) - ISNULL(acc_trans_master.crAmt, 0)) AS tran_amt, ISNULL(acc_trans_master.crAmt, 0) AS credit, ISNULL(acc_trans_master.drAmt, 0) AS debit, UserMast.User_Name, acc_tran_header.user_id,   acc_tran_header.from_doc_ref, acc_tran_header.from_doc_type, acc_tran_header.sub_code, acc_tran_header.sub_name, acc_tran_header.stampdatetime, acc_tran_header.amt FROM   acc_tran_header INNER JOIN  acc_trans_master ON acc_tran_header.tran_ref = acc_trans_master.tran_ref INNER JOIN  acc_master ON acc_trans_master.acc_ref = acc_master.acc_ref LEFT OUTER JOIN  UserMast ON acc_tran_header.user_id = UserMast.User_Id "
             Dim safeRefs As New List(Of String)
             ' Only entries that parse as Long are kept, so blanks and non-numeric text are
@@ -276,12 +279,14 @@ WHERE h.tran_date >= @from_date
                 Dim refValue As Long
                 If Long.TryParse(refText.Trim(), refValue) Then safeRefs.Add(refValue.ToString())
             Next
+            If safeRefs.Count = 0 Then Return Nothing
             Sql = Sql & " WHERE        (acc_tran_header.tran_ref in (" & String.Join(",", safeRefs) & " ))"
             Sql = Sql & " order by acc_trans_master.tran_id "
-            Dim reportCmd As New SqlCommand(Sql, report_connection)
+            reportCmd = New SqlCommand(Sql, report_connection)
             reportCmd.CommandType = CommandType.Text
-            Dim reportAdp As New SqlDataAdapter(reportCmd)
+            reportAdp = New SqlDataAdapter(reportCmd)
             reportAdp.Fill(dst_entery_report, "double_entery_report")
+            Finally
             If Not IsNothing(report_connection) Then
                 If report_connection.State = ConnectionState.Open Then
                     SqlConnection.ClearAllPools()
@@ -290,8 +295,9 @@ WHERE h.tran_date >= @from_date
                 report_connection.Dispose()
             End If
 
-            reportCmd.Dispose()
-            reportAdp.Dispose()
+            If reportCmd IsNot Nothing Then reportCmd.Dispose()
+            If reportAdp IsNot Nothing Then reportAdp.Dispose()
+            End Try
 
             For Each r As DataRow In dst_entery_report.Tables(0).Rows
                 Dim tranAmt As Object = mycon.IsNull(r("tran_amt"), 0)
@@ -414,8 +420,8 @@ WHERE h.tran_date >= @from_date
             For Each r As DataGridViewRow In selectedRows
                 If r Is Nothing Then Continue For
                 ' Only rows whose from_doc_type is Manual, in any letter case, are sent for
-                ' deletion. Other rows are skipped without notice, so a selection of only such
-                ' rows sends an empty set.
+                ' deletion. Other rows are skipped without notice; a selection of only such rows
+                ' is refused below.
                 If Not String.Equals(Convert.ToString(r.Cells("from_doc_type").Value), "Manual", StringComparison.OrdinalIgnoreCase) Then Continue For
 
                 Dim tranRef As String = Convert.ToString(r.Cells("tran_ref").Value)
@@ -423,6 +429,11 @@ WHERE h.tran_date >= @from_date
 
                 tranRefs.Add(tranRef)
             Next
+
+            If tranRefs.Count = 0 Then
+                Code.MsgBox("No Manual entries were selected. Nothing was deleted.", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                Exit Sub
+            End If
 
             Using con As SqlConnection = GetConnection(60)
                 If con Is Nothing OrElse con.State <> ConnectionState.Open Then Exit Sub
@@ -436,6 +447,10 @@ WHERE h.tran_date >= @from_date
                 Code.pos_id,
                 Application.ProductVersion,
                 Nothing)
+                If Not ok Then
+                    Code.MsgBox("Delete double entry failed. No entries were deleted.", Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+                    Exit Sub
+                End If
             End Using
 
             For Each r As DataGridViewRow In selectedRows
