@@ -524,7 +524,7 @@ Public Class frm_double_entery_tran
         Try
             ' Create a DoubleEntery object for open balance
             Dim ledger As New DoubleEntery()
-            ledger.tran_ref = tran_ref ' Use existing tran_ref if any
+            ledger.tran_ref = 0 ' The lookup below supplies the year's existing tran_ref if any
             ' Opening balances are always dated on the first day of the picker's year, whatever
             ' day is selected.
             ledger.tran_date = New Date(DateTimePicker1.Value.Year, 1, 1) ' First day of the year
@@ -574,8 +574,8 @@ Public Class frm_double_entery_tran
 
                 ' First, try to find existing OPEN transaction for this year
                 Using tmpComm As New SqlClient.SqlCommand("SELECT TOP 1 tran_ref FROM acc_tran_header WHERE UPPER(ISNULL(from_doc_type, ''))='OPEN' AND YEAR(tran_date)=@yr ORDER BY tran_ref;", cn)
-                    ' An existing OPEN header for the year replaces the form's tran_ref, so each
-                    ' year keeps one opening-balance header instead of gaining a new one.
+                    ' An existing OPEN header for the year supplies the tran_ref, so each year
+                    ' keeps one opening-balance header instead of gaining a new one.
                     tmpComm.CommandType = CommandType.Text
                     tmpComm.Parameters.AddWithValue("@yr", CInt(DateTimePicker1.Value.Year))
                     Dim scalar = tmpComm.ExecuteScalar()
@@ -708,6 +708,7 @@ Public Class frm_double_entery_tran
 
             ' A new lookup form is created on every text change in an account cell, and each one
             ' is shown modally.
+            If Filter IsNot Nothing Then Filter.Dispose()
             Filter = New frm_choose_acc_ref
             Filter.Width = DataGridView1.Width
             Filter.Grid.DataSource = dst_account_master.Tables("acc_master").DefaultView
@@ -793,11 +794,13 @@ Public Class frm_double_entery_tran
                         ' If Debit entered then set 0 for Credit
                         DataGridView1.Rows(e.RowIndex).Cells("credit").Value = 0
                     End If
+                    DataGridView1.Rows(e.RowIndex).Cells("amt").Value = CDec(mycon.IsNull(DataGridView1.Rows(e.RowIndex).Cells("debit").Value, 0D)) - CDec(mycon.IsNull(DataGridView1.Rows(e.RowIndex).Cells("credit").Value, 0D))
                 Case "credit"
                     If mycon.IsNull(DataGridView1.Rows(e.RowIndex).Cells("credit").Value, 0) > 0 Then
                         ' If Credit entered then set 0 for Debit
                         DataGridView1.Rows(e.RowIndex).Cells("debit").Value = 0
                     End If
+                    DataGridView1.Rows(e.RowIndex).Cells("amt").Value = CDec(mycon.IsNull(DataGridView1.Rows(e.RowIndex).Cells("debit").Value, 0D)) - CDec(mycon.IsNull(DataGridView1.Rows(e.RowIndex).Cells("credit").Value, 0D))
             End Select
             Update_Total()
         End If
