@@ -1,0 +1,35 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' The incubator items' search, as a user's typing reaches it.
+''' </summary>
+Public Class BusinessIncubatorItemsTests
+
+    Private Shared Sub Raise(target As Object, onEvent As String, args As EventArgs)
+        target.GetType().GetMethod(onEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {args})
+    End Sub
+
+    <Fact>
+    Public Sub IncubatorItemSearchFindsANameWithSquareBrackets()
+        ' The columns of the supplier's item summary that the search filter names.
+        Dim items As New DataTable
+        For Each name In {"item_code", "barcode", "item_name", "item_ar_name"}
+            items.Columns.Add(name)
+        Next
+        items.Rows.Add("1001", "6291041500213", "Dates box [1 kg]", "")
+        items.Rows.Add("1002", "6291041500220", "Honey jar", "")
+        Using f As New frm_business_incubator_items(1)
+            Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
+            GetType(frm_business_incubator_items).GetField("_itemsTable", flags).SetValue(f, items)
+            Dim view As New DataView(items)
+            GetType(frm_business_incubator_items).GetField("_itemsView", flags).SetValue(f, view)
+            Dim search = DirectCast(GetType(frm_business_incubator_items).GetProperty("_txtSearch", flags).GetValue(f), Control)
+            search.Text = "[1 kg]"
+            ' The pause in typing fires the search timer.
+            Raise(f._searchTimer, "OnTick", EventArgs.Empty)
+            Assert.Equal(1, view.Count)
+        End Using
+    End Sub
+
+End Class
