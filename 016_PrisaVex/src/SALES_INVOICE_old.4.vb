@@ -150,11 +150,12 @@ Partial Public Class SALES_INVOICE_old
                 cmd.ExecuteNonQuery()
             End If
             cmd.Parameters.Clear()
-            ' A re-save rewrites all lines and serials from the grid. Only batch transactions with
-            ' status 'O' or NULL are cleared; rows with any other status stay.
-            cmd.CommandText = "delete SO_IN_DETAIL where doc_ref=@doc_ref;delete so_in_serials where doc_ref=@doc_ref;delete from sc_batch_item_trans where doc_ref=@doc_ref and isnull(status,'O') = 'O' ;"
+            ' A re-save rewrites all lines, serials and optical rows from the grid. Only batch
+            ' transactions with status 'O' or NULL are cleared; rows with any other status stay.
+            cmd.CommandText = "delete SO_IN_DETAIL where doc_ref=@doc_ref;delete so_in_serials where doc_ref=@doc_ref;delete from sc_batch_item_trans where doc_ref=@doc_ref and isnull(status,'O') = 'O' ;delete from sc_optical_tran where doc_ref=@doc_ref and doc_type=@doc_type;"
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
+            cmd.Parameters.AddWithValue("@doc_type", doc_type)
             cmd.ExecuteNonQuery()
             Dim row As DataRow
             Dim rows As DataRow()
@@ -321,17 +322,18 @@ Partial Public Class SALES_INVOICE_old
                     ' Package components of this line still point at its grid TRN. They are
                     ' re-pointed to the new SO_IN_DETAIL identity so that, when inserted later in
                     ' this loop, their package_trn refers to the saved parent row.
+                    Dim grid_trn As Object = row.Item("trn")
                     rows = usr_sales1.dst_doc.Tables("items").Select("package_trn=" & row.Item("TRN"), "TRN asc")
                     Dim i As Integer = 0
                     While i < rows.Length
                         rows(i).Item("package_trn") = tran_trn
                         ' The row's own trn becomes the identity only when it has package
-                        ' components. The serial and optical lookups below read row.trn after
-                        ' this, so both tables must be keyed the same way.
+                        ' components. The serial and optical lookups below use the grid trn
+                        ' kept in grid_trn.
                         row.Item("trn") = tran_trn
                         i += 1
                     End While
-                    rows = usr_sales1.dst_doc.Tables("serial").Select("trn=" & row.Item("trn"))
+                    rows = usr_sales1.dst_doc.Tables("serial").Select("trn=" & grid_trn)
                     If rows.Length > 0 Then
                         For Each serialrow As DataRow In rows  ' Loop over the rows.
                             lsql = "INSERT INTO So_IN_serials (DOC_rEF,CODE,ITEM_CODE,STATUS,TR_TRN) values (@doc_ref,@code,@item_code,@status,@tr_trn);"
@@ -365,7 +367,7 @@ Partial Public Class SALES_INVOICE_old
                         Next
                     End If
 
-                    rows = usr_sales1.dst_doc.Tables("optical").Select("trn=" & row.Item("trn"))
+                    rows = usr_sales1.dst_doc.Tables("optical").Select("trn=" & grid_trn)
                     If rows.Length > 0 Then
                         For Each OpticalRow As DataRow In rows  ' Loop over the rows.
                             ' Optical data is upserted by detail identity and doc_ref. Each save

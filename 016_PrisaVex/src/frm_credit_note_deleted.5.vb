@@ -149,12 +149,13 @@ Partial Public Class frm_credit_note_deleted
                 cmd.ExecuteNonQuery()
             End If
             cmd.Parameters.Clear()
-            ' Every save deletes and re-inserts all detail and serial rows. Batch transactions are
-            ' removed only while their status is 'O' or null, so batch rows with any other status
-            ' are kept.
-            cmd.CommandText = "delete SO_IN_DETAIL where doc_ref=@doc_ref;delete so_in_serials where doc_ref=@doc_ref;delete from sc_batch_item_trans where doc_ref=@doc_ref and isnull(status,'O') = 'O' ;"
+            ' Every save deletes and re-inserts all detail, serial and optical rows. Batch
+            ' transactions are removed only while their status is 'O' or null, so batch rows with
+            ' any other status are kept.
+            cmd.CommandText = "delete SO_IN_DETAIL where doc_ref=@doc_ref;delete so_in_serials where doc_ref=@doc_ref;delete from sc_batch_item_trans where doc_ref=@doc_ref and isnull(status,'O') = 'O' ;delete from sc_optical_tran where doc_ref=@doc_ref and doc_type=@doc_type;"
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
+            cmd.Parameters.AddWithValue("@doc_type", doc_type)
             cmd.ExecuteNonQuery()
             'update package for items
             For Each package_row As DataRow In usr_sales1.dst_doc.Tables("package").Rows
@@ -309,17 +310,18 @@ Partial Public Class frm_credit_note_deleted
                     ' Child lines point at their parent through the parent's TRN. Once the parent
                     ' is inserted, they are re-pointed to its detail identity. This reaches only
                     ' children not yet saved, so it relies on TRN order placing the parent first.
-                    ' The row's own trn also changes here, which changes the serial and optical
-                    ' lookups below.
+                    ' The row's own trn also changes here, so the serial and optical lookups below
+                    ' use the grid trn kept in grid_trn.
+                    Dim grid_trn As Object = ROW_DETAIL("trn")
                     Dim child_rows_ As DataRow() = usr_sales1.dst_doc.Tables("items").Select("package_trn=" & ROW_DETAIL("TRN"), "TRN asc")
                     For Each child_row As DataRow In child_rows_
                         child_row("package_trn") = tran_trn
                         ROW_DETAIL("trn") = tran_trn
                     Next
 
-                    ' Serials are matched on the row's trn as it stands now. The block above may
-                    ' already have replaced it with the detail identity.
-                    Dim SerialDetailtado As DataRow() = usr_sales1.dst_doc.Tables("serial").Select("trn=" & ROW_DETAIL("trn"))
+                    ' Serials are matched on the row's grid trn, kept before the block above may
+                    ' have replaced it with the detail identity.
+                    Dim SerialDetailtado As DataRow() = usr_sales1.dst_doc.Tables("serial").Select("trn=" & grid_trn)
                     If SerialDetailtado.Length > 0 Then
                         For Each drowSerie As DataRow In SerialDetailtado
                             sql = "INSERT INTO So_IN_serials (DOC_rEF,CODE,ITEM_CODE,STATUS,TR_TRN) values (@doc_ref,@code,@item_code,@status,@tr_trn);"
@@ -354,7 +356,7 @@ Partial Public Class frm_credit_note_deleted
                         Next
                     End If
 
-                    Dim OpticalDetailtado As DataRow() = usr_sales1.dst_doc.Tables("optical").Select("trn=" & ROW_DETAIL("trn"))
+                    Dim OpticalDetailtado As DataRow() = usr_sales1.dst_doc.Tables("optical").Select("trn=" & grid_trn)
                     If OpticalDetailtado.Length > 0 Then
                         For Each drowOptical As DataRow In OpticalDetailtado
                             ' The optical record is inserted or updated, keyed on the new detail
@@ -457,7 +459,7 @@ Partial Public Class frm_credit_note_deleted
                     End If
                 End Using
 
-                ' A zero rate is treated as 1 so the division below cannot fail.
+                ' A zero rate is treated as 1.
                 If currentRate = 0D Then currentRate = 1D
 
                 Dim lineDiscountSum As Decimal = 0D
@@ -470,10 +472,9 @@ Partial Public Class frm_credit_note_deleted
                 If discSumObj IsNot Nothing AndAlso Not IsDBNull(discSumObj) Then lineDiscountSum = CDec(discSumObj)
 
                 Dim totalDiscAll As Decimal = headerDiscValue + lineDiscountSum
-                ' Net return value is the header base converted by the rate, less VAT. BASE_AMT is
-                ' the sum of line totals, which include VAT. For example, base 115, rate 1 and VAT
-                ' 15 give 100.
-                Dim revenueAmount As Decimal = (taxableDocAmount / currentRate) - taxAmount
+                ' Net return value is the header base, less VAT. BASE_AMT is the sum of line totals,
+                ' which include VAT. For example, base 115 and VAT 15 give 100.
+                Dim revenueAmount As Decimal = taxableDocAmount - taxAmount
                 Dim docLocAmount As Decimal = taxableDocAmount
                 Dim salesReturnExpenseAcc As String = ""
                 Dim cogsAccToReturn As String = ""
@@ -543,13 +544,13 @@ Partial Public Class frm_credit_note_deleted
                 If String.IsNullOrWhiteSpace(docCreditAcc) Then Throw New ApplicationException("Credit account for CN not resolved.")
 
                 ' The customer or payment account takes the gross amount as a negative figure.
-                ' Return and VAT legs are positive, and the discount leg is negative. Without a
-                ' discount, -115, +100 and +15 sum to zero.
+                ' Return and VAT legs are positive, and the discount leg is negative and is added
+                ' back on the return leg. Without a discount, -115, +100 and +15 sum to zero.
                 totalEntery.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = entCurr, .rate = entRate, .amt = -docLocAmount, .acc_ref = docCreditAcc, .descr = totalEntery.Description})
 
                 ' Legs with a zero amount or a blank account are left out of the entry.
                 If revenueAmount <> 0 AndAlso Not String.IsNullOrWhiteSpace(salesReturnExpenseAcc) Then
-                    totalEntery.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = entCurr, .rate = entRate, .amt = revenueAmount, .acc_ref = salesReturnExpenseAcc, .descr = totalEntery.Description})
+                    totalEntery.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = entCurr, .rate = entRate, .amt = revenueAmount + If(totalDiscAll > 0 AndAlso Not String.IsNullOrWhiteSpace(discountOnSalesAcc), totalDiscAll, 0D), .acc_ref = salesReturnExpenseAcc, .descr = totalEntery.Description})
                 End If
                 If taxAmount > 0 AndAlso Not String.IsNullOrWhiteSpace(vatOnSalesAcc) Then
                     totalEntery.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = entCurr, .rate = entRate, .amt = taxAmount, .acc_ref = vatOnSalesAcc, .descr = totalEntery.Description})

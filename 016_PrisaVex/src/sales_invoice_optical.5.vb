@@ -165,12 +165,13 @@ Partial Public Class sales_invoice_optical
             sql = Nothing
 
             cmd.Parameters.Clear()
-            ' Lines, serials and open batch rows (status null or 'O') are removed and rebuilt on
-            ' every save, so a resave does not duplicate them. Batch rows with any other status
-            ' are kept.
-            cmd.CommandText = "delete SO_IN_DETAIL where doc_ref=@doc_ref;delete so_in_serials where doc_ref=@doc_ref;delete from sc_batch_item_trans where doc_ref=@doc_ref and isnull(status,'O') = 'O' ;"
+            ' Lines, serials, optical rows and open batch rows (status null or 'O') are removed and
+            ' rebuilt on every save, so a resave does not duplicate them. Batch rows with any other
+            ' status are kept.
+            cmd.CommandText = "delete SO_IN_DETAIL where doc_ref=@doc_ref;delete so_in_serials where doc_ref=@doc_ref;delete from sc_batch_item_trans where doc_ref=@doc_ref and isnull(status,'O') = 'O' ;delete from sc_optical_tran where doc_ref=@doc_ref and doc_type=@doc_type;"
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@doc_ref", print_doc_ref)
+            cmd.Parameters.AddWithValue("@doc_type", doc_type)
             cmd.ExecuteNonQuery()
 
 
@@ -331,7 +332,7 @@ Partial Public Class sales_invoice_optical
                     End If
                     Dim optic() As DataRow
 
-                    optic = usr_sales1.dst_doc.Tables("optical").Select("trn=" & row("trn"))
+                    optic = usr_sales1.dst_doc.Tables("optical").Select("trn=" & line_trn)
 
                     If optic.Length > 0 Then
                         For Each row1 As DataRow In optic
