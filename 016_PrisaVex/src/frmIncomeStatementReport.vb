@@ -19,6 +19,12 @@ Public Class frmIncomeStatementReport
         Public Property AccType As String
         Public Property AccRef As String
         Public Property AccCode As String
+        ''' <summary>The code, or the reference when the code is blank: rows are shown and sorted by it.</summary>
+        Public ReadOnly Property ShownCode As String
+            Get
+                Return If(String.IsNullOrWhiteSpace(AccCode), AccRef, AccCode)
+            End Get
+        End Property
         Public Property AccName As String
         Public Property ParentAccRef As String
         Public Property DirectTransactionCount As Long
@@ -185,7 +191,7 @@ ORDER BY ia.acc_code, ia.acc_ref;", conn)
         For Each kvp In childMap
             ' This is an ordinal string sort, not a numeric one, so code "1000" comes before
             ' "200".
-            kvp.Value.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
+            kvp.Value.Sort(Function(a, b) String.Compare(a.ShownCode, b.ShownCode, StringComparison.OrdinalIgnoreCase))
         Next
 
         ' The memo ensures each subtree is summed only once, even though every node is visited as
@@ -297,7 +303,7 @@ ORDER BY ia.acc_code, ia.acc_ref;", conn)
 
         sb.Append("<tr>")
         ' The link text falls back to the ref when the code is blank.
-        sb.Append("<td><a class='acc-link' href='" & FinancialReportHtmlHelper.HtmlEncode(accountHref) & "'>" & FinancialReportHtmlHelper.HtmlEncode(If(String.IsNullOrWhiteSpace(n.AccCode), n.AccRef, n.AccCode)) & "</a></td>")
+        sb.Append("<td><a class='acc-link' href='" & FinancialReportHtmlHelper.HtmlEncode(accountHref) & "'>" & FinancialReportHtmlHelper.HtmlEncode(n.ShownCode) & "</a></td>")
         sb.Append("<td><span class='indent' style='width:" & indentStyle.ToString(Globalization.CultureInfo.InvariantCulture) & "px'></span>")
 
         If hasChildren Then
@@ -350,7 +356,7 @@ ORDER BY ia.acc_code, ia.acc_ref;", conn)
             End If
         Next
 
-        result.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
+        result.Sort(Function(a, b) String.Compare(a.ShownCode, b.ShownCode, StringComparison.OrdinalIgnoreCase))
         Return result
     End Function
 

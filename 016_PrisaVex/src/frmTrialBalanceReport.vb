@@ -6,6 +6,12 @@ Public Class frmTrialBalanceReport
     Private Class TrialNode
         Public Property AccRef As String
         Public Property AccCode As String
+        ''' <summary>The code, or the reference when the code is blank: rows are shown and sorted by it.</summary>
+        Public ReadOnly Property ShownCode As String
+            Get
+                Return If(String.IsNullOrWhiteSpace(AccCode), AccRef, AccCode)
+            End Get
+        End Property
         Public Property AccName As String
         Public Property ParentAccRef As String
         Public Property AccType As String
@@ -160,7 +166,7 @@ ORDER BY a.acc_code, a.acc_ref;", connect)
         Next
 
         For Each kv In childMap
-            kv.Value.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
+            kv.Value.Sort(Function(a, b) String.Compare(a.ShownCode, b.ShownCode, StringComparison.OrdinalIgnoreCase))
         Next
 
         Dim topNodes As New List(Of TrialNode)
@@ -173,7 +179,7 @@ ORDER BY a.acc_code, a.acc_ref;", connect)
             End If
         Next
 
-        topNodes.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
+        topNodes.Sort(Function(a, b) String.Compare(a.ShownCode, b.ShownCode, StringComparison.OrdinalIgnoreCase))
 
         ' AggregateRollup changes each node it totals, so memo makes sure every node is rolled up
         ' only once. Without it, child sums would be added onto totals that already include them.
@@ -316,7 +322,7 @@ ORDER BY a.acc_code, a.acc_ref;", connect)
             sb.Append("<a class='acc-link' href='" & FinancialReportHtmlHelper.HtmlEncode(AccountingReportViewerShared.BuildNodeHref(n.AccRef)) & "' style='margin-right:6px'>" & If(_viewerState.ExpandedNodes.Contains(n.AccRef), "-", "+") & "</a>")
         End If
         ' When the account code is blank, the ref is shown instead.
-        sb.Append("<a class='acc-link' href='" & FinancialReportHtmlHelper.HtmlEncode(href) & "'>" & FinancialReportHtmlHelper.HtmlEncode(If(String.IsNullOrWhiteSpace(n.AccCode), n.AccRef, n.AccCode)) & "</a></td>")
+        sb.Append("<a class='acc-link' href='" & FinancialReportHtmlHelper.HtmlEncode(href) & "'>" & FinancialReportHtmlHelper.HtmlEncode(n.ShownCode) & "</a></td>")
         sb.Append("<td><span class='indent' style='width:" & indentPx.ToString(CultureInfo.InvariantCulture) & "px'></span>" & FinancialReportHtmlHelper.HtmlEncode(n.AccName) & "</td>")
         sb.Append("<td>" & FinancialReportHtmlHelper.HtmlEncode(n.AccType) & "</td>")
         sb.Append("<td class='num'>" & FinancialReportHtmlHelper.FmtAmt(n.Opening) & "</td>")

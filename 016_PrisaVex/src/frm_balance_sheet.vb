@@ -201,7 +201,7 @@ WHERE h.tran_date >= CASE WHEN @includePrior = 1 THEN CONVERT(DATETIME,'19000101
         Next
 
         For Each kvp In children
-            kvp.Value.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
+            kvp.Value.Sort(Function(a, b) String.Compare(a.ShownCode, b.ShownCode, StringComparison.OrdinalIgnoreCase))
         Next
 
         ' Holds every loaded account, so the visibility filters below never hide a row. Expand and
@@ -277,6 +277,12 @@ WHERE h.tran_date >= CASE WHEN @includePrior = 1 THEN CONVERT(DATETIME,'19000101
         Public Property AccRef As String
         Public Property AccName As String
         Public Property AccCode As String
+        ''' <summary>The code, or the reference when the code is blank: rows are shown and sorted by it.</summary>
+        Public ReadOnly Property ShownCode As String
+            Get
+                Return If(String.IsNullOrWhiteSpace(AccCode), AccRef, AccCode)
+            End Get
+        End Property
         Public Property ParentAccRef As String
         Public Property AccType As String
         Public Property DirectDebit As Decimal
@@ -298,7 +304,7 @@ WHERE h.tran_date >= CASE WHEN @includePrior = 1 THEN CONVERT(DATETIME,'19000101
 
             result.Add(n)
         Next
-        result.Sort(Function(a, b) String.Compare(If(String.IsNullOrWhiteSpace(a.AccCode), a.AccRef, a.AccCode), If(String.IsNullOrWhiteSpace(b.AccCode), b.AccRef, b.AccCode), StringComparison.OrdinalIgnoreCase))
+        result.Sort(Function(a, b) String.Compare(a.ShownCode, b.ShownCode, StringComparison.OrdinalIgnoreCase))
         Return result
     End Function
 
@@ -339,7 +345,7 @@ WHERE h.tran_date >= CASE WHEN @includePrior = 1 THEN CONVERT(DATETIME,'19000101
         sb.AppendLine("<tr>")
         ' The +/- toggle appears only on accounts with children. Its symbol follows the saved
         ' expansion state.
-        sb.AppendLine("<td>" & If(hasChildren, "<a class='acc-link' href='" & FinancialReportHtmlHelper.HtmlEncode(AccountingReportViewerShared.BuildNodeHref(n.AccRef)) & "' style='margin-right:6px'>" & If(_viewerState.ExpandedNodes.Contains(n.AccRef), "-", "+") & "</a>", "") & "<a class='acc-link' href='" & FinancialReportHtmlHelper.HtmlEncode(accountHref) & "'>" & FinancialReportHtmlHelper.HtmlEncode(If(String.IsNullOrWhiteSpace(n.AccCode), n.AccRef, n.AccCode)) & "</a></td>")
+        sb.AppendLine("<td>" & If(hasChildren, "<a class='acc-link' href='" & FinancialReportHtmlHelper.HtmlEncode(AccountingReportViewerShared.BuildNodeHref(n.AccRef)) & "' style='margin-right:6px'>" & If(_viewerState.ExpandedNodes.Contains(n.AccRef), "-", "+") & "</a>", "") & "<a class='acc-link' href='" & FinancialReportHtmlHelper.HtmlEncode(accountHref) & "'>" & FinancialReportHtmlHelper.HtmlEncode(n.ShownCode) & "</a></td>")
         sb.AppendLine("<td><span class='indent' style='width:" & indent.ToString(Globalization.CultureInfo.InvariantCulture) & "px'></span>" & FinancialReportHtmlHelper.HtmlEncode(n.AccName) & "</td>")
         sb.AppendLine("<td class='num'>" & FinancialReportHtmlHelper.FmtAmt(n.Debit) & "</td>")
         sb.AppendLine("<td class='num'>" & FinancialReportHtmlHelper.FmtAmt(n.Credit) & "</td>")
