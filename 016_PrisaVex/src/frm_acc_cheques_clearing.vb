@@ -412,13 +412,9 @@ FROM            acc_pdc_master INNER JOIN
                 ' transaction.
                 If IsDBNull(rw.Cells("cleared_acc_tran_ref").Value) AndAlso mycon.IsNull(rw.Cells("status").Value, "") = "Returned" Then
                     Select Case rw.Cells("from_doc_type").Value
-                        Case Is = "RV", "PINV", "PR"
+                        Case Is = "RV", "PINV", "PR", "PV", "AOUT", "IN", "SR"
                             ' The copy swaps drAmt and crAmt and negates amt. A line with drAmt
                             ' 100 and crAmt 0 becomes drAmt 0, crAmt 100 and amt -100.
-                            Sql_Statment &= "insert into acc_trans_master ( tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref, tran_ref) " &
-                            " select  distinct tran_date, user_id, curr_code, rate, (ISNULL(drAmt,0) - ISNULL(crAmt,0))*-1, ISNULL(crAmt,0), ISNULL(drAmt,0), acc_ref,  tran_ref from acc_trans_master where tran_ref=@acc_tran_ref and not exists (select 1 from acc_pdc_history where acc_tran_id=@acc_tran_id and status='Returned');"
-                            Sql_Statment &= "update acc_receipt_voucher_details set amount = 0 where doc_ref=@from_doc_ref; "
-                        Case Is = "PV", "AOUT", "IN", "SR"
                             Sql_Statment &= "insert into acc_trans_master ( tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref, tran_ref) " &
                             " select  distinct tran_date, user_id, curr_code, rate, (ISNULL(drAmt,0) - ISNULL(crAmt,0))*-1, ISNULL(crAmt,0), ISNULL(drAmt,0), acc_ref,  tran_ref from acc_trans_master where tran_ref=@acc_tran_ref and not exists (select 1 from acc_pdc_history where acc_tran_id=@acc_tran_id and status='Returned');"
                             Sql_Statment &= "update acc_receipt_voucher_details set amount = 0 where doc_ref=@from_doc_ref; "
