@@ -1,6 +1,5 @@
 Public Class frm_addons_selection
     Property dst_adds As New DataSet
-    Private db_failed As Boolean
     Sub Fill_adds()
         Try
             ' A fresh DataSet keeps a reload from appending rows onto the previous table.
@@ -18,32 +17,34 @@ Public Class frm_addons_selection
         End Try
 
     End Sub
-    Sub Insert_adds(item_code As String)
+    ''' <summary>Returns False when the insert failed; the error has been shown.</summary>
+    Function Insert_adds(item_code As String) As Boolean
         Try
-            db_failed = False
             Dim str_cmd As String = "insert into g_sc_addons (item_code) values (@item_code);"
             Dim __cmd As New SqlClient.SqlCommand(str_cmd, Code.GetConnection(60))
             __cmd.Parameters.AddWithValue("@item_code", item_code)
             __cmd.ExecuteNonQuery()
+            Return True
         Catch ex As Exception
-            db_failed = True
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return False
         End Try
 
-    End Sub
-    Sub delete_adds(item_code As String)
+    End Function
+    ''' <summary>Returns False when the delete failed; the error has been shown.</summary>
+    Function delete_adds(item_code As String) As Boolean
         Try
-            db_failed = False
             Dim str_cmd As String = "delete from   g_sc_addons where item_code=@item_code;"
             Dim __cmd As New SqlClient.SqlCommand(str_cmd, Code.GetConnection(60))
             __cmd.Parameters.AddWithValue("@item_code", item_code)
             __cmd.ExecuteNonQuery()
+            Return True
         Catch ex As Exception
-            db_failed = True
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return False
         End Try
 
-    End Sub
+    End Function
     Function Added(item_code As String) As Boolean
         ' Single quotes are doubled so a code containing an apostrophe stays a valid filter
         ' literal. Tables(0) exists only after Fill_adds has run.
@@ -65,8 +66,7 @@ Public Class frm_addons_selection
                 If Added(x.DataGridView1.CurrentRow.Cells("code").Value) = False Then
                     ' Values follow the column order of the Fill_adds query: item_code, then name.
                     Dim new_row As DataRow = dst_adds.Tables(0).Rows.Add({x.DataGridView1.CurrentRow.Cells("code").Value, x.DataGridView1.CurrentRow.Cells("name").Value})
-                    Insert_adds(x.DataGridView1.CurrentRow.Cells("code").Value)
-                    If db_failed Then dst_adds.Tables(0).Rows.Remove(new_row)
+                    If Not Insert_adds(x.DataGridView1.CurrentRow.Cells("code").Value) Then dst_adds.Tables(0).Rows.Remove(new_row)
                 End If
             End If
         Catch ex As Exception
@@ -83,9 +83,8 @@ Public Class frm_addons_selection
         ' nothing is deleted.
         On Error Resume Next
         ' The database delete runs first, while the selected row can still be read.
-        db_failed = False
-        delete_adds(dg_addons.SelectedRows(0).Cells("item_code").Value)
-        If db_failed Then Exit Sub
+        Dim delete_failed As Boolean = Not delete_adds(dg_addons.SelectedRows(0).Cells("item_code").Value)
+        If delete_failed Then Exit Sub
         dg_addons.Rows.Remove(dg_addons.SelectedRows(0))
         dg_addons.EndEdit()
         ' Removes the deleted row from the table instead of leaving it pending.
