@@ -11,9 +11,9 @@ Public Class frm_choose_location
 
             Using cn As SqlClient.SqlConnection = GetConnection(60)
             Dim stquery As String = "select * from sc_loc;"
-            Using com As New SqlClient.SqlCommand(stquery, cn)
+            Dim com As New SqlClient.SqlCommand(stquery, cn)
             com.CommandType = CommandType.Text
-            Using da As New SqlClient.SqlDataAdapter(com)
+            Dim da As New SqlClient.SqlDataAdapter(com)
             da.Fill(ds, "sc_loc")
             ' Each button keeps the location Code in Tag and the Name in Text, because the click
             ' handler reads both back from the button.
@@ -34,8 +34,6 @@ Public Class frm_choose_location
             End If
             com.Dispose()
             da.Dispose()
-            End Using
-            End Using
             End Using
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
