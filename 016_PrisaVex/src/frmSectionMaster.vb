@@ -126,9 +126,7 @@ Public Class frmSectionMaster
                     ' file.
                     _bgID = Nothing
 
-                    Dim oldImg As Image = PictureBox1.Image
-                    PictureBox1.Image = img
-                    If oldImg IsNot Nothing Then oldImg.Dispose()
+                    ShowPreviewImage(img)
                 End If
             End Using
         Catch ex As Exception
@@ -358,9 +356,7 @@ WHERE s.sectionID = @sectionID;"
                                 _imageWidth = SafeGetInt(rdr, "widthPx")
                                 _imageHeight = SafeGetInt(rdr, "heightPx")
 
-                                Dim oldImg As Image = PictureBox1.Image
-                                PictureBox1.Image = Image.FromStream(New MemoryStream(_imageBytes))
-                                If oldImg IsNot Nothing Then oldImg.Dispose()
+                                ShowPreviewImage(Image.FromStream(New MemoryStream(_imageBytes)))
                             Else
                                 ClearImagePreview()
                             End If
@@ -430,13 +426,20 @@ WHERE sectionID  = @sectionID
     End Function
 
     ''' <summary>
+    ''' Shows img in the preview and disposes the image it replaces.
+    ''' </summary>
+    Private Sub ShowPreviewImage(img As Image)
+        Dim oldImg As Image = PictureBox1.Image
+        PictureBox1.Image = img
+        If oldImg IsNot Nothing Then oldImg.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' Clears the preview and the pending image data, but leaves _bgID unchanged.
     ''' </summary>
     Private Sub ClearImagePreview()
         Try
-            Dim oldImg As Image = PictureBox1.Image
-            PictureBox1.Image = Nothing
-            If oldImg IsNot Nothing Then oldImg.Dispose()
+            ShowPreviewImage(Nothing)
             _imageBytes = Nothing
             _imageContentType = Nothing
             _imageFileName = Nothing
