@@ -6,10 +6,6 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class BusinessIncubatorItemsTests
 
-    Private Shared Sub Raise(target As Object, onEvent As String, args As EventArgs)
-        target.GetType().GetMethod(onEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {args})
-    End Sub
-
     <Fact>
     Public Sub IncubatorItemSearchFindsANameWithSquareBrackets()
         ' The columns of the supplier's item summary that the search filter names.

@@ -7,10 +7,6 @@ Imports System.Reflection
 ''' </summary>
 Public Class HrMastersTests
 
-    Private Shared Function Run(target As Object, method As String, ParamArray args As Object()) As Object
-        Return target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
-    End Function
-
     Private Shared Sub SetEmployee(f As frmEmployeeMstr, ds As DataSet)
         GetType(frmEmployeeMstr).GetField("dst_employee", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, ds)
     End Sub

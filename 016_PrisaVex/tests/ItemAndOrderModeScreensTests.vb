@@ -10,10 +10,6 @@ Imports LanriDex.Inventory
 ''' </summary>
 Public Class ItemAndOrderModeScreensTests
 
-    Private Shared Function Run(target As Object, method As String, ParamArray args As Object()) As Object
-        Return target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
-    End Function
-
     ''' <summary>Lets the search box's 500 ms pause timer fire.</summary>
     Private Shared Sub Pause()
         For i = 1 To 8

@@ -1,5 +1,4 @@
 Imports System.Drawing
-Imports System.Reflection
 Imports System.Runtime.Serialization
 Imports System.Windows.Forms
 
@@ -9,10 +8,6 @@ Imports System.Windows.Forms
 ''' column's setters need the column to be in its grid.
 ''' </summary>
 Public Class LinkColumnsTests
-
-    Private Shared Function Run(target As Object, method As String, ParamArray args As Object()) As Object
-        Return target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
-    End Function
 
     Private Shared Function Table(ParamArray names As String()) As DataTable
         Dim t As New DataTable

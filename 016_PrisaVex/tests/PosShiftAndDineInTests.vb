@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Drawing.Printing
-Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 
@@ -9,10 +8,6 @@ Imports System.Windows.Forms
 ''' the cashier meets them.
 ''' </summary>
 Public Class PosShiftAndDineInTests
-
-    Private Shared Function Run(target As Object, method As String, ParamArray args As Object()) As Object
-        Return target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
-    End Function
 
     <Fact>
     Public Sub UnsavedBillKeepsTheNumberItWasGiven()

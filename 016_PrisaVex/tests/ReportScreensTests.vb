@@ -7,10 +7,6 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class ReportScreensTests
 
-    Private Shared Sub Raise(target As Object, onEvent As String, args As EventArgs)
-        target.GetType().GetMethod(onEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {args})
-    End Sub
-
     <Fact>
     Public Sub BillReportKeepsTheTypedBillNumberWhenItsLookupIsCancelled()
         ' A code an earlier lookup elsewhere left behind.
