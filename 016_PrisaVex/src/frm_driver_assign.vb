@@ -63,7 +63,7 @@ Public Class frm_driver_assign
 
 
     Sub Load_Subscriptions()
-        ' On any failure the grid keeps its previous contents and no message is shown.
+        ' On any failure the grid is cleared and the error is shown.
         Try
             Dim str_sql As String
             str_sql = "SELECT cust_subscription_master.doc_ref, cust_subscription_master.cust_ref, " &
@@ -93,7 +93,8 @@ Public Class frm_driver_assign
             dt.Load(cmd.ExecuteReader)
             DataGridView1.DataSource = dt
         Catch ex As Exception
-
+            DataGridView1.DataSource = Nothing
+            Code.MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
