@@ -77,7 +77,11 @@ Public Class frm_driver_assignment
             ' exist. For example, 3 unassigned deliveries add (0, "Non Drivers", 3).
             Dim dr_unset() As DataRow = dt_order_count.Select("DriverID=0")
             If dr_unset.Length > 0 Then
-                dt_driver_list.Rows.Add(0, "Non Drivers", dr_unset(0).Item("OrderCount"))
+                Dim unset_count As Integer = 0
+                For Each r_unset As DataRow In dr_unset
+                    unset_count = unset_count + CInt(r_unset.Item("OrderCount"))
+                Next
+                dt_driver_list.Rows.Add(0, "Non Drivers", unset_count)
             End If
 
 
