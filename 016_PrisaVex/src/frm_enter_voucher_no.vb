@@ -21,14 +21,20 @@ Public Class frm_enter_voucher_no
             cn_ = value
         End Set
     End Property
+    Private Sub frm_enter_voucher_no_FormClosed(sender As Object, e As Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        If Not IsNothing(cn_) Then
+            cn_.Dispose()
+            cn_ = Nothing
+        End If
+    End Sub
     ''' <summary>
     ''' Returns True when POS_PAYMENT_TEMP already holds a positive PAYMENTGIVEN total for this
-    ''' card_no and doc_ref.
+    ''' card_no and doc_ref, and when the check itself fails.
     ''' </summary>
     Function Check_Used_In_Same_Bill(ByVal Voucher_No As String, doc_ref As String) As Boolean
         Try
             Dim msg, sqlstr As String
-            Dim paid As Integer
+            Dim paid As Decimal
             sqlstr = "Select isnull(SUM(PAYMENTGIVEN),0) as payment  from POS_PAYMENT_TEMP where card_no = @card_no and doc_ref=@doc_ref"
             Dim search As New SqlCommand(sqlstr, Connect)
             search.Parameters.AddWithValue("@card_no", If(Voucher_No, ""))
@@ -49,6 +55,7 @@ Public Class frm_enter_voucher_no
             End If
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return True
         End Try
     End Function
     Function Check_Voucher(ByVal Voucher_No As String, amt As Decimal) As Boolean
