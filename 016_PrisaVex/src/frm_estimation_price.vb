@@ -232,11 +232,12 @@ Public Class frm_estimation_price
 
     End Sub
     Public Function Get_Customer_Info(codee As String, refill As Boolean) As Boolean
+        Dim cn As SqlConnection = Nothing
         Try
             ' The balance shows 0 until a customer row is found. The function returns False when
             ' the code matches no customer.
             txt_customer_balance.Text = 0
-            Dim cn As SqlConnection = GetConnection(60)
+            cn = GetConnection(60)
             Dim sql As String = "select *,(select balance from acc_master where acc_master.acc_ref=cust_master.acc_ref) as balance from cust_master  where code=@code;"
 
             Dim sqlcomand As New SqlCommand(sql, cn)
@@ -271,6 +272,8 @@ Public Class frm_estimation_price
 
         Catch ex As SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If Not IsNothing(cn) Then cn.Dispose()
         End Try
     End Function
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
@@ -400,11 +403,11 @@ Public Class frm_estimation_price
                         Dim lst = dtt.Select("item_code='" & r.Item("item_code") & "'", "l_unit_cost asc")
                         If lst.Length > 0 Then
                             If IsNothing(sql_filter) Then
-                                ' One row is identified by its trn together with its Publisher,
+                                ' One row is identified by its trn together with its Publisher and doc_ref,
                                 ' because trn values can repeat across different PI documents.
-                                sql_filter &= " (trn=" & lst(0).Item("trn") & " and Publisher='" & lst(0).Item("Publisher") & "')"
+                                sql_filter &= " (trn=" & lst(0).Item("trn") & " and Publisher='" & lst(0).Item("Publisher").ToString.Replace("'", "''") & "' and doc_ref='" & lst(0).Item("doc_ref").ToString.Replace("'", "''") & "')"
                             Else
-                                sql_filter &= " or (  trn=" & lst(0).Item("trn") & " and Publisher='" & lst(0).Item("Publisher") & "')"
+                                sql_filter &= " or (  trn=" & lst(0).Item("trn") & " and Publisher='" & lst(0).Item("Publisher").ToString.Replace("'", "''") & "' and doc_ref='" & lst(0).Item("doc_ref").ToString.Replace("'", "''") & "')"
                             End If
                         End If
                     Next
@@ -479,6 +482,7 @@ Public Class frm_estimation_price
                 End If
             Catch ex As Exception
                 MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                Return False
             End Try
             If Not IsNothing(usr) Then
                 ' The details are rewritten in full: the old rows for this estimation are deleted,
@@ -547,6 +551,7 @@ Public Class frm_estimation_price
             If Not IsNothing(Est_Transactions) Then
                 Est_Transactions.Dispose()
             End If
+            con.Dispose()
             GC.Collect()
         End Try
 
@@ -576,10 +581,10 @@ Public Class frm_estimation_price
             Case Is = True
                 btn_focus_selected_item.Text = "Remove Focus Item"
                 Dim p = Get_Selected_USR()
-                If Not IsNothing(p) Then
+                If Not IsNothing(p) AndAlso Not IsNothing(p.DataGridView1.CurrentRow) Then
                     Dim itc As String = p.DataGridView1.CurrentRow.Cells("item_code").Value
                     For Each m In Grids.FindAll(Function(x) x.DocType <> "Main")
-                        m.Filter("item_code='" & itc & "'")
+                        m.Filter("item_code='" & Replace(itc, "'", "''") & "'")
                     Next
                 End If
             Case Else
