@@ -244,8 +244,8 @@ Public Class frm_export_item_master
         ' check fielpath
         If (Not String.IsNullOrEmpty(filepath)) Then
             Try
-                ' xlOpenXMLWorkbook saves as .xlsx.
-                excelWorksheet.SaveAs(filepath, Excel.XlFileFormat.xlOpenXMLWorkbook)
+                ' The format follows the chosen name: .xls callers get the old format, others .xlsx.
+                excelWorksheet.SaveAs(filepath, If(filepath.EndsWith(".xls", StringComparison.OrdinalIgnoreCase), Excel.XlFileFormat.xlExcel8, Excel.XlFileFormat.xlOpenXMLWorkbook))
                 excelApp.Quit()
                 Return True
             Catch ex As Exception

@@ -14,6 +14,7 @@ Namespace Microsoft.Office.Interop.Excel
     Public Enum XlFileFormat
         xlWorkbookDefault = 51
         xlOpenXMLWorkbook = 51
+        xlExcel8 = 56
     End Enum
 
     Public Enum XlFixedFormatType
