@@ -50,6 +50,9 @@ Public Class frm_fast_inventory_transfere
             cmd.CommandType = CommandType.Text
             Dim da As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dst_, "fast_inventory_transfere")
+            cn.Close()
+            cmd.Dispose()
+            da.Dispose()
             DataGridView1.DataSource = dst_
             DataGridView1.DataMember = "fast_inventory_transfere"
 
@@ -159,7 +162,7 @@ Public Class frm_fast_inventory_transfere
             End If
 
         Catch ex As Exception
-
+            Code.MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
 
 
@@ -274,12 +277,15 @@ Public Class frm_fast_inventory_transfere
         Try
 
             Dim cn = GetConnection(60)
-            ' Open lines are marked posted and given the reference of the new document.
-            Dim str As String = "update sc_fast_stock_transfere set status='P' , doc_ref=@doc_ref where status='O';"
+            ' Open lines of the chosen date are marked posted and given the reference of the new document.
+            Dim str As String = "update sc_fast_stock_transfere set status='P' , doc_ref=@doc_ref where status='O' and doc_date=@doc_date;"
             Dim cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand(str, cn)
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
+            cmd.Parameters.AddWithValue("@doc_date", Format(DateTimePicker1.Value, GlobalDatedFromat))
             cmd.ExecuteNonQuery()
+            cn.Close()
+            cmd.Dispose()
         Catch ex As Exception
             Code.MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
