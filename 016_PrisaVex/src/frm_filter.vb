@@ -147,6 +147,9 @@ Public Class frm_filter
             ' Cosmetics and column visibility
             ConfigureColumns()
 
+            ' Apply the filter parameters and any prefilled search text
+            FilterGrid(TextBox1.Text)
+
             TextBox1.Focus()
             ' The caret is placed at the end so that typing appends to any prefilled text.
             TextBox1.SelectionStart = TextBox1.Text.Length
