@@ -264,6 +264,9 @@ Public Class frm_financial_period_close
     Private Sub RefreshCenter()
         _selectedYear = TryCast(centerFiscalYearCombo.SelectedItem, FiscalYearInfo)
         _selectedPeriod = TryCast(centerPeriodCombo.SelectedItem, FiscalPeriodInfo)
+        ' The combo holds the period as it was bound; its status is read again so the buttons
+        ' follow a close or reopen done since.
+        If _selectedPeriod IsNot Nothing Then _selectedPeriod = If(_repository.LoadPeriod(_selectedPeriod.FiscalPeriodId), _selectedPeriod)
 
         ' With no period, the screen shows empty figures and no issues. History is still loaded,
         ' with period id 0.
