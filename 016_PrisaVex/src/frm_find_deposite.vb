@@ -50,7 +50,7 @@ Public Class frm_find_deposite
 
             ' "A" adds no status filter and no @status parameter.
             If Get_Status() <> "A" Then
-                sql &= " AND ISNULL(docStatus, 'O') = @status"
+                sql &= " AND ISNULL(docStatus, 'P') = @status"
             End If
 
             Using cn = Connect
