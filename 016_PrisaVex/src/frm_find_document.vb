@@ -212,12 +212,12 @@ Public Class frm_find_document
             For Each column As DataGridViewColumn In DataGridView1.Columns
                 column.Visible = False
             Next
-            ' Every SELECT above must return columns named Doc Ref, Doc Date, status and Name.
+            ' Every SELECT above must return columns named Doc Ref, Doc Date and Name; status is shown when present.
             ' Columns() gives Nothing for a missing name, and the resulting NullReferenceException
             ' is not caught by the SqlException handler below.
             DataGridView1.Columns("Doc Ref").Visible = True
             DataGridView1.Columns("Doc Date").Visible = True
-            DataGridView1.Columns("status").Visible = True
+            If DataGridView1.Columns.Contains("status") Then DataGridView1.Columns("status").Visible = True
             DataGridView1.Columns("Name").Visible = True
             Select Case doc_type
                 Case "LT", "DI"
@@ -261,7 +261,7 @@ Public Class frm_find_document
                 If cmb_doc_status.Items.Contains("Any") Then
                     Return "Any"
                 Else
-                    Return "Open"
+                    Return "O"
                 End If
 
         End Select
