@@ -85,6 +85,7 @@ Public Class frm_find_voucher
                 Dim prog As New frm_print_progress
                 prog.ProgressBar1.Maximum = DataGridView1.SelectedRows.Count
                 prog.Label1.Text = ""
+                prog.Show()
 
                 For Each row In DataGridView1.SelectedRows
                     Application.DoEvents()
@@ -109,11 +110,13 @@ Public Class frm_find_voucher
                     RV.btnPrint_Click(sender, New EventArgs)
 
                 Next
+                prog.Close()
             Case "PV"
                 Dim PV As New pop_payment_voucher
                 Dim prog As New frm_print_progress
                 prog.ProgressBar1.Maximum = DataGridView1.SelectedRows.Count
                 prog.Label1.Text = ""
+                prog.Show()
                 For Each row In DataGridView1.SelectedRows
                     Application.DoEvents()
                     prog.BringToFront()
@@ -134,6 +137,7 @@ Public Class frm_find_voucher
                     PV.btnPrint_Click(sender, New EventArgs)
 
                 Next
+                prog.Close()
 
 
         End Select
@@ -177,20 +181,25 @@ Public Class frm_find_voucher
         Next
 
         Dim cn As SqlClient.SqlConnection = Get_Connection()
-        Dim mycmd As SqlClient.SqlCommand
-        ' Balances are rebuilt once, after every selected voucher is deleted, not after each row.
-        mycmd = New SqlClient.SqlCommand("update_all_customer_balance", cn)
+        Dim mycmd As SqlClient.SqlCommand = Nothing
+        Try
+            ' Balances are rebuilt once, after every selected voucher is deleted, not after each row.
+            mycmd = New SqlClient.SqlCommand("update_all_customer_balance", cn)
 
-        mycmd.CommandType = CommandType.StoredProcedure
-        mycmd.ExecuteNonQuery()
-        If Not IsNothing(cn) Then
-            If cn.State = ConnectionState.Open Then
-                SqlConnection.ClearAllPools()
-                cn.Close()
+            mycmd.CommandType = CommandType.StoredProcedure
+            mycmd.ExecuteNonQuery()
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+        Finally
+            If Not IsNothing(cn) Then
+                If cn.State = ConnectionState.Open Then
+                    SqlConnection.ClearAllPools()
+                    cn.Close()
+                End If
+                cn.Dispose()
             End If
-            cn.Dispose()
-        End If
-        mycmd.Dispose()
+            If Not IsNothing(mycmd) Then mycmd.Dispose()
+        End Try
 
         prog.Close()
         Load_Document()
