@@ -92,7 +92,7 @@ Public Class frm_freight_master
                     txt_creditlimit.Text = mycon.IsNull(.Item("credit_limit"), "")
                     txt_balance.Text = mycon.IsNull(.Item("current_balance"), "")
                     txt_paymentmethod.Text = mycon.IsNull(.Item("payment_method"), "")
-                    dt_agreement.Value = mycon.IsNull(.Item("agreement_date"), "")
+                    dt_agreement.Value = mycon.IsNull(.Item("agreement_date"), Now)
                     txt_agreement_ref.Text = mycon.IsNull(.Item("agreement_no"), "")
                     ' A null status falls back to 1, so such a record shows as active.
                     chk_status.Checked = mycon.IsNull(.Item("status"), 1)
