@@ -48,6 +48,11 @@ Public Class frm_giftcard_payment
                 ' acc_ref is public and reflects the last lookup; it is cleared when the card is
                 ' not found.
                 acc_ref = CStr(mycon.IsNull(m("acc_ref"), ""))
+                If chk_inactive.Checked Then
+                    Set_Status("Gift Card Inactive", Color.Red)
+                    btn_ok.Enabled = False
+                    Exit Sub
+                End If
                 ' shift_date must be set to a parseable date before a lookup; otherwise CDate
                 ' throws and the error is shown.
                 Dim cur_date As Date = CDate(shift_date)
