@@ -68,7 +68,7 @@ Public Class frm_hr_salary_payable
             dst_salary = New DataSet
             ' Only the month and year of the picker are used, so any day within a month selects
             ' the same period.
-            Dim period As String = CDate(dt_period.Value.Month & "/" & dt_period.Value.Year).ToString
+            Dim period As String = New Date(dt_period.Value.Year, dt_period.Value.Month, 1).ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture)
             Dim strsql As String = ""
             strsql &= "select (select doc_date from  hr_salary_header where hr_salary_header.doc_ref=hr_salary_details.doc_ref) as tran_date,doc_ref, emp_no, "
             strsql &= "emp_name,net_salary,isnull(paid,0) as paid,isnull(balance,0) as balance,isnull(pay,0) as pay, pay_type, pay_source, cheque_ref, cheque_date,"
@@ -76,7 +76,7 @@ Public Class frm_hr_salary_payable
             strsql &= "trn, status, acc_tran_id, emp_acc_ref   from hr_salary_details where doc_ref in "
             ' Only lines whose header for that period has status 'P' are loaded. A NULL status
             ' counts as 'O', so it is left out.
-            strsql &= "(select doc_ref from hr_salary_header where salary_period=convert(datetime,@period) and isnull(status,'O') = 'P' ) order by emp_no;"
+            strsql &= "(select doc_ref from hr_salary_header where salary_period=convert(datetime,@period) and isnull(status,'O') = 'P' ) and (@doc_ref = '' or doc_ref = @doc_ref) order by emp_no;"
 
 
             Dim con As SqlConnection = Code.GetConnection(60)
@@ -88,6 +88,10 @@ Public Class frm_hr_salary_payable
 
             Dim da As New SqlDataAdapter(cmd)
             da.Fill(dst_salary, "hr_salary_details")
+            con.Close()
+            con.Dispose()
+            cmd.Dispose()
+            da.Dispose()
 
             dst_salary.Tables(0).TableName = "hr_salary_details"
             DataGridView1.DataSource = dst_salary
@@ -669,6 +673,10 @@ Public Class frm_hr_salary_payable
         Dim dst_validate As New DataSet
         Dim dapter As New SqlDataAdapter(cmd)
         dapter.Fill(dst_validate)
+        Con.Close()
+        Con.Dispose()
+        cmd.Dispose()
+        dapter.Dispose()
 
         Dim Dtroot As DataRow
         Dim msg As String = Nothing
@@ -710,7 +718,7 @@ Public Class frm_hr_salary_payable
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
 
         ' Nothing is validated or saved unless the pay column adds up to more than zero.
-        Dim pay_total As Double = dst_salary.Tables(0).Compute("sum(pay)", Nothing)
+        Dim pay_total As Double = IsNull(dst_salary.Tables(0).Compute("sum(pay)", Nothing), 0)
         If pay_total <= 0 Then
             Exit Sub
         End If
