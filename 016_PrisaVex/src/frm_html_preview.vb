@@ -413,9 +413,11 @@ Public Class frm_html_preview
             If cboZoom.Items.Contains(zoomText) Then
                 cboZoom.SelectedItem = zoomText
             Else
-                ' Percentages not in the list, such as a clamped value or a fit result like 349%,
-                ' are set as text instead of a selection.
-                cboZoom.Text = zoomText
+                ' Percentages not in the list, such as a clamped value or a custom initial zoom,
+                ' are added to the list and selected, because the drop-down-list style cannot show
+                ' free text.
+                cboZoom.Items.Add(zoomText)
+                cboZoom.SelectedItem = zoomText
             End If
         Finally
             _isUpdatingZoomCombo = False
@@ -585,6 +587,7 @@ Public Class frm_html_preview
 
         If cssPageSize.Success Then
             Dim sizeTokens As String() = cssPageSize.Groups(1).Value.Trim().Split(New Char() {" "c, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
+            Dim cssWidthSet As Boolean = False
             For Each token As String In sizeTokens
                 Dim t As String = token.Trim()
                 If String.IsNullOrWhiteSpace(t) Then Continue For
@@ -608,7 +611,12 @@ Public Class frm_html_preview
                    t.IndexOf("in", StringComparison.OrdinalIgnoreCase) >= 0 OrElse
                    t.IndexOf("x", StringComparison.OrdinalIgnoreCase) >= 0 Then
                     settings.PageSize = Nothing
-                    settings.PageWidth = t
+                    If cssWidthSet Then
+                        settings.PageHeight = t
+                    Else
+                        settings.PageWidth = t
+                        cssWidthSet = True
+                    End If
                     hasCustomSize = True
                     Continue For
                 End If
@@ -721,7 +729,7 @@ Public Class frm_html_preview
 
             Using dlg As New SaveFileDialog()
                 dlg.Filter = "Excel Workbook (*.xlsx)|*.xlsx"
-                dlg.FileName = WebBrowser1.DocumentTitle & Date.Now.ToString("yyyyMMdd_HHmm") & ".xlsx"
+                dlg.FileName = BuildDefaultExportFileName("xlsx")
                 If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
 
                 ' optional UI
