@@ -33,6 +33,7 @@ Public Class frm_import_close_stock
     Private Sub frm_import_close_stock_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         load_inventory_period(cmb_period)
         Code.load_Inventory(cmb_inv, Code.Branch_Code, False)
+        btn_start.Enabled = RichTextBox1.Text.Length > 0
 
     End Sub
 End Class
