@@ -14,13 +14,14 @@ Public Class frm_import_jewelery_items
     Dim item_code_format As String
     Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim xdata As MemoryStream
+            Dim xdata As MemoryStream = Nothing
             Select Case Jewelerry_Versions
                 Case JeweleryVersion.One
                     xdata = New IO.MemoryStream(My.Resources.Import_Jewelery_Items_Sample)
                 Case JeweleryVersion.Two
                     xdata = New IO.MemoryStream(My.Resources.Import_Jewelery_Items_Sample_v2)
             End Select
+            If xdata Is Nothing Then Exit Sub
 
             Dim stream As System.IO.FileStream = _
                     New System.IO.FileStream(SaveFileDialog1.FileName, System.IO.FileMode.Create)
@@ -34,6 +35,10 @@ Public Class frm_import_jewelery_items
 
     End Sub
     Private Sub frm_imports_items_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If Not closebutton.Enabled Then
+            e.Cancel = True
+            Exit Sub
+        End If
         ' Closing from the title bar sets ExitProcess and disposes the form, the same as the Close
         ' button.
         ExitProcess = True
@@ -50,7 +55,7 @@ Public Class frm_import_jewelery_items
     Public Shared Function GetSheetNamesFromExcel(ByVal connectionString As String) As String()
         Try
             Dim dataTable As DataTable = Nothing
-            Dim conn As New OleDbConnection(connectionString)
+            Using conn As New OleDbConnection(connectionString)
             conn.Open()
             dataTable = conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, Nothing)
             If Not dataTable Is Nothing AndAlso dataTable.Rows.Count > 0 Then
@@ -64,6 +69,7 @@ Public Class frm_import_jewelery_items
             Else
                 Return Nothing
             End If
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
@@ -82,7 +88,7 @@ Public Class frm_import_jewelery_items
             ' status.
             Dim connStr As String = String.Format("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & filePath & ";Extended Properties=""Excel 12.0;HDR=YES;""")
             For Each sheetName As String In GetSheetNamesFromExcel(connStr)
-                Dim conn As New OleDbConnection(connStr)
+                Using conn As New OleDbConnection(connStr)
                 ' Sheet names come back with a trailing "$". The query keeps it, but the table
                 ' name drops it, so "Sheet1$" becomes table "Sheet1".
                 Dim dt As New DataTable(sheetName.ToString().Replace("$", String.Empty))
@@ -91,6 +97,7 @@ Public Class frm_import_jewelery_items
                 Dim adapter As New OleDbDataAdapter(query, conn)
                 adapter.Fill(dt)
                 completeDataSet.Tables.Add(dt)
+                End Using
             Next
 
             Return completeDataSet
@@ -349,6 +356,8 @@ nn:
     Dim new_item_amount As Decimal
     Public Sub Import_Jewellery_Master()
         Try
+            Button1.Enabled = False
+            closebutton.Enabled = False
 
             ' One distinct row per product_no, so each product is saved once however many
             ' component rows the sheet holds. The progress bar counts products, not sheet rows.
@@ -379,8 +388,8 @@ nn:
                     ' character, and the first of them is taken as the main row. drs2 holds every
                     ' row of the product, main row included, and is passed on as its component
                     ' rows.
-                    Dim drs As DataRow() = dst_items.Tables(0).Select("product_no='" & sm.Item("product_no") & "' and len(item_name)>1 ")
-                    Dim drs2 As DataRow() = dst_items.Tables(0).Select("product_no='" & sm.Item("product_no") & "'")
+                    Dim drs As DataRow() = dst_items.Tables(0).Select("product_no='" & sm.Item("product_no").ToString().Replace("'", "''") & "' and len(item_name)>1 ")
+                    Dim drs2 As DataRow() = dst_items.Tables(0).Select("product_no='" & sm.Item("product_no").ToString().Replace("'", "''") & "'")
                     If drs.Length > 0 Then
 
                         master_row = drs(0)
@@ -480,7 +489,8 @@ nn:
 
             End Try
         Finally
-
+            Button1.Enabled = True
+            closebutton.Enabled = True
 
             GC.Collect()
         End Try
