@@ -34,6 +34,7 @@ Public Class frm_imports_customer
     End Sub
 
     Dim dst_items As DataTable
+    Private _importing As Boolean = False
     ''' <summary>
     ''' dst_items is reset to Nothing before the import-mode dialog, so a cancelled dialog leaves
     ''' nothing to import. The sheet is read and bound to the grid only when that dialog returns OK.
@@ -245,8 +246,8 @@ Public Class frm_imports_customer
 
     ''' <summary>
     ''' Inserts or updates a subscription keyed by doc_ref, with all seven weekdays set to 1 and an
-    ''' empty address code and delivery time. Errors are caught here and not rethrown, so the
-    ''' caller's loop continues and its transaction still commits.
+    ''' empty address code and delivery time. Errors are rethrown, so the caller's loop stops and
+    ''' its transaction rolls back.
     ''' </summary>
     Sub Update_Subscription(ByVal cmd As SqlCommand, ByVal doc_ref As String, ByVal startdate As String, ByVal todate As String, ByVal txt_cust_code As String, ByVal txt_package_name As String, ByVal nm_duration As Integer, ByVal comment As String)
         Try
@@ -268,6 +269,7 @@ Public Class frm_imports_customer
 
             cmd.CommandType = CommandType.Text
             cmd.CommandText = sql
+            cmd.Parameters.Clear()
             cmd.Parameters.AddWithValue("@doc_ref", doc_ref)
             ' doc_date and from_date both take startdate, formatted with GlobalDatedFromat.
             cmd.Parameters.AddWithValue("@doc_date", Format(CDate(startdate), GlobalDatedFromat))
@@ -288,7 +290,7 @@ Public Class frm_imports_customer
             cmd.Parameters.AddWithValue("@comment", comment)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -297,6 +299,9 @@ Public Class frm_imports_customer
     ''' open.
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        If _importing Then Return
+        _importing = True
+        Try
         Select Case ImportType
             Case _ImportType_.Retail
                 If Import_Item_Master() Then Me.Close()
@@ -309,6 +314,9 @@ Public Class frm_imports_customer
                     LanriDex.CustomerMasterService.ImportFromDataTable(dst_items, Code.Branch_Code, ProgressBar1)
                 End If
         End Select
+        Finally
+            _importing = False
+        End Try
 
     End Sub
 
