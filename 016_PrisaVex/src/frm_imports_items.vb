@@ -80,6 +80,7 @@ Public Class frm_imports_items
 
 	Private Sub closebutton_Click(sender As Object, e As EventArgs) Handles closebutton.Click
 		ExitProcess = True
+		If _cts IsNot Nothing AndAlso Not _cts.IsCancellationRequested Then _cts.Cancel()
 		Me.Dispose()
 	End Sub
 
@@ -210,8 +211,8 @@ SET @out = @code_out;"
             Return mycon.IsNull(cmd.Parameters("@out").Value, en)
         Catch ex As Exception
             Code.MsgBox("GetOrCreateUnitCode: " & ex.Message, MsgBoxStyle.Critical, "GetOrCreateUnitCode", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
-            ' On failure the untrimmed input is returned, and it may be Nothing.
-            Return unitName
+            ' On failure the error is passed on to the caller.
+            Throw
         End Try
     End Function
 
