@@ -21,7 +21,7 @@ Public Class frm_imports_items_laundry
             ' The blank template is the embedded resource, copied byte for byte to the chosen
             ' file.
             Dim ms As New System.IO.MemoryStream(My.Resources.AIT_Laundry_Format)
-            Dim fs As New System.IO.FileStream(SaveFileDialog1.FileName, System.IO.FileMode.OpenOrCreate)
+            Dim fs As New System.IO.FileStream(SaveFileDialog1.FileName, System.IO.FileMode.Create)
             ms.WriteTo(fs)
             ms.Close()
             fs.Close()
