@@ -91,6 +91,9 @@ Public Class frm_imports_supplier
                             ' the sheet. A missing column throws, which rolls back the whole
                             ' import.
                             Dim m_cust_info = Update_Supplier(cmd, mycon.IsNull(row("acc_ref"), ""), mycon.IsNull(row("code"), ""), mycon.IsNull(row("name"), ""), "", "", "", "", mycon.IsNull(row("mobile"), ""), "", "", Default_Currency_Code, "", "", "1", "", "", "", "", "", "", 0, 0, Default_Price_List_code, "", mycon.IsNull(row("vat_ref"), ""), "", "")
+                            If Not m_cust_info.status Then
+                                Throw New Exception("Supplier row could not be saved: " & mycon.IsNull(row("code"), "").ToString())
+                            End If
 
                             ' Update the opening balance (Amount column)
                             Dim dblAmount As Decimal = 0.0
