@@ -25,8 +25,8 @@ Public Class frm_inv_alert
             dt.Load(cmd.ExecuteReader)
             Return dt
         Catch ex As Exception
-            ' On failure this returns Nothing, so the loop in Load_Document throws and its own
-            ' handler shows a second message.
+            ' On failure this returns Nothing, and Load_Document then stops without a second
+            ' message.
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Function
@@ -35,11 +35,12 @@ Public Class frm_inv_alert
 
 
             Dim loc As DataTable = get_inv()
+            If loc Is Nothing Then Exit Sub
             Const types As String = "'ExpiryItem','Stocking','Assembly','Weighed','Specific id','Weighed Assembly'"
      
 
             Dim Str As String = String.Empty
-            Dim Con As SqlConnection = GetConnection(60)
+            Using Con As SqlConnection = GetConnection(60)
             Str = "Select code,name,on_hand,RE_ORD_LEVEL  from sc_mast where isnull(ON_HAND,0) <= isnull(RE_ORD_LEVEL,0) and isnull(RE_ORD_LEVEL,0) <> 0 and stock_type in (" & types & ");"
             Str = "SELECT  SC_MAST.code, SC_MAST.NAME, sum(qty) AS ON_HAND, SC_MAST.RE_ORD_LEVEL  "
             Dim locParams As New List(Of SqlParameter)
@@ -67,6 +68,7 @@ Public Class frm_inv_alert
             da.Fill(dt, "doc")
             DataGridView1.DataSource = dt
             DataGridView1.DataMember = "doc"
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             Exit Sub
