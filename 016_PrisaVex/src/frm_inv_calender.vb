@@ -104,7 +104,7 @@ END
                     ' as latest. The to date plays no part.
                     cmd.Parameters.Add("@prd", SqlDbType.Int).Value = fromDate.Month
                     cmd.Parameters.Add("@yer", SqlDbType.Int).Value = fromDate.Year
-                    cmd.Parameters.Add("@cost_process_id", SqlDbType.Int).Value = 1
+                    cmd.Parameters.Add("@cost_process_id", SqlDbType.Int).Value = If(cmb_cost_process.SelectedValue Is Nothing, 1, Convert.ToInt32(cmb_cost_process.SelectedValue))
 
                     cmd.ExecuteNonQuery()
                 End Using
