@@ -99,7 +99,7 @@ Public Class frm_inv_edit_item_groups
         On Error Resume Next
         Dim tmpdst As DataSet = dst_groups.Copy
         If Not IsNothing(parent) Then
-            Dim tmpdrs() As DataRow = (tmpdst.Tables(0).Select("[PARENT] ='" & parent & "'"))
+            Dim tmpdrs() As DataRow = (tmpdst.Tables(0).Select("[PARENT] ='" & parent.Replace("'", "''") & "'"))
 
 
             For Each dr As DataRow In tmpdrs
@@ -116,7 +116,7 @@ Public Class frm_inv_edit_item_groups
             If IsNothing(s) Then
                 s = "'" & x.Name.Replace("'", "''") & "'"
             Else
-                s = s & ",'" & x.Name.Replace("'", "''") & "'"
+                s = s & "," & get_groups(x)
             End If
         Next
         Return s
@@ -201,11 +201,13 @@ Public Class frm_inv_edit_item_groups
         End Try
     End Sub
     Public Sub Find_Items(Optional ByVal Group_code As String = Nothing)
+        Dim cn As SqlClient.SqlConnection = Nothing
         Try
             If Loaded = False Then Exit Sub
 
 
-            If IsNothing(Connect()) Then Exit Sub
+            cn = Connect()
+            If IsNothing(cn) Then Exit Sub
 
 
             Dim oksql As String
@@ -298,7 +300,7 @@ Public Class frm_inv_edit_item_groups
                 oksql = oksql & " and (isnull(sc_mast.saleable,0) = 1)"
             End If
             oksql = oksql & "order by SC_MAST.code"
-            Dim Cmd As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand(oksql, Me.Connect)
+            Dim Cmd As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand(oksql, cn)
             Cmd.Parameters.AddWithValue("@find", Me.TXTFIND.Text)
             Cmd.Parameters.AddWithValue("@supp_code", txt_supp_code.Text)
             Cmd.Parameters.AddWithValue("@price_code", price_code)
@@ -333,6 +335,8 @@ Public Class frm_inv_edit_item_groups
 
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        Finally
+            If Not IsNothing(cn) Then cn.Dispose()
         End Try
     End Sub
 
@@ -576,6 +580,7 @@ Public Class frm_inv_edit_item_groups
     End Sub
 
     Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Dim prog As frmProgress = Nothing
         Try
             If dst_items Is Nothing OrElse dst_items.Tables.Count = 0 Then
                 MsgBox("There is no selected items to update ", MsgBoxStyle.Critical, "Button2_Click_1", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
@@ -592,7 +597,7 @@ Public Class frm_inv_edit_item_groups
             Dim fp As New frm_inv_multi_apply
             If fp.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
 
-            Dim prog As New frmProgress("Updating items")
+            prog = New frmProgress("Updating items")
             prog.Show(Me)
             prog.SetStatus("Preparing item list...")
             Application.DoEvents()
@@ -690,6 +695,7 @@ JOIN #Codes AS c ON c.code = s.code;", cn)
             MsgBox("Successfully Update Selected Items", MsgBoxStyle.Information, "Button2_Click_1", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
 
         Catch ex As Exception
+            If prog IsNot Nothing AndAlso Not prog.IsDisposed Then prog.Close()
             MsgBox("Button2_Click_1: " & ex.Message, MsgBoxStyle.Critical, "Button2_Click_1", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
