@@ -64,7 +64,7 @@ Public Class frm_invoices
                 FORM.txt_lpo.Text = mycon.IsNull(row.Cells("app_ref").Value, "")
                 FORM.txt_lpo.Enabled = False
                 FORM.txt_cust_code.Text = mycon.IsNull(row.Cells("patient_code").Value, "")
-                FORM.Get_Customer_Info(CStr(row.Cells("patient_code").Value), True)
+                FORM.Get_Customer_Info(CStr(mycon.IsNull(row.Cells("patient_code").Value, "")), True)
                 FORM.ShowDialog()
 
             End If
@@ -81,5 +81,6 @@ Public Class frm_invoices
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
         Payinvoice()
+        Load_invoices()
     End Sub
 End Class
