@@ -136,7 +136,9 @@ ORDER BY closed, yer, prd;
         Get_Sales_Query &= "select  distinct doc_ref AS DOC_REF,doc_date as DOC_DATE,QTY*-1 AS qty,(-1*QTY*PRICE) AS net_amt,cus_supp,CUS_SUPP AS Name,cost as UnitCost ,price as UnitPrice , DOC_TYPE ,trn" & _
             " from sc_tran where item=@item_code and LOCN_CODE=@locn_code" & _
             " and (DOC_DATE BETWEEN ISNULL(CONVERT(datetime, @fromdate), DOC_DATE) " & _
-            "AND ISNULL(CONVERT(datetime, @todate), DOC_DATE)) and DOC_TYPE='PN'  "
+            "AND ISNULL(CONVERT(datetime, @todate), DOC_DATE)) and DOC_TYPE='PN'  " & _
+            " and not exists (select 1 from SO_SO_HEADER where SO_SO_HEADER.DOC_REF = sc_tran.doc_ref)" & _
+            " and not exists (select 1 from SO_IN_HEADER where SO_IN_HEADER.DOC_REF = sc_tran.doc_ref) "
     End Function
 
 
@@ -256,8 +258,7 @@ ORDER BY closed, yer, prd;
             End If
 
 
-            ' When Inventory is chosen, NewMethod returns Get_Inventory_Query alone. The three IF
-            ' lines above and the reserved query are then not part of the batch sent.
+            ' NewMethod returns the batch as built, including the three IF lines above.
             Dim sql As String = NewMethod(cmd.ToString())
             Dim ds As New DataSet()
             Dim summary_dt As New DataTable()
@@ -378,10 +379,6 @@ WHERE   SC_QTY.item_code = @item_code;
     End Sub
 
     Private Function NewMethod(sql As String) As String
-        If rd_inventory.Checked Then
-            sql = Get_Inventory_Query()
-        End If
-
         Return sql
     End Function
 
