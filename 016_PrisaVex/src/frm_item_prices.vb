@@ -172,6 +172,7 @@ Public Class frm_item_prices
 
             Dim cmd As New SqlClient.SqlCommand(sql, cn)
             cmd.CommandType = CommandType.Text
+            Try
             ToolStripProgressBar1.Maximum = DataGridView1.Rows.Count
             ToolStripProgressBar1.Value = 0
             For Each rwo As DataGridViewRow In DataGridView1.Rows
@@ -208,6 +209,13 @@ Public Class frm_item_prices
             Next
             MsgBox("Items Updated", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             ToolStripProgressBar1.Value = 0
+            Catch ex As Exception
+                MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                ToolStripProgressBar1.Value = 0
+            Finally
+                cmd.Dispose()
+                cn.Dispose()
+            End Try
         End If
     End Sub
 
@@ -350,10 +358,11 @@ Public Class frm_item_prices
                 Dim newp() As String
 
 
-                ' Each line must hold a barcode, a tab, then a price. newp(1) fails on a line with
-                ' no tab.
+                ' Each line must hold a barcode, a tab, then a price. A line with no tab or no
+                ' valid price is skipped.
                 newp = lne.Split(vbTab)
                 Dim barcode As String = newp(0)
+                Dim new_price As Decimal
 
 
 
@@ -368,7 +377,7 @@ Public Class frm_item_prices
 
                 ' A barcode not found in the selected list is skipped without notice. When it
                 ' matches several rows, only the first is used.
-                If dt_temp.Rows.Count > 0 Then
+                If dt_temp.Rows.Count > 0 AndAlso newp.Length > 1 AndAlso Decimal.TryParse(newp(1), new_price) Then
 
                     'skip the item if the code and unit are already listed
                     Dim row_temp As DataRow = dt_temp.Rows(0)
@@ -385,9 +394,8 @@ Public Class frm_item_prices
                         newrow("factor") = row_temp("factor")
                         newrow("unit") = row_temp("unit")
                         newrow("old_price") = row_temp("CUR_PRICE")
-                        ' The pasted price text is converted to the column's decimal type, and
-                        ' text that is not a number throws here.
-                        newrow("new_price") = newp(1)
+                        ' The pasted price text was already parsed as a decimal above.
+                        newrow("new_price") = new_price
                         newrow("buy_price") = row_temp("buy_price")
                         newrow("avg_cost") = row_temp("avg_cost")
 
