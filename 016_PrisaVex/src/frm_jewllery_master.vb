@@ -48,14 +48,15 @@ Public Class frm_jewllery_master
                 Dim tn2 As TreeNode
                 tn2 = TreeView1.Nodes.Add(drx.Item("stock_code"), drx.Item("stock_name"))
                 tn2.Tag = drx
-                ' The root's Name is replaced by stock_name because the loop below looks roots up
-                ' by name. If two roots share a name, both lookups return the first one.
+                ' The root's Name is replaced by stock_name. The loop below walks the root nodes
+                ' themselves, so roots that share a name each keep their own children.
                 tn2.Name = drx.Item("stock_name")
             Next
-            ' Children are attached only after every root exists, so each name lookup can find its
-            ' node.
-            For Each dr As DataRow In parent_group
-                addchild(CInt(dr.Item("stock_code")), TreeView1.Nodes.Item(dr.Item("stock_name")))
+            ' Children are attached only after every root exists, and each root node is passed
+            ' directly.
+            For Each rootNode As TreeNode In TreeView1.Nodes
+                Dim dr As DataRow = CType(rootNode.Tag, DataRow)
+                addchild(CInt(dr.Item("stock_code")), rootNode)
             Next
         Catch ex As Exception
         End Try
@@ -215,9 +216,8 @@ Public Class frm_jewllery_master
                 Dim pop_group As New pop_jewelery_details_edit
                 pop_group.parent_group_code = TreeView1.SelectedNode.Tag.Item("stock_code")
                 If pop_group.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                    ' A code of 0 or an unused code makes Add_Group insert with the next id. The
-                    ' typed code is not stored.
-                    Add_Group(CInt(IsNull(pop_group.txt_code.Text, 0)), pop_group.txt_group_name.Text, TreeView1.SelectedNode.Tag.Item("stock_code"))
+                    ' A code of 0 makes Add_Group insert with the next id, so a typed code is never used.
+                    Add_Group(0, pop_group.txt_group_name.Text, TreeView1.SelectedNode.Tag.Item("stock_code"))
                     filldata()
                 End If
             End If
