@@ -88,10 +88,6 @@ Public Class frm_kids_status
                         ' A null Width falls back to 50 and a null SortID to display position 0.
                         DataGridView1.Columns(dr_("name").ToString).Width = mycon.IsNull(dr_("Width"), 50)
                         DataGridView1.Columns(dr_("name").ToString).DisplayIndex = mycon.IsNull(dr_("SortID"), 0)
-                    Else
-                        DataGridView1.Columns(dr_("name").ToString).Visible = True
-                        DataGridView1.Columns(dr_("name").ToString).Width = 60
-                        DataGridView1.Columns(dr_("name").ToString).DisplayIndex = 0
                     End If
                 Next
             Else
