@@ -130,7 +130,7 @@ Public Class frm_lab_job_list
             cn.Dispose()
             cmd_.Dispose()
         Catch ex As Exception
-
+            Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
     ''' <summary>
@@ -337,7 +337,7 @@ Public Class frm_lab_job_list
                 btn_close.BackColor = Color.White
                 btn_delete_job.Enabled = True
             End If
-            If dg_history.CurrentRow.Cells("status").Value = "D" Then
+            If Convert.ToString(dg_history.CurrentRow.Cells("status").Value) = "D" Then
                 ' This changes only the bound table for display, not the database.
                 dg_history.CurrentRow.Cells("status_name").Value = "Deleted"
                 btn_close.Enabled = False
@@ -390,7 +390,7 @@ Public Class frm_lab_job_list
         If IsNothing(dg_history.CurrentRow) = False Then
             ' Deletion details are shown only for a deleted row, and only when its status_name
             ' cell is clicked.
-            If dg_history.CurrentRow.Cells("status").Value = "D" Then
+            If Convert.ToString(dg_history.CurrentRow.Cells("status").Value) = "D" Then
                 If e.ColumnIndex = dg_history.Columns("status_name").Index Then
                     Dim msg_ As String = "This Operation Deleted By :" & dg_history.CurrentRow.Cells("delete_user").Value
                     msg_ &= vbCrLf & " On :" & dg_history.CurrentRow.Cells("delete_time").Value
