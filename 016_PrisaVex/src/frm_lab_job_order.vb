@@ -13,6 +13,7 @@ Public Class frm_lab_job_order
         txt_descr.Text = ""
         txt_file_no.Text = ""
         txt_patient_name.Text = ""
+        txt_job_ref.Text = ""
         cmb_employee.SelectedValue = DBNull.Value
         ' If no delete right is found, the default 0 disables the button.
         btn_delete.Enabled = mycon.IsNull(GetRights("delete_laborator_order", False), 0)
