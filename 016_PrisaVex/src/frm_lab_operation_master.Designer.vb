@@ -41,6 +41,7 @@ Partial Class frm_lab_operation_master
         'TreeView1
         '
         Me.TreeView1.AllowDrop = True
+        Me.TreeView1.ContextMenuStrip = Me.ContextMenuStrip1
         Me.TreeView1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TreeView1.HideSelection = False
         Me.TreeView1.Location = New System.Drawing.Point(0, 0)
