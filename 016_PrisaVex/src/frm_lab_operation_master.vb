@@ -56,7 +56,7 @@ Public Class frm_lab_operation_master
 
             Next
         Catch ex As Exception
-
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
 
     End Function
@@ -79,6 +79,7 @@ Public Class frm_lab_operation_master
                 Next
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
 
 
