@@ -126,14 +126,16 @@ Public Class frm_lab_operation_status_master
             If Code.MsgBox("Are you sure , want to delete selected status?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) Then
 
 
-                Dim MyConnection As SqlConnection = GetConnection(60)
+                Using MyConnection As SqlConnection = GetConnection(60)
                 Dim sqlstr As String = "delete from lab_operation_status_master where status_id=@status_id ;"
-                Dim MyCommand As New SqlCommand(sqlstr, MyConnection)
+                Using MyCommand As New SqlCommand(sqlstr, MyConnection)
                 ' The code box is read-only, so the id deleted is only ever one set by Clear or a
                 ' double-click.
                 MyCommand.Parameters.AddWithValue("@status_id", txt_code.Text)
 
                 MyCommand.ExecuteNonQuery()
+                End Using
+                End Using
 
                 Clear()
                 load_lab_operation_master()
