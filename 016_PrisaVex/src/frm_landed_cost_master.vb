@@ -30,6 +30,8 @@ Public Class frm_landed_cost_master
             Dim dset As New DataSet
             Dim SDA1 As New SqlClient.SqlDataAdapter(cmd1)
             SDA1.Fill(dset)
+            sqlconn1.Close()
+            sqlconn1.Dispose()
             For Each ROW As DataTable In dset.Tables
                 dset.Tables(0).Merge(ROW, True)
             Next
@@ -61,6 +63,7 @@ Public Class frm_landed_cost_master
 
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return True
         End Try
     End Function
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
