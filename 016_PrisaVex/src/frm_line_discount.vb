@@ -103,8 +103,9 @@ Public Class frm_line_discount
   End Sub
 
   Public Function check_values() As Boolean
-    ' The minimum-price checks run first, on the raw text, before the clamping below changes any
-    ' box.
+    ' A non-numeric price becomes 0 first. The minimum-price checks then run before the clamping
+    ' below changes any other box.
+    If Not IsNumeric(txt_item_price.Text) Then txt_item_price.Text = 0
     If CDec(mycon.IsNull(txt_item_price.Text, 0)) < CDec(mycon.IsNull(txt_disc_permit_item.Text, 0)) Then
       Code.MsgBox("Can not sell item less than item price permited!", , , MsgBoxStyle.Exclamation)
       Return False
@@ -115,11 +116,10 @@ Public Class frm_line_discount
       Code.MsgBox("Can not give discount more than permited!", , , MsgBoxStyle.Exclamation)
       Return False
     End If
-        If CDbl(txt_disc_amt.Text) > 100 Then txt_disc_amt.Text = 100
+        If CDbl(txt_disc_amt.Text) > CDbl(txt_item_price.Text) Then txt_disc_amt.Text = txt_item_price.Text
         If CDbl(txt_disc_amt.Text) < 0 Then txt_disc_amt.Text = 0
         If CDbl(txt_disc_perc.Text) > 100 Then txt_disc_perc.Text = 100
         If CDbl(txt_disc_perc.Text) < 0 Then txt_disc_perc.Text = 0
-        If Not IsNumeric(txt_item_price.Text) Then txt_item_price.Text = 0
         ' A negative price restores the loaded current price and rejects the dialog.
         If CDbl(txt_item_price.Text) < 0 Then
             Code.MsgBox("Can not sell item less than zero price!", , , MsgBoxStyle.Exclamation)
@@ -201,7 +201,7 @@ Public Class frm_line_discount
         txt_item_price.Text = txt_current_price.Text
       End If
       If Not IsNumeric(txt_disc_amt.Text) Then txt_disc_amt.Text = 0
-            If CDbl(txt_disc_amt.Text) > 100 Then txt_disc_amt.Text = 100
+            If CDbl(txt_disc_amt.Text) > CDbl(txt_item_price.Text) Then txt_disc_amt.Text = txt_item_price.Text
             If CDbl(txt_disc_amt.Text) < 0 Then txt_disc_amt.Text = 0
             If CDec(mycon.IsNull(txt_item_price.Text, 0)) > 0 Then
         ' For example, amount 25 on price 200 gives 12.50. The "00.00" format pads to two integer
