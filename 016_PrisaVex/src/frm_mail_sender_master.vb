@@ -11,6 +11,7 @@ Public Class frm_mail_sender_master
         SMTPAutoTLS.Checked = False
         SMTPSecure.Checked = False
         chk_send_shift.Checked = False
+        btn_mail_signature.Tag = ""
     End Sub
     Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
         Clear()
