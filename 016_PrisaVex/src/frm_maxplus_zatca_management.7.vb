@@ -146,7 +146,7 @@ Partial Public Class frm_maxplus_zatca_management
 
         Dim parsed As Date
         ' Text that does not parse as a date gives Nothing instead of an exception.
-        If Date.TryParse(Convert.ToString(value, Globalization.CultureInfo.InvariantCulture), parsed) Then Return parsed
+        If Date.TryParse(Convert.ToString(value, Globalization.CultureInfo.InvariantCulture), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, parsed) Then Return parsed
         Return Nothing
     End Function
 
