@@ -373,7 +373,7 @@ Partial Public Class frm_maxplus_zatca_settings
             .Otp = otpValue,
             .EgsUnitUuid = egsUnitUuid,
             .EgsSerialNumber = egsSerialNumber,
-            .OnboardingCommonName = deviceName,
+            .OnboardingCommonName = onboardingCommonName,
             .OnboardingEmail = onboardingEmail,
             .OnboardingInvoiceType = onboardingInvoiceType,
             .RegisteredAddress = "",
