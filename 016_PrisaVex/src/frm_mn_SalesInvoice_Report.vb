@@ -242,7 +242,7 @@ Public Class frm_mn_SalesInvoice_Report
 
     Private Sub btn_summary_Click(sender As Object, e As EventArgs) Handles btn_summary.Click
         Dim myds As DataSet = get_dataset(sender)
-
+        If myds Is Nothing Then Exit Sub
         Print_HTML_Report(myds)
     End Sub
 
