@@ -35,7 +35,7 @@ Public Class frm_mn_agent_master
             con.Dispose()
             cmd.Dispose()
         Catch ex As Exception
-
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
         End Try
     End Sub
     Sub load_price_list(ByVal agent_id As String)
@@ -63,7 +63,7 @@ Public Class frm_mn_agent_master
             cmd.Dispose()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -227,11 +227,13 @@ Public Class frm_mn_agent_master
     Private Sub DeleteBtn_Click(sender As Object, e As EventArgs) Handles DeleteBtn.Click
         Try
             If MsgBox("Are you sure , want to delete selected agent?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation) Then
-                Dim con As SqlConnection = GetConnection(60)
-                Dim sql As String = "delete from mp_agent_master where id=@id ;"
-                Dim cmd As New SqlCommand(sql, con)
-                cmd.Parameters.AddWithValue("@id", txt_code.Text)
-                cmd.ExecuteNonQuery()
+                Using con As SqlConnection = GetConnection(60)
+                    Dim sql As String = "delete from mp_agent_master where id=@id ;"
+                    Using cmd As New SqlCommand(sql, con)
+                        cmd.Parameters.AddWithValue("@id", txt_code.Text)
+                        cmd.ExecuteNonQuery()
+                    End Using
+                End Using
                 Clear()
                 load_agent()
             End If
