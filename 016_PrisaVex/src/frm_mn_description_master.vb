@@ -37,6 +37,7 @@ Public Class frm_mn_description_master
             cmd.Parameters.AddWithValue("@name", txt_name.Text)
 
             cmd.ExecuteNonQuery()
+            con.Dispose()
 
             ' Clearing before reloading returns the form to new-entry state, so another Save adds
             ' a new row.
@@ -68,7 +69,7 @@ Public Class frm_mn_description_master
             con.Dispose()
             cmd_select.Dispose()
         Catch ex As Exception
-
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -82,6 +83,7 @@ Public Class frm_mn_description_master
                 Dim cmd As SqlCommand = New SqlCommand(sql, con)
                 cmd.Parameters.AddWithValue("@id", txt_code.Text)
                 cmd.ExecuteNonQuery()
+                con.Dispose()
                 Clear()
                 load_description()
             End If
