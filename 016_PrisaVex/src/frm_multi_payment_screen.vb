@@ -212,7 +212,7 @@ ORDER BY name;"
 
     Private Sub num_deduct_perc_ValueChanged(sender As Object, e As EventArgs) Handles num_deduct_perc.ValueChanged
         ' The focus check stops the reset from running when the value changes from code.
-        If num_deduct_perc.Focused = True Then
+        If num_deduct_perc.ContainsFocus = True Then
             txt_deduct_amt.Text = 0
         End If
         Calculate_Total_paid()
