@@ -79,7 +79,7 @@ Public Class frm_multieditgroups
         Try
             ' ItemCheck fires before the state changes. CheckedItems still holds the old state, so
             ' the new one comes from e.NewValue.
-            Dim hasSelection As Boolean = CheckedListBox1.CheckedItems.Count > 0 OrElse e.NewValue = CheckState.Checked
+            Dim hasSelection As Boolean = e.NewValue = CheckState.Checked OrElse CheckedListBox1.CheckedItems.Count > If(e.CurrentValue = CheckState.Checked, 1, 0)
             If Not hasSelection Then
                 Return
             End If
