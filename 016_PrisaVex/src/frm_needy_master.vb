@@ -91,6 +91,9 @@ Public Class frm_needy_master
             da.Dispose()
             If cpr_no = "" Then
                 txt_doc_ref.Text = doc_ref
+            ElseIf dst_data.Tables(0).Rows.Count > 0 Then
+                doc_ref = mycon.IsNull(dst_data.Tables(0).Rows(0).Item("doc_ref"), "")
+                txt_doc_ref.Text = doc_ref
             End If
             ' When no row is found the fields are left as they are, so callers clear the form
             ' first.
@@ -790,6 +793,10 @@ FROM            ass_request_needy_master INNER JOIN
         On Error Resume Next
         Dim doc = DocumentPath() + ListBox1.SelectedItem
         File.Delete(doc)
+        If Err.Number <> 0 Then
+            Code.MsgBox(Err.Description, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Exit Sub
+        End If
         ListBox1.Items.RemoveAt(ListBox1.SelectedIndex)
     End Sub
 
