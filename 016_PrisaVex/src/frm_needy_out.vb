@@ -284,9 +284,9 @@ Find_Again:
                             ' parameter, not the bank itself. The bank account goes into
                             ' acc_pdc_master as bank_acc_ref.
                             sql_str += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @amt*-1, 0, @amt, '" + pdc_Acc_Ref + "')"
-                            ' Takes the highest tran_id in the whole table right after the pdc
+                            ' Takes the highest tran_id of this tran_ref right after the pdc
                             ' credit row is inserted, to link the pdc record to that ledger row.
-                            sql_str += "declare @acc_tran_id int ;set @acc_tran_id = (select max(tran_id) from acc_trans_master);"
+                            sql_str += "declare @acc_tran_id int ;set @acc_tran_id = (select max(tran_id) from acc_trans_master where tran_ref=@tran_ref);"
                             sql_str = sql_str + "insert into  acc_pdc_master  " +
                              "(pdc_tran_type,pdc_tran_ref,pdc_mode,pdc_acc_ref, acc_tran_id, acc_tran_ref, tran_date, bank_ref, bank_acc_ref, cheque_date, " +
                              "from_doc_ref, from_doc_type, cheque_ref) values ('CUST',@reference,'" + cmb_type.Text + "','" + pdc_Acc_Ref + "',@acc_tran_id,@tran_ref,@tran_date,'" & cmb_source.SelectedItem("bank_ref") & "','" & cmb_source.SelectedValue & "','" & Format(dt_cheque_date.Value, Code.GlobalDatedFromat) & "',@doc_ref,'" & Doc_Type & "',@cheque_ref);"
@@ -332,10 +332,10 @@ Find_Again:
                 End If
             Catch ex As Exception
                 Try
-                    sql_tran.Rollback()
+                    If Not IsNothing(sql_tran.Connection) Then sql_tran.Rollback()
                     Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 Catch ex2 As Exception
-                    sql_tran.Rollback()
+                    Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                     Code.MsgBox(ex2.Message, , , MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 End Try
             End Try
@@ -411,7 +411,7 @@ Find_Again:
             If dst.Tables(0).Rows.Count > 0 Then
                 Dim dr = dst.Tables(0).Rows(0)
                 txt_doc_ref.Text = dr("doc_ref")
-                txt_amt.Text = mycon.IsNull(dr("amt_without_vat"), 0)
+                txt_amt.Text = If(CInt(mycon.IsNull(dr("vat_mode"), 0)) = 1, mycon.IsNull(dr("amt"), 0), mycon.IsNull(dr("amt_without_vat"), 0))
                 cmb_vat_mode.SelectedIndex = CInt(mycon.IsNull(dr("vat_mode"), 0))
                 txt_vat_amt.Text = mycon.IsNull(dr("vat_amt"), 0)
                 txt_net_price.Text = (dr("amt"))
@@ -544,7 +544,7 @@ Find_Again:
                 Else
                     txt_vat_amt.Text = 0
                 End If
-                txt_net_price.Text = Code.Currency(CDec(txt_amt.Text), False)
+                txt_net_price.Text = Code.Currency(If(IsNumeric(txt_amt.Text), CDec(txt_amt.Text), 0D), False)
             Case 2
                 lbl_vat_rate.Text = VAT_Perc & " % VAT"
                 If IsNumeric(txt_amt.Text) Then
@@ -558,7 +558,7 @@ Find_Again:
                 Else
                     txt_vat_amt.Text = 0
                 End If
-                txt_net_price.Text = Code.Currency(CDbl(txt_amt.Text) + CDec(txt_vat_amt.Text), False)
+                txt_net_price.Text = Code.Currency(If(IsNumeric(txt_amt.Text), CDbl(txt_amt.Text), 0.0) + CDec(txt_vat_amt.Text), False)
         End Select
     End Sub
 
