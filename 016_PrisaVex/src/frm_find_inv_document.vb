@@ -34,11 +34,11 @@ Public Class frm_find_inv_document
             Dim Con As SqlClient.SqlConnection = Code.GetConnection(60)
 
             Dim SqlCmd As SqlClient.SqlCommand
-            ' SA documents come from SC_TRHD; ST and CINV documents come from SC_STHD.
+            ' SA documents come from SC_TRHD; ST, CINV and OINV documents come from SC_STHD.
             Select Case doc_type
                 Case "SA"
                     strsql = "select doc_ref,doc_date,status from SC_TRHD where (doc_type= @doc_type) and  (status = @status) and (( doc_ref like '%' + @find + '%' )or (doc_date like '%' + @find + '%'))"
-                Case "ST", "CINV"
+                Case "ST", "CINV", "OINV"
                     strsql = "select doc_ref,doc_date,status from SC_STHD where (doc_type= @doc_type) and  (status = @status) and (( doc_ref like '%' + @find + '%' ) or (doc_date like '%' + @find + '%'))"
 
             End Select

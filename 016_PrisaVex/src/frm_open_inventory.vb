@@ -297,7 +297,7 @@ Public Class frm_open_inventory
                     SqlClient.SqlConnection.ClearAllPools()
                     connection.Close()
                     connection.Dispose()
-                    command.Dispose()
+                    If Not IsNothing(command) Then command.Dispose()
                     ' New_qty becomes the number of serials entered. For example, five serial
                     ' lines give a quantity of 5, whatever was typed before.
                     row.Cells("New_qty").Value = u.dg_multi.Rows.Count
@@ -316,6 +316,10 @@ Public Class frm_open_inventory
     End Sub
 
 
+    Private Function FilterValue(ByVal v As Object) As String
+        Return Convert.ToString(v).Replace("'", "''")
+    End Function
+
     Private Sub DataGridView1_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
         If e.RowIndex < 0 Then GoTo 1
         Dim column As Boolean = False
@@ -328,14 +332,14 @@ Public Class frm_open_inventory
 
             ' Rows in dst_temp are keyed by code plus unit. Editing New_qty in the search grid
             ' drops any earlier row with that key and adds a fresh copy, so the last edit wins.
-            Dim x = DirectCast(dst_temp.Tables(0).Select("code='" & row.Cells("code").Value & "' and unit='" & row.Cells("unit").Value & "'").Clone, DataRow())
+            Dim x = DirectCast(dst_temp.Tables(0).Select("code='" & FilterValue(row.Cells("code").Value) & "' and IsNull(unit,'')='" & FilterValue(row.Cells("unit").Value) & "'").Clone, DataRow())
             If x.Length > 0 Then
                 For Each oldRow As DataRow In x
                     dst_temp.Tables(0).Rows.Remove(oldRow)
                 Next
             End If
             Dim row1 As DataRow
-            Dim res As DataRow() = DirectCast(DSET.Tables(0).Select("code='" & row.Cells("code").Value & "' and unit='" & row.Cells("unit").Value & "'").Clone, DataRow())
+            Dim res As DataRow() = DirectCast(DSET.Tables(0).Select("code='" & FilterValue(row.Cells("code").Value) & "' and IsNull(unit,'')='" & FilterValue(row.Cells("unit").Value) & "'").Clone, DataRow())
             If res.Length > 0 Then
                 row1 = dst_temp.Tables(0).Rows.Add
                 For g As Integer = 0 To res(0).Table.Columns.Count - 1
@@ -513,7 +517,7 @@ Public Class frm_open_inventory
             ' Disposing the uncommitted transaction rolls back the header, the deleted lines and
             ' the new lines together.
             Try
-                myTrans.Dispose()
+                If Not IsNothing(myTrans) Then myTrans.Dispose()
                 Code.MsgBox(ex.Message, , , MsgBoxStyle.Exclamation)
                 System.GC.Collect()
 
@@ -617,9 +621,10 @@ Public Class frm_open_inventory
             Dim dt As New DataTable
             Dim c As New SqlClient.SqlCommand("", Connect)
 
-            ' Each line is expected as code, qty and cost separated by tabs. Fewer than three
-            ' fields makes items(1) or items(2) out of range.
+            ' Each line is expected as code, qty and cost separated by tabs. Lines with fewer
+            ' than three fields are skipped.
             For Each line As String In u.RichTextBox1.Lines
+                If line.Split(vbTab).Length < 3 Then Continue For
                 Dim sql = "SELECT DISTINCT  SC_MAST.Stock_type, SC_MAST.code, SC_MAST.NAME,SO_sALES_DETAIL.barcode,SO_sALES_DETAIL.buy_price, " & _
                       "(SELECT        ISNULL(sum(QTY), 0) AS Expr1  " & _
                            "  FROM            SC_QTY  " & _
@@ -668,6 +673,7 @@ Public Class frm_open_inventory
 
             ' Same as the item code bulk add, but each line is matched by barcode.
             For Each line As String In u.RichTextBox1.Lines
+                If line.Split(vbTab).Length < 3 Then Continue For
                 Dim sql = "SELECT DISTINCT  SC_MAST.Stock_type, SC_MAST.code, SC_MAST.NAME,SO_sALES_DETAIL.barcode,SO_sALES_DETAIL.buy_price, " & _
                       "(SELECT        ISNULL(sum(QTY), 0) AS Expr1  " & _
                            "  FROM            SC_QTY  " & _
@@ -765,7 +771,7 @@ Public Class frm_open_inventory
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         Dim frm As New frm_find_inv_document
-        frm.doc_type = "CINV"
+        frm.doc_type = Doc_Type
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
             Load_Document(frm.DataGridView1.SelectedRows(0).Cells("doc_ref").Value)
         End If
