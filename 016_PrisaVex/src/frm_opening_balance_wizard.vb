@@ -202,7 +202,6 @@ Public Class frm_opening_balance_wizard
         Dim issues As List(Of BalanceSheetDiagnosticIssue) = repairService.DiagnoseForOpen(FiscalYearId)
         _dgvDiagnostics.DataSource = BalanceSheetRepairService.ToDataTable(issues)
         ' Only blank boxes are prefilled, so values the user typed survive revisiting this step.
-        If _year IsNot Nothing AndAlso String.IsNullOrWhiteSpace(_txtConfirmation.Text) Then _txtConfirmation.Text = _year.YearCode
         If _txtAdjustmentAccount IsNot Nothing AndAlso String.IsNullOrWhiteSpace(_txtAdjustmentAccount.Text) Then _txtAdjustmentAccount.Text = Me.Repository.LoadSuspenseAccount()
     End Sub
 
