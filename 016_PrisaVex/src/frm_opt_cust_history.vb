@@ -94,32 +94,38 @@ Public Class frm_opt_cust_history
     End Sub
 
     Private Sub DataGridView1_SelectionChanged(sender As Object, e As EventArgs) Handles DataGridView1.SelectionChanged
-        ' CurrentRow is Nothing when the customer has no jobs, and the panels then keep their old
-        ' values.
+        ' CurrentRow is Nothing when the customer has no jobs, and the panels are then cleared.
         If Not IsNothing(DataGridView1.CurrentRow) Then
 
 
             Dim row As DataGridViewRow = DataGridView1.CurrentRow
-            left_add.Text = row.Cells("add_l").Value
-            left_axis.Text = row.Cells("axis_l").Value
-            left_cyl.Text = row.Cells("cyl_l").Value
-            left_dia.Text = row.Cells("dia_l").Value
-            left_far_pd.Text = row.Cells("far_pd_l").Value
-            left_near_pd.Text = row.Cells("near_pd_l").Value
-            left_sphere.Text = row.Cells("spher_l").Value
+            left_add.Text = mycon.IsNull(row.Cells("add_l").Value, "")
+            left_axis.Text = mycon.IsNull(row.Cells("axis_l").Value, "")
+            left_cyl.Text = mycon.IsNull(row.Cells("cyl_l").Value, "")
+            left_dia.Text = mycon.IsNull(row.Cells("dia_l").Value, "")
+            left_far_pd.Text = mycon.IsNull(row.Cells("far_pd_l").Value, "")
+            left_near_pd.Text = mycon.IsNull(row.Cells("near_pd_l").Value, "")
+            left_sphere.Text = mycon.IsNull(row.Cells("spher_l").Value, "")
             txt_item_l_name.Text = mycon.IsNull(row.Cells("left_item_name").Value, "")
             txt_item_left.Text = mycon.IsNull(row.Cells("lens_type_l_item_code").Value, "")
 
-            right_add.Text = row.Cells("add_r").Value
-            right_axis.Text = row.Cells("axis_r").Value
-            right_cyl.Text = row.Cells("cyl_r").Value
-            right_dia.Text = row.Cells("dia_r").Value
-            right_far_pd.Text = row.Cells("far_pd_r").Value
-            right_newr_pd.Text = row.Cells("near_pd_r").Value
-            right_sphere.Text = row.Cells("spher_r").Value
+            right_add.Text = mycon.IsNull(row.Cells("add_r").Value, "")
+            right_axis.Text = mycon.IsNull(row.Cells("axis_r").Value, "")
+            right_cyl.Text = mycon.IsNull(row.Cells("cyl_r").Value, "")
+            right_dia.Text = mycon.IsNull(row.Cells("dia_r").Value, "")
+            right_far_pd.Text = mycon.IsNull(row.Cells("far_pd_r").Value, "")
+            right_newr_pd.Text = mycon.IsNull(row.Cells("near_pd_r").Value, "")
+            right_sphere.Text = mycon.IsNull(row.Cells("spher_r").Value, "")
             txt_item_r_name.Text = mycon.IsNull(row.Cells("right_item_name").Value, "")
             txt_item_right.Text = mycon.IsNull(row.Cells("lens_type_r_item_code").Value, "")
 
+        Else
+            For Each ctrl As Control In pnl_left.Controls
+                If TypeOf ctrl Is TextBox Then ctrl.Text = ""
+            Next
+            For Each ctrl As Control In pnl_right.Controls
+                If TypeOf ctrl Is TextBox Then ctrl.Text = ""
+            Next
         End If
     End Sub
 
@@ -212,11 +218,13 @@ Public Class frm_opt_cust_history
     Private Sub btn_save_Click(sender As Object, e As EventArgs) Handles btn_save.Click
         Try
 
-            Dim f As New frm_job
-            f.Show()
             ' With no row selected, CurrentRow is Nothing, and the exception is caught and its
             ' message shown.
-            f.Find_Document(DataGridView1.CurrentRow.Cells("doc_ref").Value, DataGridView1.CurrentRow.Cells("branch_code").Value)
+            Dim sel_doc_ref = DataGridView1.CurrentRow.Cells("doc_ref").Value
+            Dim sel_branch_code = DataGridView1.CurrentRow.Cells("branch_code").Value
+            Dim f As New frm_job
+            f.Show()
+            f.Find_Document(sel_doc_ref, sel_branch_code)
 
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
