@@ -240,15 +240,15 @@ Public Class frm_package_item_tran_laundry
     End Sub
     Sub Load_items()
         Try
-            ' Selection always resets to the first group. With no groups this throws, and the
+            ' With no selection the first group is selected. With no groups this throws, and the
             ' Catch reports it.
-            ListBox1.SelectedItem = ListBox1.Items(0)
+            If ListBox1.SelectedIndex < 0 Then ListBox1.SelectedItem = ListBox1.Items(0)
             Dim row As DataRow = ListBox1.SelectedItem
             flo_items.Controls.Clear()
             If Not IsNothing(dst_item) Then
                 If dst_item.Tables.Count > 0 Then
                     If dst_item.Tables(0).Rows.Count > 0 Then
-                        For Each R As DataRow In dst_item.Tables(0).Rows
+                        For Each R As DataRow In dst_item.Tables(0).Select("parent_package_id = '" & row("package_id") & "'")
                             Dim btn As New Button
                             btn.Font = New Font("Arial", 10)
                             ' Every button takes the colours of the selected group row.
@@ -384,7 +384,7 @@ Public Class frm_package_item_tran_laundry
         For Each vl As Windows.Forms.Button In flo_items.Controls
             ' Add All stops once the grid would exceed the package level. With level 3 and one row
             ' already chosen, two more are added. With level "0", nothing is added.
-            If (DataGridView1.Rows.Count + 1) > CInt(lbl_package_level.Text) Then Exit Sub
+            If (DataGridView1.Rows.Count + 1) > CInt(lbl_package_level.Text) Then Exit For
             Dim row As DataRow = CType(vl.Tag, DataRow)
             Dim r As DataRow = dst_selection.Tables(1).Rows.Add()
             r("Unit_Price") = row("item_Price")
@@ -396,8 +396,13 @@ Public Class frm_package_item_tran_laundry
             r("sales_rep") = Sales_Man_Id
             r("rep_perc") = rep_perc
             r("sales_man") = Sales_Man_Name
+            r("cost") = row("avg_cost")
+            r("package_group_name") = ListBox1.SelectedItem("package_name")
+            r("change_qty") = ListBox1.SelectedItem("allow_change_qty")
             dst_selection.AcceptChanges()
         Next
+        Update_unit_Price()
+        Refresh_Qty()
     End Sub
 
     Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
@@ -570,8 +575,9 @@ Public Class frm_package_item_tran_laundry
 
             ' Items found by search are added with qty 1 under group "General" and keep qty
             ' editable.
-            Dim r As DataRow = dst_selection.Tables(1).Rows.Add()
             Dim row As DataRow = Get_Barcode_Details(CType(fr.DataGridView1.SelectedRows(0).Cells("bar_code").Value, String))
+            If IsNothing(row) Then Exit Sub
+            Dim r As DataRow = dst_selection.Tables(1).Rows.Add()
             r("Unit_Price") = row("unit_price")
             r("unit_name") = row("NAME")
             r("qty") = 1
