@@ -297,6 +297,7 @@ Public Class frm_packing_print_preview
                         page_settings.PrinterSettings.PrinterName = printDig.PrinterSettings.PrinterName
 
 
+                        Dim failed_rows As Integer = 0
                         For Each row As DataGridViewRow In dg_selected.Rows
 
                             ProgressBar1.Value += 1
@@ -308,11 +309,10 @@ Public Class frm_packing_print_preview
                                 If IsNull(row.Cells("google_map_address").Value, "") <> "" Then
                                     Try
 
-                                        ' No separator is added between the folder and the mobile
-                                        ' number. StartupPath "C:\App" and mobile "0500" give
-                                        ' "C:\App0500.jpg". Rows that share a mobile number write
+                                        ' The image is named after the mobile number inside the
+                                        ' application folder. Rows that share a mobile number write
                                         ' to the same file.
-                                        path_img = Application.StartupPath & row.Cells("MOBILE").Value & ".jpg"
+                                        path_img = IO.Path.Combine(Application.StartupPath, row.Cells("MOBILE").Value & ".jpg")
 
                                         Dim qrOptions As ZXing.QrCode.QrCodeEncodingOptions = New ZXing.QrCode.QrCodeEncodingOptions()
                                         With qrOptions
@@ -357,10 +357,11 @@ Public Class frm_packing_print_preview
                                 ' Task.Delay keeps the UI responsive between pages.
                                 Await Wait(2000)
                             Catch ex As Exception
+                                failed_rows += 1
                                 RichTextBox1.AppendText(ex.Message)
                             End Try
                         Next
-                        Code.MsgBox("Finished Printing", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                        Code.MsgBox(If(failed_rows = 0, "Finished Printing", "Finished Printing, " & failed_rows & " sticker(s) not printed"), Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                     End If
                 Case _Report_Type.FullDetailsSticker
                     Dim dt = DirectCast(DataGridView1.DataSource, System.Data.DataView).ToTable()
@@ -387,7 +388,7 @@ Public Class frm_packing_print_preview
                         For Each row As DataRow In dt.Rows
                             ProgressBar1.Value += 1
 
-                            Dim path_img = Application.StartupPath & row("MOBILE") & ".jpg"
+                            Dim path_img = IO.Path.Combine(Application.StartupPath, row("MOBILE") & ".jpg")
 
                             Dim qrOptions As ZXing.QrCode.QrCodeEncodingOptions = New ZXing.QrCode.QrCodeEncodingOptions()
                             With qrOptions
@@ -400,7 +401,9 @@ Public Class frm_packing_print_preview
                             Dim writer As ZXing.BarcodeWriter = New ZXing.BarcodeWriter()
                             writer.Options = qrOptions
                             writer.Format = ZXing.BarcodeFormat.QR_CODE
-                            Dim qr_bitmap As Bitmap = writer.Write(IsNull(row("google_map_address"), "NoData").Trim)
+                            Dim qr_text As String = IsNull(row("google_map_address"), "NoData").Trim
+                            If qr_text = "" Then qr_text = "NoData"
+                            Dim qr_bitmap As Bitmap = writer.Write(qr_text)
                             qr_bitmap.Save(path_img)
 
                             Report.SetParameterValue("img", path_img)
@@ -461,6 +464,7 @@ Public Class frm_packing_print_preview
 
                     If printDig.ShowDialog() = DialogResult.OK Then
                         Code.SetDefaultPrinter(printDig.PrinterSettings.PrinterName)
+                        Dim failed_rows As Integer = 0
                         For Each row As DataRow In dt.Rows
                             Try
                                 ' Refresh runs before this row's parameters are set. Keep that
@@ -490,13 +494,14 @@ Public Class frm_packing_print_preview
                             Catch ex As Exception
                                 Application.DoEvents()
                                 ProgressBar1.Value += 1
+                                failed_rows += 1
 
                                 RichTextBox1.AppendText(row("item_name") & " QTY: " & IsNull(row("qty"), 0) & "  Error " & ex.Message & vbCrLf)
                             End Try
 
                         Next
                         Report.Dispose()
-                        Code.MsgBox("All Document Printed", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                        Code.MsgBox(If(failed_rows = 0, "All Document Printed", failed_rows & " row(s) not printed"), Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                     End If
                 Case _Report_Type.Items_Ver2
                     Dim dt = DirectCast(DataGridView1.DataSource, System.Data.DataView).ToTable()
@@ -518,6 +523,7 @@ Public Class frm_packing_print_preview
 
                     If printDig.ShowDialog() = DialogResult.OK Then
                         Code.SetDefaultPrinter(printDig.PrinterSettings.PrinterName)
+                        Dim failed_rows As Integer = 0
                         For Each row As DataRow In dt.Rows
                             Try
                                 Report.Refresh()
@@ -546,12 +552,13 @@ Public Class frm_packing_print_preview
                             Catch ex As Exception
                                 Application.DoEvents()
                                 ProgressBar1.Value += 1
+                                failed_rows += 1
                                 RichTextBox1.AppendText(row("item_name") & " QTY: " & IsNull(row("qty"), 0) & "  Error " & ex.Message & vbCrLf)
                             End Try
 
                         Next
                         Report.Dispose()
-                        Code.MsgBox("All Document Printed", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                        Code.MsgBox(If(failed_rows = 0, "All Document Printed", failed_rows & " row(s) not printed"), Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                     End If
             End Select
         Catch ex As Exception
