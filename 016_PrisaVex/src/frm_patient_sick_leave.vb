@@ -36,6 +36,7 @@ Public Class frm_patient_sick_leave
             MsgBox(ex.Message, Nothing, Nothing, vbExclamation, vbOKOnly)
 
         End Try
+        Return Now
     End Function
     Sub load_patient_sick_leave_history(ByVal pat_code As String)
 
@@ -404,6 +405,7 @@ Public Class frm_patient_sick_leave
             Console.WriteLine("Neither record was written to database.")
         Finally
             myTrans.Dispose()
+            con.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -448,7 +450,7 @@ Public Class frm_patient_sick_leave
         Me.ch_p_u_f_d.Checked = True
         Me.ch_r_s.Checked = True
         ' Each call queries the server separately. If a call fails, it shows the error and returns
-        ' the default Date value.
+        ' the local clock time.
         Me.dt_doc_date.Value = get_server_date()
         Me.dt_c_o.Value = get_server_date()
 
