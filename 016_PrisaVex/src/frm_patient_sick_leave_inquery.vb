@@ -169,6 +169,8 @@ Public Class frm_patient_sick_leave_inquery
             If dialog.ShowDialog() = DialogResult.OK Then
                 rpt_sick_leave.PrintToPrinter(dialog.PrinterSettings, New PageSettings(), False)
             End If
+            rpt_sick_leave.Close()
+            rpt_sick_leave.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
