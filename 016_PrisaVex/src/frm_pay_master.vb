@@ -21,8 +21,8 @@ Public Class frm_pay_master
     End Sub
 
     Private Sub UNITS_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        load_pos_pay_master()
         cmb_paytype.SelectedIndex = 0
+        load_pos_pay_master()
         ' Only users with this right may link a pay type to an existing account instead of a
         ' generated one.
         If GetRights(Rights.alllow_change_user_accounts, False) = True Then
