@@ -61,10 +61,10 @@ Public Class frm_payment_screen
             ' nothing is paid, the balance is 0 and the form closes on the first recalculation.
             Dim to_pay As Double = Val(IsNull(txt_have_to_pay.Text, 0))
             Dim remain As Double
-            ' A negative amount due marks a sales return, where payments are recorded as
-            ' negatives. The bill is settled once their sum brings the total up to zero. For
-            ' example, due -50 and paid -50 gives a balance of 0 and sets DialogResult OK, which
-            ' closes the modal form.
+            ' A negative amount due marks a sales return. The refunds are entered as positive
+            ' amounts (the dialogs ask for the balance without its sign), and the bill is settled
+            ' once they bring the total up to zero. For example, due -50 and paid 50 gives a
+            ' balance of 0 and sets DialogResult OK, which closes the modal form.
             If to_pay < 0 Then
                 remain = to_pay + total_pay
                 If remain >= 0 Then Me.DialogResult = DialogResult.OK
@@ -428,6 +428,7 @@ WHERE
                 ' new temp row. That trn links the pos_cheque_payment row below to the payment.
                 Cheque = New Cheque_Detals
                 Add_Payment(paymodename, FcAmt, FcAmt, paymode, billno, code, "C", "", rate, acc_ref, trantype, customercode, customercode, 0)
+                If Cheque.payment_trn = 0 Then Exit Sub
                 Using mycomm2 As New SqlCommand("INSERT INTO pos_cheque_payment (payment_trn, bill_no, branch_code, bank_name, cheque_date, amount, descr, status, code) VALUES (@payment_trn, @bill_no, @branch_code, @bank_name, @cheque_date, @amount, @descr, @status, @code)", GetConnection(60))
                     mycomm2.Parameters.AddWithValue("@payment_trn", Cheque.payment_trn)
                     mycomm2.Parameters.AddWithValue("@bill_no", billno)
