@@ -105,9 +105,9 @@ Public Class frm_permited_discount
 
     Private Sub txt_voucher_TextChanged(sender As Object, e As EventArgs) Handles txt_voucher.TextChanged
         If txt_voucher.Text = "" Then
-            Button10.Enabled = False
-        Else
             Button10.Enabled = True
+        Else
+            Button10.Enabled = False
         End If
     End Sub
 End Class
