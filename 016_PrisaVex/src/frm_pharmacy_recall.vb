@@ -25,6 +25,7 @@ Public Class frm_pharmacy_recall
             DataGridView1.Columns("branch_code").Visible = False
 
         Catch ex As Exception
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
 
     End Sub
