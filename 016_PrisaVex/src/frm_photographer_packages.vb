@@ -122,20 +122,25 @@ FROM     SC_MAST INNER JOIN SO_sALES_DETAIL ON SC_MAST.code = SO_sALES_DETAIL.it
         End Try
     End Sub
 
+    Dim deleting_code As Object = Nothing
+    Private Sub DataGridView1_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DataGridView1.UserDeletingRow
+        deleting_code = e.Row.Cells("code").Value
+    End Sub
+
     Private Sub DataGridView1_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles DataGridView1.RowsRemoved
-        If Loaded Then
-            If Not IsNothing(DataGridView1.DataSource) Then
-                If e.RowIndex >= 0 Then
-                    Dim row As DataGridViewRow = DataGridView1.Rows(e.RowIndex)
-                    Dim item As New cls_item_master
-                    item.Delete_Item_Master(row.Cells("code").Value)
-                End If
-
-
-            End If
-        End If
-
+        Dim del_code As Object = deleting_code
+        deleting_code = Nothing
         Try
+            If Loaded Then
+                If Not IsNothing(DataGridView1.DataSource) Then
+                    If e.RowIndex >= 0 AndAlso Not IsNothing(del_code) Then
+                        Dim item As New cls_item_master
+                        item.Delete_Item_Master(del_code)
+                    End If
+
+
+                End If
+            End If
 
         Catch ex As Exception
             Code.MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation)
