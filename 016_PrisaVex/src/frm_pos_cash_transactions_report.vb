@@ -28,7 +28,7 @@ Public Class frm_pos_cash_transactions_report
             Case 0
                 Return ""
         End Select
-        Return cmb_pay_type.SelectedText
+        Return cmb_pay_type.Text
     End Function
 
     Function get_sql() As String
