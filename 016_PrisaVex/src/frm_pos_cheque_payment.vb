@@ -32,6 +32,10 @@ Public Class frm_pos_cheque_payment
         txt_bank_name.Text = Replace(txt_bank_name.Text, ";", "")
         txt_requir_amt.Text = Replace(txt_requir_amt.Text, ";", "")
         ' The caller reads for_currency after an OK result.
+        If Not IsNumeric(txt_amt.Text) Then
+            MsgBox("Please,enter valid amount!", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Exit Sub
+        End If
         for_currency = CDbl(mycon.IsNull(txt_amt.Text, ""))
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
