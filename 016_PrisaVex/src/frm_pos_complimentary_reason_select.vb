@@ -513,6 +513,9 @@ Public Class frm_pos_complimentary_reason_select
     End Sub
 
     Private Sub ReasonCardsMouseWheel(sender As Object, e As MouseEventArgs)
+        If sender Is reasonCardsFlow Then Return
+        Dim handledArgs As HandledMouseEventArgs = TryCast(e, HandledMouseEventArgs)
+        If handledArgs IsNot Nothing Then handledArgs.Handled = True
         ' Delta is positive when the wheel turns away from the user. At offset 200, one 120-unit
         ' notch up gives 80, and SetReasonScroll clamps the result.
         SetReasonScroll((-reasonCardsFlow.AutoScrollPosition.Y) - e.Delta)
@@ -547,6 +550,7 @@ Public Class frm_pos_complimentary_reason_select
         Dim threshold As Integer = Math.Max(ReasonSlideThresholdPixels, SystemInformation.DragSize.Height * 2)
         If Math.Abs(delta) > threshold Then
             _slideMoved = True
+            _suppressCardClick = True
             ' Scrolling is relative to where the press started. Starting at offset 100 and
             ' dragging down 40 px gives offset 60, so the content follows the pointer.
             SetReasonScroll(_slideStartScroll - delta)
@@ -655,6 +659,7 @@ Public Class frm_pos_complimentary_reason_select
     ''' </summary>
     Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
         MyBase.OnKeyDown(e)
+        If _txtDescription.Focused AndAlso e.KeyCode <> Keys.Escape Then Return
         Select Case e.KeyCode
             Case Keys.Escape
                 DialogResult = DialogResult.Cancel
