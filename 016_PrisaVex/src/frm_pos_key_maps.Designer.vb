@@ -59,7 +59,7 @@ Partial Class frm_pos_key_maps
         'btn_cancel
         '
         Me.btn_cancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btn_cancel.Location = New System.Drawing.Point(-52, 394)
+        Me.btn_cancel.Location = New System.Drawing.Point(345, 394)
         Me.btn_cancel.Name = "btn_cancel"
         Me.btn_cancel.Size = New System.Drawing.Size(106, 28)
         Me.btn_cancel.TabIndex = 2
