@@ -415,6 +415,9 @@ Public Class frm_pos_summary_sales_report
     ''' </summary>
     Public Function GetDataset() As DataSet
         Dim model As PosSummaryReportModel = BuildReportModel()
+        If model Is Nothing Then
+            Throw New Exception("Unable to build the POS sales summary report.")
+        End If
         Dim ds As New DataSet()
 
         Dim dtSales As New DataTable("pos_sales_summary")
