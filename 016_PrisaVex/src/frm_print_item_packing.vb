@@ -81,10 +81,10 @@ Public Class frm_print_item_packing
                                 objReport.SetParameterValue("carbs", 0)
                                 objReport.SetParameterValue("protein", 0)
                                 Dim pagesetting = New PageSettings(myprintdialog.PrinterSettings)
-                                pagesetting.PaperSize = New PaperSize("newsize", myprintdialog.PrinterSettings.DefaultPageSettings.PaperSize.Height, myprintdialog.PrinterSettings.DefaultPageSettings.PaperSize.Height)
+                                pagesetting.PaperSize = New PaperSize("newsize", myprintdialog.PrinterSettings.DefaultPageSettings.PaperSize.Width, myprintdialog.PrinterSettings.DefaultPageSettings.PaperSize.Height)
                                 ' Zero margins let the layout use the whole sticker.
                                 pagesetting.Margins = New Printing.Margins(0, 0, 0, 0)
-                                objReport.PrintOptions.CopyTo(myprintdialog.PrinterSettings, pagesetting)
+                                objReport.PrintOptions.CopyFrom(myprintdialog.PrinterSettings, pagesetting)
                                 RichTextBox1.AppendText("Printer Name:" & myprintdialog.PrinterSettings.PrinterName)
                                 ' One copy, uncollated; start and end page 0 print all pages.
                                 objReport.PrintToPrinter(1, False, 0, 0)
