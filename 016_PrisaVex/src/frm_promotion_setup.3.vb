@@ -104,13 +104,17 @@ Partial Public Class frm_promotion_setup
     End Function
 
     ''' <summary>
-    ''' Focus is never cancelled; bad input is replaced rather than rejected. Both boxes go through
-    ''' RuleDecimal, so the priority box can keep a fraction such as "12.5".
+    ''' Focus is never cancelled; bad input is replaced rather than rejected. The priority box goes
+    ''' through RuleInteger and the amount box through RuleDecimal.
     ''' </summary>
     Private Sub NumericRuleText_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
         Dim textbox As TextBox = TryCast(sender, TextBox)
         If textbox Is Nothing Then Exit Sub
-        textbox.Text = RuleDecimal(textbox.Text).ToString()
+        If textbox Is txt_priority_no Then
+            textbox.Text = RuleInteger(textbox.Text).ToString()
+        Else
+            textbox.Text = RuleDecimal(textbox.Text).ToString()
+        End If
     End Sub
 
     Private Function GridCellBool(row As DataGridViewRow, columnName As String) As Boolean
