@@ -42,8 +42,8 @@ Partial Public Class frm_promotion_setup
             sqlupdate = sqlupdate & "if @counter = 0 begin "
             sqlupdate = sqlupdate & "insert into sc_promotion_header ( doc_date, from_date, to_date, descr, active,  price_list ,buy_qty, get_qty, each_amt, get_discount, promotion_mode,payment_method,auto_generate_voucher_no,voucher_doc_ref,multi_used,loyalty_code,from_time,to_time,priority_no,allow_stacking,exclude_promoted_items,max_discount_amt,discount_value_type)"
             sqlupdate = sqlupdate & " values ( @doc_date, @from_date, @to_date, @descr, @active, @price_list,@buy_qty, @get_qty, @each_amt, @get_discount, @promotion_mode,@payment_method,@auto_generate_voucher_no,@voucher_doc_ref,@multi_used,@loyalty_code,@from_time,@to_time,@priority_no,@allow_stacking,@exclude_promoted_items,@max_discount_amt,@discount_value_type) ;"
-            ' The new reference is read back as the highest doc_ref in the table.
-            sqlupdate = sqlupdate & "   set @doc_ref=(select max(doc_ref) from sc_promotion_header ) ; end "
+            ' The new reference is read back as the identity value created by this insert.
+            sqlupdate = sqlupdate & "   set @doc_ref=SCOPE_IDENTITY() ; end "
 
             sqlupdate = sqlupdate & " if @counter > 0 begin "
 
