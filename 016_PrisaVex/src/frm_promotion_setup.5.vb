@@ -49,13 +49,13 @@ Partial Public Class frm_promotion_setup
                 Next
             End If
             ' Whole-row and cell selections are both collected, so a row can be deleted from a
-            ' partial cell selection. The seen set only removes duplicates among cells.
+            ' partial cell selection. Rows already collected and repeated cells are skipped.
             If DataGridView1.SelectedCells IsNot Nothing AndAlso DataGridView1.SelectedCells.Count > 0 Then
                 Dim seen As New HashSet(Of Integer)()
                 For Each c As DataGridViewCell In DataGridView1.SelectedCells
                     If c Is Nothing OrElse c.OwningRow Is Nothing OrElse c.OwningRow.IsNewRow Then Continue For
                     Dim idx As Integer = c.OwningRow.Index
-                    If seen.Contains(idx) Then Continue For
+                    If seen.Contains(idx) OrElse rowsToRemove.Contains(c.OwningRow) Then Continue For
                     rowsToRemove.Add(c.OwningRow)
                     seen.Add(idx)
                 Next
