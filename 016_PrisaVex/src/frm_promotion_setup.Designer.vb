@@ -733,7 +733,7 @@ Partial Class frm_promotion_setup
         Me.amountRuleLayout.Location = New System.Drawing.Point(8, 8)
         Me.amountRuleLayout.Name = "amountRuleLayout"
         Me.amountRuleLayout.RowCount = 3
-        Me.amountRuleLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 0.0!))
+        Me.amountRuleLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 32.0!))
         Me.amountRuleLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 32.0!))
         Me.amountRuleLayout.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 32.0!))
         Me.amountRuleLayout.Size = New System.Drawing.Size(502, 103)
