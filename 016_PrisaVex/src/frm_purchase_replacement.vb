@@ -339,20 +339,35 @@ Public Class frm_purchase_replacement
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the full order in three passes: visible tabs in their on-screen order, then hidden
-    ''' tabs in their previous relative order, then any default key still missing. Hidden tabs
-    ''' therefore always sort after visible ones. Example: with order return, receive, history and
-    ''' receive hidden, dragging history before return gives history, return, receive.
+    ''' Rebuilds the full order in three passes: the slots held by visible tabs are filled with the
+    ''' visible tabs in their on-screen order while hidden tabs keep their previous slots, then any
+    ''' visible tab not yet placed, then any default key still missing. Example: with order return,
+    ''' receive, history and receive hidden, dragging history before return gives history,
+    ''' receive, return.
     ''' </summary>
     Private Sub UpdateWorkspaceOrderFromVisibleTabs()
-        Dim newOrder As New List(Of String)
+        Dim visibleOrder As New List(Of String)
         For Each tab As TabPage In workspaceTabs.TabPages
             Dim tabKey = WorkspaceTabKey(tab)
-            If IsWorkspaceKey(tabKey) AndAlso Not newOrder.Contains(tabKey) Then newOrder.Add(tabKey)
+            If IsWorkspaceKey(tabKey) AndAlso Not visibleOrder.Contains(tabKey) Then visibleOrder.Add(tabKey)
         Next
 
+        Dim newOrder As New List(Of String)
+        Dim nextVisible = 0
         For Each tabKey In _workspaceTabOrder
-            If IsWorkspaceKey(tabKey) AndAlso Not newOrder.Contains(tabKey) Then newOrder.Add(tabKey)
+            If Not IsWorkspaceKey(tabKey) Then Continue For
+            If visibleOrder.Contains(tabKey) Then
+                If nextVisible < visibleOrder.Count Then
+                    newOrder.Add(visibleOrder(nextVisible))
+                    nextVisible += 1
+                End If
+            ElseIf Not newOrder.Contains(tabKey) Then
+                newOrder.Add(tabKey)
+            End If
+        Next
+
+        For Each tabKey In visibleOrder
+            If Not newOrder.Contains(tabKey) Then newOrder.Add(tabKey)
         Next
 
         For Each tabKey In DefaultWorkspaceTabOrder()
