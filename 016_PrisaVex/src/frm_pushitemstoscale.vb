@@ -14,7 +14,7 @@ Public Class frm_pushitemstoscale
 
                 myProcess = New System.Diagnostics.Process()
                 myProcess.StartInfo.FileName = backupapp
-                myProcess.StartInfo.UseShellExecute = False
+                myProcess.StartInfo.UseShellExecute = True
                 myProcess.StartInfo.CreateNoWindow = True
                 myProcess.StartInfo.Verb = "runas"
                 myProcess.EnableRaisingEvents = True
