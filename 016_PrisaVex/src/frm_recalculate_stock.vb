@@ -18,7 +18,11 @@ Public Class frm_recalculate_stock
             CheckBox1.Text = "Stop"
             ' load_doc must run first, because Start_Recalculate reads dst_doc and doc_ref_list.
             Call load_doc()
-            Call Start_Recalculate()
+            If IsNothing(doc_ref_list) Then
+                CheckBox1.Checked = False
+            Else
+                Call Start_Recalculate()
+            End If
         Else
             CheckBox1.Text = "Start"
         End If
@@ -127,7 +131,7 @@ Public Class frm_recalculate_stock
             cn.Dispose()
             cmd.Dispose()
             GC.Collect()
-            CheckBox1.Checked = True
+            CheckBox1.Checked = False
         Catch ex As Exception
             Try
                 ' Unchecking raises CheckedChanged again, which restores the "Start" caption.
