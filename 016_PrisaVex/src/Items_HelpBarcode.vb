@@ -193,9 +193,8 @@ Public Class Items_HelpBarcode
         End Try
     End Sub
     ''' <summary>
-    ''' Returns the node and its direct children as a quoted SQL list. For node "10" with children
-    ''' "11" and "12" it gives '10','11','12'. Grandchildren are not included, so items in deeper
-    ''' groups are not found from a higher node.
+    ''' Returns the node and all groups below it as a quoted SQL list. For node "10" with children
+    ''' "11" and "12" it gives '10','11','12', and a child's own subgroups follow it.
     ''' </summary>
     Public Function get_groups(n As TreeNode) As String
         Try
@@ -207,9 +206,9 @@ Public Class Items_HelpBarcode
             ' Include the current node's name
             sb.Append("'" & n.Name.Replace("'", "''") & "'")
 
-            ' Append the direct child node names
+            ' Append each child node with its subgroups
             For Each child As TreeNode In n.Nodes
-                sb.Append(",'" & child.Name.Replace("'", "''") & "'")
+                sb.Append("," & get_groups(child))
             Next
 
             Return sb.ToString()
