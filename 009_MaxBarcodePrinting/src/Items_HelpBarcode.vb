@@ -144,9 +144,8 @@ Public Class Items_HelpBarcode
     End Sub
 
     ''' <summary>
-    ''' Returns the node's own code plus its direct children's codes, quoted, with embedded quotes
-    ''' doubled. Grandchildren are not included. For example, A with children B and O'K gives
-    ''' 'A','B','O''K'.
+    ''' Returns the node's own code plus the codes of all groups below it, quoted, with embedded
+    ''' quotes doubled. For example, A with children B and O'K gives 'A','B','O''K'.
     ''' </summary>
     Public Function get_groups(ByVal n As TreeNode) As String
         get_groups = "'" & n.Name.Replace("'", "''") & "'"
@@ -154,7 +153,7 @@ Public Class Items_HelpBarcode
             If IsNothing(get_groups) Then
                 get_groups = "'" & nn.Name.Replace("'", "''") & "'"
             Else
-                get_groups = get_groups + ",'" + nn.Name.Replace("'", "''") + "'"
+                get_groups = get_groups + "," + get_groups(nn)
             End If
         Next
     End Function
