@@ -135,7 +135,7 @@ Public Class Items_HelpBarcode
         Else
             ' Builds the subtree by recursion on child codes. Node keys are codes, so Name is the
             ' code here too.
-            Dim chds() As DataRow = dst.Tables(0).Select("[PARENT] ='" & parent & "'")
+            Dim chds() As DataRow = dst.Tables(0).Select("[PARENT] ='" & parent.Replace("'", "''") & "'")
             For Each parent_row In chds
                 Dim nd_p As TreeNode = nd.Nodes.Add(parent_row("code").ToString, parent_row("name"))
                 addchild(parent_row("code"), nd_p)

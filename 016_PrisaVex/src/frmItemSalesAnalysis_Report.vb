@@ -432,7 +432,7 @@ Public Class frmItemSalesAnalysis_Report
             If Not IsNothing(parent) Then
                 ' Children are the rows whose PARENT equals this code. Nodes.Add(key, text) sets
                 ' Name to the code, which Get_Selected_Nodes reads.
-                Dim rows() As DataRow = dst_groups.Tables(0).Select("[PARENT] ='" + parent + "'")
+                Dim rows() As DataRow = dst_groups.Tables(0).Select("[PARENT] ='" + parent.Replace("'", "''") + "'")
                 For Each r As DataRow In rows
                     Dim Node As TreeNode = nd.Nodes.Add(r("code").ToString, r("name"))
                     Node.Tag = r

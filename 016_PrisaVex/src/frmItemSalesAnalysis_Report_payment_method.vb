@@ -303,7 +303,7 @@ Public Class frmItemSalesAnalysis_Report_payment_method
     Sub addchild(ByVal parent As String, ByVal nd As TreeNode)
         Try
             If Not IsNothing(parent) Then
-                Dim children() As DataRow = dst_groups.Tables(0).Select("[PARENT] ='" & parent & "'")
+                Dim children() As DataRow = dst_groups.Tables(0).Select("[PARENT] ='" & parent.Replace("'", "''") & "'")
                 Dim Item As DataRow
                 Dim parentNode As TreeNode
                 For Each Item In children

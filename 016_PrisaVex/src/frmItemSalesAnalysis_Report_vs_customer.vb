@@ -240,7 +240,7 @@ Public Class frmItemSalesAnalysis_Report_vs_customer
     Public Sub addchild(ByVal parent As String, ByVal nd As TreeNode)
         Try
             If IsNothing(parent) Then Exit Sub
-            Dim dr() As DataRow = dst_groups.Tables(0).Select("[PARENT] ='" & parent & "'")
+            Dim dr() As DataRow = dst_groups.Tables(0).Select("[PARENT] ='" & parent.Replace("'", "''") & "'")
             For Each r As DataRow In dr
                 Dim txt As Object = r.Item("name")
                 Dim n As TreeNode = nd.Nodes.Add(r.Item("code").ToString, txt)

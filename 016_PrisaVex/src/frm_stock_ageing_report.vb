@@ -70,7 +70,7 @@ Public Class frm_stock_ageing_report
 
         Try
             If Not IsNothing(parent) Then
-                Dim rows = dst_groups.Tables(0).Select("[PARENT] ='" & parent & "'")
+                Dim rows = dst_groups.Tables(0).Select("[PARENT] ='" & parent.Replace("'", "''") & "'")
                 Dim n As TreeNode
                 For Each r In rows
                     n = nd.Nodes.Add(r("code").ToString, r("name"))

@@ -95,7 +95,7 @@ Public Class frm_stockstatement_barcode_wise
                 Dim dr As DataRow
                 Dim CH() As DataRow
                 Dim ndr As TreeNode
-                CH = dst_groups.Tables(0).Select("[PARENT] ='" & parent & "'")
+                CH = dst_groups.Tables(0).Select("[PARENT] ='" & parent.Replace("'", "''") & "'")
                 For Each dr In CH
                     ndr = nd.Nodes.Add(dr.Item("code").ToString, dr.Item("name"))
                     ndr.Tag = dr
