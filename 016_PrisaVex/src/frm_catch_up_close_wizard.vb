@@ -29,8 +29,7 @@ Public Class frm_catch_up_close_wizard
 
     Protected Overrides Sub OnLoad(e As EventArgs)
         MyBase.OnLoad(e)
-        ' Both records must load before BuildSteps, which reads them for the target fields and the
-        ' prefilled confirmation code.
+        ' Both records must load before BuildSteps, which reads them for the target fields.
         _targetYear = Repository.LoadFiscalYear(FiscalYearId)
         _targetPeriod = Repository.LoadPeriod(FiscalPeriodId)
         _storeItems = DefaultStoreItems()
@@ -85,7 +84,7 @@ Public Class frm_catch_up_close_wizard
         _txtAdjustmentAccount = AddEditableField(approvalLayout, 0, FinancialCloseText.T("Adjustment Account", "حساب التسوية"), Repository.LoadSuspenseAccount())
         _txtReason = AddEditableField(approvalLayout, 1, FinancialCloseText.T("Reason", "السبب"), "")
         _txtApprovedBy = AddEditableField(approvalLayout, 2, FinancialCloseText.T("Approved By", "اعتمد بواسطة"), Convert.ToString(Code.usr_id))
-        _txtConfirmation = AddEditableField(approvalLayout, 3, FinancialCloseText.T("Confirmation Code", "رمز التأكيد"), If(_targetYear Is Nothing, "", _targetYear.YearCode))
+        _txtConfirmation = AddEditableField(approvalLayout, 3, FinancialCloseText.T("Confirmation Code", "رمز التأكيد"), "")
         _chkRepairDerived = New CheckBox() With {.Text = FinancialCloseText.T("Repair safe derived amount values during execution.", "إصلاح القيم المشتقة الآمنة أثناء التنفيذ."), .Dock = DockStyle.Fill}
         _chkApprove = New CheckBox() With {.Text = FinancialCloseText.T("I reviewed the dry run and approve catch-up close.", "راجعت الفحص المبدئي وأعتمد إقفال السنوات السابقة."), .Dock = DockStyle.Fill}
         approvalLayout.Controls.Add(_chkRepairDerived, 1, 4)
