@@ -590,7 +590,7 @@ FROM     cl_sales_invoice_payment INNER JOIN
         Dim dt As DataTable = e.Tables(0).DefaultView.ToTable(True, "doc_ref", "HDR_DISC_AMT", "vat_amt", "BASE_AMT", "DOC_TYPE", "total_paid", "doc_date", "cust_code", "CUST_NAME")
         dt.DefaultView.Sort = "doc_date,doc_ref"
         Dim r_count As Integer
-        For Each r As DataRow In dt.Rows
+        For Each r As DataRow In dt.DefaultView.ToTable().Rows
             r_count += 1
             doc_ref = r("doc_ref")
             hdr_disc_amt = mycon.IsNull(r("HDR_DISC_AMT"), 0)
