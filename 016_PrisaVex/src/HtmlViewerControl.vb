@@ -164,7 +164,7 @@ Public Class HtmlViewerControl
                 sfd.Filter = "Excel Workbook (*.xlsx)|*.xlsx"
                 ' The file name is the document title followed directly by a minute-resolution
                 ' timestamp.
-                sfd.FileName = _browser.DocumentTitle & Date.Now.ToString("yyyyMMdd_HHmm") & ".xlsx"
+                sfd.FileName = String.Join("_", _browser.DocumentTitle.Split(IO.Path.GetInvalidFileNameChars())) & Date.Now.ToString("yyyyMMdd_HHmm") & ".xlsx"
                 If sfd.ShowDialog(Me) <> DialogResult.OK Then Return
 
                 If ProgressBar1 IsNot Nothing Then
@@ -634,7 +634,7 @@ Public Class HtmlViewerControl
 
             Using sfd As New SaveFileDialog()
                 sfd.Filter = "PDF File (*.pdf)|*.pdf"
-                sfd.FileName = _browser.DocumentTitle & Date.Now.ToString("yyyyMMdd_HHmm") & ".pdf"
+                sfd.FileName = String.Join("_", _browser.DocumentTitle.Split(IO.Path.GetInvalidFileNameChars())) & Date.Now.ToString("yyyyMMdd_HHmm") & ".pdf"
                 If sfd.ShowDialog(Me) <> DialogResult.OK Then Return
 
                 Dim settings = BuildSettingsFromHtml(Me.Html)
@@ -679,6 +679,7 @@ Public Class HtmlViewerControl
         Dim pageSizeMatch As Match = Regex.Match(html, "@page\s*{[^}]*size\s*:\s*([^;}{]+)", RegexOptions.IgnoreCase)
         If pageSizeMatch.Success Then
             Dim tokens() As String = pageSizeMatch.Groups(1).Value.Trim().Split(" "c, ControlChars.Tab)
+            Dim cssWidthSet As Boolean = False
             For Each token As String In tokens
                 Dim item As String = token.Trim()
                 If String.IsNullOrEmpty(item) Then
@@ -690,10 +691,16 @@ Public Class HtmlViewerControl
                     settings.Orientation = CultureInfo.InvariantCulture.TextInfo.ToTitleCase(item.ToLowerInvariant())
                     Continue For
                 End If
-                ' Any token carrying a unit or an "x" is taken as a custom width. Any other token
-                ' is taken as a named paper size and uppercased, so "a4" becomes "A4".
+                ' The first token carrying a unit or an "x" is taken as a custom width, a second one
+                ' as the height. Any other token is taken as a named paper size and uppercased, so
+                ' "a4" becomes "A4".
                 If item.IndexOf("mm", StringComparison.OrdinalIgnoreCase) >= 0 OrElse item.IndexOf("cm", StringComparison.OrdinalIgnoreCase) >= 0 OrElse item.IndexOf("in", StringComparison.OrdinalIgnoreCase) >= 0 OrElse item.Contains("x") Then
-                    settings.PageWidth = item
+                    If cssWidthSet Then
+                        settings.PageHeight = item
+                    Else
+                        settings.PageWidth = item
+                        cssWidthSet = True
+                    End If
                 Else
                     settings.PageSize = item.ToUpperInvariant()
                 End If
