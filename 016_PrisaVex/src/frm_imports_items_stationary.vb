@@ -30,7 +30,7 @@ Public Class frm_imports_items_stationary
         If SaveFileDialog1.ShowDialog = DialogResult.OK Then
             Dim str As New MemoryStream(My.Resources.Import_Stationary_Items_Sample)
 
-            Dim fs As New FileStream(SaveFileDialog1.FileName, FileMode.OpenOrCreate)
+            Dim fs As New FileStream(SaveFileDialog1.FileName, FileMode.Create)
             str.WriteTo(fs)
             str.Close()
             fs.Close()
@@ -175,11 +175,10 @@ baa:        Dim bar_no As Integer = 1
     End Function
 
     ''' <summary>
-    ''' Doubles single quotes and drops double quotes: Kid's "Pen" becomes Kid''s Pen. A Nothing
-    ''' argument throws.
+    ''' Drops double quotes: Kid's "Pen" becomes Kid's Pen. The text goes in as a parameter, so
+    ''' single quotes stay. A Nothing argument throws.
     ''' </summary>
     Function Filter_String(ByVal vl As String) As String
-        vl = vl.Replace("'", "''")
         vl = vl.Replace(Chr(34), "")
         Return vl
     End Function
@@ -293,9 +292,11 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
             Dim ST As New cl_stock_take
 
             ST.Save_Header(cmd, "P", stock_ref, Format(Now, GlobalDatedFromat), "ST", "", svf, "Update Stock From Excel Sheet", "", Code.usr_id)
+            myTrans.Commit()
 
             Dim new_item As Boolean = False
             For Each dr As DataRow In dst_items.Tables(0).Rows
+                Dim row_totals() As Decimal = {new_item_amount, adjusted_item_amount}
                 Try
                     new_item = False
                     ' Cleaned text is written back into the row, so the grid shows what was saved.
@@ -305,6 +306,7 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
                     dr("group_b") = Me.Filter_String(IsNull(dr("group_b"), ""))
                     dr("product_type") = Me.Filter_String(IsNull(dr("product_type"), ""))
                     cmd = sqlCon.CreateCommand
+                    myTrans = sqlCon.BeginTransaction
                     cmd.Transaction = myTrans
                     Dim new_id As String = dr("code").ToString
                     If IsNull(new_id, "") = "" Then
@@ -432,7 +434,7 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
                     ' new supplier is created with a generated code, independent of the supp_code
                     ' column used just above.
                     cmd.CommandText = "select code from dbo.vw_supplier_party where name=@name;"
-                    cmd.Parameters.AddWithValue("@name", IsNull(dr("publisher_en_name"), ""))
+                    cmd.Parameters.AddWithValue("@name", Filter_String(IsNull(dr("publisher_en_name"), "")))
                     Dim supp_code As String = IsNull(cmd.ExecuteScalar, "")
                     If supp_code = "" Then
                         Dim supp As New Supplier_File
@@ -479,7 +481,7 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
                     cmd.Parameters.Clear()
                     cmd.CommandType = CommandType.Text
                     cmd.CommandText = "select sc_category_id from sc_stationary_categories where sc_category_en_name=@sc_category_en_name;"
-                    cmd.Parameters.AddWithValue("@sc_category_en_name", IsNull(dr("category"), ""))
+                    cmd.Parameters.AddWithValue("@sc_category_en_name", Filter_String(IsNull(dr("category"), "")))
                     sc_category_id = IsNull(cmd.ExecuteScalar, 0)
                     If sc_category_id = 0 Then
                         cmd.Parameters.Clear()
@@ -569,7 +571,7 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
 
                     ' Every sheet row with this code is applied here, so one item can carry
                     ' several barcodes and price codes.
-                    Dim dr_items() As DataRow = dst_items.Tables(0).Select("code='" & new_id & "'")
+                    Dim dr_items() As DataRow = dst_items.Tables(0).Select("code='" & new_id.Replace("'", "''") & "'")
                     Dim wh_factor As String = "Stocking"
                     For Each dr_item In dr_items
                         Dim bar_code As String
@@ -683,9 +685,11 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
 
                     myTrans.Commit()
                 Catch ex As Exception
-                    ' A failing row records its message in status, and the loop goes on with the
-                    ' next row.
+                    ' A failing row records its message in status, its writes are rolled back,
+                    ' and the loop goes on with the next row.
                     dr("status") = ex.Message
+                    If Not IsNothing(myTrans.Connection) Then myTrans.Rollback()
+                    new_item_amount = row_totals(0) : adjusted_item_amount = row_totals(1)
                 End Try
 
 
@@ -712,23 +716,23 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
 
             sql_me += "update SC_STDL set COST_VAR=Null where COST_VAR=0 and doc_ref=@doc_ref ;"
 
-            ' new_item still holds the flag of the last sheet row processed. That row alone
-            ' decides whether the capital account or the stock adjustment account receives the
-            ' item line. The inventory line below always takes the sum of both totals.
-            If new_item Then
-                ' When the chosen total is zero the jump skips the posting. No accounting header
-                ' or lines are written, and this second transaction is not committed.
-                If new_item_amount = 0 Then GoTo new_findings
-                ' The item line takes the side opposite the inventory line below, with amt
-                ' negated: 150 gives drAmt 0 and crAmt 150; -150 gives drAmt 150 and crAmt 0.
+            ' The new-item total goes to the capital account and the adjusted total to the stock
+            ' adjustment account, each as its own item line. The inventory line below always
+            ' takes the sum of both totals.
+            ' When both totals are zero the jump skips the posting. No accounting header
+            ' or lines are written, and this second transaction is not committed.
+            If new_item_amount = 0 AndAlso adjusted_item_amount = 0 Then GoTo new_findings
+            ' Each item line takes the side opposite the inventory line below, with amt
+            ' negated: 150 gives drAmt 0 and crAmt 150; -150 gives drAmt 150 and crAmt 0.
+            If new_item_amount <> 0 Then
                 sql_me += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @item_amount * -1, CASE WHEN @item_amount < 0 THEN (@item_amount * -1) ELSE 0 END, CASE WHEN @item_amount > 0 THEN @item_amount ELSE 0 END, @item_acc_ref)"
                 cmd.Parameters.AddWithValue("@item_amount", new_item_amount)
                 cmd.Parameters.AddWithValue("@item_acc_ref", Capital_Account_Ref)
-            Else
-                If adjusted_item_amount = 0 Then GoTo new_findings
-                sql_me += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @item_amount * -1, CASE WHEN @item_amount < 0 THEN (@item_amount * -1) ELSE 0 END, CASE WHEN @item_amount > 0 THEN @item_amount ELSE 0 END, @item_acc_ref)"
-                cmd.Parameters.AddWithValue("@item_amount", adjusted_item_amount)
-                cmd.Parameters.AddWithValue("@item_acc_ref", Stock_Adjustment_Acc_ref)
+            End If
+            If adjusted_item_amount <> 0 Then
+                sql_me += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @adj_amount * -1, CASE WHEN @adj_amount < 0 THEN (@adj_amount * -1) ELSE 0 END, CASE WHEN @adj_amount > 0 THEN @adj_amount ELSE 0 END, @adj_acc_ref)"
+                cmd.Parameters.AddWithValue("@adj_amount", adjusted_item_amount)
+                cmd.Parameters.AddWithValue("@adj_acc_ref", Stock_Adjustment_Acc_ref)
             End If
             sql_me += "insert into acc_trans_master (tran_ref, tran_date, user_id, curr_code, rate, amt, drAmt, crAmt, acc_ref) values (@tran_ref, @tran_date, @user_id, @curr_code, @rate, @total_amount, CASE WHEN @total_amount > 0 THEN @total_amount ELSE 0 END, CASE WHEN @total_amount < 0 THEN (@total_amount * -1) ELSE 0 END, @inv_acc_ref)"
             cmd.Parameters.AddWithValue("@total_amount", new_item_amount + adjusted_item_amount)
@@ -903,7 +907,9 @@ New_Findings:
         cmd.Parameters.AddWithValue("@PRD", Format(Now.Month, "00"))
         cmd.Parameters.AddWithValue("@FACTOR", 1)
         cmd.Parameters.AddWithValue("@COST", UNIT_COST)
-        cmd.Parameters.AddWithValue("@last_value", 0).Direction = ParameterDirection.Output
+        cmd.Parameters.Add("@last_value", SqlDbType.Decimal).Direction = ParameterDirection.Output
+        cmd.Parameters("@last_value").Precision = 20
+        cmd.Parameters("@last_value").Scale = 3
         cmd.ExecuteNonQuery()
 
         Dim last_adjust_price As Decimal = cmd.Parameters("@last_value").Value
