@@ -649,11 +649,13 @@ Public Class Items_HelpBarcode
 
     ''' <summary>
     ''' Forwards the typed character to the search box, so typing over the grid keeps editing the
-    ''' search. SendKeys reads +, ^, %, ~, braces and parentheses as codes, not as text.
+    ''' search. SendKeys reads +, ^, %, ~, braces and parentheses as codes, so these go in braces.
     ''' </summary>
     Private Sub DataGridView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataGridView1.KeyPress
         Me.TXTFIND.Focus()
-        My.Computer.Keyboard.SendKeys(e.KeyChar.ToString())
+        Dim keyText As String = e.KeyChar
+        If "+^%~(){}[]".Contains(keyText) Then keyText = "{" & keyText & "}"
+        My.Computer.Keyboard.SendKeys(keyText)
     End Sub
 
     ''' <summary>
