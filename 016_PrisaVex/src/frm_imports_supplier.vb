@@ -9,6 +9,7 @@ Public Class frm_imports_supplier
     End Enum
     Public Property ImportType As _ImportType_ = _ImportType_.Retail
     Private dst_items As DataTable
+    Private _importing As Boolean = False
     Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
         If SaveFileDialog1.ShowDialog <> System.Windows.Forms.DialogResult.OK Then Exit Sub
         Dim ms As MemoryStream
@@ -244,12 +245,20 @@ Public Class frm_imports_supplier
 
     End Function
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        ' The import's DoEvents lets a second click start a nested import that waits forever on
+        ' the first one's locks, so such a click is ignored.
+        If _importing Then Return
+        _importing = True
+        Try
         Select Case ImportType
             Case _ImportType_.Retail
                 If Import_Item_Master() Then
                     Me.Close()
                 End If
         End Select
+        Finally
+            _importing = False
+        End Try
 
     End Sub
 
