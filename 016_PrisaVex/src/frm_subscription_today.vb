@@ -484,7 +484,7 @@ font-style:  italic;
     ''' </summary>
     Function GetQR(code As String, google_map_address As String) As String
         Try
-            Dim filename As String = Application.StartupPath & code & ".jpg"
+            Dim filename As String = IO.Path.Combine(Application.StartupPath, code & ".jpg")
             Dim options As New QrCodeEncodingOptions
             With options
                 ' With ECI disabled, the code carries no character-set marker, while the text
