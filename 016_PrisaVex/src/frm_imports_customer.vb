@@ -125,6 +125,9 @@ Public Class frm_imports_customer
                             Application.DoEvents()
                             Dim cust As Cust_Info = Code.Update_Customer(cmd, mycon.IsNull(row("acc_ref"), ""), mycon.IsNull(row("code"), ""), mycon.IsNull(row("name"), ""), "", "", "", "", mycon.IsNull(row("mobile"), ""), "", "", Code.Default_Currency_Code, "", "", 1, "", "", "", "", "", "", 0, 0, Code.Default_Price_List_code, "",
                                 mycon.IsNull(row("vat_ref"), ""), DBNull.Value, 0, Now, 0, "", "", "", Nothing, 0, 1)
+                            If Not cust.status Then
+                                Throw New Exception("Customer row could not be saved: " & mycon.IsNull(row("code"), "").ToString())
+                            End If
 
                             ' The stored balance is the absolute value, so a cell of -150.25 is
                             ' stored as 150.25. Empty or non-numeric cells give 0.
@@ -218,6 +221,9 @@ Public Class frm_imports_customer
                             dx2.Rows.Add(srow)
                             dx2.AcceptChanges()
                             Dim cust As Cust_Info = Code.Update_Customer(cmd, "", mycon.IsNull(row("code"), ""), mycon.IsNull(row("name"), ""), "", "", "", "", mycon.IsNull(row("mobile"), ""), "", "", Code.Default_Currency_Code, "", "", 1, "", "", "", "", "", "", 0, 0, Code.Default_Price_List_code, "", "", DBNull.Value, 0, Now, 0, 0, "", "Male", dx2, 0, 1)
+                            If Not cust.status Then
+                                Throw New Exception("Customer row could not be saved: " & mycon.IsNull(row("code"), "").ToString())
+                            End If
                             If mycon.IsNull(row("package_name"), "") <> "" Then
                                 ' Empty dates default to the current time, so a missing start or
                                 ' end date becomes the import day.
