@@ -339,7 +339,7 @@ Public Class frm_stock_adjustment
                 ' Any held row for the same code and unit is removed first. Editing New_qty twice
                 ' for one item and unit therefore leaves one held row with the latest quantity.
                 ' The array is cloned so removing rows does not disturb the loop.
-                Dim rows_temp = CType(dst_temp.Tables(0).Select("code='" & row.Cells("code").Value & "' and unit='" & row.Cells("unit").Value & "'").Clone, DataRow())
+                Dim rows_temp = CType(dst_temp.Tables(0).Select("code='" & Replace(row.Cells("code").Value & "", "'", "''") & "' and IsNull(unit,'')='" & Replace(row.Cells("unit").Value & "", "'", "''") & "'").Clone, DataRow())
                 If rows_temp.Length > 0 Then
                     For Each rr As DataRow In rows_temp
                         dst_temp.Tables(0).Rows.Remove(rr)
@@ -347,7 +347,7 @@ Public Class frm_stock_adjustment
                 End If
 
 
-                Dim rows = CType(DSET.Tables(0).Select("code='" & row.Cells("code").Value & "' and unit='" & row.Cells("unit").Value & "'").Clone, DataRow())
+                Dim rows = CType(DSET.Tables(0).Select("code='" & Replace(row.Cells("code").Value & "", "'", "''") & "' and IsNull(unit,'')='" & Replace(row.Cells("unit").Value & "", "'", "''") & "'").Clone, DataRow())
                 If rows.Length > 0 Then
                     Dim row1 As DataRow = dst_temp.Tables(0).Rows.Add()
                     ' Copies by column index, so the search query and the Load_Document query must
