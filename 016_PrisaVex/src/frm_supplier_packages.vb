@@ -126,23 +126,28 @@ Public Class frm_supplier_packages
         End Try
     End Sub
 
+    Dim deleting_code As Object = Nothing
+    Private Sub DataGridView1_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DataGridView1.UserDeletingRow
+        deleting_code = e.Row.Cells("code").Value
+    End Sub
+
     ''' <summary>
-    ''' Deletes the item with the code in the row at e.RowIndex, only after loading and while the
-    ''' grid is bound.
+    ''' Deletes the item of the row the user deleted, whose code UserDeletingRow kept, only after
+    ''' loading and while the grid is bound.
     ''' </summary>
     Private Sub DataGridView1_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles DataGridView1.RowsRemoved
-        If Loaded Then
-            If IsNothing(DataGridView1.DataSource) = False Then
+        Dim del_code As Object = deleting_code
+        deleting_code = Nothing
+        Try
+            If Loaded Then
+                If IsNothing(DataGridView1.DataSource) = False Then
 
-                If e.RowIndex >= 0 Then
-                    Dim dgr As DataGridViewRow
-                    dgr = Me.DataGridView1.Rows(e.RowIndex)
-                    Dim clsitem As New cls_item_master
-                    clsitem.Delete_Item_Master(dgr.Cells("code").Value)
+                    If e.RowIndex >= 0 AndAlso Not IsNothing(del_code) Then
+                        Dim clsitem As New cls_item_master
+                        clsitem.Delete_Item_Master(del_code)
+                    End If
                 End If
             End If
-        End If
-        Try
         Catch ex As Exception
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation)
         End Try
