@@ -640,7 +640,7 @@ Public Class frm_receipt_voucher_dental
                 cmd.Parameters.AddWithValue("@branch_code", r.Cells("branch_code").Value)
                 cmd.ExecuteNonQuery()
                 Select Case r.Cells("doc_type").Value
-                    Case "INDISC"
+                    Case "Discount"
                         cmd.Parameters.Clear()
                         cmd.CommandType = CommandType.Text
                         strupdatesql &= " update so_in_discount set voucher_ref=@doc_ref where doc_ref=@collect_from_doc_ref"
@@ -816,7 +816,7 @@ Public Class frm_receipt_voucher_dental
                 cmd.Parameters.AddWithValue("@ref", ent.tran_ref)
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
-                MsgBox("Receipt Voucher (RV) posting failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+                Throw New ApplicationException("Receipt Voucher (RV) posting failed: " & ex.Message, ex)
             End Try
 
             ' Attempt to commit the transaction.
@@ -980,6 +980,8 @@ Public Class frm_receipt_voucher_dental
                 Case "Cash"
                     pnl_bank.Visible = False
                 Case "Cheques", "Transfer"
+                    Label6.Visible = True
+                    dt_cheque_date.Visible = True
                     pnl_bank.Visible = True
                 Case "Credit Card"
                     Label6.Visible = False
@@ -1099,6 +1101,7 @@ Public Class frm_receipt_voucher_dental
 
     End Sub
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
+        If e.RowIndex < 0 Then Exit Sub
         Dim colnm As Integer = e.ColumnIndex
         Select Case colnm
             Case DataGridView1.Columns("doc_ref").Index
