@@ -158,12 +158,11 @@ Public Class frm_package_item_tran
     Public Sub Update_unit_Price()
         Try
             If chk_auto_price.Checked = False Then Exit Sub
-            If CUrrentBill?.PackageList Is Nothing Then Exit Sub
+            If dst_selection Is Nothing OrElse dst_selection.Tables("tran") Is Nothing Then Exit Sub
             Dim total As Decimal = 0
-            ' The total is summed from CUrrentBill.PackageList entries with this Tranid, not from
-            ' the rows shown in the grid.
-            For Each package As PackageItem In CUrrentBill.PackageList
-                If package.SubTranId = Tranid Then total += Val(mycon.IsNull(package.UnitPrice, 0)) * Val(mycon.IsNull(package.Qty, 0))
+            ' The total is summed from the rows of the "tran" table shown in the grid.
+            For Each row As DataRow In dst_selection.Tables("tran").Rows
+                total += Val(mycon.IsNull(row("unit_price"), 0)) * Val(mycon.IsNull(row("qty"), 0))
             Next
             lbl_unit_price.Text = Code.Currency(total)
 
@@ -568,9 +567,11 @@ Public Class frm_package_item_tran
                 dst_selection.AcceptChanges()
 
             Else
-                Exit Sub
+                Exit For
             End If
         Next
+        Update_unit_Price()
+        Refresh_Qty()
     End Sub
     Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         If e.RowIndex >= 0 Then
