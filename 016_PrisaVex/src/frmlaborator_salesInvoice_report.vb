@@ -374,6 +374,7 @@ FROM         sc_doc_terms RIGHT OUTER JOIN
     ''' </summary>
     Private Sub btn_summary_Click(sender As System.Object, e As System.EventArgs) Handles btn_summary.Click
         Dim ds As DataSet = get_dataset(sender)
+        If ds Is Nothing Then Exit Sub
         Print_HTML_Report(ds)
     End Sub
     ''' <summary>
