@@ -1,0 +1,79 @@
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' The lab job order's New, the cash transactions report's pay type, the jewellery import's
+''' product rows and the e-invoicing outbox dates, as a user's clicks reach them with no database
+''' behind them.
+''' </summary>
+Public Class ExpiryAlertAndZatcaManagementTests
+
+    <Fact>
+    Public Sub NewLabJobOrderDoesNotKeepTheLastJobRef()
+        ' The closer shuts the load's connection messages.
+        Using New ModalBoxCloser()
+            Using f As New frm_lab_job_order
+                f.Show()
+                f.txt_job_ref.Text = "JR-17"
+                f.btn_new.PerformClick()
+                Assert.Equal("", f.txt_job_ref.Text)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CashTransactionsReportFiltersOnThePickedPayType()
+        Using New ModalBoxCloser()
+            Using f As New frm_pos_cash_transactions_report
+                f.Show()
+                f.cmb_pay_type.SelectedIndex = 1
+                Assert.Equal("Cash Out", f.GetPayType())
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub JewelleryImportMarksAProductWithAnApostropheOnItsOwnRow()
+        Using New ModalBoxCloser()
+            Using f As New frm_import_jewelery_items With {.Jewelerry_Versions = frm_import_jewelery_items.JeweleryVersion.Two}
+                f.Show()
+                ' The sheet as the workbook read gives it; with no database each save fails and
+                ' the failure is written into the product's own status cell.
+                Dim sheet As New DataTable("Sheet1")
+                For Each name In {"product_no", "item_name", "status"}
+                    sheet.Columns.Add(name)
+                Next
+                sheet.Rows.Add("R100", "Ring", Nothing)
+                sheet.Rows.Add("O'N200", "Chain", Nothing)
+                Dim items As New DataSet
+                items.Tables.Add(sheet)
+                GetType(frm_import_jewelery_items).GetField("dst_items", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, items)
+                f.Button1.PerformClick()
+                Assert.False(IsDBNull(sheet.Rows(1)("status")))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OutboxIssueDateKeepsItsDayAndMonth()
+        ' The program runs in en-GB (CultureBootstrap); the outbox query gives the date as a
+        ' datetime.
+        Dim before = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
+        Try
+            Using New ModalBoxCloser()
+                Using f As New frm_maxplus_zatca_management
+                    Dim outbox As New DataTable
+                    outbox.Columns.Add("issue_date", GetType(Date))
+                    outbox.Rows.Add(New Date(2025, 3, 4))
+                    Dim item = ScreenReflection.Run(f, "MapDashboardRow", outbox.Rows(0))
+                    Assert.Equal(CType(New Date(2025, 3, 4), Date?), CType(item.GetType().GetProperty("IssueDate").GetValue(item), Date?))
+                End Using
+            End Using
+        Finally
+            Thread.CurrentThread.CurrentCulture = before
+        End Try
+    End Sub
+
+End Class
