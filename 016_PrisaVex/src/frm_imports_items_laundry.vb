@@ -368,6 +368,7 @@ again:
     ''' Holds the current transaction across both import phases.
     ''' </summary>
     Dim myTrans As SqlTransaction
+    Private _importing As Boolean = False
     Dim adjusted_item_amount As Decimal = 0
     Dim new_item_amount As Decimal = 0
     ''' <summary>
@@ -375,6 +376,11 @@ again:
     ''' per row in a second transaction.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        ' The import's DoEvents lets a second click start a nested import that waits forever on
+        ' the first one's locks, so such a click is ignored.
+        If _importing Then Return
+        _importing = True
+        Try
         item_code_format = Code.get_system_parameter_value("Ask Code Formate")
         Dim adjustment_code As String = mycon.IsNull(Code.get_system_parameter_value("Stock_Adjustment_Acc_ref"), "")
         Dim capital_code As String = mycon.IsNull(Code.get_system_parameter_value("Capital_Acc_ref"), "")
@@ -566,6 +572,9 @@ again:
                 myTrans.Dispose()
             End If
             GC.Collect()
+        End Try
+        Finally
+            _importing = False
         End Try
     End Sub
 

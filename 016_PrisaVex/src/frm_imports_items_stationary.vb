@@ -12,6 +12,7 @@ Public Class frm_imports_items_stationary
     Dim dst_items As DataSet
     Dim item_code_format As String
     Dim myTrans As SqlTransaction
+    Private _importing As Boolean = False
     ''' <summary>
     ''' Running totals of the value Add_Item posts, split by whether the item was new; they feed the
     ''' accounting lines.
@@ -248,6 +249,11 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
 
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        ' The import's DoEvents lets a second click start a nested import that waits forever on
+        ' the first one's locks, so such a click is ignored.
+        If _importing Then Return
+        _importing = True
+        Try
 
         item_code_format = get_system_parameter_value("Ask Code Formate").ToString
 
@@ -781,6 +787,9 @@ New_Findings:
             GC.Collect()
         End Try
 
+        Finally
+            _importing = False
+        End Try
     End Sub
 
     Sub FILLHEADER(ByVal cmd As SqlCommand, ByVal doc_ref As String, ByVal loc_code As String)
