@@ -123,7 +123,7 @@ Public Class frm_lab_operation_status_master
 
     Private Sub DeleteBtn_Click(sender As Object, e As EventArgs) Handles DeleteBtn.Click
         Try
-            If Code.MsgBox("Are you sure , want to delete selected status?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) Then
+            If Code.MsgBox("Are you sure , want to delete selected status?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
 
 
                 Using MyConnection As SqlConnection = GetConnection(60)

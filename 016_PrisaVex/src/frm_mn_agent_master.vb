@@ -226,7 +226,7 @@ Public Class frm_mn_agent_master
 
     Private Sub DeleteBtn_Click(sender As Object, e As EventArgs) Handles DeleteBtn.Click
         Try
-            If MsgBox("Are you sure , want to delete selected agent?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation) Then
+            If MsgBox("Are you sure , want to delete selected agent?", "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation) = MsgBoxResult.Yes Then
                 Using con As SqlConnection = GetConnection(60)
                     Dim sql As String = "delete from mp_agent_master where id=@id ;"
                     Using cmd As New SqlCommand(sql, con)
