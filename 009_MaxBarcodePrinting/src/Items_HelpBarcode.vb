@@ -605,7 +605,10 @@ Public Class Items_HelpBarcode
         ' Moves the keystroke to the find box by resending the character after the focus change.
         TXTFIND.Focus()
 
-        My.Computer.Keyboard.SendKeys(e.KeyChar.ToString())
+        Dim keyText As String = e.KeyChar
+        ' SendKeys reads + ^ % ~ ( ) { } [ ] as codes; braces make them plain text.
+        If "+^%~(){}[]".Contains(keyText) Then keyText = "{" & keyText & "}"
+        My.Computer.Keyboard.SendKeys(keyText)
 
     End Sub
 
