@@ -185,11 +185,10 @@ Public Class frm_find_document
             sCmd = New SqlClient.SqlCommand(sqlstr, my_con)
             sCmd.CommandType = CommandType.Text
             sCmd.Parameters.AddWithValue("@from_date", Format(dt_from.Value, GlobalDatedFromat) & " 00:00:00")
-            ' The range is sent as text, from 00:00:00 to 23:59:00, so a document stamped 23:59:30
-            ' on the last day falls outside. Picking the 1st to the 7th covers the 1st at midnight
-            ' through the 7th at 23:59:00. The string must be in a format SQL Server parses under
-            ' its own date settings.
-            sCmd.Parameters.AddWithValue("@to_date", Format(dt_to.Value, GlobalDatedFromat) & " 23:59:00")
+            ' The range is sent as text, from 00:00:00 to 23:59:59.997, so picking the 1st to the 7th
+            ' covers the 1st at midnight through the whole of the 7th. The string must be in a format
+            ' SQL Server parses under its own date settings.
+            sCmd.Parameters.AddWithValue("@to_date", Format(dt_to.Value, GlobalDatedFromat) & " 23:59:59.997")
             sCmd.Parameters.AddWithValue("@status", Get_Status)
             sCmd.Parameters.AddWithValue("@cust_code", txt_find_cust_code.Text)
             ' The text goes inside LIKE, so a % or _ typed by the user acts as a wildcard.
