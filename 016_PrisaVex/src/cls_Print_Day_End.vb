@@ -180,6 +180,21 @@ Public Class cls_Print_Day_End
         pnt.Y += 6
         Return pnt
     End Function
+    ''' <summary>
+    ''' Draws a section title centred in a 10-point bold font, framed across the page, and moves
+    ''' down below the frame.
+    ''' </summary>
+    Private Function Draw_Section_Title(hdr As String, pnt As Point, e As PrintPageEventArgs) As Point
+        strfmt.Alignment = StringAlignment.Center
+        strfmt.LineAlignment = StringAlignment.Center
+        Using fnth As New Font(Font_Name, 10, FontStyle.Bold)
+            sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
+            e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
+        End Using
+        e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
+        pnt.Y += sz.Height + 2
+        Return pnt
+    End Function
     Private Function Draw_En_Header(pnt As Point, e As PrintPageEventArgs) As Point
         If Not IsNothing(dst_shift) Then
             If dst_shift.Tables.Count > 0 Then
@@ -234,16 +249,7 @@ Public Class cls_Print_Day_End
     End Function
     Private Function Draw_En_Sales_Summary(pnt As Point, e As PrintPageEventArgs) As Point
         Dim dr As DataRow = dst_shift.Tables(0).Rows(0)
-        strfmt.Alignment = StringAlignment.Center
-        strfmt.LineAlignment = StringAlignment.Center
-        Dim hdr As String
-        Dim fnth As New Font(Font_Name, 10, FontStyle.Bold)
-        hdr = "Sales Summary"
-        sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
-        e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
-        e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
-        pnt.Y += sz.Height + 2
-        fnth.Dispose()
+        pnt = Draw_Section_Title("Sales Summary", pnt, e)
         pnt = Get_Block("Cash Sales", Format(CDbl(mycon.IsNull(dr("Cash_Sales"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("Other Payment", Format(CDbl(mycon.IsNull(dr("Other_Sales"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("Discount", Format(CDbl(mycon.IsNull(dr("Discount"), 0)), Code.Currency_Format), pnt, e)
@@ -267,16 +273,7 @@ Public Class cls_Print_Day_End
     End Function
     Private Function Draw_En_Other_Details(pnt As Point, e As PrintPageEventArgs) As Point
         Dim dr As DataRow = dst_shift.Tables(0).Rows(0)
-        strfmt.Alignment = StringAlignment.Center
-        strfmt.LineAlignment = StringAlignment.Center
-        Dim hdr As String
-        Dim fnth As New Font(Font_Name, 10, FontStyle.Bold)
-        hdr = "Other Details"
-        sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
-        e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
-        e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
-        pnt.Y += sz.Height + 2
-        fnth.Dispose()
+        pnt = Draw_Section_Title("Other Details", pnt, e)
         ' This amount is printed without the currency format, unlike the rows below it.
         pnt = Get_Block("Credit Collections", Format(CDbl(mycon.IsNull(dr("Credit_Customer"), 0)), ""), pnt, e)
         pnt = Get_Block("Cash_Out", Format(CDbl(mycon.IsNull(dr("Cash_Out"), 0)), Code.Currency_Format), pnt, e)
@@ -288,16 +285,7 @@ Public Class cls_Print_Day_End
     End Function
     Private Function Draw_En_Payment_Type(pnt As Point, e As PrintPageEventArgs) As Point
         Try
-            strfmt.Alignment = StringAlignment.Center
-            strfmt.LineAlignment = StringAlignment.Center
-            Dim hdr As String
-            Dim fnth As New Font(Font_Name, 10, FontStyle.Bold)
-            hdr = "Payment Method Summary"
-            sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
-            e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
-            e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
-            pnt.Y += sz.Height + 2
-            fnth.Dispose()
+            pnt = Draw_Section_Title("Payment Method Summary", pnt, e)
             pnt = Get_Block("Method Name", "Amount", pnt, e)
             ' A half-width line goes under the heading row.
             pnt = Draw_Line(pnt, e, Print_Width / 2)
@@ -320,16 +308,7 @@ Public Class cls_Print_Day_End
     End Function
     Private Function Draw_En_Gift_Card(pnt As Point, e As PrintPageEventArgs) As Point
         Dim dr As DataRow = dst_shift.Tables(0).Rows(0)
-        strfmt.Alignment = StringAlignment.Center
-        strfmt.LineAlignment = StringAlignment.Center
-        Dim hdr As String
-        Dim fnth As New Font(Font_Name, 10, FontStyle.Bold)
-        hdr = "Gift Card Report"
-        sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
-        e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
-        e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
-        pnt.Y += sz.Height + 2
-        fnth.Dispose()
+        pnt = Draw_Section_Title("Gift Card Report", pnt, e)
 
         pnt = Get_Block("Sold Gift Card", Format(dr("new_gift_card"), Code.Currency_Format), pnt, e)
         pnt = Get_Block("Recharge Gift Card", Format(CDbl(mycon.IsNull(dr("recharge_gift_card"), 0)), Code.Currency_Format), pnt, e)
@@ -360,16 +339,7 @@ Public Class cls_Print_Day_End
     End Function
     Private Function Draw_AR_Sales_Summary(pnt As Point, e As PrintPageEventArgs) As Point
         Dim dr As DataRow = dst_shift.Tables(0).Rows(0)
-        strfmt.Alignment = StringAlignment.Center
-        strfmt.LineAlignment = StringAlignment.Center
-        Dim hdr As String
-        Dim fnth As New Font(Font_Name, 10, FontStyle.Bold)
-        hdr = "ملخص المبيعات"
-        sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
-        e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
-        e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
-        pnt.Y += sz.Height + 2
-        fnth.Dispose()
+        pnt = Draw_Section_Title("ملخص المبيعات", pnt, e)
         pnt = Get_Block("المبيعات النقدية", Format(CDbl(mycon.IsNull(dr("Cash_Sales"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("مبيعات بطرق دفع اخرى", Format(CDbl(mycon.IsNull(dr("Other_Sales"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("خصومات الفواتير", Format(CDbl(mycon.IsNull(dr("Discount"), 0)), Code.Currency_Format), pnt, e)
@@ -389,16 +359,7 @@ Public Class cls_Print_Day_End
     End Function
     Private Function Draw_AR_Other_Details(pnt As Point, e As PrintPageEventArgs) As Point
         Dim dr As DataRow = dst_shift.Tables(0).Rows(0)
-        strfmt.Alignment = StringAlignment.Center
-        strfmt.LineAlignment = StringAlignment.Center
-        Dim hdr As String
-        Dim fnth As New Font(Font_Name, 10, FontStyle.Bold)
-        hdr = "تفاصيل اخرى"
-        sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
-        e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
-        e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
-        pnt.Y += sz.Height + 2
-        fnth.Dispose()
+        pnt = Draw_Section_Title("تفاصيل اخرى", pnt, e)
         pnt = Get_Block("العملاء المدينون", Format(CDbl(mycon.IsNull(dr("Credit_Customer"), 0)), ""), pnt, e)
         pnt = Get_Block("نقدية خارجة", Format(CDbl(mycon.IsNull(dr("Cash_Out"), 0)), Code.Currency_Format), pnt, e)
         pnt = Get_Block("نقدية داخلة", Format(CDbl(mycon.IsNull(dr("Cash_In"), 0)), Code.Currency_Format), pnt, e)
@@ -409,16 +370,7 @@ Public Class cls_Print_Day_End
     End Function
     Private Function Draw_AR_Payment_Type(pnt As Point, e As PrintPageEventArgs) As Point
         Try
-            strfmt.Alignment = StringAlignment.Center
-            strfmt.LineAlignment = StringAlignment.Center
-            Dim hdr As String
-            Dim fnth As New Font(Font_Name, 10, FontStyle.Bold)
-            hdr = "تفاصيل طرق التحصيل"
-            sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
-            e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
-            e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
-            pnt.Y += sz.Height + 2
-            fnth.Dispose()
+            pnt = Draw_Section_Title("تفاصيل طرق التحصيل", pnt, e)
             pnt = Get_Block("اسم الطريقة", "المبلغ", pnt, e)
             pnt = Draw_Line(pnt, e, Print_Width / 2)
             Dim vd_user As DataTable = dst_shift.Tables("payment_method").DefaultView.ToTable(True, "Name")
@@ -435,16 +387,7 @@ Public Class cls_Print_Day_End
     End Function
     Private Function Draw_AR_Gift_Card(pnt As Point, e As PrintPageEventArgs) As Point
         Dim dr As DataRow = dst_shift.Tables(0).Rows(0)
-        strfmt.Alignment = StringAlignment.Center
-        strfmt.LineAlignment = StringAlignment.Center
-        Dim hdr As String
-        Dim fnth As New Font(Font_Name, 10, FontStyle.Bold)
-        hdr = "تقرير كوبونات الهدايا"
-        sz = e.Graphics.MeasureString(hdr, fnth, Print_Width)
-        e.Graphics.DrawString(hdr, fnth, Brushes.Black, New Rectangle(0, pnt.Y, Print_Width, sz.Height), strfmt)
-        e.Graphics.DrawRectangle(Pens.Black, 0, pnt.Y, Print_Width, sz.Height + 2)
-        pnt.Y += sz.Height + 2
-        fnth.Dispose()
+        pnt = Draw_Section_Title("تقرير كوبونات الهدايا", pnt, e)
 
         pnt = Get_Block("كوبونات مباعة", Format(dr("new_gift_card"), Code.Currency_Format), pnt, e)
         pnt = Get_Block("شحن كوبون هدايا", Format(CDbl(mycon.IsNull(dr("recharge_gift_card"), 0)), Code.Currency_Format), pnt, e)
