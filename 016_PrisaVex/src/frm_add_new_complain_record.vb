@@ -10,9 +10,7 @@ Public Class frm_add_new_complain_record
         Dim cmd As SqlCommand = Nothing
         Try
             dbCon = GetConnection(60)
-            cmd = dbCon.CreateCommand
             Items_Transactions = dbCon.BeginTransaction()
-            cmd.Connection = dbCon
             cmd = dbCon.CreateCommand
             cmd.Transaction = Items_Transactions
             ' The transaction is set on cmd before Auto_Generate gets it, because SqlClient
@@ -63,9 +61,6 @@ Public Class frm_add_new_complain_record
                     SqlConnection.ClearAllPools()
                 End If
             End If
-            dbCon.Dispose()
-            cmd.Dispose()
-            GC.Collect()
             Return DialogResult.OK
         Catch ex As Exception
             ' If the insert fails, Commit is never reached, and disposing an uncommitted
