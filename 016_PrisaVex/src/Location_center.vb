@@ -233,18 +233,12 @@ Public Class Location_center
 
                 Try
                     cmdviews.ExecuteNonQuery()
-                Catch
+                    MsgBox("One Record Updated Sucessfully", "Update", MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                    SqlConnection.ClearAllPools()
+                Finally
                     conviews.Dispose()
                     cmdviews.Dispose()
-                    Throw
                 End Try
-                MsgBox("One Record Updated Sucessfully", "Update", MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
-                SqlConnection.ClearAllPools()
-                conviews.Close()
-
-                conviews.Dispose()
-
-                cmdviews.Dispose()
 
                 clearall()
                 fillgrid()
