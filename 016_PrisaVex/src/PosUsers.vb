@@ -448,11 +448,7 @@ Public Class PosUsers
                 Dim cmd As New SqlCommand(sql, conn)
                 cmd.CommandType = CommandType.Text
                 PictureBox1.Image.Save(My.Computer.FileSystem.SpecialDirectories.Temp & "\img.png", Imaging.ImageFormat.Png)
-                Dim fs As New System.IO.FileStream(My.Computer.FileSystem.SpecialDirectories.Temp & "\img.png", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
-                Dim br As New System.IO.BinaryReader(fs)
-                Dim imageBinaryBuffer As Byte() = New Byte(fs.Length - 1) {}
-                br.Read(imageBinaryBuffer, 0, fs.Length)
-                fs.Close()
+                Dim imageBinaryBuffer As Byte() = System.IO.File.ReadAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & "\img.png")
                 cmd.Parameters.AddWithValue("@img", imageBinaryBuffer)
                 cmd.Parameters.AddWithValue("@user_id", TextBox1.Text)
                 cmd.Parameters.AddWithValue("@login_id", txt_user_id.Text)

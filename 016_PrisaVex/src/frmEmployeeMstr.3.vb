@@ -97,18 +97,9 @@ Partial Public Class frmEmployeeMstr
 
                 ' The whole file is read into memory and sent as the image bytes; only
                 ' SqlException is caught, so a missing or locked file raises out of this method.
-                Dim fs1 As New FileStream(OpenFileDocPic.FileName, FileMode.Open, FileAccess.Read)
+                Dim photo1() As Byte = File.ReadAllBytes(OpenFileDocPic.FileName)
                 Dim itmID As String
                 itmID = cmb_document.SelectedValue
-
-                Dim br1 As New BinaryReader(fs1)
-                Dim photo1() As Byte
-                Try
-                    ReDim photo1(fs1.Length - 1)
-                    br1.Read(photo1, 0, fs1.Length)
-                Finally
-                    fs1.Close()
-                End Try
 
                 Command1.Parameters.AddWithValue("@img", photo1)
                 Command1.Parameters.AddWithValue("@EMP_NO", Me.txt_emp_code.Text)
@@ -116,7 +107,6 @@ Partial Public Class frmEmployeeMstr
                 Command1.Parameters.AddWithValue("@trn", 0)
 
                 Command1.ExecuteNonQuery()
-                conn.Close()
             Catch myerror As SqlException
                 MsgBox(myerror.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical)
                 Exit Sub
@@ -137,15 +127,9 @@ Partial Public Class frmEmployeeMstr
                 Dim Command1 As New SqlClient.SqlCommand(Comm1, conn)
                 Command1.CommandType = CommandType.StoredProcedure
 
-                Dim fs1 As New FileStream(OpenFileEmpPic.FileName, FileMode.Open, FileAccess.Read)
+                Dim photo1() As Byte = File.ReadAllBytes(OpenFileEmpPic.FileName)
                 Dim itmID As String
                 itmID = txt_emp_code.Text
-
-                Dim br1 As New BinaryReader(fs1)
-                Dim photo1() As Byte
-                ReDim photo1(fs1.Length - 1)
-                br1.Read(photo1, 0, fs1.Length)
-                fs1.Close()
 
                 Command1.Parameters.AddWithValue("@img", photo1)
                 Command1.Parameters.AddWithValue("@EMP_NO", Me.txt_emp_code.Text)
