@@ -761,13 +761,11 @@ Public Class DeliveryCustomerDialog
                 Dim combo As ComboBox = DirectCast(sender, ComboBox)
                 Dim txt As String = combo.GetItemText(combo.Items(e.Index))
 
-                ' Define font with increased size
-                Using itemFont As New Font("Segoe UI", 12, FontStyle.Regular) ' Increase size here
-                    Using textBrush As Brush = New SolidBrush(Color.Black)
+                ' Drawn in the box's own font, Segoe UI 12
+                Using textBrush As Brush = New SolidBrush(Color.Black)
 
-                        ' Draw text
-                        e.Graphics.DrawString(txt, itemFont, textBrush, e.Bounds)
-                    End Using
+                    ' Draw text
+                    e.Graphics.DrawString(txt, combo.Font, textBrush, e.Bounds)
                 End Using
             End If
 
@@ -789,11 +787,8 @@ Public Class DeliveryCustomerDialog
             Dim combo As ComboBox = DirectCast(sender, ComboBox)
             Dim txt As String = combo.GetItemText(combo.Items(e.Index))
 
-            Using itemFont As New Font("Segoe UI", 12, FontStyle.Regular)
-
-                Using textBrush As Brush = New SolidBrush(e.ForeColor)
-                    e.Graphics.DrawString(txt, itemFont, textBrush, e.Bounds)
-                End Using
+            Using textBrush As Brush = New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(txt, combo.Font, textBrush, e.Bounds)
             End Using
 
             e.DrawFocusRectangle()
