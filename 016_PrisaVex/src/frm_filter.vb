@@ -138,16 +138,8 @@ Public Class frm_filter
         Try
             If ItemMasterList Is Nothing OrElse ItemMasterList.Count = 0 Then Return
 
-            ' Let the grid show raw public properties
-            Grid.AutoGenerateColumns = True
-
-            ' Bind a copy of the master list
-            Grid.DataSource = ItemMasterList.ToList()
-
-            ' Cosmetics and column visibility
-            ConfigureColumns()
-
-            ' Apply the filter parameters and any prefilled search text
+            ' Bind the master list with the filter parameters and any prefilled search text
+            ' applied; FilterGrid also sets up the columns.
             FilterGrid(TextBox1.Text)
 
             TextBox1.Focus()
