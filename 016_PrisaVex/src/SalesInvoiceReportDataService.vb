@@ -656,15 +656,7 @@ WHERE cam.address_code IN (
                     End If
 
 
-                    Dim sqlAddress As String =
-                    "SELECT id, en_name, ar_name, img FROM sys_delivery_method WHERE id IN (SELECT DISTINCT delivery_method_id FROM SO_IN_HEADER WHERE doc_ref IN (" + inParams + "))"
-                    Using cmd4 As New SqlClient.SqlCommand(sqlAddress, con)
-                        cmd4.CommandTimeout = 0
-                        AddInListParameters(cmd4, "d", docRefs)
-                        Using da4 As New SqlClient.SqlDataAdapter(cmd4)
-                            da4.Fill(dst, "sys_delivery_method")
-                        End Using
-                    End Using
+                    Load_sys_delivery_method(con, dst, docRefs)
 
                     ' Decode image column to byte[] for Crystal Report display
                     If dst.Tables.Contains("sys_delivery_method") Then
