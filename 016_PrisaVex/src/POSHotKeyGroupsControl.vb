@@ -1248,10 +1248,6 @@ Public Class POSHotKeyGroupsControl
     ''' </summary>
     Private Function GetItemsPerPage() As Integer
         Try
-            If _columnCount > 0 AndAlso _rowCount > 0 Then
-                Return Math.Max(1, _columnCount * _rowCount)
-            End If
-
             Dim cols As Integer = Math.Max(1, GetColumnCount())
             Dim rows As Integer = Math.Max(1, GetRowCount())
 
