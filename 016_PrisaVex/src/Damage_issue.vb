@@ -427,14 +427,7 @@ Public Class Damage_issue
             ' Commit happens only after every step above succeeded.
             doc_Transactions.Commit()
 
-
-            If Not IsNothing(con) Then
-                If con.State = ConnectionState.Open Then
-                    con.Close()
-                End If
-            End If
-
-            con.Dispose()
+            ' The connection is closed in the Finally block below.
             cmd.Dispose()
             GC.Collect()
 
