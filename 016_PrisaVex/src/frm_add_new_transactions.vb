@@ -347,7 +347,8 @@ END;"
                             ' Lines with no item_code are skipped and never saved. A service
                             ' from Load_Services with no sales detail row has a null barcode, so
                             ' it is saved with an empty barcode.
-                            If Convert.ToString(mycon.IsNull(row.Cells("item_code").Value, "")).Trim().Length = 0 Then Continue For
+                            Dim itemCode As String = Convert.ToString(mycon.IsNull(row.Cells("item_code").Value, ""))
+                            If itemCode.Trim().Length = 0 Then Continue For
 
                             cmd.Parameters("@doc_ref").Value = documentRef
                             cmd.Parameters("@branch_code").Value = mycon.IsNull(branch_code, Code.Branch_Code)
@@ -357,7 +358,7 @@ END;"
                             ' changing the customer moves all lines of the document on the next
                             ' save.
                             cmd.Parameters("@cust_code").Value = txt_cust_code.Text
-                            cmd.Parameters("@item_code").Value = Convert.ToString(mycon.IsNull(row.Cells("item_code").Value, ""))
+                            cmd.Parameters("@item_code").Value = itemCode
                             cmd.Parameters("@barcode").Value = barcode
                             cmd.Parameters("@unit_price").Value = CDec(mycon.IsNull(row.Cells("unit_price").Value, 0))
                             cmd.Parameters("@gov_fee").Value = CDec(mycon.IsNull(row.Cells("gov_fee").Value, 0))
