@@ -59,11 +59,10 @@ Public Class ItemAndOrderModeScreensTests
             f.Show()
             f.txtSearch.Text = "a"
             Pause()
-            Dim grid = GetType(DataGridView)
             Dim nameColumn = f.DGV.Columns("Name").Index
             ' A double-click on a row raises a cell click, then the double-click.
-            grid.GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.DGV, {New DataGridViewCellEventArgs(nameColumn, 0)})
-            grid.GetMethod("OnCellDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.DGV, {New DataGridViewCellEventArgs(nameColumn, 0)})
+            Raise(f.DGV, "OnCellClick", New DataGridViewCellEventArgs(nameColumn, 0))
+            Raise(f.DGV, "OnCellDoubleClick", New DataGridViewCellEventArgs(nameColumn, 0))
             ' A click on a row header raises a cell click in column -1, then the header click (Mono's
             ' grid raises no such cell click, so the screen's handlers take them as Windows does).
             Run(f, "DGV_CellClick_Select", f.DGV, New DataGridViewCellEventArgs(-1, 1))
@@ -87,7 +86,7 @@ Public Class ItemAndOrderModeScreensTests
             f.DataGridView1.DataSource = lines
             Run(f, "ConfigureBoundColumns")
             Dim descr = f.DataGridView1.Columns("ITEM_DESCR").Index
-            GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.DataGridView1, {New DataGridViewCellMouseEventArgs(descr, -1, 2, 2, New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))})
+            Raise(f.DataGridView1, "OnColumnHeaderMouseClick", New DataGridViewCellMouseEventArgs(descr, -1, 2, 2, New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)))
             Assert.Equal("TOTAL", f.DataGridView1.Rows(2).Cells("ITEM_DESCR").Value)
         End Using
     End Sub
