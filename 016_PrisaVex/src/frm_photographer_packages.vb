@@ -36,8 +36,7 @@ Public Class frm_photographer_packages
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_photgrapher.SelectedIndexChanged
-        ' Rebinding the grid raises RowsRemoved, and clearing Loaded keeps those events from
-        ' deleting stock items.
+        ' Loaded is cleared while the grid is rebound, so no stock item is deleted meanwhile.
         Loaded = False
         load_packages()
         Loaded = True
@@ -90,8 +89,7 @@ FROM     SC_MAST INNER JOIN SO_sALES_DETAIL ON SC_MAST.code = SO_sALES_DETAIL.it
     Private Sub frm_photographer_packages_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         load_photographer()
-        ' Loaded is set only after the combo is filled, so rows dropped during the first binding
-        ' are not deleted.
+        ' Loaded is set only after the combo is filled, so no stock item is deleted before then.
         Loaded = True
     End Sub
 
@@ -122,18 +120,12 @@ FROM     SC_MAST INNER JOIN SO_sALES_DETAIL ON SC_MAST.code = SO_sALES_DETAIL.it
         End Try
     End Sub
 
-    Dim deleting_code As Object = Nothing
     Private Sub DataGridView1_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DataGridView1.UserDeletingRow
-        deleting_code = e.Row.Cells("code").Value
-    End Sub
-
-    Private Sub DataGridView1_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles DataGridView1.RowsRemoved
-        Dim del_code As Object = deleting_code
-        deleting_code = Nothing
         Try
             If Loaded Then
                 If Not IsNothing(DataGridView1.DataSource) Then
-                    If e.RowIndex >= 0 AndAlso Not IsNothing(del_code) Then
+                    Dim del_code As Object = e.Row.Cells("code").Value
+                    If Not IsNothing(del_code) Then
                         Dim item As New cls_item_master
                         item.Delete_Item_Master(del_code)
                     End If

@@ -37,8 +37,8 @@ Public Class frm_supplier_packages
     End Sub
 
     ''' <summary>
-    ''' Loaded stays False while the grid is rebound, so rows dropped by replacing the data source
-    ''' are not deleted in RowsRemoved.
+    ''' Loaded stays False while the grid is rebound, so no item is deleted while the data source
+    ''' is replaced.
     ''' </summary>
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_photgrapher.SelectedIndexChanged
         Loaded = False
@@ -82,7 +82,8 @@ Public Class frm_supplier_packages
         End Try
     End Sub
     ''' <summary>
-    ''' Gates the deletes in RowsRemoved. It is False during the first load and during each reload.
+    ''' Gates the deletes in UserDeletingRow. It is False during the first load and during each
+    ''' reload.
     ''' </summary>
     Public Property Loaded As Boolean = False
     Private Sub frm_photographer_packages_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -126,23 +127,17 @@ Public Class frm_supplier_packages
         End Try
     End Sub
 
-    Dim deleting_code As Object = Nothing
-    Private Sub DataGridView1_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DataGridView1.UserDeletingRow
-        deleting_code = e.Row.Cells("code").Value
-    End Sub
-
     ''' <summary>
-    ''' Deletes the item of the row the user deleted, whose code UserDeletingRow kept, only after
-    ''' loading and while the grid is bound.
+    ''' Deletes the item of the row the user deletes, only after loading and while the grid is
+    ''' bound.
     ''' </summary>
-    Private Sub DataGridView1_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles DataGridView1.RowsRemoved
-        Dim del_code As Object = deleting_code
-        deleting_code = Nothing
+    Private Sub DataGridView1_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DataGridView1.UserDeletingRow
         Try
             If Loaded Then
                 If IsNothing(DataGridView1.DataSource) = False Then
 
-                    If e.RowIndex >= 0 AndAlso Not IsNothing(del_code) Then
+                    Dim del_code As Object = e.Row.Cells("code").Value
+                    If Not IsNothing(del_code) Then
                         Dim clsitem As New cls_item_master
                         clsitem.Delete_Item_Master(del_code)
                     End If
