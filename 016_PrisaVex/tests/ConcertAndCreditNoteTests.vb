@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports BH.CIO.Smartcard.Data
 
 ''' <summary>
@@ -22,7 +21,7 @@ Public Class ConcertAndCreditNoteTests
                 f.cmb_nationality.DataSource = nations
                 f.cmb_nationality.DisplayMember = "name"
                 f.cmb_nationality.ValueMember = "code"
-                GetType(frm_cpr_reader).GetMethod("Reader_CardRead", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {card})
+                Run(f, "Reader_CardRead", card)
                 Assert.Equal("17", f.cmb_nationality.SelectedValue)
             End Using
         End Using
@@ -67,7 +66,7 @@ Public Class ConcertAndCreditNoteTests
         header("CURR") = "USD" : header("RATE") = 0.385
         line("trn") = 1 : line("TaxHeaderId") = 0 : line("ITEM_QTY") = 1 : line("ITEM_PRICE_FOR") = 50 : line("FOR_TOT_AMT") = 50 : line("LOC_TOT_AMT") = 19.25
         Using f As New frm_credit_note, closer As New ModalBoxCloser()
-            Dim md = GetType(frm_credit_note).GetMethod("MapPOToDocumentMaster", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {header, line.Table, New DataTable})
+            Dim md = Run(f, "MapPOToDocumentMaster", header, line.Table, New DataTable)
             Assert.Equal(50D, md.items(0).UnitPrice)
             Assert.Equal(50D, md.items(0).NetPrice)
         End Using
