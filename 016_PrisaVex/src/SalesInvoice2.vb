@@ -1064,13 +1064,14 @@ Public Class SalesInvoice2
                 ' gives +1150 and −1000. All entries carry the document currency and rate.
                 IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = IN_total_amt_loc, .acc_ref = sup_acc_ref, .descr = IN_tran_desc})
 
+                Dim IN_vat_posted As Boolean = IN_vat_amt > 0 AndAlso vat_acc_ref <> ""
                 Dim IN_sales_amt As Decimal = IN_total_amt_loc
-                If IN_vat_amt > 0 AndAlso vat_acc_ref <> "" Then IN_sales_amt -= IN_vat_amt
+                If IN_vat_posted Then IN_sales_amt -= IN_vat_amt
                 IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = -IN_sales_amt, .acc_ref = rec_acc_ref, .descr = IN_tran_desc})
 
                 ' The VAT entry is added only for a positive VAT amount with a configured account,
                 ' for example −150 on a 1150 invoice.
-                If IN_vat_amt > 0 AndAlso vat_acc_ref <> "" Then
+                If IN_vat_posted Then
                     IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = -IN_vat_amt, .acc_ref = vat_acc_ref, .descr = IN_tran_desc})
                 End If
                 ' The discount entry is added only when line discounts exceed 0 and a discount

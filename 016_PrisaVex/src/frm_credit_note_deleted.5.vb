@@ -548,14 +548,15 @@ Partial Public Class frm_credit_note_deleted
                 ' back on the return leg. Without a discount, -115, +100 and +15 sum to zero.
                 totalEntery.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = entCurr, .rate = entRate, .amt = -docLocAmount, .acc_ref = docCreditAcc, .descr = totalEntery.Description})
 
+                Dim discPosted As Boolean = totalDiscAll > 0 AndAlso Not String.IsNullOrWhiteSpace(discountOnSalesAcc)
                 ' Legs with a zero amount or a blank account are left out of the entry.
                 If revenueAmount <> 0 AndAlso Not String.IsNullOrWhiteSpace(salesReturnExpenseAcc) Then
-                    totalEntery.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = entCurr, .rate = entRate, .amt = revenueAmount + If(totalDiscAll > 0 AndAlso Not String.IsNullOrWhiteSpace(discountOnSalesAcc), totalDiscAll, 0D), .acc_ref = salesReturnExpenseAcc, .descr = totalEntery.Description})
+                    totalEntery.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = entCurr, .rate = entRate, .amt = revenueAmount + If(discPosted, totalDiscAll, 0D), .acc_ref = salesReturnExpenseAcc, .descr = totalEntery.Description})
                 End If
                 If taxAmount > 0 AndAlso Not String.IsNullOrWhiteSpace(vatOnSalesAcc) Then
                     totalEntery.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = entCurr, .rate = entRate, .amt = taxAmount, .acc_ref = vatOnSalesAcc, .descr = totalEntery.Description})
                 End If
-                If totalDiscAll > 0 AndAlso Not String.IsNullOrWhiteSpace(discountOnSalesAcc) Then
+                If discPosted Then
                     totalEntery.Enteries.Add(New Accounts.AccountEntery With {.user_id = usr_id, .curr_code = entCurr, .rate = entRate, .amt = -totalDiscAll, .acc_ref = discountOnSalesAcc, .descr = totalEntery.Description})
                 End If
 

@@ -482,6 +482,7 @@ Partial Public Class sales_invoice_optical
                     ' Posting currency & rate (document based)
                     Dim post_currency As String = IsNull(cmb_currency.SelectedValue, Code.Default_Currency_Code)
                     Dim post_rate As Decimal = rate
+                    Dim vat_posted As Boolean = vat_amt > 0 AndAlso Not String.IsNullOrWhiteSpace(vat_acc)
 
 
                     ' Positive amt is a debit and negative amt a credit, as the receivable entry
@@ -501,13 +502,13 @@ Partial Public Class sales_invoice_optical
                         .user_id = usr_id,
                         .curr_code = post_currency,
                         .rate = CDbl(post_rate),
-                        .amt = -(debit - If(vat_amt > 0 AndAlso Not String.IsNullOrWhiteSpace(vat_acc), vat_amt, 0D)), ' credit
+                        .amt = -(debit - If(vat_posted, vat_amt, 0D)), ' credit
                         .acc_ref = recv_acc,
                         .descr = description
                     })
 
 
-                    If vat_amt > 0 AndAlso Not String.IsNullOrWhiteSpace(vat_acc) Then
+                    If vat_posted Then
                         db.Enteries.Add(New LanriDex.Accounts.AccountEntery With {
                             .user_id = usr_id,
                             .curr_code = post_currency,
