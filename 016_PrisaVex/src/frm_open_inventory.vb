@@ -624,7 +624,8 @@ Public Class frm_open_inventory
             ' Each line is expected as code, qty and cost separated by tabs. Lines with fewer
             ' than three fields are skipped.
             For Each line As String In u.RichTextBox1.Lines
-                If line.Split(vbTab).Length < 3 Then Continue For
+                Dim items = line.Split(vbTab)
+                If items.Length < 3 Then Continue For
                 Dim sql = "SELECT DISTINCT  SC_MAST.Stock_type, SC_MAST.code, SC_MAST.NAME,SO_sALES_DETAIL.barcode,SO_sALES_DETAIL.buy_price, " & _
                       "(SELECT        ISNULL(sum(QTY), 0) AS Expr1  " & _
                            "  FROM            SC_QTY  " & _
@@ -634,7 +635,6 @@ Public Class frm_open_inventory
 
                 c.Parameters.Clear()
                 c.CommandText = sql
-                Dim items = line.Split(vbTab)
                 line = items(0)
 
                 c.Parameters.AddWithValue("@code", line)
@@ -673,7 +673,8 @@ Public Class frm_open_inventory
 
             ' Same as the item code bulk add, but each line is matched by barcode.
             For Each line As String In u.RichTextBox1.Lines
-                If line.Split(vbTab).Length < 3 Then Continue For
+                Dim items = line.Split(vbTab)
+                If items.Length < 3 Then Continue For
                 Dim sql = "SELECT DISTINCT  SC_MAST.Stock_type, SC_MAST.code, SC_MAST.NAME,SO_sALES_DETAIL.barcode,SO_sALES_DETAIL.buy_price, " & _
                       "(SELECT        ISNULL(sum(QTY), 0) AS Expr1  " & _
                            "  FROM            SC_QTY  " & _
@@ -683,7 +684,6 @@ Public Class frm_open_inventory
 
                 c.Parameters.Clear()
                 c.CommandText = sql
-                Dim items = line.Split(vbTab)
                 line = items(0)
 
                 c.Parameters.AddWithValue("@code", line)
