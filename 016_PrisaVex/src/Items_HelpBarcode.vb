@@ -653,9 +653,7 @@ Public Class Items_HelpBarcode
     ''' </summary>
     Private Sub DataGridView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataGridView1.KeyPress
         Me.TXTFIND.Focus()
-        Dim keyText As String = e.KeyChar
-        If "+^%~(){}[]".Contains(keyText) Then keyText = "{" & keyText & "}"
-        My.Computer.Keyboard.SendKeys(keyText)
+        Code.SendKeyAsText(e.KeyChar)
     End Sub
 
     ''' <summary>

@@ -32,11 +32,7 @@ Public Class frm_filter
     Private Sub Grid_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles Grid.KeyPress
         ''''''''''''system must focus on textbox for direct writings'''''''''''''''''''''''''''
         TextBox1.Focus()
-        Dim keyText As String = e.KeyChar
-        ' SendKeys treats + ^ % ~ ( ) { } [ ] as commands, so they are wrapped in braces to be
-        ' typed literally. For example, "+" is sent as "{+}".
-        If "+^%~(){}[]".Contains(keyText) Then keyText = "{" & keyText & "}"
-        My.Computer.Keyboard.SendKeys(keyText)
+        Code.SendKeyAsText(e.KeyChar)
     End Sub
 
     Private Sub FilterGrid(vl As String)

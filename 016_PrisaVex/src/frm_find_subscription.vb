@@ -91,10 +91,7 @@ Public Class frm_find_subscription
     ''' </summary>
     Private Sub DataGridView1_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles DataGridView1.KeyPress
         TextBox1.Focus()
-        Dim keyText As String = e.KeyChar
-        ' SendKeys reads + ^ % ~ ( ) { } [ ] as codes; braces make them plain text.
-        If "+^%~(){}[]".Contains(keyText) Then keyText = "{" & keyText & "}"
-        My.Computer.Keyboard.SendKeys(keyText)
+        Code.SendKeyAsText(e.KeyChar)
     End Sub
 
     Private Sub frm_find_subscription_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown

@@ -479,10 +479,7 @@ Public Class frm_inv_edit_item_groups
     Private Sub DataGridView1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DataGridView1.KeyPress
 
         TXTFIND.Focus()
-        Dim keyText As String = e.KeyChar
-        ' SendKeys reads + ^ % ~ ( ) { } [ ] as codes; braces make them plain text.
-        If "+^%~(){}[]".Contains(keyText) Then keyText = "{" & keyText & "}"
-        My.Computer.Keyboard.SendKeys(keyText)
+        Code.SendKeyAsText(e.KeyChar)
 
     End Sub
 
