@@ -329,13 +329,14 @@ Public Class Items_HelpBarcode
             String.Format("ISNULL(CONVERT(NVARCHAR(MAX), SC_MAST.ar_long_descr), N'') LIKE N'%{0}%')", searchText)
     End Function
 
-    Private Function BuildExactItemTextClause(ByVal searchText As String) As String
-        Return "(" & _
-            String.Format("CONVERT(NVARCHAR(MAX), SC_MAST.[NAME]) = N'{0}' OR ", searchText) & _
-            String.Format("CONVERT(NVARCHAR(MAX), SC_MAST.[DESCR]) = N'{0}' OR ", searchText) & _
-            String.Format("CONVERT(NVARCHAR(MAX), SC_MAST.ar_descr) = N'{0}' OR ", searchText) & _
-            String.Format("CONVERT(NVARCHAR(MAX), SC_MAST.ar_long_descr) = N'{0}')", searchText)
-    End Function
+    ''' <summary>
+    ''' The exact-value match of the item's names against the @find parameter.
+    ''' </summary>
+    Private Const ExactItemTextClause As String = "(" &
+        "CONVERT(NVARCHAR(MAX), SC_MAST.[NAME]) = @find OR " &
+        "CONVERT(NVARCHAR(MAX), SC_MAST.[DESCR]) = @find OR " &
+        "CONVERT(NVARCHAR(MAX), SC_MAST.ar_descr) = @find OR " &
+        "CONVERT(NVARCHAR(MAX), SC_MAST.ar_long_descr) = @find)"
 
     Public dst_items As New DataSet
     Public Find_Item_Master As Boolean = False
@@ -432,14 +433,14 @@ Public Class Items_HelpBarcode
                 Else
                     Dim searchText = TXTFIND.Text.Trim().Replace("'", "''")
                     If Exactly_Value Then
-                        If SelectedFilter.ItemCode Then Where_Clauses.Add($"SC_MAST.code = N'{searchText}'")
-                        If SelectedFilter.Item_Name Then Where_Clauses.Add(BuildExactItemTextClause(searchText))
-                        If SelectedFilter.Barcode Then Where_Clauses.Add($"SO_sALES_DETAIL.barcode = N'{searchText}'")
-                        If SelectedFilter.ListOfSupplierCode Then Where_Clauses.Add($"PO_SUPP_ITEM.SUPP_ITEM_CODE = N'{searchText}'")
-                        If SelectedFilter.Any Then Where_Clauses.Add($"(SO_sALES_DETAIL.barcode = N'{searchText}' OR {BuildExactItemTextClause(searchText)} OR SC_MAST.code = N'{searchText}' OR PO_SUPP_ITEM.SUPP_ITEM_CODE = N'{searchText}')")
+                        If SelectedFilter.ItemCode Then Where_Clauses.Add("SC_MAST.code = @find")
+                        If SelectedFilter.Item_Name Then Where_Clauses.Add(ExactItemTextClause)
+                        If SelectedFilter.Barcode Then Where_Clauses.Add("SO_sALES_DETAIL.barcode = @find")
+                        If SelectedFilter.ListOfSupplierCode Then Where_Clauses.Add("PO_SUPP_ITEM.SUPP_ITEM_CODE = @find")
+                        If SelectedFilter.Any Then Where_Clauses.Add($"(SO_sALES_DETAIL.barcode = @find OR {ExactItemTextClause} OR SC_MAST.code = @find OR PO_SUPP_ITEM.SUPP_ITEM_CODE = @find)")
                         ' Matches any barcode of the item in SC_BAR_CODE, so every unit row of
                         ' that item is returned, not only the one whose barcode matched.
-                        If SelectedFilter.ListOfBarcode Then Where_Clauses.Add($"SC_MAST.code IN (SELECT item_code FROM SC_BAR_CODE WHERE bar_code = N'{searchText}' OR item_code = N'{searchText}')")
+                        If SelectedFilter.ListOfBarcode Then Where_Clauses.Add("SC_MAST.code IN (SELECT item_code FROM SC_BAR_CODE WHERE bar_code = @find OR item_code = @find)")
                     Else
                         If SelectedFilter.ItemCode Then Where_Clauses.Add($"SC_MAST.code LIKE N'%{searchText}%'")
                         If SelectedFilter.Item_Name Then Where_Clauses.Add(BuildItemTextSearchClause(searchText))
@@ -476,7 +477,7 @@ Public Class Items_HelpBarcode
             sql_String.AppendLine("ORDER BY SC_MAST.code")
 
             Using cmd_items As New SqlClient.SqlCommand(sql_String.ToString(), GetConnection(60))
-                ' All six parameters are always added, even when the query does not use them.
+                ' All seven parameters are always added, even when the query does not use them.
                 ' @inv_code is one value, so IN (@inv_code) matches a single location.
                 cmd_items.Parameters.AddWithValue("@inv_code", Default_Location_Code)
                 cmd_items.Parameters.AddWithValue("@price_code", If(Price_Code, ""))
@@ -484,6 +485,8 @@ Public Class Items_HelpBarcode
                 cmd_items.Parameters.AddWithValue("@unit", If(SelectedFilter.Unit, ""))
                 cmd_items.Parameters.AddWithValue("@pub_code", If(SelectedFilter.PublisherCode, ""))
                 cmd_items.Parameters.AddWithValue("@auth_code", If(SelectedFilter.AuthorCode, ""))
+                ' The exact-value search compares with the trimmed search text.
+                cmd_items.Parameters.AddWithValue("@find", TXTFIND.Text.Trim())
                 dst_items = New DataSet
 
                 Using Da_Pos_Groups As New SqlClient.SqlDataAdapter(cmd_items)
