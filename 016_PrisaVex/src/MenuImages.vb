@@ -142,11 +142,9 @@ Public NotInheritable Class MenuImages
 End Class
 
 Public Class ControlsCollection
-    Private Shared m_controls As Collection
+    Private m_controls As Collection
 
     Private m_ControlsCollection As ControlsCollection
-
-    Private m_myControls As Collection
 
     Private ReadOnly Property MyControls() As Collection
         Get
@@ -155,33 +153,32 @@ Public Class ControlsCollection
     End Property
 
     Public Sub New(myForm As Object)
-        ' The Shared list is filled by the walker, then kept by this instance.
+        ' Each instance has its own list, which the walker fills.
         m_controls = New Collection
 
-        Dim cWalk As ControlWalker = New ControlWalker(myForm)
-        m_myControls = m_controls
+        Dim cWalk As ControlWalker = New ControlWalker(myForm, m_controls)
     End Sub
 
     Public ReadOnly Property Controls() As Collection
         Get
-            Return m_myControls
+            Return m_controls
         End Get
     End Property
 
     Private Class ControlWalker
         Private mContainer As Object
 
-        Public Sub New(Container As Object)
+        Public Sub New(Container As Object, found As Collection)
             Dim ChildControl As Control
 
             ' Late-bound call, so any object exposing HasChildren and Controls is accepted. Each
             ' parent is added before its children.
             If Container.haschildren Then
                 For Each ChildControl In Container.controls
-                    m_controls.Add(ChildControl)
+                    found.Add(ChildControl)
 
                     If ChildControl.HasChildren Then
-                        Dim cWalk As ControlWalker = New ControlWalker(ChildControl)
+                        Dim cWalk As ControlWalker = New ControlWalker(ChildControl, found)
                     End If
                 Next
             End If
