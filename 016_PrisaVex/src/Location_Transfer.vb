@@ -331,8 +331,8 @@ Public Class Location_Transfer
     End Sub
 
     ''' <summary>
-    ''' Returns False as soon as one line needs more than the source location holds. Returns True
-    ''' when there are no lines.
+    ''' Returns False as soon as the lines of one item need more than the source location holds.
+    ''' Returns True when there are no lines.
     ''' </summary>
     Private Function CheckStockAvailability(ByVal con As SqlConnection, ByVal tran As SqlTransaction) As Boolean
         Try
@@ -357,15 +357,15 @@ Public Class Location_Transfer
                 Next
                 stockTable.Load(cmd.ExecuteReader())
             End Using
-            For Each row As DataRow In detailsTable.Rows
-                Dim filter = "item_code='" & row("item_code").ToString() & "'"
+            For Each itemCode As String In itemCodes
+                Dim filter = "item_code='" & itemCode & "'"
                 Dim matchedRows = stockTable.Select(filter)
 
                 ' The requirement is in base units, so qty is multiplied by factor. 3 units with
                 ' factor 12 need 36. A null qty counts as 0 and a null factor as 1. It is summed
                 ' over all lines of the same item.
                 Dim requiredQty = detailsTable.AsEnumerable().
-                    Where(Function(r) r("item_code").ToString() = row("item_code").ToString()).
+                    Where(Function(r) r("item_code").ToString() = itemCode).
                     Sum(Function(r) CDbl(IsNull(r("qty"), 0)) * CDbl(IsNull(r("factor"), 1)))
 
                 ' An item with no sc_qty row at the source location counts as no stock and fails
