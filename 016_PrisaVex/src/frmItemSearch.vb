@@ -166,17 +166,8 @@ Public Class frmItemSearch
         Try
             Dim q As String = If(txtSearch.Text, "").Trim()
 
-            ' Empty text with no category binds every item of the selected price list. Any other
-            ' case also keeps only items of the selected price list.
-            If String.IsNullOrWhiteSpace(q) AndAlso groupCode Is Nothing Then
-                Bind(_src.Where(Function(x) x IsNot Nothing AndAlso
-                                    String.Equals(If(x.PriceCode, ""), Me.SelectedPriceCode,
-                                                  StringComparison.OrdinalIgnoreCase)).ToList())
-                searchDone = True
-                Exit Sub
-            End If
-
-
+            ' Empty text with no category binds every item of the selected price list: no group
+            ' filter applies and an empty search matches every item.
             Dim priceCode = Me.SelectedPriceCode
             Dim hasGroupFilter As Boolean = Not String.IsNullOrWhiteSpace(groupCode)
 
