@@ -42,20 +42,22 @@ Partial Public Class frm_promotion_setup
             If DataGridView1 Is Nothing OrElse DataGridView1.RowCount = 0 Then Exit Sub
             DataGridView1.EndEdit()
             Dim rowsToRemove As New List(Of DataGridViewRow)()
+            ' Indexes of the rows collected so far, whole rows and cell rows alike.
+            Dim seen As New HashSet(Of Integer)()
             If DataGridView1.SelectedRows IsNot Nothing AndAlso DataGridView1.SelectedRows.Count > 0 Then
                 For Each r As DataGridViewRow In DataGridView1.SelectedRows
                     If r.IsNewRow Then Continue For
                     rowsToRemove.Add(r)
+                    seen.Add(r.Index)
                 Next
             End If
             ' Whole-row and cell selections are both collected, so a row can be deleted from a
             ' partial cell selection. Rows already collected and repeated cells are skipped.
             If DataGridView1.SelectedCells IsNot Nothing AndAlso DataGridView1.SelectedCells.Count > 0 Then
-                Dim seen As New HashSet(Of Integer)()
                 For Each c As DataGridViewCell In DataGridView1.SelectedCells
                     If c Is Nothing OrElse c.OwningRow Is Nothing OrElse c.OwningRow.IsNewRow Then Continue For
                     Dim idx As Integer = c.OwningRow.Index
-                    If seen.Contains(idx) OrElse rowsToRemove.Contains(c.OwningRow) Then Continue For
+                    If seen.Contains(idx) Then Continue For
                     rowsToRemove.Add(c.OwningRow)
                     seen.Add(idx)
                 Next
