@@ -51,6 +51,25 @@ Public Class frm_back_order
         Return SQL
     End Function
     ''' <summary>
+    ''' The query of Get_PO_Wise_SQL on mycon, with the parameters that the four reports share.
+    ''' </summary>
+    Private Function Get_PO_Wise_Command(ByVal mycon As SqlClient.SqlConnection) As SqlClient.SqlCommand
+        Dim mycommand As New SqlClient.SqlCommand(Get_PO_Wise_SQL(), mycon)
+        mycommand.CommandType = CommandType.Text
+        ' These four values are always empty, but they must still be added because the
+        ' prologue refers to them.
+        mycommand.Parameters.AddWithValue("@datef", "")
+        mycommand.Parameters.AddWithValue("@datet", "")
+        mycommand.Parameters.AddWithValue("@docf", "")
+        mycommand.Parameters.AddWithValue("@doct", "")
+        ' An empty text box means no supplier filter.
+        mycommand.Parameters.AddWithValue("@supf", txt_supp_code.Text)
+        mycommand.Parameters.AddWithValue("@itemf", txt_item_code.Text)
+        mycommand.Parameters.AddWithValue("@custf", txt_cust_code.Text)
+        mycommand.Parameters.AddWithValue("@type", 0)
+        Return mycommand
+    End Function
+    ''' <summary>
     ''' Runs the shared query and opens the PO-wise report in a non-modal viewer. Any failure is
     ''' reported in a message box, and no viewer opens.
     ''' </summary>
@@ -59,22 +78,7 @@ Public Class frm_back_order
 
             Dim mycon As SqlClient.SqlConnection
             mycon = GetConnection(60)
-            Dim SQL As String = Get_PO_Wise_SQL()
-
-
-            Dim mycommand As New SqlClient.SqlCommand(SQL, mycon)
-            mycommand.CommandType = CommandType.Text
-            ' These four values are always empty, but they must still be added because the
-            ' prologue refers to them.
-            mycommand.Parameters.AddWithValue("@datef", "")
-            mycommand.Parameters.AddWithValue("@datet", "")
-            mycommand.Parameters.AddWithValue("@docf", "")
-            mycommand.Parameters.AddWithValue("@doct", "")
-            ' An empty text box means no supplier filter.
-            mycommand.Parameters.AddWithValue("@supf", txt_supp_code.Text)
-            mycommand.Parameters.AddWithValue("@itemf", txt_item_code.Text)
-            mycommand.Parameters.AddWithValue("@custf", txt_cust_code.Text)
-            mycommand.Parameters.AddWithValue("@type", 0)
+            Dim mycommand As SqlClient.SqlCommand = Get_PO_Wise_Command(mycon)
             Dim da As New SqlClient.SqlDataAdapter
             da.SelectCommand = mycommand
             Dim ds As DataSet = New DataSet
@@ -141,17 +145,7 @@ Public Class frm_back_order
         Try
             Dim mycon As SqlClient.SqlConnection
             mycon = GetConnection(60)
-            Dim SQL As String = Get_PO_Wise_SQL()
-            Dim mycommand As New SqlClient.SqlCommand(SQL, mycon)
-            mycommand.CommandType = CommandType.Text
-            mycommand.Parameters.AddWithValue("@itemf", txt_item_code.Text)
-            mycommand.Parameters.AddWithValue("@datef", "")
-            mycommand.Parameters.AddWithValue("@datet", "")
-            mycommand.Parameters.AddWithValue("@docf", "")
-            mycommand.Parameters.AddWithValue("@doct", "")
-            mycommand.Parameters.AddWithValue("@supf", txt_supp_code.Text)
-            mycommand.Parameters.AddWithValue("@custf", txt_cust_code.Text)
-            mycommand.Parameters.AddWithValue("@type", 0)
+            Dim mycommand As SqlClient.SqlCommand = Get_PO_Wise_Command(mycon)
             Dim da As New SqlClient.SqlDataAdapter
             da.SelectCommand = mycommand
             Dim ds As DataSet = New DataSet
@@ -207,17 +201,7 @@ Public Class frm_back_order
         Try
             Dim mycon As SqlClient.SqlConnection
             mycon = GetConnection(60)
-            Dim SQL As String = Get_PO_Wise_SQL()
-            Dim mycommand As New SqlClient.SqlCommand(SQL, mycon)
-            mycommand.CommandType = CommandType.Text
-            mycommand.Parameters.AddWithValue("@itemf", txt_item_code.Text)
-            mycommand.Parameters.AddWithValue("@datef", "")
-            mycommand.Parameters.AddWithValue("@datet", "")
-            mycommand.Parameters.AddWithValue("@docf", "")
-            mycommand.Parameters.AddWithValue("@doct", "")
-            mycommand.Parameters.AddWithValue("@supf", txt_supp_code.Text)
-            mycommand.Parameters.AddWithValue("@custf", txt_cust_code.Text)
-            mycommand.Parameters.AddWithValue("@type", 0)
+            Dim mycommand As SqlClient.SqlCommand = Get_PO_Wise_Command(mycon)
             Dim da As New SqlClient.SqlDataAdapter
             da.SelectCommand = mycommand
             Dim ds As DataSet = New DataSet
@@ -273,17 +257,7 @@ Public Class frm_back_order
         Try
             Dim mycon As SqlClient.SqlConnection
             mycon = GetConnection(60)
-            Dim SQL As String = Get_PO_Wise_SQL()
-            Dim mycommand As New SqlClient.SqlCommand(SQL, mycon)
-            mycommand.CommandType = CommandType.Text
-            mycommand.Parameters.AddWithValue("@itemf", txt_item_code.Text)
-            mycommand.Parameters.AddWithValue("@datef", "")
-            mycommand.Parameters.AddWithValue("@datet", "")
-            mycommand.Parameters.AddWithValue("@docf", "")
-            mycommand.Parameters.AddWithValue("@doct", "")
-            mycommand.Parameters.AddWithValue("@supf", txt_supp_code.Text)
-            mycommand.Parameters.AddWithValue("@custf", txt_cust_code.Text)
-            mycommand.Parameters.AddWithValue("@type", 0)
+            Dim mycommand As SqlClient.SqlCommand = Get_PO_Wise_Command(mycon)
             Dim da As New SqlClient.SqlDataAdapter
             da.SelectCommand = mycommand
             Dim ds As DataSet = New DataSet
