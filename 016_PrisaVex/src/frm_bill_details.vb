@@ -20,7 +20,6 @@ Public Class frm_bill_details
     Public Property dst_bill As DataSet
     Public Property Branch_Code As String
     Private _htmlReady As Boolean = False
-    Private _printAllPrinter As String = Nothing
     ''' <summary>
     ''' Loads the template list, binds the grid to the first table of dst_bill, then applies the
     ''' till's bill_language as the template.
@@ -234,7 +233,6 @@ Public Class frm_bill_details
             Using dlg As New PrintDialog()
                 If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
                 Dim targetPrinter As String = dlg.PrinterSettings.PrinterName
-                _printAllPrinter = targetPrinter
                 Dim templateId As Integer = CInt(cmbTemplate.ComboBox.SelectedValue)
 
                 Dim eligibleRows As List(Of DataGridViewRow) = DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
@@ -257,7 +255,7 @@ Public Class frm_bill_details
                         If billNoObj Is Nothing OrElse branchObj Is Nothing Then Continue For
                         Dim billNo As Integer = Convert.ToInt32(billNoObj)
                         Dim branchCode As String = Convert.ToString(branchObj)
-                        Dim ok = PrintBill(billNo, branchCode)
+                        Dim ok = PrintBill(billNo, branchCode, targetPrinter)
                         If ok Then printedCount += 1
                     Catch exRow As Exception
                         MsgBox("btn_print_all_Click/Row: " & exRow.Message, MsgBoxStyle.Critical, "btn_print_all_Click", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
@@ -270,8 +268,6 @@ Public Class frm_bill_details
 
         Catch ex As Exception
             MsgBox("btn_print_all_Click: " & ex.Message, MsgBoxStyle.Critical, "btn_print_all_Click", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
-        Finally
-            _printAllPrinter = Nothing
         End Try
     End Sub
 
@@ -676,7 +672,7 @@ Public Class frm_bill_details
     ''' bill number, a blank branch, no Posmaster row, a closed connection or a missing bill. Other
     ''' errors are shown and also return False.
     ''' </summary>
-    Public Function PrintBill(billNo As Integer, BranchCode As String) As Boolean
+    Public Function PrintBill(billNo As Integer, BranchCode As String, Optional printerOverride As String = Nothing) As Boolean
 
         Dim posRowLocal As DataRow = Nothing
         Dim templateLocal As TemplateListItem = Nothing
@@ -713,9 +709,10 @@ Public Class frm_bill_details
                 If billModel Is Nothing Then Return False
 
                 ' "A4" in any case prints on a4_printer_name. Every other paper size, including
-                ' the "Roll" default, uses printer_name. A printer chosen in Print All takes precedence.
+                ' the "Roll" default, uses printer_name. A printer passed in, as Print All does,
+                ' takes precedence.
                 Dim targetPrinter As String = If(String.Equals(printFormat, "A4", StringComparison.OrdinalIgnoreCase), a4PrinterName, printerName)
-                If Not String.IsNullOrWhiteSpace(_printAllPrinter) Then targetPrinter = _printAllPrinter
+                If Not String.IsNullOrWhiteSpace(printerOverride) Then targetPrinter = printerOverride
                 bIsPrintok = Code.PrintBill(billModel, 1, targetPrinter, templateLocal, True)
             End Using
 
