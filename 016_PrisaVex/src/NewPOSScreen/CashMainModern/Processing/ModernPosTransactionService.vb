@@ -78,10 +78,6 @@ Public Class ModernPosTransactionService
             End If
         Next
 
-        ' Payable lines were checked before the state was replaced, so this failure is not
-        ' expected here.
-        If billState.Lines.Count = 0 Then Return ModernPosOperationResult.Fail("Held bill has no payable transaction lines.", True)
-
         Dim lineDiscount = billState.Lines.Sum(Function(item) item.DiscountAmount)
         ' Line discounts are already part of each line, so only the part of the header discount
         ' they do not cover is kept as the bill discount. For example, a header DiscAmt of 50 with
