@@ -578,13 +578,7 @@ Public Class Validation
         Return SETPRIVCHANGE(UPD)
     End Function
     Public Function SETPRIVPOST(ByVal POST As String)
-        Dim I As Integer
-        For I = 0 To Code.USRSET.Tables("ROLE_PRIV").Rows.Count - 1
-            If Code.USRSET.Tables("ROLE_PRIV").Rows(I).Item(0) = POST Then
-                Return True
-            End If
-        Next
-        Return False
+        Return SETPRIVCHANGE(POST)
     End Function
     Public Function valid_Entry(ByRef vflag As String, ByVal Ent_Val As String, Optional ByVal tblname As String = "sc_mast", Optional ByVal clname As String = "NAME", Optional ByVal cl_cond As String = "code")
 
