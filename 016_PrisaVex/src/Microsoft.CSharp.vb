@@ -264,7 +264,6 @@ Public Class cls_delete_document
                                 loc_code = IsNull(row("locn_code"), "")
                                 Select Case Business_type
                                     Case BusinessType.Jewellery
-                                        loc_code = IsNull(row("locn_code"), "")
                                         str = str & "exec Update_SC_STAT @LOCN_CODE=" & AddParameter(cmd, "@loc_code" & n, loc_code) & ",@prd=" & AddParameter(cmd, "@stat_prd", month) & ",@year=" & AddParameter(cmd, "@stat_year", year) & ",@ITEM=" & AddParameter(cmd, "@item_code" & n, Convert.ToString(row("item_code"))) & ",@DOC_TYPE=" & AddParameter(cmd, "@stat_doc_type", doc_type) & ",@USR=" & AddParameter(cmd, "@usr_id", Convert.ToString(usr_id)) & " ;"
                                         str = str & " update sc_jewelery_specifications set sold_out= null,sales_invoice=null where product_no=" & AddParameter(cmd, "@product_no" & n, Convert.ToString(IsNull(row("item_code"), ""))) & " "
 
