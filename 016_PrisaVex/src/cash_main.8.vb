@@ -226,16 +226,10 @@ Partial Public Class Cash_Main
     Public Function Get_Logo_Photo() As Image
         Try
             If File.Exists(company_logo_path) Then
-                Dim myfilestream As New StreamReader(company_logo_path)
-                Try
-                    Using img = System.Drawing.Image.FromStream(myfilestream.BaseStream)
-                        Dim result As Image = New Bitmap(img)
-                        Return result
-                    End Using
-                Finally
-                    myfilestream.Close()
-                    myfilestream.Dispose()
-                End Try
+                Using myfilestream As New StreamReader(company_logo_path),
+                      img = System.Drawing.Image.FromStream(myfilestream.BaseStream)
+                    Return New Bitmap(img)
+                End Using
             Else
                 ' When the logo file is missing, the embedded logo is used. Any error returns
                 ' Nothing.
