@@ -120,6 +120,18 @@ Public Class frm_close_inventory
             Dim created_at_int As Integer
             Dim loc_code As String = ""
 
+            ' VALIDATE selected location before proceeding
+            If fr.cmb_inv.SelectedValue Is Nothing OrElse TypeOf fr.cmb_inv.SelectedValue Is DataRowView Then
+                MsgBox("Please select a valid location.", vbExclamation)
+                Exit Sub
+            End If
+
+            loc_code = fr.cmb_inv.SelectedValue.ToString.Trim
+            If loc_code.Length = 0 Then
+                MsgBox("Please select a valid location.", vbExclamation)
+                Exit Sub
+            End If
+
             Dim _conn As SqlConnection = GetConnection(60)
 
             Dim _cmd As New SqlClient.SqlCommand("upload_open_stock", _conn)
@@ -142,19 +154,6 @@ Public Class frm_close_inventory
             Dim t As Date = fr.cmb_period.SelectedItem("from_date")
             ' doc_date is always the first day of the selected period's month.
             Dim mydate As New Date(t.Year, t.Month, 1)
-            ' VALIDATE selected location before proceeding
-            If fr.cmb_inv.SelectedValue Is Nothing OrElse TypeOf fr.cmb_inv.SelectedValue Is DataRowView Then
-                MsgBox("Please select a valid location.", vbExclamation)
-                _conn.Close()
-                Exit Sub
-            End If
-
-            loc_code = fr.cmb_inv.SelectedValue.ToString.Trim
-            If loc_code.Length = 0 Then
-                MsgBox("Please select a valid location.", vbExclamation)
-                _conn.Close()
-                Exit Sub
-            End If
 
             ' Value is increased for every line, including empty ones, so it ends exactly at
             ' Maximum.
