@@ -11,15 +11,7 @@ Public Class frmBil_Report
             FRMBill_Report_help.shiftDate = CDate(Format(CDate(fromDate.Text), GlobalDatedFromat))
         End If
 
-        ' Enter in the help grid returns Yes with the row's code in supp_code; on cancel the box
-        ' keeps what was typed.
-        Dim result = FRMBill_Report_help.ShowDialog
-        If result = DialogResult.OK Then
-            txtBillNo.Text = FRMBill_Report_help.DataGridView1.CurrentRow.Cells(0).Value
-        ElseIf result = DialogResult.Yes Then
-            txtBillNo.Text = supp_code
-        End If
-        FRMBill_Report_help.Dispose()
+        ShowHelpInto(FRMBill_Report_help, txtBillNo)
     End Sub
 
     Private Sub txtPosNo_DoubleClick(sender As Object, e As EventArgs) Handles txtPosNo.DoubleClick
@@ -29,13 +21,7 @@ Public Class frmBil_Report
             FRMBill_Report_help.shiftDate = CDate(Format(CDate(fromDate.Text), GlobalDatedFromat))
         End If
 
-        Dim result = FRMBill_Report_help.ShowDialog
-        If result = DialogResult.OK Then
-            txtPosNo.Text = FRMBill_Report_help.DataGridView1.CurrentRow.Cells(0).Value
-        ElseIf result = DialogResult.Yes Then
-            txtPosNo.Text = supp_code
-        End If
-        FRMBill_Report_help.Dispose()
+        ShowHelpInto(FRMBill_Report_help, txtPosNo)
     End Sub
 
     Private Sub txtShiftNo_DoubleClick(sender As Object, e As EventArgs) Handles txtShiftNo.DoubleClick
@@ -46,13 +32,7 @@ Public Class frmBil_Report
         End If
         ' The current POS number goes to the help form along with the date.
         FRMBill_Report_help.PosNo = txtPosNo.Text
-        Dim result = FRMBill_Report_help.ShowDialog
-        If result = DialogResult.OK Then
-            txtShiftNo.Text = FRMBill_Report_help.DataGridView1.CurrentRow.Cells(0).Value
-        ElseIf result = DialogResult.Yes Then
-            txtShiftNo.Text = supp_code
-        End If
-        FRMBill_Report_help.Dispose()
+        ShowHelpInto(FRMBill_Report_help, txtShiftNo)
     End Sub
 
     Private Sub txtUser_DoubleClick(sender As Object, e As EventArgs) Handles txtUser.DoubleClick
@@ -63,13 +43,22 @@ Public Class frmBil_Report
         End If
         ' The current shift number goes to the help form along with the date.
         FRMBill_Report_help.ShiftNo = txtShiftNo.Text
-        Dim result = FRMBill_Report_help.ShowDialog
-        If result = DialogResult.OK Then
-            txtUser.Text = FRMBill_Report_help.DataGridView1.CurrentRow.Cells(0).Value
-        ElseIf result = DialogResult.Yes Then
-            txtUser.Text = supp_code
-        End If
-        FRMBill_Report_help.Dispose()
+        ShowHelpInto(FRMBill_Report_help, txtUser)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the help form and disposes it. OK takes the current row's code; Enter in the help
+    ''' grid returns Yes with the row's code in supp_code; on cancel the box keeps what was typed.
+    ''' </summary>
+    Private Sub ShowHelpInto(help As frmBill_Report_help, box As TextBox)
+        Using help
+            Dim result = help.ShowDialog
+            If result = DialogResult.OK Then
+                box.Text = help.DataGridView1.CurrentRow.Cells(0).Value
+            ElseIf result = DialogResult.Yes Then
+                box.Text = supp_code
+            End If
+        End Using
     End Sub
 
     Private Sub txt_customer_DoubleClick(sender As Object, e As EventArgs) Handles txt_customer.DoubleClick
