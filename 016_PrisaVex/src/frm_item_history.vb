@@ -258,8 +258,7 @@ ORDER BY closed, yer, prd;
             End If
 
 
-            ' NewMethod returns the batch as built, including the three IF lines above.
-            Dim sql As String = NewMethod(cmd.ToString())
+            Dim sql As String = cmd.ToString()
             Dim ds As New DataSet()
             Dim summary_dt As New DataTable()
             Using cn_load As SqlConnection = GetConnection(60)
@@ -377,10 +376,6 @@ WHERE   SC_QTY.item_code = @item_code;
             MsgBox("init_datagrid: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Sub
-
-    Private Function NewMethod(sql As String) As String
-        Return sql
-    End Function
 
     Private Sub rd_all_CheckedChanged(sender As Object, e As EventArgs) Handles rd_all.CheckedChanged, rd_distribute.CheckedChanged, rd_inventory.CheckedChanged, rd_purchase.CheckedChanged, rd_sales.CheckedChanged
         Try
