@@ -153,8 +153,7 @@ Public Class frmDineInLayout
             End Try
             ' The first section's tables and background are loaded explicitly, because the handler was not
             ' attached when the combo was filled.
-            LoadSectionTables(GetSelectedSectionID)
-            tblLayoutControl.SetSectionBackground(GetSectionBackgroundBytes(GetSelectedSectionID))
+            ShowSection(GetSelectedSectionID)
 
         Catch ex As Exception
             Code.MsgBox("frmDineInLayout_Load: " & ex.Message, , , MsgBoxStyle.Critical)
@@ -257,19 +256,19 @@ WHERE m.sectionID = @id;", cn)
 
         Return bytes
     End Function
-    ''' <summary>
-    ''' Tables are loaded first, then the background is applied for the same sectionID.
-    ''' </summary>
     Private Sub cmbSectionMaster_SelectedIndexChanged(sender As Object, e As EventArgs)
         Try
-            Dim sectionID As Integer = CInt(cmbSectionMaster.SelectedValue)
-            LoadSectionTables(sectionID)
-
-            Dim bgBytes = GetSectionBackgroundBytes(sectionID)
-            tblLayoutControl.SetSectionBackground(bgBytes)
+            ShowSection(CInt(cmbSectionMaster.SelectedValue))
         Catch ex As Exception
             Code.MsgBox("cmbSectionMaster_SelectedIndexChanged: " & ex.Message, , , MsgBoxStyle.Critical)
         End Try
+    End Sub
+    ''' <summary>
+    ''' Tables are loaded first, then the background is applied for the same sectionID.
+    ''' </summary>
+    Private Sub ShowSection(sectionID As Integer)
+        LoadSectionTables(sectionID)
+        tblLayoutControl.SetSectionBackground(GetSectionBackgroundBytes(sectionID))
     End Sub
     ''' <summary>
     ''' Replaces currentSetionTables with the rows of sectionID, ordered by tableID. Selection is
