@@ -132,20 +132,21 @@ Public NotInheritable Class MaxPlusZatcaManagementLauncher
         cts.CancelAfter(TimeSpan.FromSeconds(InteractiveSubmitTimeoutSeconds))
         submitPopup.AttachCancellation(cts)
 
-        Dim firstResultDelivered As Integer = 0
-        Dim terminalResultDelivered As Integer = 0
+        Dim firstResultDelivered As Boolean = False
+        Dim terminalResultDelivered As Boolean = False
         Dim publishGate As New Object()
         ' The callback fires at most twice: once for the first non-terminal result, and once for
-        ' the terminal result. The submit task and the status watcher both call this, so the
-        ' Interlocked flags stop either of them from repeating a delivery. A non-terminal result
-        ' that arrives after a terminal one is dropped.
+        ' the terminal result. The submit task and the status watcher both call this, so it runs
+        ' under one lock, and the flags stop either of them from repeating a delivery. A
+        ' non-terminal result that arrives after a terminal one is dropped.
         Dim publishResult As Action(Of Global.MaxPlusZatca.Core.ProcessingResult) = Sub(result)
                                                                                         SyncLock publishGate
                                                                                         If IsTerminalResult(result) Then
                                                                                             ' Only the first terminal result reaches the
                                                                                             ' callback. A later terminal result from the other
                                                                                             ' task is ignored even if its content differs.
-                                                                                            If Interlocked.Exchange(terminalResultDelivered, 1) = 0 Then
+                                                                                            If Not terminalResultDelivered Then
+                                                                                                terminalResultDelivered = True
                                                                                                 NotifyResultCallback(resultCallback, result)
                                                                                             End If
                                                                                             Return
@@ -155,7 +156,8 @@ Public NotInheritable Class MaxPlusZatcaManagementLauncher
                                                                                         ' non-terminal result from the submit task cannot
                                                                                         ' follow a terminal one the watcher already
                                                                                         ' delivered.
-                                                                                        If Volatile.Read(terminalResultDelivered) = 0 AndAlso Interlocked.Exchange(firstResultDelivered, 1) = 0 Then
+                                                                                        If Not terminalResultDelivered AndAlso Not firstResultDelivered Then
+                                                                                            firstResultDelivered = True
                                                                                             NotifyResultCallback(resultCallback, result)
                                                                                         End If
                                                                                         End SyncLock
