@@ -171,18 +171,6 @@ ELSE
         End Function
 
         ''' <summary>
-        ''' A blank global format falls back to the fixed format, as SafeGlobalDateFormat does. An
-        ''' invalid one makes ToString throw, and the fixed format is used instead.
-        ''' </summary>
-        Private Shared Function FormatShiftDate(value As Date) As String
-            Try
-                Return value.ToString(SafeGlobalDateFormat())
-            Catch
-                Return value.ToString("dd/MMM/yyyy")
-            End Try
-        End Function
-
-        ''' <summary>
         ''' Session values win. The global value is the fallback, and "" is used if reading it
         ''' throws.
         ''' </summary>
@@ -236,14 +224,6 @@ ELSE
             Catch
                 Return ""
             End Try
-        End Function
-
-        Private Shared Function SafeGlobalDateFormat() As String
-            Try
-                If Not String.IsNullOrWhiteSpace(Code.GlobalDatedFromat) Then Return Code.GlobalDatedFromat
-            Catch
-            End Try
-            Return "dd/MMM/yyyy"
         End Function
 
         Private Shared Function SafeText(value As Object) As String

@@ -403,17 +403,6 @@ Namespace NewPOSScreen.CashMainModern.Processing
         End Function
 
         ''' <summary>
-        ''' If the global format throws, "dd/MMM/yyyy" is used instead.
-        ''' </summary>
-        Private Shared Function FormatShiftDate(value As Date) As String
-            Try
-                Return value.ToString(SafeGlobalDateFormat())
-            Catch
-                Return value.ToString("dd/MMM/yyyy")
-            End Try
-        End Function
-
-        ''' <summary>
         ''' The order is the session code (trimmed), then Code.Default_Price_List_code, then "RTL".
         ''' Lookup exceptions fall through to the next step.
         ''' </summary>
@@ -503,21 +492,6 @@ Namespace NewPOSScreen.CashMainModern.Processing
             Catch
                 Return ""
             End Try
-        End Function
-
-        ''' <summary>
-        ''' A blank or unreadable global format falls back to "dd/MMM/yyyy", the same default
-        ''' FormatShiftDate uses.
-        ''' </summary>
-        Private Shared Function SafeGlobalDateFormat() As String
-            Try
-                If Not String.IsNullOrWhiteSpace(Code.GlobalDatedFromat) Then
-                    Return Code.GlobalDatedFromat
-                End If
-            Catch
-            End Try
-
-            Return "dd/MMM/yyyy"
         End Function
 
         Private Shared Function SafeText(value As Object) As String

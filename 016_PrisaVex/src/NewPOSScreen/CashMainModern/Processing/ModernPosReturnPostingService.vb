@@ -592,17 +592,6 @@ WHERE ROUND(rn.RandomNumber * 10000000000, 0) NOT IN (SELECT cn_no FROM POS_CN_M
     End Sub
 
     ''' <summary>
-    ''' A blank global format falls back to the fixed format. An invalid one makes ToString throw, and the fixed format is used instead.
-    ''' </summary>
-    Private Shared Function FormatShiftDate(value As DateTime) As String
-        Try
-            Return value.ToString(SafeGlobalDateFormat())
-        Catch
-            Return value.ToString("dd/MMM/yyyy")
-        End Try
-    End Function
-
-    ''' <summary>
     ''' A non-blank trimmed session value wins. Otherwise the Code global is used, and any failure
     ''' reading it gives "".
     ''' </summary>
@@ -675,20 +664,6 @@ WHERE ROUND(rn.RandomNumber * 10000000000, 0) NOT IN (SELECT cn_no FROM POS_CN_M
         Catch
             Return ""
         End Try
-    End Function
-
-    ''' <summary>
-    ''' A blank global format falls back to the same fixed format as FormatShiftDate.
-    ''' </summary>
-    Private Shared Function SafeGlobalDateFormat() As String
-        Try
-            If Not String.IsNullOrWhiteSpace(Code.GlobalDatedFromat) Then
-                Return Code.GlobalDatedFromat
-            End If
-        Catch
-        End Try
-
-        Return "dd/MMM/yyyy"
     End Function
 
     Private Shared Function SafeText(value As Object) As String
