@@ -77,18 +77,20 @@ Public Class frmAllowanceMstr
 
 
     End Function
+    ''' <summary>
+    ''' The code as btnSave_Click saves it. The prefix is added only when "ALL" appears nowhere in
+    ''' the code. For example "HRA" becomes "ALLHRA", while "BALL" and "XALLY" are kept as typed.
+    ''' Any "DED" then becomes "ALL".
+    ''' </summary>
+    Private Shared Function SavedCode(code As String) As String
+        If code.Contains("ALL") = False Then code = "ALL" + code
+        Return code.Replace("DED", "ALL")
+    End Function
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Try
             check = checkempty()
             If (check = True) Then
-                ' The prefix is added only when "ALL" appears nowhere in the code. For example
-                ' "HRA" becomes "ALLHRA", while "BALL" and "XALLY" are saved as typed.
-                If Me.txtAllowCode.Text.ToString().Contains("ALL") = False Then
-                    Me.txtAllowCode.Text = "ALL" + Me.txtAllowCode.Text
-                End If
-                If Me.txtAllowCode.Text.ToString().Contains("DED") = True Then
-                    Me.txtAllowCode.Text = Me.txtAllowCode.Text.ToString().Replace("DED", "ALL")
-                End If
+                Me.txtAllowCode.Text = SavedCode(Me.txtAllowCode.Text)
                 connect()
                 Dim S1 As String = "HR_ALLO_Insert"
                 ' With @trn = 0 the insert runs only when no row already has this code, so a
@@ -256,10 +258,7 @@ Public Class frmAllowanceMstr
         ' it already has.
         If Me.txtAllowCode.Text <> "" And trn = 0 And smode = False Then
             ' Single quotes are doubled so the code can be placed inside the SQL string literal.
-            Dim sCode As String = Me.txtAllowCode.Text
-            If sCode.Contains("ALL") = False Then sCode = "ALL" + sCode
-            sCode = sCode.Replace("DED", "ALL")
-            sSql = " select code from HR_ALLO_MASTER   where code = '" & sCode.Replace("'", "''") & "'"
+            sSql = " select code from HR_ALLO_MASTER   where code = '" & SavedCode(Me.txtAllowCode.Text).Replace("'", "''") & "'"
             Dim r As New Validation
             Value = r.RetuValue(sSql, "TEXT", conn)
             If Value <> "" Then
