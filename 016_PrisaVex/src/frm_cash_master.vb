@@ -180,17 +180,15 @@ Public Class frm_cash_master
                     ' cash_ref. A ledger ref missing from acc_master (None gives a new one) is created
                     ' under @parent_acc_ref; an existing account chosen in the combo is linked as it is.
                     qrystr = "declare @counter int ;set @counter = (select count (*) from acc_cash_master  where cash_ref=@cash_ref); "
+                    qrystr += "if not exists (select * from acc_master where acc_ref=@acc_ref) insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@cash_name,@parent_acc_ref,@curr_code) ;"
                     qrystr += "if @counter=0  begin  insert into acc_cash_master (cash_ref, cash_name, descr, curr_code,acc_ref) values (@cash_ref, @cash_name, @descr, @curr_code,@acc_ref)     ;"
-
-                    qrystr += "if not exists (select * from acc_master where acc_ref=@acc_ref) insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@cash_name,@parent_acc_ref,@curr_code) "
-                    qrystr &= " ; end  "
+                    qrystr &= " end  "
 
                     qrystr += " if @counter> 0  begin  update acc_cash_master set  acc_ref=@acc_ref,cash_name=@cash_name, descr=@descr, curr_code=@curr_code where cash_ref=@cash_ref  ;"
                     ' The update branch renames the ledger account chosen in the combo
                     ' (@sel_acc_ref), while acc_cash_master stores @acc_ref. These are the same
                     ' unless the combo shows None, in which case @acc_ref is a newly generated
                     ' ref.
-                    qrystr += "if not exists (select * from acc_master where acc_ref=@acc_ref) insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@cash_name,@parent_acc_ref,@curr_code) ;"
                     qrystr += "update acc_master set acc_name=@cash_name ,curr_code=@curr_code where acc_ref=@sel_acc_ref end ;"
 
                     sqlcomm = New SqlClient.SqlCommand(qrystr, sqlconn)
