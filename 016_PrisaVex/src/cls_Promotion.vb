@@ -759,10 +759,12 @@ Public Class cls_Promotion
                 Next
             End If
 
+            ' This promotion's own line for an item, the one that holds its promotion_price.
+            Dim promoRowOf = Function(itemCode As String) dstPromo.Tables(1).Select("doc_ref = '" & promoDocRef.Replace("'", "''") & "' AND item_code = '" & mycon.IsNull(itemCode, "").ToString.Replace("'", "''") & "'").FirstOrDefault
             Dim orderedTran = currentBill.TranList.
                 Where(Function(x) itemCodes.Contains(x.ItemCode) AndAlso x.SubTranId = 0).
                 OrderBy(Function(t)
-                            Dim orderRow = dstPromo.Tables(1).Select("doc_ref = '" & promoDocRef.Replace("'", "''") & "' AND item_code = '" & mycon.IsNull(t.ItemCode, "").ToString.Replace("'", "''") & "'").FirstOrDefault
+                            Dim orderRow = promoRowOf(t.ItemCode)
                             Return If(orderRow IsNot Nothing, Val(mycon.IsNull(orderRow("promotion_price"), 0)), Val(mycon.IsNull(t.FactorPrice, 0)))
                         End Function)
 
@@ -770,7 +772,7 @@ Public Class cls_Promotion
 
                 If qtyRemaining <= 0D Then Exit For
                 Dim tranQty As Decimal = CDec(Val(mycon.IsNull(tran.Qty, 0)) * Val(mycon.IsNull(tran.Factor, 1)))
-                Dim promoRow = dstPromo.Tables(1).Select("doc_ref = '" & promoDocRef.Replace("'", "''") & "' AND item_code = '" & mycon.IsNull(tran.ItemCode, "").ToString.Replace("'", "''") & "'").FirstOrDefault
+                Dim promoRow = promoRowOf(tran.ItemCode)
                 If promoRow Is Nothing Then Continue For
 
                 Dim promoPrice As Decimal = CDec(Val(mycon.IsNull(promoRow("promotion_price"), 0)))
