@@ -435,7 +435,10 @@ Public Class Pop_user_comision
                     billno = billNumber.ToString()
                     ' Unit rate is recovered from the line amount, for example 7.50 / 3 = 2.50. A
                     ' zero or null qty gives a rate of 0, and a null Amt counts as 0.
-                    Price = If(Convert.ToDecimal(mycon.IsNull(row("qty"), 0)) = 0, 0D, Convert.ToDecimal(mycon.IsNull(row("Amt"), 0)) / Convert.ToDecimal(row("qty")))
+                    Dim qty As Decimal = Convert.ToDecimal(mycon.IsNull(row("qty"), 0))
+                    Dim amt As Decimal = Convert.ToDecimal(mycon.IsNull(row("Amt"), 0))
+                    Dim discAmt As Decimal = Convert.ToDecimal(mycon.IsNull(row("Disc_amt"), 0))
+                    Price = If(qty = 0, 0D, amt / qty)
                     sb.AppendLine($"<tr style='{borderStyle}'>")
 
                     ' Employee Name
@@ -461,16 +464,16 @@ Public Class Pop_user_comision
                     sb.AppendLine($"<td>{Price.ToString(currencyFormat)}</td>")
 
                     ' Taxable Amount
-                    sb.AppendLine($"<td>{Convert.ToDecimal(mycon.IsNull(row("Amt"), 0)).ToString(currencyFormat)}</td>")
+                    sb.AppendLine($"<td>{amt.ToString(currencyFormat)}</td>")
 
                     ' Discount %
                     sb.AppendLine($"<td></td>")
 
                     ' Discount
-                    sb.AppendLine($"<td>{Convert.ToDecimal(mycon.IsNull(row("Disc_amt"), 0)).ToString(currencyFormat)}</td>")
+                    sb.AppendLine($"<td>{discAmt.ToString(currencyFormat)}</td>")
 
                     ' Net Taxable Amount
-                    sb.AppendLine($"<td>{(Convert.ToDecimal(mycon.IsNull(row("Amt"), 0)) - Convert.ToDecimal(mycon.IsNull(row("Disc_amt"), 0))).ToString(currencyFormat)}</td>")
+                    sb.AppendLine($"<td>{(amt - discAmt).ToString(currencyFormat)}</td>")
                     ' VAT
                     sb.AppendLine($"<td>{Convert.ToDecimal(mycon.IsNull(row("vat_amt"), 0)).ToString(currencyFormat)}</td>")
 
