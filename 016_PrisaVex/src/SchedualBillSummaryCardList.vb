@@ -17,6 +17,7 @@ Public Class SchedualBillSummaryCardList
     Private Const StatusTileHeight As Integer = 24
     Private Const StatusTileGap As Integer = 2
     Private Const ActionButtonHeight As Integer = 30
+    Private Const ActionButtonMinWidth As Integer = 64
     Private Const ActionButtonGap As Integer = 8
     Private Const DetailLabelWidth As Integer = 88
     Private Const ScrollBarWidth As Integer = 12
@@ -644,7 +645,7 @@ Public Class SchedualBillSummaryCardList
 
     Private Sub DrawActionButton(g As Graphics, bounds As Rectangle, text As String, textFont As Font, isEnabled As Boolean, backColor As Color, foreColor As Color, borderColor As Color, glyph As ActionButtonGlyph)
         ' Buttons narrower than 64 px are not drawn.
-        If bounds.Width < 64 Then
+        If bounds.Width < ActionButtonMinWidth Then
             Return
         End If
 
@@ -766,7 +767,7 @@ Public Class SchedualBillSummaryCardList
             Dim item As SchedualBillSummaryCardItem = _items(i)
             Dim layout As CardLayout = GetCardLayout(cardBounds, item)
             ' Buttons narrower than 64 px are not drawn, so they are not hit either.
-            If layout.ReadyButtonRect.Width < 64 Then
+            If layout.ReadyButtonRect.Width < ActionButtonMinWidth Then
                 Exit For
             End If
 
