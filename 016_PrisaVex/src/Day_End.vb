@@ -261,10 +261,9 @@ Public Class Day_End
     ''' from a list. If the user cancels the picker, only printing is skipped; the day stays closed.
     ''' </summary>
     Public Sub day_end_report()
-        Dim x As frm_pos_summary_sales_report = Nothing
         Try
 
-            x = New frm_pos_summary_sales_report
+            Using x As New frm_pos_summary_sales_report
             ' From and to are both set to the closed day, so the summary covers exactly that day.
             x.MaskedTextBox1.Text = current_shift_date
             x.MaskedTextBox2.Text = current_shift_date
@@ -284,7 +283,6 @@ Public Class Day_End
                     prtSet.PrinterName = _frm_printer_list.ListBox1.SelectedItem
                 Else
                     MsgBox("Day Closed Successfully Without Printing, please Setup default printer parameter,there is no printer selected to print!", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
-                    x.Dispose()
                     Exit Sub
                 End If
             End If
@@ -303,11 +301,10 @@ Public Class Day_End
             prt_Day_end.Print()
 
 
-            x.Dispose()
+            End Using
 
 
         Catch ex As Exception
-            If x IsNot Nothing Then x.Dispose()
             MsgBox(Convert.ToString(ex.Message), Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
