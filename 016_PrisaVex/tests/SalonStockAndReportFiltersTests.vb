@@ -12,12 +12,11 @@ Public Class SalonStockAndReportFiltersTests
     ''' Mono's RadioButton checks itself on a click even with AutoCheck off, as .NET's does not.
     ''' </summary>
     Private Shared Sub Click(f As frmSelectRestaurantTable, mode As RadioButton)
-        GetType(frmSelectRestaurantTable).GetMethod("ModeRadio_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {mode, EventArgs.Empty})
+        Run(f, "ModeRadio_Click", mode, EventArgs.Empty)
     End Sub
 
     Private Shared Sub ClickTable(f As frmSelectRestaurantTable, tableID As Integer)
-        GetType(frmSelectRestaurantTable).GetMethod("tblLayoutControl_TableSelectChanged", BindingFlags.Instance Or BindingFlags.NonPublic).
-            Invoke(f, {New LanriDex.RestaurantTableMaster With {.tableID = tableID}})
+        Run(f, "tblLayoutControl_TableSelectChanged", New LanriDex.RestaurantTableMaster With {.tableID = tableID})
     End Sub
 
     ''' <summary>What the first Transfer click keeps once it has found the table's bill.</summary>
@@ -90,8 +89,7 @@ Public Class SalonStockAndReportFiltersTests
                 Dim line As New LanriDex.BillTransaction With {.ItemCode = "I-1", .Qty = 1, .UnitPrice = 5}
                 card.AddItem(line)
                 ' The user clicks the line; with no other bill to take it, a new bill is opened.
-                GetType(ucSplitBillCard).GetMethod("BillTranCardList1_SelectionChanged", BindingFlags.Instance Or BindingFlags.NonPublic).
-                    Invoke(card, {Nothing, New BillTranCardList.BillTranCardClickEventArgs(0, line)})
+                Run(card, "BillTranCardList1_SelectionChanged", Nothing, New BillTranCardList.BillTranCardClickEventArgs(0, line))
                 Assert.Equal(3, f.TabControl1.TabPages.Count)
             End Using
         End Using
