@@ -98,25 +98,17 @@ FROM     SC_MAST INNER JOIN SO_sALES_DETAIL ON SC_MAST.code = SO_sALES_DETAIL.it
 
     End Sub
 
-    Dim deleting_code As Object = Nothing
     Private Sub DataGridView1_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DataGridView1.UserDeletingRow
-        deleting_code = e.Row.Cells("code").Value
-    End Sub
 
-    Private Sub DataGridView1_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles DataGridView1.RowsRemoved
-
-        ' Only removals made after loading reach the delete, since rebinding runs with Loaded
-        ' False.
+        ' Only deletions made after loading reach the delete.
         Try
         If Loaded Then
 
             If (Not IsNothing(DataGridView1.DataSource)) Then
 
 
-                If e.RowIndex >= 0 AndAlso Not IsNothing(deleting_code) Then
-
-                    Dim item_code As Object = deleting_code
-                    deleting_code = Nothing
+                Dim item_code As Object = e.Row.Cells("code").Value
+                If Not IsNothing(item_code) Then
 
 
                     Dim cls_item As New cls_item_master
