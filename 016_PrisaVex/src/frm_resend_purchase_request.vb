@@ -153,6 +153,10 @@ Public Class frm_resend_purchase_request
         Try
             ' Runs on every selection change, including the rebind in Load_Documents, so each
             ' refill queries the publishers again.
+            If DataGridView1.CurrentRow Is Nothing Then
+                dg_publisher.DataSource = Nothing
+                Exit Sub
+            End If
             Load_Publisher(DataGridView1.CurrentRow.Cells("doc_ref").Value)
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
