@@ -82,7 +82,7 @@ Public Class frm_resend_to_supplier
         ' Items with no supplier get the default one, so the publisher filter and the request both
         ' see a code for every row.
         For Each row As DataGridViewRow In DataGridView1.Rows
-            If IsNull(row.Cells("Publisher_Code").Value, "") = "" Then
+            If IsNull(row.Cells("Publisher_Code").Value, "") = "" AndAlso Not IsNothing(supp_row) Then
                 row.Cells("Publisher_Code").Value = supp_row("supp_code")
                 row.Cells("publisher_name").Value = supp_row("publisher_name")
             End If
@@ -250,8 +250,11 @@ Public Class frm_resend_to_supplier
                 cmd.Transaction = tran
                 Try
 
-                    sq.Save(cmd, "", "O", Format(Now, GlobalDatedFromat), txt_supp_code.Text, txt_supp_name.Text, Default_Location_Code, "", 0, 0, 0, 0, "", 0, "", nwDs, Doc_Ref, Default_Price_List_code, Default_Currency_Code, 1)
-
+                    ' Save shows its own error and returns False; nothing it wrote is committed then.
+                    If Not sq.Save(cmd, "", "O", Format(Now, GlobalDatedFromat), txt_supp_code.Text, txt_supp_name.Text, Default_Location_Code, "", 0, 0, 0, 0, "", 0, "", nwDs, Doc_Ref, Default_Price_List_code, Default_Currency_Code, 1) Then
+                        tran.Rollback()
+                        Exit Sub
+                    End If
 
                     tran.Commit()
                     cmd.Dispose()
