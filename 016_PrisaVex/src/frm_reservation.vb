@@ -122,6 +122,7 @@ Public Class frm_reservation
             DateCultureHelper.AddDateParameter(cmd, "@app_date", DateCultureHelper.StartOfDay(DateTimePicker1.Value))
             da = New SqlClient.SqlDataAdapter(cmd)
             da.Fill(ds, "emp")
+            cmd.Connection.Dispose()
             Usr_reseller1.Items.Clear()
             For Each r As DataRow In ds.Tables(0).Rows
 
@@ -236,11 +237,12 @@ Public Class frm_reservation
 
             Dim dt As New DataTable
             dt.Load(cmd.ExecuteReader)
+            cmd.Connection.Dispose()
             If Not IsNothing(dt) Then
 
-                ' With no appointments on the date, the counts are left as they are. Salespeople
-                ' missing from the result keep their previous count.
-                If dt.Rows.Count > 0 Then
+                ' Salespeople missing from the result, including when the date has no
+                ' appointments, get a count of zero.
+                If dt.Columns.Contains("counter") Then
 
                     For Each r As DataRow In Usr_reseller1.Items
                         ' DoEvents lets queued UI events run in the middle of the loop.
@@ -248,6 +250,8 @@ Public Class frm_reservation
                         Dim _nr() As DataRow = dt.Select("sales_rep_code='" & r("code") & "'")
                         If _nr.Length > 0 Then
                             r("counter") = _nr(0)("counter")
+                        Else
+                            r("counter") = 0
                         End If
                     Next
 
