@@ -3,6 +3,7 @@ Imports System.Data.SqlClient
 
 Public Class frm_reservation_customer
     Dim Current_Customer_Acc_ref As String
+    Dim Cust_Saved As Boolean
     Public price_list As String
     ''' <summary>
     ''' Returns the first matching row with Cust_* aliases, or Nothing when no row matches or an
@@ -29,6 +30,7 @@ Public Class frm_reservation_customer
 
             dt.Dispose()
             Searchcmd.Dispose()
+            Searchcon.Dispose()
             Return Selected_Row
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
@@ -226,12 +228,14 @@ Public Class frm_reservation_customer
             Check_Mobile_No()
             If txt_id.Text = "" Then filldata()
             update_cust_master()
+            If Not Cust_Saved Then Exit Sub
             DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
     Public Sub update_cust_master()
+        Cust_Saved = False
         Try
             Dim Mysqlcon As SqlConnection = GetConnection(60)
 
@@ -243,7 +247,7 @@ Public Class frm_reservation_customer
                 Current_Customer_Acc_ref = Current_Customer_Acc_ref
             End If
 
-            ' The parent account is used only by the insert branch.
+            ' The parent account is used only when an acc_master row is inserted.
             Dim parent_acc_ref As String = get_system_parameter_value("Customer_Acc_ref")
 
             Dim Mysqlstr As String
@@ -263,7 +267,7 @@ Public Class frm_reservation_customer
 
             Mysqlstr = Mysqlstr & "end  ;"
             Mysqlstr = Mysqlstr & "if @check >0 begin update cust_master set limitation_block=@limitation_block,crlimit=@crlimit,loyality=@loyality,name=@name ,ADDRESS = @address ,MOBILE = @mobile,email=@email,remark=@remark,vat_ref=@vat_ref  where code=@code  ;"
-            Mysqlstr = Mysqlstr & "update acc_master set acc_name=@name where acc_ref=@acc_ref end ;"
+            Mysqlstr = Mysqlstr & "update acc_master set acc_name=@name where acc_ref=@acc_ref ; if not exists (select acc_ref from acc_master where acc_ref=@acc_ref) insert into acc_master (acc_ref,acc_name,parent_acc_ref,curr_code) values (@acc_ref,@name,@parent_acc_ref,@curr) end ;"
             ' This runs outside both branches, so cust_master.acc_ref is rewritten with @acc_ref
             ' on every save, new or existing.
             Mysqlstr = Mysqlstr & "update cust_master set acc_ref=@acc_ref where code=@code;"
@@ -286,6 +290,7 @@ Public Class frm_reservation_customer
             Mysqlcmd.Parameters.AddWithValue("@acc_ref", If(Current_Customer_Acc_ref, ""))
             Mysqlcmd.Parameters.AddWithValue("@parent_acc_ref", If(parent_acc_ref, ""))
             Mysqlcmd.ExecuteNonQuery()
+            Cust_Saved = True
 
             If Not IsNothing(Mysqlcon) Then
 
@@ -344,14 +349,16 @@ Public Class frm_reservation_customer
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Sub
-    ''' <summary>
-    ''' Only these fields are reset. Email, notes, VAT ref, points, discount and the block flag keep
-    ''' their values until a customer is loaded.
-    ''' </summary>
     Public Sub clear()
         txt_address.Text = ""
         txt_name.Text = ""
         txt_mobile.Text = ""
+        txt_mail.Text = ""
+        txt_remark.Text = ""
+        txt_points.Text = 0
+        txt_credit_limit.Text = 0
+        txt_vat_ref.Text = ""
+        chk_limit.Checked = False
         Current_Customer_Acc_ref = ""
         cmb_loyalty.SelectedValue = DBNull.Value
         ' Credit limit is editable for new entries. load_customer applies the rights check for
@@ -412,8 +419,7 @@ Public Class frm_reservation_customer
     End Sub
 
     ''' <summary>
-    ''' load_customer clears first, so an unknown code leaves the name, mobile, address and loyalty
-    ''' empty.
+    ''' load_customer clears first, so an unknown code leaves the other fields empty.
     ''' </summary>
     Private Sub txt_id_Validating(sender As Object, e As CancelEventArgs) Handles txt_id.Validating
         load_customer(txt_id.Text)
