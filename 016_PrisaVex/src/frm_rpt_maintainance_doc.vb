@@ -165,7 +165,7 @@ Public Class frm_rpt_maintainance_doc
 
         ' Setting the index raises SelectedIndexChanged, which shows the paper size group.
         ComboBox1.SelectedIndex = 0
-        If IsNothing(txt_doc_ref.Text) Then
+        If String.IsNullOrEmpty(txt_doc_ref.Text) Then
 
 
             dt_fromdate.Text = Format(Now.Date, GlobalDatedFromat)
@@ -196,8 +196,10 @@ Public Class frm_rpt_maintainance_doc
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_preview.Click
+        Dim rpt As ReportDocument = Get_Maintaincance_Document()
+        If IsNothing(rpt) Then Exit Sub
         Dim view As New frmReports_Viewer
-        view.CrystalReportViewer1.ReportSource = Get_Maintaincance_Document()
+        view.CrystalReportViewer1.ReportSource = rpt
         If rd_roll.Checked Then
             view.Thermall = True
         End If
