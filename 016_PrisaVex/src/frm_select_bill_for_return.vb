@@ -55,6 +55,11 @@ Public Class frm_select_bill_for_return
                "AND ISNULL(PromotionTransactions.promotion_doc_ref, '') <> '') THEN 1 ELSE 0 END)"
     End Function
 
+    Private Function IsBillNumber(ByVal text As String) As Boolean
+        Dim billNo As Integer
+        Return Integer.TryParse(text, billNo)
+    End Function
+
     Public Sub Find_Bill(ByVal md As String)
         ' A fresh DataSet on each search, so a caller reading dst_bill gets only the latest
         ' lookup.
@@ -94,7 +99,7 @@ Public Class frm_select_bill_for_return
                 Case "bill"
                     ' A non-numeric bill number drops the bill filter, which lists every paid
                     ' top-level sale line of the branch.
-                    If IsNumeric(TextBox1.Text) Then
+                    If IsBillNumber(TextBox1.Text) Then
                         ' The first result set holds top-level lines only (sub_tranid 0 or NULL).
                         ' Only these carry return_from, returned_qty, invoice_has_promotion and
                         ' batch_ref.
@@ -135,7 +140,7 @@ Public Class frm_select_bill_for_return
 
             Select Case md
                 Case "bill"
-                    If IsNumeric(TextBox1.Text) Then
+                    If IsBillNumber(TextBox1.Text) Then
                         ' The second result set holds sub-lines (sub_tranid > 0) under the same
                         ' bill, barcode and branch filters, without the return columns.
                         Sql_Text = Sql_Text & " WHERE Transactions.tran_type = 'SA' AND ISNULL(Transactions.sub_tranid, 0) > 0 AND Transactions.bill_no = @source_bill_no"
@@ -157,11 +162,11 @@ Public Class frm_select_bill_for_return
             cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Branch_Code
             ' The kids statement references @kids_bill_no in every mode, so this parameter is
             ' always added. A non-numeric bill box sends -1.
-            cmd.Parameters.Add("@kids_bill_no", SqlDbType.Int).Value = If(IsNumeric(TextBox1.Text), CInt(TextBox1.Text), -1)
+            cmd.Parameters.Add("@kids_bill_no", SqlDbType.Int).Value = If(IsBillNumber(TextBox1.Text), CInt(TextBox1.Text), -1)
             ' Each optional parameter is added under the same test that put it into the WHERE
             ' clauses above. If the two tests drift apart, SQL Server fails with an
             ' undeclared-variable error.
-            If IsNumeric(TextBox1.Text) Then cmd.Parameters.Add("@source_bill_no", SqlDbType.Int).Value = CInt(TextBox1.Text)
+            If IsBillNumber(TextBox1.Text) Then cmd.Parameters.Add("@source_bill_no", SqlDbType.Int).Value = CInt(TextBox1.Text)
             If Not String.IsNullOrWhiteSpace(txt_barcode.Text) Then cmd.Parameters.Add("@source_barcode", SqlDbType.VarChar, 100).Value = txt_barcode.Text.Trim()
             Dim da As New SqlClient.SqlDataAdapter(cmd)
             da.Fill(dst_bill, "bill")
