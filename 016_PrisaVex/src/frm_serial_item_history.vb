@@ -27,7 +27,7 @@ Public Class frm_serial_item_history
             If Not IsNothing(dt) Then
                 If dt.Rows.Count = 1 Then
                     txt_item_code.Text = CStr(dt.Rows(0).Item("item_code"))
-                    txt_item_name.Text = CStr(dt.Rows(0).Item("name"))
+                    txt_item_name.Text = dt.Rows(0).Item("name").ToString()
                 End If
                 ' Only item_code and name stay visible in the chooser. The name column is the
                 ' subquery alias from the query above.
@@ -41,7 +41,7 @@ Public Class frm_serial_item_history
                     ch.DataGridView1.Columns("name").Visible = True
                     If ch.ShowDialog = Windows.Forms.DialogResult.OK Then
                         txt_item_code.Text = CStr(ch.DataGridView1.SelectedRows(0).Cells("item_code").Value)
-                        txt_item_name.Text = CStr(ch.DataGridView1.SelectedRows(0).Cells("name").Value)
+                        txt_item_name.Text = ch.DataGridView1.SelectedRows(0).Cells("name").Value.ToString()
                     End If
                 End If
             End If
@@ -116,7 +116,7 @@ Public Class frm_serial_item_history
     End Sub
 
     Private Sub btn_print_Click(sender As Object, e As EventArgs) Handles btn_print.Click
-        If Not IsNothing(dst_items) Then
+        If Not IsNothing(dst_items) AndAlso dst_items.Tables.Contains("company_master") Then
 
             Dim vwr As New frmReports_Viewer
             Dim rpt As New rpt_serial_item_history
