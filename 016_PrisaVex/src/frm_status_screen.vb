@@ -302,6 +302,7 @@ Public Class frm_status_screen
             SetStatus("Loaded " & rowCount.ToString(CultureInfo.InvariantCulture) & " order(s).", False)
         Catch ex As Exception
             DataGridView1.DataSource = Nothing
+            dstData = Nothing
             lblGridSummary.Text = "Unable to load orders."
             SetStatus("Load failed: " & FriendlyErrorText(ex), True)
             MessageBox.Show("Orders could not be loaded." & Environment.NewLine & Environment.NewLine & FriendlyErrorText(ex), "Order Status", MessageBoxButtons.OK, MessageBoxIcon.Error)
