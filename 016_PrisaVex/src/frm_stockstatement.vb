@@ -25,6 +25,7 @@ Public Class frm_stockstatement
     Private Sub chk_groups_CheckedChanged(sender As Object, e As EventArgs) Handles chk_groups.CheckedChanged
         For Each f As TreeNode In Me.TreeView1.Nodes
             f.Checked = Me.chk_groups.Checked
+            SetChildChecked(f, Me.chk_groups.Checked)
         Next
         Return
     End Sub
@@ -185,7 +186,7 @@ Public Class frm_stockstatement
                     End If
                     sb.Append(t.Name)
                 End If
-                Call Get_Selected_Nodes(t.Nodes)
+                CollectCheckedNodes(t.Nodes, sb)
             Next
             Selected_Groups = sb.ToString()
         Catch ex As Exception
