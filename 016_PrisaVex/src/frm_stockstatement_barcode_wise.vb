@@ -83,6 +83,7 @@ Public Class frm_stockstatement_barcode_wise
                 addchild(dr.Item("code"), TreeView1.Nodes.Item(dr.Item("code")))
             Next
         Catch ex As Exception
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Function
     ''' <summary>
@@ -103,6 +104,7 @@ Public Class frm_stockstatement_barcode_wise
                 Next
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
     Private Sub Button2_Click(sender As Object, e As System.EventArgs) Handles btn_find.Click
@@ -210,25 +212,20 @@ Public Class frm_stockstatement_barcode_wise
             Dim r1 = "'DT','PN','DI','PR','LO','CM'"
             Dim sql As String = "SELECT  (@branch_name) as branch_name,(@inv_name)  as inv_name ,SC_MAST.code, SC_MAST.NAME, sc_barcode_state.loc_code, SC_BAR_CODE.Bar_code as barcode, SC_BAR_CODE.descr as [Caption], isnull(sc_barcode_state.on_hand,0) as on_hand, SC_BAR_CODE.factor
 FROM            SC_MAST INNER JOIN SC_BAR_CODE ON SC_MAST.code = SC_BAR_CODE.item_code LEFT OUTER JOIN sc_barcode_state ON SC_BAR_CODE.Bar_code = sc_barcode_state.barcode AND 
-SC_BAR_CODE.item_code = sc_barcode_state.item_code "
+SC_BAR_CODE.item_code = sc_barcode_state.item_code AND sc_barcode_state.loc_code=@loc_code "
 
             If Me.txt_item_code.Text = "" Then
                 If Not (IsNothing(Selected_Groups)) Then
-                    sql = sql & " where (SC_MAST.GROUP_A in (" & Selected_Groups & "))"
+                    sql = sql & " where (SC_MAST.GROUP_A in ('" & Selected_Groups.Replace("'", "''").Replace(",", "','") & "'))"
                 End If
             Else
                 sql = sql & "  where SC_MAST.code=@item_code  "
                 If Not (IsNothing(Selected_Groups)) Then
-                    sql = sql & " and (SC_MAST.GROUP_A in (" & Selected_Groups & "))"
+                    sql = sql & " and (SC_MAST.GROUP_A in ('" & Selected_Groups.Replace("'", "''").Replace(",", "','") & "'))"
                 End If
             End If
-            ' The location test uses WHERE only when neither the item nor the group clause was
-            ' added; otherwise it uses AND. Keep this in step with the branches above.
-            If Me.txt_item_code.Text = "" AndAlso IsNothing(Selected_Groups) Then
-                sql = sql & " where sc_barcode_state.loc_code=@loc_code"
-            Else
-                sql = sql & " and sc_barcode_state.loc_code=@loc_code"
-            End If
+            ' The location test sits in the outer join condition, so barcodes without a stock
+            ' row at the location still appear with zero on hand.
             Dim cmd As New SqlCommand(sql, connect)
             cmd.Parameters.AddWithValue("@branch_name", Me.cmb_branch_master.Text)
             cmd.Parameters.AddWithValue("@inv_name", Me.cmb_inv.Text)
@@ -268,7 +265,7 @@ SC_BAR_CODE.item_code = sc_barcode_state.item_code "
             Case ReportMode.BarcodeWisw
                 If (IsNothing(Me.DataGridView1.DataSource)) Then
                     Button1_Click(sender, New EventArgs)
-
+                    If (IsNothing(Me.DataGridView1.DataSource)) Then Exit Sub
                 End If
                 Dim rpt As New rpt_inventory_statement_barcode_wise
                 rpt.Database.Tables("COMPANY_MASTER").SetDataSource(dst_report.Tables("COMPANY_MASTER"))
