@@ -108,7 +108,7 @@ Public Class frm_sub_print_shelf_sticker
                 ' Each pass prints one copy. For example, a count of 3 gives three prints, and a
                 ' count of 0 or less prints nothing.
                 While countinue <= c
-                    rptdoc.PrintToPrinter(ps.PrinterSettings, ps.PrinterSettings.DefaultPageSettings, False)
+                    rptdoc.PrintToPrinter(ps.PrinterSettings, ps, False)
                     countinue = countinue + 1
                 End While
                 rptdoc.Dispose()
@@ -167,7 +167,7 @@ Public Class frm_sub_print_shelf_sticker
                 Dim countinue As Integer = 1
                 Dim c As Integer = mycon.IsNull(Me.txt_count.Text, 1)
                 While countinue <= c
-                    rptdoc.PrintToPrinter(ps.PrinterSettings, ps.PrinterSettings.DefaultPageSettings, False)
+                    rptdoc.PrintToPrinter(ps.PrinterSettings, ps, False)
                     countinue = countinue + 1
                 End While
                 rptdoc.Dispose()
