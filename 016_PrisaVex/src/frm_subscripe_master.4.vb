@@ -347,7 +347,7 @@ Partial Public Class frm_subscripe_master
                     TabControl1.SelectedTab = TabControl1.TabPages(row("day_name"))
                     Exit Sub
                 End If
-                TabControl1.SelectedTab.BackColor = Me.BackColor
+                TabControl1.TabPages(row("day_name")).BackColor = Me.BackColor
 
             End If
         Next
@@ -382,6 +382,7 @@ Partial Public Class frm_subscripe_master
             cmd.Parameters.AddWithValue("@cust_code", If(cust_code, ""))
             Dim dt As New DataTable
             dt.Load(cmd.ExecuteReader)
+            cn.Close()
             cmb_day_address.DataSource = dt
             cmb_day_address.DisplayMember = "Address"
             cmb_day_address.ValueMember = "address_code"
@@ -444,6 +445,7 @@ Partial Public Class frm_subscripe_master
                     Dim cmd As New SqlClient.SqlCommand(sql_str, cn)
                     cmd.Parameters.AddWithValue("@doc_ref", txt_doc_ref.Text)
                     cmd.ExecuteNonQuery()
+                    cn.Close()
                     MsgBox("Document deleted", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                     Load_Document(txt_doc_ref.Text)
 
