@@ -28,6 +28,7 @@ Partial Public Class frm_subscripe_master
             Dim dataReader As SqlDataReader
             dataReader = cmd.ExecuteReader()
             mytbl.Load(dataReader)
+            con.Close()
             ' With no matching document, the fields keep the values of the previously loaded
             ' document.
             If mytbl.Rows.Count > 0 Then
@@ -133,8 +134,8 @@ Partial Public Class frm_subscripe_master
             f.txt_ar_name.Text = mycon.IsNull(row.Cells("ar_name").Value, "")
             f.ID = mycon.IsNull(row.Cells("id").Value, 0)
             If f.ShowDialog = DialogResult.OK Then
-                Update_Package(f.ID, f.txt_en_name.Text, f.txt_ar_name.Text)
-                ' The local row is matched by id and updated whatever Update_Package returned.
+                If Update_Package(f.ID, f.txt_en_name.Text, f.txt_ar_name.Text) = 0 Then Exit Sub
+                ' The local row is matched by id and updated only when Update_Package succeeded.
                 Dim prows() As DataRow = dst_package.Tables(0).Select("id=" & f.ID)
                 If prows.Length > 0 Then
                     prows(0)("en_name") = f.txt_en_name.Text
@@ -236,6 +237,7 @@ Partial Public Class frm_subscripe_master
             Dim dataReader As SqlDataReader
             dataReader = cmd.ExecuteReader()
             mytbl.Load(dataReader)
+            con.Close()
             cmb_delivery_method.DataSource = mytbl
             cmb_delivery_method.DisplayMember = "name"
             cmb_delivery_method.ValueMember = "name"
@@ -257,6 +259,7 @@ Partial Public Class frm_subscripe_master
             Dim dataReader As SqlDataReader
             dataReader = cmd.ExecuteReader()
             mytbl.Load(dataReader)
+            con.Close()
             cmb_comments.DataSource = mytbl
             cmb_comments.DisplayMember = "comment"
             cmb_comments.ValueMember = "comment"
@@ -453,12 +456,13 @@ lo1:
             f.txt_code.Text = txt_cust_code.Text
             f.txt_name.Text = txt_cust_name.Text
             If Not IsNothing(txt_cust_code.Tag) Then
-                ' Tag must be indexable by "acc_ref". Any exception in this handler is silently
-                ' ignored and the report does not open.
+                ' Tag must be indexable by "acc_ref". Any exception in this handler is shown
+                ' and the report does not open.
                 f.txt_acc_ref.Text = txt_cust_code.Tag("acc_ref")
             End If
             f.Show()
         Catch ex As Exception
+            Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
