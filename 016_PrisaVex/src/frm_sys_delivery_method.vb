@@ -81,8 +81,8 @@ Public Class frm_sys_delivery_method
         Dim openFileDialog As New OpenFileDialog()
         openFileDialog.Filter = "Image files (*.jpg, *.jpeg, *.jpe, *.jfif, *.png) | *.jpg; *.jpeg; *.jpe; *.jfif; *.png"
         If openFileDialog.ShowDialog() = DialogResult.OK Then
-            ' Image.FromFile keeps the file open while the image is in use.
-            Dim img As Image = Image.FromFile(openFileDialog.FileName)
+            ' The file is read into memory first, so it is not held open while the image is in use.
+            Dim img As Image = Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(openFileDialog.FileName)))
             pbImage.Image = img
         End If
     End Sub
@@ -169,9 +169,13 @@ Public Class frm_sys_delivery_method
             ' The code box can be typed into, so it is parsed before use.
             If Integer.TryParse(txtId.Text, id) Then
                 If Code.MsgBox("Are you sure you want to delete the selected delivery method?", "Confirm Deletion", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
-                    DeleteDeliveryMethod(id)
-                    ClearInputs()
-                    LoadDeliveryMethods()
+                    Try
+                        DeleteDeliveryMethod(id)
+                        ClearInputs()
+                        LoadDeliveryMethods()
+                    Catch ex As Exception
+                        Code.MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                    End Try
                 End If
             Else
                 MessageBox.Show("Please enter a valid numeric ID.", "Invalid ID", MessageBoxButtons.OK, MessageBoxIcon.Warning)
