@@ -483,7 +483,8 @@ Public Class frm_sys_tax_header
         Dim rowIndex As Integer = dgDetails.SelectedCells(0).RowIndex
 
         If rowIndex >= 0 AndAlso Not dgDetails.Rows(rowIndex).IsNewRow Then
-            dstDetail.Rows.RemoveAt(rowIndex)
+            Dim rowView As DataRowView = TryCast(dgDetails.Rows(rowIndex).DataBoundItem, DataRowView)
+            If rowView IsNot Nothing Then dstDetail.Rows.Remove(rowView.Row)
             dgDetails.Refresh()
         End If
     End Sub
