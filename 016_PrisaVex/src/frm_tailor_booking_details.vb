@@ -227,11 +227,17 @@ Public Class frm_tailor_booking_details
 
                 ' Each group tile is filled with its row's btn_color and labelled in its
                 ' fnt_color.
-                e.Graphics.FillRectangle(New SolidBrush(Get_color(DirectCast(ListBox1.Items(e.Index), DataRow).Item("btn_color"))), New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
-                e.Graphics.DrawString(mycon.IsNull(ListBox1.Items(e.Index)("package_name"), ""), ListBox1.Font, New SolidBrush(Get_color(ListBox1.Items(e.Index)("fnt_color"))), New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                Dim backBrush As New SolidBrush(Get_color(DirectCast(ListBox1.Items(e.Index), DataRow).Item("btn_color")))
+                Dim foreBrush As New SolidBrush(Get_color(ListBox1.Items(e.Index)("fnt_color")))
+                e.Graphics.FillRectangle(backBrush, New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height))
+                e.Graphics.DrawString(mycon.IsNull(ListBox1.Items(e.Index)("package_name"), ""), ListBox1.Font, foreBrush, New RectangleF(e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height), frmt)
+                backBrush.Dispose()
+                foreBrush.Dispose()
             End If
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-                e.Graphics.DrawRectangle(New Pen(Brushes.Blue, 2), New Rectangle(e.Bounds.Left + 4, e.Bounds.Top + 4, e.Bounds.Width - 8, e.Bounds.Height - 8))
+                Dim selPen As New Pen(Brushes.Blue, 2)
+                e.Graphics.DrawRectangle(selPen, New Rectangle(e.Bounds.Left + 4, e.Bounds.Top + 4, e.Bounds.Width - 8, e.Bounds.Height - 8))
+                selPen.Dispose()
             End If
         End If
     End Sub
@@ -240,6 +246,13 @@ Public Class frm_tailor_booking_details
         Try
             If TypeOf ListBox1.SelectedItem Is DataRow Then
                 Dim row As DataRow = ListBox1.SelectedItem
+                For i As Integer = flo_items.Controls.Count - 1 To 0 Step -1
+                    Dim oldCtl As Control = flo_items.Controls(i)
+                    Dim oldFont As Drawing.Font = oldCtl.Font
+                    Dim sharedFont As Boolean = oldFont Is flo_items.Font
+                    oldCtl.Dispose()
+                    If Not sharedFont Then oldFont.Dispose()
+                Next
                 flo_items.Controls.Clear()
                 If Not IsNothing(dst_item) Then
                     If dst_item.Tables.Count > 0 Then
@@ -370,8 +383,8 @@ Public Class frm_tailor_booking_details
 
             ' This removes the booking's old lines and its tran_details rows, so the inserts below
             ' fully replace them rather than adding to them.
-            str = "delete from Transactions where  bill_no=@bill_no and  sub_tranid=@tranid;" & _
-                       "delete from  tran_details WHERE tranid=@tranid;"
+            str = "delete from  tran_details WHERE tranid=@tranid or tranid in (select tranid from Transactions where  bill_no=@bill_no and  sub_tranid=@tranid);" & _
+                       "delete from Transactions where  bill_no=@bill_no and  sub_tranid=@tranid;"
             cmd.Parameters.Clear()
             cmd.CommandType = CommandType.Text
             cmd.CommandText = str
@@ -812,11 +825,12 @@ Public Class frm_tailor_booking_details
         frm.SelectedFilter.Change_Price_List = False
         frm.Default_Price_List_code = Code.Default_Price_List_code
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
-            ' The line is added before its details are read, and it is filled from the first
+            ' The line is added after its details are read, and it is filled from the first
             ' matching barcode row.
-            Dim row As DataRow = dst_selection.Tables(1).Rows.Add()
             Dim det As DataRow
             det = Get_Barcode_Details(frm.DataGridView1.SelectedRows(0).Cells("bar_code").Value)
+            If IsNothing(det) Then Return
+            Dim row As DataRow = dst_selection.Tables(1).Rows.Add()
             row.Item("Unit_Price") = det.Item("unit_price")
             row.Item("unit_name") = det.Item("NAME")
             row.Item("qty") = 1
