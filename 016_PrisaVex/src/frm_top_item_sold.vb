@@ -77,9 +77,9 @@ Public Class frm_top_item_sold
             sqlstr += " and (SC_MAST.GROUP_A in (" + Selected_Groups + "))"
         End If
 
-        ' Because Bill_Mast.Cancled is also grouped, one item gives a separate row for each
-        ' Cancled value that passes the filter, for example NULL and 'N'.
-        sqlstr += " GROUP BY Transactions.Barcode, Bill_Mast.Cancled, SC_MAST.NAME, Transactions.item_code  "
+        ' Bill_Mast.Cancled is not grouped, so bills with a NULL or 'N' Cancled value add to the
+        ' same row for an item.
+        sqlstr += " GROUP BY Transactions.Barcode, SC_MAST.NAME, Transactions.item_code  "
         Return sqlstr
     End Function
     ''' <summary>
