@@ -766,10 +766,18 @@ INTO dbo.sys_controls_audit
 
             BeginLoading("Scanning form controls...")
 
-            ' The type is looked up in the PrisaVex namespace in the entry assembly. A name typed
-            ' by hand that matches no type gives Nothing and ends the scan.
+            ' The type is looked up in the PrisaVex namespace in the entry assembly, then by its
+            ' listed name in this assembly. A name typed by hand that matches no type gives
+            ' Nothing and ends the scan.
             Dim formTypeName As String = "PrisaVex." & selectedFormName
             Dim currentForm As Form = TryCast(Assembly.GetEntryAssembly().CreateInstance(formTypeName), Form)
+
+            If currentForm Is Nothing Then
+                Dim listedType As Type = Assembly.GetExecutingAssembly().GetTypes().FirstOrDefault(Function(t) t.Name = selectedFormName AndAlso GetType(Form).IsAssignableFrom(t))
+                If listedType IsNot Nothing Then
+                    currentForm = TryCast(Activator.CreateInstance(listedType), Form)
+                End If
+            End If
 
             If currentForm Is Nothing Then
                 Exit Sub
@@ -790,6 +798,7 @@ INTO dbo.sys_controls_audit
                 UpdateLoading("Scanning controls... " & i & "/" & totalControls, i)
                 CollectControl(currentForm, ctrl, items)
             Next
+            currentForm.Dispose()
 
             If selectedFormName = "frmfirst" Then
                 UpdateLoading("Scanning frmfirst pages...")
