@@ -73,6 +73,7 @@ Public Class frm_update_package_items_sals_man
 
 
         cmd.ExecuteNonQuery()
+        cn.Dispose()
         ' The grid cells change only after the update returns, so a failed update leaves the
         ' screen unchanged.
         row.Cells("sales_rep").Value = CType(f.Waiters1.SelectedItem, Waiters.MyItem).Id
