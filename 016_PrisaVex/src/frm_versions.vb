@@ -41,7 +41,7 @@ Public Class frm_versions
                         v = d1.ToString.Substring(3, 2) + d1.ToString.Substring(1, 2) + "0" + d1.ToString.Substring(0, 1)
                         v = Format(CInt(d1.ToString.Substring(3, 2)), "00") + Format(CInt(d1.ToString.Substring(1, 2)), "00").ToString + Format(CInt(d1.ToString.Substring(0, 1)), "00").ToString
                     Case 6
-                        v = Format(CInt(d1.ToString.Substring(4, 2)), "00") + Format(CInt(d1.ToString.Substring(1, 1)), "00").ToString + Format(CInt(d1.ToString.Substring(0, 1)), "00").ToString
+                        v = Format(CInt(d1.ToString.Substring(4, 2)), "00") + Format(CInt(d1.ToString.Substring(2, 2)), "00").ToString + Format(CInt(d1.ToString.Substring(0, 2)), "00").ToString
                     Case 7
                         v = d1.ToString.Substring(4, 2) + d1.ToString.Substring(3, 2) + d1.ToString.Substring(0, 2)
                 End Select
