@@ -396,6 +396,7 @@ Public Class frm_withdrawal_transactions
                                 Catch ex As Exception
                                     Code.MsgBox("acc_pdc_master transaction saved faild." & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
                                     trans.Rollback()
+                                    Exit Sub
                                 End Try
                             End If
                         End If
