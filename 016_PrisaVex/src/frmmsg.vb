@@ -474,7 +474,8 @@ Public Class frmmsg
 
     Private Sub ApplyMessageDirection()
         ' The message decides the direction. The title is used only when the message is blank.
-        Dim directionText = If(Not String.IsNullOrWhiteSpace(messageText.Text), messageText.Text, lblTitle.Text)
+        Dim visibleMessage = GetVisibleMessageText()
+        Dim directionText = If(Not String.IsNullOrWhiteSpace(visibleMessage), visibleMessage, lblTitle.Text)
         Dim isRtl = IsRtlDominantText(directionText)
 
         If isRtl Then
@@ -529,7 +530,7 @@ Public Class frmmsg
     Private Sub AdjustDialogSizeToMessage()
         Dim workingArea = Screen.FromControl(Me).WorkingArea
         Dim minimumWidth = 520
-        Dim messageValue = If(messageText.Text, String.Empty)
+        Dim messageValue = If(GetVisibleMessageText(), String.Empty)
         Dim useDetailLayout = UsesDetailLayout(messageValue)
         Dim minimumHeight = If(useDetailLayout, 326, 286)
         Dim maximumWidth = Math.Max(minimumWidth, Math.Min(760, workingArea.Width - 80))
