@@ -59,4 +59,11 @@ Public Class frmstatusprogress
             Me.Dispose()
         End If
     End Sub
+
+    Private Sub frmstatusprogress_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If Not Can_close Then
+            StopProcess = True
+            e.Cancel = True
+        End If
+    End Sub
 End Class
