@@ -386,9 +386,8 @@ Public Class frmsystempages
 
                 Dim connection As SqlClient.SqlConnection = GetConnection(60)
 
-                ' Only the selected page's row is deleted. Child rows keep a parent_page_id that
-                ' no longer matches any row, so the rebuilt tree does not show them.
-                Dim sSQL As String = "delete sys_pages where page_id=@page_id"
+                ' The selected page and every page below it in the tree are deleted.
+                Dim sSQL As String = "with sub as (select page_id from sys_pages where page_id=@page_id union all select p.page_id from sys_pages p inner join sub on p.parent_page_id=sub.page_id) delete sys_pages where page_id in (select page_id from sub)"
                 Dim command As New SqlClient.SqlCommand(sSQL, connection)
                 command.CommandType = CommandType.Text
                 command.Parameters.AddWithValue("@page_id", Me.TreeView1.SelectedNode.Name)
@@ -438,6 +437,8 @@ Public Class frmsystempages
 
             Dim t As New DataTable
             t.Load(cmd.ExecuteReader)
+            cmd.Connection.Dispose()
+            cmd.Dispose()
             Dim newcode As Int32
             If t.Rows.Count > 0 Then
                 newcode = t.Rows(0)(0)
@@ -455,6 +456,8 @@ Public Class frmsystempages
 
                 t = New DataTable
                 t.Load(cmd.ExecuteReader)
+                cmd.Connection.Dispose()
+                cmd.Dispose()
 
                 If t.Rows.Count > 0 Then
 
@@ -491,6 +494,8 @@ Public Class frmsystempages
             cmd.Parameters.AddWithValue("@sort", Me.STextBox1.Text)
 
             cmd.ExecuteNonQuery()
+            cmd.Connection.Dispose()
+            cmd.Dispose()
         End If
     End Sub
 
