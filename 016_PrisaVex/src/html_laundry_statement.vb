@@ -48,13 +48,13 @@ Public Class html_laundry_statement
         Try
             Dim pageSetupKey As String = "HKEY_CURRENT_USER\Software\Microsoft\Internet Explorer\PageSetup"
             My.Computer.Registry.SetValue(pageSetupKey, "duplex", "1")
-            My.Computer.Registry.SetValue(pageSetupKey, "orientation", "2")
+            My.Computer.Registry.SetValue(pageSetupKey, "orientation", "1")
             My.Computer.Registry.SetValue(pageSetupKey, "header", "")
             My.Computer.Registry.SetValue(pageSetupKey, "footer", "")
-            My.Computer.Registry.SetValue(pageSetupKey, "margin_bottom", CssNumber(GetBottomMarginMillimeters()))
-            My.Computer.Registry.SetValue(pageSetupKey, "margin_left", CssNumber(GetLeftMarginMillimeters()))
-            My.Computer.Registry.SetValue(pageSetupKey, "margin_right", CssNumber(GetRightMarginMillimeters()))
-            My.Computer.Registry.SetValue(pageSetupKey, "margin_top", CssNumber(GetTopMarginMillimeters()))
+            My.Computer.Registry.SetValue(pageSetupKey, "margin_bottom", CssNumber(GetBottomMarginMillimeters() / 25.4D))
+            My.Computer.Registry.SetValue(pageSetupKey, "margin_left", CssNumber(GetLeftMarginMillimeters() / 25.4D))
+            My.Computer.Registry.SetValue(pageSetupKey, "margin_right", CssNumber(GetRightMarginMillimeters() / 25.4D))
+            My.Computer.Registry.SetValue(pageSetupKey, "margin_top", CssNumber(GetTopMarginMillimeters() / 25.4D))
         Catch
         End Try
     End Sub
