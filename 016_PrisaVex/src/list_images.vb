@@ -19,6 +19,7 @@ Public Class list_images
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
         ' A new path for each item keeps captions from earlier items from being filled again.
+        pth.Dispose()
         pth = New Drawing2D.GraphicsPath
         pth.AddString(Me.Items(e.Index).ToString, Me.Font.FontFamily, Me.Font.Style, Me.Font.Size, e.Bounds, ss)
 
@@ -28,7 +29,9 @@ Public Class list_images
         ' Leaves a 5 px margin on the left, top and right, and 30 px at the bottom for the
         ' caption. For example, a 100 px item gets a 65 px image.
         e.Graphics.DrawImage(Me.Items(e.Index), e.Bounds.Left + 5, e.Bounds.Top + 5, e.Bounds.Width - 10, e.Bounds.Height - 35)
-        e.Graphics.FillPath(New SolidBrush(e.ForeColor), pth)
+        Dim br As New SolidBrush(e.ForeColor)
+        e.Graphics.FillPath(br, pth)
+        br.Dispose()
         e.Graphics.DrawRectangle(Pens.Black, e.Bounds)
 
     End Sub
