@@ -23,7 +23,7 @@ Public Class loc_help
     End Enum
 
     ''' <summary>
-    ''' A database error here is swallowed and the grid stays empty.
+    ''' A database error here is shown in a message box and the grid stays empty.
     ''' </summary>
     Private Sub cost_help_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
@@ -39,6 +39,7 @@ Public Class loc_help
             conn.Close()
             Me.DataGridView1.Columns(1).Width = 180
         Catch ex As SqlException
+            MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
@@ -47,9 +48,9 @@ Public Class loc_help
         ' supp_code and supp_name unchanged for the caller.
         On Error Resume Next
         If dset.Tables("SC_LOC").Rows.Count > 0 Then
-            If Not IsDBNull(dset.Tables("SC_LOC").Rows(Me.DataGridView1.CurrentRow.Index)(0)) Then
-                supp_code = dset.Tables("SC_LOC").Rows(Me.DataGridView1.CurrentRow.Index)(0)
-                supp_name = dset.Tables("SC_LOC").Rows(Me.DataGridView1.CurrentRow.Index)(1)
+            If Not IsDBNull(CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)) Then
+                supp_code = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)
+                supp_name = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(1)
             End If
         End If
         Me.Close()
@@ -60,9 +61,9 @@ Public Class loc_help
             Case Keys.Enter
                 On Error Resume Next
                 If dset.Tables("SC_LOC").Rows.Count > 0 Then
-                    If Not IsDBNull(dset.Tables("SC_LOC").Rows(Me.DataGridView1.CurrentRow.Index)(0)) Then
-                        supp_code = dset.Tables("SC_LOC").Rows(Me.DataGridView1.CurrentRow.Index)(0)
-                        supp_name = dset.Tables("SC_LOC").Rows(Me.DataGridView1.CurrentRow.Index)(1)
+                    If Not IsDBNull(CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)) Then
+                        supp_code = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)
+                        supp_name = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(1)
                     End If
                 End If
                 Me.Close()
