@@ -754,6 +754,10 @@ Public Class login : Inherits MyFrmStyle
                                    gtKey.SetValue("Name", Process.GetCurrentProcess().ProcessName)
                                    gtKey.SetValue("Version", Application.ProductVersion)
                                End Using
+                           Catch ex As UnauthorizedAccessException
+                               'Machine hive is not writable for this user; registry setup is skipped.
+                           Catch ex As System.Security.SecurityException
+                               'Machine hive is not writable for this user; registry setup is skipped.
                            Catch ex As Exception
                                ShowDetailedError(ex, "Registry Setup")
                            End Try
@@ -1050,7 +1054,6 @@ Public Class login : Inherits MyFrmStyle
             Dim processHandle As Process = Process.Start(launchInfo)
             If processHandle IsNot Nothing Then processHandle.Dispose()
         Catch ex As Exception
-            ShowDetailedError(ex, "Launch Updater")
             Throw
         End Try
     End Sub
