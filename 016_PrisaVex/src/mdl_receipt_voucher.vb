@@ -150,7 +150,7 @@ Module mdl_receipt_voucher
                 cmd.Parameters.AddWithValue("@cust_code", cust_code)
                 cmd.Parameters.AddWithValue("@amt", paid_amt / curr_rate)
                 cmd.Parameters.AddWithValue("@balance", due_amt / curr_rate)
-                cmd.Parameters.AddWithValue("@branch_code", inv_branch_code)
+                cmd.Parameters.AddWithValue("@branch_code", IsNull(inv_branch_code, Branch_Code))
                 cmd.ExecuteNonQuery()
 
             End If
@@ -173,18 +173,11 @@ Module mdl_receipt_voucher
             ' returns False.
             If String.IsNullOrWhiteSpace(cust_acc_ref) Then Throw New ApplicationException("Customer account not defined for: " & cust_code)
 
-            ' Worked numbers: paid 500 at rate 4 gives 125. With a positive amount, the customer
-            ' line is -125 and the payment line is +125. When amount is not positive, the customer
-            ' line takes the opposite sign.
+            ' Worked numbers: paid 500 at rate 4 gives 125. The customer line is -125 and the
+            ' payment line is +125: the customer line always takes the opposite sign of the payment
+            ' line.
             Dim rv_amt_sys As Decimal = CDec(paid_amt / curr_rate)
-            Dim cr_amt_sys As Decimal = rv_amt_sys
-            If rv_amt_sys > 0 Then cr_amt_sys = rv_amt_sys * -1D
-            Dim dr_amt_sys As Decimal
-            If amount > 0 Then
-                dr_amt_sys = cr_amt_sys
-            Else
-                dr_amt_sys = cr_amt_sys * -1D
-            End If
+            Dim dr_amt_sys As Decimal = rv_amt_sys * -1D
             Dim cash_amt_sys As Decimal = rv_amt_sys
 
             Dim pdc_acc_ref As String = IsNull(get_system_parameter_value("pdc_Acc_ref"), "")
