@@ -146,6 +146,7 @@ Public Class pop_acc_daily_trans
             dst_tran = New DataSet
             Dim da As New SqlDataAdapter(cmd)
             da.Fill(dst_tran, "acc_trans_master")
+            cn.Close()
             ' filldata reloads the account list and rebuilds the whole tree from the new
             ' transactions.
             filldata()
@@ -184,10 +185,10 @@ Public Class pop_acc_daily_trans
         If (e.Nodes.Count > 0) Then
             e.SubItems(0).Text = 0
             For Each i As TreeListNode In e.Nodes
-                ' Each child's amount is added before that child is recomputed, so this call uses
-                ' the child totals left by earlier expands.
-                e.SubItems(0).Text = CDec(i.SubItems(0).Text) + CDec(e.SubItems(0).Text)
+                ' Each child is recomputed before its amount is added, so this call uses the
+                ' current child totals.
                 Update_Node_Text(i)
+                e.SubItems(0).Text = CDec(i.SubItems(0).Text) + CDec(e.SubItems(0).Text)
             Next
         End If
     End Sub
@@ -229,8 +230,9 @@ Public Class pop_acc_daily_trans
     Private Sub FindInTreeView(TreeListNode As WinControls.ListView.Collections.TreeListNodeCollection, strNode As String)
         For Each tn As TreeListNode In TreeListNode
             tn.BackColor = TreeListView1.BackColor
+            tn.ForeColor = TreeListView1.ForeColor
             For Each sb As ContainerListViewObject.ContainerListViewSubItem In tn.SubItems
-                sb.ForeColor = TreeListView1.BackColor
+                sb.ForeColor = TreeListView1.ForeColor
                 ' Matching ignores case and looks for the text anywhere in the cell; an empty
                 ' search string matches every node.
                 If sb.Text.ToLower().Contains(strNode.ToLower()) Then
