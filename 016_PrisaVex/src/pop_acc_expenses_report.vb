@@ -223,6 +223,7 @@ Public Class pop_acc_expenses_report
             ' report class compiled into the program used.
             If System.IO.File.Exists(rpt_path) Then
                 rpt.Load(rpt_path, CrystalDecisions.Shared.OpenReportMethod.OpenReportByDefault)
+                rpt_obj.Dispose()
                 Return rpt
             Else
                 rpt.Dispose()
