@@ -202,6 +202,7 @@ Public Class pop_choose_batch_ref
         ' limit on the quantity.
         If batchOnHand > 0 AndAlso nextQty > batchOnHand Then nextQty = batchOnHand
         SetBatchQty(rowIndex, nextQty)
+        If SingleBatch AndAlso nextQty > 0 Then ClearOtherBatchQuantities(rowIndex)
     End Sub
 
 
