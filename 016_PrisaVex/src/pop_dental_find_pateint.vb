@@ -77,7 +77,14 @@ Public Class pop_dental_find_pateint
             TXTFIND.Text = fr.txt_code.Text
 
 
-            btn_ok_Click(sender, New EventArgs)
+            For Each row As DataGridViewRow In DataGridView1.Rows
+                If Convert.ToString(row.Cells("code").Value) = fr.txt_code.Text Then
+                    DataGridView1.ClearSelection()
+                    row.Selected = True
+                    btn_ok_Click(sender, New EventArgs)
+                    Exit For
+                End If
+            Next
         End If
     End Sub
 
@@ -229,7 +236,7 @@ Public Class pop_dental_find_pateint
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        If lbl_last_appointment.Text <> "" Then
+        If lbl_last_appointment.Text <> "" AndAlso lbl_last_appointment.Text <> "0" Then
 
             ' The appointment reference and its branch both come from the last-appointment label
             ' set on selection.
