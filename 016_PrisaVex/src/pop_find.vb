@@ -43,7 +43,8 @@ Public Class pop_find
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
         If Not IsNothing(DataGridView1) Then
-            DataGridRow = DataGridView1.CurrentRow
+            If e.RowIndex < 0 OrElse e.RowIndex >= DataGridView1.Rows.Count Then Return
+            DataGridRow = DataGridView1.Rows(e.RowIndex)
             DialogResult = DialogResult.OK
         End If
     End Sub
