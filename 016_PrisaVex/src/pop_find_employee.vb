@@ -21,7 +21,7 @@ Public Class pop_find_employee
 
         Select Case e.KeyCode
             Case Keys.Enter
-                e.Handled = False
+                e.Handled = True
                 btn_ok_Click(sender, New System.EventArgs())
             Case Keys.Escape
                 btn_close_Click(sender, New System.EventArgs())
