@@ -73,6 +73,7 @@ Public Class pop_general_ledger_report
             Next
 
         Catch ex As Exception
+            MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
 
 
         End Try
@@ -349,11 +350,10 @@ FROM     acc_trans_master INNER JOIN
                     If dst_report.Tables(0).Rows.Count > 0 Then
                         txt_debit.Text = IsNull(dst_report.Tables(0).Compute("sum(Debit)", ""), 0)
                         txt_credit.Text = IsNull(dst_report.Tables(0).Compute("sum(Credit)", ""), 0)
-                        ' The closing balance is opening plus debits minus credits. For example,
-                        ' 100 + 50 - 30 = 120. It is set only when at least one transaction row
-                        ' exists; otherwise it keeps the 0 set above.
-                        txt_close_balance.Text = CDbl(txt_open_balance.Text) + CDbl(txt_debit.Text) - CDbl(txt_credit.Text)
                     End If
+                    ' The closing balance is opening plus debits minus credits. For example,
+                    ' 100 + 50 - 30 = 120. With no transaction rows it equals the opening balance.
+                    txt_close_balance.Text = CDbl(txt_open_balance.Text) + CDbl(txt_debit.Text) - CDbl(txt_credit.Text)
 
                 End If
             End If
@@ -490,6 +490,9 @@ FROM     acc_trans_master INNER JOIN
                 Dim cmd As New SqlCommand("Select * from company_master", cn)
                 cmd.CommandType = CommandType.Text
                 Dim da As New SqlDataAdapter(cmd)
+                If dst_report.Tables.Contains("COMPANY_MASTER") Then
+                    dst_report.Tables("COMPANY_MASTER").Clear()
+                End If
                 da.Fill(dst_report, "COMPANY_MASTER")
                 cn.Close()
                 cmd.Dispose()
@@ -544,9 +547,9 @@ FROM     acc_trans_master INNER JOIN
                 For Each no As TreeNode In nd.Nodes
                     SelectedAccoounts = SelectedAccoounts & ",'" & no.Name.Replace("'", "''") & "'"
                 Next
-                ' dst_report is replaced with the summary tables. The grid and the Print Report
-                ' button read this same field.
-                dst_report = New DataSet
+                ' The summary tables go into a local DataSet, so the grid and the Print Report
+                ' button keep reading the ledger data in the form field.
+                Dim dst_report As New DataSet
 
                 Dim cn = GetConnection(60)
 
