@@ -115,7 +115,7 @@ Public Class pop_gift_card_report
                 End If
 
                 mycommand.Parameters.AddWithValue("@card_ref", txt_card_ref.Text)
-                mycommand.Parameters.AddWithValue("@bill_no", cmb_bill_no.SelectedText)
+                mycommand.Parameters.AddWithValue("@bill_no", cmb_bill_no.Text)
 
                 Dim rptsummarydset As New DataSet
                 Dim da As SqlDataAdapter
