@@ -223,16 +223,16 @@ Partial Public Class pop_jewelery_specifications_ver2
     End Sub
     Function GetLossPercentage() As Double
         Dim LossPer As Double
-        ' The loss text loses its decimal point and is appended to "1.", so a loss of 2.50 gives
-        ' "1.250", a factor of 1.25, and a loss of 12 gives 1.12.
-        LossPer = "1." & IsNull(txt_loss.Text, 0).ToString.Replace(".", "")
+        ' The loss text is read as a percentage, so a loss of 2.50 gives a factor of 1.025, and a
+        ' loss of 12 gives 1.12.
+        LossPer = 1 + Val(IsNull(txt_loss.Text, 0).ToString) / 100
         Return LossPer
     End Function
     Sub Calculate_Gold_Cost()
         Try
             ' A cost the user is typing is left alone, because the cost handler works the other
             ' way. Price 250 × weight 4 gives cost 1000, and a loss of 2.50 makes the price with
-            ' loss 1250.
+            ' loss 1025.
             If txt_gold_cost.Focused Then
                 Exit Sub
             End If
@@ -245,9 +245,8 @@ Partial Public Class pop_jewelery_specifications_ver2
             txt_price_w_loss.Text = CType(IsNull(txt_gold_cost.Text, 0), Decimal) * GetLossPercentage()
             Update_Total_Cost()
         Catch ex As Exception
-            ' Writing the price raises its TextChanged, which reruns this method with a price of
-            ' 0.
-            txt_gold_price.Text = 0
+            ' The results are left at 0 and the entered price is kept.
+            txt_gold_cost.Text = 0
             txt_price_w_loss.Text = 0
         End Try
     End Sub
