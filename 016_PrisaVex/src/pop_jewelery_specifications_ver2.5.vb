@@ -103,9 +103,10 @@ Partial Public Class pop_jewelery_specifications_ver2
                     If img.Width > 400 Then
                         Dim rimg = ResizeImage(img, 400, CInt(400 * (img.Height / img.Width)))
                         Me.pic_logo.Image = rimg
+                        img.Dispose()
 
                     Else
-                        Me.pic_logo.Image = Drawing.Image.FromFile(OpenFileDialog3.FileName)
+                        Me.pic_logo.Image = img
 
                     End If
                 End If
@@ -222,6 +223,7 @@ Partial Public Class pop_jewelery_specifications_ver2
             Return result
         Catch ex As Exception
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return True
         End Try
     End Function
     ''' <summary>
@@ -243,6 +245,7 @@ Partial Public Class pop_jewelery_specifications_ver2
                 Dim MyCmd3 As New SqlCommand(sql2, mydb)
                 MyCmd3.Parameters.AddWithValue("@product_no", Me.txt_product_no.Text)
                 MyCmd3.ExecuteNonQuery()
+                mydb.Close()
                 MsgBox("Item Deleted", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                 clear()
             End If
