@@ -26,9 +26,9 @@ Public Class pop_jewellery_groups_edit
             End If
             sqlcommand.Dispose()
             da.Dispose()
-            ds_grp.Tables(0).Rows.Add(0, "None", "0")
+            ds_grp.Tables(0).Rows.Add("None", "0")
             Me.cmb_parent.DataSource = ds_grp.Tables(0)
-            Me.cmb_parent.DisplayMember = "stock_name"
+            Me.cmb_parent.DisplayMember = "name"
             Me.cmb_parent.ValueMember = "stock_code"
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
