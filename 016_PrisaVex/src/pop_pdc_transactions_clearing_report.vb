@@ -43,6 +43,7 @@ Public Class pop_pdc_transactions_clearing_report
             cmd.Parameters.AddWithValue("@fromdate", Format(dt_from.Value, GlobalDatedFromat))
             cmd.Parameters.AddWithValue("@todate", Format(dt_to.Value, GlobalDatedFromat))
             Dim adp As New SqlClient.SqlDataAdapter(cmd)
+            adp.TableMappings.Add("clearing_pdc_payment1", "COMPANY_MASTER")
             adp.Fill(dt, "clearing_pdc_payment")
 
             Dim rptv As New frmReports_Viewer
