@@ -7,6 +7,7 @@ Imports System.ComponentModel
 Public Class pop_pos_customer
     Dim cn_ As SqlConnection
     Dim Current_Customer_Acc_ref As String
+    Dim cust_saved As Boolean
     Public Property Connect() As SqlConnection
         Get
             If IsNothing(cn_) Then
@@ -92,8 +93,8 @@ Public Class pop_pos_customer
     Public Sub load_customer(ByVal cust_code As String)
         Try
 
-            ' Clears first, so a code that is not found leaves name, mobile, address and acc_ref
-            ' blank while the typed code stays in txt_id.
+            ' Clears first, so a code that is not found leaves the other fields blank while the
+            ' typed code stays in txt_id.
             clear()
             Dim sql As String
             Dim ds As DataSet
@@ -273,6 +274,7 @@ Public Class pop_pos_customer
             ' A new code is generated only when no customer was typed in or found by mobile.
             If txt_id.Text = "" Then filldata()
             update_cust_master()
+            If Not cust_saved Then Exit Sub
             DialogResult = DialogResult.OK
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
@@ -280,8 +282,10 @@ Public Class pop_pos_customer
     End Sub
     Public Sub update_cust_master()
         Try
+            cust_saved = False
             ' A null loyalty value is passed on as DBNull, so "None" saves as no loyalty.
             Code.update_cust_master(Connect, Current_Customer_Acc_ref, txt_id.Text, txt_name.Text, txt_address.Text, txt_mobile.Text, txt_mail.Text, txt_remark.Text, cmb_price_list.SelectedValue, mycon.IsNull(cmb_loyalty.SelectedValue, DBNull.Value), chk_limit.Checked, mycon.IsNull(txt_credit_limit.Text, 0), txt_vat_ref.Text, DateTimePicker1.Value, "", "", mycon.IsNull(txt_points.Text, 0))
+            cust_saved = True
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
@@ -313,6 +317,14 @@ Public Class pop_pos_customer
         txt_address.Text = ""
         txt_name.Text = ""
         txt_mobile.Text = ""
+        txt_mail.Text = ""
+        txt_remark.Text = ""
+        txt_points.Text = 0
+        txt_credit_limit.Text = 0
+        txt_vat_ref.Text = ""
+        chk_limit.Checked = False
+        DateTimePicker1.Value = Now
+        cmb_price_list.SelectedValue = Default_Price_List_code
         Current_Customer_Acc_ref = ""
         cmb_loyalty.SelectedValue = DBNull.Value
         txt_credit_limit.Enabled = True
