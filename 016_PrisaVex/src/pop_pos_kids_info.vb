@@ -1,6 +1,7 @@
 Public Class pop_pos_kids_info
     Dim cn_ As SqlClient.SqlConnection
     Dim Current_Customer_Acc_ref As String
+    Dim Cust_Update_Failed As Boolean
     Public Property Connect() As SqlClient.SqlConnection
         Get
             ' A missing or closed connection is replaced with a fresh one from GetConnection
@@ -102,13 +103,11 @@ Public Class pop_pos_kids_info
                         cmb_loyalty.SelectedValue = ds.Tables(0).Rows(0).Item("loyality")
                         txt_points.Text = IsNull(ds.Tables(0).Rows(0).Item("cust_points"), 0)
                         Gender = IsNull(ds.Tables(0).Rows(0).Item("gender"), "")
-                        cmb_nationality.SelectedItem = IsNull(ds.Tables(0).Rows(0).Item("country"), "")
+                        cmb_nationality.SelectedValue = IsNull(ds.Tables(0).Rows(0).Item("country"), "")
                         ' A missing birthday falls back to today, which shows an age of 0.
                         DateTimePicker1.Value = IsNull(ds.Tables(0).Rows(0).Item("birthday"), Now)
-                        ' DateDiff by year counts calendar-year boundaries, not whole years.
-                        ' Someone born in December of one year and checked in January of the next
-                        ' shows 1.
-                        lbl_age.Text = DateDiff(DateInterval.Year, DateTimePicker1.Value, Now)
+                        ' The age counts whole years, so it rises only once the birthday has come.
+                        lbl_age.Text = Age_In_Years(DateTimePicker1.Value)
                         pic_signature.Image = Nothing
                         If Not IsDBNull(ds.Tables(0).Rows(0).Item("cust_sign")) Then
                             Dim imgarray As Byte() = ds.Tables(0).Rows(0)("cust_sign")
@@ -232,7 +231,9 @@ Public Class pop_pos_kids_info
             Check_Mobile_No()
             ' A new code is drawn only when no customer was found or typed.
             If txt_id.Text = "" Then filldata()
+            If txt_id.Text = "" Then Exit Sub
             update_cust_master()
+            If Cust_Update_Failed Then Exit Sub
 
 
             Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -243,6 +244,7 @@ Public Class pop_pos_kids_info
 
     Sub update_cust_master()
         Try
+            Cust_Update_Failed = False
             ' The loyalty value comes from the combo, so the "None" row sends its null code
             ' through IsNull.
             Code.update_cust_master(Connect,
@@ -263,6 +265,7 @@ Public Class pop_pos_kids_info
                                IsNull(cmb_nationality.Text, ""),
                                0)
         Catch ex As Exception
+            Cust_Update_Failed = True
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
@@ -314,7 +317,7 @@ Public Class pop_pos_kids_info
         txt_mobile.Focus()
         ' ValueChanged is not raised for the picker's initial value, so the age label is filled
         ' here once.
-        lbl_age.Text = DateDiff(DateInterval.Year, DateTimePicker1.Value, Now)
+        lbl_age.Text = Age_In_Years(DateTimePicker1.Value)
 
 
     End Sub
@@ -348,8 +351,14 @@ Public Class pop_pos_kids_info
     End Sub
 
     Private Sub DateTimePicker1_ValueChanged(sender As Object, e As EventArgs) Handles DateTimePicker1.ValueChanged
-        lbl_age.Text = DateDiff(DateInterval.Year, DateTimePicker1.Value, Now)
+        lbl_age.Text = Age_In_Years(DateTimePicker1.Value)
     End Sub
+
+    Private Function Age_In_Years(ByVal birth As Date) As Integer
+        Dim years As Integer = Date.Today.Year - birth.Year
+        If birth.Date.AddYears(years) > Date.Today Then years -= 1
+        Return years
+    End Function
     Property dt_kids_info As New DataTable
     Private Sub btn_declaration_Click(sender As Object, e As EventArgs) Handles btn_declaration.Click
         Dim frm As New frm_customer_agreement
