@@ -184,7 +184,7 @@ Public Class Pop_Purchase_supplier_request
     End Sub
 
     Function Get_Supplier_Info(ByVal codee As String, ByVal reset As Boolean) As Boolean
-        Dim conn As SqlConnection
+        Dim conn As SqlConnection = Nothing
         Dim cmd As SqlCommand
         Dim da As SqlDataAdapter
         Dim sql As String
@@ -226,6 +226,8 @@ Public Class Pop_Purchase_supplier_request
             End If
         Catch ex As SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+        Finally
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Function
