@@ -63,8 +63,8 @@ Public Class pop_supplier_statment
                 command.Parameters.AddWithValue("@supp_code", txt_sup_code.Text)
             End If
 
-            ' The checked state is sent even while the box is hidden for a detailed statement.
-            command.Parameters.AddWithValue("@morezero", chk_zero.Checked)
+            ' The checked state is sent only for a summary; a detailed statement sends it unchecked.
+            command.Parameters.AddWithValue("@morezero", chk_zero.Checked AndAlso rd_summary.Checked)
             command.Parameters.AddWithValue("@pos_id", pos_id)
 
             Dim ds1 As New DataSet
