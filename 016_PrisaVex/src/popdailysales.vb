@@ -13,8 +13,8 @@ Public Class popdailysales
         ' Branches must be loaded first, because load_Inventory reads the branch now selected to
         ' fill the location list.
         Code.load_branches(cmb_branch, True)
-        cmb_loc.SelectedValue = Code.Default_Location_Code
         Code.load_Inventory(cmb_loc, CStr(cmb_branch.SelectedValue), True)
+        cmb_loc.SelectedValue = Code.Default_Location_Code
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
