@@ -90,10 +90,10 @@ Public Class pos_function_button
 
     Public Function Total_Page() As Integer
         If Not IsNothing(dtItems) Then
-            ' The count is truncated, and Page_No accepts values from 0 up to this value
+            ' This is the last page index, and Page_No accepts values from 0 up to this value
             ' inclusive. For example, 25 rows at 12 per page gives 2, so pages 0, 1 and 2 are
             ' accepted.
-            Return CInt(Math.Truncate(dtItems.Tables(0).Rows.Count / Item_Count_Per_Page))
+            Return Math.Max(0, CInt(Math.Ceiling(dtItems.Tables(0).Rows.Count / Item_Count_Per_Page)) - 1)
         End If
         Return 0
     End Function
@@ -147,6 +147,7 @@ Public Class pos_function_button
                 End If
 
                 ' Create a new bitmap with the control's dimensions
+                If bit IsNot Nothing Then bit.Dispose()
                 bit = New Bitmap(Width, Height)
 
                 ' Populate data into the Items array
@@ -219,8 +220,7 @@ Public Class pos_function_button
 
             ' The Min guards against Items being shorter than the page size.
             Dim itemsToDraw As Integer = Math.Min(Item_Count_Per_Page, Items.Count)
-            Dim oldimgg As Image = My.Resources.buttoneff75x60
-            Using g As Graphics = Graphics.FromImage(bit)
+            Using g As Graphics = Graphics.FromImage(bit), oldimgg As Image = My.Resources.buttoneff75x60
                 g.SmoothingMode = Drawing2D.SmoothingMode.None
                 g.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
                 For i As Integer = 0 To itemsToDraw - 1
@@ -419,11 +419,12 @@ Public Class pos_function_button
         Try
             Init_Items()
             FocusedCell = Nothing
+            Dim prevCell As Item = SelectedCell
             Load_Page(0)
 
-            If SelectedCell IsNot Nothing AndAlso Items IsNot Nothing AndAlso Items.Count > 0 Then
-                Dim selColumn As Integer = SelectedCell.Column_Index
-                Dim selRow As Integer = SelectedCell.Row_Index
+            If SelectedCell Is Nothing AndAlso prevCell IsNot Nothing AndAlso Items IsNot Nothing AndAlso Items.Count > 0 Then
+                Dim selColumn As Integer = prevCell.Column_Index
+                Dim selRow As Integer = prevCell.Row_Index
                 SelectedCell = Items.Find(Function(m) m.Column_Index = selColumn AndAlso m.Row_Index = selRow)
             End If
 
