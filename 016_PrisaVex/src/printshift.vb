@@ -1629,7 +1629,7 @@ Public Class PrintShift
 
             ' ===== APPLY GROSS SALES FORMULA HERE =====
             ' Gross Sales = Net Sales + Total Sales Return + Total Sales Void + Discounts + Complimentary
-            grossSales = netSalesInvoiceDiscount + totalSalesReturn + totalSalesVoid + itemDiscount + sales_discount + complimentaryAmount
+            grossSales = netSalesInvoiceDiscount + Math.Abs(totalSalesReturn) + totalSalesVoid + itemDiscount + sales_discount + complimentaryAmount
 
             ' ===== PAYMENT DETAILS =====
             Dim paymentsDict As New Dictionary(Of String, Decimal)(StringComparer.OrdinalIgnoreCase)
@@ -1654,13 +1654,12 @@ Public Class PrintShift
 
             ' Fallback when no totals source gave net sales: the payment total becomes net sales
             ' and gross sales is recomputed with the same formula. For example, 1,000 + returns
-            ' -50 + void 20 + line discount 30 + discount 40 + complimentary 10 = 1,050. Returns
-            ' are added with their loaded sign, and close totals report them negative for
-            ' positive-net return bills.
+            ' 50 + void 20 + line discount 30 + discount 40 + complimentary 10 = 1,150. Returns
+            ' are added at their absolute value, as close totals report them negative.
             If netSalesInvoiceDiscount = 0D AndAlso totalPayments <> 0D Then
                 netSalesInvoiceDiscount = totalPayments
                 grossSales = netSalesInvoiceDiscount _
-                    + totalSalesReturn _
+                    + Math.Abs(totalSalesReturn) _
                     + totalSalesVoid _
                     + itemDiscount _
                     + sales_discount _
@@ -1714,7 +1713,7 @@ Public Class PrintShift
                 shiftDate = SafeStr(r, "shift_date")
                 userId = SafeStr(r, "user_id")
                 posId = SafeStr(r, "pos_id")
-                Dim tstartRaw As String = SafeStr(r, "shift_date")
+                Dim tstartRaw As String = SafeStr(r, "Tstart")
                 Dim tendRaw As String = SafeStr(r, "tend")
                 tstart = tstartRaw
                 tend = tendRaw
