@@ -51,8 +51,8 @@ Public Class proforma_invoice
         Catch ex As Exception
             Code.MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         Finally
-            cmd.Dispose()
-            da.Dispose()
+            If cmd IsNot Nothing Then cmd.Dispose()
+            If da IsNot Nothing Then da.Dispose()
         End Try
 
     End Sub
@@ -232,7 +232,7 @@ Public Class proforma_invoice
         cmb_currency.SelectedValue = Code.Default_Currency_Code
         ' CInt fails here if the default currency is not in the active list, since SelectedItem
         ' would then be Nothing.
-        usr_sales1.SetCurrency_Decimal(CInt(cmb_currency.SelectedItem("curr_digit")))
+        usr_sales1.SetCurrency_Decimal(CInt(mycon.IsNull(cmb_currency.SelectedItem("curr_digit"), Code.Default_Currency_Decimal)))
         usr_sales1.doc_type = doc_type
         usr_sales1.Fill_Grid("", Nothing, True)
 
@@ -307,18 +307,18 @@ Public Class proforma_invoice
                 Me.cmb_currency.SelectedValue = mycon.IsNull(dr("CURR"), Code.Default_Currency_Code)
 
                 txt_doc_date.Text = Format(CDate(dr("doc_date")), Code.GlobalDatedFromat)
-                txt_rmarks.Text = dr("ANAL1")
+                txt_rmarks.Text = CStr(mycon.IsNull(dr("ANAL1"), ""))
                 usr_sales1.txt_disc_amt.Text = CStr(mycon.IsNull(dr("DISC_AMT"), 0))
                 usr_sales1.txt_amt.Text = CStr(mycon.IsNull(dr("TRAN_AMT"), 0))
                 usr_sales1.txt_net_amt.Text = CStr(mycon.IsNull(dr("BASE_AMT"), 0))
                 txt_supp_code.Text = dr("supp_CODE")
                 txt_supp_name.Text = CStr(dr("supp_NAME"))
 
-                txt_phone.Text = CStr(dr("TEL"))
-                txt_mobile.Text = CStr(dr("MOBILE"))
-                txt_address.Text = CStr(dr("ADDRESS"))
-                txt_freight_amt.Text = CStr(dr("freight_amt"))
-                txt_freight_perc.Text = CStr(dr("freight_perc"))
+                txt_phone.Text = CStr(mycon.IsNull(dr("TEL"), ""))
+                txt_mobile.Text = CStr(mycon.IsNull(dr("MOBILE"), ""))
+                txt_address.Text = CStr(mycon.IsNull(dr("ADDRESS"), ""))
+                txt_freight_amt.Text = CStr(mycon.IsNull(dr("freight_amt"), 0))
+                txt_freight_perc.Text = CStr(mycon.IsNull(dr("freight_perc"), 0))
                 txt_profit_margin.Text = CStr(mycon.IsNull(dr("profit_margin"), 0))
             End If
             ' The grid is loaded for the reference now in txt_doc_ref, not for the argument. If no
@@ -369,7 +369,9 @@ Public Class proforma_invoice
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         If usr_sales1.Delete_Document(txt_doc_ref.Text, dst_doc, False) Then
+            dst_doc.Tables(0).Rows.Clear()
             ClearAll()
+            cmb_currency_SelectedValueChanged(sender, New EventArgs())
         End If
 
 
