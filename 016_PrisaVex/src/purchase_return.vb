@@ -887,8 +887,8 @@ WHERE doc_ref=@doc_ref;", con)
     End Function
 
     ''' <summary>
-    ''' Neither CLEARALL nor load_document("") clears this, so after New it still holds the last
-    ''' loaded return, which SetCurrency and Get_Supplier_Info consult.
+    ''' CLEARALL does not clear this, but load_document("") does, so after New it no longer holds
+    ''' the last loaded return that SetCurrency and Get_Supplier_Info consult.
     ''' </summary>
     Dim dst_doc As DataSet
     Dim expiry As cls_expiry_item
@@ -902,6 +902,7 @@ WHERE doc_ref=@doc_ref;", con)
     Public Sub load_document(ByVal doc As String)
         Try
             If String.IsNullOrWhiteSpace(doc) Then
+                dst_doc = Nothing
                 InitializeDocumentMaster("")
                 BindDocumentTransactions()
                 Exit Sub
@@ -978,7 +979,7 @@ WHERE doc_ref=@doc_ref;", con)
             sqlcmd.Parameters.AddWithValue("@Price_code", GetSelectedPriceListCode())
             sqlcmd.Parameters.AddWithValue("@locn_code", GetSelectedLocationCode())
             sqlcmd.Parameters.AddWithValue("@supp_ref", txt_other_ref.Text)
-            sqlcmd.Parameters.AddWithValue("@supp_Date", CDate(txt_doc_date.Text))
+            sqlcmd.Parameters.AddWithValue("@supp_Date", DocumentMaster.lpoDate)
             sqlcmd.Parameters.AddWithValue("@CURR", mycon.IsNull(cmb_currency.SelectedValue, Default_Currency_Code))
             sqlcmd.Parameters.AddWithValue("@RATE", mycon.IsNull(txt_rate.Text, 1))
             sqlcmd.Parameters.AddWithValue("@supp_AMT", UsrDocumentTransactions2.NetAmount)
@@ -1078,8 +1079,8 @@ WHERE doc_ref=@doc_ref;", con)
                         For Each serial_row As DataRow In lineSerialRows
                             ' A serial not yet in sc_serial is inserted as Available and linked to
                             ' this line in po_grn_serials through tr_trn. A serial already in
-                            ' sc_serial only gets its doc_ref changed; no po_grn_serials row is
-                            ' written for it.
+                            ' sc_serial gets its doc_ref changed and is linked to this line the
+                            ' same way.
                             str = "declare @counter int ; set @counter =(select count(*) from  sc_serial where code=@code and item_code=@item_code);"
                             str &= "if @counter = 0 begin " & _
                         " insert into sc_serial (item_code,code,status,warranty,doc_ref) values (@item_code,@code,'Available','0',@doc_ref ) ;" &
@@ -1087,6 +1088,7 @@ WHERE doc_ref=@doc_ref;", con)
                         "end "
                             str &= "if @counter > 0 begin " & _
                         " update sc_serial set doc_ref=@doc_ref  where CODE=@CODE AND ITEM_CODE=@ITEM_CODE ;" &
+                        "INSERT INTO po_grn_serials (DOC_rEF,CODE,ITEM_CODE,TR_TRN) values (@doc_ref,@code,@item_code,@tr_trn);" &
                             "end "
                             sqlcmd.Parameters.Clear()
                             sqlcmd.CommandText = str
@@ -1109,8 +1111,7 @@ WHERE doc_ref=@doc_ref;", con)
                 End If
 
                 ' Expiry quantities are in base units: qty × factor, e.g. 2 boxes × 12 = 24. A
-                ' failure here is shown to the user but not rethrown, so the save goes on and can
-                ' still commit.
+                ' failure here stops the save and rolls it back.
                 If String.Equals(ValueToString(loadedItem.ItemType), "ExpiryItem", StringComparison.OrdinalIgnoreCase) Then
                     Try
                         If expiry Is Nothing Then expiry = New cls_expiry_item
@@ -1122,7 +1123,7 @@ WHERE doc_ref=@doc_ref;", con)
                         Dim postResult = expiry.Update_Expiry_Item(sqlcmd, Convert.ToString(loadedItem.ItemCode), Convert.ToString(loadedItem.Barcode), expDateValue, ValueToString(loadedItem.BatchRef), saved_doc_ref, tran_trn, doc_type, effectiveQty, GetSelectedLocationCode(), doc_status, prdDateValue)
 
                     Catch expiryEx As Exception
-                        MsgBox("Failed to update expiry item: " & expiryEx.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+                        Throw New ApplicationException("Failed to update expiry item: " & expiryEx.Message, expiryEx)
                     End Try
 
                 End If
@@ -1174,7 +1175,7 @@ WHERE doc_ref=@doc_ref;", con)
                 sqlcmd.CommandType = CommandType.Text
                 ' The amounts are read back from the header written earlier in this same
                 ' transaction, so the ledger uses the values as stored. A stored rate of 0 is
-                ' replaced by 1 so the division above cannot be by zero.
+                ' replaced by 1.
                 sqlcmd.CommandText = "SELECT ISNULL(base_amt,0), ISNULL(vat_amt,0), ISNULL(rate,1) FROM PO_PR_HEADER WHERE doc_ref=@doc_ref"
                 sqlcmd.Parameters.AddWithValue("@doc_ref", saved_doc_ref)
 
@@ -1191,7 +1192,7 @@ WHERE doc_ref=@doc_ref;", con)
                 Dim total_amt As Decimal = header_base_amt
                 ' This is the stock value without VAT. At rate 1, base 115 and VAT 15 it gives
                 ' 100. It is computed again below once the discount account is known.
-                Dim basic_amt As Decimal = (header_base_amt / header_rate) - header_vat_amt
+                Dim basic_amt As Decimal = header_base_amt - header_vat_amt
                 Dim tr_descr As String = ""
                 Dim DirectPurchaseAccount As String = mycon.IsNull(get_system_parameter_value("purchase_acc_ref"), "")
                 Dim pdc_Acc_Ref As String = mycon.IsNull(get_system_parameter_value("pdc_Acc_ref"), "")
@@ -1225,7 +1226,7 @@ WHERE doc_ref=@doc_ref;", con)
                 ' A document discount is split out of the stock line only when a discount account
                 ' is configured. With base 115, VAT 15 and discount 5 this gives 95. Without a
                 ' discount account it stays 100 and no discount entry is added.
-                basic_amt = (header_base_amt / header_rate) - header_vat_amt - documentDiscountAmount
+                basic_amt = header_base_amt - header_vat_amt - documentDiscountAmount
 
                 Dim PR_ID As Date = CDate(txt_doc_date.Text)
                 Dim tran_descr As String = mycon.IsNull(txt_rmarks.Text, "")
