@@ -107,14 +107,16 @@ Partial Public Class sales_invoice_optical
         ' parameter value.
         cmd.Parameters.AddWithValue("@act_code", If(Cust_code, ""))
         Dim dr As SqlDataReader
-        dr = cmd.ExecuteReader()
+        dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
         If dr.HasRows Then
             dr.Read()
 
             Dim Total As Decimal = dr(0)
+            dr.Close()
             Return Total
         Else
+            dr.Close()
             Return (0)
         End If
 
@@ -131,14 +133,16 @@ Partial Public Class sales_invoice_optical
         Dim cmd As New SqlCommand(sql, cn)
         cmd.Parameters.AddWithValue("@code", If(Cust_code, ""))
         Dim dr As SqlDataReader
-        dr = cmd.ExecuteReader()
+        dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
 
         If dr.HasRows Then
             dr.Read()
 
             Dim Total As Decimal = dr(0)
+            dr.Close()
             Return Total
         Else
+            dr.Close()
             Return (0)
         End If
 
@@ -288,6 +292,7 @@ Partial Public Class sales_invoice_optical
             Dim ds As New DataSet
             Dim da As New SqlDataAdapter(cmd)
             da.Fill(ds, "info")
+            cn.Close()
             If ds.Tables.Count > 0 Then
                 If ds.Tables(0).Rows.Count > 0 Then
                     Dim dr As DataRow = ds.Tables(0).Rows(0)
