@@ -112,8 +112,8 @@ Partial Public Class sales_invoice_optical
                 Dim x As New Cus_List_Help : x.Backoffice_mode = True : x.BringToFront()
 
                 If x.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    txt_cust_code.Text = (x.Selected_Customer.Cells("code").Value)
-                    txt_cust_name.Text = (x.Selected_Customer.Cells("name").Value)
+                    txt_cust_code.Text = mycon.IsNull(x.Selected_Customer.Cells("code").Value, "")
+                    txt_cust_name.Text = mycon.IsNull(x.Selected_Customer.Cells("name").Value, "")
                 End If
 
                 Call Get_Customer_Info(txt_cust_code.Text, True)
@@ -152,16 +152,16 @@ Partial Public Class sales_invoice_optical
                 End Select
                 ' A null branch on the saved invoice falls back to the current Branch_Code.
                 Current_Branch_Code = mycon.IsNull(dr1("branch_code"), Branch_Code)
-                Me.doc_trn = dr1("trn") : Me.txt_doc_ref.Text = dr1("doc_ref") : Me.txt_other_ref.Text = dr1("cust_ref")
+                Me.doc_trn = dr1("trn") : Me.txt_doc_ref.Text = dr1("doc_ref") : Me.txt_other_ref.Text = mycon.IsNull(dr1("cust_ref"), "")
                 Me.cmb_currency.SelectedValue = dr1("CURR") : Me.txt_rate.Text = dr1("RATE")
                 Me.txt_doc_date.Text = Format(CDate(dr1("doc_date")), GlobalDatedFromat) : Me.txt_due_date.Text = Format(CDate(dr1("DUEDATE")), GlobalDatedFromat)
-                Me.txt_rmarks.Text = dr1("ANAL1") : Me.cmb_users.SelectedValue = dr1("sales_man")
+                Me.txt_rmarks.Text = mycon.IsNull(dr1("ANAL1"), "") : Me.cmb_users.SelectedValue = dr1("sales_man")
                 Me.usr_sales1.txt_vat.Text = dr1("vat_amt") : Me.usr_sales1.txt_disc_amt.Text = dr1("DISC_AMT")
                 Me.usr_sales1.txt_amt.Text = dr1("TRAN_AMT") : Me.usr_sales1.txt_net_amt.Text = dr1("BASE_AMT")
                 Me.txt_cust_code.Text = dr1("CUST_CODE")
                 Me.txt_cust_name.Text = dr1("CUST_NAME")
-                Me.txt_mobile.Text = dr1("MOBILE")
-                txt_address.Text = dr1("ADDRESS")
+                Me.txt_mobile.Text = mycon.IsNull(dr1("MOBILE"), "")
+                txt_address.Text = mycon.IsNull(dr1("ADDRESS"), "")
                 txt_lpo.Text = mycon.IsNull(dr1("lpo_ref"), "")
             End If
             If dst_doc.Tables(1).Rows.Count > 0 Then
