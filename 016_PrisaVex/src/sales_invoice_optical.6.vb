@@ -38,7 +38,7 @@ Partial Public Class sales_invoice_optical
             load_document(frm.DataGridView1.SelectedRows(0).Cells("Doc Ref").Value)
             ' This reads curr_digit after load_document, so the decimal places follow whichever
             ' currency is selected once the document is loaded.
-            usr_sales1.SetCurrency_Decimal(CInt(cmb_currency.SelectedItem("curr_digit")))
+            usr_sales1.SetCurrency_Decimal(CInt(mycon.IsNull(cmb_currency.SelectedItem("curr_digit"), Default_Currency_Decimal)))
         End If
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
@@ -79,7 +79,7 @@ Partial Public Class sales_invoice_optical
                         txt_rmarks.Text = mtxt
                     Else : txt_rmarks.AppendText(vbCrLf & mtxt)
                     End If
-                    txt_doc_date.Text = From_Doc.Rows(0)("doc_date").ToString()
+                    txt_doc_date.Text = docDateDisp
                     txt_rate.Text = From_Doc.Rows(0)("RATE").ToString()
                     ' The currency is set last because SelectedValueChanged can then replace
                     ' txt_rate with the stored document rate or the master rate.
