@@ -102,6 +102,7 @@ Public Class sys_branch_master
             sqlcom.Parameters.AddWithValue("@prefix", txt_prefix.Text)
             sqlcom.Parameters.AddWithValue("@item_master_code", txt_item_master_code.Text)
             sqlcom.ExecuteNonQuery()
+            sqlcon.Dispose()
 
             ' The same message is shown for both insert and update.
             Code.MsgBox("One Record Updated Sucessfully", "Update", Windows.Forms.MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
@@ -124,6 +125,7 @@ Public Class sys_branch_master
             Dim adapt As New SqlDataAdapter
             adapt.SelectCommand = sqlcom
             adapt.Fill(dset, "sys_branch_master")
+            sqlcom.Connection.Dispose()
             DataGridView1.DataSource = dset
             DataGridView1.DataMember = "sys_branch_master"
             ' Columns.Item throws if the table has no column with this exact spelling.
@@ -143,6 +145,7 @@ Public Class sys_branch_master
             sqlcom.Parameters.AddWithValue("@branch_code", txt_code.Text)
 
             sqlcom.ExecuteNonQuery()
+            sqlcom.Connection.Dispose()
             Call FillGrid()
             Code.MsgBox("One Record Deleted Successfully", "Delete", Windows.Forms.MessageBoxButtons.OK, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End If
