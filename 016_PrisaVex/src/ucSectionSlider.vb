@@ -21,6 +21,8 @@ Public Class ucSectionSlider
     Private btnPrev As Button
     Private btnNext As Button
     Private pnlHost As Panel
+    Private Shared ReadOnly _nameFont As New Font("Segoe UI Semibold", 10)
+    Private Shared ReadOnly _subFont As New Font("Segoe UI", 9, FontStyle.Regular)
 
     Public Sub New()
         InitializeComponent()
@@ -75,9 +77,9 @@ Public Class ucSectionSlider
             If pi IsNot Nothing Then pi.SetValue(pnlHost, True, Nothing)
 
             Dim _toolTip As New ToolTip() With {.AutomaticDelay = 200}
-            ' Runs when a control is added to this UserControl. Each card found in pnlHost gets a
+            ' Runs when a control is added to pnlHost. Each card found in pnlHost gets a
             ' tooltip built from its Tag, which is the section ID.
-            AddHandler Me.ControlAdded, Sub(s, e)
+            AddHandler Me.pnlHost.ControlAdded, Sub(s, e)
                 For Each ctrl As Control In Me.pnlHost.Controls
                     If TypeOf ctrl Is Panel AndAlso ctrl.Tag IsNot Nothing Then
                         Dim name = CStr(ctrl.Tag)
@@ -163,7 +165,9 @@ Public Class ucSectionSlider
                                                  If(isSelected, Color.FromArgb(250, 252, 255), Color.White),
                                                  If(isSelected, Color.FromArgb(225, 238, 255), Color.FromArgb(245, 246, 247)),
                                                  90)
-                                           g.FillPath(bgBrush, RoundPath(cardRect, 12))
+                                           Using bgPath As GraphicsPath = RoundPath(cardRect, 12)
+                                               g.FillPath(bgBrush, bgPath)
+                                           End Using
                                        End Using
 
                                        If isSelected Then
@@ -175,7 +179,9 @@ Public Class ucSectionSlider
                                        Using borderPen As New Pen(
                                                  If(isSelected, Color.DodgerBlue, Color.FromArgb(180, 200, 210)),
                                                  If(isSelected, 2.0F, 1.0F))
-                                           g.DrawPath(borderPen, RoundPath(cardRect, 12))
+                                           Using borderPath As GraphicsPath = RoundPath(cardRect, 12)
+                                               g.DrawPath(borderPen, borderPath)
+                                           End Using
                                        End Using
                                    End Sub
 
@@ -191,7 +197,7 @@ Public Class ucSectionSlider
             ' With the 90 px control the card is 68 px high, so the name label is 35 px (top 8 to
             ' 43). The Arabic label then starts at 41 and is 68 - 43 - 10 = 15 px high.
             lblName.Height = CInt(card.Height * 0.52)
-            lblName.Font = New Font("Segoe UI Semibold", 10)
+            lblName.Font = _nameFont
             lblName.Text = sec.sectionEnName
             ' The labels carry the same Tag as the card, so a click on the text selects the same
             ' section as a click on the card.
@@ -205,7 +211,7 @@ Public Class ucSectionSlider
             lblSub.Left = 10 : lblSub.Top = lblName.Bottom - 2
             lblSub.Width = card.Width - 20
             lblSub.Height = card.Height - lblName.Bottom - 10
-            lblSub.Font = New Font("Segoe UI", 9, FontStyle.Regular)
+            lblSub.Font = _subFont
             lblSub.Text = sec.sectionArName
             lblSub.Tag = sec.sectionID
             lblSub.BackColor = Color.Transparent
