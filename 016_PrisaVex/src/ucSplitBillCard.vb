@@ -4,6 +4,7 @@ Imports System.ComponentModel
 Public Class ucSplitBillCard
     Public Event BillNameChanged(ByVal sender As Object, ByVal e As EventArgs)
     Public Property Changes As Boolean = False
+    Private _loadingBillName As Boolean = False
 
     ''' <summary>
     ''' Creates the card list in code and puts it inside pnlTransactionsCard, which fills the space
@@ -54,9 +55,14 @@ Public Class ucSplitBillCard
             If Bill IsNot Nothing AndAlso Bill.RestaurantTableTran IsNot Nothing Then
                 values = Bill.RestaurantTableTran.billName
             End If
-            ' Setting Text here also runs txtBillName_TextChanged when the value differs. That
-            ' handler writes the name back to the model and sets Changes.
-            Me.txtBillName.Text = values
+            ' Setting Text here also runs txtBillName_TextChanged when the value differs. The flag
+            ' makes that handler skip, so loading a name does not set Changes.
+            _loadingBillName = True
+            Try
+                Me.txtBillName.Text = values
+            Finally
+                _loadingBillName = False
+            End Try
             Me.lblTotalAmount.Text = tips.ToString("N3")
         Catch ex As Exception
             Code.MsgBox("UpdateBillInfo failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
@@ -79,6 +85,7 @@ Public Class ucSplitBillCard
         Try
             ' Typed text is kept only while a bill with a table record is loaded. Otherwise the
             ' change stays in the box alone.
+            If _loadingBillName Then Return
             If Bill Is Nothing OrElse Bill.RestaurantTableTran Is Nothing Then Return
             Bill.RestaurantTableTran.billName = txtBillName.Text
             ' The event fires before Changes is set, so handlers still see its earlier value.
