@@ -82,7 +82,9 @@ Public Class ucTableLayout
         If imgBytes IsNot Nothing AndAlso imgBytes.Length > 0 Then
             ' try to create Image from bytes
             Using ms As New IO.MemoryStream(imgBytes)
-                _bgImage = Image.FromStream(ms)
+                Using tmp As Image = Image.FromStream(ms)
+                    _bgImage = New Bitmap(tmp)
+                End Using
             End Using
         End If
 
@@ -393,7 +395,7 @@ Public Class ucTableLayout
                 End If
 
                 ' ---- Name (or fallback to seats count number) + small background for readability
-                Dim label As String = If(String.IsNullOrEmpty(t.tableCode), CStr(t.seatsCount.Value), t.tableCode)
+                Dim label As String = If(String.IsNullOrEmpty(t.tableCode), t.seatsCount.ToString(), t.tableCode)
 
                 If Not String.IsNullOrEmpty(label) Then
                     Using font As New Font("Tahoma", 9, FontStyle.Bold)
@@ -925,9 +927,10 @@ Public Class ucTableLayout
 
     Private Function HitTestTable(p As Point) As LanriDex.RestaurantTableMaster
         Try
-            ' Returns the first match in list order. Where tables overlap, that is the one drawn
-            ' underneath.
-            For Each t In _tables
+            ' Walks from the end of the list, so where tables overlap the one drawn on top is
+            ' returned.
+            For i = _tables.Count - 1 To 0 Step -1
+                Dim t = _tables(i)
                 Dim r As New Rectangle(t.locationX, t.locationY, t.tableWidth, t.tableHeight)
                 If r.Contains(p) Then
                     Return t
