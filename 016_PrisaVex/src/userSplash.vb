@@ -543,14 +543,14 @@ Public Class userSplash
 
             ' ConfigureAwait(False) lets the rest of this method run on a pool thread, so
             ' BeginLoadHtml is marshalled through BeginInvoke and ShowFallback marshals itself.
-            Await ConfigureBrowserEmulationAsync(_loadCts.Token).ConfigureAwait(False)
+            Dim token As CancellationToken = _loadCts.Token
+            Await ConfigureBrowserEmulationAsync(token).ConfigureAwait(False)
 
             ' Re-checked after the await because the control may have been disposed, or a newer
             ' call may have cancelled this load, while the registry write ran. The token is copied
-            ' to a local so the queued lambda never reads _loadCts after CancelPendingLoad sets it
-            ' to Nothing.
-            If _loadCts IsNot Nothing AndAlso Not _loadCts.IsCancellationRequested AndAlso Not Me.IsDisposed AndAlso browser IsNot Nothing AndAlso Not browser.IsDisposed Then
-                Dim token As CancellationToken = _loadCts.Token
+            ' to a local before the await, so this check and the queued lambda never read _loadCts,
+            ' which a newer call may have replaced.
+            If Not token.IsCancellationRequested AndAlso Not Me.IsDisposed AndAlso browser IsNot Nothing AndAlso Not browser.IsDisposed Then
                 If browser.InvokeRequired Then
                     browser.BeginInvoke(New MethodInvoker(Sub() BeginLoadHtml(token)))
                 Else
