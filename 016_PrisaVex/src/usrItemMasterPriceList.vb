@@ -684,8 +684,11 @@ Public Class usrItemMasterPriceList
         If msg <> "" Then MsgBox(msg, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
 
         dgPriceList.Rows(rowIndex).Cells(colIndex).Value = _oldBarcodeValue
-        dgPriceList.CurrentCell = dgPriceList.Rows(rowIndex).Cells(colIndex)
-        dgPriceList.BeginEdit(True)
+        Me.BeginInvoke(New MethodInvoker(
+            Sub()
+                dgPriceList.CurrentCell = dgPriceList.Rows(rowIndex).Cells(colIndex)
+                dgPriceList.BeginEdit(True)
+            End Sub))
     End Sub
 
     ''' <summary>
