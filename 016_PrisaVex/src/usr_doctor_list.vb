@@ -60,6 +60,7 @@ Public Class usr_doctor_list
         If Not IsNothing(img_button_gpth) Then
             ' The bitmap is two pixels larger than the outline bounds so the pen stroke on the far
             ' edges stays inside it.
+            If Not IsNothing(img) Then img.Dispose()
             img = New Bitmap(CInt(img_button_gpth.GetBounds.Width + 2), CInt(img_button_gpth.GetBounds.Height + 2))
             Dim g As Graphics = Graphics.FromImage(img)
             g.Clear(Color.White)
@@ -74,10 +75,12 @@ Public Class usr_doctor_list
             Dim gren_pen As New Pen(t_gradient, 1)
             g.DrawPath(gren_pen, img_button_gpth)
             gren_pen.Dispose()
+            t_gradient.Dispose()
 
             If Not IsNothing(Hovered_Item.ground_pth) Then
                 Dim t_gradient2 As New LinearGradientBrush(New Point(Button_Width / 2, 0), New Point(Button_Width / 2, Button_Height), Color.White, Color.SlateBlue)
                 g.FillPath(t_gradient2, Hovered_Item.ground_pth)
+                t_gradient2.Dispose()
             End If
 
             ' The selected fill is painted after the hover fill, so an item that is both shows as
@@ -85,6 +88,7 @@ Public Class usr_doctor_list
             If Not IsNothing(Selected_Item.ground_pth) Then
                 Dim t_gradient2 As New LinearGradientBrush(New Point(Button_Width / 2, 0), New Point(Button_Width / 2, Button_Height), Color.SlateBlue, Color.White)
                 g.FillPath(t_gradient2, Selected_Item.ground_pth)
+                t_gradient2.Dispose()
             End If
 
             ' Labels are filled last so the text stays on top of the hover and selection fills.
@@ -154,6 +158,7 @@ Public Class usr_doctor_list
 
                 ' Hover changes only when a row matches. Moving over empty space keeps the last
                 ' highlight until the mouse leaves.
+                If Not IsNothing(Hovered_Item.ground_pth) Then Hovered_Item.ground_pth.Dispose()
                 Hovered_Item = Nothing
                 Hovered_Item.dr = dr(0)
                 Hovered_Item.ground_pth = New Drawing2D.GraphicsPath
