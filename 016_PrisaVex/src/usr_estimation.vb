@@ -172,7 +172,7 @@ Public Class usr_estimation
             bs.RemoveFilter()
             Control.FromHandle(ParentHandle).Text = Text
         End If
-        ' Rebinding fires DataSourceChanged, which restyles the last row.
+        ' Rebinding fires DataSourceChanged, which restyles the Total row.
         DataGridView1.DataSource = bs.List
     End Sub
     Public Function SetDataSource(ByVal dst_doc As DataSet) As Boolean
@@ -214,8 +214,8 @@ Public Class usr_estimation
                 txt_disc.Text = mycon.IsNull(dst_Document.Tables(0).Rows(0)("disc_amt"), "")
                 txt_doc_date.Text = mycon.IsNull(dst_Document.Tables(0).Rows(0)("doc_date"), "")
                 txt_doc_ref.Text = mycon.IsNull(dst_Document.Tables(0).Rows(0)("doc_ref"), "")
-                txt_freight_amt.Text = dst_Document.Tables(0).Rows(0)("freight_amt")
-                txt_freight_perc.Text = dst_Document.Tables(0).Rows(0)("freight_perc")
+                txt_freight_amt.Text = mycon.IsNull(dst_Document.Tables(0).Rows(0)("freight_amt"), 0)
+                txt_freight_perc.Text = mycon.IsNull(dst_Document.Tables(0).Rows(0)("freight_perc"), 0)
                 For Each column As DataGridViewColumn In DataGridView1.Columns
                     column.ReadOnly = True
                     column.SortMode = DataGridViewColumnSortMode.NotSortable
@@ -338,15 +338,15 @@ Public Class usr_estimation
                         If mycon.IsNull(e.Value, "").ToString.Contains("%") Then
                             ' A value typed with "%" is taken as the margin on the selling price
                             ' and stored as the cost-to-price ratio.
-                            Dim n As Decimal = e.Value.ToString.Replace("%", "")
+                            Dim n As Decimal = If(IsNumeric(e.Value.ToString.Replace("%", "")), CDec(e.Value.ToString.Replace("%", "")), 0D)
                             Select Case n
                                 Case Is <= 0
-                                    e.Value = 0
-                                Case Is < 100, Is > 0
+                                    e.Value = 1D
+                                Case Is < 100
                                     ' For example, "20%" is stored as 0.8, so a cost of 80 is
                                     ' quoted at 100, which is a margin of 20 on the price.
                                     e.Value = (100 - n) / 100
-                                Case 100
+                                Case Is >= 100
                                     e.Value = 100
                             End Select
                         Else
@@ -373,10 +373,9 @@ Public Class usr_estimation
         Dim smy_row As DataRow
         ' The Total row is looked up by its item_descr. A new one is added only when none exists,
         ' so repeated calls keep a single Total row.
-        Dim total_row = CType(bs.List, DataView).ToTable.Select("item_descr='Total'")
+        Dim total_row = dst_Document.Tables(1).Select("item_descr='Total'")
         If total_row.Length = 0 Then
-            ' The new row is appended at the end, which is where the row styling and the totals
-            ' code expect it.
+            ' The new row is appended at the end, which is where the totals code expects it.
             smy_row = dst_Document.Tables(1).Rows.Add()
         Else
             smy_row = total_row(0)
@@ -408,6 +407,7 @@ Public Class usr_estimation
 
         DataGridView1.Columns("trn").Visible = False
         total_row = Nothing
+        DataGridView1_DataSourceChanged(DataGridView1, EventArgs.Empty)
     End Sub
 
     Public Function GetUsr() As usr_estimation
@@ -437,10 +437,14 @@ Public Class usr_estimation
 
     Private Sub DataGridView1_DataSourceChanged(sender As Object, e As EventArgs) Handles DataGridView1.DataSourceChanged
         If DataGridView1.Rows.Count > 0 Then
-            ' The last row is styled as the Total row.
-            DataGridView1.Rows(DataGridView1.Rows.Count - 1).DefaultCellStyle.BackColor = Color.Red
-            DataGridView1.Rows(DataGridView1.Rows.Count - 1).DefaultCellStyle.ForeColor = Color.Yellow
-            DataGridView1.Rows(DataGridView1.Rows.Count - 1).DefaultCellStyle.Font = New Font("arial", 10, FontStyle.Bold)
+            ' The row whose item_descr is "Total" is styled as the Total row.
+            For Each r As DataGridViewRow In DataGridView1.Rows
+                If DataGridView1.Columns.Contains("item_descr") AndAlso mycon.IsNull(r.Cells("item_descr").Value, "").ToString = "Total" Then
+                    r.DefaultCellStyle.BackColor = Color.Red
+                    r.DefaultCellStyle.ForeColor = Color.Yellow
+                    r.DefaultCellStyle.Font = New Font("arial", 10, FontStyle.Bold)
+                End If
+            Next
             DataGridView1.EndEdit()
         End If
     End Sub
