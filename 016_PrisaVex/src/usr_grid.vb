@@ -163,6 +163,7 @@ Public Class usr_grid
 
                         datt = newdate
                     Next
+                    v_scroll_Max = Item_Count
                     Update_Binding_Source()
                     init_rows()
                 End If
@@ -189,21 +190,20 @@ Public Class usr_grid
             Else
 
             End If
-            ' A negative value is replaced by v_scroll_value_step, and the call returns without
-            ' laying out rows.
-            If v_scroll_value < 0 Then v_scroll_value = v_scroll_value_step : Exit Sub
+            ' A negative value is replaced by 0, the top row.
+            If v_scroll_value < 0 Then v_scroll_value = 0
 
             If v_scroll_value + Item_Per_Page < v_scroll_Max Then ' we go down
             Else ' hold
                 ' Pulls the window back so that the last row index does not pass v_scroll_Max.
-                If Item_Per_Page + v_scroll_value > v_scroll_Max Then v_scroll_value = v_scroll_Max - Item_Per_Page
+                If Item_Per_Page + v_scroll_value > v_scroll_Max Then v_scroll_value = Math.Max(0, v_scroll_Max - Item_Per_Page)
             End If
             rows_ground_pth = New GraphicsPath
             rows_font_pth = New GraphicsPath
             Dim dex As Integer = 0
             ' Both bounds are inclusive, so Item_Per_Page + 1 rows are laid out.
             For i = v_scroll_value To Item_Per_Page + v_scroll_value
-                If i > v_scroll_Max Then Exit Sub
+                If i > v_scroll_Max Then Exit For
                 If i < 0 Then  ' we go up 
                     Exit For
                 End If
@@ -286,6 +286,7 @@ Public Class usr_grid
                 row_img = New Bitmap(CInt(rows_ground_pth.GetBounds.Width + 2), CInt(rows_ground_pth.GetBounds.Height + 2))
                 Dim g As Graphics = Graphics.FromImage(row_img)
                 g.Clear(Color.White)
+                Draw_Columns()
                 Exit Sub
             Else
 
@@ -307,7 +308,9 @@ Public Class usr_grid
                     ' The gradient spans one row height and tiles. Rows start at multiples of
                     ' row_height, so every highlighted row gets the full gradient.
                     Dim br As LinearGradientBrush = New LinearGradientBrush(New Point(row_height / 2, 0), New Point(row_height / 2, row_height), Color.SlateBlue, Color.DarkGray)
-                    g.DrawPath(New Pen(br, 2), Hovered_Item.ground_pth)
+                    Using pn As New Pen(br, 2)
+                        g.DrawPath(pn, Hovered_Item.ground_pth)
+                    End Using
                     br.Dispose()
                 End If
 
@@ -349,6 +352,7 @@ Public Class usr_grid
                 g.DrawPath(New Pen(br1, 1), Selected_Column.Item("ground_pth"))
                 br1.Dispose()
             End If
+            g.Dispose()
         End If
 
     End Sub
