@@ -4,6 +4,7 @@ Public Class usr_patient_history_record
     Public Property Changed As Boolean
     Public Property Loaded As Boolean = False
     Public Property ID As Integer
+    Private DeleteFailed As Boolean = False
 
     Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
         MyBase.OnControlAdded(e)
@@ -49,6 +50,7 @@ Public Class usr_patient_history_record
     End Sub
 
     Public Sub Delete()
+        DeleteFailed = False
         Try
             Dim CONN1 = GetConnection(60)
             Dim sql As String = "delete from cl_patient_check_out where id=" & ID
@@ -59,6 +61,7 @@ Public Class usr_patient_history_record
             CONN1.Dispose()
             Comm1.Dispose()
         Catch ex As Exception
+            DeleteFailed = True
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
@@ -70,8 +73,9 @@ Public Class usr_patient_history_record
             ' plan box is editable.
             If Not txt_plane.ReadOnly Then
                 Delete()
+                If DeleteFailed Then Exit Sub
             End If
-            ' Runs even if Delete failed, because Delete catches its own errors and only shows a
+            ' Runs only if Delete succeeded; Delete catches its own errors and shows a
             ' message.
             Me.Dispose()
         End If
