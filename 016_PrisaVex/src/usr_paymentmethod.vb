@@ -408,7 +408,7 @@ Public Class usr_paymentmethod
         Try
             If String.IsNullOrWhiteSpace(code) Then Return Nothing
             If _paymentMethods Is Nothing OrElse _paymentMethods.Count = 0 Then Return Nothing
-            Return _paymentMethods.Find(Function(x) x IsNot Nothing AndAlso String.Equals(x.Code, code, StringComparison.OrdinalIgnoreCase))
+            Return _paymentMethods.Find(Function(x) x IsNot Nothing AndAlso String.Equals(SafeText(x.Code), SafeText(code), StringComparison.OrdinalIgnoreCase))
         Catch ex As Exception
             LogError("FindPaymentMethod", ex)
             Return Nothing
@@ -612,8 +612,8 @@ Public Class usr_paymentmethod
         ' Selection and hover are tracked by trimmed code, not by object. Duplicate codes
         ' highlight every card sharing that code, and a selection stays marked across page
         ' changes.
-        Dim isSelected As Boolean = String.Equals(_selectedCode, SafeText(item.Code), StringComparison.OrdinalIgnoreCase)
-        Dim isHovered As Boolean = String.Equals(_hoveredCode, SafeText(item.Code), StringComparison.OrdinalIgnoreCase)
+        Dim isSelected As Boolean = _selectedCode <> String.Empty AndAlso String.Equals(_selectedCode, SafeText(item.Code), StringComparison.OrdinalIgnoreCase)
+        Dim isHovered As Boolean = _hoveredCode <> String.Empty AndAlso String.Equals(_hoveredCode, SafeText(item.Code), StringComparison.OrdinalIgnoreCase)
 
         ' The names are crossed: borderColor fills the card and fillColor is the outline pen
         ' colour.
@@ -1064,7 +1064,7 @@ Public Class usr_paymentmethod
             If item Is Nothing Then Return Nothing
 
             Dim key As String = SafeText(item.Code)
-            If key = String.Empty Then key = Guid.NewGuid().ToString()
+            If key = String.Empty Then key = ChrW(0) & _paymentMethods.IndexOf(item).ToString()
 
             ' Keys compare without case, so two methods whose codes differ only in case share one
             ' cached image.
