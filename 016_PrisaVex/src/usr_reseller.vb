@@ -48,14 +48,18 @@ Public Class usr_reseller
 					If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
 						' Each DataRow needs "name" and "counter" columns, because the lookup by
 						' column name throws if either is missing.
-						e.Graphics.DrawString(Items(e.Index)("name"), Me.Font, New SolidBrush(Color.White), Textarea, fontstyle)
-						e.Graphics.DrawString(Items(e.Index)("counter"), Me.Font, New SolidBrush(Color.White), coreare, fontstyle)
-						e.Graphics.DrawEllipse(New Pen(Color.White, 1), coreare)
+						Using br As New SolidBrush(Color.White), pn As New Pen(Color.White, 1)
+							e.Graphics.DrawString(Items(e.Index)("name"), Me.Font, br, Textarea, fontstyle)
+							e.Graphics.DrawString(Items(e.Index)("counter"), Me.Font, br, coreare, fontstyle)
+							e.Graphics.DrawEllipse(pn, coreare)
+						End Using
 
 					Else
-						e.Graphics.DrawString(Items(e.Index)("name"), Me.Font, New SolidBrush(ForeColor), Textarea, fontstyle)
-						e.Graphics.DrawString(Items(e.Index)("counter"), Me.Font, New SolidBrush(ForeColor), coreare, fontstyle)
-						e.Graphics.DrawEllipse(New Pen(ForeColor, 1), coreare)
+						Using br As New SolidBrush(ForeColor), pn As New Pen(ForeColor, 1)
+							e.Graphics.DrawString(Items(e.Index)("name"), Me.Font, br, Textarea, fontstyle)
+							e.Graphics.DrawString(Items(e.Index)("counter"), Me.Font, br, coreare, fontstyle)
+							e.Graphics.DrawEllipse(pn, coreare)
+						End Using
 					End If
 					e.Graphics.DrawRectangle(Pens.Black, e.Bounds)
 				End If
