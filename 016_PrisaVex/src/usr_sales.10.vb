@@ -38,7 +38,7 @@ Partial Public Class usr_sales
                 Return ' نفس الصنف – مفيش داعي إعادة تحميل الرصيد والسعر
             End If
             ' The key is stored before the lookup, so if Get_Item_Details returns Nothing the same
-            ' item is not queried again until a different item is selected.
+            ' item is not queried again until the selection changes.
             _lastItemKey = key
 
             ' نكمل زي اللي كتبته
@@ -70,6 +70,7 @@ Partial Public Class usr_sales
         Try
             ' Labels are cleared before the row check, so an empty selection leaves them blank.
             ResetItemInfoLabels()
+            _lastItemKey = Nothing
 
             Dim Row As DataGridViewRow = Nothing
             If DataGridView1 IsNot Nothing Then
