@@ -292,7 +292,6 @@ Partial Public Class usr_sales
 
                     price = buy_price
                 End If
-                price = buy_price
                 ' For example, price 10, qty 3 and 15% give tax 4.5, net 30 and total 34.5.
                 tax_amt = price * qty * (item.taxPercentage / 100)
                 net_price = qty * price
