@@ -230,7 +230,7 @@ Partial Public Class usr_sales
                                 " LEFT JOIN PO_SUPP_ITEM ON SC_MAST.code = PO_SUPP_ITEM.item_code " &
                                 " WHERE SO_sALES_DETAIL.barcode = @barcode"
 
-                        If cmb_store.ComboBox Is Nothing Then
+                        If cmb_store.ComboBox.SelectedValue Is Nothing Then
                             MsgBox("Store not selected!!!",
                                     MsgBoxStyle.Critical, "Import Expiry Items", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                             Exit Sub
@@ -303,7 +303,7 @@ Partial Public Class usr_sales
                                         selectedRow.Cells("item_name").Value, "PCS", 1,' factor
                                         selectedRow.Cells("selling_price").Value, buy_price,' avg_cost
                                         buy_price, buy_price,' last_buy_price
-                                        "Stocking", selectedRow.Cells("taxHeaderID").Value,' taxHeaderID
+                                        stock_type, selectedRow.Cells("taxHeaderID").Value,' taxHeaderID
                             False, "S", batch_ref, expiryDate)' force_batch_ref
                         End If
                     Next
