@@ -256,6 +256,7 @@ Partial Public Class usr_sales
             End Using
         Catch ex As Exception
             MsgBox("YourFunctionName: " & ex.Message, MsgBoxStyle.Critical, "YourFunctionName")
+            Exit Sub
         End Try
 
 
@@ -324,7 +325,7 @@ Partial Public Class usr_sales
         For Each dr As DataRow In dst.Tables("serial").Rows
             Dim Drv As DataRow = dst_doc.Tables("serial").Rows.Add()
             For Each dc As DataColumn In dst.Tables("serial").Columns
-                If dst.Tables("serial").Columns.Contains(dc.ColumnName) Then
+                If dst_doc.Tables("serial").Columns.Contains(dc.ColumnName) Then
                     Drv(dc.ColumnName) = dr(dc.ColumnName)
 
                 End If
@@ -335,7 +336,7 @@ Partial Public Class usr_sales
             For Each dr As DataRow In dst.Tables("package").Rows
                 Dim Drv As DataRow = dst_doc.Tables("package").Rows.Add()
                 For Each dc As DataColumn In dst.Tables("package").Columns
-                    If dst.Tables("package").Columns.Contains(dc.ColumnName) Then
+                    If dst_doc.Tables("package").Columns.Contains(dc.ColumnName) Then
                         Drv(dc.ColumnName) = dr(dc.ColumnName)
 
                     End If
