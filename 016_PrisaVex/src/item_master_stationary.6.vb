@@ -257,10 +257,10 @@ Partial Public Class item_master_stationary
 
                     If c.ColumnName.ToString.Contains("PR/") Then
                         price_code = c.ColumnName.ToString.Replace("PR/", "")
-                        ' A null factor is compared as 1 and a null buy_price as 0. The first
-                        ' matching row supplies the price. When no row matches, the cell stays
-                        ' empty.
-                        Dim pRows() As DataRow = dst_item.Tables("price_list").Select("barcode='" & r("barcode") & "' and barcode_type='" & r("barcode_type") & "' and factor=" & mycon.IsNull(r("factor"), 1) & " and buy_price=" & mycon.IsNull(r("buy_price"), 0) & " and unit='" & r("unit") & "' and price_code='" & price_code & "'")
+                        ' A null factor is compared as 1, a null buy_price as 0 and a null unit
+                        ' as '' on both sides. The first matching row supplies the price. When no
+                        ' row matches, the cell stays empty.
+                        Dim pRows() As DataRow = dst_item.Tables("price_list").Select("barcode='" & r("barcode") & "' and barcode_type='" & r("barcode_type") & "' and isnull(factor,1)=" & mycon.IsNull(r("factor"), 1) & " and isnull(buy_price,0)=" & mycon.IsNull(r("buy_price"), 0) & " and isnull(unit,'')='" & r("unit") & "' and price_code='" & price_code & "'")
                         If pRows.Length > 0 Then
                             r(c) = pRows(0)("selling_price")
                         End If
@@ -320,10 +320,10 @@ Partial Public Class item_master_stationary
                             "  so_sales ON sc_promotion_header.price_list = so_sales.PRICE_CODE where  sc_promotion_details.item_code=@item_code;   "
             searchproduct &= "select item_code,descr,item_image from sc_mast_images where item_code=@item_code;"
             searchproduct &= "select * from sc_mast_stationary where item_code=@item_code;"
-            ' Covers every location with a positive qty. avg_cost is a plain average of the
-            ' location costs. For example, 10 at 2.0 and 5 at 4.0 give qty 15, avg_cost 3.0 and
-            ' total 40.
-            searchproduct &= "select sum(qty) as qty,avg(avg_cost) as avg_cost,sum(qty*avg_cost)as total ,item_code from sc_qty where isnull(qty,0)>0  and  item_code=@item_code group by item_code ;"
+            ' Covers every location with a positive qty. avg_cost is the total divided by the
+            ' qty. For example, 10 at 2.0 and 5 at 4.0 give qty 15, total 40 and avg_cost
+            ' 40/15.
+            searchproduct &= "select sum(qty) as qty,sum(qty*avg_cost)/sum(qty) as avg_cost,sum(qty*avg_cost)as total ,item_code from sc_qty where isnull(qty,0)>0  and  item_code=@item_code group by item_code ;"
             Dim cmd As New SqlClient.SqlCommand(searchproduct, Connect)
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@item_code", item_code)
