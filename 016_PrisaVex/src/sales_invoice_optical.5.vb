@@ -385,8 +385,8 @@ Partial Public Class sales_invoice_optical
 
 
             ' Posting runs on the same connection and transaction. An error inside is shown in a
-            ' message box and not rethrown, so the invoice still commits without its journal
-            ' entries.
+            ' message box and the invoice is rolled back, so no posted invoice is left without
+            ' its journal entries.
             If doc_status = "P" Then
                 Try
                     Dim doc_ref As String = print_doc_ref
@@ -538,7 +538,7 @@ Partial Public Class sales_invoice_optical
                         Throw New ApplicationException("Failed to post Sales Invoice (IN) accounting.")
                     End If
                 Catch exPost As Exception
-                    Code.MsgBox("Posting Sales Invoice (IN) failed: " & exPost.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
+                    Throw New ApplicationException("Posting Sales Invoice (IN) failed: " & exPost.Message, exPost)
                 End Try
             End If
 
