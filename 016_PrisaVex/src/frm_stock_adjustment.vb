@@ -347,7 +347,7 @@ Public Class frm_stock_adjustment
                 End If
 
 
-                Dim rows = CType(DSET.Tables(0).Select("code='" & Replace(row.Cells("code").Value & "", "'", "''") & "' and IsNull(unit,'')='" & Replace(row.Cells("unit").Value & "", "'", "''") & "'").Clone, DataRow())
+                Dim rows = New DataRow() {CType(row.DataBoundItem, DataRowView).Row}
                 If rows.Length > 0 Then
                     Dim row1 As DataRow = dst_temp.Tables(0).Rows.Add()
                     ' Copies by column index, so the search query and the Load_Document query must
@@ -476,6 +476,7 @@ Public Class frm_stock_adjustment
             ' The batch returns two result sets. Fill names them "details" and "details1", so the
             ' second is renamed. dst_temp keeps both tables, and Delete_Document receives them.
             da.Fill(dset, "details")
+            cmd.Connection.Dispose()
             dset.Tables(1).TableName = "header"
             dst_temp = dset.Copy
             If Not IsNothing(dset) Then
