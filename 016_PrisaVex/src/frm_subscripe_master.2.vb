@@ -55,7 +55,7 @@ Partial Public Class frm_subscripe_master
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
 
         Finally
-
+            If Cn IsNot Nothing Then Cn.Close()
         End Try
     End Function
 
