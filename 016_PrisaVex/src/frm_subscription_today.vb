@@ -208,7 +208,7 @@ font-style:  italic;
                 Dim row_total As Double
                 For Each rowdescr As DataRow In descr_table.Rows
                     Dim descr As String = IsNull(rowdescr("descr"), "")
-                    Dim rs() As DataRow = e.Tables(0).Select("item_name='" & item_name & "'  and descr='" & descr & "'")
+                    Dim rs() As DataRow = e.Tables(0).Select("item_name='" & item_name.Replace("'", "''") & "'  and descr='" & descr.Replace("'", "''") & "'")
                     If rs.Length > 0 Then
                         For Each rw As DataRow In rs
                             bdy = bdy & " <td>" & rw("qty") & "</td>"
@@ -417,12 +417,11 @@ font-style:  italic;
                         row("ID") = i
                         e.AcceptChanges()
                         ' A qty above 1 becomes a bold prefix; for example, 3 gives "3@ " before
-                        ' the item name. A qty of 1, 0 or null prints a bold "0" before the name
-                        ' instead.
+                        ' the item name. A qty of 1, 0 or null prints no prefix before the name.
                         If IsNull(row("qty"), 0) > 1 Then
                             strRepeat = IsNull(row("qty"), 0) & "@ "
                         Else
-                            strRepeat = "0"
+                            strRepeat = ""
                         End If
 
                         ' The same encoded fragment goes into both the report cell and the sticker
@@ -484,7 +483,7 @@ font-style:  italic;
     ''' </summary>
     Function GetQR(code As String, google_map_address As String) As String
         Try
-            Dim filename As String = IO.Path.Combine(Application.StartupPath, code & ".jpg")
+            Dim filename As String = IO.Path.Combine(Application.StartupPath, code.Replace("/", "_") & ".jpg")
             Dim options As New QrCodeEncodingOptions
             With options
                 ' With ECI disabled, the code carries no character-set marker, while the text
@@ -499,8 +498,9 @@ font-style:  italic;
             writer.Options = options
             writer.Format = BarcodeFormat.QR_CODE
             ' Surrounding spaces are trimmed so the encoded text is just the address.
-            Dim img As Drawing.Bitmap = writer.Write(IsNull(google_map_address, "NoData").Trim)
-            img.Save(filename)
+            Using img As Drawing.Bitmap = writer.Write(IsNull(google_map_address, "NoData").Trim)
+                img.Save(filename)
+            End Using
             Return filename
         Catch ex As Exception
         End Try
@@ -564,7 +564,7 @@ font-style:  italic;
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
-        ' Any error, including a failed query, is swallowed without a message.
+        ' Any error, including a failed query, is shown in a message.
         Try
             Dim frm As New pop_date_period
             If frm.ShowDialog = DialogResult.OK Then
@@ -585,7 +585,7 @@ font-style:  italic;
                 Print_Expiration_Report(ds, frm.DateTimePicker1.Value, frm.DateTimePicker2.Value)
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
     Sub Print_Expiration_Report(e As DataSet, fromdate As Date, todate As Date)
@@ -820,7 +820,8 @@ font-style:  italic;
             bdy = bdy & vbCrLf & "<tr> <td class='main_cat' colspan = '5'>" & HtmlText(row_delivery_time("delivery_time")) & "-->  Total: " & row_delivery_time_rows.Length & "  </td></tr>"
             For Each row_comment As DataRow In tbl_comment.Rows
 
-                Dim rs() As DataRow = tbl.Select("comment='" & row_comment("comment") & "' and delivery_time='" & row_delivery_time("delivery_time") & "'")
+                Dim comment_filter As String = If(IsDBNull(row_comment("comment")), "comment IS NULL", "comment='" & row_comment("comment").ToString.Replace("'", "''") & "'")
+                Dim rs() As DataRow = tbl.Select(comment_filter & " and delivery_time='" & row_delivery_time("delivery_time") & "'")
                 If rs.Length > 0 Then
                     bdy = bdy & vbCrLf & "<tr> <td class='cust_group' colspan = '5'>" & HtmlText(row_comment("comment")) & "-->  Total: " & rs.Length & "  </td></tr>"
                     For Each r As DataRow In rs
