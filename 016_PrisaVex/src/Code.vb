@@ -664,9 +664,9 @@ OUTER APPLY (
             ' Parent account for new customer accounts. It is empty when the Customer_Acc_ref
             ' system parameter is not set.
             Dim customer_acc_ref As String = mycon.IsNull(get_system_parameter_value("Customer_Acc_ref"), "").ToString
-            ' @check decides between insert and update. The acc_master row is only created for a
-            ' new customer, while an existing one only has its account renamed. The final UPDATE
-            ' always points cust_master.acc_ref at @acc_ref.
+            ' @check decides between insert and update. A new customer gets its acc_master row, and
+            ' an existing one has its account renamed, or created when no row has @acc_ref. The
+            ' final UPDATE always points cust_master.acc_ref at @acc_ref.
             Dim sql As String = "
             DECLARE @terms VARCHAR(50);
             DECLARE @deff_curr VARCHAR(50);
@@ -703,6 +703,9 @@ OUTER APPLY (
                 WHERE code = @code;
 
                 UPDATE acc_master SET acc_name = @name WHERE acc_ref = @acc_ref;
+                IF NOT EXISTS (SELECT acc_ref FROM acc_master WHERE acc_ref = @acc_ref)
+                    INSERT INTO acc_master (acc_ref, acc_name, parent_acc_ref, curr_code)
+                    VALUES (@acc_ref, @name, @parent_acc_ref, @curr);
             END;
 
             UPDATE cust_master SET acc_ref = @acc_ref WHERE code = @code;
@@ -738,7 +741,7 @@ OUTER APPLY (
             End Using
 
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
+            Throw
         End Try
     End Sub
 
