@@ -73,8 +73,6 @@ Public Class pop_pos_kids_info
 
     Sub load_customer(ByVal cust_code As String)
         Try
-            ' clear() resets the ID-related fields but leaves e-mail, note, points, gender and
-            ' birthday alone. When no row matches, those keep whatever was shown before.
             clear()
             Dim Q As String
             Q = "select * from cust_master where code=@cust_code"
@@ -294,6 +292,11 @@ Public Class pop_pos_kids_info
         txt_address.Text = ""
         txt_name.Text = ""
         txt_mobile.Text = ""
+        txt_mail.Text = ""
+        txt_remark.Text = ""
+        txt_points.Text = 0
+        Gender = ""
+        DateTimePicker1.Value = Now
         Current_Customer_Acc_ref = ""
         cmb_loyalty.SelectedValue = DBNull.Value
         txt_id.Enabled = True
