@@ -305,7 +305,7 @@ Public Class SalesInvoice2
                 F.BringToFront()
                 If F.ShowDialog = Windows.Forms.DialogResult.OK Then
                     txt_cust_code.Text = F.Selected_Customer.Cells("code").Value
-                    txt_cust_name.Text = F.Selected_Customer.Cells("name").Value
+                    txt_cust_name.Text = IsNull(F.Selected_Customer.Cells("name").Value, "")
                 End If
                 Me.Get_Customer_Info(txt_cust_code.Text, True)
         End Select
