@@ -305,7 +305,7 @@ Partial Public Class frm_debit_note
                 cus.BringToFront()
                 If cus.ShowDialog = DialogResult.OK Then
                     txt_cust_code.Text = cus.Selected_Customer.Cells("code").Value
-                    txt_cust_name.Text = cus.Selected_Customer.Cells("name").Value
+                    txt_cust_name.Text = mycon.IsNull(cus.Selected_Customer.Cells("name").Value, "")
                 End If
                 Get_Customer_Info(txt_cust_code.Text)
         End Select
