@@ -151,7 +151,7 @@ Public Class DeliveryNote
             ' passes the code to the grid.
             txt_cust_code.Focus()
             txt_cust_code.Text = custf.Selected_Customer.Cells("code").Value
-            txt_cust_name.Text = custf.Selected_Customer.Cells("name").Value
+            txt_cust_name.Text = mycon.IsNull(custf.Selected_Customer.Cells("name").Value, "")
         End If
 
         ' Get Customer INfo :
