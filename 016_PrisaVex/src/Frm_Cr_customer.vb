@@ -855,7 +855,7 @@ Public Class Frm_Cr_customer
         hp.BringToFront()
         If hp.ShowDialog() = Windows.Forms.DialogResult.OK Then
             TXTID.Text = hp.Selected_Customer.Cells("code").Value
-            TXTNAME.Text = hp.Selected_Customer.Cells("name").Value
+            TXTNAME.Text = mycon.IsNull(hp.Selected_Customer.Cells("name").Value, "")
         End If
         ' Runs even when the dialog is cancelled. Setting TXTID already triggered a reload, so
         ' bills load twice.
@@ -965,7 +965,7 @@ Public Class Frm_Cr_customer
         hp.BringToFront()
         If hp.ShowDialog() = Windows.Forms.DialogResult.OK Then
             TXTID.Text = hp.Selected_Customer.Cells("code").Value
-            TXTNAME.Text = hp.Selected_Customer.Cells("name").Value
+            TXTNAME.Text = mycon.IsNull(hp.Selected_Customer.Cells("name").Value, "")
         End If
         load_cust_bill(TXTID.Text)
     End Sub
