@@ -183,7 +183,7 @@ Public Class Pop_customer_sales_report
         Dim frm As New Cus_List_Help
         If (frm.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
             txt_customer.Text = frm.Selected_Customer.Cells("code").Value
-            txt_custoemr_name.Text = frm.Selected_Customer.Cells("name").Value
+            txt_custoemr_name.Text = mycon.IsNull(frm.Selected_Customer.Cells("name").Value, "")
         Else
             frm.Close()
         End If
