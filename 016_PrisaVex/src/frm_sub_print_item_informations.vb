@@ -139,7 +139,7 @@ Public Class frm_sub_print_item_informations
                 ' text fails the conversion and ends in the error message below.
                 count = mycon.IsNull(txt_count.Text, 1)
                 For _i As Integer = 1 To count
-                    rpt.PrintToPrinter(pages.PrinterSettings, pages.PrinterSettings.DefaultPageSettings, False)
+                    rpt.PrintToPrinter(pages.PrinterSettings, pages, False)
                 Next
 
                 rpt.Dispose()
@@ -197,7 +197,7 @@ Public Class frm_sub_print_item_informations
                 Dim count As Integer
                 count = mycon.IsNull(txt_count.Text, 1)
                 For _i As Integer = 1 To count
-                    rpt.PrintToPrinter(pages.PrinterSettings, pages.PrinterSettings.DefaultPageSettings, False)
+                    rpt.PrintToPrinter(pages.PrinterSettings, pages, False)
                 Next
 
                 rpt.Dispose()
