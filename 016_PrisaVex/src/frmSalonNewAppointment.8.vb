@@ -424,9 +424,10 @@ Partial Public Class frmSalonNewAppointment
 
     Private Sub dtBirthDate_ValueChanged(sender As System.Object, e As System.EventArgs)
         Try
-            ' DateDiff by year counts year boundaries crossed, not full years. Someone born on 31
-            ' December shows "1 Years" the next day.
-            lblyears.Text = $"{DateDiff(DateInterval.Year, dtBirthDate.Value, Now())} Years"
+            ' Whole years: the age rises only once the birthday has come.
+            Dim years As Integer = Date.Today.Year - dtBirthDate.Value.Year
+            If dtBirthDate.Value.Date.AddYears(years) > Date.Today Then years -= 1
+            lblyears.Text = $"{years} Years"
         Catch ex As Exception
             lblyears.Text = Nothing
         End Try
