@@ -137,12 +137,12 @@ Partial Public Class Item_Master_Pharmacy
             Dim pricesel() As DataRow
             ' Each distinct row takes the selling price of the first source row that matches all
             ' its key fields and the column's price code. Cells with no match stay DBNull. A null
-            ' factor is matched as 1 and a null buy price as 0.
+            ' factor is matched as 1, a null buy price as 0 and a null unit as '' on both sides.
             For Each r As DataRow In dt_price_list.Rows
                 For Each c1 As DataColumn In dt_price_list.Columns
                     If c1.ColumnName.ToString.Contains("PR/") Then
                         pricecode = c1.ColumnName.ToString.Replace("PR/", "")
-                        pricesel = dst_item.Tables("price_list").Select("barcode='" & r("barcode") & "' and barcode_type='" & r("barcode_type") & "' and factor=" & mycon.IsNull(r("factor"), 1) & " and buy_price=" & mycon.IsNull(r("buy_price"), 0) & " and unit='" & r("unit") & "' and price_code='" & pricecode & "'")
+                        pricesel = dst_item.Tables("price_list").Select("barcode='" & r("barcode") & "' and barcode_type='" & r("barcode_type") & "' and isnull(factor,1)=" & mycon.IsNull(r("factor"), 1) & " and isnull(buy_price,0)=" & mycon.IsNull(r("buy_price"), 0) & " and isnull(unit,'')='" & r("unit") & "' and price_code='" & pricecode & "'")
                         If pricesel.Length > 0 Then
                             r(c1) = pricesel(0)("selling_price")
                         End If
