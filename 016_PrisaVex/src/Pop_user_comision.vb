@@ -691,8 +691,8 @@ Public Class Pop_user_comision
 
         chk_select_all_class.Checked = True
         Code.load_branches(cmb_branch, True)
-        cmb_loc.SelectedValue = Code.Default_Location_Code
         Code.load_Inventory(cmb_loc, cmb_branch.SelectedValue, True)
+        cmb_loc.SelectedValue = Code.Default_Location_Code
     End Sub
 
     ''' <summary>
