@@ -435,10 +435,11 @@ Public Class cust_buttons
     Public Sub ResetControl()
         Init_Items()
         FocusedCell = Nothing
-        Load_Page(0)
-        ' The rebuilt grid holds new Item objects, so the selection is matched again by column and
-        ' row.
-        If Not IsNothing(SelectedCell) = True Then SelectedCell = Items.Find(Function(m As Item) m.Column_Index = SelectedCell.Column_Index AndAlso m.Row_Index = SelectedCell.Row_Index)
+        Dim prevCell As Item = SelectedCell
+        Load_Page(pgno)
+        ' The rebuilt grid holds new Item objects on the same page, and Load_Page cleared the
+        ' selection, so it is matched again by column and row.
+        If IsNothing(SelectedCell) AndAlso Not IsNothing(prevCell) Then SelectedCell = Items.Find(Function(m As Item) m.Column_Index = prevCell.Column_Index AndAlso m.Row_Index = prevCell.Row_Index)
         Refresh()
     End Sub
     ''' <summary>
