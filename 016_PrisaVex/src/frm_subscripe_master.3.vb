@@ -344,7 +344,7 @@ Partial Public Class frm_subscripe_master
     End Sub
 
 
-    Private Sub frm_subscripe_master_Load(sender As Object, e As EventArgs)
+    Private Sub frm_subscripe_master_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' Day tabs start empty.
         For Each ctrl As TabPage In TabControl1.TabPages
