@@ -17,11 +17,12 @@ Public Class frm_supplier_packages
             Dim datatbl As New DataTable
             datatbl.Load(cmd.ExecuteReader)
             ' Assigning DataSource raises SelectedIndexChanged before DisplayMember and
-            ' ValueMember are set, so the first load_packages call sees a DataRowView as
-            ' SelectedValue.
+            ' ValueMember are set, so that load_packages call sees a DataRowView as SelectedValue
+            ' and the first supplier's packages are loaded here.
             cmb_photgrapher.DataSource = datatbl
             cmb_photgrapher.DisplayMember = "Name"
             cmb_photgrapher.ValueMember = "code"
+            load_packages()
             If Not IsNothing(cn) Then
                 If cn.State = ConnectionState.Open Then
                     SqlClient.SqlConnection.ClearAllPools()
