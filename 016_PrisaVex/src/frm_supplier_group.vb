@@ -36,6 +36,7 @@ Public Class frm_supplier_group
             tbl_ = New DataSet
             adapter_ = New SqlClient.SqlDataAdapter(cmd_)
             adapter_.Fill(tbl_)
+            conn.Close()
             ' Every result set is merged into the first table so that usage queries appended to
             ' sql are all counted by the loop below.
             For Each svTable As DataTable In tbl_.Tables
