@@ -14,12 +14,14 @@ Public Class frm_photographer_packages
             dta.Load(dtp.ExecuteReader())
 
             ' DataSource is set before DisplayMember and ValueMember, so selection events fire
-            ' first with a DataRowView value, which load_packages skips.
+            ' first with a DataRowView value, which load_packages skips; the first
+            ' photographer's packages are loaded here.
             cmb_photgrapher.DataSource = dta
 
 
             cmb_photgrapher.DisplayMember = "Name"
             cmb_photgrapher.ValueMember = "code"
+            load_packages()
             If Not IsNothing(con) Then
                 If con.State = ConnectionState.Open Then
                     SqlClient.SqlConnection.ClearAllPools()
