@@ -58,11 +58,8 @@ Public Class ucSplitBillCard
             ' Setting Text here also runs txtBillName_TextChanged when the value differs. The flag
             ' makes that handler skip, so loading a name does not set Changes.
             _loadingBillName = True
-            Try
-                Me.txtBillName.Text = values
-            Finally
-                _loadingBillName = False
-            End Try
+            Me.txtBillName.Text = values
+            _loadingBillName = False
             Me.lblTotalAmount.Text = tips.ToString("N3")
         Catch ex As Exception
             Code.MsgBox("UpdateBillInfo failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
@@ -83,9 +80,9 @@ Public Class ucSplitBillCard
 
     Private Sub txtBillName_TextChanged(sender As Object, e As EventArgs) Handles txtBillName.TextChanged
         Try
+            If _loadingBillName Then Return
             ' Typed text is kept only while a bill with a table record is loaded. Otherwise the
             ' change stays in the box alone.
-            If _loadingBillName Then Return
             If Bill Is Nothing OrElse Bill.RestaurantTableTran Is Nothing Then Return
             Bill.RestaurantTableTran.billName = txtBillName.Text
             ' The event fires before Changes is set, so handlers still see its earlier value.
