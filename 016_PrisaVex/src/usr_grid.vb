@@ -308,9 +308,9 @@ Public Class usr_grid
                     ' The gradient spans one row height and tiles. Rows start at multiples of
                     ' row_height, so every highlighted row gets the full gradient.
                     Dim br As LinearGradientBrush = New LinearGradientBrush(New Point(row_height / 2, 0), New Point(row_height / 2, row_height), Color.SlateBlue, Color.DarkGray)
-                    Using pn As New Pen(br, 2)
-                        g.DrawPath(pn, Hovered_Item.ground_pth)
-                    End Using
+                    Dim pn As New Pen(br, 2)
+                    g.DrawPath(pn, Hovered_Item.ground_pth)
+                    pn.Dispose()
                     br.Dispose()
                 End If
 
