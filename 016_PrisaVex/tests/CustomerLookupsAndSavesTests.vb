@@ -2,10 +2,46 @@ Imports System.ComponentModel
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The kids' customer popup's lookup of a code, as a user's typing reaches it. With no server
-''' every query fails, as a lost connection does.
+''' The customer dialogs' save and their lookup of a typed code, as a user's clicks and typing
+''' reach them. With no server every query fails, as a lost connection does.
 ''' </summary>
 Public Class CustomerLookupsAndSavesTests
+
+    <Fact>
+    Public Sub CustomerSaveThatFailsLeavesTheDialogOpen()
+        Using New ModalBoxCloser()
+            Using pos As New pop_pos_customer, reservation As New frm_reservation_customer
+                For Each f As Form In {pos, reservation}
+                    f.Controls.Find("txt_id", True)(0).Text = "00042"
+                    f.Controls.Find("txt_name", True)(0).Text = "Sara"
+                    f.Controls.Find("txt_mobile", True)(0).Text = "0500000001"
+                    Run(f, "Button1_Click", Nothing, EventArgs.Empty)
+                    Assert.NotEqual(DialogResult.OK, f.DialogResult)
+                Next
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnknownCustomerCodeClearsTheShownCustomersDetails()
+        Using New ModalBoxCloser()
+            Using pos As New pop_pos_customer, reservation As New frm_reservation_customer
+                For Each f As Form In {pos, reservation}
+                    ' What a customer loaded before left on the screen.
+                    f.Controls.Find("txt_mail", True)(0).Text = "old@example.com"
+                    f.Controls.Find("txt_remark", True)(0).Text = "old remark"
+                    f.Controls.Find("txt_vat_ref", True)(0).Text = "300000000000003"
+                    f.Controls.Find("txt_credit_limit", True)(0).Text = "500"
+                    f.Controls.Find("txt_id", True)(0).Text = "99999"
+                    Run(f, "txt_id_Validating", Nothing, New CancelEventArgs)
+                    Assert.Equal("", f.Controls.Find("txt_mail", True)(0).Text)
+                    Assert.Equal("", f.Controls.Find("txt_remark", True)(0).Text)
+                    Assert.Equal("", f.Controls.Find("txt_vat_ref", True)(0).Text)
+                    Assert.Equal("0", f.Controls.Find("txt_credit_limit", True)(0).Text)
+                Next
+            End Using
+        End Using
+    End Sub
 
     <Fact>
     Public Sub KidsUnknownCustomerCodeClearsTheShownCustomersDetails()
