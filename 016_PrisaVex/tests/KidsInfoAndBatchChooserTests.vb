@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' The kids' popup age, the batch chooser's single-batch scans, the clinic's check-in of a patient
 ''' with no appointment and the laundry receipt's page setup.
 ''' </summary>
-Public Class SubscriptionMasterAndKidsInfoTests
+Public Class KidsInfoAndBatchChooserTests
 
     <Fact>
     Public Sub KidsAgeRisesOnlyOnTheBirthday()
