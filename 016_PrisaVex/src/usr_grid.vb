@@ -349,7 +349,9 @@ Public Class usr_grid
 
             If Not IsNothing(Selected_Column) Then
                 Dim br1 As LinearGradientBrush = New LinearGradientBrush(New Point(Column_Header_height / 2, 0), New Point(Column_Header_height / 2, Column_Header_height), Color.Red, Color.Yellow)
-                g.DrawPath(New Pen(br1, 1), Selected_Column.Item("ground_pth"))
+                Dim pn As New Pen(br1, 1)
+                g.DrawPath(pn, Selected_Column.Item("ground_pth"))
+                pn.Dispose()
                 br1.Dispose()
             End If
             g.Dispose()
