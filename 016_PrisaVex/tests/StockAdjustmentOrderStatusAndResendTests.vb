@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' The stock adjustment's held line, the order status screen after a failed reload and the
 ''' purchase request resend screen after its grid is rebound, as a user's edits reach them.
 ''' </summary>
-Public Class OpticalInvoiceAndLedgerTests
+Public Class StockAdjustmentOrderStatusAndResendTests
 
     Private Shared Sub SetField(target As Object, name As String, value As Object)
         target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(target, value)
