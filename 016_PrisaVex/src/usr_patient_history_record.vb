@@ -75,8 +75,7 @@ Public Class usr_patient_history_record
                 Delete()
                 If DeleteFailed Then Exit Sub
             End If
-            ' Runs only if Delete succeeded; Delete catches its own errors and shows a
-            ' message.
+            ' Skipped when Delete failed; Delete catches its own errors and shows a message.
             Me.Dispose()
         End If
     End Sub
