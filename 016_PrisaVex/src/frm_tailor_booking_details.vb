@@ -246,12 +246,10 @@ Public Class frm_tailor_booking_details
         Try
             If TypeOf ListBox1.SelectedItem Is DataRow Then
                 Dim row As DataRow = ListBox1.SelectedItem
+                ' Each item button has its own font, made below.
                 For i As Integer = flo_items.Controls.Count - 1 To 0 Step -1
-                    Dim oldCtl As Control = flo_items.Controls(i)
-                    Dim oldFont As Drawing.Font = oldCtl.Font
-                    Dim sharedFont As Boolean = oldFont Is flo_items.Font
-                    oldCtl.Dispose()
-                    If Not sharedFont Then oldFont.Dispose()
+                    flo_items.Controls(i).Font.Dispose()
+                    flo_items.Controls(i).Dispose()
                 Next
                 flo_items.Controls.Clear()
                 If Not IsNothing(dst_item) Then
