@@ -498,9 +498,9 @@ font-style:  italic;
             writer.Options = options
             writer.Format = BarcodeFormat.QR_CODE
             ' Surrounding spaces are trimmed so the encoded text is just the address.
-            Using img As Drawing.Bitmap = writer.Write(IsNull(google_map_address, "NoData").Trim)
-                img.Save(filename)
-            End Using
+            Dim img As Drawing.Bitmap = writer.Write(IsNull(google_map_address, "NoData").Trim)
+            img.Save(filename)
+            img.Dispose()
             Return filename
         Catch ex As Exception
         End Try
