@@ -184,7 +184,7 @@ Public Class Pop_Purchase_supplier_request
     End Sub
 
     Function Get_Supplier_Info(ByVal codee As String, ByVal reset As Boolean) As Boolean
-        Dim conn As SqlConnection = Nothing
+        Dim conn As SqlConnection
         Dim cmd As SqlCommand
         Dim da As SqlDataAdapter
         Dim sql As String
@@ -207,6 +207,7 @@ Public Class Pop_Purchase_supplier_request
             Dim ds As New DataSet
             da = New SqlDataAdapter(cmd)
             da.Fill(ds, "info")
+            conn.Close()
             If ds.Tables.Count > 0 Then
                 If ds.Tables(0).Rows.Count > 0 Then
                     Dim row As DataRow = ds.Tables(0).Rows(0)
@@ -226,8 +227,6 @@ Public Class Pop_Purchase_supplier_request
             End If
         Catch ex As SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
-        Finally
-            If conn IsNot Nothing Then conn.Dispose()
         End Try
 
     End Function
