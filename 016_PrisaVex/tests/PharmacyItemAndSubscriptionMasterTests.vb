@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ''' The pharmacy item master's price grid for a row with no buy price, and the subscription
 ''' screen's own load.
 ''' </summary>
-Public Class SameFaultElsewhereTests
+Public Class PharmacyItemAndSubscriptionMasterTests
 
     <Fact>
     Public Sub PharmacyPriceGridShowsThePriceOfARowWithNoBuyPrice()
