@@ -760,11 +760,12 @@ Partial Public Class usr_short_cut_group
     Public Sub ResetControl()
         Init_Items()
         FocusedCell = Nothing
+        Dim prevCell As Item = SelectedCell
         Load_Page(0)
-        ' Init_Items has rebuilt the tiles, so the selection is looked up again by column and row
-        ' in the new list.
-        If Not IsNothing(SelectedCell) Then
-            SelectedCell = Items.Find(Function(m) m.Column_Index = SelectedCell.Column_Index AndAlso m.Row_Index = SelectedCell.Row_Index)
+        ' Init_Items has rebuilt the tiles and Load_Page cleared the selection, so it is looked up
+        ' again by column and row in the new list.
+        If Not IsNothing(prevCell) Then
+            SelectedCell = Items.Find(Function(m) m.Column_Index = prevCell.Column_Index AndAlso m.Row_Index = prevCell.Row_Index)
         End If
         Refresh()
     End Sub
