@@ -274,7 +274,7 @@ font-style:  italic;
     Public Property SelectedAccoounts() As String
 
     ''' <summary>
-    ''' This DataSet is shared by the grid and both print buttons.
+    ''' This DataSet is shared by the grid and the Print Report button.
     ''' </summary>
     Dim dst_report As New DataSet
     Function Load_report() As DataSet
