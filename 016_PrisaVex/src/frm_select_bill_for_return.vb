@@ -97,8 +97,8 @@ Public Class frm_select_bill_for_return
                                      "INNER JOIN Bill_Mast ON Transactions.bill_no = Bill_Mast.Bill_no AND Transactions.branch_code = Bill_Mast.branch_code ON cust_master.CODE = Bill_Mast.Cust_Id "
             Select Case md
                 Case "bill"
-                    ' A non-numeric bill number drops the bill filter, which lists every paid
-                    ' top-level sale line of the branch.
+                    ' A bill number that is not a whole number drops the bill filter, which lists
+                    ' every paid top-level sale line of the branch.
                     If IsBillNumber(TextBox1.Text) Then
                         ' The first result set holds top-level lines only (sub_tranid 0 or NULL).
                         ' Only these carry return_from, returned_qty, invoice_has_promotion and
@@ -161,7 +161,7 @@ Public Class frm_select_bill_for_return
             Dim cmd As New SqlClient.SqlCommand(Sql_Text, cn)
             cmd.Parameters.Add("@branch_code", SqlDbType.VarChar, 50).Value = Branch_Code
             ' The kids statement references @kids_bill_no in every mode, so this parameter is
-            ' always added. A non-numeric bill box sends -1.
+            ' always added. A bill box that is not a whole number sends -1.
             cmd.Parameters.Add("@kids_bill_no", SqlDbType.Int).Value = If(IsBillNumber(TextBox1.Text), CInt(TextBox1.Text), -1)
             ' Each optional parameter is added under the same test that put it into the WHERE
             ' clauses above. If the two tests drift apart, SQL Server fails with an
