@@ -225,7 +225,7 @@ Partial Public Class pop_jewelery_specifications_ver2
         Dim LossPer As Double
         ' The loss text is read as a percentage, so a loss of 2.50 gives a factor of 1.025, and a
         ' loss of 12 gives 1.12.
-        LossPer = 1 + Val(IsNull(txt_loss.Text, 0).ToString) / 100
+        LossPer = 1 + CDec(IsNull(txt_loss.Text, 0)) / 100
         Return LossPer
     End Function
     Sub Calculate_Gold_Cost()
