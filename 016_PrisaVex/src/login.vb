@@ -754,9 +754,7 @@ Public Class login : Inherits MyFrmStyle
                                    gtKey.SetValue("Name", Process.GetCurrentProcess().ProcessName)
                                    gtKey.SetValue("Version", Application.ProductVersion)
                                End Using
-                           Catch ex As UnauthorizedAccessException
-                               'Machine hive is not writable for this user; registry setup is skipped.
-                           Catch ex As System.Security.SecurityException
+                           Catch ex As Exception When TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex Is System.Security.SecurityException
                                'Machine hive is not writable for this user; registry setup is skipped.
                            Catch ex As Exception
                                ShowDetailedError(ex, "Registry Setup")
