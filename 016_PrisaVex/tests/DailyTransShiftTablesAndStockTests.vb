@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 ''' The daily transactions tree's totals and find, the shift report's gross sales, the table
 ''' layout's click and the stock statement's All groups box, with no database behind them.
 ''' </summary>
-Public Class DailyTransAndSickLeaveTests
+Public Class DailyTransShiftTablesAndStockTests
 
     ''' <summary>Adds a node whose Amount column holds amount.</summary>
     Private Shared Function AddNode(nodes As WinControls.ListView.Collections.TreeListNodeCollection, name As String, amount As String) As WinControls.ListView.TreeListNode
