@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 ''' A purchase document's line for a VAT-inclusive buy price, and the split bill screen's card as it
 ''' shows a bill's name.
 ''' </summary>
-Public Class SalesGridAndWaiterTests
+Public Class SalesGridAndSplitBillTests
 
     <Fact>
     Public Sub PurchaseLineOfAVatInclusiveBuyPriceCountsTheVatOnce()
