@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' The location help's pick on a sorted grid and the purchase return's rate after New, as a
 ''' user's clicks and keys reach them.
 ''' </summary>
-Public Class TailorBookingAndPurchaseReturnTests
+Public Class LocationHelpAndPurchaseReturnTests
 
     Private Shared Function Field(target As Object, name As String) As FieldInfo
         Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic)
