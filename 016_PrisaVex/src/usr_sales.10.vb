@@ -25,21 +25,10 @@ Partial Public Class usr_sales
             End If
 
             Dim barcode As String = IsNull((row.Cells("barcode").Value), "")
-            ' Without a barcode the key is not updated, so the next row with a barcode always
-            ' reloads.
+            ' Without a barcode the details are not looked up.
             If barcode = "" Then
                 Return
             End If
-
-            Dim key As String = MakeItemKey(row)
-
-            ' تأمين ضد null في `_lastItemKey`
-            If _lastItemKey IsNot Nothing AndAlso String.Equals(_lastItemKey, key, StringComparison.Ordinal) Then
-                Return ' نفس الصنف – مفيش داعي إعادة تحميل الرصيد والسعر
-            End If
-            ' The key is stored before the lookup, so if Get_Item_Details returns Nothing the same
-            ' item is not queried again until the selection changes.
-            _lastItemKey = key
 
             ' نكمل زي اللي كتبته
             Dim Item_code As String = IsNull((row.Cells("item_code").Value), "")
@@ -70,7 +59,6 @@ Partial Public Class usr_sales
         Try
             ' Labels are cleared before the row check, so an empty selection leaves them blank.
             ResetItemInfoLabels()
-            _lastItemKey = Nothing
 
             Dim Row As DataGridViewRow = Nothing
             If DataGridView1 IsNot Nothing Then
