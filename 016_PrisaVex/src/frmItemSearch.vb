@@ -656,7 +656,7 @@ Public Class frmItemSearch
         ' Row-header clicks are toggled by DGV_RowHeaderMouseClick_Select
         If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
         ' The checkbox column is toggled by DGV_CellClick
-        If e.ColumnIndex >= 0 AndAlso DGV.Columns(e.ColumnIndex).Name = SEL_COL Then Exit Sub
+        If DGV.Columns(e.ColumnIndex).Name = SEL_COL Then Exit Sub
         ToggleRowChecked(e.RowIndex)
     End Sub
 
