@@ -28,8 +28,8 @@ Public Class frmTransModifires
 
     Private _isApplyingResponsiveLayout As Boolean
 
-    Private _subTransFont As Font
-    Private _subTransHeaderFont As Font
+    Private ReadOnly _subTransFont As New Font("Segoe UI", 9.5!, FontStyle.Regular)
+    Private ReadOnly _subTransHeaderFont As New Font("Segoe UI Semibold", 9.25!, FontStyle.Bold)
 
     Private Sub SetupSubTranGridSingleColumn()
         ' This method runs on every rebind. Removing the handlers first keeps them attached once;
@@ -63,13 +63,11 @@ Public Class frmTransModifires
         dgSubTrans.CellBorderStyle = DataGridViewCellBorderStyle.SingleHorizontal
         dgSubTrans.GridColor = Color.FromArgb(230, 236, 244)
         dgSubTrans.BackgroundColor = SurfaceBackColor
-        If _subTransFont Is Nothing Then _subTransFont = New Font("Segoe UI", 9.5!, FontStyle.Regular)
         dgSubTrans.Font = _subTransFont
         dgSubTrans.EnableHeadersVisualStyles = False
         dgSubTrans.ColumnHeadersBorderStyle = DataGridViewHeaderBorderStyle.Single
         dgSubTrans.ColumnHeadersDefaultCellStyle.BackColor = Color.FromArgb(248, 250, 252)
         dgSubTrans.ColumnHeadersDefaultCellStyle.ForeColor = MutedTextColor
-        If _subTransHeaderFont Is Nothing Then _subTransHeaderFont = New Font("Segoe UI Semibold", 9.25!, FontStyle.Bold)
         dgSubTrans.ColumnHeadersDefaultCellStyle.Font = _subTransHeaderFont
         dgSubTrans.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
         dgSubTrans.DefaultCellStyle.BackColor = SurfaceBackColor
