@@ -440,7 +440,6 @@ Partial Public Class frm_credit_note_deleted
             If doc_status = "P" Then
                 Dim taxableDocAmount As Decimal = 0D
                 Dim taxAmount As Decimal = 0D
-                Dim currentRate As Decimal = 1D
                 Dim headerDiscValue As Decimal = 0D
 
                 cmd.Parameters.Clear()
@@ -454,13 +453,9 @@ Partial Public Class frm_credit_note_deleted
                     If rdrTax.Read Then
                         taxableDocAmount = rdrTax.GetDecimal(0)
                         taxAmount = rdrTax.GetDecimal(1)
-                        currentRate = rdrTax.GetDecimal(2)
                         headerDiscValue = rdrTax.GetDecimal(3)
                     End If
                 End Using
-
-                ' A zero rate is treated as 1.
-                If currentRate = 0D Then currentRate = 1D
 
                 Dim lineDiscountSum As Decimal = 0D
                 cmd.Parameters.Clear()
