@@ -179,15 +179,7 @@ Public Class frm_stockstatement
             If IsNothing(n) Then
                 n = TreeView1.Nodes
             End If
-            For Each t As TreeNode In n
-                If t.Checked Then
-                    If sb.Length > 0 Then
-                        sb.Append(",")
-                    End If
-                    sb.Append(t.Name)
-                End If
-                CollectCheckedNodes(t.Nodes, sb)
-            Next
+            CollectCheckedNodes(n, sb)
             Selected_Groups = sb.ToString()
         Catch ex As Exception
             MsgBox("An error occurred: " & ex.Message, vbCritical, "Error", vbExclamation)
