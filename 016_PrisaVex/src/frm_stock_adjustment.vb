@@ -347,18 +347,16 @@ Public Class frm_stock_adjustment
                 End If
 
 
-                Dim rows = New DataRow() {CType(row.DataBoundItem, DataRowView).Row}
-                If rows.Length > 0 Then
-                    Dim row1 As DataRow = dst_temp.Tables(0).Rows.Add()
-                    ' Copies by column index, so the search query and the Load_Document query must
-                    ' keep the same column order: Stock_type, code, name, barcode, buy_price,
-                    ' Current_Qty, New_qty, avg_cost, unit.
-                    For i = 0 To rows(0).Table.Columns.Count - 1
-                        row1(i) = rows(0)(i)
-                    Next
-                    dst_temp.AcceptChanges()
-                    dg_temp.Refresh()
-                End If
+                Dim edited_row As DataRow = CType(row.DataBoundItem, DataRowView).Row
+                Dim row1 As DataRow = dst_temp.Tables(0).Rows.Add()
+                ' Copies by column index, so the search query and the Load_Document query must
+                ' keep the same column order: Stock_type, code, name, barcode, buy_price,
+                ' Current_Qty, New_qty, avg_cost, unit.
+                For i = 0 To edited_row.Table.Columns.Count - 1
+                    row1(i) = edited_row(i)
+                Next
+                dst_temp.AcceptChanges()
+                dg_temp.Refresh()
             End If
         End If
         If dg_temp.Rows.Count > 0 Then
