@@ -4,7 +4,6 @@ Public Class usr_patient_history_record
     Public Property Changed As Boolean
     Public Property Loaded As Boolean = False
     Public Property ID As Integer
-    Private DeleteFailed As Boolean = False
 
     Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
         MyBase.OnControlAdded(e)
@@ -49,8 +48,10 @@ Public Class usr_patient_history_record
         End If
     End Sub
 
-    Public Sub Delete()
-        DeleteFailed = False
+    ''' <summary>
+    ''' Returns False when the delete failed; the error has then been shown.
+    ''' </summary>
+    Public Function Delete() As Boolean
         Try
             Dim CONN1 = GetConnection(60)
             Dim sql As String = "delete from cl_patient_check_out where id=" & ID
@@ -60,11 +61,12 @@ Public Class usr_patient_history_record
             CONN1.Close()
             CONN1.Dispose()
             Comm1.Dispose()
+            Return True
         Catch ex As Exception
-            DeleteFailed = True
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return False
         End Try
-    End Sub
+    End Function
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btn_delete.Click
         Dim result = MsgBox("Are you want to delete selected data?!", "", MsgBoxStyle.YesNo, MsgBoxStyle.Question, MsgBoxStyle.OkOnly)
@@ -72,8 +74,7 @@ Public Class usr_patient_history_record
             ' A read-only record is only removed from the screen; the row is deleted only when the
             ' plan box is editable.
             If Not txt_plane.ReadOnly Then
-                Delete()
-                If DeleteFailed Then Exit Sub
+                If Not Delete() Then Exit Sub
             End If
             ' Skipped when Delete failed; Delete catches its own errors and shows a message.
             Me.Dispose()
