@@ -302,7 +302,8 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
 
             Dim new_item As Boolean = False
             For Each dr As DataRow In dst_items.Tables(0).Rows
-                Dim row_totals() As Decimal = {new_item_amount, adjusted_item_amount}
+                Dim new_amount_before As Decimal = new_item_amount
+                Dim adjusted_amount_before As Decimal = adjusted_item_amount
                 Try
                     new_item = False
                     ' Cleaned text is written back into the row, so the grid shows what was saved.
@@ -695,7 +696,8 @@ baa:    Dim doc_ref As String = Auto_Generate(cmd, "ST")
                     ' and the loop goes on with the next row.
                     dr("status") = ex.Message
                     If Not IsNothing(myTrans.Connection) Then myTrans.Rollback()
-                    new_item_amount = row_totals(0) : adjusted_item_amount = row_totals(1)
+                    new_item_amount = new_amount_before
+                    adjusted_item_amount = adjusted_amount_before
                 End Try
 
 
