@@ -332,14 +332,15 @@ Public Class frm_open_inventory
 
             ' Rows in dst_temp are keyed by code plus unit. Editing New_qty in the search grid
             ' drops any earlier row with that key and adds a fresh copy, so the last edit wins.
-            Dim x = DirectCast(dst_temp.Tables(0).Select("code='" & FilterValue(row.Cells("code").Value) & "' and IsNull(unit,'')='" & FilterValue(row.Cells("unit").Value) & "'").Clone, DataRow())
+            Dim keyFilter As String = "code='" & FilterValue(row.Cells("code").Value) & "' and IsNull(unit,'')='" & FilterValue(row.Cells("unit").Value) & "'"
+            Dim x = DirectCast(dst_temp.Tables(0).Select(keyFilter).Clone, DataRow())
             If x.Length > 0 Then
                 For Each oldRow As DataRow In x
                     dst_temp.Tables(0).Rows.Remove(oldRow)
                 Next
             End If
             Dim row1 As DataRow
-            Dim res As DataRow() = DirectCast(DSET.Tables(0).Select("code='" & FilterValue(row.Cells("code").Value) & "' and IsNull(unit,'')='" & FilterValue(row.Cells("unit").Value) & "'").Clone, DataRow())
+            Dim res As DataRow() = DirectCast(DSET.Tables(0).Select(keyFilter).Clone, DataRow())
             If res.Length > 0 Then
                 row1 = dst_temp.Tables(0).Rows.Add
                 For g As Integer = 0 To res(0).Table.Columns.Count - 1
