@@ -48,9 +48,10 @@ Public Class loc_help
         ' supp_code and supp_name unchanged for the caller.
         On Error Resume Next
         If dset.Tables("SC_LOC").Rows.Count > 0 Then
-            If Not IsDBNull(CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)) Then
-                supp_code = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)
-                supp_name = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(1)
+            Dim picked As DataRow = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row
+            If Not IsDBNull(picked(0)) Then
+                supp_code = picked(0)
+                supp_name = picked(1)
             End If
         End If
         Me.Close()
@@ -61,9 +62,10 @@ Public Class loc_help
             Case Keys.Enter
                 On Error Resume Next
                 If dset.Tables("SC_LOC").Rows.Count > 0 Then
-                    If Not IsDBNull(CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)) Then
-                        supp_code = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(0)
-                        supp_name = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row(1)
+                    Dim picked As DataRow = CType(Me.DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row
+                    If Not IsDBNull(picked(0)) Then
+                        supp_code = picked(0)
+                        supp_name = picked(1)
                     End If
                 End If
                 Me.Close()
