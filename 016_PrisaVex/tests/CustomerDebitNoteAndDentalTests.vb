@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -72,12 +71,11 @@ Public Class CustomerDebitNoteAndDentalTests
         Code.dst_pages = New DataSet
         Code.dst_pages.Tables.Add(Table({"page_id"}, {"668"}))
         Code.dst_pages.Tables(0).TableName = "pages"
-        Dim map = GetType(frm_debit_note).GetMethod("MapPOToDocumentMaster", BindingFlags.Instance Or BindingFlags.NonPublic)
         Try
             Using New ModalBoxCloser()
                 Using f As New frm_debit_note
-                    map.Invoke(f, {header.Rows(0), lines, addresses})
-                    Dim open = CType(map.Invoke(f, {header.Rows(1), lines, addresses}), LanriDex.DocumentMasterModel)
+                    Run(f, "MapPOToDocumentMaster", header.Rows(0), lines, addresses)
+                    Dim open = CType(Run(f, "MapPOToDocumentMaster", header.Rows(1), lines, addresses), LanriDex.DocumentMasterModel)
                     Assert.Equal("L1", open.InvCode)
                     Assert.Equal(50D, open.items(0).NetPrice)
                     Assert.True(f.Button10.Enabled)
