@@ -7,7 +7,6 @@ Imports System.ComponentModel
 Public Class pop_pos_customer
     Dim cn_ As SqlConnection
     Dim Current_Customer_Acc_ref As String
-    Dim cust_saved As Boolean
     Public Property Connect() As SqlConnection
         Get
             If IsNothing(cn_) Then
@@ -273,23 +272,22 @@ Public Class pop_pos_customer
             Check_Mobile_No()
             ' A new code is generated only when no customer was typed in or found by mobile.
             If txt_id.Text = "" Then filldata()
-            update_cust_master()
-            If Not cust_saved Then Exit Sub
+            If Not update_cust_master() Then Exit Sub
             DialogResult = DialogResult.OK
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
-    Public Sub update_cust_master()
+    Public Function update_cust_master() As Boolean
         Try
-            cust_saved = False
             ' A null loyalty value is passed on as DBNull, so "None" saves as no loyalty.
             Code.update_cust_master(Connect, Current_Customer_Acc_ref, txt_id.Text, txt_name.Text, txt_address.Text, txt_mobile.Text, txt_mail.Text, txt_remark.Text, cmb_price_list.SelectedValue, mycon.IsNull(cmb_loyalty.SelectedValue, DBNull.Value), chk_limit.Checked, mycon.IsNull(txt_credit_limit.Text, 0), txt_vat_ref.Text, DateTimePicker1.Value, "", "", mycon.IsNull(txt_points.Text, 0))
-            cust_saved = True
+            Return True
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return False
         End Try
-    End Sub
+    End Function
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         Dim record As New Cus_List_Help
         supp_code = ""
