@@ -1,7 +1,6 @@
 Public Class pop_pos_kids_info
     Dim cn_ As SqlClient.SqlConnection
     Dim Current_Customer_Acc_ref As String
-    Dim Cust_Update_Failed As Boolean
     Public Property Connect() As SqlClient.SqlConnection
         Get
             ' A missing or closed connection is replaced with a fresh one from GetConnection
@@ -230,8 +229,7 @@ Public Class pop_pos_kids_info
             ' A new code is drawn only when no customer was found or typed.
             If txt_id.Text = "" Then filldata()
             If txt_id.Text = "" Then Exit Sub
-            update_cust_master()
-            If Cust_Update_Failed Then Exit Sub
+            If Not update_cust_master() Then Exit Sub
 
 
             Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -240,9 +238,8 @@ Public Class pop_pos_kids_info
         End Try
     End Sub
 
-    Sub update_cust_master()
+    Function update_cust_master() As Boolean
         Try
-            Cust_Update_Failed = False
             ' The loyalty value comes from the combo, so the "None" row sends its null code
             ' through IsNull.
             Code.update_cust_master(Connect,
@@ -262,11 +259,12 @@ Public Class pop_pos_kids_info
                                Gender,
                                IsNull(cmb_nationality.Text, ""),
                                0)
+            Return True
         Catch ex As Exception
-            Cust_Update_Failed = True
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return False
         End Try
-    End Sub
+    End Function
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         Dim frm As New Cus_List_Help
