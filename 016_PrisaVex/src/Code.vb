@@ -766,6 +766,15 @@ OUTER APPLY (
         End Using
     End Function
 
+    ''' <summary>
+    ''' Whole years: the age rises only once the birthday has come.
+    ''' </summary>
+    Public Function Age_In_Years(ByVal birth As Date) As Integer
+        Dim years As Integer = Date.Today.Year - birth.Year
+        If birth.Date.AddYears(years) > Date.Today Then years -= 1
+        Return years
+    End Function
+
     Public Function Get_Selected_Customer_info(ByVal cust_code As String) As DataRow
         Try
             Using cn As SqlConnection = GetConnection(60)

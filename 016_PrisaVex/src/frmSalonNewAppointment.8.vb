@@ -424,10 +424,7 @@ Partial Public Class frmSalonNewAppointment
 
     Private Sub dtBirthDate_ValueChanged(sender As System.Object, e As System.EventArgs)
         Try
-            ' Whole years: the age rises only once the birthday has come.
-            Dim years As Integer = Date.Today.Year - dtBirthDate.Value.Year
-            If dtBirthDate.Value.Date.AddYears(years) > Date.Today Then years -= 1
-            lblyears.Text = $"{years} Years"
+            lblyears.Text = $"{Age_In_Years(dtBirthDate.Value)} Years"
         Catch ex As Exception
             lblyears.Text = Nothing
         End Try

@@ -354,12 +354,6 @@ Public Class pop_pos_kids_info
     Private Sub DateTimePicker1_ValueChanged(sender As Object, e As EventArgs) Handles DateTimePicker1.ValueChanged
         lbl_age.Text = Age_In_Years(DateTimePicker1.Value)
     End Sub
-
-    Private Function Age_In_Years(ByVal birth As Date) As Integer
-        Dim years As Integer = Date.Today.Year - birth.Year
-        If birth.Date.AddYears(years) > Date.Today Then years -= 1
-        Return years
-    End Function
     Property dt_kids_info As New DataTable
     Private Sub btn_declaration_Click(sender As Object, e As EventArgs) Handles btn_declaration.Click
         Dim frm As New frm_customer_agreement
