@@ -18,9 +18,8 @@ Public Class list_images
         On Error Resume Next
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
-        ' A new path for each item keeps captions from earlier items from being filled again.
-        pth.Dispose()
-        pth = New Drawing2D.GraphicsPath
+        ' Emptying the path for each item keeps captions from earlier items from being filled again.
+        pth.Reset()
         pth.AddString(Me.Items(e.Index).ToString, Me.Font.FontFamily, Me.Font.Style, Me.Font.Size, e.Bounds, ss)
 
         e.DrawBackground()
