@@ -366,25 +366,6 @@ Partial Public Class usr_sales
 
     End Sub
 
-    Private Function MakeItemKey(row As DataGridViewRow) As String
-        Dim itemCode As String = mycon.IsNull(row.Cells("item_code").Value, "")
-        Dim barcode As String = mycon.IsNull(row.Cells("barcode").Value, "")
-        Dim unit As String = mycon.IsNull(row.Cells("Unit").Value, "")
-
-        ' The key uses the default price list, not the selection in cmb_price_list. The store
-        ' falls back to an empty string.
-        Dim priceListCode As String = Code.Default_Price_List_code
-
-        Dim storeCode As Object = Nothing
-        If cmb_store IsNot Nothing AndAlso cmb_store.ComboBox IsNot Nothing Then
-            storeCode = cmb_store.ComboBox.SelectedValue
-        End If
-
-
-        ' For example "A1|123|PCS|PL1|S1".
-        Return $"{itemCode}|{barcode}|{unit}|{priceListCode}|{If(storeCode, "")}"
-    End Function
-
     Private Sub ResetItemInfoLabels()
         lbl_last_buy_price.Text = "0"
         lbl_unit.Text = ""

@@ -83,8 +83,6 @@ Partial Public Class usr_sales
 
     Public Property isLoading As Boolean = False
 
-    Private _lastItemKey As String = Nothing
-
 
     Dim ctl As DataGridViewTextBoxEditingControl
 
