@@ -3,7 +3,6 @@ Imports System.Data.SqlClient
 
 Public Class frm_reservation_customer
     Dim Current_Customer_Acc_ref As String
-    Dim Cust_Saved As Boolean
     Public price_list As String
     ''' <summary>
     ''' Returns the first matching row with Cust_* aliases, or Nothing when no row matches or an
@@ -227,15 +226,13 @@ Public Class frm_reservation_customer
             ' new code is generated only when txt_id is still empty after this.
             Check_Mobile_No()
             If txt_id.Text = "" Then filldata()
-            update_cust_master()
-            If Not Cust_Saved Then Exit Sub
+            If Not update_cust_master() Then Exit Sub
             DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
     End Sub
-    Public Sub update_cust_master()
-        Cust_Saved = False
+    Public Function update_cust_master() As Boolean
         Try
             Dim Mysqlcon As SqlConnection = GetConnection(60)
 
@@ -290,7 +287,7 @@ Public Class frm_reservation_customer
             Mysqlcmd.Parameters.AddWithValue("@acc_ref", If(Current_Customer_Acc_ref, ""))
             Mysqlcmd.Parameters.AddWithValue("@parent_acc_ref", If(parent_acc_ref, ""))
             Mysqlcmd.ExecuteNonQuery()
-            Cust_Saved = True
+            update_cust_master = True
 
             If Not IsNothing(Mysqlcon) Then
 
@@ -304,7 +301,7 @@ Public Class frm_reservation_customer
         Catch ex As Exception
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End Try
-    End Sub
+    End Function
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
         Dim ff As New Cus_List_Help
         supp_code = ""
