@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -7,10 +6,6 @@ Imports System.Windows.Forms
 ''' user's clicks and keys reach them.
 ''' </summary>
 Public Class LocationHelpAndPurchaseReturnTests
-
-    Private Shared Function Field(target As Object, name As String) As FieldInfo
-        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic)
-    End Function
 
     <Fact>
     Public Sub LocationHelpEnterOnASortedGridPicksTheRowShown()

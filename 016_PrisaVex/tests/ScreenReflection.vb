@@ -10,6 +10,10 @@ Friend Module ScreenReflection
         Return target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
     End Function
 
+    Friend Function Field(target As Object, name As String) As FieldInfo
+        Return target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic)
+    End Function
+
     Friend Sub Raise(target As Object, onEvent As String, args As EventArgs)
         target.GetType().GetMethod(onEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {args})
     End Sub

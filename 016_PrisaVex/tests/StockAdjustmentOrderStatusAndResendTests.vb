@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -6,10 +5,6 @@ Imports System.Windows.Forms
 ''' purchase request resend screen after its grid is rebound, as a user's edits reach them.
 ''' </summary>
 Public Class StockAdjustmentOrderStatusAndResendTests
-
-    Private Shared Sub SetField(target As Object, name As String, value As Object)
-        target.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(target, value)
-    End Sub
 
     <Fact>
     Public Sub StockAdjustmentHoldsTheSearchLineWhoseQuantityWasEdited()
@@ -25,8 +20,8 @@ Public Class StockAdjustmentOrderStatusAndResendTests
             Using f As New frm_stock_adjustment
                 f.Show()
                 Dim held = found.Clone()
-                SetField(f, "DSET", found)
-                SetField(f, "dst_temp", held)
+                Field(f, "DSET").SetValue(f, found)
+                Field(f, "dst_temp").SetValue(f, held)
                 f.DataGridView1.DataSource = lines
                 f.DataGridView1.Rows(1).Cells("New_qty").Value = "3"
                 Dim line = held.Tables(0).Rows.Cast(Of DataRow)().Single()
