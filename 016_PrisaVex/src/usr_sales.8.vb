@@ -408,6 +408,7 @@ Partial Public Class usr_sales
 
                 Dim dst_export As New DataTable("AIT Export")
                 dst_export.Load(sqlCmdRead.ExecuteReader)
+                conx.Close()
                 Dim dlg As New frm_export_item_master()
                 dlg.Text = "AIT Export"
                 dlg.ProcessMode = frm_export_item_master.Process_Mode.Export
