@@ -46,7 +46,7 @@ Partial Public Class usr_sales
                                     dr1("Price") = mycon.IsNull(dr("item_price"), IT.sales_price)
                                     dr1("item_cost") = mycon.IsNull(dr("item_cost"), IT.avg_cost)
                                 Case "GRN", "PO", "PINV", "PR", "DI", "LT", "PSR", "PI"
-                                    dr1("Price") = mycon.IsNull(dr("item_price"), IT.sales_price)
+                                    dr1("Price") = mycon.IsNull(dr("item_price"), IT.Last_Buy_Price)
                                     dr1("Last_Buy_Price") = mycon.IsNull(dr("item_price"), IT.Last_Buy_Price)
                             End Select
                             dr1("qty") = dr("item_qty")
@@ -104,6 +104,7 @@ Partial Public Class usr_sales
 
             If Percentage > 0 Then
                 For Each row As DataGridViewRow In DataGridView1.Rows
+                    If row.Cells("total").Value Is Nothing OrElse IsDBNull(row.Cells("total").Value) Then Continue For
                     ' Each line's total is cut by the percentage, e.g. 10 on 200 gives 180. Zero
                     ' or negative values change nothing.
                     row.Cells("total").Value = row.Cells("total").Value - (row.Cells("total").Value * (Percentage / 100))
@@ -330,7 +331,7 @@ Partial Public Class usr_sales
                     Dim row As DataGridViewRow = DataGridView1.Rows(idx)
                     If row Is Nothing Then Continue For
                     ' The blank new row has no trn yet, so it is skipped.
-                    If row.Cells("trn").Value Is Nothing Then Continue For
+                    If row.Cells("trn").Value Is Nothing OrElse IsDBNull(row.Cells("trn").Value) Then Continue For
 
                     Dim tranId As Integer = Convert.ToInt32(row.Cells("trn").Value)
 
