@@ -109,8 +109,8 @@ Partial Public Class usr_short_cut_group
             If Not IsNothing(dtItems) Then
 
                 ' Integer division; Page_No treats the result as the highest page index. With 25
-                ' rows and 12 per page this gives 2, so pages 0, 1 and 2.
-                Return dtItems.Tables(0).Rows.Count \ Item_Count_Per_Page
+                ' rows and 12 per page this gives 2, so pages 0, 1 and 2; 24 rows give pages 0 and 1.
+                Return (dtItems.Tables(0).Rows.Count - 1) \ Item_Count_Per_Page
             Else
                 Return 0
             End If
@@ -161,7 +161,8 @@ Partial Public Class usr_short_cut_group
             dt_items.Tables.Add(_dt)
 
             dtItems = dt_items
-            Load_Page(0)
+            ' New data starts on page 0, whatever page was shown before.
+            Page_No = 0
         Catch ex As Exception
             MsgBox(ex.StackTrace, Nothing, Nothing, MsgBoxStyle.Exclamation)
         End Try
@@ -215,6 +216,11 @@ Partial Public Class usr_short_cut_group
 
             ' Now convert to DataTable (with filter applied)
             tb_page_items = dv.ToTable()
+            ' The pictures belong to the rows shown before; Draw_Items decodes them again for these.
+            For Each pageItem In Items
+                pageItem.Item_Image?.Dispose()
+                pageItem.Item_Image = Nothing
+            Next
             Dim itemsToShow As Integer = Math.Min(Item_Count_Per_Page, Items.Count)
             Dim dataRows As Integer = tb_page_items.Rows.Count
             ' Fill items with data or make them empty
@@ -583,7 +589,9 @@ Partial Public Class usr_short_cut_group
             If Loaded Then
                 If Height > 0 AndAlso Width > 0 Then
 
+                    Items?.ForEach(Sub(m) m.Item_Image?.Dispose())
                     Items = New List(Of Item)
+                    Dim built = Items
 
                     ' With a zero row or column count the loops below run zero times, so Items
                     ' ends up empty.
@@ -602,8 +610,10 @@ Partial Public Class usr_short_cut_group
                     For i = 0 To Column_Count - 1
                         For j = 0 To Row_Count - 1
                             ' Pending messages are processed here, so paint and mouse handlers can
-                            ' run while Items is only partly filled.
+                            ' run while Items is only partly filled. A resize among them rebuilds
+                            ' the tiles itself, and this older build stops.
                             Application.DoEvents()
+                            If Items IsNot built Then Return
                             Dim rec = New Rectangle(i * rec_width, j * rec_height, rec_width, rec_height)
                             Items.Add(New Item(Items.Count, Nothing, New Point(rec.X, rec.Y), "", rec, Nothing, i, j, New cl_shortcut(0)))
                         Next
@@ -761,7 +771,7 @@ Partial Public Class usr_short_cut_group
         Init_Items()
         FocusedCell = Nothing
         Dim prevCell As Item = SelectedCell
-        Load_Page(0)
+        Page_No = 0
         ' Init_Items has rebuilt the tiles and Load_Page cleared the selection, so it is looked up
         ' again by column and row in the new list.
         If Not IsNothing(prevCell) Then
