@@ -179,6 +179,7 @@ Partial Public Class pop_jewelery_specifications_ver2
 
                 ' Every specification row is exported, not only the loaded item.
                 dt.Load(cmd.ExecuteReader)
+                cn.Close()
 
 
                 Dim frm As New frm_export_item_master
