@@ -1,8 +1,8 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' A purchase document's line for a VAT-inclusive buy price, and the split bill screen's card as it
-''' shows a bill's name.
+''' A purchase document's line for a VAT-inclusive buy price, the removal of chosen lines, and the
+''' split bill screen's card as it shows a bill's name.
 ''' </summary>
 Public Class SalesGridAndSplitBillTests
 
@@ -38,6 +38,34 @@ Public Class SalesGridAndSplitBillTests
         Finally
             LanriDex.LanriDex.SysTaxHeaders = before
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub RemoveTakesTheChosenLineAlsoWhenTheBlankLineIsChosenWithIt()
+        Dim ds As New DataSet
+        Dim items = ds.Tables.Add("items")
+        items.Columns.Add("trn", GetType(Integer))
+        items.Columns.Add("Name")
+        items.Columns.Add("item_code")
+        ds.Tables.Add("serial").Columns.Add("trn", GetType(Integer))
+        items.Rows.Add(1, "Tea")
+        ' The line a user has entered but not filled yet holds no trn.
+        items.Rows.Add(DBNull.Value)
+        ' Answers Yes to the confirmation.
+        Using answer As New Timer With {.Interval = 100}
+            AddHandler answer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.DialogResult = DialogResult.Yes)
+            answer.Start()
+            Using f As New Form, doc As New usr_sales With {.dst_doc = ds}
+                f.Controls.Add(doc)
+                doc.DataGridView1.DataSource = ds
+                doc.DataGridView1.DataMember = "items"
+                doc.DataGridView1.Rows(0).Cells("Name").Selected = True
+                doc.DataGridView1.Rows(1).Cells("Name").Selected = True
+                doc.ToolStripButton1.PerformClick()
+                Assert.Equal(1, items.Rows.Count)
+                Assert.True(IsDBNull(items.Rows(0)("trn")))
+            End Using
+        End Using
     End Sub
 
     <Fact>
