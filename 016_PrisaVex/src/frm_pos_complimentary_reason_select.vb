@@ -71,7 +71,6 @@ Public Class frm_pos_complimentary_reason_select
         AddHandler radSelectedItem.CheckedChanged, AddressOf ScopeChanged
         AddHandler radWholeInvoice.CheckedChanged, AddressOf ScopeChanged
         AddHandler cardsViewport.Resize, AddressOf CardsViewportResized
-        AddHandler reasonCardsFlow.MouseWheel, AddressOf ReasonCardsMouseWheel
         AddHandler reasonCardsFlow.MouseDown, AddressOf ReasonRailMouseDown
         AddHandler reasonCardsFlow.MouseMove, AddressOf ReasonRailMouseMove
         AddHandler reasonCardsFlow.MouseUp, AddressOf ReasonRailMouseUp
@@ -513,7 +512,6 @@ Public Class frm_pos_complimentary_reason_select
     End Sub
 
     Private Sub ReasonCardsMouseWheel(sender As Object, e As MouseEventArgs)
-        If sender Is reasonCardsFlow Then Return
         Dim handledArgs As HandledMouseEventArgs = TryCast(e, HandledMouseEventArgs)
         If handledArgs IsNot Nothing Then handledArgs.Handled = True
         ' Delta is positive when the wheel turns away from the user. At offset 200, one 120-unit
