@@ -142,6 +142,8 @@ Public Class frmVoidBill
                 Exit Sub
             End If
 
+            ' OK is set before the reload, so it holds even when the bill could not be reloaded and no
+            ' receipt was printed.
             DialogResult = System.Windows.Forms.DialogResult.OK
 
             Using dbCon = GetConnection(60)
@@ -159,8 +161,6 @@ Public Class frmVoidBill
                 End If
             End Using
 
-            ' OK is set even when the bill could not be reloaded and no receipt was printed.
-            DialogResult = System.Windows.Forms.DialogResult.OK
 
         Catch ex As Exception
             MsgBox("Failed to process voided transactions: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
