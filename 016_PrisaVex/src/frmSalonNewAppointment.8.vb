@@ -272,7 +272,6 @@ Partial Public Class frmSalonNewAppointment
             cmd.Parameters.AddWithValue("@doc_date", doc_date)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            Code.MsgBox(ex.Message)
             Throw
         End Try
     End Sub
