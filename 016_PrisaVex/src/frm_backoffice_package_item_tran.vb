@@ -253,13 +253,10 @@ FROM         sc_packages_items LEFT OUTER JOIN
             ' current buttons stay.
             If TypeOf (Me.ListBox1.SelectedItem) Is DataRow Then
                 Dim pakage_row As DataRow = ListBox1.SelectedItem
+                ' Each item button has its own font, made below.
                 For i As Integer = Me.flo_items.Controls.Count - 1 To 0 Step -1
-                    Dim old_ctl As Control = Me.flo_items.Controls(i)
-                    Dim old_font As Font = old_ctl.Font
-                    old_ctl.Dispose()
-                    If old_font IsNot Me.flo_items.Font Then
-                        old_font.Dispose()
-                    End If
+                    Me.flo_items.Controls(i).Font.Dispose()
+                    Me.flo_items.Controls(i).Dispose()
                 Next
                 Me.flo_items.Controls.Clear()
                 If Not IsNothing(dst_item) Then
