@@ -17,9 +17,9 @@ Public Class BusinessIncubatorItemsTests
         items.Rows.Add("1002", "6291041500220", "Honey jar", "")
         Using f As New frm_business_incubator_items(1)
             Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic
-            GetType(frm_business_incubator_items).GetField("_itemsTable", flags).SetValue(f, items)
+            Field(f, "_itemsTable").SetValue(f, items)
             Dim view As New DataView(items)
-            GetType(frm_business_incubator_items).GetField("_itemsView", flags).SetValue(f, view)
+            Field(f, "_itemsView").SetValue(f, view)
             Dim search = DirectCast(GetType(frm_business_incubator_items).GetProperty("_txtSearch", flags).GetValue(f), Control)
             search.Text = "[1 kg]"
             ' The pause in typing fires the search timer.

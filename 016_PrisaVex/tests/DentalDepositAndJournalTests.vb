@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports LanriDex
 
@@ -15,7 +14,7 @@ Public Class DentalDepositAndJournalTests
             Using f As New frm_document_adjustments
                 f.Show()
                 ' The types a database would load; Add preselects the first.
-                Dim types = CType(GetType(frm_document_adjustments).GetField("adjustmentTypes", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), List(Of DocumentAdjustmentType))
+                Dim types = CType(Field(f, "adjustmentTypes").GetValue(f), List(Of DocumentAdjustmentType))
                 types.Add(New DocumentAdjustmentType With {.AdjustmentTypeCode = "DISC", .PostingAccRef = "4100", .ContraAccRef = "1200"})
                 types.Add(New DocumentAdjustmentType With {.AdjustmentTypeCode = "FREIGHT", .PostingAccRef = "5300", .ContraAccRef = "2100"})
                 f.btnAdd.PerformClick()

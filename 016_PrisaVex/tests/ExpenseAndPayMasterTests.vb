@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -21,7 +20,7 @@ Public Class ExpenseAndPayMasterTests
             groups.Rows.Add(4, "Chain", 2)
             Dim ds As New DataSet
             ds.Tables.Add(groups)
-            GetType(frm_jewllery_master).GetField("dst_groups", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, ds)
+            Field(f, "dst_groups").SetValue(f, ds)
             f.filltree()
             Dim children = f.TreeView1.Nodes.Cast(Of TreeNode)().ToDictionary(
                 Function(n) CInt(CType(n.Tag, DataRow)("stock_code")),
@@ -39,7 +38,7 @@ Public Class ExpenseAndPayMasterTests
             lines.Columns.Add("pay", GetType(Decimal))
             Dim ds As New DataSet
             ds.Tables.Add(lines)
-            GetType(frm_hr_salary_payable).GetField("dst_salary", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, ds)
+            Field(f, "dst_salary").SetValue(f, ds)
             ScreenReflection.Run(f, "btnSave_Click", f.btnSave, EventArgs.Empty)
         End Using
     End Sub

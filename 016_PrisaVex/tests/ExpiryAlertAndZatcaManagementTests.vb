@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
@@ -48,7 +47,7 @@ Public Class ExpiryAlertAndZatcaManagementTests
                 sheet.Rows.Add("O'N200", "Chain", Nothing)
                 Dim items As New DataSet
                 items.Tables.Add(sheet)
-                GetType(frm_import_jewelery_items).GetField("dst_items", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, items)
+                Field(f, "dst_items").SetValue(f, items)
                 f.Button1.PerformClick()
                 Assert.False(IsDBNull(sheet.Rows(1)("status")))
             End Using

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' The HR screens: the employee file as it loads a stored employee, an allowance row and keeps an
 ''' experience entry, and the HR calendar's check before it saves. SQL Server is not here, so the
@@ -8,7 +6,7 @@ Imports System.Reflection
 Public Class HrMastersTests
 
     Private Shared Sub SetEmployee(f As frmEmployeeMstr, ds As DataSet)
-        GetType(frmEmployeeMstr).GetField("dst_employee", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, ds)
+        Field(f, "dst_employee").SetValue(f, ds)
     End Sub
 
     <Fact>
@@ -52,7 +50,7 @@ Public Class HrMastersTests
         t.Columns.Add("EndDate", GetType(Date))
         t.Rows.Add("1", "ALLOWANCE", "Monthly", "Active", "ALLHRA", "HOUSING", "120", New Date(2024, 1, 1))
         Using f As New frmEmployeeMstr, closer As New ModalBoxCloser()
-            GetType(frmEmployeeMstr).GetField("dst_master", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, master)
+            Field(f, "dst_master").SetValue(f, master)
             f.dgvAllowance.BindingContext = New Windows.Forms.BindingContext()
             f.dgvAllowance.DataSource = t
             f.dgvAllowance.CurrentCell = f.dgvAllowance.Rows(0).Cells("descr")

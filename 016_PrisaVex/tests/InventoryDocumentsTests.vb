@@ -38,7 +38,7 @@ Public Class InventoryDocumentsTests
             Using f As New Units
                 f.Show()
                 Application.DoEvents()
-                Dim units = DirectCast(GetType(Units).GetField("dset", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet)
+                Dim units = DirectCast(Field(f, "dset").GetValue(f), DataSet)
                 ' The columns of the screen's fill query, in its order.
                 Dim t = units.Tables.Add("sc_unit")
                 For Each name In {"code", "English Name", "Arabic Name", "factor"}

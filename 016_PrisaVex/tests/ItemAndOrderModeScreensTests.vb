@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 Imports LanriDex.Inventory
@@ -114,10 +113,10 @@ Public Class ItemAndOrderModeScreensTests
         ' A double-click on the grid leaves the row's trn behind, smode and Lock stay False.
         Using closer As New ModalBoxCloser(), religion As New frmReligionMstr, qualification As New frmQualificationMstr
             religion.txtRelCode.Text = "ISL"
-            GetType(frmReligionMstr).GetField("trn", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(religion, 4)
+            Field(religion, "trn").SetValue(religion, 4)
             Assert.True(CBool(Run(religion, "ValidateData")))
             qualification.txtCode.Text = "BSC"
-            GetType(frmQualificationMstr).GetField("trn", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(qualification, 9)
+            Field(qualification, "trn").SetValue(qualification, 9)
             Assert.True(CBool(Run(qualification, "ValidateData")))
         End Using
     End Sub

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -45,12 +44,12 @@ Public Class ItemImportsAndPaymentScreenTests
                 Next
                 items.Columns.Add("unit")
                 items.Rows.Add("Stocking", "T'1", "Tea", "111", 2D, 0D, 0D, 2D, DBNull.Value)
-                Dim found = CType(GetType(frm_open_inventory).GetField("DSET", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet)
+                Dim found = CType(Field(f, "DSET").GetValue(f), DataSet)
                 found.Tables.Add(items)
                 ' The document's lines start empty, with the search's columns, as the first search leaves them.
                 Dim doc As New DataSet
                 doc.Tables.Add(items.Clone())
-                GetType(frm_open_inventory).GetField("dst_temp", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, doc)
+                Field(f, "dst_temp").SetValue(f, doc)
                 f.DataGridView1.DataSource = found
                 f.DataGridView1.DataMember = "SC_mast"
                 f.DataGridView1.Rows(0).Cells("New_qty").Value = 5D

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -39,7 +38,7 @@ Public Class ItemMasterScreensTests
     <Fact>
     Public Sub StockClassPadsAWeighedBarcodeToTheStockLength()
         Using f As New Item_Master_Pharmacy
-            GetType(Item_Master_Pharmacy).GetField("Weight_Barcode_Length", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, 5)
+            Field(f, "Weight_Barcode_Length").SetValue(f, 5)
             f.Stock_Barcode_Length = 13
             Dim prices As New DataTable
             prices.Columns.Add("barcode", GetType(String))

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -36,7 +35,7 @@ Public Class KidsInfoAndBatchChooserTests
                 f.dst_batches = ds
                 f.DataGridView1.DataSource = ds
                 f.DataGridView1.DataMember = "batches"
-                Dim scan = DirectCast(GetType(pop_choose_batch_ref).GetField("_scanTextBox", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), TextBox)
+                Dim scan = DirectCast(Field(f, "_scanTextBox").GetValue(f), TextBox)
                 For Each batch In {"B1", "B2"}
                     scan.Text = batch
                     Run(f, "ScanBatchTextBox_KeyDown", scan, New KeyEventArgs(Keys.Enter))

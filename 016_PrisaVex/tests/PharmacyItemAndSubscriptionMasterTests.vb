@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -19,7 +18,7 @@ Public Class PharmacyItemAndSubscriptionMasterTests
             lists.Columns.Add("name", GetType(String))
             lists.Rows.Add("01", "Retail")
             f.dst_units = units
-            Dim item = DirectCast(GetType(Item_Master_Pharmacy).GetField("dst_item", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet)
+            Dim item = DirectCast(Field(f, "dst_item").GetValue(f), DataSet)
             Dim prices = item.Tables.Add("price_list")
             For Each c In {"barcode", "caption", "barcode_type", "unit", "price_code"}
                 prices.Columns.Add(c, GetType(String))

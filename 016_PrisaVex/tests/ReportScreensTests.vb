@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -35,7 +34,7 @@ Public Class ReportScreensTests
         Using New ModalBoxCloser()
             Using f As New frmGroupHeader
                 f.Show()
-                GetType(frmGroupHeader).GetField("_dtDetails", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, details)
+                Field(f, "_dtDetails").SetValue(f, details)
                 f.dg_pos_modifier_details.DataSource = details
                 f.dg_pos_modifier_details.CurrentCell = f.dg_pos_modifier_details.Rows(0).Cells("caption_en_name")
                 f.btnRemove.PerformClick()

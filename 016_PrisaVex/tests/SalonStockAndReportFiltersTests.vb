@@ -23,7 +23,7 @@ Public Class SalonStockAndReportFiltersTests
     Private Shared Sub PickTransferSource(f As frmSelectRestaurantTable)
         Dim source = Activator.CreateInstance(GetType(frmSelectRestaurantTable).GetNestedType("TransfereSource", BindingFlags.NonPublic))
         source.GetType().GetProperty("SourceTable").SetValue(source, New LanriDex.RestaurantTableMaster With {.tableID = 1})
-        GetType(frmSelectRestaurantTable).GetField("SelectedSourceTable", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, source)
+        Field(f, "SelectedSourceTable").SetValue(f, source)
     End Sub
 
     <Fact>

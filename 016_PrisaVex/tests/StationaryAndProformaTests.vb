@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -66,7 +65,7 @@ Public Class StationaryAndProformaTests
                 details.Columns.Add("tax_perc", GetType(Decimal))
                 details.Rows.Add(1, "Excise", 50D)
                 details.Rows.Add(2, "VAT", 15D)
-                GetType(frm_sys_tax_header).GetField("dstDetail", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, details)
+                Field(f, "dstDetail").SetValue(f, details)
                 f.dgDetails.DataSource = details
                 ' The user sorts by name, Z to A, and picks the top row, VAT.
                 f.dgDetails.Sort(f.dgDetails.Columns("en_name"), System.ComponentModel.ListSortDirection.Descending)

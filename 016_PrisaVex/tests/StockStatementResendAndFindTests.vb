@@ -33,7 +33,7 @@ Public Class StockStatementResendAndFindTests
                 ' What LoadItems leaves behind for an order whose item has no supplier.
                 Dim bs As New BindingSource(items, "items")
                 f.dst_items = items
-                GetType(frm_resend_to_supplier).GetField("BS", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, bs)
+                Field(f, "BS").SetValue(f, bs)
                 f.DataGridView1.DataSource = bs.List
                 Run(f, "Button6_Click", f.Button6, EventArgs.Empty)
                 Assert.Equal(1, f.DataGridView1.Rows.Count)

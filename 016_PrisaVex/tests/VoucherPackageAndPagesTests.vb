@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports LanriDex
 
@@ -37,7 +36,7 @@ Public Class VoucherPackageAndPagesTests
                 packages.Rows.Add(Nothing, Nothing, Nothing, "Suit", Nothing, "S2", "B2", "PC", 3D, 1D, 1D, 30D, 10D)
                 Dim items As New DataSet
                 items.Tables.Add(packages)
-                GetType(frm_package_item_tran).GetField("dst_item", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, items)
+                Field(f, "dst_item").SetValue(f, items)
                 ' The price row and the services table, bound as the load binds them.
                 f.dst_selection = New DataSet
                 f.dst_selection.Tables.Add("item")
