@@ -150,7 +150,7 @@ Partial Public Class Cash_Main
 
                     ' If keys are pressed slowly (more than 100ms apart), clear buffer
                     ' This handles cases where previous scan was incomplete
-                    If timeDiff.TotalMilliseconds > 100 Then
+                    If timeDiff.TotalMilliseconds > ScanResetMs Then
                         _scanBuffer.Clear()
                     End If
                 End If
