@@ -88,9 +88,7 @@ Partial Public Class Cash_Main
             ' Signal deferred startup UI wait helper before the final loader status is shown.
             frmLoader.LoadingCompleted = True
 
-            ' ScanResetMs is 100, so this reports 100 percent. Changing that constant also changes
-            ' this final progress value and the parameter size used in LoadSystemParameters.
-            Report(loader, progress, ScanResetMs, "POS ready.")
+            Report(loader, progress, 100, "POS ready.")
             tm.Mark("POS ready", Nothing)
             tm.Finish(Nothing)
             ' This runs after the bill is prepared and the timer has finished. It uses
@@ -471,9 +469,8 @@ Partial Public Class Cash_Main
                 Using cmd As New SqlCommand(q, con)
                     cmd.CommandTimeout = 120
                     For i As Integer = 0 To distinct.Length - 1
-                        ' Each key is sent as a VarChar whose size comes from ScanResetMs, so the
-                        ' declared size is 100 characters.
-                        cmd.Parameters.Add(prms(i), Data.SqlDbType.VarChar, Cash_Main.ScanResetMs).Value = distinct(i)
+                        ' Each key is sent as a VarChar of 100 characters.
+                        cmd.Parameters.Add(prms(i), Data.SqlDbType.VarChar, 100).Value = distinct(i)
                     Next
                     ' SequentialAccess requires columns to be read in order, so column 0 must be
                     ' read before column 1.
