@@ -207,7 +207,7 @@ Partial Public Class Cash_Main
                 CurrentBill.Bill.BillNo = bll
             End If
 
-            Return CInt(bll)
+            Return bll
 
         Catch ex As Exception
             Code.MsgBox("Bill_no: " & ex.Message, "Bill_no", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
