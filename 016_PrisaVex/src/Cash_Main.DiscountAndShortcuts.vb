@@ -244,15 +244,15 @@ EndSub:
         Try
             If IsNothing(ItemMasterList) OrElse ItemMasterList.Count <= 0 Then Exit Sub
 
-            Dim Yitem_code As String
+            Dim itemCode As String
             ' No item is added while tl_groups is visible.
             If e Is Nothing OrElse Usr_pos_shortcut1.tl_groups.Visible Then Exit Sub
 
-            Yitem_code = mycon.IsNull(e.ItemCode, String.Empty).ToString
+            itemCode = mycon.IsNull(e.ItemCode, String.Empty).ToString
 
             ' This match is exact and case-sensitive on ItemCode, unlike
             ' ResolveShortcutItemMatches.
-            Dim shortcutMatches As List(Of ItemMasterModel) = ItemMasterList.Where(Function(x) x.Code = Yitem_code).ToList()
+            Dim shortcutMatches As List(Of ItemMasterModel) = ItemMasterList.Where(Function(x) x.Code = itemCode).ToList()
 
             If shortcutMatches Is Nothing OrElse shortcutMatches.Count = 0 Then
                 Exit Sub

@@ -247,12 +247,12 @@ Partial Public Class Cash_Main
         Try
             'True=yesterday          Flase=Today
             If mycon.IsNull(Day_End_Mode, "0").ToString <> "0" Then
-                Dim tyear As TimeSpan = Now.TimeOfDay
-                Dim byear As TimeSpan = TimeSpan.Parse(Day_End_Mode)
+                Dim currentTime As TimeSpan = Now.TimeOfDay
+                Dim dayEndTime As TimeSpan = TimeSpan.Parse(Day_End_Mode)
                 ' Day_End_Mode is a time of day such as "04:00". At 02:30 the shift date is
                 ' yesterday; from 04:00 onward it is today. A value that TimeSpan.Parse rejects is
                 ' caught below and leaves shift_date unchanged.
-                shift_date = If(tyear < byear, CDate(Now.Date.AddDays(-1)), Now.Date)
+                shift_date = If(currentTime < dayEndTime, CDate(Now.Date.AddDays(-1)), Now.Date)
             End If
             tm.Mark("Shift date logic", Nothing)
         Catch ex As Exception

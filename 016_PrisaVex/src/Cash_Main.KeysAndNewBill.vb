@@ -479,8 +479,8 @@ Partial Public Class Cash_Main
             ' The drawer opens and change is shown only when at least one payment is cash
             ' (PAYMODETYPE "C"). Card-only bills and bills with no payment exit here.
             If bill.PaymentList.Count > 0 Then
-                Dim cc = bill.PaymentList.Any(Function(p) p.PAYMODETYPE = "C")
-                If cc = False Then
+                Dim hasCashPayment = bill.PaymentList.Any(Function(p) p.PAYMODETYPE = "C")
+                If hasCashPayment = False Then
                     Exit Sub
                 End If
             Else

@@ -70,10 +70,10 @@ Partial Public Class Cash_Main
                         ' Invoke runs the shift dialog on the owner's UI thread and blocks until
                         ' it closes, so this method can be called from a worker thread.
                         owner.Invoke(Sub()
-                                         Dim cre As New Cash_Deno
-                                         cre.owner = Me
-                                         cre.From_Pos = True
-                                         need_create = (cre.ShowDialog() = Windows.Forms.DialogResult.OK)
+                                         Dim cashDenoForm As New Cash_Deno
+                                         cashDenoForm.owner = Me
+                                         cashDenoForm.From_Pos = True
+                                         need_create = (cashDenoForm.ShowDialog() = Windows.Forms.DialogResult.OK)
                                      End Sub)
                         If Not need_create Then Return False
                     End If

@@ -211,19 +211,19 @@ EXEC dbo.POS_CN_CancelIssuedByBill
                 frm.txtSearch.Text = vl
                 If frm.ShowDialog() = DialogResult.OK Then
                     If Not IsNothing(frm.SelectedItem) Then
-                        Dim sl = frm.SelectedItem
-                        Dim vc = sl.Barcode
+                        Dim selectedItem = frm.SelectedItem
+                        Dim itemBarcode = selectedItem.Barcode
                         ' An item without a barcode cannot be added, because the line is added
                         ' through the barcode path.
-                        If String.IsNullOrWhiteSpace(vc) Then
+                        If String.IsNullOrWhiteSpace(itemBarcode) Then
                             MsgBox("Invalid barcode.", MsgBoxStyle.Critical, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
                             Exit Sub
                         End If
                         ' The barcode is written to the textbox before Tran, so the box shows the
                         ' code that was added.
-                        txtbarcode.Text = vc
+                        txtbarcode.Text = itemBarcode
                         txtbarcode.Focus()
-                        Tran(vc, Scan_Mode = ScanMode.Barcode)
+                        Tran(itemBarcode, Scan_Mode = ScanMode.Barcode)
                     End If
                 End If
             End Using
@@ -409,8 +409,8 @@ EXEC dbo.POS_CN_CancelIssuedByBill
             ' The context is built once and then refreshed from the form's state on every payment.
             If _payCtx Is Nothing Then InitPayProcessor()
             RefreshPayCtx()
-            Dim ss = NetBill()
-            ShowCustomerDisplayMessage("Total Bill", Format(ss, Code.Currency_Format).ToString)
+            Dim billTotal = NetBill()
+            ShowCustomerDisplayMessage("Total Bill", Format(billTotal, Code.Currency_Format).ToString)
             BillPaymentProcessor.Pay_Bill(_payCtx, Submit_Mode, CashCollect)
         Catch ex As Exception
             MsgBox("Pay_Bill: " & ex.Message, "Pay_Bill", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)

@@ -437,7 +437,7 @@ Partial Public Class Cash_Main
     End Sub
 
     Sub UpdateRowValues(ByVal tranId As Integer, ByVal fieldName As FeildName)
-        Dim _cou As Integer = tranId
+        Dim rowTranId As Integer = tranId
         ' The previous flag is restored rather than cleared, so calls made from inside
         ' RecalculateTransactionPromotions stay suppressed.
         Dim previousSuppress As Boolean = suppressTransactionValueEvents
@@ -452,7 +452,7 @@ Partial Public Class Cash_Main
             ' The loop runs at most twice. It reloads the grid list once if the row is missing,
             ' then leaves the method silently if it is still not found.
             Do
-                _tran = BindingTranList.FirstOrDefault(Function(b) b.TranId = _cou)
+                _tran = BindingTranList.FirstOrDefault(Function(b) b.TranId = rowTranId)
                 If (_tran Is Nothing) AndAlso Not waitedForBindingList Then
                     waitedForBindingList = True
                     LoadTranListToGrid(False)
@@ -557,7 +557,7 @@ Partial Public Class Cash_Main
             _tran.roundingAmt = Convert.ToDouble(RoundCurrencyAmount(_tran.NetPrice - (((_tran.Qty * _tran.UnitPrice) - _tran.Discount) + _tran.VatAmt)))
 
 
-            RefreshPaintedTransactionGrid(_cou)
+            RefreshPaintedTransactionGrid(rowTranId)
             Update_Total_Info()
 
 

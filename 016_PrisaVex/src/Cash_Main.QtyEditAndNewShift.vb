@@ -150,13 +150,13 @@ Partial Public Class Cash_Main
                             ' Ratio is taken after a return's quantity is negated, so both values
                             ' are negative and the ratio stays positive. Example: old 2, new 5
                             ' gives 2.5, and a package quantity of 4 becomes 10.
-                            Dim unitPriceNetPrice = If(oldQty = 0, 0, newBaseQty / oldQty)
-                            pkg.Qty = Convert.ToDouble(pkg.Qty * unitPriceNetPrice)
-                            pkg.NetPrice = Convert.ToDouble(pkg.NetPrice * unitPriceNetPrice)
+                            Dim qtyRatio = If(oldQty = 0, 0, newBaseQty / oldQty)
+                            pkg.Qty = Convert.ToDouble(pkg.Qty * qtyRatio)
+                            pkg.NetPrice = Convert.ToDouble(pkg.NetPrice * qtyRatio)
 
-                            pkg.Discount = Convert.ToDouble(pkg.Discount * unitPriceNetPrice)
-                            pkg.VatAmt = Convert.ToDouble(pkg.VatAmt * unitPriceNetPrice)
-                            pkg.CommissionAmt = Convert.ToDouble(pkg.CommissionAmt * unitPriceNetPrice)
+                            pkg.Discount = Convert.ToDouble(pkg.Discount * qtyRatio)
+                            pkg.VatAmt = Convert.ToDouble(pkg.VatAmt * qtyRatio)
+                            pkg.CommissionAmt = Convert.ToDouble(pkg.CommissionAmt * qtyRatio)
                         Next
                     End If
 

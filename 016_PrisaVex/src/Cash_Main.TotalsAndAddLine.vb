@@ -203,11 +203,11 @@ Partial Public Class Cash_Main
             End If
 
             Dim loc = Default_Location_Code
-            Dim pricrListCode = mycon.IsNull(SelectedPriceListCode, Default_Price_List_code).ToString()
+            Dim priceListCode = mycon.IsNull(SelectedPriceListCode, Default_Price_List_code).ToString()
             ' A null loc skips the location and price-list check. The price list falls back to
             ' Default_Price_List_code when no list is selected. Each cached row is one item at one
             ' location in one price list.
-            Dim itemMasterInfo = ItemMasterList.Where(Function(o) loc Is Nothing OrElse (o.Locn = loc AndAlso o.PriceCode = pricrListCode))
+            Dim itemMasterInfo = ItemMasterList.Where(Function(o) loc Is Nothing OrElse (o.Locn = loc AndAlso o.PriceCode = priceListCode))
             Dim getItemMasterInfo As List(Of Inventory.ItemMasterModel)
 
             ' In non-specific mode a barcode prefix is enough, so several items can match. In
