@@ -54,7 +54,7 @@ Partial Public Class usr_sales
         End Using
     End Sub
 
-    ' ===== 5) DataGridView1_SelectionChanged (مؤمّن + API حديثة) =====
+    ' ===== DataGridView1_SelectionChanged (مؤمّن + API حديثة) =====
     Private Sub DataGridView1_SelectionChanged(sender As Object, e As EventArgs) Handles DataGridView1.SelectionChanged
         Try
             ' Labels are cleared before the row check, so an empty selection leaves them blank.
