@@ -118,7 +118,7 @@ Partial Public Class usr_sales
             DataGridView1.DataSource = dst_doc
             DataGridView1.DataMember = "items"
             ' Enter is sent only when the grid's current row is the blank new-row placeholder.
-            If CBool(DataGridView1.CurrentRow IsNot Nothing AndAlso DataGridView1.CurrentRow.IsNewRow) Then
+            If DataGridView1.CurrentRow IsNot Nothing AndAlso DataGridView1.CurrentRow.IsNewRow Then
                 SendKeys.Send("{Enter}")
             End If
             ' Totals are recalculated once, after all selected jobs have been added.
@@ -171,7 +171,7 @@ Partial Public Class usr_sales
             dst_data.AcceptChanges()
             DataGridView1.DataSource = dst_doc
             DataGridView1.DataMember = "items"
-            If CBool(DataGridView1.CurrentRow IsNot Nothing AndAlso DataGridView1.CurrentRow.IsNewRow) Then
+            If DataGridView1.CurrentRow IsNot Nothing AndAlso DataGridView1.CurrentRow.IsNewRow Then
                 SendKeys.Send("{Enter}")
             End If
             Update_amt()
