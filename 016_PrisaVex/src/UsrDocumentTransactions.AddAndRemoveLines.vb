@@ -65,8 +65,7 @@ Partial Public Class UsrDocumentTransactions
 
             If newRow < 0 Then Exit Sub
 
-            Dim cell = DataGridView1.Rows(newRow).Cells(col)
-            DataGridView1.CurrentCell = cell
+            DataGridView1.CurrentCell = DataGridView1.Rows(newRow).Cells(col)
             DataGridView1.BeginEdit(True)
 
         Catch ex As Exception
@@ -188,8 +187,7 @@ Partial Public Class UsrDocumentTransactions
             Else
                 ' New lines go through AddNewRow so the id, hooks and document mirroring stay in
                 ' one place.
-                Dim newIdx As Integer = AddNewRow(target)
-                SelectGridRow(newIdx)
+                SelectGridRow(AddNewRow(target))
             End If
 
             RefreshTotal()

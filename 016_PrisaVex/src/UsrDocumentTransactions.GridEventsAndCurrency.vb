@@ -507,8 +507,7 @@ Partial Public Class UsrDocumentTransactions
             ' do not shift tiny amounts into derived columns.
             Dim lineRounding = RoundCurrencyAmount(CDec(row.roundingAmt))
             Dim derivedGross = RoundCurrencyAmount(row.NetPrice - row.VatAmt - lineRounding)
-            Dim derivedUnitPrice = RoundCurrencyAmount((derivedGross + row.Discount) / row.Qty)
-            row.UnitPrice = derivedUnitPrice
+            row.UnitPrice = RoundCurrencyAmount((derivedGross + row.Discount) / row.Qty)
             row.Gross = derivedGross
             ' The rounding amount is rebuilt as whatever is left of net after gross and VAT, so
             ' the three parts always add back to the stored net price.

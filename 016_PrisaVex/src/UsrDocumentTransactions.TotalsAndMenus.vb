@@ -136,8 +136,7 @@ Partial Public Class UsrDocumentTransactions
                 Return
             End If
 
-            Dim items = DocumentMaster.items
-            Dim totals = CalculateZatcaDocumentTotals(items)
+            Dim totals = CalculateZatcaDocumentTotals(DocumentMaster.items)
             ' Adjustments use the line payable amount as their base. Percent-based adjustments are
             ' rebased on it before the summary is taken.
             Dim adjustmentImpact = GetDocumentAdjustmentImpact(totals.PayableAmount)
@@ -162,8 +161,7 @@ Partial Public Class UsrDocumentTransactions
         DocumentAdjustmentService.RefreshPercentBaseAmounts(DocumentMaster.DocumentAdjustments,
                                                             baseAmountLc,
                                                             DocumentMaster.currencyRate)
-        Dim adjustmentSummary = DocumentAdjustmentService.CalculateSummary(DocumentMaster.DocumentAdjustments)
-        Return adjustmentSummary.DocumentTotalImpactLc
+        Return DocumentAdjustmentService.CalculateSummary(DocumentMaster.DocumentAdjustments).DocumentTotalImpactLc
     End Function
 
     Private Sub SetSummaryTotals(totalAmt As Decimal,

@@ -248,8 +248,7 @@ Partial Public Class usr_sales
 
             ' DefaultIfEmpty(0) makes a table whose rows all have a null trn give 1. The result is
             ' max plus one, so if the highest line is deleted its number is handed out again.
-            Dim maxTranID As Integer = usedIDs.DefaultIfEmpty(0).Max()
-            Return maxTranID + 1
+            Return usedIDs.DefaultIfEmpty(0).Max() + 1
         Catch ex As Exception
 
             MsgBox("GenerateTranID: " & ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "GenerateTranID", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)

@@ -94,8 +94,7 @@ Partial Public Class usr_sales
             Dim frm As New frm_bulk_promotion
             frm.lbl_format.Text = "BarCode     Qty      Price     Discount    Comment"
             If frm.ShowDialog <> DialogResult.OK Then Return
-            Dim lines As String() = frm.RichTextBox1.Lines
-            For Each line As String In lines
+            For Each line As String In frm.RichTextBox1.Lines
                 If String.IsNullOrWhiteSpace(line) Then Continue For
                 Dim parts As String() = line.Split(vbTab)
                 Dim barcodeStr As String = If(parts.Length > 0, parts(0).Trim(), "")
@@ -110,8 +109,7 @@ Partial Public Class usr_sales
                 ' Every document line with this barcode takes the values, and a barcode not in the
                 ' document is skipped. A later pasted line for the same barcode overwrites an
                 ' earlier one.
-                Dim rows As DataRow() = dst_doc.Tables(0).Select("barcode='" & barcodeStr & "'")
-                For Each drw As DataRow In rows
+                For Each drw As DataRow In dst_doc.Tables(0).Select("barcode='" & barcodeStr & "'")
                     drw("qty") = qty
                     drw("Price") = price
                     drw("Discount") = disc

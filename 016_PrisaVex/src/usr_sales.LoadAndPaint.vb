@@ -349,8 +349,7 @@ Partial Public Class usr_sales
                 Dim has_barcode As Boolean = False
 
                 If dgv.Columns.Contains("barcode") Then
-                    Dim bcValue = dgv.Rows(e.RowIndex).Cells("barcode").Value
-                    Dim bc As String = Convert.ToString(bcValue)
+                    Dim bc As String = Convert.ToString(dgv.Rows(e.RowIndex).Cells("barcode").Value)
                     has_barcode = Not String.IsNullOrWhiteSpace(bc)
                 End If
 
@@ -402,8 +401,7 @@ Partial Public Class usr_sales
                                 centerFormat.LineAlignment = StringAlignment.Center
                                 e.Graphics.FillRectangle(cellbackground, e.CellBounds)
                                 e.Graphics.DrawRectangle(Pens.Gray, rowBounds)
-                                Dim rowseq As String = CStr(e.RowIndex + 1)
-                                e.Graphics.DrawString(rowseq, e.CellStyle.Font, Brushes.Crimson, e.CellBounds, centerFormat)
+                                e.Graphics.DrawString(CStr(e.RowIndex + 1), e.CellStyle.Font, Brushes.Crimson, e.CellBounds, centerFormat)
                             End Using
                         End Using
                     End Using
