@@ -19,41 +19,41 @@ Partial Public Class UsrDocumentTransactions
                 Return
             End If
 
-            Dim frIstance As frm_item_history = Nothing
+            Dim historyForm As frm_item_history = Nothing
 
             For Each f As Form In Application.OpenForms
                 If TypeOf f Is frm_item_history Then
-                    frIstance = DirectCast(f, frm_item_history)
+                    historyForm = DirectCast(f, frm_item_history)
                     Exit For
                 End If
             Next
 
             ' A window found among OpenForms may already be disposed, so a fresh one is created in
             ' that case.
-            If frIstance Is Nothing OrElse frIstance.IsDisposed Then
-                frIstance = New frm_item_history()
+            If historyForm Is Nothing OrElse historyForm.IsDisposed Then
+                historyForm = New frm_item_history()
 
                 Dim ownerForm As Form = Me.FindForm()
                 If ownerForm IsNot Nothing Then
-                    AddHandler ownerForm.FormClosed, Sub() frIstance = Nothing
+                    AddHandler ownerForm.FormClosed, Sub() historyForm = Nothing
                     ' Showing it owned by the host form keeps it above that form and closes it
                     ' when the host closes.
-                    frIstance.Show(ownerForm)
+                    historyForm.Show(ownerForm)
                 Else
-                    frIstance.Show()
+                    historyForm.Show()
                 End If
             End If
 
             ' Item code and name are set before Load_item_details, which runs last so that it
             ' loads the new item.
-            frIstance.Item_Code = selected.ItemCode
-            frIstance.txt_item_name.Text = GetInsightItemName(selected)
+            historyForm.Item_Code = selected.ItemCode
+            historyForm.txt_item_name.Text = GetInsightItemName(selected)
 
             ' A minimized or hidden existing window is restored and brought forward as well.
-            frIstance.WindowState = FormWindowState.Normal
-            frIstance.BringToFront()
-            frIstance.Activate()
-            frIstance.Load_item_details()
+            historyForm.WindowState = FormWindowState.Normal
+            historyForm.BringToFront()
+            historyForm.Activate()
+            historyForm.Load_item_details()
         Catch ex As Exception
             MsgBox("Open item history failed: " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try

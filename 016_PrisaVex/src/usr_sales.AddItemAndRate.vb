@@ -132,9 +132,9 @@ Partial Public Class usr_sales
             If dst_doc IsNot Nothing Then
                 If dst_doc.Tables.Contains("items") AndAlso dst_doc.Tables("items") IsNot Nothing Then
                     Dim to_be_deleted = dst_doc.Tables("items").Select("barcode IS NULL")
-                    Dim A = dst_doc.Tables("items")
+                    Dim itemsTable = dst_doc.Tables("items")
                     For Each row In to_be_deleted
-                        A.Rows.Remove(row)
+                        itemsTable.Rows.Remove(row)
                     Next
                 End If
             End If
@@ -365,19 +365,19 @@ Partial Public Class usr_sales
             If Me.DesignMode Then Exit Sub
             If DataGridView1.Columns.Count > 0 Then
                 If DataGridView1.Columns.Contains("local_price") Then
-                    Dim A As Double
+                    Dim discountFraction As Double
                     ' Visibility follows the rate field, while prices below use Currency_Rate.
                     If rate = 1 Then
                         DataGridView1.Columns("local_price").Visible = False
                     Else : DataGridView1.Columns("local_price").Visible = True
                     End If
                     For Each row As DataGridViewRow In DataGridView1.Rows
-                        A = 0
+                        discountFraction = 0
                         If mycon.IsNull(row.Cells("Discount").Value, 0) > 0 AndAlso mycon.IsNull(row.Cells("Price").Value, 0) > 0 Then
                             ' The discount is kept as a fraction of the old price and reapplied
                             ' after the price changes. For example, Discount 10 on Price 100 gives
                             ' 0.1, and a new Price of 375 gives Discount 37.5.
-                            A = mycon.IsNull(row.Cells("Discount").Value, 0) / row.Cells("Price").Value
+                            discountFraction = mycon.IsNull(row.Cells("Discount").Value, 0) / row.Cells("Price").Value
 
 
                         End If
@@ -392,7 +392,7 @@ Partial Public Class usr_sales
                         End Select
 
 
-                        row.Cells("Discount").Value = row.Cells("Price").Value * A
+                        row.Cells("Discount").Value = row.Cells("Price").Value * discountFraction
                         Update_Row_QTY(row.Index)
                     Next
                     Update_amt()

@@ -237,12 +237,12 @@ Partial Public Class usr_sales
                     Dim selectedItem = f.SelectedItem
                     If selectedItem Is Nothing Then Exit Sub
 
-                    Dim row = DataGridView1.CurrentCell
+                    Dim cell = DataGridView1.CurrentCell
 
                     ' Only the barcode column takes the chosen item; in the name column the choice
                     ' is not written to the cell.
-                    If row.OwningColumn.Name = "barcode" Then
-                        row.Value = selectedItem.Barcode
+                    If cell.OwningColumn.Name = "barcode" Then
+                        cell.Value = selectedItem.Barcode
                         ctl.Text = selectedItem.Barcode
 
                         ' Commits the chosen barcode and leaves edit mode.
@@ -302,10 +302,10 @@ Partial Public Class usr_sales
                 If con Is Nothing Then Exit Sub
                 ' Two result sets: ds.Tables(0) holds the bill header and ds.Tables(1) holds its
                 ' lines.
-                Dim gg As String =
+                Dim sql As String =
                     "SELECT * FROM Bill_Mast WHERE bill_no = @bill_no; " &
                     "SELECT * FROM Transactions WHERE bill_no = @bill_no;"
-                Using cmd As New SqlCommand(gg, con)
+                Using cmd As New SqlCommand(sql, con)
                     cmd.Parameters.AddWithValue("@bill_no", SqlDbType.VarChar).Value = billNo
                     Using ad As New SqlDataAdapter(cmd)
                         Dim ds As New DataSet
