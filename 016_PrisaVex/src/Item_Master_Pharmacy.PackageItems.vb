@@ -439,13 +439,11 @@ Partial Public Class Item_Master_Pharmacy
             End If
 
             If IsNumeric(e.Value) = False Then
-                Dim new_Value = 0.0
-                e.Value = new_Value
+                e.Value = 0.0
             End If
             If IsNumeric(e.Value) = True Then
                 If e.Value < 0 Then
-                    Dim new_Val As Double = 0.0
-                    e.Value = new_Val
+                    e.Value = 0.0
                 End If
             End If
 
@@ -457,13 +455,11 @@ Partial Public Class Item_Master_Pharmacy
         Select Case e.ColumnIndex
             Case dg_price_list.Columns("buy_price").Index
                 If IsNumeric(e.Value) = False Then
-                    Dim NewValue = 0D
-                    e.Value = NewValue
+                    e.Value = 0D
                 End If
                 If IsNumeric(e.Value) = True Then
                     If e.Value < 0 Then
-                        Dim new_Val = 0D
-                        e.Value = new_Val
+                        e.Value = 0D
                     End If
                 End If
                 e.ParsingApplied = True
@@ -472,15 +468,13 @@ Partial Public Class Item_Master_Pharmacy
 
 
                 If IsNumeric(e.Value) = False Then
-                    Dim NewValue = 1D
-                    e.Value = NewValue
+                    e.Value = 1D
                 End If
                 If IsNumeric(e.Value) = True Then
                     ' A factor of zero or below is forced to 1 because the stock price divides buy
                     ' price by factor.
                     If e.Value <= 0 Then
-                        Dim new_Val = 1D
-                        e.Value = new_Val
+                        e.Value = 1D
                     End If
                 End If
                 e.ParsingApplied = True

@@ -536,10 +536,8 @@ Partial Public Class Item_Master_Pharmacy
         Return Color.FromArgb(c(0), c(1), c(2), c(3))
     End Function
     Public Function Set_Color(ByVal vl As Color) As String
-        Dim st As String
         ' Alpha comes first to match the order Get_color reads back.
-        st = vl.A & "," & vl.R & "," & vl.G & "," & vl.B
-        Return st
+        Return vl.A & "," & vl.R & "," & vl.G & "," & vl.B
     End Function
 
 End Class

@@ -33,13 +33,11 @@ Partial Public Class Item_Master_prod
             ' Non-numeric or negative prices fall back to 0. ParsingApplied tells the grid to keep
             ' this value instead of running its own conversion.
             If Not IsNumeric(e.Value) Then
-                Dim dValue As Double = 0
-                e.Value = dValue
+                e.Value = 0.0
 
             End If
             If IsNumeric(e.Value) AndAlso e.Value < 0 Then
-                Dim dValue As Double = 0
-                e.Value = dValue
+                e.Value = 0.0
             End If
 
             e.ParsingApplied = True
@@ -48,12 +46,10 @@ Partial Public Class Item_Master_prod
         Select Case e.ColumnIndex
             Case dg_price_list.Columns("buy_price").Index
                 If Not IsNumeric(e.Value) Then
-                    Dim decValue As Decimal = 0
-                    e.Value = decValue
+                    e.Value = 0D
                 End If
                 If IsNumeric(e.Value) AndAlso e.Value < 0 Then
-                    Dim decValue As Decimal = 0
-                    e.Value = decValue
+                    e.Value = 0D
                 End If
 
                 e.ParsingApplied = True
@@ -61,12 +57,10 @@ Partial Public Class Item_Master_prod
             ' by zero.
             Case dg_price_list.Columns("Factor").Index
                 If Not IsNumeric(e.Value) Then
-                    Dim decValue As Decimal = 1
-                    e.Value = decValue
+                    e.Value = 1D
                 End If
                 If IsNumeric(e.Value) AndAlso e.Value <= 0 Then
-                    Dim decValue As Decimal = 1
-                    e.Value = decValue
+                    e.Value = 1D
                 End If
 
 
@@ -297,12 +291,10 @@ Partial Public Class Item_Master_prod
             Case dg_package_items.Columns("qty").Index
                 ' Package quantities must be positive; anything else becomes 1.
                 If Not IsNumeric(e.Value) Then
-                    Dim decValue As Decimal = 1
-                    e.Value = decValue
+                    e.Value = 1D
                 End If
                 If IsNumeric(e.Value) AndAlso e.Value <= 0 Then
-                    Dim decValue As Decimal = 1
-                    e.Value = decValue
+                    e.Value = 1D
                 End If
                 e.ParsingApplied = True
         End Select

@@ -103,8 +103,7 @@ Partial Public Class Item_Master_prod
 
     End Function
     Function Set_Color(vl As Color) As String
-        Dim str As String = vl.A & "," & vl.R & "," & vl.G & "," & vl.B
-        Return str
+        Return vl.A & "," & vl.R & "," & vl.G & "," & vl.B
 
     End Function
 
