@@ -208,7 +208,7 @@ ORDER BY m.pos_kitchen_printer_name;", con)
                     INSERT INTO pos_kitchen_printer_items(item_code, pos_kitchen_printer_id) 
                     VALUES (@itemCode, @pid);", con, tx)
                     cmd.Parameters.Add("@itemCode", SqlDbType.NVarChar, 50).Value = itemCode
-                    cmd.Parameters.AddWithValue("@pid", Data.SqlDbType.Int).Value = CInt(pid)
+                    cmd.Parameters.AddWithValue("@pid", Data.SqlDbType.Int).Value = pid
                     cmd.ExecuteNonQuery()
                 End Using
             Next

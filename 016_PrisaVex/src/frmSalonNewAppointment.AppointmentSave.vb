@@ -323,7 +323,7 @@ WHERE doctor_id=@doctor_id
                     cmd.Parameters.Add("@doc_ref", SqlDbType.VarChar, 50).Value = currentDocRef
                 End If
 
-                Dim cnt As Integer = CInt(Convert.ToInt32(cmd.ExecuteScalar()))
+                Dim cnt As Integer = Convert.ToInt32(cmd.ExecuteScalar())
                 Return (cnt > 0)
             End Using
         Catch ex As Exception
