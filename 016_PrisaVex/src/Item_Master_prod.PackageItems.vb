@@ -375,13 +375,13 @@ Partial Public Class Item_Master_prod
                 Dim package_id As Integer = ListBox1.SelectedItem("package_id")
                 Dim dr As DataRow = ListBox1.SelectedItem
 
-                Dim dra As New Items_HelpBarcode(False, "Booking,Package Item,Specific id,ExpiryItem", True)
-                dra.Find_Item_Master = False
-                dra.CheckBox1.Checked = False
-                dra.BringToFront()
-                dra.TXTFIND.Focus()
-                If dra.ShowDialog = DialogResult.OK Then
-                    Dim rows() As DataRow = dra.dst_items.Tables(0).Select("Select='True'")
+                Dim itemHelp As New Items_HelpBarcode(False, "Booking,Package Item,Specific id,ExpiryItem", True)
+                itemHelp.Find_Item_Master = False
+                itemHelp.CheckBox1.Checked = False
+                itemHelp.BringToFront()
+                itemHelp.TXTFIND.Focus()
+                If itemHelp.ShowDialog = DialogResult.OK Then
+                    Dim rows() As DataRow = itemHelp.dst_items.Tables(0).Select("Select='True'")
                     For Each rd As DataRow In rows
                         ' The item being edited is never added as a package item of itself.
                         If rd("code") = txt_item_code.Text Then
@@ -408,7 +408,7 @@ Partial Public Class Item_Master_prod
                     Call load_groups(False)
                     ListBox1.SelectedIndex = pos
                 End If
-                dra.Dispose()
+                itemHelp.Dispose()
 
             End If
         Catch ex As Exception
