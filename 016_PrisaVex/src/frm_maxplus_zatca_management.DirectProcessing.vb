@@ -62,8 +62,8 @@ Partial Public Class frm_maxplus_zatca_management
                     If retryFirst AndAlso item.OutboxId > 0 Then
                         UpdateOperationRow(operationRow, "Resetting", "Running", "Resetting failed/blocked row before direct processing.")
                         ' Copies the id into a local before the worker-thread lambda captures it.
-                        Dim resetLoad = item.OutboxId
-                        Dim resetOk As Boolean = Await Task.Run(Function() _repository.RequestManualRetry(resetLoad, MaxPlusZatcaUiSupport.CurrentUserName()))
+                        Dim outboxId = item.OutboxId
+                        Dim resetOk As Boolean = Await Task.Run(Function() _repository.RequestManualRetry(outboxId, MaxPlusZatcaUiSupport.CurrentUserName()))
                         If Not resetOk Then
                             skipped += 1
                             UpdateOperationRow(operationRow, "Skipped", "Skipped", "Row was not reset because it is no longer retryable.")

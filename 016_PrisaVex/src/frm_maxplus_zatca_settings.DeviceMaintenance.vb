@@ -80,8 +80,8 @@ Partial Public Class frm_maxplus_zatca_settings
 
             If Not result.Success Then
                 ' The error text prefers ErrorMessage, then Message, then a generic text.
-                Dim error1 = If(String.IsNullOrWhiteSpace(result.ErrorMessage), result.Message, result.ErrorMessage)
-                Throw New InvalidOperationException(If(String.IsNullOrWhiteSpace(error1), "Device maintenance failed.", error1))
+                Dim errorMessage = If(String.IsNullOrWhiteSpace(result.ErrorMessage), result.Message, result.ErrorMessage)
+                Throw New InvalidOperationException(If(String.IsNullOrWhiteSpace(errorMessage), "Device maintenance failed.", errorMessage))
             End If
 
             Dim maintenanceEventType = "reset_local"
