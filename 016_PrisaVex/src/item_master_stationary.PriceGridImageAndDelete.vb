@@ -11,7 +11,7 @@ Partial Public Class item_master_stationary
                 ' × 25 / 100 = 2.5, and the price becomes 12.5 after Code.Currency.
                 Precent_value = ((IsNull(dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value, 0) * Replace(IsNull(e.Value, "0"), "%", "") / 100))
                 Precent = CDbl(Code.Currency(Precent_value + IsNull(dg_price_list.Rows(e.RowIndex).Cells("buy_price").Value, 0), False))
-                e.Value = CDbl(Precent)
+                e.Value = Precent
             End If
             ' Text that is not a number, or a negative price, is stored as 0 rather than rejected.
             If Not IsNumeric(e.Value) Then
