@@ -108,14 +108,12 @@ Partial Public Class item_master_stationary
         ' The text must be "A,R,G,B", as Set_Color writes it; for example, "255,0,128,0" is opaque
         ' green. Fewer than four parts, or values outside 0 to 255, throw.
         Dim values() = vl.Split(",")
-        Dim color1 As Color = Color.FromArgb(values(0), values(1), values(2), values(3))
-        Return color1
+        Return Color.FromArgb(values(0), values(1), values(2), values(3))
     End Function
 
     Function Set_Color(vl As Color) As String
         ' This writes the alpha first, in the order Get_color reads it back.
-        Dim color1 As String = vl.A & "," & vl.R & "," & vl.G & "," & vl.B
-        Return color1
+        Return vl.A & "," & vl.R & "," & vl.G & "," & vl.B
     End Function
 
     Private Sub MyListBox1_DrawItem(sender As Object, e As DrawItemEventArgs) Handles ListBox1.DrawItem

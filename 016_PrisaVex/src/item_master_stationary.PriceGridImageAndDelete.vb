@@ -458,8 +458,7 @@ Partial Public Class item_master_stationary
     Private Sub ToolStripButton4_Click(sender As Object, e As EventArgs) Handles ToolStripButton4.Click
         Try
             ' A True result stops the delete before any confirmation is shown.
-            Dim uaa As Boolean = CheckUsed_Accont(txt_item_code.Text, True, True)
-            If uaa = True Then Exit Sub
+            If CheckUsed_Accont(txt_item_code.Text, True, True) = True Then Exit Sub
             If Code.MsgBox("Are You Sure You Want Delete This Record?" _
                         , "", MsgBoxStyle.YesNo, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) = MsgBoxResult.Yes Then
 
