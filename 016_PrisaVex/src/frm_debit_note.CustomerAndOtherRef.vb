@@ -76,9 +76,9 @@ Partial Public Class frm_debit_note
             ' Lookups are skipped until Loaded is set, so filling controls during form load does
             ' not trigger customer checks.
             If Loaded = False Then Exit Sub
-            Dim b As String = txt_cust_code.Text.Trim
-            If b = "" Then Exit Sub
-            If checkcus(b) = False Then
+            Dim customerCode As String = txt_cust_code.Text.Trim
+            If customerCode = "" Then Exit Sub
+            If checkcus(customerCode) = False Then
                 MsgBox("Wrong Customer Number", Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
                 txt_cust_code.Clear()
                 txt_cust_code.Focus()
@@ -86,7 +86,7 @@ Partial Public Class frm_debit_note
                 Exit Sub
             Else
                 txt_cust_name.Text = supp_name
-                Get_Customer_Info(b)
+                Get_Customer_Info(customerCode)
             End If
         Catch ex As Exception
             MsgBox(mymethodname & " " & ex.Message, Nothing, Nothing, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
