@@ -138,7 +138,7 @@ Partial Public Class Parameters
                                 ' A stored value that parses as a date means the day is closed
                                 ' automatically at that time. Anything else, including an empty
                                 ' value, means manual close.
-                                Dim itmrow As Object = DataGridView1.Item("value", DataGridView1.CurrentRow.Index).Value
+                                Dim closeTimeValue As Object = DataGridView1.Item("value", DataGridView1.CurrentRow.Index).Value
 
                                 cmb_values.DropDownStyle = ComboBoxStyle.DropDownList
                                 cmb_values.Items.Clear()
@@ -147,7 +147,7 @@ Partial Public Class Parameters
                                 ' Index 0 is "Auto Close Day End" and index 1 is "Manual Close Day
                                 ' End", so these indexes depend on the order of the two Add calls
                                 ' above.
-                                If IsDate(itmrow) = True Then
+                                If IsDate(closeTimeValue) = True Then
                                     cmb_values.SelectedIndex = 0
 
                                     pnl_close_day.Visible = True
@@ -161,15 +161,15 @@ Partial Public Class Parameters
 
                             Case "inventory_acc_method"
                                 ' An empty value is shown as "Perpetually".
-                                Dim itmd As Object = mycon.IsNull(DataGridView1.Item("value", DataGridView1.CurrentRow.Index).Value, "Perpetually")
+                                Dim inventoryMethod As Object = mycon.IsNull(DataGridView1.Item("value", DataGridView1.CurrentRow.Index).Value, "Perpetually")
                                 cmb_values.DropDownStyle = ComboBoxStyle.DropDownList
                                 'Perpetually or Periodic
                                 cmb_values.Items.Clear()
                                 cmb_values.Items.Add("Perpetually")
                                 cmb_values.Items.Add("Periodic")
-                                cmb_values.Text = itmd
+                                cmb_values.Text = inventoryMethod
                             Case "scan_mode"
-                                Dim itmdf As Object = DataGridView1.Item("value", DataGridView1.CurrentRow.Index).Value
+                                Dim scanMode As Object = DataGridView1.Item("value", DataGridView1.CurrentRow.Index).Value
                                 cmb_values.DropDownStyle = ComboBoxStyle.DropDownList
                                 cmb_values.Items.Clear()
                                 cmb_values.Items.Add("Barcode")
@@ -177,7 +177,7 @@ Partial Public Class Parameters
                                 ' SelectedItem matches by equality against the string entries. A
                                 ' value that is neither "Barcode" nor "Any" leaves nothing
                                 ' selected.
-                                cmb_values.SelectedItem = itmdf
+                                cmb_values.SelectedItem = scanMode
                             Case "default_vat_mode"
                                 Dim ids As Integer
                                 cmb_values.DataSource = Nothing
