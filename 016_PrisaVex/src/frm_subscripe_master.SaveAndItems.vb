@@ -278,7 +278,7 @@ Partial Public Class frm_subscripe_master
     ''' or on an SQL error.
     ''' </summary>
     Function get_item_category(ByVal item_code As String) As String
-        Dim xdoc As String = ""
+        Dim categoryName As String = ""
         Try
             Dim cn As SqlClient.SqlConnection = GetConnection(60)
             Dim cmd_Str As String = "select name from sc_groups where code=(select group_a from sc_mast where code=@item_code);"
@@ -287,15 +287,15 @@ Partial Public Class frm_subscripe_master
             Dim dt As New DataTable
             dt.Load(cmd.ExecuteReader)
             If dt.Rows.Count > 0 Then
-                xdoc = dt.Rows(0)("name")
+                categoryName = dt.Rows(0)("name")
             End If
             dt.Dispose()
             cmd.Dispose()
             cn.Close()
-            Return xdoc
+            Return categoryName
         Catch ex As SqlClient.SqlException
             MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
-            Return xdoc
+            Return categoryName
         End Try
 
     End Function

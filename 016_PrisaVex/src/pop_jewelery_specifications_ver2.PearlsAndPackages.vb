@@ -433,22 +433,22 @@ Partial Public Class pop_jewelery_specifications_ver2
 
     Private Sub ToolStripButton1_Click_1(sender As Object, e As EventArgs) Handles btn_copy.Click
         Dim frm As New frm_jewellery_copy
-        Dim ffr As New frm_copy_jewllery_item_progress
+        Dim progressForm As New frm_copy_jewllery_item_progress
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The bar's maximum is the requested copy count, and it advances before each progress
             ' dialog. For each copy, the product number is set to 0 before Button10_Click runs.
             ' Anything but OK stops the remaining copies.
-            ffr.ProgressBar1.Maximum = frm.NumericUpDown1.Value
+            progressForm.ProgressBar1.Maximum = frm.NumericUpDown1.Value
             For i As Integer = 0 To frm.NumericUpDown1.Value - 1
-                ffr.ProgressBar1.Value += 1
-                If ffr.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                progressForm.ProgressBar1.Value += 1
+                If progressForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     txt_product_no.Text = 0
                     Button10_Click(sender, New EventArgs)
                 Else
                     Exit For
                 End If
             Next
-            ffr.Dispose()
+            progressForm.Dispose()
             frm.Dispose()
             MsgBox("Process Finished", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End If
