@@ -382,7 +382,7 @@ SET amt = (
 WHERE tran_ref = @tran_ref;", con, trn)
 
 					cmd.CommandType = CommandType.Text
-					cmd.CommandTimeout = 0
+					cmd.CommandTimeout = CmdTimeoutSeconds
 
 					cmd.Parameters.Add("@tran_ref", SqlDbType.Int)
 
@@ -400,7 +400,7 @@ WHERE tran_ref = @tran_ref;", con, trn)
 						' with the next reference.
 						Try
 							Using auditCmd As New SqlCommand("", con, trn)
-								auditCmd.CommandTimeout = 0
+								auditCmd.CommandTimeout = CmdTimeoutSeconds
 								SolviLorSecurity.UserTracking.User_Log(
 									auditCmd,
 									SolviLorSecurity.UserTracking.User_Logs.Delete_Account_Double_Entery,
