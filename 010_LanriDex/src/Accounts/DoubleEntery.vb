@@ -24,8 +24,7 @@ Public Class DoubleEntery
     ''' Json.NET writes every public property, so Enteries appears as null when it is not set.
     ''' </summary>
     Public Function ToJson(Optional indented As Boolean = False) As String
-        Dim format__1 As Formatting = If(indented, Formatting.Indented, Formatting.None)
-        Return JsonConvert.SerializeObject(Me, format__1)
+        Return JsonConvert.SerializeObject(Me, If(indented, Formatting.Indented, Formatting.None))
     End Function
 End Class
 End Namespace
