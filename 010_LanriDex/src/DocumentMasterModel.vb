@@ -140,8 +140,7 @@ Public Class DocumentMasterModel
             ' invMonth passes through its setter again, which leaves an already padded value
             ' unchanged.
             Dim jsonOriginal As String = JsonConvert.SerializeObject(Me)
-            Dim cloneDoc As DocumentMasterModel = JsonConvert.DeserializeObject(Of DocumentMasterModel)(jsonOriginal)
-            Return cloneDoc
+            Return JsonConvert.DeserializeObject(Of DocumentMasterModel)(jsonOriginal)
         Catch ex As Exception
             GreenTechEventViewer.GreenTechEvent.Message(
         $"DocumentMasterModel.Clone failed: {ex.Message}",

@@ -114,8 +114,7 @@ Public Class NahraItemsDetailModel
     Public Function ToJson() As String
         ' Public properties are written under their own names, and a property left as Nothing is
         ' written as null.
-        Dim Json As String = JsonConvert.SerializeObject(Me)
-        Return Json
+        Return JsonConvert.SerializeObject(Me)
     End Function
 
     ''' <summary>
