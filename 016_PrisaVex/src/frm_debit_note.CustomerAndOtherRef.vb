@@ -426,14 +426,14 @@ Partial Public Class frm_debit_note
         ' Inputs: Current selected customer in the header.
         ' Database objects: Opens customer master data by showing the customer form.
         If txt_cust_code.Text <> get_system_parameter_value("CASH_CUS") Then
-            Dim myrp As New rp
-            myrp.drq = Me
-            myrp.drp = New Cust
-            myrp.drp.Load_From_Another = True
-            myrp.drp.txt_code.Text = txt_cust_code.Text
-            AddHandler myrp.drp.FormClosed, AddressOf ada
-            AddHandler myrp.drp.Shown, AddressOf myrp.drr
-            myrp.drp.Show()
+            Dim customerEdit As New CustomerEditRequest
+            customerEdit.RequestingForm = Me
+            customerEdit.CustomerForm = New Cust
+            customerEdit.CustomerForm.Load_From_Another = True
+            customerEdit.CustomerForm.txt_code.Text = txt_cust_code.Text
+            AddHandler customerEdit.CustomerForm.FormClosed, AddressOf CustomerForm_FormClosed
+            AddHandler customerEdit.CustomerForm.Shown, AddressOf customerEdit.CustomerForm_Shown
+            customerEdit.CustomerForm.Show()
         Else
             MsgBox("can not edit cash customer information!", MsgBoxStyle.Critical, "Error", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
         End If

@@ -4,7 +4,7 @@ Partial Public Class frm_debit_note
     ''' When the customer form opened by lbl_edit_customer closes, the header reloads the customer
     ''' so edits to the name or balance show.
     ''' </summary>
-    Private Sub ada(sender As Object, e As FormClosedEventArgs)
+    Private Sub CustomerForm_FormClosed(sender As Object, e As FormClosedEventArgs)
         Get_Customer_Info(txt_cust_code.Text, True)
     End Sub
 
