@@ -60,7 +60,7 @@ Public Class ServiceInstallerHelper
         Return ServiceController.GetServices().Any(Function(s) s.ServiceName.Equals(serviceName, StringComparison.OrdinalIgnoreCase))
     End Function
 
-    Public Shared Function UninstallService(serviceName As String, Optional waitSeconds As Integer = 20) As Boolean
+    Public Shared Function UninstallService(serviceName As String, Optional waitSeconds As Integer = ServiceDeleteTimeoutSeconds) As Boolean
         ClearLastError()
 
         Try

@@ -105,7 +105,7 @@ Namespace Forms
             ' SideDocumentTabCloseGlyphMaxSize is smaller), placed at Right - 17 and Top + 5; very
             ' short tabs still get at least 8 pixels.
             Dim size = Math.Min(SideDocumentTabCloseGlyphMaxSize, Math.Max(8, tabBounds.Height - 10))
-            Dim left = tabBounds.Right - 7 - size
+            Dim left = tabBounds.Right - SideDocumentTabClosePadding - size
             Dim top = tabBounds.Top + (tabBounds.Height - size) \ 2
             Return New Rectangle(left, top, size, size)
         End Function
