@@ -1252,8 +1252,7 @@ Module Code
             Using response As HttpWebResponse = CType(Await request.GetResponseAsync(), HttpWebResponse)
                 Using responseStream As Stream = response.GetResponseStream()
                     ' Convert the response stream to an image
-                    Dim img As Image = Image.FromStream(responseStream)
-                    Return img
+                    Return Image.FromStream(responseStream)
                 End Using
             End Using
         Catch ex As Exception
