@@ -13,9 +13,8 @@ Public Class frm_collect_giftcard_from_pos
         Get
 
             If IsNothing(cn_) Then cn_ = GetConnection(60)
-            ' State 1 is ConnectionState.Open, so a closed or broken connection is replaced before
-            ' use.
-            If Not cn_.State = 1 Then
+            ' A closed or broken connection is replaced before use.
+            If Not cn_.State = ConnectionState.Open Then
                 cn_.Dispose()
                 cn_ = GetConnection(60)
             End If

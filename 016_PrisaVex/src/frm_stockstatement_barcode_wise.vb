@@ -203,9 +203,8 @@ Public Class frm_stockstatement_barcode_wise
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Try
-            ' 1 is ReportMode.BarcodeWisw (ItemWise is 0), so Print uses the barcode layout after
-            ' this run.
-            Me.SelectedReportMode = 1
+            ' Print uses the barcode layout after this run.
+            Me.SelectedReportMode = ReportMode.BarcodeWisw
             Selected_Groups = Nothing
             Me.Get_Selected_Nodes(Nothing)
             Dim r0 = "'ST','GRN','PC','SR','LI','SA','CR'"

@@ -14,8 +14,7 @@ Public Class frm_sub_delivery_time
             s = "select * from cust_subscription_delivery_time;"
 
             CMD = New SqlClient.SqlCommand(s, GetConnection(60))
-            ' 1 is CommandType.Text.
-            CMD.CommandType = 1
+            CMD.CommandType = CommandType.Text
 
             dt1.Load(CMD.ExecuteReader)
             DataGridView1.DataSource = dt1
@@ -71,7 +70,7 @@ Public Class frm_sub_delivery_time
             st = st & " end "
 
             Dim cmd = New SqlClient.SqlCommand(st, GetConnection(60))
-            cmd.CommandType = 1
+            cmd.CommandType = CommandType.Text
 
             cmd.Parameters.AddWithValue("@id", IsNull(txt_code.Text, 0))
             cmd.Parameters.AddWithValue("@name", txt_name.Text)
@@ -97,7 +96,7 @@ Public Class frm_sub_delivery_time
                 st = "delete from cust_subscription_delivery_time where id=@id;"
 
                 Dim cmd = New SqlClient.SqlCommand(st, GetConnection(60))
-                cmd.CommandType = 1
+                cmd.CommandType = CommandType.Text
                 ' The row deleted is the one whose code is in the box, not necessarily the row
                 ' highlighted in the grid.
                 cmd.Parameters.AddWithValue("@id", IsNull(txt_code.Text, 0))

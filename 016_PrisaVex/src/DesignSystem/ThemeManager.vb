@@ -142,9 +142,7 @@ Public NotInheritable Class ThemeManager
         Dim p = GetPalette(theme)
         panel.BackColor = p.Surface
         panel.ForeColor = p.Text
-        ' Literal 12, the same value as LayoutTokens.PanelPadding. Changing that constant does not
-        ' change this.
-        panel.Padding = New Padding(12)
+        panel.Padding = New Padding(LayoutTokens.PanelPadding)
     End Sub
 
     Public Shared Function BuildSimpleHtmlDocument(title As String, bodyText As String) As String
