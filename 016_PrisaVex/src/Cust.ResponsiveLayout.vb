@@ -446,7 +446,7 @@ Partial Class Cust
         card.CardBackColor = Color.White
         card.Padding = New Padding(8)
         card.Title = title
-        card.TitleForeColor = Color.FromArgb(VAT_MAX_LEN, 23, 42)
+        card.TitleForeColor = Color.FromArgb(15, 23, 42)
         card.BodyPanel.BackColor = Color.White
         card.BodyPanel.Padding = New Padding(0)
     End Sub

@@ -456,11 +456,9 @@ Public Class SchedualBillSummaryCardList
         Dim availableWidth As Integer = GetAvailableCardWidth()
         ' The empty panel is at least 280 px wide.
         Dim emptyBounds As New Rectangle(OuterPadding, 28, Math.Max(280, availableWidth), EmptyStateHeight)
-        Dim iconBounds As New Rectangle(emptyBounds.X + 22, emptyBounds.Y + StatusTileHeight, 44, 44)
-        ' The empty state reuses shared layout constants as offsets and widths. Changing
-        ' StatusTileHeight, ScrollStep or CardSpacing also moves this panel.
-        Dim titleBounds As New Rectangle(iconBounds.Right + 16, emptyBounds.Y + StatusTileHeight, emptyBounds.Width - iconBounds.Width - ScrollStep, StatusTileHeight)
-        Dim bodyBounds As New Rectangle(iconBounds.Right + 16, emptyBounds.Y + 52, emptyBounds.Width - iconBounds.Width - ScrollStep, 38)
+        Dim iconBounds As New Rectangle(emptyBounds.X + 22, emptyBounds.Y + 24, 44, 44)
+        Dim titleBounds As New Rectangle(iconBounds.Right + 16, emptyBounds.Y + 24, emptyBounds.Width - iconBounds.Width - 56, 24)
+        Dim bodyBounds As New Rectangle(iconBounds.Right + 16, emptyBounds.Y + 52, emptyBounds.Width - iconBounds.Width - 56, 38)
 
         Using path As GraphicsPath = CreateRoundRect(emptyBounds, 18)
             Using brush As New SolidBrush(Color.White)
@@ -471,7 +469,7 @@ Public Class SchedualBillSummaryCardList
             End Using
         End Using
 
-        Using iconPath As GraphicsPath = CreateRoundRect(iconBounds, CardSpacing)
+        Using iconPath As GraphicsPath = CreateRoundRect(iconBounds, 14)
             Using iconBrush As New SolidBrush(Color.FromArgb(232, 241, 251))
                 g.FillPath(iconBrush, iconPath)
             End Using
@@ -483,7 +481,7 @@ Public Class SchedualBillSummaryCardList
             iconPen.EndCap = LineCap.Round
             g.DrawRectangle(iconPen, iconBounds.X + 12, iconBounds.Y + 11, 20, 16)
             g.DrawLine(iconPen, iconBounds.X + 16, iconBounds.Y + 16, iconBounds.X + 28, iconBounds.Y + 16)
-            g.DrawLine(iconPen, iconBounds.X + 16, iconBounds.Y + 21, iconBounds.X + StatusTileHeight, iconBounds.Y + 21)
+            g.DrawLine(iconPen, iconBounds.X + 16, iconBounds.Y + 21, iconBounds.X + 24, iconBounds.Y + 21)
             g.DrawLine(iconPen, iconBounds.X + 18, iconBounds.Y + 29, iconBounds.X + 26, iconBounds.Y + 29)
         End Using
 
@@ -667,7 +665,7 @@ Public Class SchedualBillSummaryCardList
             End Using
         End Using
 
-        Dim iconBounds As New Rectangle(bounds.X + 10, bounds.Y + (bounds.Height - CardSpacing) \ 2, CardSpacing, CardSpacing)
+        Dim iconBounds As New Rectangle(bounds.X + 10, bounds.Y + (bounds.Height - 14) \ 2, 14, 14)
         Dim textBounds As New Rectangle(iconBounds.Right + 6, bounds.Y, bounds.Width - (iconBounds.Right - bounds.X) - 12, bounds.Height)
         DrawButtonGlyph(g, iconBounds, glyph, effectiveForeColor)
         DrawTextBlock(g, text, textFont, textBounds, effectiveForeColor, DefaultTextFlags)
@@ -847,7 +845,7 @@ Public Class SchedualBillSummaryCardList
         Dim actionContentWidth As Integer = actionColumnRect.Width - 20
         ' The amount panel is 42 px tall, at 8 to 50. The three 30 px buttons with 8 px gaps then
         ' run from 60 to 166 below the content top.
-        Dim amountBounds As New Rectangle(actionContentX, actionColumnRect.Y + 8, actionContentWidth, ScrollBarThumbMinHeight)
+        Dim amountBounds As New Rectangle(actionContentX, actionColumnRect.Y + 8, actionContentWidth, 42)
         Dim actionsTop As Integer = amountBounds.Bottom + 10
 
         layout.LeftColumnRect = leftColumnRect
@@ -962,7 +960,7 @@ Public Class SchedualBillSummaryCardList
             Return 0
         End If
 
-        Return StatusTileHeight
+        Return ScrollBarWidth + ScrollBarGap
     End Function
 
     Private Function GetContentViewportRect() As Rectangle

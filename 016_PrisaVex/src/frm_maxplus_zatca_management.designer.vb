@@ -632,7 +632,7 @@ Partial Class frm_maxplus_zatca_management
         '
         Me.tsRefresh.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.tsRefresh.Name = "tsRefresh"
-        Me.tsRefresh.Size = New System.Drawing.Size(DirectSubmitHardLimit, 25)
+        Me.tsRefresh.Size = New System.Drawing.Size(50, 25)
         Me.tsRefresh.Text = "Refresh"
         '
         'tsCancelAutoSubmit

@@ -1167,7 +1167,7 @@ Partial Class frm_maxplus_zatca_settings
         Me.nudTimeout.Increment = New Decimal(New Integer() {1, 0, 0, 0})
         Me.nudTimeout.Location = New System.Drawing.Point(743, 3)
         Me.nudTimeout.Margin = New System.Windows.Forms.Padding(3)
-        Me.nudTimeout.Maximum = New Decimal(New Integer() {SaveAndRegisterTimeoutSeconds, 0, 0, 0})
+        Me.nudTimeout.Maximum = New Decimal(New Integer() {300, 0, 0, 0})
         Me.nudTimeout.Minimum = New Decimal(New Integer() {5, 0, 0, 0})
         Me.nudTimeout.Name = "nudTimeout"
         Me.nudTimeout.ShowCaption = True
@@ -1207,7 +1207,7 @@ Partial Class frm_maxplus_zatca_settings
         Me.nudRetryDelay.ShowCaption = True
         Me.nudRetryDelay.Size = New System.Drawing.Size(364, 52)
         Me.nudRetryDelay.TabIndex = 4
-        Me.nudRetryDelay.Value = New Decimal(New Integer() {SaveAndRegisterTimeoutSeconds, 0, 0, 0})
+        Me.nudRetryDelay.Value = New Decimal(New Integer() {300, 0, 0, 0})
         '
         'lblProcessingHint
         '

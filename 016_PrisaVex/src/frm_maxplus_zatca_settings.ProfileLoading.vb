@@ -241,12 +241,12 @@ Partial Public Class frm_maxplus_zatca_settings
             chkAuto.Checked = profile.AutoProcessingEnabled
             chkAllowHttp.Checked = profile.AllowDeveloperHttp
             ' A zero or negative stored value is replaced by the editor default: poll 60 s, batch
-            ' 25, timeout 30 s. The retry delay falls back to SaveAndRegisterTimeoutSeconds.
+            ' 25, retry delay 300 s, timeout 30 s.
             SetNumericValue(nudPoll, If(profile.PollIntervalSeconds <= 0, 60, profile.PollIntervalSeconds))
             SetNumericValue(nudBatch, If(profile.BatchSize <= 0, 25, profile.BatchSize))
             ' The retry count has no fallback, so a stored 0 stays 0.
             SetNumericValue(nudRetryCount, profile.MaxRetryCount)
-            SetNumericValue(nudRetryDelay, If(profile.RetryDelaySeconds <= 0, SaveAndRegisterTimeoutSeconds, profile.RetryDelaySeconds))
+            SetNumericValue(nudRetryDelay, If(profile.RetryDelaySeconds <= 0, 300, profile.RetryDelaySeconds))
             SetNumericValue(nudTimeout, If(profile.RequestTimeoutSeconds <= 0, 30, profile.RequestTimeoutSeconds))
             SetArtifactPathForEditor(profile.ArtifactPath)
             UpdateStatusBadges()

@@ -49,8 +49,7 @@ Partial Public Class frm_maxplus_zatca_settings
         SetNumericValue(nudPoll, 60)
         SetNumericValue(nudBatch, 25)
         SetNumericValue(nudRetryCount, 5)
-        ' The retry delay default comes from SaveAndRegisterTimeoutSeconds rather than a literal.
-        SetNumericValue(nudRetryDelay, SaveAndRegisterTimeoutSeconds)
+        SetNumericValue(nudRetryDelay, 300)
         SetNumericValue(nudTimeout, 30)
         SetArtifactPathForEditor("")
         UpdateStatusBadges()

@@ -387,9 +387,7 @@ Public Class ucTableLayout
                         g.FillRectangle(b, r)
                     End Using
 
-                    ' The alpha comes from HANDLE_SIZE (10 of 255), so changing the handle size
-                    ' also changes this border's opacity.
-                    Using p As New Pen(Color.FromArgb(HANDLE_SIZE, col), 1.5F)
+                    Using p As New Pen(Color.FromArgb(10, col), 1.5F)
                         g.DrawRectangle(p, r)
                     End Using
                 End If
@@ -497,9 +495,7 @@ Public Class ucTableLayout
                 Using pen As New Pen(col, 3.0F)
                     pen.LineJoin = Drawing2D.LineJoin.Round
                     Using path = New Drawing2D.GraphicsPath()
-                        ' The corner arcs also use HANDLE_SIZE, so the handle size and the glow
-                        ' rounding change together.
-                        Dim d As Integer = HANDLE_SIZE ' arc diameter
+                        Dim d As Integer = 10 ' arc diameter
                         path.AddArc(gr.X, gr.Y, d, d, 180, 90) ' top-left
                         path.AddArc(gr.Right - d, gr.Y, d, d, 270, 90) ' top-right
                         path.AddArc(gr.Right - d, gr.Bottom - d, d, d, 0, 90) ' bottom-right

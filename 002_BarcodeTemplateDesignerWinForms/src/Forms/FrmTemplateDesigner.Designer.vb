@@ -536,7 +536,7 @@ Partial Class FrmTemplateDesigner
         Me.quickPanel.Controls.Add(Me._nudQuickFontSize, 1, 9)
         Me.quickPanel.Controls.Add(Me.lblQuickAlign, 0, 10)
         Me.quickPanel.Controls.Add(Me._cmbQuickAlign, 1, 10)
-        Me.quickPanel.Controls.Add(Me._chkQuickBold, 1, SideDocumentTabCloseGlyphMaxSize)
+        Me.quickPanel.Controls.Add(Me._chkQuickBold, 1, 11)
         Me.quickPanel.Controls.Add(Me._chkQuickItalic, 1, 12)
         Me.quickPanel.Controls.Add(Me._chkQuickUnderline, 1, 13)
         Me.quickPanel.Controls.Add(Me._chkQuickRightToLeft, 1, 14)
@@ -718,7 +718,7 @@ Partial Class FrmTemplateDesigner
         Me._nudQuickWidth.Maximum = New Decimal(New Integer() {10000, 0, 0, 0})
         Me._nudQuickWidth.Name = "_nudQuickWidth"
         Me._nudQuickWidth.Size = New System.Drawing.Size(260, 20)
-        Me._nudQuickWidth.TabIndex = SideDocumentTabCloseGlyphMaxSize
+        Me._nudQuickWidth.TabIndex = 11
         '
         'lblQuickHeight
         '

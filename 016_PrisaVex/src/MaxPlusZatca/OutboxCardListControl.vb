@@ -11,12 +11,6 @@ Namespace MaxPlusZatca
 Public Class OutboxCardListControl
     Inherits UserControl
 
-    ''' <summary>
-    ''' Several of these constants also serve as plain pixel offsets elsewhere. CardMargin is a text
-    ''' inset, CardCornerRadius is the top offset of grid buttons and pager text, GridHeaderHeight
-    ''' and TopAreaHeight are minimum button widths, and PagerButtonHeight is a width trim and
-    ''' ellipsis step. Changing one moves more than its name suggests.
-    ''' </summary>
     Private Const CardHeight As Integer = 212
     Private Const CardMargin As Integer = 10
     Private Const ScrollBarWidth As Integer = 20
@@ -540,7 +534,7 @@ Public Class OutboxCardListControl
 
         If _items.Count = 0 Then
             Dim msg As String = "No items match current filters."
-            TextRenderer.DrawText(g, msg, New Font("Segoe UI", 10F, FontStyle.Italic), New Rectangle(ScrollBarWidth, ScrollBarWidth, viewport.Width - ScrollBarWidth, PagerButtonHeight), Color.DimGray, TextFormatFlags.Default)
+            TextRenderer.DrawText(g, msg, New Font("Segoe UI", 10F, FontStyle.Italic), New Rectangle(20, 20, viewport.Width - 20, 24), Color.DimGray, TextFormatFlags.Default)
             Return
         End If
 
@@ -583,7 +577,7 @@ Public Class OutboxCardListControl
 
         If _items.Count = 0 Then
             Me.DrawGridHeader(g, viewport.Width)
-            Dim emptyRect As New Rectangle(ScrollBarWidth, 62, viewport.Width - 40, viewport.Height - GridHeaderHeight - 40)
+            Dim emptyRect As New Rectangle(20, 62, viewport.Width - 40, viewport.Height - GridHeaderHeight - 40)
             TextRenderer.DrawText(g, "No items match current filters.", New Font("Segoe UI", 10F, FontStyle.Italic), emptyRect, Color.DimGray, TextFormatFlags.Default)
 
             If hasPager Then
@@ -728,16 +722,16 @@ Public Class OutboxCardListControl
                     ' The second pass uses 42-pixel buttons and stretches Upload over the
                     ' remainder, with a minimum of 46.
                     Dim baseButtonWidth As Integer = Math.Max(44, (actionWidth - buttonGap * 2) \ 3)
-                    Dim btnY As Integer = rowRect.Top + CardCornerRadius
+                    Dim btnY As Integer = rowRect.Top + 14
                     Dim firstX As Integer = kv.Value.Left + CardMargin
                     Dim detailsRect As New Rectangle(firstX, btnY, baseButtonWidth, ButtonHeight)
                     Dim retryRect As New Rectangle(detailsRect.Right + buttonGap, btnY, baseButtonWidth, ButtonHeight)
                     Dim enqueueRect As New Rectangle(retryRect.Right + buttonGap, btnY, baseButtonWidth, ButtonHeight)
                     If enqueueRect.Right > kv.Value.Right Then
-                        baseButtonWidth = Math.Max(GridHeaderHeight, (actionWidth - buttonGap * 2) \ 3)
+                        baseButtonWidth = Math.Max(42, (actionWidth - buttonGap * 2) \ 3)
                         detailsRect = New Rectangle(firstX, btnY, baseButtonWidth, ButtonHeight)
                         retryRect = New Rectangle(detailsRect.Right + buttonGap, btnY, baseButtonWidth, ButtonHeight)
-                        enqueueRect = New Rectangle(retryRect.Right + buttonGap, btnY, Math.Max(TopAreaHeight, kv.Value.Right - retryRect.Right - buttonGap - CardMargin), ButtonHeight)
+                        enqueueRect = New Rectangle(retryRect.Right + buttonGap, btnY, Math.Max(46, kv.Value.Right - retryRect.Right - buttonGap - CardMargin), ButtonHeight)
                     End If
 
                     rowLayout.DetailsRect = detailsRect
@@ -767,7 +761,7 @@ Public Class OutboxCardListControl
     Private Sub DrawGridStatusBadge(g As Graphics, badgeRect As Rectangle, statusText As String)
         Dim fill As Color = StatusPalette(statusText)
         Dim textColor As Color = StatusTextPalette(statusText)
-        Using path As GraphicsPath = RoundedRect(badgeRect, CardMargin)
+        Using path As GraphicsPath = RoundedRect(badgeRect, 10)
             Using badgeBrush As New SolidBrush(fill)
                 g.FillPath(badgeBrush, path)
             End Using
@@ -828,7 +822,7 @@ Public Class OutboxCardListControl
         End Using
 
         Dim pageText As String = "Page " & _currentPage.ToString(CultureInfo.InvariantCulture) & " of " & TotalPages.ToString(CultureInfo.InvariantCulture) & "  (" & TotalRows.ToString(CultureInfo.InvariantCulture) & " total)"
-        TextRenderer.DrawText(g, pageText, New Font("Segoe UI", 10.0F, FontStyle.Regular), New Rectangle(pagerRect.Left + CardCornerRadius, pagerRect.Top + CardCornerRadius, 300, BadgeHeight), Color.FromArgb(53, 68, 86), TextFormatFlags.Default)
+        TextRenderer.DrawText(g, pageText, New Font("Segoe UI", 10.0F, FontStyle.Regular), New Rectangle(pagerRect.Left + 14, pagerRect.Top + 14, 300, BadgeHeight), Color.FromArgb(53, 68, 86), TextFormatFlags.Default)
 
         Dim prevX As Integer = pagerRect.Right - 420
         Dim pagerY As Integer = pagerRect.Top + (pagerRect.Height - PagerButtonHeight) \ 2
@@ -853,7 +847,7 @@ Public Class OutboxCardListControl
                 DrawPagerButton(g, New Rectangle(pageX, pagerY, PagerButtonWidth, PagerButtonHeight), "1", True, "page", "1")
                 pageX += 40
                 DrawPagerEllipsis(g, pageX, pagerY)
-                pageX += PagerButtonHeight
+                pageX += 24
             End If
 
             For p As Integer = start To finish
@@ -863,7 +857,7 @@ Public Class OutboxCardListControl
 
             If finish < total Then
                 DrawPagerEllipsis(g, pageX, pagerY)
-                pageX += PagerButtonHeight
+                pageX += 24
                 DrawPagerButton(g, New Rectangle(pageX, pagerY, PagerButtonWidth, PagerButtonHeight), total.ToString(CultureInfo.InvariantCulture), True, "page", total.ToString(CultureInfo.InvariantCulture), False)
                 pageX += 40
             End If
@@ -972,7 +966,7 @@ Public Class OutboxCardListControl
             Dim rowsBottom As Integer = Height - pagerHandleHeight
 
             ' This pager geometry must match DrawGridPager step for step. Both use prev at Right -
-            ' 420, a 40-pixel step per button, and 24 pixels (PagerButtonHeight) per ellipsis. If
+            ' 420, a 40-pixel step per button, and 24 pixels per ellipsis. If
             ' one side changes alone, clicks land on the wrong page.
             If hasPager AndAlso point.Y >= rowsBottom Then
                 Dim pagerTop As Integer = rowsBottom
@@ -1010,7 +1004,7 @@ Public Class OutboxCardListControl
                         End If
 
                         prevX += 40
-                        prevX += PagerButtonHeight
+                        prevX += 24
                     End If
 
                     Dim p As Integer
@@ -1026,7 +1020,7 @@ Public Class OutboxCardListControl
                     Next
 
                     If finish < total Then
-                        prevX += PagerButtonHeight
+                        prevX += 24
                         Dim lastPageRect As New Rectangle(prevX, pagerY, PagerButtonWidth, PagerButtonHeight)
                         If lastPageRect.Contains(point) Then
                             Return New HitTestResult(-1, "page", total.ToString(CultureInfo.InvariantCulture))
@@ -1164,11 +1158,11 @@ Public Class OutboxCardListControl
         Dim badgeRect As New Rectangle(cardBounds.Left + CardMargin, cardBounds.Top + CardMargin, CInt(Math.Max(76, Math.Min(180, g.MeasureString(statusText, New Font("Segoe UI", 8.5F, FontStyle.Bold)).Width + 20))), BadgeHeight)
         DrawBadge(g, badgeRect, statusText, statusFill, statusText_Color)
 
-        Dim dotRect As New Rectangle(cardBounds.Right - ButtonHeight, cardBounds.Top + 12, 18, 18)
+        Dim dotRect As New Rectangle(cardBounds.Right - 28, cardBounds.Top + 12, 18, 18)
         cardData.SelectRect = dotRect
         DrawSelectionDot(g, dotRect, isSelected, isHover)
 
-        cardData.BodyRect = New Rectangle(cardBounds.Left + 12, cardBounds.Top + 38, cardBounds.Width - PagerButtonHeight, cardBounds.Height - 64)
+        cardData.BodyRect = New Rectangle(cardBounds.Left + 12, cardBounds.Top + 38, cardBounds.Width - 24, cardBounds.Height - 64)
         DrawMainText(g, item, cardData.BodyRect)
 
         Dim buttonRowY As Integer = cardBounds.Bottom - 44
@@ -1224,7 +1218,7 @@ Public Class OutboxCardListControl
     End Sub
 
     Private Sub DrawBadge(g As Graphics, rect As Rectangle, caption As String, fill As Color, textColor As Color)
-        Using path As GraphicsPath = RoundedRect(rect, CardMargin)
+        Using path As GraphicsPath = RoundedRect(rect, 10)
             Using badgeBrush As New SolidBrush(fill)
                 g.FillPath(badgeBrush, path)
             End Using
@@ -1276,7 +1270,7 @@ Public Class OutboxCardListControl
 
         Dim metaY As Integer = y + 6
         ' The last error text wraps and gets at least 42 pixels of height.
-        Dim metaRect As New Rectangle(x, metaY, textWidth, Math.Max(GridHeaderHeight, textBounds.Bottom - metaY - 4))
+        Dim metaRect As New Rectangle(x, metaY, textWidth, Math.Max(42, textBounds.Bottom - metaY - 4))
         TextRenderer.DrawText(g, meta, meta2, metaRect, Color.FromArgb(123, 34, 42), TextFormatFlags.EndEllipsis Or TextFormatFlags.WordBreak)
         hdr.Dispose()
         meta1.Dispose()
@@ -1359,7 +1353,7 @@ Public Class OutboxCardListControl
             _vScroll.Maximum = Math.Max(0, contentHeight + 2)
             _vScroll.LargeChange = Math.Max(1, Height - footerOffset - CardMargin)
             ' One wheel step is 85% of a row, 48 pixels.
-            _vScroll.SmallChange = Math.Max(PagerButtonHeight, CInt(GridRowHeight * 0.85))
+            _vScroll.SmallChange = Math.Max(24, CInt(GridRowHeight * 0.85))
         End If
 
         _vScroll.Visible = needsScroll
