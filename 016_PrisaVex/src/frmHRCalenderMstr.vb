@@ -179,8 +179,7 @@ Public Class frmHRCalenderMstr
         If trn > 0 Then
             Try
                 r = MsgBox("Are You Sure You Want Delete This Record?", "Delete", MessageBoxButtons.YesNo, MsgBoxStyle.Exclamation)
-                ' 6 is the value of DialogResult.Yes.
-                If r = 6 Then
+                If r = DialogResult.Yes Then
                     connect()
                     Dim sSql As String
                     sSql = "HR_Calender_Delete"

@@ -19,7 +19,7 @@ Public Class frm_Jewellery_summary_report
         Dim cn = Code.GetConnection(60)
         Dim dst As New DataSet
         Try
-            If cn.State = 0 Then
+            If cn.State = ConnectionState.Closed Then
                 cn.Open()
             End If
             Dim str As New StringBuilder
