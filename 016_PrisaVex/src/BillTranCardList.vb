@@ -346,13 +346,11 @@ Public Class BillTranCardList
                 _vScrollBar.Visible = False
                 _scrollOffset = 0
                 Dim message As String = "No transactions to display"
-                ' MinRowHeight (40) doubles as the total horizontal and vertical inset, leaving 20
-                ' pixels on each side after the 20-pixel left and top offsets.
                 Dim emptyRect As Rectangle = New Rectangle(
                     _cardPadding + 20,
                     HeaderHeight + _cardPadding + 20,
-                    rcClient.Width - (_cardPadding * 2) - MinRowHeight,
-                    rcClient.Height - HeaderHeight - (_cardPadding * 2) - MinRowHeight)
+                    rcClient.Width - (_cardPadding * 2) - 40,
+                    rcClient.Height - HeaderHeight - (_cardPadding * 2) - 40)
 
                 Using backBrush = New SolidBrush(Color.White)
                     RoundedGraphics.FillRoundedRectangle(g, backBrush, emptyRect, 12)

@@ -52,7 +52,7 @@ Public Class ItemCardListControl
         _vScroll.Dock = DockStyle.Right
         _vScroll.Width = ScrollBarWidth
         _vScroll.LargeChange = CardHeight
-        _vScroll.SmallChange = Math.Max(ScrollBarWidth, CardHeight \ 2)
+        _vScroll.SmallChange = Math.Max(48, CardHeight \ 2)
         AddHandler _vScroll.Scroll, AddressOf HandleScroll
         AddHandler MouseWheel, AddressOf HandleMouseWheel
         Controls.Add(_vScroll)
@@ -85,7 +85,7 @@ Public Class ItemCardListControl
         _vScroll.Visible = True
         _vScroll.Minimum = 0
         _vScroll.LargeChange = Math.Max(CardHeight, Height)
-        _vScroll.SmallChange = Math.Max(ScrollBarWidth, CardHeight \ 2)
+        _vScroll.SmallChange = Math.Max(48, CardHeight \ 2)
         _vScroll.Maximum = Math.Max(0, totalHeight - 1)
         ' Re-clamps the current offset after a resize or a reload that shortened the content.
         SetScrollOffset(_scrollOffset)
@@ -206,7 +206,7 @@ Public Class ItemCardListControl
         ' In Arabic the text starts at the left and stops short of the badge lane on the right. In
         ' English it is shifted right by BadgeLaneWidth + 8 to clear the badge. Its width never
         ' drops below 80.
-        Dim contentRect As New Rectangle(r.X + 16, r.Y + OuterPadding, r.Width - BadgeSize, r.Height - 28)
+        Dim contentRect As New Rectangle(r.X + 16, r.Y + OuterPadding, r.Width - 32, r.Height - 28)
         Dim textRect As Rectangle
         If isArabic Then
             textRect = New Rectangle(contentRect.X, contentRect.Y, Math.Max(80, contentRect.Width - BadgeLaneWidth - 8), contentRect.Height)

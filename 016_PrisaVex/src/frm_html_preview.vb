@@ -482,7 +482,7 @@ Public Class frm_html_preview
     Private Sub ReportProgress(p As Integer)
         If Me.IsDisposed OrElse ProgressBar1 Is Nothing Then Return
         ' The value is clamped to 0–100 to match the bar's 0–100 range.
-        Dim v As Integer = System.Math.Max(0, System.Math.Min(BrowserZoomActualPercent, p))
+        Dim v As Integer = System.Math.Max(0, System.Math.Min(100, p))
         ' Progress and status may be reported from a non-UI thread. BeginInvoke marshals the
         ' update without blocking the caller.
         If Me.InvokeRequired Then

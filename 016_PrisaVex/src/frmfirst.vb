@@ -794,8 +794,8 @@ Public Class frmfirst
             workspaceBounds = New Rectangle(
                 240,
                 ToolStrip1.Height + 16,
-                Math.Max(0, Me.ClientSize.Width - CompactShellRailWidth - DetailMenuIconSize),
-                Math.Max(0, Me.ClientSize.Height - ToolStrip1.Height - Panel4.Height - DetailMenuIconSize)
+                Math.Max(0, Me.ClientSize.Width - CompactShellRailWidth - 32),
+                Math.Max(0, Me.ClientSize.Height - ToolStrip1.Height - Panel4.Height - 32)
             )
         End If
 
