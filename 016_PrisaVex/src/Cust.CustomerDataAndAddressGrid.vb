@@ -201,9 +201,9 @@ FROM cust_address_master  WHERE cust_code = @code AND address_code is not null;"
         dt.Columns.Add("id", GetType(Integer))
         dt.Columns.Add("display", GetType(String))
         Dim newRow As DataRow = dt.NewRow()
-        ' -1 is the sentinel for a new address. GetAddressRowById and the delete button treat any
-        ' id of 0 or less as unsaved.
-        newRow("id") = -1
+        ' AddNewAddressId is the sentinel for a new address. GetAddressRowById and the delete
+        ' button treat any id of 0 or less as unsaved.
+        newRow("id") = AddNewAddressId
         newRow("display") = "-- Add New --"
         dt.Rows.Add(newRow)
         For Each row As DataRow In addrSrc.Rows
@@ -222,7 +222,7 @@ FROM cust_address_master  WHERE cust_code = @code AND address_code is not null;"
             .DisplayMember = "display"
             .ValueMember = "id"
             .DataSource = dt
-            .SelectedValue = -1
+            .SelectedValue = AddNewAddressId
         End With
         _bindingAddr = False
         ' Setting the index after the guard is lifted raises SelectedIndexChanged, so the last
@@ -254,7 +254,7 @@ FROM cust_address_master  WHERE cust_code = @code AND address_code is not null;"
     Private Sub cmbAddress_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbAddress.SelectedIndexChanged
         If _bindingAddr Then Return
         Dim id As Integer = GetSelectedAddressId()
-        If id = -1 Then
+        If id = AddNewAddressId Then
             ClearAddressFields()
             SetDefaultAddressCountry()
             UpdateAddressDeleteState()

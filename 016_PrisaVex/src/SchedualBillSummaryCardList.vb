@@ -862,14 +862,14 @@ Public Class SchedualBillSummaryCardList
         layout.OwnerRect = ownerBounds
         layout.NoteRect = noteBounds
         layout.OrderRect = orderBounds
-        layout.ReceiveRect = New Rectangle(orderBounds.X, layout.OrderRect.Bottom + 2, orderBounds.Width, StatusTileHeight)
-        layout.KitchenRect = New Rectangle(orderBounds.X, layout.ReceiveRect.Bottom + 2, orderBounds.Width, StatusTileHeight)
-        layout.PrintedRect = New Rectangle(orderBounds.X, layout.KitchenRect.Bottom + 2, orderBounds.Width, StatusTileHeight)
-        layout.ReadyRect = New Rectangle(orderBounds.X, layout.PrintedRect.Bottom + 2, orderBounds.Width, StatusTileHeight)
-        layout.DeliveredRect = New Rectangle(orderBounds.X, layout.ReadyRect.Bottom + 2, orderBounds.Width, StatusTileHeight)
+        layout.ReceiveRect = New Rectangle(orderBounds.X, layout.OrderRect.Bottom + StatusTileGap, orderBounds.Width, StatusTileHeight)
+        layout.KitchenRect = New Rectangle(orderBounds.X, layout.ReceiveRect.Bottom + StatusTileGap, orderBounds.Width, StatusTileHeight)
+        layout.PrintedRect = New Rectangle(orderBounds.X, layout.KitchenRect.Bottom + StatusTileGap, orderBounds.Width, StatusTileHeight)
+        layout.ReadyRect = New Rectangle(orderBounds.X, layout.PrintedRect.Bottom + StatusTileGap, orderBounds.Width, StatusTileHeight)
+        layout.DeliveredRect = New Rectangle(orderBounds.X, layout.ReadyRect.Bottom + StatusTileGap, orderBounds.Width, StatusTileHeight)
         layout.ReadyButtonRect = New Rectangle(actionContentX, actionsTop, actionContentWidth, ActionButtonHeight)
-        layout.DeliveredButtonRect = New Rectangle(actionContentX, layout.ReadyButtonRect.Bottom + 8, actionContentWidth, ActionButtonHeight)
-        layout.PrintButtonRect = New Rectangle(actionContentX, layout.DeliveredButtonRect.Bottom + 8, actionContentWidth, ActionButtonHeight)
+        layout.DeliveredButtonRect = New Rectangle(actionContentX, layout.ReadyButtonRect.Bottom + ActionButtonGap, actionContentWidth, ActionButtonHeight)
+        layout.PrintButtonRect = New Rectangle(actionContentX, layout.DeliveredButtonRect.Bottom + ActionButtonGap, actionContentWidth, ActionButtonHeight)
 
         Return layout
     End Function

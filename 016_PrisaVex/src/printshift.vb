@@ -808,7 +808,7 @@ Public Class PrintShift
                                          (metricCount * 3.5D) +
                                          (heroCount * 10D) +
                                          (estimatedTextLines * 1.5D) +
-                                         8D
+                                         ThermalReportBottomFeedMm
 
         ' Rounded up to a 5 mm step: 417.5 becomes 420.
         estimatedHeight = Math.Ceiling(estimatedHeight / 5D) * 5D

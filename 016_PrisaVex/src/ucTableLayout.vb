@@ -2,7 +2,7 @@ Public Class ucTableLayout
     ' ===== Constants & state =====
     Private Const HANDLE_SIZE As Integer = 10
     ''' <summary>
-    ''' MIN_W and MIN_H bound interactive resizes. AutoArrange floors sizes with its own literal 32.
+    ''' MIN_W and MIN_H bound interactive resizes and the sizes AutoArrange lays out.
     ''' </summary>
     Private Const MIN_W As Integer = 32
     Private Const MIN_H As Integer = 32
@@ -968,9 +968,7 @@ Public Class ucTableLayout
                 ' An empty rectangle contains no point, so ResizeCorner.None never hits.
                 Return Rectangle.Empty
         End Select
-        ' The -5 is half of HANDLE_SIZE and centres the handle on the corner, so the two must
-        ' change together.
-        Return New Rectangle(x - 5, y - 5, HANDLE_SIZE, HANDLE_SIZE)
+        Return New Rectangle(x - HANDLE_SIZE \ 2, y - HANDLE_SIZE \ 2, HANDLE_SIZE, HANDLE_SIZE)
     End Function
 
     Private Function GetSelectedGroupBounds() As Rectangle
@@ -1286,8 +1284,8 @@ ORDER BY tableStatusID;", sqlCon)
                                       StringComparer.OrdinalIgnoreCase).ToList()
 
             ' 2) Capture widths/heights
-            Dim wAll() As Integer = ordered.Select(Function(t) Math.Max(32, t.tableWidth)).ToArray()
-            Dim hAll() As Integer = ordered.Select(Function(t) Math.Max(32, t.tableHeight)).ToArray()
+            Dim wAll() As Integer = ordered.Select(Function(t) Math.Max(MIN_W, t.tableWidth)).ToArray()
+            Dim hAll() As Integer = ordered.Select(Function(t) Math.Max(MIN_H, t.tableHeight)).ToArray()
 
             ' 3) Resolve column count and row count
             Dim cols As Integer
@@ -1301,7 +1299,7 @@ ORDER BY tableStatusID;", sqlCon)
                 cols = Math.Max(1, CInt(Math.Ceiling(ordered.Count / CDbl(maxRows))))
             Else
                 ' fallback: estimate how many columns would fit if there is no explicit max rows given
-                Dim avgW As Integer = Math.Max(32, CInt(wAll.Average()))
+                Dim avgW As Integer = Math.Max(MIN_W, CInt(wAll.Average()))
                 ' Example: a client 820 wide with padding 10, hGap 12 and an average width of 100
                 ' gives availW 800, and (800 + 12) \ (100 + 12) = 7 columns.
                 Dim availW As Integer = Math.Max(100, Me.ClientSize.Width - padding * 2)

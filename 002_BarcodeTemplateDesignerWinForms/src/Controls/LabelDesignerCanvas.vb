@@ -1254,7 +1254,7 @@ Namespace Controls
 
         Private Shared Function GetHandleRect(ByVal centerX As Integer, ByVal centerY As Integer) As Rectangle
             ' The 7-pixel square is offset by 3 so it is centered on the given point.
-            Return New Rectangle(centerX - 3, centerY - 3, ResizeHandleSize, ResizeHandleSize)
+            Return New Rectangle(centerX - ResizeHandleSize \ 2, centerY - ResizeHandleSize \ 2, ResizeHandleSize, ResizeHandleSize)
         End Function
 
         Private Sub UpdateHoverCursor(ByVal hitPoint As Point)
