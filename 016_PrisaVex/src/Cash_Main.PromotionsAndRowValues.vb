@@ -437,7 +437,6 @@ Partial Public Class Cash_Main
     End Sub
 
     Sub UpdateRowValues(ByVal tranId As Integer, ByVal fieldName As FeildName)
-        Dim rowTranId As Integer = tranId
         ' The previous flag is restored rather than cleared, so calls made from inside
         ' RecalculateTransactionPromotions stay suppressed.
         Dim previousSuppress As Boolean = suppressTransactionValueEvents
@@ -452,7 +451,7 @@ Partial Public Class Cash_Main
             ' The loop runs at most twice. It reloads the grid list once if the row is missing,
             ' then leaves the method silently if it is still not found.
             Do
-                _tran = BindingTranList.FirstOrDefault(Function(b) b.TranId = rowTranId)
+                _tran = BindingTranList.FirstOrDefault(Function(b) b.TranId = tranId)
                 If (_tran Is Nothing) AndAlso Not waitedForBindingList Then
                     waitedForBindingList = True
                     LoadTranListToGrid(False)
@@ -557,7 +556,7 @@ Partial Public Class Cash_Main
             _tran.roundingAmt = Convert.ToDouble(RoundCurrencyAmount(_tran.NetPrice - (((_tran.Qty * _tran.UnitPrice) - _tran.Discount) + _tran.VatAmt)))
 
 
-            RefreshPaintedTransactionGrid(rowTranId)
+            RefreshPaintedTransactionGrid(tranId)
             Update_Total_Info()
 
 
