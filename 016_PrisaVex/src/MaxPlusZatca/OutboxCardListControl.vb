@@ -25,6 +25,7 @@ Public Class OutboxCardListControl
     Private Const GridMinColumnWidth As Integer = 56
     Private Const PagerButtonWidth As Integer = 34
     Private Const PagerButtonHeight As Integer = 24
+    Private Const PagerEllipsisWidth As Integer = 24
 
     ''' <summary>
     ''' _selectedIndexes, _cardLayout, _gridLayout and _hoverCardIndex all hold positions in _items,
@@ -847,7 +848,7 @@ Public Class OutboxCardListControl
                 DrawPagerButton(g, New Rectangle(pageX, pagerY, PagerButtonWidth, PagerButtonHeight), "1", True, "page", "1")
                 pageX += 40
                 DrawPagerEllipsis(g, pageX, pagerY)
-                pageX += 24
+                pageX += PagerEllipsisWidth
             End If
 
             For p As Integer = start To finish
@@ -857,7 +858,7 @@ Public Class OutboxCardListControl
 
             If finish < total Then
                 DrawPagerEllipsis(g, pageX, pagerY)
-                pageX += 24
+                pageX += PagerEllipsisWidth
                 DrawPagerButton(g, New Rectangle(pageX, pagerY, PagerButtonWidth, PagerButtonHeight), total.ToString(CultureInfo.InvariantCulture), True, "page", total.ToString(CultureInfo.InvariantCulture), False)
                 pageX += 40
             End If
@@ -966,7 +967,7 @@ Public Class OutboxCardListControl
             Dim rowsBottom As Integer = Height - pagerHandleHeight
 
             ' This pager geometry must match DrawGridPager step for step. Both use prev at Right -
-            ' 420, a 40-pixel step per button, and 24 pixels per ellipsis. If
+            ' 420, a 40-pixel step per button, and PagerEllipsisWidth per ellipsis. If
             ' one side changes alone, clicks land on the wrong page.
             If hasPager AndAlso point.Y >= rowsBottom Then
                 Dim pagerTop As Integer = rowsBottom
@@ -1004,7 +1005,7 @@ Public Class OutboxCardListControl
                         End If
 
                         prevX += 40
-                        prevX += 24
+                        prevX += PagerEllipsisWidth
                     End If
 
                     Dim p As Integer
@@ -1020,7 +1021,7 @@ Public Class OutboxCardListControl
                     Next
 
                     If finish < total Then
-                        prevX += 24
+                        prevX += PagerEllipsisWidth
                         Dim lastPageRect As New Rectangle(prevX, pagerY, PagerButtonWidth, PagerButtonHeight)
                         If lastPageRect.Contains(point) Then
                             Return New HitTestResult(-1, "page", total.ToString(CultureInfo.InvariantCulture))
