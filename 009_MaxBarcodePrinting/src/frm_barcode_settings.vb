@@ -102,6 +102,7 @@ Public Class frm_barcode_settings
 
                     Using ms As New MemoryStream(imgBytes)
                         Dim bf As New BinaryFormatter()
+                        bf.Binder = New TemplateBinder()
                         Dim loaded = TryCast(bf.Deserialize(ms), barcode_configurations)
                         If loaded Is Nothing Then Exit Sub
 

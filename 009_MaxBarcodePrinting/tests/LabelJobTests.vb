@@ -78,12 +78,14 @@ Public Class LabelJobTests
         layout.Measure = barcode_configurations.MeasureUnit.millimeter
         layout.Sticker_Size = New Size(50, 30)
 
-        ' Templates are kept as BinaryFormatter bytes (company_logo.logo and exported .txt files).
+        ' Templates are kept as BinaryFormatter bytes (company_logo.logo and exported .txt files)
+        ' and read back through TemplateBinder, as the screens read them.
         Dim loaded As barcode_configurations
         Using ms As New MemoryStream()
             Dim bf As New BinaryFormatter()
             bf.Serialize(ms, layout)
             ms.Position = 0
+            bf.Binder = New TemplateBinder()
             loaded = DirectCast(bf.Deserialize(ms), barcode_configurations)
         End Using
         Assert.Equal(layout.Currency, loaded.Currency)
@@ -96,6 +98,17 @@ Public Class LabelJobTests
             Dim barsRow = Enumerable.Range(loaded.Barcode_location.X, 200).Select(Function(x) label.GetPixel(x, loaded.Barcode_location.Y + 20).GetBrightness())
             Assert.Contains(barsRow, Function(b) b < 0.5F)
             Assert.Contains(barsRow, Function(b) b > 0.5F)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavedLayoutReaderRefusesBytesOfAnotherType()
+        Using ms As New MemoryStream()
+            Dim bf As New BinaryFormatter()
+            bf.Serialize(ms, New Collections.Hashtable From {{"Company_Name", "Shop"}})
+            ms.Position = 0
+            bf.Binder = New TemplateBinder()
+            Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() bf.Deserialize(ms))
         End Using
     End Sub
 

@@ -122,3 +122,20 @@ Public Class barcode_configurations
     Public Property CommandType As CommandPrinterType = CommandPrinterType.Graphic
 
 End Class
+
+''' <summary>
+''' Set as the BinaryFormatter's Binder where a saved template is read back: it lets through only the
+''' types a barcode_configurations holds and refuses any other type in the bytes.
+''' </summary>
+Public NotInheritable Class TemplateBinder
+    Inherits System.Runtime.Serialization.SerializationBinder
+
+    Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
+        For Each t As Type In {GetType(barcode_configurations), GetType(barcode_configurations.BarcodeType), GetType(barcode_configurations.CommandPrinterType),
+                               GetType(barcode_configurations.MeasureUnit), GetType(Point), GetType(Size), GetType(FontStyle)}
+            If t.FullName = typeName Then Return t
+        Next
+        Throw New System.Runtime.Serialization.SerializationException("Type not permitted in a barcode template: " & typeName)
+    End Function
+
+End Class
