@@ -312,6 +312,7 @@ ELSE
 
                 Using ms As New IO.MemoryStream(fileBytes, writable:=False)
                     Dim bf As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+                    bf.Binder = New BarcodeConfigurations.TemplateBinder()
                     Dim loaded = TryCast(bf.Deserialize(ms), BarcodeConfigurations.barcode_configurations)
                     If loaded Is Nothing Then
                         MsgBox("Invalid barcode configuration format.")
