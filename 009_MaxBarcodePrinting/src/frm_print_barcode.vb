@@ -495,6 +495,7 @@ Public Class frm_print_barcode
                     ' Binary ► object
                     Using ms As New MemoryStream(bin)
                         Dim fmt As New BinaryFormatter()
+                        fmt.Binder = New BarcodeConfigurations.TemplateBinder()
                         Dim cfg = TryCast(fmt.Deserialize(ms), BarcodeConfigurations.barcode_configurations)
                         If cfg Is Nothing Then Exit Sub
 
