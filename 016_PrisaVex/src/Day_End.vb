@@ -383,7 +383,7 @@ Public Class Day_End
     ''' Uses an external .rpt file from Report_Path when one exists and falls back to the built-in
     ''' report class otherwise. The date range is the single closed day.
     ''' </summary>
-    Public Function get_rpt_pos_discount_report() As CrystalDecisions.CrystalReports.Engine.ReportClass
+    Public Function get_rpt_pos_discount_report() As CrystalDecisions.CrystalReports.Engine.ReportDocument
         Try
             Dim cn As SqlClient.SqlConnection = GetConnection(60)
             Dim Cmd As New SqlClient.SqlCommand("POS_Discount_Report", cn)
@@ -498,7 +498,7 @@ Public Class Day_End
             MessageBox.Show(Convert.ToString(ex.Message))
         End Try
     End Function
-    Public Function get_rpt_pos_group_sales_report() As CrystalDecisions.CrystalReports.Engine.ReportClass
+    Public Function get_rpt_pos_group_sales_report() As CrystalDecisions.CrystalReports.Engine.ReportDocument
         Try
             Dim cn As SqlClient.SqlConnection = GetConnection(60)
             Dim Cmd As New SqlClient.SqlCommand("GroupSalesAnalysis_Report", cn)
