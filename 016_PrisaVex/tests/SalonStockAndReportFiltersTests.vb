@@ -1,9 +1,11 @@
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The shift end report's re-close after a search, the table screen's transfer mode and the
-''' split bill's new bills, as a user's clicks reach them.
+''' The shift end report's re-close after a search, the table screen's transfer mode, the
+''' split bill's new bills, and the query of the items sold report, as a user's clicks reach
+''' them.
 ''' </summary>
 Public Class SalonStockAndReportFiltersTests
 
@@ -92,6 +94,17 @@ Public Class SalonStockAndReportFiltersTests
                 Run(card, "BillTranCardList1_SelectionChanged", Nothing, New BillTranCardList.BillTranCardClickEventArgs(0, line))
                 Assert.Equal(3, f.TabControl1.TabPages.Count)
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ItemsSoldReportPosRowsFillTheColumnsOfTheDocumentRows()
+        Using f As New frmItemSoldToCustomers_Report
+            Dim selects = f.getSql().Split({"; SELECT"}, StringSplitOptions.None)
+            ' Each POS alias names a column of the first SELECT, so the merge adds none.
+            For Each m As Match In Regex.Matches(selects(1), "\bas\s+(\w+)", RegexOptions.IgnoreCase)
+                Assert.Matches("(?i)(\.|\bAS\s+)" & m.Groups(1).Value & "\b", selects(0))
+            Next
         End Using
     End Sub
 
