@@ -232,6 +232,10 @@ WHERE
         ' procedure.
         SQL &= " AND soh.status IN " & Usr_document_status1.Value
 
+        If cmb_branch.SelectedValue <> "" Then
+            SQL &= " AND soh.branch_code = @branch_code"
+        End If
+
         Return SQL
     End Function
 

@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' The shift end report's re-close after a search, the table screen's transfer mode, the
-''' split bill's new bills, and the query of the items sold report, as a user's clicks reach
-''' them.
+''' split bill's new bills, and the queries of the items sold and sales invoice reports, as a
+''' user's clicks reach them.
 ''' </summary>
 Public Class SalonStockAndReportFiltersTests
 
@@ -105,6 +105,23 @@ Public Class SalonStockAndReportFiltersTests
             For Each m As Match In Regex.Matches(selects(1), "\bas\s+(\w+)", RegexOptions.IgnoreCase)
                 Assert.Matches("(?i)(\.|\bAS\s+)" & m.Groups(1).Value & "\b", selects(0))
             Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SalesInvoiceReportKeepsToThePickedBranch()
+        Dim branches As New DataTable
+        branches.Columns.Add("branch_code")
+        branches.Columns.Add("branch_name")
+        branches.Rows.Add("", "All")
+        branches.Rows.Add("B2", "Branch 2")
+        Using f As New frmSalesInvoice_Report
+            f.cmb_branch.BindingContext = New BindingContext
+            f.cmb_branch.DataSource = branches
+            f.cmb_branch.DisplayMember = "branch_name"
+            f.cmb_branch.ValueMember = "branch_code"
+            f.cmb_branch.SelectedValue = "B2"
+            Assert.Contains("soh.branch_code = @branch_code", f.Get_Sql())
         End Using
     End Sub
 
