@@ -501,12 +501,13 @@ Public Class frmsystempages
 
     ''' <summary>
     ''' The password check runs on Shown, after Load has already filled the tree and lists. The form
-    ''' closes unless the dialog returns OK and its text matches exactly, with case counting.
+    ''' closes unless the dialog returns OK and its text matches the SystemPagesPassword setting
+    ''' exactly, with case counting.
     ''' </summary>
     Private Sub frmsystempages_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim frm_password As New frm_password
         If (frm_password.ShowDialog() = Windows.Forms.DialogResult.OK) Then
-            If Not frm_password.TextBox1.Text = "CHANGE_ME_PASSWORD" Then
+            If Not frm_password.TextBox1.Text = My.Settings.SystemPagesPassword Then
                 Me.Close()
             End If
         Else

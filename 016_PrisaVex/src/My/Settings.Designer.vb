@@ -325,6 +325,15 @@ Namespace My
                 Return CType(Me("InternetCheckHost"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("CHANGE_ME_PASSWORD")>  _
+        Public ReadOnly Property SystemPagesPassword() As String
+            Get
+                Return CType(Me("SystemPagesPassword"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
