@@ -19,7 +19,7 @@ Public Class Form1
                 ' The right is a column name and cannot be a parameter: it is quoted as one identifier.
                 Using cmd As New SqlClient.SqlCommand("select top 1 u.user_id, isnull(r.[" & clmname.Replace("]", "]]") & "], 0) as allowed from usermast u left join PosUserRights r on r.code = u.user_type where u.user_id=@id and u.User_PASS=@pass and isnull(u.delflag,'N')<>'Y';", con)
                     cmd.Parameters.AddWithValue("@id", txt_user.Text.Trim())
-                    cmd.Parameters.AddWithValue("@pass", txt_password.Text.Trim())
+                    cmd.Parameters.AddWithValue("@pass", txt_password.Text)
                     Using dr = cmd.ExecuteReader()
                         If Not dr.Read() Then
                             MsgBox("Incorrect Login Data", "Login", MsgBoxStyle.Exclamation, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)

@@ -180,7 +180,7 @@ ELSE
                     cmd.CommandType = CommandType.Text
                     cmd.CommandTimeout = 0
                     cmd.Parameters.Add("@userid", SqlDbType.VarChar, 50).Value = userId
-                    cmd.Parameters.Add("@password", SqlDbType.VarChar, 100).Value = userPass
+                    cmd.Parameters.Add("@password", SqlDbType.VarChar, 100).Value = txt_password.Text
                     cmd.Parameters.Add("@PermisionCode", SqlDbType.Int).Value = PermisionCode
 
                     Using rdr As SqlDataReader = cmd.ExecuteReader()

@@ -884,7 +884,7 @@ Public Class login : Inherits MyFrmStyle
                     PosMasterCmd.Parameters.AddWithValue("@id", If(rd_user.Checked, txt_id.Text.Trim(), txt_card_id.Text.Trim()))
 
                     If rd_user.Checked = True Then
-                        PosMasterCmd.Parameters.AddWithValue("@pass", txt_password.Text.Trim())
+                        PosMasterCmd.Parameters.AddWithValue("@pass", txt_password.Text)
                     End If
 
 
