@@ -129,10 +129,13 @@ FROM cust_address_master  WHERE cust_code = @code AND address_code is not null;"
                     cmb_physical_activity.Text = mycon.IsNull(.Item("physical_activity"), "").ToString
                     txt_chronic_dis.Text = mycon.IsNull(.Item("chronic_dis"), "").ToString
                     txt_body_length.Text = mycon.IsNull(.Item("body_lenght"), 0).ToString
-                    ' A null partyType is shown as 1. CInt throws on a non-numeric value, and the
-                    ' exception reaches the outer Catch, so the address and image steps below are
-                    ' skipped.
-                    cmbPartyType.SelectedValue = CInt(mycon.IsNull(.Item("partyType"), 1))
+                    ' A null or blank partyType is shown as 1, and the names Customer, Supplier and
+                    ' Both, which the queries accept beside the codes, as their codes. CInt throws
+                    ' on any other non-numeric value, and the exception reaches the outer Catch, so
+                    ' the address and image steps below are skipped.
+                    Dim partyTypeText As String = mycon.IsNull(.Item("partyType"), "").ToString.Trim
+                    Dim namedPartyType As PartyTypeItem = PartyTypes.GetAll().Find(Function(p) String.Equals(p.EnglishName, partyTypeText, StringComparison.OrdinalIgnoreCase))
+                    cmbPartyType.SelectedValue = If(namedPartyType IsNot Nothing, namedPartyType.Value, If(partyTypeText = "", 1, CInt(partyTypeText)))
                 End With
             End If
 
