@@ -134,8 +134,8 @@ Public Class BalanceSheetRepairService
         If preview.Count = 0 Then Return Fail("NO_SOURCE", "Could not generate OPEN journal because no source balances were found.", "تعذر توليد قيد الافتتاح لعدم وجود أرصدة مصدر.")
 
         Dim tranDate = fy.StartDate
-        ' The reference comes from GetExistingOpenTranRef, while the posting below always uses
-        ' Add mode.
+        ' The reference comes from GetExistingOpenTranRef. The OpenBalance posting below updates
+        ' an existing OPEN journal under it and replaces its lines, or inserts one when it is 0.
         Dim tran As New DoubleEntery() With {
             .tran_ref = _repository.GetExistingOpenTranRef(request.FiscalYearId),
             .tran_date = tranDate,
