@@ -206,6 +206,10 @@ ORDER BY m.createdTime DESC
         LoadStockTakeList()
     End Sub
 
+    Private Sub cmb_period_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmb_period.SelectedIndexChanged
+        LoadStockTakeList()
+    End Sub
+
     Private Sub frmStockTake_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         load_inventory_period(cmb_period)
         load_branches(cmb_branch_master, False)

@@ -58,4 +58,25 @@ Public Class InventoryDocumentsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub StockTakeListReloadsWhenAnotherPeriodIsPicked()
+        Dim shown As New List(Of String)()
+        Using New ModalBoxCloser(shown)
+            Using f As New frmStockTake
+                ' The branch, location and periods as the load binds them.
+                Dim branches As New DataTable() : branches.Columns.Add("code") : branches.Rows.Add("01")
+                f.cmb_branch_master.DataSource = branches : f.cmb_branch_master.ValueMember = "code"
+                Dim locations As New DataTable() : locations.Columns.Add("code") : locations.Rows.Add("L1")
+                f.cmb_inv.DataSource = locations : f.cmb_inv.ValueMember = "code"
+                Dim periods As New DataTable() : periods.Columns.Add("id", GetType(Integer)) : periods.Columns.Add("from_date", GetType(Date))
+                periods.Rows.Add(1, New Date(2024, 4, 1)) : periods.Rows.Add(2, New Date(2024, 5, 1))
+                f.cmb_period.DataSource = periods : f.cmb_period.ValueMember = "id"
+                shown.Clear()
+                f.cmb_period.SelectedIndex = 1
+                ' The list's query for the new period: where no server answers, its connection message.
+                Assert.Single(shown)
+            End Using
+        End Using
+    End Sub
+
 End Class
