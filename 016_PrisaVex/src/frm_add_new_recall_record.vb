@@ -35,7 +35,7 @@ Public Class frm_add_new_recall_record
             Items_cmd.Parameters.AddWithValue("@doc_date", Format(Now, GlobalDatedFromat))
             Items_cmd.Parameters.AddWithValue("@call_reason", txt_recall_reason.Text)
             Items_cmd.Parameters.AddWithValue("@level_of_recall", txt_level_of_recall.Text)
-            Items_cmd.Parameters.AddWithValue("@batch_ref", DataGridView1.CurrentRow.Cells("batch_ref").Value)
+            Items_cmd.Parameters.AddWithValue("@batch_ref", "")
             Items_cmd.Parameters.AddWithValue("@item_code", txt_item_code.Text)
             Items_cmd.Parameters.AddWithValue("@qty", 0)
             Items_cmd.Parameters.AddWithValue("@manufactor", "")
@@ -45,7 +45,11 @@ Public Class frm_add_new_recall_record
             Items_cmd.Parameters.AddWithValue("@nahra_comments", txt_nahra_comment.Text)
             Items_cmd.Parameters.AddWithValue("@note", txt_note.Text)
             Items_cmd.Parameters.AddWithValue("@user_id", usr_id)
-            Items_cmd.ExecuteNonQuery()
+            ' One record is stored for each ticked batch, all under the one doc_ref.
+            For Each chosen As DataRow In dt.Tables(0).Select("Choose=1")
+                Items_cmd.Parameters("@batch_ref").Value = chosen("Batch_Ref")
+                Items_cmd.ExecuteNonQuery()
+            Next
 
 
             Items_Transactions.Commit()
