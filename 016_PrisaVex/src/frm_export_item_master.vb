@@ -275,9 +275,13 @@ Public Class frm_export_item_master
                 Case Process_Mode.Export
 
                     Me.Text = "Export Data To Excel Sheet"
-                    ' Setting DialogResult closes the modal dialog. Nothing is written to Excel
-                    ' here.
-                    Me.DialogResult = Windows.Forms.DialogResult.OK
+                    ' As a dialog, the form writes dst_items to filepath and closes with OK only
+                    ' once the file is written. Shown without a dialog, its caller writes it.
+                    If Not Me.Modal OrElse Dataset_To_Excel(dst_items) Then
+                        Me.DialogResult = Windows.Forms.DialogResult.OK
+                    Else
+                        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+                    End If
 
                 Case Process_Mode.Import
                     Me.Text = "Open Excel Sheet"

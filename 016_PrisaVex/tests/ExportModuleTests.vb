@@ -52,4 +52,21 @@ Public Class ExportModuleTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SalesExportDialogWritesTheFileBeforeItReportsSuccess()
+        ' The sales export's dialog (frm_export's export_sales): success is told on OK alone.
+        Dim sales As New DataTable("shift_sales")
+        sales.Columns.Add("Bill_no") : sales.Columns.Add("amount", GetType(Decimal))
+        sales.Rows.Add("B1", 12.5D)
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "sales_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        Try
+            Using f As New frm_export_item_master With {.dst_items = sales, .filepath = path}, closer As New ModalBoxCloser()
+                Assert.Equal(Windows.Forms.DialogResult.OK, f.ShowDialog())
+            End Using
+            Assert.True(File.Exists(path))
+        Finally
+            File.Delete(path)
+        End Try
+    End Sub
+
 End Class
