@@ -388,7 +388,6 @@ Public Class UpdateRunnerForm
             SetBusyState(True)
             ResetProgress()
             lblStatus.Text = "Preparing upgrade..."
-            RequestParentClose()
 
             Dim request = BuildSetupWizardRequest()
             Dim result = Await SetupWizardUpdater.DownloadAndRunLatestAsync(
@@ -397,7 +396,8 @@ Public Class UpdateRunnerForm
                 ProgressBarSetup,
                 lblStatus,
                 Nothing,
-                False)
+                False,
+                AddressOf RequestParentClose)
 
             If result.Succeeded Then
                 If SetupResultHasWarningOutput(result) Then

@@ -128,6 +128,36 @@ Public Class UpdaterTests
         Assert.True(File.Exists(Path.Combine(folder, "p", "bin", "notes.txt")))
     End Function
 
+    <Fact>
+    Public Sub AnUpgradeThatStopsBeforeSetupLeavesTheParentApplicationRunning()
+        ' The upgrade stops before setup: under Mono the form's Windows download folder cannot be
+        ' written, and on Windows the 2.0.10 package holds no setup wizard.
+        Using parent = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("sleep", "60") With {.UseShellExecute = False})
+            Try
+                Using form As New UpdateRunnerForm(New UpdateLaunchContext With {.CurrentVersion = "1.0.0.0", .ParentProcessId = parent.Id, .Server = "srv"})
+                    Dim upgrade = DirectCast(form.Controls.Find("btnUpgrade", True).Single(), Windows.Forms.Button)
+                    Dim closeButton = form.Controls.Find("btnClose", True).Single()
+                    form.Show()
+                    PumpUntil(Function() upgrade.Enabled)
+                    upgrade.PerformClick()
+                    PumpUntil(Function() closeButton.Enabled)
+                    Assert.StartsWith("Upgrade stopped with errors.", form.Controls.Find("lblStatus", True).Single().Text)
+                    Assert.False(parent.HasExited)
+                End Using
+            Finally
+                If Not parent.HasExited Then parent.Kill()
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Sub PumpUntil(done As Func(Of Boolean))
+        Dim deadline = DateTime.Now.AddSeconds(30)
+        While Not done() AndAlso DateTime.Now < deadline
+            Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
     <Theory>
     <InlineData("1.10", "http://h/p.zip", "1.9", True, "Update is available.")>
     <InlineData("2.0", "http://h/p.zip", "2.0.0", False, "There is no available update.")>

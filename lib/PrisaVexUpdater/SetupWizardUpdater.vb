@@ -69,8 +69,10 @@ Public NotInheritable Class SetupWizardUpdater
     ''' Downloads the package, unpacks a .zip beside it, and runs the setup wizard found in it
     ''' (the *Setup*Wizard*.exe) with request.Mode and the login; waits for it to end. Its
     ''' "progress n/m" lines move the setup progress bar; all it prints is the log summary.
+    ''' beforeSetup, when given, runs just before the setup wizard starts, and not at all when the
+    ''' upgrade stops sooner.
     ''' </summary>
-    Public Shared Async Function DownloadAndRunLatestAsync(request As SetupWizardUpdateRequest, downloadProgressBar As ProgressBar, setupProgressBar As ProgressBar, statusLabel As Label, cancellationToken As CancellationToken, showSetupWindow As Boolean) As Task(Of SetupWizardUpdateResult)
+    Public Shared Async Function DownloadAndRunLatestAsync(request As SetupWizardUpdateRequest, downloadProgressBar As ProgressBar, setupProgressBar As ProgressBar, statusLabel As Label, cancellationToken As CancellationToken, showSetupWindow As Boolean, Optional beforeSetup As Action = Nothing) As Task(Of SetupWizardUpdateResult)
         Dim result As New SetupWizardUpdateResult With {.ExitCode = -1}
         Try
             result.DownloadedFilePath = Await DownloadLatestAsync(request, downloadProgressBar, statusLabel, cancellationToken).ConfigureAwait(False)
@@ -93,6 +95,7 @@ Public NotInheritable Class SetupWizardUpdater
             ShowStatus(statusLabel, "Running the Setup Wizard...")
             ShowProgress(setupProgressBar, 0)
             Dim output As New List(Of String)()
+            If beforeSetup IsNot Nothing Then beforeSetup()
             result.ExitCode = Await RunSetupAsync(setupPath, BuildSetupArguments(request, result.SetupLogFilePath), output, setupProgressBar, statusLabel, cancellationToken, showSetupWindow).ConfigureAwait(False)
             result.SetupLogSummary = String.Join(Environment.NewLine, output)
             result.Succeeded = result.ExitCode = 0
