@@ -139,14 +139,14 @@ Public NotInheritable Class CustomerMasterService
             "SELECT address_code
              FROM cust_address_master
              WHERE cust_code = @cust_code
-               AND city = @city
-               AND block = @block
-               AND road = @road
-               AND building = @building
+               AND ISNULL(city,'') = ISNULL(@city,'')
+               AND ISNULL(block,'') = ISNULL(@block,'')
+               AND ISNULL(road,'') = ISNULL(@road,'')
+               AND ISNULL(building,'') = ISNULL(@building,'')
                AND ISNULL(flat,'') = ISNULL(@flat,'')"
 
-            ' Only flat is compared through ISNULL, so a NULL flat matches an empty stored
-            ' flat; the other key columns compare with =.
+            ' The key columns other than cust_code compare through ISNULL, so a blank part,
+            ' sent as NULL, matches a stored NULL or empty one.
             Using checkCmd As New SqlCommand(checkSql, con, tr)
                 AddParam(checkCmd, "@cust_code", addr.CustomerCode)
                 AddParam(checkCmd, "@city", addr.City)
