@@ -273,7 +273,7 @@ Public NotInheritable Class CustomerMasterService
 
     ''' <summary>
     ''' Opens its own connection. Returns the first customer with exactly this mobile, loading
-    ''' only code, name, mobile and addresses. Returns Nothing for a blank mobile, no match or
+    ''' its cust_master fields and addresses. Returns Nothing for a blank mobile, no match or
     ''' an error.
     ''' </summary>
     Public Shared Function SearchByMobile(mobile As String) As CustomerMaster
@@ -292,12 +292,8 @@ Public NotInheritable Class CustomerMasterService
                     Using rdr As SqlDataReader = cmd.ExecuteReader()
                         If rdr.Read() Then
                             foundCode = rdr("code").ToString()
-                            customer = New CustomerMaster() With {
-                            .CustomerCode = foundCode,
-                            .Name = rdr("name").ToString(),
-                            .Mobile = rdr("mobile").ToString(),
-                            .Addresses = New List(Of CustomerMaster.CustomerAddress)()
-                        }
+                            customer = MapReaderToCustomer(rdr)
+                            customer.Addresses = New List(Of CustomerMaster.CustomerAddress)()
                         End If
                     End Using
                 End Using
@@ -443,9 +439,8 @@ Public NotInheritable Class CustomerMasterService
                     ' Search existing customer
                     Dim customer = SearchByMobile(mobile)
 
-                    ' For an existing customer the file's name is ignored. Only code, name and
-                    ' mobile were loaded, so the update in Save writes NULL to the other
-                    ' cust_master columns.
+                    ' For an existing customer the file's name is ignored, and the update in Save
+                    ' writes back the other cust_master fields as they were loaded.
                     If customer Is Nothing Then
                         customer = New CustomerMaster With {
                         .CustomerCode = Nothing,
