@@ -442,6 +442,8 @@ Partial Public Class Cust
                                 ' transaction as the customer record.
                                 updatepic(cmd)
                                 MsgBox("One record updated successfully.", "Update", MsgBoxStyle.OkOnly, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                            Else
+                                Throw New Exception("Customer could not be saved: " & custCode)
                             End If
 
                             tx.Commit()
@@ -450,13 +452,14 @@ Partial Public Class Cust
                     Catch ex As Exception
                         Try : tx.Rollback() : Catch : End Try
                         MsgBox("Button10_Click transaction error: " & ex.Message, MsgBoxStyle.Critical, "Button10_Click", MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+                        Exit Sub
                     End Try
                 End Using
             End Using
 
-            ' When the form was opened from another form, it returns DialogResult.OK and
-            ' closes so the caller can pick up the saved customer. Otherwise it resets and
-            ' reloads in place.
+            ' Only reached after a commit, because the transaction catch exits the sub. When the
+            ' form was opened from another form, it returns DialogResult.OK and closes so the
+            ' caller can pick up the saved customer. Otherwise it resets and reloads in place.
             If Me.Load_From_Another = False AndAlso Me.Load_From_Another_Clear = False Then
                 clearall()
                 load_accounts()
