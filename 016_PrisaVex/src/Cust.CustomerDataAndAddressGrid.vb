@@ -230,7 +230,9 @@ FROM cust_address_master  WHERE cust_code = @code AND address_code is not null;"
         _bindingAddr = False
         ' Setting the index after the guard is lifted raises SelectedIndexChanged, so the last
         ' address is loaded into the fields. With no addresses the last item is "-- Add New --",
-        ' which clears the fields and applies the default country instead.
+        ' which clears the fields and applies the default country instead. Setting the index the
+        ' binding already left raises no event, so the handler is then called directly.
+        If cmbAddress.SelectedIndex = cmbAddress.Items.Count - 1 Then cmbAddress_SelectedIndexChanged(cmbAddress, EventArgs.Empty)
         cmbAddress.SelectedIndex = cmbAddress.Items.Count - 1
         UpdateAddressDeleteState()
     End Sub

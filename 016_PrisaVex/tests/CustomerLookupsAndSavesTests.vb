@@ -2,8 +2,8 @@ Imports System.ComponentModel
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The customer dialogs' save and their lookup of a typed code, as a user's clicks and typing
-''' reach them. With no server every query fails, as a lost connection does.
+''' The customer dialogs' save, their lookup of a typed code and the customer screen's address
+''' fields, as a user's clicks and typing reach them. With no server every query fails, as a lost connection does.
 ''' </summary>
 Public Class CustomerLookupsAndSavesTests
 
@@ -58,6 +58,25 @@ Public Class CustomerLookupsAndSavesTests
                 Assert.Equal("", f.txt_remark.Text)
                 Assert.Null(f.Gender)
                 Assert.Equal(Date.Today, f.DateTimePicker1.Value.Date)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CustomerWithNoAddressesClearsThePreviousCustomersAddress()
+        Using New ModalBoxCloser()
+            Using f As New Cust
+                ' A customer with one stored address, then one with none, as the load binds them.
+                f.dst_cust = New DataSet
+                Dim addresses = f.dst_cust.Tables.Add("address")
+                addresses.Columns.Add("id", GetType(Integer))
+                addresses.Columns.Add("block")
+                addresses.Rows.Add(7, "12")
+                Run(f, "BindAddresses")
+                Assert.Equal("12", f.txtBlock.Text)
+                f.dst_cust = New DataSet
+                Run(f, "BindAddresses")
+                Assert.Equal("", f.txtBlock.Text)
             End Using
         End Using
     End Sub
