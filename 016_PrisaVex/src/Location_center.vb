@@ -429,9 +429,9 @@ Public Class Location_center
             End If
 
         Catch ex As Exception
-            ' After this message the function ends without a Return and yields False, so a failed
-            ' check does not block the delete prompt.
+            ' A failed check counts the location as used, so nothing is deleted.
             MsgBox(ex.Message, "Error", MsgBoxStyle.Critical, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+            Return True
 
 
         End Try

@@ -2,8 +2,8 @@ Imports System.ComponentModel
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The location help's pick on a sorted grid and the purchase return's rate after New, as a
-''' user's clicks and keys reach them.
+''' The location help's pick on a sorted grid, the location screen's delete check and the
+''' purchase return's rate after New, as a user's clicks and keys reach them.
 ''' </summary>
 Public Class LocationHelpAndPurchaseReturnTests
 
@@ -28,6 +28,16 @@ Public Class LocationHelpAndPurchaseReturnTests
                 f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells(0)
                 Run(f, "DataGridView1_KeyDown", f.DataGridView1, New KeyEventArgs(Keys.Enter))
                 Assert.Equal("Annex", Code.supp_name)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LocationDeleteCheckThatFailsCountsTheLocationAsUsed()
+        Using New ModalBoxCloser()
+            Using f As New Location_center
+                ' With no server the usage query fails; a failed check must not let the delete on.
+                Assert.True(f.CheckUsed_Inventory("L1", False))
             End Using
         End Using
     End Sub
