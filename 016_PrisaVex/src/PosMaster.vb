@@ -918,10 +918,10 @@ Public Class PosMaster
     Sub fillPOS()
         Try
             If DataGridView1.CurrentRow Is Nothing Then Exit Sub
-            Dim c As Integer = DataGridView1.CurrentRow.Index
+            Dim c As Integer = dset.Tables("posmaster").Rows.IndexOf(CType(DataGridView1.CurrentRow.DataBoundItem, DataRowView).Row)
             If dset.Tables("posmaster").Rows.Count = 0 Then Exit Sub
-            ' The grid row index is used as the table row index. This holds only while the grid
-            ' shows posmaster in the table's own order, which is pos_id order from fillgrid.
+            ' The table row bound to the clicked grid row is loaded, so a grid sorted by a column
+            ' header still loads the row shown.
             With dset.Tables("posmaster").Rows.Item(c)
 
                 ' Everything is cleared first, so any field not set below stays in its cleared

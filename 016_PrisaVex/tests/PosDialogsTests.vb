@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Screens of the POS path as they are shown: the shift dialog's fields, the salon appointment's
-''' services grid, and the loader shown while the POS starts.
+''' services grid, the loader shown while the POS starts, and the POS master's grid click.
 ''' </summary>
 Public Class PosDialogsTests
 
@@ -55,6 +55,31 @@ Public Class PosDialogsTests
             f.MyKeys1.btnOK.PerformClick()
             ' OK would hand the till an empty price, which it reads as 0.
             Assert.NotEqual(DialogResult.OK, f.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PosMasterClickOnASortedGridLoadsTheRowShown()
+        Using New ModalBoxCloser()
+            Using f As New PosMaster
+                f.Show()
+                ' The rows the load's query would give, in pos_id order; with no server it gives none.
+                Dim dset As DataSet = Field(f, "dset").GetValue(f)
+                dset.Clear()
+                Dim terminals = If(dset.Tables("posmaster"), dset.Tables.Add("posmaster"))
+                terminals.Columns.Clear()
+                terminals.Columns.Add("POS ID")
+                terminals.Columns.Add("Pos Name")
+                terminals.Rows.Add("1", "Front till")
+                terminals.Rows.Add("2", "Back till")
+                f.DataGridView1.DataSource = dset
+                f.DataGridView1.DataMember = "posmaster"
+                ' The user sorts by id, newest first, and clicks the top row.
+                f.DataGridView1.Sort(f.DataGridView1.Columns("POS ID"), System.ComponentModel.ListSortDirection.Descending)
+                f.DataGridView1.CurrentCell = f.DataGridView1.Rows(0).Cells("POS ID")
+                Run(f, "DataGridView1_CellClick", f.DataGridView1, New DataGridViewCellEventArgs(0, 0))
+                Assert.Equal("2", f.TextBox1.Text)
+            End Using
         End Using
     End Sub
 
