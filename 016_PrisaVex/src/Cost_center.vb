@@ -124,11 +124,12 @@ Public Class Cost_center
 
                 Dim str As String
                 ' Save is an upsert keyed by cost_code. When no row has that code, the new code is
-                ' the current row count plus one. For example, with 5 rows and a blank code, the
-                ' new row gets code 6.
+                ' one more than the highest trn, as the location screen does, so a deleted row's
+                ' code is not given again. For example, with a highest trn of 7, the new row gets
+                ' code 8.
                 str = "declare @counter int ;set @counter =(select count(*) from cost_center where code=@code);"
                 str = str + "if @counter = 0 begin"
-                str = str + " set @code = (select count(*) from cost_center) + 1 ;"
+                str = str + " set @code = isnull((select max(trn) from cost_center),0) + 1 ;"
                 str = str + "insert into cost_center (code,name,curr,usr) values(@code,@name,@curr,@usr) ;end  "
                 ' The update path is the only one that writes role and company. Insert leaves
                 ' those columns to the table's defaults.
