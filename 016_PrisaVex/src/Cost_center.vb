@@ -143,7 +143,7 @@ Public Class Cost_center
                 cmd2.Parameters(0).SqlDbType = SqlDbType.VarChar
                 cmd2.Parameters(0).Size = 40
                 cmd2.Parameters(0).Direction = ParameterDirection.Output
-                cmd2.Parameters.AddWithValue("@code", cost_code)
+                cmd2.Parameters.AddWithValue("@code", If(cost_code, ""))
                 ' Names are always stored upper-cased, whatever case was typed.
                 cmd2.Parameters.AddWithValue("@name", TextBox2.Text.ToUpper)
                 cmd2.Parameters.AddWithValue("@trn", trn)
