@@ -38,6 +38,7 @@ Public Class frm_add_database
                     ' present are skipped to avoid duplicates.
                     If Not cmb_database.Items.Contains(_row("name")) Then cmb_database.Items.Add(_row("name"))
                 Next
+                _sql_connection.Close()
             End If
 
         Catch ex As Exception
