@@ -15,7 +15,7 @@ Module MyCode
     ''' 12.5 becomes "12.500".
     ''' </summary>
     Public Function isnull(Value, Optional ByVal New_value = "")
-        If IsNothing(Value) = True OrElse IsDBNull(Value) = True OrElse Value = "" OrElse Value = "." Then
+        If IsNothing(Value) = True OrElse IsDBNull(Value) = True OrElse Value.ToString = "" OrElse Value.ToString = "." Then
             isnull = New_value
         ElseIf IsDate(Value) = True Then
             isnull = Format(Value, GlobalDatedFromat)

@@ -58,6 +58,13 @@ Public Class ObmeVikTests
     End Sub
 
     <Fact>
+    Public Sub IsNullFormatsNumbersAndDatesAndGivesTheNewValueForBlanks()
+        Assert.Equal("12.500", MyCode.isnull(12.5))
+        Assert.Equal("05/March/2024", MyCode.isnull(New Date(2024, 3, 5)))
+        Assert.Equal("-", MyCode.isnull(DBNull.Value, "-"))
+    End Sub
+
+    <Fact>
     Public Sub EnterAfterAScanClosesThePromptShownAsMainShowsItWithOk()
         Using prompt As New frmscannow()
             AddHandler prompt.Shown, Sub()
