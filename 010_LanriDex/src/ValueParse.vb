@@ -28,7 +28,7 @@ Public NotInheritable Class ValueParse
         Try
             If IsNullOrEmpty(v) Then Return def.ToString()
             ' Only this path trims. The default is returned as given, untrimmed.
-            Return CStr(v).Trim()
+            Return If(TypeOf v Is IConvertible, CStr(v), v.ToString()).Trim()
         Catch ex As Exception
             GreenTechEvent.Message($"ValueParse.ToStr : {ex.Message}", EventLogEntryType.Error, Reflection.MethodBase.GetCurrentMethod().DeclaringType.FullName)
             Return def.ToString()

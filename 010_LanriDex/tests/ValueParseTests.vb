@@ -14,4 +14,10 @@ Public Class ValueParseTests
         Assert.False(ValueParse.ToBool("on"))
         Assert.Null(ValueParse.ToDate("not a date"))
     End Sub
+
+    <Fact>
+    Public Sub A_guid_gives_its_text_not_the_default()
+        Dim id = Guid.NewGuid()
+        Assert.Equal(id.ToString(), ValueParse.ToStr(id, "x"))
+    End Sub
 End Class
