@@ -1113,10 +1113,10 @@ Public Class frmfirst
     End Sub
     ''' <summary>
     ''' Runs on a pool thread during startup, so it shows errors only through ShowDetailedErrorSafe
-    ''' and touches no controls. Code.dst_pages is replaced only after the fill has succeeded. If
-    ''' there is no connection, the previous pages stay in place.
+    ''' and touches no controls. Code.dst_pages is replaced only after the fill has succeeded and
+    ''' while the given token is not cancelled. If there is no connection, the previous pages stay in place.
     ''' </summary>
-    Public Sub load_role_pages(ByVal role As String)
+    Public Sub load_role_pages(ByVal role As String, Optional token As CancellationToken = Nothing)
         Dim code_location = "load_role_pages"
         Try
             Using cn = Code.GetConnection(60)
@@ -1145,6 +1145,7 @@ Public Class frmfirst
                     Using daf As New SqlClient.SqlDataAdapter(cmd)
                         Dim dst As New DataSet()
                         daf.Fill(dst, "pages")
+                        If token.IsCancellationRequested Then Return
                         Code.dst_pages = dst
                     End Using
                 End Using
@@ -2001,7 +2002,7 @@ Public Class frmfirst
             ' be setting it.
             Await Task.Run(Sub()
                                token.ThrowIfCancellationRequested()
-                               load_role_pages(role)
+                               load_role_pages(role, token)
                                token.ThrowIfCancellationRequested()
                            End Sub, token)
             PerfLog.Mark(scope, "load_role_pages (background)", stepSw.ElapsedMilliseconds)
