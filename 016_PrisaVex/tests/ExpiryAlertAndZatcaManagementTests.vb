@@ -1,5 +1,7 @@
+Imports System.Drawing
 Imports System.Globalization
 Imports System.Threading
+Imports System.Windows.Forms
 
 ''' <summary>
 ''' The lab job order's New, the cash transactions report's pay type, the jewellery import's
@@ -73,6 +75,21 @@ Public Class ExpiryAlertAndZatcaManagementTests
         Finally
             Thread.CurrentThread.CurrentCulture = before
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub OutboxCardKeepsItsTextOffTheButtonsAndInsideTheCard()
+        Using list As New Global.PrisaVex.MaxPlusZatca.OutboxCardListControl With {.Size = New Size(400, 800)},
+              page As New Bitmap(400, 800), g = Graphics.FromImage(page)
+            list.LoadItems({New Global.PrisaVex.MaxPlusZatca.OutboxCardListItem With {.InvoiceNo = "INV-1", .LastError = String.Join(" ", Enumerable.Repeat("The invoice was rejected.", 12))}})
+            g.Clear(Color.White)
+            Raise(list, "OnPaint", New PaintEventArgs(g, New Rectangle(0, 0, 400, 800)))
+            Dim card = CType(Field(list, "_cardLayout").GetValue(list), Collections.IDictionary)(0)
+            ' Text is the only dark ink in the gap between Details and Retry and below the card's shadow.
+            Dim inked = Function(area As Rectangle) Enumerable.Range(area.Left, area.Width).Any(Function(x) Enumerable.Range(area.Top, area.Height).Any(Function(y) page.GetPixel(x, y).G < 150))
+            Assert.False(inked(Rectangle.FromLTRB(card.DetailsRect.Right + 3, card.DetailsRect.Top, card.RetryRect.Left - 3, card.DetailsRect.Bottom)))
+            Assert.False(inked(Rectangle.FromLTRB(0, card.CardRect.Bottom + 6, 400, 800)))
+        End Using
     End Sub
 
 End Class

@@ -11,7 +11,7 @@ Namespace MaxPlusZatca
 Public Class OutboxCardListControl
     Inherits UserControl
 
-    Private Const CardHeight As Integer = 212
+    Private Const CardHeight As Integer = 330
     Private Const CardMargin As Integer = 10
     Private Const ScrollBarWidth As Integer = 20
     Private Const CardCornerRadius As Integer = 14
@@ -1163,7 +1163,7 @@ Public Class OutboxCardListControl
         cardData.SelectRect = dotRect
         DrawSelectionDot(g, dotRect, isSelected, isHover)
 
-        cardData.BodyRect = New Rectangle(cardBounds.Left + 12, cardBounds.Top + 38, cardBounds.Width - 24, cardBounds.Height - 64)
+        cardData.BodyRect = New Rectangle(cardBounds.Left + 12, cardBounds.Top + 38, cardBounds.Width - 24, cardBounds.Height - 82)
         DrawMainText(g, item, cardData.BodyRect)
 
         Dim buttonRowY As Integer = cardBounds.Bottom - 44
