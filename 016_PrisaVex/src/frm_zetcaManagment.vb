@@ -478,7 +478,7 @@ ELSE
                 Dim dt As Date = todate.Value
                 Dim st As Integer = getDocumentStatus()
 
-                Await Code.FendaVex.StartProcessAsync(DataGridView1, df.ToString, dt.ToString, ProgressBar1, New Action(Of DataGridViewRow, ZatcaInvoice.RowStatus)(AddressOf SetStatus),
+                Await Code.FendaVex.StartProcessAsync(DataGridView1, df.ToString("yyyy-MM-dd"), dt.ToString("yyyy-MM-dd"), ProgressBar1, New Action(Of DataGridViewRow, ZatcaInvoice.RowStatus)(AddressOf SetStatus),
                                                    st)
             End If
 
