@@ -96,7 +96,7 @@ FROM            associate_distribute_product_details INNER JOIN
                     If System.IO.File.Exists(file) Then
                         report.Load(file) ' Raises an error if the file was not found.
                     Else
-                        report = New rpt_needy_cash_out_report_ar
+                        report = New rpt_needy_distribute_report_ar
                     End If
 
                 Else
@@ -105,7 +105,7 @@ FROM            associate_distribute_product_details INNER JOIN
                     If System.IO.File.Exists(file) Then
                         report.Load(file) ' Raises an error if the file was not found.
                     Else
-                        report = New rpt_needy_cash_out_report_ar
+                        report = New rpt_needy_distribute_report_ar
                     End If
                 End If
             Else
