@@ -45,6 +45,7 @@ Public Class frmItemSalesAnalysis_Report_payment_method
         Get_Sql += " and (isnull(Bill_Mast.status,'P')='P')"
         Get_Sql += " and (Transactions.branch_code=isnull(@branch_code,Transactions.branch_code))"
         Get_Sql += " and (@suppfrom is null or SC_MAST.SUPP_CODE >= @suppfrom) and (@suppto is null or SC_MAST.SUPP_CODE <= @suppto)"
+        Get_Sql += " and (Bill_Mast.user_id =isnull(@user_id,Bill_Mast.user_id))"
 
 
         ' Selected_Groups stays Nothing when no tree node is checked, and then every group is

@@ -125,4 +125,12 @@ Public Class SalonStockAndReportFiltersTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ItemSalesByPaymentMethodReportKeepsToThePickedCashier()
+        Using f As New frmItemSalesAnalysis_Report_payment_method
+            f.TextBox3.Text = "U1"
+            Assert.Contains("Bill_Mast.user_id =isnull(@user_id,Bill_Mast.user_id)", f.Get_Sql())
+        End Using
+    End Sub
+
 End Class
