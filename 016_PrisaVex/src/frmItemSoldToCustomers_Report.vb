@@ -97,7 +97,7 @@ Public Class frmItemSoldToCustomers_Report
             End If
 
             ' validInput sets the flags, so setDateTime runs only for dates that are present.
-            ' Those values only feed the report header.
+            ' Those values feed both the query and the report header.
             If boolDate1 = True Then
                 setDateTime1()
             End If
@@ -119,12 +119,11 @@ Public Class frmItemSoldToCustomers_Report
 
                     Dim custFromValue As Object = If(Not String.IsNullOrWhiteSpace(txtCust_CodeFrom.Text), CType(txtCust_CodeFrom.Text, Object), DBNull.Value)
                     Dim datefValue As Object = DBNull.Value
-                    ' The query bounds come straight from the box text through CDate. dDateF1 and
-                    ' dDateF2 are only used for the header parameters.
-                    If IsDate(MaskedTextBox1.Text) Then datefValue = CType(MaskedTextBox1.Text, Date)
+                    ' The query bounds are dDateF1 and dDateF2, the dates the report header shows.
+                    If boolDate1 Then datefValue = dDateF1
 
                     Dim datetValue As Object = DBNull.Value
-                    If IsDate(MaskedTextBox2.Text) Then datetValue = CType(MaskedTextBox2.Text, Date)
+                    If boolDate2 Then datetValue = dDateF2
 
                     Dim fromItemValue As Object = If(Not String.IsNullOrWhiteSpace(txtItemFrom.Text), CType(txtItemFrom.Text, Object), DBNull.Value)
                     Dim toItemValue As Object = If(Not String.IsNullOrWhiteSpace(txtItemTo.Text), CType(txtItemTo.Text, Object), DBNull.Value)
@@ -213,7 +212,7 @@ Public Class frmItemSoldToCustomers_Report
 
                         rpt.SetDataSource(ds)
 
-                        If MaskedTextBox1.Text.Trim() <> "" AndAlso IsDate(MaskedTextBox1.Text) Then
+                        If boolDate1 Then
                             ' Parameters 0 and 1 are set by position, so every layout must declare
                             ' date-from and date-to first, in that order.
                             rpt.SetParameterValue(0, DateCultureHelper.FormatDisplay(dDateF1))
@@ -221,7 +220,7 @@ Public Class frmItemSoldToCustomers_Report
                             rpt.SetParameterValue(0, " ")
                         End If
 
-                        If MaskedTextBox2.Text.Trim() <> "" AndAlso IsDate(MaskedTextBox2.Text) Then
+                        If boolDate2 Then
                             rpt.SetParameterValue(1, DateCultureHelper.FormatDisplay(dDateF2))
                         Else
                             rpt.SetParameterValue(1, " ")
