@@ -162,8 +162,9 @@ EXEC dbo.POS_CN_CancelIssuedByBill
                             sqlC3.Parameters.AddWithValue("@shift_id", shift_id)
                             sqlC3.ExecuteNonQuery()
                         End Using
-                        Using sqlC4 As New SqlCommand("DELETE FROM pos_return_bill WHERE bill_no=@bill_no", con, transaction)
+                        Using sqlC4 As New SqlCommand("DELETE FROM pos_return_bill WHERE bill_no=@bill_no AND branch_code=@branch_code", con, transaction)
                             sqlC4.Parameters.AddWithValue("@bill_no", Bill_no(0))
+                            sqlC4.Parameters.AddWithValue("@branch_code", Branch_Code)
                             sqlC4.ExecuteNonQuery()
                         End Using
                         Using sqlC5 As New SqlCommand("UPDATE Hold_Trans SET retr='Y' WHERE bill_no=@bill_no", con, transaction)

@@ -1070,7 +1070,7 @@ Public Class Frm_Cr_customer
                                     @bill_no=@bill_no, @branch_code=@branch_code, @user_id=@user_id, @reason=@reason;
                                 UPDATE bill_mast SET status='C', Cancled='Y' WHERE bill_no=@bill_no AND branch_code=@branch_code;
                                 UPDATE sc_serial SET status='Available', warranty=0, sold_warranty=0, sold_date=NULL WHERE bill_no=@bill_no AND branch_code=@branch_code;
-                                DELETE FROM pos_return_bill WHERE bill_no=@bill_no;
+                                DELETE FROM pos_return_bill WHERE bill_no=@bill_no AND branch_code=@branch_code;
                                 UPDATE Hold_Trans SET retr='Y' WHERE bill_no=@bill_no;
                                 DELETE FROM pos_bill_payment WHERE bill_no=@bill_no AND branch_code=@branch_code;
                                 INSERT INTO sys_doc_deleted_master (doc_ref, branch_code, reason, user_id) 

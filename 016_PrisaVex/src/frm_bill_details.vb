@@ -426,7 +426,7 @@ Public Class frm_bill_details
                 Next
                 Query.AppendLine("UPDATE bill_mast SET status = 'C', Cancled = 'Y' WHERE bill_no = @bill_no AND branch_code = @branch_code;")
                 Query.AppendLine("UPDATE sc_serial SET status = 'Available', warranty = 0, sold_warranty = 0, sold_date = NULL WHERE bill_no = @bill_no AND shift_id = @shift_id;")
-                Query.AppendLine("DELETE FROM pos_return_bill WHERE bill_no = @bill_no;")
+                Query.AppendLine("DELETE FROM pos_return_bill WHERE bill_no = @bill_no AND branch_code = @branch_code;")
                 Query.AppendLine("UPDATE Hold_Trans SET retr = 'Y' WHERE bill_no = @bill_no;")
                 Query.AppendLine("DELETE FROM pos_bill_payment WHERE bill_no = @bill_no AND branch_code = @branch_code;")
                 Query.AppendLine("INSERT INTO sys_doc_deleted_master (doc_ref, branch_code, reason, user_id) VALUES (@bill_no, @branch_code, @reason, @user_id);")
