@@ -76,11 +76,11 @@ Public Class cl_stock_take
             cmd.Parameters.AddWithValue("@COST_VAR", ACT_TOTOL_COST)
             cmd.Parameters.AddWithValue("@barcode", barcode)
             cmd.ExecuteNonQuery()
-            ' QTY is the counted quantity in base units, AMT values it at COST_PER_UNIT, and BQTY
-            ' carries the variance. With the numbers above, QTY is 120, AMT is 2880 and BQTY is
+            ' QTY is the counted quantity in base units, AMT values it at PER_Cost, and BQTY
+            ' carries the variance. With the numbers above, QTY is 120, AMT is 240 and BQTY is
             ' 72.
             Dim QTY As Double = ST_QTY * FACTOR
-            Dim AMT As Double = QTY * COST_PER_UNIT
+            Dim AMT As Double = QTY * PER_Cost
             Dim BQTY As Double = ACT_QTY
             str = "INSERT INTO  COST_TRAN   (DOC_DATE ,DOC_TYPE ,DOC_REF,QTY ,PRICE ,AMT ,BQTY,BAMT,COST,ITEM_CODE,UNIT) "
             str &= "VALUES (@DOC_DATE ,@DOC_TYPE ,@DOC_REF,@QTY ,@PRICE ,@AMT ,@BQTY,@BAMT,@COST,@ITEM_CODE,@UNIT) "
