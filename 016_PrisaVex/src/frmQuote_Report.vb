@@ -181,10 +181,7 @@ Public Class frmQuote_Report
             Dim reps_main_report As New ReportDocument
             Dim reportFile As String
             If rd_summary.Checked Then
-                ' With BusinessType.Restaurant, summary mode loads no report into the
-                ' ReportDocument created above.
                 Select Case Business_type
-                    Case BusinessType.Restaurant
                     Case Else
                         If default_language_master_id <> 1 Then
                             reportFile = mycon.con().Report_Path & "\Sales_order_report_ar.rpt"
@@ -208,8 +205,7 @@ Public Class frmQuote_Report
                 End Select
             End If
 
-            ' Details mode loads the same report files as summary mode. Only the Restaurant
-            ' handling differs.
+            ' Details mode loads the same report files as summary mode.
             If rd_details.Checked Then
                 If default_language_master_id <> 1 Then
                     reportFile = mycon.con().Report_Path & "\Sales_order_report_ar.rpt"
