@@ -621,10 +621,9 @@ FROM     cl_sales_invoice_payment INNER JOIN
             html = html & "<td class='amount'>" & Currency(hdr_disc_amt, False) & "</td> "
             html = html & "<td class='amount'>" & Currency(vat_amt, False) & "</td> "
             html = html & "<td class='amount'>" & Currency(base_amt, False) & "</td> "
-            ' Total Paid adds cash, cheques, transfers and insurance; credit card is shown but not
-            ' added. For example, base 1150, cash 500 and cheques 200 give paid 700 and balance
-            ' 450.
-            total_paid = cash + cheques + transfers + insurance
+            ' Total Paid adds cash, cheques, transfers, insurance and credit card. For example, base
+            ' 1150, cash 500 and cheques 200 give paid 700 and balance 450.
+            total_paid = cash + cheques + transfers + insurance + credit_cards
             balance = base_amt - total_paid
             html = html & "<td class='amount'>" & Currency(total_paid, False) & "</td> "
             html = html & "<td class='amount'>" & Currency(cash, False) & "</td> "
