@@ -64,6 +64,7 @@ FROM            SC_BAR_CODE INNER JOIN
                 ' BETWEEN includes both ends. With one date blank, only the other bound applies.
                 sSql = sSql & " and bill_mast.sales_date between isnull(@DateFrom,bill_mast.sales_date)  and  isnull(@dateTo,bill_mast.sales_date)"
                 sSql = sSql & " and Bill_Mast.branch_code  = isnull(@branch_code,Bill_Mast.branch_code)  "
+                sSql = sSql & " and Bill_Mast.loc_code  between isnull(@LocFrom,Bill_Mast.loc_code)  and  isnull(@LOCTo,Bill_Mast.loc_code)"
                 ' POS bounds come from free text. Non-numeric text makes convert(int, ...) fail on
                 ' the server, and the catch below shows that error.
                 sSql = sSql & " and posmaster.pos_id  between isnull(convert(int,@POSFrom),posmaster.pos_id)  and  isnull(convert(int,@POSTo),posmaster.pos_id)"
