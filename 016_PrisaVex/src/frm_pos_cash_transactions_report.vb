@@ -169,7 +169,8 @@ FROM     dbo.pos_pay_trans INNER JOIN
                 r.SetParameterValue("todate", "")
             End If
 
-            If rd_details.Checked Then
+            ' Roll paper, index 0 of the paper size box, prints through the viewer's thermal mode.
+            If cmb_paper_size.SelectedIndex = 0 Then
                 frmRep.Thermall = True
             End If
 
