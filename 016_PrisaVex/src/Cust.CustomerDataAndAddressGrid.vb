@@ -21,8 +21,8 @@ Partial Public Class Cust
                 ' SQL against cust_address_master on this connection.
                 Dim address_postal_code_clause As String = CustomerAddressPostalCodeSelectExpression(oconsql)
                 ' In supplier mode the first SELECT returns a row only when partyType is 2, 3,
-                ' Supplier or Both. Otherwise "cust" is empty, the form fields keep their previous
-                ' values, and addresses and images are still bound.
+                ' Supplier or Both. Otherwise "cust" is empty and the form is cleared as for a
+                ' new record, so no address or image of that code is bound.
                 Dim sql As String = "
 SELECT  code, Name, Con_name AS [Contact Name], desg AS [Desgnation], Tel AS [Phone], Mobile,
         Fax, email AS [E-Mail], address, Remark, curr, curr AS [Currancy], payterm AS [Pay Term],
@@ -137,6 +137,8 @@ FROM cust_address_master  WHERE cust_code = @code AND address_code is not null;"
                     Dim namedPartyType As PartyTypeItem = PartyTypes.GetAll().Find(Function(p) String.Equals(p.EnglishName, partyTypeText, StringComparison.OrdinalIgnoreCase))
                     cmbPartyType.SelectedValue = If(namedPartyType IsNot Nothing, namedPartyType.Value, If(partyTypeText = "", 1, CInt(partyTypeText)))
                 End With
+            Else
+                clearall()
             End If
 
             ' The grid binds before the picker. BindAddresses ends by selecting an entry, which
