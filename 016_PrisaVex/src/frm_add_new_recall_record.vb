@@ -66,7 +66,7 @@ Public Class frm_add_new_recall_record
             Return Windows.Forms.DialogResult.OK
 
         Catch ex As Exception
-            Items_Transactions.Dispose()
+            If Not IsNothing(Items_Transactions) Then Items_Transactions.Dispose()
             MsgBox(ex.Message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             GC.Collect()
         Finally

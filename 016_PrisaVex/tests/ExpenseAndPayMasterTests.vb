@@ -90,4 +90,23 @@ Public Class ExpenseAndPayMasterTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RecallSaveThatCannotReachTheDatabaseShowsTheErrorAndKeepsTheFormOpen()
+        ' The closer shuts the connection and error messages.
+        Using New ModalBoxCloser()
+            Using f As New frm_add_new_recall_record
+                f.txt_item_code.Text = "A1"
+                ' The batches a database would load, one of them ticked.
+                Dim batches As New DataTable("items")
+                batches.Columns.Add("Batch_Ref")
+                batches.Columns.Add("Choose", GetType(Boolean))
+                batches.Rows.Add("B1", True)
+                f.dt = New DataSet
+                f.dt.Tables.Add(batches)
+                ScreenReflection.Run(f, "Button1_Click", f.Button1, EventArgs.Empty)
+                Assert.NotEqual(DialogResult.OK, f.DialogResult)
+            End Using
+        End Using
+    End Sub
+
 End Class
