@@ -203,17 +203,16 @@ Public Class cls_grn
                             ' serial rows passed in by the caller are discarded.
                             dst_doc.Tables("serial").Rows.Clear()
                             For Each r As DataRow In dst_doc.Tables("sc_jewelery_specifications").Select("grn_doc_tran_id=" & mycon.IsNull(row("trn"), 0))
-                                ' The specification row is replaced, not updated. Its product
-                                ' number then becomes the serial code for the item line.
-                                sql = "delete from sc_jewelery_specifications where product_no=@product_no;"
+                                ' A stored specification row is updated in place, so its product
+                                ' number stays; that number becomes the serial code for the item line.
+                                sql = "if exists (select 1 from sc_jewelery_specifications where product_no=@product_no) update sc_jewelery_specifications set item_code=@item_code, certification_no=@certification_no, total_weight=@total_weight, gold_weight=@gold_weight, gold_type=@gold_type, gold_cost=@gold_cost, no_of_pearls=@no_of_pearls, pearls_weight=@pearls_weight, pearls_cost=@pearls_cost, chain=@chain, carat=@carat, chew=@chew, working_charge=@working_charge, baladyia=@baladyia, lab=@lab, diamond_cost=@diamond_cost, other=@other, grn_doc_ref=@grn_doc_ref, grn_doc_tran_id=@grn_doc_tran_id where product_no=@product_no else begin "
                                 sql = sql & "insert into sc_jewelery_specifications (item_code, certification_no, total_weight, gold_weight, gold_type, " &
                     "gold_cost, no_of_pearls, pearls_weight, pearls_cost, chain, carat, chew, working_charge, baladyia, lab, " &
                     "diamond_cost, other,grn_doc_ref,grn_doc_tran_id) values  (@item_code, @certification_no, @total_weight, " &
         "@gold_weight, @gold_type, @gold_cost, @no_of_pearls, @pearls_weight, @pearls_cost, @chain, @carat, @chew, @working_charge, " &
     "@baladyia, @lab, @diamond_cost, @other,@grn_doc_ref,@grn_doc_tran_id) ;"
-                                ' A product number of 0 takes the identity of the row just
-                                ' inserted. A nonzero product number is kept as the serial code.
-                                sql = sql & " if @product_no = 0 begin "
+                                ' A new row takes the identity of the row just inserted as its
+                                ' product number.
                                 sql = sql & "set @product_no = (SELECT SCOPE_IDENTITY())  ;"
                                 sql = sql & " end "
                                 cmd.Parameters.Clear()
