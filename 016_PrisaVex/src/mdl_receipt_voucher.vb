@@ -230,7 +230,7 @@ Module mdl_receipt_voucher
 
             ' The header total and the PDC lookup below use rvAcc.tran_ref as it stands after this
             ' call.
-            If Not Transactions.Update_Tran(rvAcc, cmd.Connection, usr_id, Default_Currency_Code, Transactions.EnteryMode.NormalEntery) Then
+            If Not Transactions.Update_Tran(rvAcc, cmd.Connection, cmd.Transaction, usr_id, Default_Currency_Code, Transactions.EnteryMode.NormalEntery) Then
                 Throw New ApplicationException("Failed to post Receipt Voucher accounting (RV).")
             End If
 
