@@ -601,7 +601,9 @@ WHERE   SC_QTY.item_code = @item_code;
            doc_type <> "PC" AndAlso
            doc_type <> "PN" AndAlso
            doc_type <> "bill" AndAlso
-           doc_type <> "OB" Then
+           doc_type <> "OB" AndAlso
+           doc_type <> "GRN" AndAlso
+           doc_type <> "PINV" Then
                 Return
             End If
 
@@ -768,8 +770,8 @@ WHERE   SC_QTY.item_code = @item_code;
                             doc_type = Convert.ToString(val).Trim
                         End If
                     End If
-                    ' These are the same allowed types as in CellValueChanged. Other rows in the
-                    ' selection are skipped without a message.
+                    ' These are the types whose UnitCost CellBeginEdit lets a user edit. Other rows
+                    ' in the selection are skipped without a message.
                     If doc_type <> "LT" AndAlso
                   doc_type <> "ST" AndAlso
                   doc_type <> "LI" AndAlso

@@ -54,4 +54,25 @@ Public Class ItemMasterScreensTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ItemHistoryPriceEditOnAPurchaseRowIsSent()
+        Dim shown As New List(Of String)
+        Using New ModalBoxCloser(shown)
+            Using f As New frm_item_history
+                Dim rows As New DataTable
+                rows.Columns.Add("doc_type")
+                rows.Columns.Add("trn", GetType(Integer))
+                rows.Columns.Add("UnitCost", GetType(Decimal))
+                rows.Columns.Add("UnitPrice", GetType(Decimal))
+                rows.Rows.Add("GRN", 5, 2D, 3D)
+                f.DataGridView1.BindingContext = New BindingContext()
+                f.DataGridView1.DataSource = rows
+                shown.Clear()
+                f.DataGridView1.Rows(0).Cells("UnitPrice").Value = 4D
+                ' The save's connection message: where no server answers, the edit was sent.
+                Assert.Single(shown)
+            End Using
+        End Using
+    End Sub
+
 End Class
