@@ -74,7 +74,8 @@ Public Class Cost_center
                     Me.Close()
                 Case DialogResult.Yes
                     ' PerformClick runs the save synchronously. check then holds the checkempty
-                    ' result from that save, so an empty name keeps the form open.
+                    ' result from that save, or False when it failed, so an empty name or a failed
+                    ' save keeps the form open.
                     Button10.PerformClick()
                     If check = True Then
                         Me.Close()
@@ -171,7 +172,8 @@ Public Class Cost_center
 
                 change = False
             End If
-        Catch ex As SqlException
+        Catch ex As Exception
+            check = False
             Code.MsgBox(ex.Message, "error", MsgBoxStyle.OkOnly, MsgBoxStyle.Critical, MsgBoxStyle.OkOnly)
         End Try
     End Sub

@@ -41,4 +41,26 @@ Public Class EntryScreensTests
         Assert.Equal("Alt", frm_get_keys.Key_Text(New KeyEventArgs(Keys.Menu Or Keys.Alt)))
     End Sub
 
+    <Fact>
+    Public Sub CostCentreSaveThatFailsOnCloseKeepsTheScreenOpen()
+        ' Answers Yes to the save question, closes every other box.
+        Using answer As New Timer With {.Interval = 100}
+            AddHandler answer.Tick, Sub()
+                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(b) b.Modal).ToList()
+                                            Dim msg = TryCast(box, frmmsg)
+                                            If msg IsNot Nothing AndAlso msg.btn_yes.Visible Then box.DialogResult = DialogResult.Yes Else box.Close()
+                                        Next
+                                    End Sub
+            answer.Start()
+            Using f As New Cost_center
+                Run(f, "TextBox2_KeyPress", f.TextBox2, New KeyPressEventArgs("M"c))
+                f.TextBox2.Text = "Main"
+                ' With no server the save fails, as a lost connection does.
+                Run(f, "ToolStripButton1_Click", f.closebutton, EventArgs.Empty)
+                Assert.False(f.IsDisposed)
+                Assert.Equal("Main", f.TextBox2.Text)
+            End Using
+        End Using
+    End Sub
+
 End Class
