@@ -693,9 +693,8 @@ Public Class usrItemMasterPriceList
 
     ''' <summary>
     ''' Returns the code of another item using the barcode. It returns "" when there is none, and
-    ''' also when the connection or query fails. A sc_bar_code match counts only if so_sales_detail
-    ''' has a line with the same item and barcode. Any so_sales_detail line for another item counts
-    ''' on its own.
+    ''' also when the connection or query fails. A sc_bar_code row of another item counts, and so
+    ''' does any so_sales_detail line for another item.
     ''' </summary>
     Private Function GetBarcodeOwnerItemCode(ByVal barcode As String, ByVal currentRowId As Integer, ByVal currentItemCode As String) As String
         Try
@@ -711,12 +710,6 @@ Public Class usrItemMasterPriceList
        FROM sc_bar_code b WITH (NOLOCK)
        WHERE LTRIM(RTRIM(ISNULL(b.bar_code,''))) = @barcode
          AND ISNULL(b.item_code,'') <> @currentItemCode
-         AND EXISTS (
-             SELECT 1
-             FROM so_sales_detail d WITH (NOLOCK)
-             WHERE ISNULL(d.item_code,'') = ISNULL(b.item_code,'')
-               AND LTRIM(RTRIM(ISNULL(d.barcode,''))) = LTRIM(RTRIM(ISNULL(b.bar_code,'')))
-         )
        UNION ALL
        SELECT d.item_code AS owner_item_code
        FROM so_sales_detail d WITH (NOLOCK)
