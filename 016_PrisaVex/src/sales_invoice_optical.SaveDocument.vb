@@ -483,11 +483,12 @@ Partial Public Class sales_invoice_optical
                     Dim post_currency As String = IsNull(cmb_currency.SelectedValue, Code.Default_Currency_Code)
                     Dim post_rate As Decimal = rate
                     Dim vat_posted As Boolean = vat_amt > 0 AndAlso Not String.IsNullOrWhiteSpace(vat_acc)
+                    Dim disc_posted As Boolean = total_disc > 0 AndAlso Not String.IsNullOrWhiteSpace(disc_acc)
 
 
                     ' Positive amt is a debit and negative amt a credit, as the receivable entry
                     ' below marks. The customer is debited base_amt and the receivable account
-                    ' credited base_amt less any VAT credited below.
+                    ' credited base_amt less any VAT credited below, plus any discount debited below.
                     db.Enteries.Add(New LanriDex.Accounts.AccountEntery With {
                         .user_id = usr_id,
                         .curr_code = post_currency,
@@ -502,7 +503,7 @@ Partial Public Class sales_invoice_optical
                         .user_id = usr_id,
                         .curr_code = post_currency,
                         .rate = CDbl(post_rate),
-                        .amt = -(debit - If(vat_posted, vat_amt, 0D)), ' credit
+                        .amt = -(debit - If(vat_posted, vat_amt, 0D) + If(disc_posted, total_disc, 0D)), ' credit
                         .acc_ref = recv_acc,
                         .descr = description
                     })
@@ -520,7 +521,7 @@ Partial Public Class sales_invoice_optical
                     End If
 
 
-                    If total_disc > 0 AndAlso Not String.IsNullOrWhiteSpace(disc_acc) Then
+                    If disc_posted Then
                         db.Enteries.Add(New LanriDex.Accounts.AccountEntery With {
                             .user_id = usr_id,
                             .curr_code = post_currency,
