@@ -55,7 +55,7 @@ Public Class frmPOS_SalesReturn_Report
 FROM            SC_BAR_CODE INNER JOIN
                          Bill_Mast AS Bill_Mast INNER JOIN
                          Shift_Master AS Shift_Master ON Bill_Mast.Shift_Id = Shift_Master.Shiftid AND Bill_Mast.branch_code = Shift_Master.branch_code INNER JOIN
-                         Transactions AS Transactions ON Bill_Mast.bill_no = Transactions.bill_no INNER JOIN
+                         Transactions AS Transactions ON Bill_Mast.bill_no = Transactions.bill_no AND Bill_Mast.branch_code = Transactions.branch_code INNER JOIN
                          UserMast AS UserMast ON Shift_Master.user_id = UserMast.User_Id INNER JOIN
                          posmaster AS posmaster ON Shift_Master.pos_id = posmaster.Pos_id ON SC_BAR_CODE.Bar_code = Transactions.Barcode INNER JOIN
                          SC_MAST ON SC_BAR_CODE.item_code = SC_MAST.code "
