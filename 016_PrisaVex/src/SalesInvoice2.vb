@@ -1060,13 +1060,14 @@ Public Class SalesInvoice2
                 Dim IN_rate_val As Decimal = IN_rate
 
                 ' The customer account is debited with the base amount and the receivable account
-                ' credited with it less any VAT posted below. For example, base 1150 with VAT 150
-                ' gives +1150 and −1000. All entries carry the document currency and rate.
+                ' credited with it less any VAT and plus any discount posted below. For example, base
+                ' 1150 with VAT 150 gives +1150 and −1000. All entries carry the document currency and rate.
                 IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = IN_total_amt_loc, .acc_ref = sup_acc_ref, .descr = IN_tran_desc})
 
                 Dim IN_vat_posted As Boolean = IN_vat_amt > 0 AndAlso vat_acc_ref <> ""
                 Dim IN_sales_amt As Decimal = IN_total_amt_loc
                 If IN_vat_posted Then IN_sales_amt -= IN_vat_amt
+                If IN_discount_cost_total > 0 AndAlso disc_received_acc_ref <> "" Then IN_sales_amt += IN_discount_cost_total
                 IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = -IN_sales_amt, .acc_ref = rec_acc_ref, .descr = IN_tran_desc})
 
                 ' The VAT entry is added only for a positive VAT amount with a configured account,
