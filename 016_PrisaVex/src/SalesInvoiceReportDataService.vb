@@ -709,47 +709,17 @@ WHERE cam.address_code IN (
             If docRefs Is Nothing OrElse docRefs.Count = 0 Then Return
 
             Dim inParams As String = BuildInListParameters("d", docRefs)
-            ' This runs the same address query as Load_Cust_Address_Master and fills it under
-            ' the name doc_adjustment_trans.
-            Dim sqlAddress As String =
-"SELECT
-    cam.id,
-    cam.address_code,
-    cam.cust_code,
-    cam.city,
-    COALESCE(city_lookup.cityEnName, cam.city) AS cityEnName,
-    COALESCE(city_lookup.cityArName, cam.city) AS cityArName,
-    cam.block,
-    cam.road,
-    cam.building,
-    cam.flat,
-    cam.floor,
-    cam.note,
-    cam.full_address,
-    cam.loc_li,
-    cam.loc_it,
-    cam.google_map_address,
-    cam.address_name,
-    cntryEn.NAme AS countryEnName,
-    cntryAr.arName AS countryArName,
-    cam.countryCode
-FROM cust_address_master AS cam
-LEFT JOIN sysCityMaster AS city_lookup
-    ON city_lookup.cityID =
-       CASE
-         WHEN ISNUMERIC(cam.city) = 1 AND cam.city NOT LIKE '%[^0-9]%'
-         THEN CAST(cam.city AS INT)
-         ELSE NULL
-       END
-LEFT JOIN HR_NAT_MASTER cntryEn ON cntryEn.Alpha2code = cam.countryCode
-LEFT JOIN HR_NAT_MASTER cntryAr ON cntryAr.Alpha2code = cam.countryCode 
-WHERE cam.address_code IN (
-    SELECT DISTINCT address_code
-    FROM SO_IN_HEADER
-    WHERE DOC_REF IN (" + inParams + ")
-);"
+            ' The adjustments saved with the invoices. A database that has never saved one lacks
+            ' the table; then no result comes back and the table stays out of the DataSet.
+            Dim sql As String =
+"IF OBJECT_ID(N'dbo.doc_adjustment_trans', N'U') IS NOT NULL
+SELECT dat.*
+FROM dbo.doc_adjustment_trans AS dat
+WHERE dat.doc_side = 'SALES' AND dat.doc_ref IN (" + inParams + ")
+    AND EXISTS (SELECT 1 FROM SO_IN_HEADER AS h WHERE h.DOC_REF = dat.doc_ref AND h.DOC_TYPE = dat.doc_type)
+ORDER BY dat.doc_ref, dat.adjustment_id;"
 
-            Using cmd As New SqlClient.SqlCommand(sqlAddress, con)
+            Using cmd As New SqlClient.SqlCommand(sql, con)
                 cmd.CommandTimeout = 0
                 AddInListParameters(cmd, "d", docRefs)
                 Using da As New SqlClient.SqlDataAdapter(cmd)
