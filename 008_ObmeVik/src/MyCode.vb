@@ -49,7 +49,7 @@ Module MyCode
 
             ' An empty server name counts as no profile. In that case con keeps its previous
             ' values.
-            If IsNothing(MyConnection.Server_Name) = False AndAlso isnull(MyConnection.Server_Name) <> "" Then
+            If IsNothing(MyConnection.Server_Name) = False AndAlso MyConnection.Server_Name <> "" Then
                 con.servername = MyConnection.Server_Name
                 con.databasename = MyConnection.Database_Name
                 con.password = MyConnection.Password

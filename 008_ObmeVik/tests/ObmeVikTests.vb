@@ -58,6 +58,23 @@ Public Class ObmeVikTests
     End Sub
 
     <Fact>
+    Public Sub AProfileNamingTheLocalServerWithADotIsLoaded()
+        Dim key As String = "SOFTWARE\WOW6432Node\SolviLor\Connections\test-" & Guid.NewGuid().ToString("N")
+        Using profile As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(key)
+            profile.SetValue("Server_Name", ".")
+            profile.SetValue("Database_Name", "ait_erp")
+            profile.SetValue("License_Type", "RETA")
+        End Using
+        Try
+            Assert.True(MyCode.LoadConnectionFile())
+            Assert.Equal(".", MyCode.con.servername)
+        Finally
+            Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(key)
+            MyCode.con = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub IsNullFormatsNumbersAndDatesAndGivesTheNewValueForBlanks()
         Assert.Equal("12.500", MyCode.isnull(12.5))
         Assert.Equal("05/March/2024", MyCode.isnull(New Date(2024, 3, 5)))
