@@ -101,6 +101,7 @@ Public Class frm_pos_edit_net_price
     End Sub
 
     Function check_values() As Boolean
+        If Not IsNumeric(txt_net_price.Text) Then txt_net_price.Text = 0
         ' Both price checks compare against the minimum price in txt_disc_permit_item. The first
         ' checks the net price alone; the second checks the net price after the discount amount.
         If CDec(IsNull(txt_net_price.Text, 0)) < CDec(IsNull(txt_disc_permit_item.Text, 0)) Then
@@ -121,7 +122,6 @@ Public Class frm_pos_edit_net_price
         If txt_disc_amt.Text < 0 Then txt_disc_amt.Text = 0
         If txt_disc_perc.Text > 100 Then txt_disc_perc.Text = 100
         If txt_disc_perc.Text < 0 Then txt_disc_perc.Text = 0
-        If Not IsNumeric(txt_net_price.Text) Then txt_net_price.Text = 0
         If txt_net_price.Text < 0 Then
             MsgBox("Can not sell item less than zero price!", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
             ' A negative net price is put back to the current price, and the dialog stays open.

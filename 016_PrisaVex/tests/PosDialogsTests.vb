@@ -3,7 +3,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Screens of the POS path as they are shown: the shift dialog's fields, the salon appointment's
-''' services grid, the loader shown while the POS starts, and the POS master's grid click.
+''' services grid, the loader shown while the POS starts, the net price dialog's OK, and the POS
+''' master's grid click.
 ''' </summary>
 Public Class PosDialogsTests
 
@@ -55,6 +56,17 @@ Public Class PosDialogsTests
             f.MyKeys1.btnOK.PerformClick()
             ' OK would hand the till an empty price, which it reads as 0.
             Assert.NotEqual(DialogResult.OK, f.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NetPriceOkWithTextInThePriceBoxTakesAZeroPrice()
+        Using f As New frm_pos_edit_net_price
+            f.txt_disc_amt.Text = "0"
+            f.txt_disc_perc.Text = "0"
+            f.txt_net_price.Text = "abc"
+            Assert.True(f.check_values())
+            Assert.Equal("0", f.txt_net_price.Text)
         End Using
     End Sub
 
