@@ -16,13 +16,11 @@ Partial Public Class usr_sales
             If DataGridView1.Columns(e.ColumnIndex).Name.Equals("QTY", StringComparison.OrdinalIgnoreCase) Then
                 ' store existing value so CellValueChanged can compare later
                 oldQty = Val(DataGridView1.Rows(e.RowIndex).Cells("QTY").Value)
-                ' Exits before the LINE_TYPE check below, so QTY stays editable even on "R" rows.
-                Exit Sub
             End If
 
             ' Rows with LINE_TYPE "R" are locked for every column except QTY; an empty LINE_TYPE
             ' counts as "S".
-            If mycon.IsNull(DataGridView1.Rows(e.RowIndex).Cells("LINE_TYPE").Value, "S").ToString() = "R" Then
+            If Not DataGridView1.Columns(e.ColumnIndex).Name.Equals("QTY", StringComparison.OrdinalIgnoreCase) AndAlso mycon.IsNull(DataGridView1.Rows(e.RowIndex).Cells("LINE_TYPE").Value, "S").ToString() = "R" Then
                 e.Cancel = True
                 Exit Sub
             End If

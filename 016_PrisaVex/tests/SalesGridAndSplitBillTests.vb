@@ -1,8 +1,8 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' A purchase document's line for a VAT-inclusive buy price, the removal of chosen lines, and the
-''' split bill screen's card as it shows a bill's name.
+''' A purchase document's line for a VAT-inclusive buy price, the removal of chosen lines, the qty
+''' lock of an invoice's expiry item, and the split bill screen's card as it shows a bill's name.
 ''' </summary>
 Public Class SalesGridAndSplitBillTests
 
@@ -65,6 +65,25 @@ Public Class SalesGridAndSplitBillTests
                 Assert.Equal(1, items.Rows.Count)
                 Assert.True(IsDBNull(items.Rows(0)("trn")))
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceQtyOfAnExpiryItemCannotBeTyped()
+        Dim ds As New DataSet
+        Dim items = ds.Tables.Add("items")
+        For Each name In {"qty", "LINE_TYPE", "stock_type"}
+            items.Columns.Add(name)
+        Next
+        items.Rows.Add("1", "S", "ExpiryItem")
+        ' Binding the lines shows the connection message where no server answers.
+        Using closer As New ModalBoxCloser(), f As New Form, doc As New usr_sales With {.dst_doc = ds, .doc_type = "IN"}
+            f.Controls.Add(doc)
+            doc.DataGridView1.DataSource = ds
+            doc.DataGridView1.DataMember = "items"
+            Dim edit As New DataGridViewCellCancelEventArgs(doc.DataGridView1.Columns("qty").Index, 0)
+            Run(doc, "DataGridView1_CellBeginEdit", doc.DataGridView1, edit)
+            Assert.True(edit.Cancel)
         End Using
     End Sub
 
