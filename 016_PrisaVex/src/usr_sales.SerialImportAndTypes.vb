@@ -177,6 +177,7 @@ Partial Public Class usr_sales
             cur_price, last_buy_price, factor, buy_price, tag_price, barcode,unit
         FROM so_sales_detail 
         WHERE item_code = @item_code
+        ORDER BY CASE WHEN price_code = @price_list THEN 0 ELSE 1 END, factor
     ) AS sd
     OUTER APPLY (
         SELECT
@@ -189,6 +190,9 @@ Partial Public Class usr_sales
                     ' A timeout of 0 lets the query run with no time limit.
                     cmd.CommandTimeout = 0
                     cmd.Parameters.Add("@item_code", SqlDbType.VarChar, 50).Value = item_code
+                    ' Of the item's price rows, those of the document's price list come first, then the
+                    ' smallest unit, as each pasted serial is one piece.
+                    cmd.Parameters.Add("@price_list", SqlDbType.VarChar, 50).Value = If(cmb_price_list.ComboBox.SelectedValue, "")
                     ' SingleRow reads at most one row. The WHERE on m.code selects the item.
                     Using dr = cmd.ExecuteReader(CommandBehavior.SingleRow)
                         If Not dr.Read() Then Return Nothing
