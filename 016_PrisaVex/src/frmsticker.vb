@@ -13,8 +13,8 @@ Public Class frmsticker
             Dim CV As ReportDocument = CrystalReportViewer1.ReportSource
             Dim PSS As New Printing.PrinterSettings
             Dim PGS As New Printing.PageSettings(PSS)
-            ' PaperSize width and height are in hundredths of an inch.
-            PGS.PaperSize = New Printing.PaperSize("newsize", 3, 2)
+            ' PaperSize width and height are in hundredths of an inch: a sticker 3 by 2 inches.
+            PGS.PaperSize = New Printing.PaperSize("newsize", 300, 200)
             PGS.Margins = New Printing.Margins(0, 0, 0, 0)
             ' Rows(0) requires at least one Posmaster row.
             Dim PN As Object = IsNull(PosDataSet.Tables("Posmaster").Rows(0).Item("printer_name"), "")
