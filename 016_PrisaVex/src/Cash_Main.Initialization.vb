@@ -67,6 +67,10 @@ Partial Public Class Cash_Main
             ' 8) Receipt language, layouts, price list and user rights
             TraceStartupProcess("InitializeCashMain.LoadReceiptDefaultsAndRights", Sub() LoadReceiptDefaultsAndRights(posRow, tm), BuildStartupTraceState())
 
+            ' This runs after step 4, which sets Day_End_Mode, and before the promotion cache and
+            ' Clear_New_Bill, so both get the adjusted shift date.
+            TraceStartupProcess("InitializeCashMain.ApplyShiftDateLogic", Sub() ApplyShiftDateLogic(tm), BuildStartupTraceState())
+
             ' 9) Background services & POS functions
             Report(loader, progress, 85, "Preparing background services...")
             If IsCanceled(token, tm, "Canceled before background services") Then Return False
@@ -76,9 +80,6 @@ Partial Public Class Cash_Main
             Report(loader, progress, 95, "Finalizing screen...")
             If IsCanceled(token, tm, "Canceled before finalize screen") Then Return False
             TraceStartupProcess("InitializeCashMain.FinalizeScreenUi", Sub() FinalizeScreenUi(tm), BuildStartupTraceState())
-            ' This runs after step 4, which sets Day_End_Mode, and before Clear_New_Bill, so the
-            ' new bill gets the adjusted shift date.
-            TraceStartupProcess("InitializeCashMain.ApplyShiftDateLogic", Sub() ApplyShiftDateLogic(tm), BuildStartupTraceState())
 
             Report(loader, progress, 97, "Preparing new bill...")
             ' Clear_New_Bill runs after the price list, rights and shift date are set, because the
@@ -264,7 +265,6 @@ Partial Public Class Cash_Main
         Try
             TracePosStartup("LoadPosFunctionsAndPromotions.RefreshInBackground", "BEGIN", BuildStartupTraceState())
             ' The refresh reads the shift date and price list as they are at this point.
-            ' ApplyShiftDateLogic has not run yet.
             PromotionCacheService.RefreshInBackground(
                 CurrentPromotionShiftDate(),
                 CurrentPromotionPriceListCode())
