@@ -1061,13 +1061,15 @@ Public Class SalesInvoice2
 
                 ' The customer account is debited with the base amount and the receivable account
                 ' credited with it less any VAT and plus any discount posted below. For example, base
-                ' 1150 with VAT 150 gives +1150 and −1000. All entries carry the document currency and rate.
+                ' 1150 with VAT 150 gives +1150 and −1000. All entries carry the document currency and
+                ' rate.
                 IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = IN_total_amt_loc, .acc_ref = sup_acc_ref, .descr = IN_tran_desc})
 
                 Dim IN_vat_posted As Boolean = IN_vat_amt > 0 AndAlso vat_acc_ref <> ""
+                Dim IN_disc_posted As Boolean = IN_discount_cost_total > 0 AndAlso disc_received_acc_ref <> ""
                 Dim IN_sales_amt As Decimal = IN_total_amt_loc
                 If IN_vat_posted Then IN_sales_amt -= IN_vat_amt
-                If IN_discount_cost_total > 0 AndAlso disc_received_acc_ref <> "" Then IN_sales_amt += IN_discount_cost_total
+                If IN_disc_posted Then IN_sales_amt += IN_discount_cost_total
                 IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = -IN_sales_amt, .acc_ref = rec_acc_ref, .descr = IN_tran_desc})
 
                 ' The VAT entry is added only for a positive VAT amount with a configured account,
@@ -1077,7 +1079,7 @@ Public Class SalesInvoice2
                 End If
                 ' The discount entry is added only when line discounts exceed 0 and a discount
                 ' account is set, for example +20.
-                If IN_discount_cost_total > 0 AndAlso disc_received_acc_ref <> "" Then
+                If IN_disc_posted Then
                     IN_entry.Enteries.Add(New LanriDex.Accounts.AccountEntery With {.user_id = Code.usr_id, .curr_code = IN_curr_code, .rate = IN_rate_val, .amt = IN_discount_cost_total, .acc_ref = disc_received_acc_ref, .descr = IN_tran_desc})
                 End If
 
