@@ -44,14 +44,7 @@ Public Class EntryScreensTests
     <Fact>
     Public Sub CostCentreSaveThatFailsOnCloseKeepsTheScreenOpen()
         ' Answers Yes to the save question, closes every other box.
-        Using answer As New Timer With {.Interval = 100}
-            AddHandler answer.Tick, Sub()
-                                        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(b) b.Modal).ToList()
-                                            Dim msg = TryCast(box, frmmsg)
-                                            If msg IsNot Nothing AndAlso msg.btn_yes.Visible Then box.DialogResult = DialogResult.Yes Else box.Close()
-                                        Next
-                                    End Sub
-            answer.Start()
+        Using answer = PosBillRulesTests.AnswerBoxes(New List(Of String)())
             Using f As New Cost_center
                 Run(f, "TextBox2_KeyPress", f.TextBox2, New KeyPressEventArgs("M"c))
                 f.TextBox2.Text = "Main"

@@ -9,7 +9,7 @@ Imports LanriDex
 Public Class PosBillRulesTests
 
     ''' <summary>Answers Yes where a box asks, closes every other modal form.</summary>
-    Private Shared Function AnswerBoxes(shown As List(Of String)) As Timer
+    Friend Shared Function AnswerBoxes(shown As List(Of String)) As Timer
         Dim closer As New Timer With {.Interval = 100}
         AddHandler closer.Tick, Sub()
                                     For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
