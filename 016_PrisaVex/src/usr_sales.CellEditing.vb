@@ -13,14 +13,15 @@ Partial Public Class usr_sales
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
 
             ' set oldQty early for the Qty column
-            If DataGridView1.Columns(e.ColumnIndex).Name.Equals("QTY", StringComparison.OrdinalIgnoreCase) Then
+            Dim isQty As Boolean = DataGridView1.Columns(e.ColumnIndex).Name.Equals("QTY", StringComparison.OrdinalIgnoreCase)
+            If isQty Then
                 ' store existing value so CellValueChanged can compare later
                 oldQty = Val(DataGridView1.Rows(e.RowIndex).Cells("QTY").Value)
             End If
 
             ' Rows with LINE_TYPE "R" are locked for every column except QTY; an empty LINE_TYPE
             ' counts as "S".
-            If Not DataGridView1.Columns(e.ColumnIndex).Name.Equals("QTY", StringComparison.OrdinalIgnoreCase) AndAlso mycon.IsNull(DataGridView1.Rows(e.RowIndex).Cells("LINE_TYPE").Value, "S").ToString() = "R" Then
+            If Not isQty AndAlso mycon.IsNull(DataGridView1.Rows(e.RowIndex).Cells("LINE_TYPE").Value, "S").ToString() = "R" Then
                 e.Cancel = True
                 Exit Sub
             End If
