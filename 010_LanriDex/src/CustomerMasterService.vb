@@ -77,8 +77,8 @@ Public NotInheritable Class CustomerMasterService
             End If
 
             ' Each address is stamped with the final customer code, which may have been
-            ' generated just above. An address that fails returns Nothing and does not fail
-            ' the save.
+            ' generated just above. An address that fails throws, so the whole save fails and
+            ' returns False.
             For Each dr In cust.Addresses
                 dr.CustomerCode = cust.CustomerCode
                 dr.CustomerName = cust.Name
@@ -119,8 +119,8 @@ Public NotInheritable Class CustomerMasterService
 
 
     ''' <summary>
-    ''' Inserts addr unless a matching row exists. Any exception is caught and gives Nothing
-    ''' with no message, and Save carries on with the next address.
+    ''' Inserts addr unless a matching row exists. Any exception is passed on to Save, which
+    ''' shows it and returns False.
     ''' </summary>
     Private Shared Function SaveOrUpdateAddress(addr As CustomerMaster.CustomerAddress,
                                                con As SqlConnection,
@@ -191,7 +191,7 @@ Public NotInheritable Class CustomerMasterService
 
             Return addr
         Catch
-            Return Nothing
+            Throw
         End Try
     End Function
 
