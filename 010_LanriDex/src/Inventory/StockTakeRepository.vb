@@ -197,8 +197,17 @@ WHERE sc_mast.code IN
             ' ================= LOOP ITEMS =================
             For Each it In batchItems
 
+                ' The batch's on_hand before this count, read by the master command below.
+                Dim previousOnHand As Decimal
+
                 ' ---------- 2) BATCH ITEM MASTER ----------
                 Using cmd As New SqlCommand("
+DECLARE @previous_on_hand DECIMAL(38, 10) = (
+    SELECT ISNULL(SUM(on_hand), 0) FROM sc_batch_item_master
+    WHERE batch_ref = @batch_ref
+      AND item_code = @item_code
+      AND loc_code = @loc_code
+)
 IF EXISTS (
     SELECT 1 FROM sc_batch_item_master
     WHERE batch_ref = @batch_ref
@@ -223,6 +232,7 @@ BEGIN
     VALUES
     (@batch_ref, @item_code, @barcode, @on_hand, @loc_code, @expire_date, @production_date)
 END
+SELECT @previous_on_hand
 ", con, tran)
 
                     cmd.CommandTimeout = 0
@@ -252,7 +262,7 @@ END
                     cmd.Parameters.Add("@on_hand", SqlDbType.Decimal).Value = it.Qty
                     cmd.Parameters.Add("@loc_code", SqlDbType.VarChar).Value = model.InvCode
 
-                    cmd.ExecuteNonQuery()
+                    previousOnHand = Convert.ToDecimal(cmd.ExecuteScalar())
 
                     ' The generated reference is written back to the item so the delete and insert
                     ' below use exactly the key stored in the master row.
@@ -290,7 +300,9 @@ VALUES
                     cmd.Parameters.Add("@tranid", SqlDbType.Int).Value = it.TranId
                     cmd.Parameters.Add("@item_code", SqlDbType.VarChar).Value = it.ItemCode
                     cmd.Parameters.Add("@barcode", SqlDbType.VarChar).Value = it.Barcode
-                    cmd.Parameters.Add("@qty", SqlDbType.Decimal).Value = it.Qty
+                    ' The movement is the count less the previous on_hand, so the reversal, which
+                    ' takes it off on_hand, restores that value.
+                    cmd.Parameters.Add("@qty", SqlDbType.Decimal).Value = it.Qty - previousOnHand
                     cmd.Parameters.Add("@doc_ref", SqlDbType.VarChar).Value = model.docRef
                     cmd.Parameters.Add("@doc_type", SqlDbType.VarChar).Value = model.docType
                     cmd.Parameters.Add("@loc_code", SqlDbType.VarChar).Value = model.InvCode
@@ -750,8 +762,8 @@ ORDER BY itemCode;
 
         End Function
         ''' <summary>
-        ''' Undoes a posted stock take by posting negated copies of its ST movements and reducing
-        ''' batch stock. It then either deletes the document or sets it back to open. Everything
+        ''' Undoes a posted stock take by posting negated copies of its ST movements and taking its
+        ''' batch movements off batch stock. It then either deletes the document or sets it back to open. Everything
         ''' runs in one transaction.
         ''' </summary>
         Public Shared Function ReverseStockAndProcessDocument(
