@@ -853,13 +853,14 @@ UPDATE m
 SET m.on_hand = m.on_hand - ISNULL(t.sum_qty, 0)
 FROM sc_batch_item_master m
 INNER JOIN (
-    SELECT item_code, batch_ref, SUM(qty) AS sum_qty
+    SELECT item_code, batch_ref, loc_code, SUM(qty) AS sum_qty
     FROM sc_batch_item_trans
     WHERE doc_ref = @docRef and doc_type='ST'
-    GROUP BY item_code, batch_ref
+    GROUP BY item_code, batch_ref, loc_code
 ) t
     ON t.item_code = m.item_code
-   AND t.batch_ref = m.batch_ref;", con, tran)
+   AND t.batch_ref = m.batch_ref
+   AND t.loc_code = m.loc_code;", con, tran)
 
                             cmd.Parameters.Add("@docRef", SqlDbType.VarChar).Value = docRef
                             cmd.ExecuteNonQuery()
