@@ -341,9 +341,11 @@ Public Class frm_patient_sick_leave
             ' The script never assigns @doc_ref, so the value read back after execution is the one
             ' that was sent.
             cmd.Parameters("@doc_ref").Direction = ParameterDirection.InputOutput
-            ' Dates go as strings in GlobalDatedFromat and are converted by the server.
-            ' date_of_attend is taken from the doc date, not from cmb_appointment, and
-            ' time_of_attend is the client clock at save time.
+            ' Dates go as strings in GlobalDatedFromat and are converted by the server. The
+            ' appointment chosen in cmb_appointment, whose time the attend time box shows, goes as
+            ' its app_time for both the attend date and time; with none chosen, they are the doc
+            ' date and the client clock at save time.
+            Dim appointment As Object = If(IsDate(cmb_appointment.SelectedValue), cmb_appointment.SelectedValue, Nothing)
             cmd.Parameters.AddWithValue("@doc_date", Format(Me.dt_doc_date.Value, GlobalDatedFromat))
             cmd.Parameters.AddWithValue("@Admitted_On", Format(Me.dt_doc_date.Value, GlobalDatedFromat))
             cmd.Parameters.AddWithValue("@pat_code", txt_file_no.Text)
@@ -351,8 +353,8 @@ Public Class frm_patient_sick_leave
             cmd.Parameters.AddWithValue("@pat_cpr", txt_cpr.Text)
             cmd.Parameters.AddWithValue("@report_sick", ch_r_s.Checked)
             cmd.Parameters.AddWithValue("@accompanying_patient", ch_a_p.Checked)
-            cmd.Parameters.AddWithValue("@time_of_attend", Now())
-            cmd.Parameters.AddWithValue("@date_of_attend", Format(Me.dt_doc_date.Value, GlobalDatedFromat))
+            cmd.Parameters.AddWithValue("@time_of_attend", If(appointment, Now()))
+            cmd.Parameters.AddWithValue("@date_of_attend", If(appointment, Format(Me.dt_doc_date.Value, GlobalDatedFromat)))
             cmd.Parameters.AddWithValue("@patient_fit_for_duty", ch_p_f_f_d.Checked)
             cmd.Parameters.AddWithValue("@patient_unfit_for_duty", ch_p_u_f_d.Checked)
             cmd.Parameters.AddWithValue("@advised_light_duty", ch_a_l_d.Checked)
