@@ -170,8 +170,8 @@ Public Class frm_double_entery_tran
                 Dim sb As New System.Text.StringBuilder()
 
                 Select Case ScreenMode
-                    Case Transactions.EnteryMode.Edit
-                        ' Edit mode - load by specific tran_ref
+                    Case Transactions.EnteryMode.Edit, Transactions.EnteryMode.NormalEntery
+                        ' Edit and normal (journal list) mode - load by specific tran_ref
                         sb.Append("SELECT h.tran_ref, h.tran_date, m.acc_ref, a.acc_name, ")
                         sb.Append("ISNULL(m.descr, '') AS tran_desc, h.descr, a.acc_code, m.tran_id,h.from_doc_ref,h.from_doc_type ,h.sub_code,h.sub_name ,")
                         sb.Append("(ISNULL(m.drAmt, 0) - ISNULL(m.crAmt, 0)) AS amt, ISNULL(m.crAmt, 0) AS credit, ")
@@ -221,7 +221,7 @@ Public Class frm_double_entery_tran
                     sqlComm.CommandTimeout = 0
 
                     ' Add parameters based on mode
-                    If ScreenMode = Transactions.EnteryMode.Edit AndAlso String.IsNullOrEmpty(Trans_Ref_List) Then
+                    If ScreenMode <> Transactions.EnteryMode.OpenBalance AndAlso String.IsNullOrEmpty(Trans_Ref_List) Then
                         sqlComm.Parameters.AddWithValue("@tran_ref", CInt(mycon.IsNull(tran_ref, 0)))
                     ElseIf ScreenMode = Transactions.EnteryMode.OpenBalance Then
                         sqlComm.Parameters.AddWithValue("@period", DateTimePicker1.Value.Year)
@@ -242,9 +242,9 @@ Public Class frm_double_entery_tran
                 cmbRepeatType.Enabled = False
                 Dim rowf = dst_entery.Tables("entery").Rows(0)
 
-                ' Only Edit mode takes the date from the data. In Open mode the picker drives the
-                ' query, and its ValueChanged handler calls Load_tran again.
-                If ScreenMode = Transactions.EnteryMode.Edit Then
+                ' Every mode but Open takes the date from the data. In Open mode the picker drives
+                ' the query, and its ValueChanged handler calls Load_tran again.
+                If ScreenMode <> Transactions.EnteryMode.OpenBalance Then
                     DateTimePicker1.Value = CDate(mycon.IsNull(rowf("tran_date"), DateTimePicker1.Value))
                 End If
                 txt_description.Text = mycon.IsNull(rowf("descr"), "").ToString()
