@@ -669,8 +669,9 @@ Module Code
         ' Convert bitmap to EPL commands
         Dim eplCommands As String = ConvertBitmapToEpl(bmpLabel)
 
-        ' Send EPL commands to the printer
-        RawPrinterHelper.SendStringToPrinter(printerName, eplCommands)
+        ' Send EPL commands to the printer. Latin-1 turns each character back into its one byte,
+        ' so the GW image bytes reach the printer unchanged, which an ANSI string send does not do.
+        Call New BarcodeTemplate.Core.Printing.RawPrinterTransport().SendBytes(printerName, Encoding.GetEncoding("iso-8859-1").GetBytes(eplCommands))
     End Sub
 
     Private Function Base64ToBitmap(ByVal base64Image As String) As Bitmap
@@ -745,11 +746,12 @@ Module Code
         Dim sb As New StringBuilder()
         Dim data As Imaging.BitmapData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format1bppIndexed)
         Try
+            ' GW takes the raw bytes, one character per byte here, not hex text.
             Dim pixels As Byte() = New Byte((bmp.Width + 7) \ 8 - 1) {}
             For y As Integer = 0 To bmp.Height - 1
                 Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, pixels, 0, pixels.Length)
                 For Each pixel As Byte In pixels
-                    sb.Append(pixel.ToString("X2"))
+                    sb.Append(ChrW(pixel))
                 Next
             Next
         Finally
