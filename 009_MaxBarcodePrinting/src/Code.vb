@@ -1253,8 +1253,9 @@ Module Code
             ' Get the response
             Using response As HttpWebResponse = CType(Await request.GetResponseAsync(), HttpWebResponse)
                 Using responseStream As Stream = response.GetResponseStream()
-                    ' Convert the response stream to an image
-                    Return Image.FromStream(responseStream)
+                    ' Convert the response stream to an image. A copy is returned, as an image read
+                    ' from a stream needs that stream for as long as it is drawn or saved.
+                    Return New Bitmap(Image.FromStream(responseStream))
                 End Using
             End Using
         Catch ex As Exception
