@@ -1429,10 +1429,10 @@ FROM     cl_sales_invoice_payment INNER JOIN
 
                         html_string &= "<tr><td rowspan = '" & rows_count & "'><p>" & master_dr("doc_ref") & " </p><p>" & master_dr("DOC_DATE") & "</p>"
                     End If
-                    total_vat += detail_dr("vat_amt")
+                    total_vat += detail_dr("tran_vat_amt")
                     total_disc += detail_dr("DTL_DISC_AMT")
                     total += detail_dr("FOR_TOT_AMT")
-                    html_string = html_string & "</td><td>" & detail_dr("ITEM_DESCR") & "</td><td>" & detail_dr("ITEM_QTY") & "</td><td class='amount'>" & detail_dr("ITEM_PRICE_FOR") & "</td><td class='amount'>" & detail_dr("DTL_DISC_AMT") & "</td><td class='amount'>" & detail_dr("vat_amt") & "</td><td class='amount'>" & detail_dr("FOR_TOT_AMT") & "</td></tr> "
+                    html_string = html_string & "</td><td>" & detail_dr("ITEM_DESCR") & "</td><td>" & detail_dr("ITEM_QTY") & "</td><td class='amount'>" & detail_dr("ITEM_PRICE_FOR") & "</td><td class='amount'>" & detail_dr("DTL_DISC_AMT") & "</td><td class='amount'>" & detail_dr("tran_vat_amt") & "</td><td class='amount'>" & detail_dr("FOR_TOT_AMT") & "</td></tr> "
 
                     count += 1
                 Next

@@ -1133,10 +1133,10 @@ FROM     cl_sales_invoice_payment INNER JOIN
                     Else
 
                     End If
-                    total_vat_amt = total_vat_amt + dr("vat_amt")
+                    total_vat_amt = total_vat_amt + dr("tran_vat_amt")
                     total_disc_amt = total_disc_amt + dr("DTL_DISC_AMT")
                     total_amt = total_amt + dr("FOR_TOT_AMT")
-                    header = header & "</td><td>" & HtmlText(dr("ITEM_DESCR")) & "</td><td>" & dr("ITEM_QTY") & "</td><td class='amount'>" & dr("ITEM_PRICE_FOR") & "</td><td class='amount'>" & dr("DTL_DISC_AMT") & "</td><td class='amount'>" & dr("vat_amt") & "</td><td class='amount'>" & dr("FOR_TOT_AMT") & "</td></tr> "
+                    header = header & "</td><td>" & HtmlText(dr("ITEM_DESCR")) & "</td><td>" & dr("ITEM_QTY") & "</td><td class='amount'>" & dr("ITEM_PRICE_FOR") & "</td><td class='amount'>" & dr("DTL_DISC_AMT") & "</td><td class='amount'>" & dr("tran_vat_amt") & "</td><td class='amount'>" & dr("FOR_TOT_AMT") & "</td></tr> "
                     i = i + 1
 
                 Next

@@ -1139,10 +1139,10 @@ FROM     cl_sales_invoice_payment INNER JOIN
                     End If
                     ' These totals run across all customers and documents and are printed once at
                     ' the end.
-                    vat_total += d("vat_amt")
+                    vat_total += d("tran_vat_amt")
                     disc_total += d("DTL_DISC_AMT")
                     total_total += d("FOR_TOT_AMT")
-                    HTML_Text += "</td><td>" & HtmlText(d("ITEM_DESCR")) & "</td><td>" & HtmlText(d("ITEM_QTY")) & "</td><td class='amount'>" & HtmlText(d("ITEM_PRICE_FOR")) & "</td><td class='amount'>" & HtmlText(d("DTL_DISC_AMT")) & "</td><td class='amount'>" & HtmlText(d("vat_amt")) & "</td><td class='amount'>" & HtmlText(d("FOR_TOT_AMT")) & "</td></tr> "
+                    HTML_Text += "</td><td>" & HtmlText(d("ITEM_DESCR")) & "</td><td>" & HtmlText(d("ITEM_QTY")) & "</td><td class='amount'>" & HtmlText(d("ITEM_PRICE_FOR")) & "</td><td class='amount'>" & HtmlText(d("DTL_DISC_AMT")) & "</td><td class='amount'>" & HtmlText(d("tran_vat_amt")) & "</td><td class='amount'>" & HtmlText(d("FOR_TOT_AMT")) & "</td></tr> "
                     cnt = cnt + 1
                 Next
             Next
