@@ -346,7 +346,6 @@ where acc_receipt_voucher_details.collect_from_doc_ref in (" & temp & ")  ;"
         ' For each business type and language, a .rpt file in Report_Path takes precedence. The
         ' compiled-in report class is used only when that file is missing.
         Select Case Code.Business_type
-            Case 11
             Case 8
                 ' As in the header text, every language id other than 1 uses the Arabic file.
                 If default_language_master_id <> 1 Then

@@ -1,8 +1,8 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The bill report's lookups, and the kitchen printer's group picker and modifier editor, as a
-''' user's clicks reach them.
+''' The bill report's lookups, the sales return report's layout, and the kitchen printer's group
+''' picker and modifier editor, as a user's clicks reach them.
 ''' </summary>
 Public Class ReportScreensTests
 
@@ -55,6 +55,23 @@ Public Class ReportScreensTests
                 Assert.Empty(f.SelectedGroupCodes)
             End Using
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SalesReturnReportGivesAWeddingHallTheReturnLayout()
+        Dim oldType = Code.Business_type
+        Dim oldConnection = mycon.selectedConnectionDetails
+        Code.Business_type = LanriDex.LanriDex.BusinessType.Wedding_Hall
+        ' A report folder without report files: the built-in layout is taken.
+        mycon.selectedConnectionDetails = New GreenTechConnections.GreenTechConnection With {.Report_Path = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())}
+        Try
+            Using closer As New ModalBoxCloser(), f As New frmSalesReturn_Report
+                Assert.IsType(Of SalesInvoice_Report_en)(f.Get_RPT())
+            End Using
+        Finally
+            Code.Business_type = oldType
+            mycon.selectedConnectionDetails = oldConnection
+        End Try
     End Sub
 
 End Class
