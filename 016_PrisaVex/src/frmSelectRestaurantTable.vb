@@ -192,7 +192,9 @@ Public Class frmSelectRestaurantTable
                     Try
                         If e Is Nothing Then Exit Sub
 
-                        If e.tableStatusID = 4 Then
+                        ' The layout gives 1 to a table with no active bill, the only one that can be
+                        ' cleaned; 2, 7, 8 and 9 are tables in use.
+                        If e.tableStatusID = 1 Then
                             Dim result = MsgBox("Mark this table as Clean?", Nothing, Nothing,
                                                 MsgBoxStyle.YesNo, MsgBoxStyle.OkOnly)
                             If result = MsgBoxResult.No Then Exit Sub

@@ -66,6 +66,20 @@ Public Class SalonStockAndReportFiltersTests
     End Sub
 
     <Fact>
+    Public Sub CleanTableModeOffersToCleanATableWithNoBill()
+        Dim shown As New List(Of String)
+        Using New ModalBoxCloser(shown)
+            Using f As New frmSelectRestaurantTable
+                f.Show()
+                Click(f, f.btnCleanTable)
+                ' Status 1 is what the layout gives a table with no active bill.
+                Run(f, "tblLayoutControl_TableSelectChanged", New LanriDex.RestaurantTableMaster With {.tableID = 2, .tableStatusID = 1})
+                Assert.Contains("Mark this table as Clean?", shown)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TableClickAfterATransferIsAPlainSelection()
         Dim shown As New List(Of String)
         Using New ModalBoxCloser(shown)
