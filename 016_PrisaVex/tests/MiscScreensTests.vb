@@ -1,5 +1,11 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Windows.Forms
+
 ''' <summary>
-''' The line discount's VAT mode as the radio buttons hold it, and the salon summary report's page.
+''' The line discount's VAT mode as the radio buttons hold it, the salon summary report's page,
+''' and the send mail screen's Send.
 ''' </summary>
 Public Class MiscScreensTests
 
@@ -29,6 +35,76 @@ Public Class MiscScreensTests
         Assert.Contains(15.5D.ToString(Code.Currency_Format), html)
         Assert.Contains("<td>Cut</td><td class='r'>3</td>", html)
         Assert.DoesNotContain("Dye", html)
+    End Sub
+
+    ''' <summary>One SMTP session on 127.0.0.1 standing in for the mail server; gives what the client sent.</summary>
+    Private Shared Async Function ReceiveOneAsync(listener As TcpListener) As Task(Of String)
+        Using client = Await listener.AcceptTcpClientAsync()
+            Dim reader As New StreamReader(client.GetStream())
+            Dim writer As New StreamWriter(client.GetStream()) With {.AutoFlush = True, .NewLine = vbCrLf}
+            Dim log As New Text.StringBuilder()
+            writer.WriteLine("220 localhost")
+            Dim inData As Boolean = False
+            Do
+                Dim line As String = Await reader.ReadLineAsync()
+                If line Is Nothing Then Exit Do
+                log.AppendLine(line)
+                If inData Then
+                    If line = "." Then inData = False : writer.WriteLine("250 queued")
+                ElseIf line.ToUpperInvariant() = "DATA" Then
+                    inData = True : writer.WriteLine("354 go on")
+                ElseIf line.ToUpperInvariant() = "QUIT" Then
+                    writer.WriteLine("221 bye") : Exit Do
+                Else
+                    writer.WriteLine("250 ok")
+                End If
+            Loop
+            Return log.ToString()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub SendMailGoesFromThePickedSenderWithTheDocument()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim senders As New DataSet
+        Dim table = senders.Tables.Add("sys_mail_sender_master")
+        For Each column In {"id", "name", "mail_id", "host", "port", "SMTPAuth", "SMTPSecure", "SMTPAutoTLS", "Username", "Password", "mail_signature", "FullName"}
+            table.Columns.Add(column)
+        Next
+        table.Rows.Add("1", "Shop", "shop@shop.test", "127.0.0.1", "1", "False", "False", "False", "", "", "", "Shop <shop@shop.test>")
+        table.Rows.Add("2", "Sales", "sales@shop.test", "127.0.0.1", CType(listener.LocalEndpoint, IPEndPoint).Port, "False", "False", "False", "", "", "", "Sales <sales@shop.test>")
+        Dim shown As New List(Of String)
+        Try
+            Code.dst_mail_sender = senders
+            Old_Program.frmfirst = New frmfirst
+            Using New ModalBoxCloser(shown)
+                Using f As New frm_send_email
+                    f.Attachments.Add(New maxmail.MaxEmail.AttachedFile With {.FileName = "INV001.pdf", .Data = Text.Encoding.ASCII.GetBytes("%PDF-1.4")})
+                    f.Show()
+                    Application.DoEvents()
+                    f.cmb_sender.SelectedIndex = 1
+                    f.txt_send_to.Text = "customer@shop.test"
+                    Dim received = Task.Run(Function() ReceiveOneAsync(listener))
+                    f.Button1.PerformClick()
+                    Dim waited = Stopwatch.StartNew()
+                    While Not shown.Contains("mail sent") AndAlso waited.ElapsedMilliseconds < 15000
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(20)
+                    End While
+                    Assert.Contains("mail sent", shown)
+                    Dim data = received.Result
+                    Assert.Contains("MAIL FROM:<sales@shop.test>", data)
+                    Assert.Contains("RCPT TO:<customer@shop.test>", data)
+                    Assert.Contains("filename=attachment.pdf", data)
+                End Using
+            End Using
+        Finally
+            listener.Stop()
+            Old_Program.frmfirst?.Dispose()
+            Old_Program.frmfirst = Nothing
+            Code.dst_mail_sender = Nothing
+        End Try
     End Sub
 
     ''' <summary>Rows of the first table point at the second (child, header).</summary>
