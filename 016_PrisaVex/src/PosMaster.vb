@@ -225,8 +225,8 @@ Public Class PosMaster
                 PosComplimentaryRepository.EnsureComplimentaryFunctionMasterReady(con1)
                 ' Visible, KeyName and Sort are computed per load and are not columns of
                 ' pos_function_master. SavePOSFunctions also reads backcolor, forecolor,
-                ' font_name, font_size and short_cut_key through the *, so those columns must
-                ' exist in the table.
+                ' font_name, font_size, font_style and short_cut_key through the *, so those
+                ' columns must exist in the table.
                 str = "SELECT CONVERT(bit, 0) AS Visible, *, '' AS KeyName, 0 AS Sort FROM pos_function_master"
 
                 Using da1 As New SqlDataAdapter(str, con1)
@@ -380,13 +380,13 @@ Public Class PosMaster
                     Dim functionId = row.Cells("function_id").Value
                     ' The parameter suffix counts checked rows only, so the names stay unique. For
                     ' example, the third checked row uses @function_id2 and @sort2. Each row adds
-                    ' 8 parameters and SQL Server accepts at most 2100 per command: 1 + 8 × 262 =
-                    ' 2097, so about 262 checked functions fit.
+                    ' 9 parameters and SQL Server accepts at most 2100 per command: 1 + 9 × 233 =
+                    ' 2098, so about 233 checked functions fit.
                     functionSql.AppendLine($"INSERT INTO pos_functions (pos_id, function_id, sort) VALUES (@pos_id, @function_id{rowIndex}, @sort{rowIndex});")
                     ' Every checked row also rewrites its pos_function_master entry. That table is
                     ' shared by all terminals, so shortcut, colour, font and Arabic-name edits
                     ' made here change those buttons on every POS, not just this one.
-                    functionSql.AppendLine($"UPDATE pos_function_master SET short_cut_key=@short_cut_key{rowIndex}, backcolor=@backcolor{rowIndex}, forecolor=@forecolor{rowIndex}, font_name=@font_name{rowIndex}, font_size=@font_size{rowIndex}, function_ar_name=@function_ar_name{rowIndex} WHERE function_id=@function_id{rowIndex};")
+                    functionSql.AppendLine($"UPDATE pos_function_master SET short_cut_key=@short_cut_key{rowIndex}, backcolor=@backcolor{rowIndex}, forecolor=@forecolor{rowIndex}, font_name=@font_name{rowIndex}, font_size=@font_size{rowIndex}, font_style=@font_style{rowIndex}, function_ar_name=@function_ar_name{rowIndex} WHERE function_id=@function_id{rowIndex};")
                     functionParameters.Add(New SqlParameter("@function_id" & rowIndex, Convert.ToString(functionId)))
                     ' A row with no sort value is saved with 1000, the same default Set_Functions
                     ' shows for a stored NULL.
@@ -396,6 +396,7 @@ Public Class PosMaster
                     functionParameters.Add(New SqlParameter("@forecolor" & rowIndex, Convert.ToString(row.Cells("forecolor").Value)))
                     functionParameters.Add(New SqlParameter("@font_name" & rowIndex, Convert.ToString(row.Cells("font_name").Value)))
                     functionParameters.Add(New SqlParameter("@font_size" & rowIndex, Convert.ToString(row.Cells("font_size").Value)))
+                    functionParameters.Add(New SqlParameter("@font_style" & rowIndex, row.Cells("font_style").Value))
                     functionParameters.Add(New SqlParameter("@function_ar_name" & rowIndex, Convert.ToString(row.Cells("function_ar_name").Value)))
                     rowIndex += 1
                 End If
