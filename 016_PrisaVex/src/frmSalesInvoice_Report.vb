@@ -725,8 +725,6 @@ FROM     cl_sales_invoice_payment INNER JOIN
         Dim Rpt As New CrystalDecisions.CrystalReports.Engine.ReportDocument
         Dim strReportpath As String
         Select Case Business_type
-            Case LanriDex.LanriDex.BusinessType.Concert
-
             Case LanriDex.LanriDex.BusinessType.Dental_Cinic
                 If default_language_master_id <> 1 Then
                     strReportpath = mycon.con().Report_Path & "\SalesInvoice_Report_dental_ar.rpt"

@@ -447,8 +447,6 @@ FROM     cl_sales_invoice_payment INNER JOIN
         Dim report_path As String
         Select Case Code.Business_type
 
-            ' For Concert, the ReportDocument created above is returned with no report loaded.
-            Case BusinessType.Concert
             Case BusinessType.Dental_Cinic
                 If default_language_master_id <> 1 Then
                     report_path = con().Report_Path & "\SalesInvoice_Report_dental_ar.rpt"

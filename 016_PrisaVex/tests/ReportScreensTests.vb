@@ -1,8 +1,8 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The bill report's lookups, the sales return report's layout, and the kitchen printer's group
-''' picker and modifier editor, as a user's clicks reach them.
+''' The bill report's lookups, the sales return and sales invoice reports' layouts, and the
+''' kitchen printer's group picker and modifier editor, as a user's clicks reach them.
 ''' </summary>
 Public Class ReportScreensTests
 
@@ -66,6 +66,22 @@ Public Class ReportScreensTests
         mycon.selectedConnectionDetails = New GreenTechConnections.GreenTechConnection With {.Report_Path = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())}
         Try
             Using closer As New ModalBoxCloser(), f As New frmSalesReturn_Report
+                Assert.IsType(Of SalesInvoice_Report_en)(f.Get_RPT())
+            End Using
+        Finally
+            Code.Business_type = oldType
+            mycon.selectedConnectionDetails = oldConnection
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SalesInvoiceReportGivesAConcertBusinessTheInvoiceLayout()
+        Dim oldType = Code.Business_type
+        Dim oldConnection = mycon.selectedConnectionDetails
+        Code.Business_type = LanriDex.LanriDex.BusinessType.Concert
+        mycon.selectedConnectionDetails = New GreenTechConnections.GreenTechConnection With {.Report_Path = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())}
+        Try
+            Using closer As New ModalBoxCloser(), f As New frmSalesInvoice_Report
                 Assert.IsType(Of SalesInvoice_Report_en)(f.Get_RPT())
             End Using
         Finally
