@@ -19,6 +19,7 @@ Public Class frm_cust_declaration
             ' The inner joins keep only declarations with a customer and detail rows, one row per
             ' child. The top(1) subqueries repeat one terms row on every line.
             SQLstr += "SELECT        cust_declare.doc_id, cust_declare.modifiy_date AS doc_date, cust_declare.code AS cust_code, cust_declare_details.kids_name, cust_master.cust_sign,                           cust_master.NAME AS customer_name, cust_master.MOBILE AS mobile,(select top(1) condition_en_details from sys_terms_condition_master) as con_en ,(select top(1) condition_ar_details from sys_terms_condition_master) as con_ar FROM            cust_declare INNER JOIN                          cust_master ON cust_declare.code = cust_master.CODE INNER JOIN                          cust_declare_details ON cust_declare.doc_id = cust_declare_details.doc_id    "
+            SQLstr += " WHERE (@date IS NULL OR CAST(cust_declare.modifiy_date AS date) = @date) "
 
 
             SQLstr += " SELECT * from COMPANY_MASTER;"
@@ -27,6 +28,8 @@ Public Class frm_cust_declaration
             Dim ds As New DataSet
             Dim SqlConnection1 As New SqlCommand(SQLstr, Code.GetConnection(60))
             SqlConnection1.CommandType = System.Data.CommandType.Text
+            ' The declarations of the day in the Date box; a blank box prints every declaration.
+            SqlConnection1.Parameters.AddWithValue("@date", If(MaskedTextBox1.GetDateValue().HasValue, CObj(MaskedTextBox1.GetDateValue().Value), DBNull.Value))
 
             Dim dataAdapter As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(SqlConnection1)
             dataAdapter.Fill(ds)
