@@ -28,7 +28,8 @@ Public Class frm_packing_print_preview
         pg = New PrinterSettings()
         Dim pageSizeSettings As New PageSettings(pg)
 
-        pageSizeSettings.PaperSize = New PaperSize("newsize", 3, 2)
+        ' PaperSize width and height are in hundredths of an inch: a sticker 3 by 2 inches.
+        pageSizeSettings.PaperSize = New PaperSize("newsize", 300, 200)
         pageSizeSettings.Margins = New Margins(0, 0, 0, 0)
 
         Dim prt_name = IsNull(PosDataSet.Tables("Posmaster").Rows(0).Item("printer_name"), "")
