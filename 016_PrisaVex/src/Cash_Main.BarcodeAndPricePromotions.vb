@@ -379,10 +379,7 @@ Partial Public Class Cash_Main
 
                 Using frm
                     If frm.ShowDialog() = DialogResult.OK AndAlso frm.Selected_Row IsNot Nothing Then
-                        Dim c = frm.Selected_Row.Barcode
-                        ' The item is found again by barcode in the original list. If items share
-                        ' a barcode, the first one is taken.
-                        selected = items.FirstOrDefault(Function(x) x.Barcode = c)
+                        selected = frm.Selected_Row
                     Else
                         Exit Sub
                     End If

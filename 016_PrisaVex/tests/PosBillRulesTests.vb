@@ -70,6 +70,36 @@ Public Class PosBillRulesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ScanOfASharedBarcodeAddsTheItemPickedInTheChooser()
+        Dim before = Code.ItemMasterList
+        Try
+            ' One barcode on two units of an item, as the till's item list holds them.
+            Code.ItemMasterList = New List(Of Inventory.ItemMasterModel) From {
+                New Inventory.ItemMasterModel With {.Code = "M1", .Name = "Milk", .Barcode = "6291041500213", .Unit = "PC", .Factor = 1, .UnitPrice = 10, .StockType = "Stock", .PriceCode = "01", .Locn = Code.Default_Location_Code},
+                New Inventory.ItemMasterModel With {.Code = "M1", .Name = "Milk", .Barcode = "6291041500213", .Unit = "BOX", .Factor = 6, .UnitPrice = 55, .StockType = "Stock", .PriceCode = "01", .Locn = Code.Default_Location_Code}}
+            ' Picks the second row where the chooser opens, closes every other box.
+            Using picker As New Timer With {.Interval = 100}
+                AddHandler picker.Tick, Sub()
+                                            For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                                                Dim chooser = TryCast(box, frm_filtered_items)
+                                                If chooser Is Nothing Then box.Close() : Continue For
+                                                chooser.DataGridView1.CurrentCell = chooser.DataGridView1.Rows(1).Cells(0)
+                                                chooser.btn_ok.PerformClick()
+                                            Next
+                                        End Sub
+                picker.Start()
+                Using pos = NewPos()
+                    pos.SelectedPriceListCode = "01"
+                    pos.Tran("6291041500213", False)
+                    Assert.Equal("BOX", pos.CurrentBill.TranList.Single().Unit)
+                End Using
+            End Using
+        Finally
+            Code.ItemMasterList = before
+        End Try
+    End Sub
+
     Private Shared Function Rights(ParamArray denied As String()) As DataSet
         Dim table As New DataTable()
         For Each name In denied
