@@ -76,7 +76,7 @@ Public Class cl_close_inventory
             cmd.Parameters.AddWithValue("@ACT_QTY", old_qty)
             cmd.Parameters.AddWithValue("@UNIT", UNIT)
             cmd.Parameters.AddWithValue("@FACTOR", FACTOR)
-            cmd.Parameters.AddWithValue("@ACT_TOTOL_COST", COST * QTY_As_is)
+            cmd.Parameters.AddWithValue("@ACT_TOTOL_COST", COST * old_qty)
             cmd.Parameters.AddWithValue("@COST_PER_UNIT", COST_PER_UNIT)
             cmd.Parameters.AddWithValue("@ST_QTY", ST_QTY)
             cmd.Parameters.AddWithValue("@item_name", item_name)

@@ -4,8 +4,9 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Stock documents as their save buttons write them: a failed line write must reach the save,
-''' whose transaction then rolls back instead of committing part of the document. And the units
-''' screen, whose grid click loads the unit that a later save or delete acts on.
+''' whose transaction then rolls back instead of committing part of the document, and a count
+''' line values the recorded quantity apart from the variance. And the units screen, whose grid
+''' click loads the unit that a later save or delete acts on.
 ''' </summary>
 Public Class InventoryDocumentsTests
 
@@ -16,6 +17,20 @@ Public Class InventoryDocumentsTests
             Using cmd As New SqlClient.SqlCommand()
                 Assert.Throws(Of InvalidOperationException)(
                     Sub() Call New cl_close_inventory().Add_Item(cmd, "P", New Date(2024, 5, 1), "CI1", "CINV", "1001", 3, "PCS", 1, 2.5, "Milk", "", "6291041500213", 1, "01", 2.5))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpenInventoryLineValuesTheRecordedQuantityAtItsCost()
+        Using New ModalBoxCloser()
+            ' The line's values stand in the command when its write fails on no connection.
+            Using cmd As New SqlClient.SqlCommand()
+                Assert.Throws(Of InvalidOperationException)(
+                    Sub() Call New cl_close_inventory().Add_Item(cmd, "N", New Date(2024, 5, 1), "CI1", "CINV", "1001", 3, "PCS", 1, 2.5, "Milk", "", "6291041500213", 1, "01", 2.5))
+                ' Recorded 1 at 2.5; counted 3, so the variance of 2 costs 5.
+                Assert.Equal(2.5, cmd.Parameters("@ACT_TOTOL_COST").Value)
+                Assert.Equal(5.0, cmd.Parameters("@COST_VAR").Value)
             End Using
         End Using
     End Sub
