@@ -67,7 +67,7 @@ Public Class cl_stock_take
             cmd.Parameters.AddWithValue("@ACT_QTY", old_qty * FACTOR)
             cmd.Parameters.AddWithValue("@UNIT", UNIT)
             cmd.Parameters.AddWithValue("@FACTOR", FACTOR)
-            cmd.Parameters.AddWithValue("@ACT_TOTOL_COST", PER_Cost * ACT_QTY)
+            cmd.Parameters.AddWithValue("@ACT_TOTOL_COST", COST_PER_UNIT * old_qty)
             cmd.Parameters.AddWithValue("@COST_PER_UNIT", COST_PER_UNIT)
             cmd.Parameters.AddWithValue("@ST_QTY", ST_QTY)
             cmd.Parameters.AddWithValue("@item_name", item_name)

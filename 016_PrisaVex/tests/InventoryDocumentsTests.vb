@@ -36,6 +36,17 @@ Public Class InventoryDocumentsTests
     End Sub
 
     <Fact>
+    Public Sub OpeningStockLineValuesTheRecordedQuantityAtItsCost()
+        ' The item master's opening stock: 4 counted at 2.5, none on record.
+        Using cmd As New SqlClient.SqlCommand()
+            Assert.Throws(Of ApplicationException)(
+                Sub() Call New cl_stock_take().Add_Item(cmd, "P", "01/05/2024", "ST1", "ST", "1001", 4, "PCS", 1, 2.5, "Milk", "", "1001", 0, "01", 2.5, False))
+            Assert.Equal(0.0, cmd.Parameters("@ACT_TOTOL_COST").Value)
+            Assert.Equal(10.0, cmd.Parameters("@COST_VAR").Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StockAdjustmentLineFailureReachesTheSave()
         Using New ModalBoxCloser()
             ' A command on no connection fails at its first statement, as any database error does.
