@@ -320,9 +320,10 @@ Partial Public Class usr_sales
             selectedItems.Add(drn)
         Next
 
-        ' Every serial row of the source is copied, including serials of lines not in Selected or
-        ' skipped by the retail return check.
+        ' Only the serials and package lines of the imported lines are copied; each is tied to its
+        ' line by that line's trn.
         For Each dr As DataRow In dst.Tables("serial").Rows
+            If Not selectedItems.Exists(Function(x) x("trn").ToString() = dr("trn").ToString()) Then Continue For
             Dim Drv As DataRow = dst_doc.Tables("serial").Rows.Add()
             For Each dc As DataColumn In dst.Tables("serial").Columns
                 If dst_doc.Tables("serial").Columns.Contains(dc.ColumnName) Then
@@ -334,6 +335,7 @@ Partial Public Class usr_sales
         ' Only the "IN", "SR", "CN" and "DN" queries produce a package table.
         If dst.Tables.Contains("package") Then
             For Each dr As DataRow In dst.Tables("package").Rows
+                If Not selectedItems.Exists(Function(x) x("trn").ToString() = dr("package_trn").ToString()) Then Continue For
                 Dim Drv As DataRow = dst_doc.Tables("package").Rows.Add()
                 For Each dc As DataColumn In dst.Tables("package").Columns
                     If dst_doc.Tables("package").Columns.Contains(dc.ColumnName) Then
