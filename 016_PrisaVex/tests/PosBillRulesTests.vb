@@ -73,6 +73,13 @@ Public Class PosBillRulesTests
     <Fact>
     Public Sub ScanOfASharedBarcodeAddsTheItemPickedInTheChooser()
         Dim before = Code.ItemMasterList
+        ' The day's promotions as loaded, none, so the scan starts no background load.
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        Dim promotions As New DataSet
+        promotions.Tables.Add("details")
+        GetType(PromotionCacheService).GetField("CachedShiftDate", flags).SetValue(Nothing, Today)
+        GetType(PromotionCacheService).GetField("CachedPriceList", flags).SetValue(Nothing, "01")
+        GetType(PromotionCacheService).GetField("CachedPromotions", flags).SetValue(Nothing, promotions)
         Try
             ' One barcode on two units of an item, as the till's item list holds them.
             Code.ItemMasterList = New List(Of Inventory.ItemMasterModel) From {
@@ -97,6 +104,7 @@ Public Class PosBillRulesTests
             End Using
         Finally
             Code.ItemMasterList = before
+            GetType(PromotionCacheService).GetField("CachedPromotions", flags).SetValue(Nothing, Nothing)
         End Try
     End Sub
 
