@@ -1,8 +1,8 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The job assignment's remove step, the debit note report's summary button and layout, and the
-''' debit note's reading of a saved document, as a user's clicks reach them.
+''' The job assignment's remove step, the debit note report's summary button and the debit note's
+''' reading of a saved document, as a user's clicks reach them.
 ''' </summary>
 Public Class CustomerDebitNoteAndDentalTests
 
@@ -48,23 +48,6 @@ Public Class CustomerDebitNoteAndDentalTests
                 Assert.NotEmpty(shown)
             End Using
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub DebitNoteReportGivesAConcertBusinessTheDebitNoteLayout()
-        Dim oldType = Code.Business_type
-        Dim oldConnection = mycon.selectedConnectionDetails
-        Code.Business_type = LanriDex.LanriDex.BusinessType.Concert
-        ' A report folder without report files: the built-in layout is taken.
-        mycon.selectedConnectionDetails = New GreenTechConnections.GreenTechConnection With {.Report_Path = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())}
-        Try
-            Using closer As New ModalBoxCloser(), f As New frm_debitNote_reports
-                Assert.IsType(Of SalesInvoice_Report_En)(f.Get_RPT())
-            End Using
-        Finally
-            Code.Business_type = oldType
-            mycon.selectedConnectionDetails = oldConnection
-        End Try
     End Sub
 
     <Fact>

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The bill report's lookups, the sales return and sales invoice reports' layouts, and the
+''' The bill report's lookups, the sales invoice, return and debit note reports' layouts, and the
 ''' kitchen printer's group picker and modifier editor, as a user's clicks reach them.
 ''' </summary>
 Public Class ReportScreensTests
@@ -57,37 +57,27 @@ Public Class ReportScreensTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub SalesReturnReportGivesAWeddingHallTheReturnLayout()
+    ''' <summary>What the screen's Get_RPT gives the business type when the report folder holds no report files.</summary>
+    Private Shared Function BuiltInLayout(type As LanriDex.LanriDex.BusinessType, screen As Func(Of Form)) As Object
         Dim oldType = Code.Business_type
         Dim oldConnection = mycon.selectedConnectionDetails
-        Code.Business_type = LanriDex.LanriDex.BusinessType.Wedding_Hall
-        ' A report folder without report files: the built-in layout is taken.
+        Code.Business_type = type
         mycon.selectedConnectionDetails = New GreenTechConnections.GreenTechConnection With {.Report_Path = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())}
         Try
-            Using closer As New ModalBoxCloser(), f As New frmSalesReturn_Report
-                Assert.IsType(Of SalesInvoice_Report_en)(f.Get_RPT())
+            Using closer As New ModalBoxCloser(), f As Form = screen()
+                Return CObj(f).Get_RPT()
             End Using
         Finally
             Code.Business_type = oldType
             mycon.selectedConnectionDetails = oldConnection
         End Try
-    End Sub
+    End Function
 
     <Fact>
-    Public Sub SalesInvoiceReportGivesAConcertBusinessTheInvoiceLayout()
-        Dim oldType = Code.Business_type
-        Dim oldConnection = mycon.selectedConnectionDetails
-        Code.Business_type = LanriDex.LanriDex.BusinessType.Concert
-        mycon.selectedConnectionDetails = New GreenTechConnections.GreenTechConnection With {.Report_Path = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())}
-        Try
-            Using closer As New ModalBoxCloser(), f As New frmSalesInvoice_Report
-                Assert.IsType(Of SalesInvoice_Report_en)(f.Get_RPT())
-            End Using
-        Finally
-            Code.Business_type = oldType
-            mycon.selectedConnectionDetails = oldConnection
-        End Try
+    Public Sub InvoiceReturnAndDebitNoteReportsGiveEveryBusinessTypeALayout()
+        Assert.IsType(Of SalesInvoice_Report_en)(BuiltInLayout(LanriDex.LanriDex.BusinessType.Wedding_Hall, Function() New frmSalesReturn_Report))
+        Assert.IsType(Of SalesInvoice_Report_en)(BuiltInLayout(LanriDex.LanriDex.BusinessType.Concert, Function() New frmSalesInvoice_Report))
+        Assert.IsType(Of SalesInvoice_Report_en)(BuiltInLayout(LanriDex.LanriDex.BusinessType.Concert, Function() New frm_debitNote_reports))
     End Sub
 
 End Class
