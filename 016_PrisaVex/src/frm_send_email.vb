@@ -34,6 +34,7 @@ Public Class frm_send_email
     End Sub
 
     Private Async Sub Button1_ClickAsync(sender As Object, e As EventArgs) Handles Button1.Click
+        Dim dsmail = New maxmail.MaxEmail(companyid)
         Dim sendto = New List(Of String)
         Dim admins_emails = mycon.IsNull(get_system_parameter_value("mail_report_receiver"), "").ToString.Split(";")
         For Each line As String In txt_send_to.Lines
@@ -41,24 +42,13 @@ Public Class frm_send_email
         Next
         Dim sAccount_email As DataRowView = cmb_sender.SelectedItem
         If sAccount_email Is Nothing Then MsgBox("No mail sender is set up (sys_mail_sender_master).", Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly) : Exit Sub
-        ' The mail goes through the sender picked in the list, read as the library reads its own.
-        Dim mailFrom As New maxmail.MaxEmail.MailSender With {
-            .Name = Convert.ToString(sAccount_email("name")), .MailId = Convert.ToString(sAccount_email("mail_id")), .Host = Convert.ToString(sAccount_email("host")),
-            .SMTPAuth = Not IsDBNull(sAccount_email("SMTPAuth")) AndAlso CBool(sAccount_email("SMTPAuth")), .Username = Convert.ToString(sAccount_email("Username")),
-            .Password = Convert.ToString(sAccount_email("Password")), .Port = If(IsNumeric(sAccount_email("port")), CInt(sAccount_email("port")), 25),
-            .SMTPSecure = Not IsDBNull(sAccount_email("SMTPSecure")) AndAlso CBool(sAccount_email("SMTPSecure")),
-            .SMTPAutoTLS = Not IsDBNull(sAccount_email("SMTPAutoTLS")) AndAlso CBool(sAccount_email("SMTPAutoTLS"))}
 
         ' Every line becomes a recipient, so blank lines leave empty entries between the
         ' semicolons.
         ' The library carries one attachment a mail: the document the screen was opened with, the first of the list.
         Dim att = Attachments.FirstOrDefault()
-        Dim res As String = "mail sent"
-        Try
-            Await maxmail.MaxEmail.SendAsync(mailFrom, maxmail.MaxEmail.ComposeMessage(mailFrom, String.Join(";", sendto), txt_subject.Text, UcRTFEditor1.GetHtml(), Old_Program.frmfirst.lbl_companyname.Text, att?.Data, If(att Is Nothing, "", IO.Path.GetExtension(If(att.FileName, "")))))
-        Catch ex As Exception
-            res = ex.Message
-        End Try
-        MsgBox(res, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
+        ' The mail goes through the sender picked in the list.
+        Dim res = Await dsmail.SendMail(DeviceID, "RETA", String.Join(";", sendto), txt_subject.Text, UcRTFEditor1.GetHtml(), Old_Program.frmfirst.lbl_companyname.Text, att?.Data, If(att Is Nothing, "", IO.Path.GetExtension(If(att.FileName, ""))), maxmail.MaxEmail.ReadSender(Function(column) sAccount_email(column)))
+        MsgBox(res.message, Nothing, Nothing, MsgBoxStyle.Exclamation, MsgBoxStyle.OkOnly)
     End Sub
 End Class

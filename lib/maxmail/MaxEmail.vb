@@ -48,12 +48,18 @@ Public Class MaxEmail
         _companyId = companyid
     End Sub
 
-    Public Async Function SendMail(deviceId As String, licenseType As String, mailTo As String, subject As String, body As String, senderName As String, attachment As Byte(), attachmentType As String) As Task(Of MailResult)
+    ''' <summary>
+    ''' Sends through the given sender; without one, through the first sender row of the
+    ''' licence's saved connection.
+    ''' </summary>
+    Public Async Function SendMail(deviceId As String, licenseType As String, mailTo As String, subject As String, body As String, senderName As String, attachment As Byte(), attachmentType As String, Optional sender As MailSender = Nothing) As Task(Of MailResult)
         Try
-            Dim profile As GreenTechConnection = MyRegistryConnection.Get_Connection(False, licenseType)
-            If String.IsNullOrWhiteSpace(profile.Server_Name) Then Return New MailResult With {.status = 0, .message = "No saved connection for " & licenseType & "."}
-            Dim sender As MailSender = LoadSender(profile)
-            If sender Is Nothing Then Return New MailResult With {.status = 0, .message = "No mail sender is set up (sys_mail_sender_master)."}
+            If sender Is Nothing Then
+                Dim profile As GreenTechConnection = MyRegistryConnection.Get_Connection(False, licenseType)
+                If String.IsNullOrWhiteSpace(profile.Server_Name) Then Return New MailResult With {.status = 0, .message = "No saved connection for " & licenseType & "."}
+                sender = LoadSender(profile)
+                If sender Is Nothing Then Return New MailResult With {.status = 0, .message = "No mail sender is set up (sys_mail_sender_master)."}
+            End If
             Await SendAsync(sender, ComposeMessage(sender, mailTo, subject, body, senderName, attachment, attachmentType)).ConfigureAwait(False)
             Return New MailResult With {.status = 1, .message = "mail sent"}
         Catch ex As Exception
@@ -96,14 +102,19 @@ Public Class MaxEmail
             Using cmd As New SqlCommand("SELECT TOP (1) name, mail_id, host, SMTPAuth, Username, Password, port, SMTPSecure, SMTPAutoTLS FROM dbo.sys_mail_sender_master ORDER BY send_shift_report DESC, id", conn)
                 Using r As SqlDataReader = cmd.ExecuteReader()
                     If Not r.Read() Then Return Nothing
-                    Return New MailSender With {
-                        .Name = Convert.ToString(r("name")), .MailId = Convert.ToString(r("mail_id")), .Host = Convert.ToString(r("host")),
-                        .SMTPAuth = Not IsDBNull(r("SMTPAuth")) AndAlso CBool(r("SMTPAuth")), .Username = Convert.ToString(r("Username")),
-                        .Password = Convert.ToString(r("Password")), .Port = If(IsNumeric(r("port")), CInt(r("port")), 25),
-                        .SMTPSecure = Not IsDBNull(r("SMTPSecure")) AndAlso CBool(r("SMTPSecure")),
-                        .SMTPAutoTLS = Not IsDBNull(r("SMTPAutoTLS")) AndAlso CBool(r("SMTPAutoTLS"))}
+                    Return ReadSender(Function(column) r(column))
                 End Using
             End Using
         End Using
+    End Function
+
+    ''' <summary>A sender from one sys_mail_sender_master row, whose columns column reads by name.</summary>
+    Public Shared Function ReadSender(column As Func(Of String, Object)) As MailSender
+        Return New MailSender With {
+            .Name = Convert.ToString(column("name")), .MailId = Convert.ToString(column("mail_id")), .Host = Convert.ToString(column("host")),
+            .SMTPAuth = Not IsDBNull(column("SMTPAuth")) AndAlso CBool(column("SMTPAuth")), .Username = Convert.ToString(column("Username")),
+            .Password = Convert.ToString(column("Password")), .Port = If(IsNumeric(column("port")), CInt(column("port")), 25),
+            .SMTPSecure = Not IsDBNull(column("SMTPSecure")) AndAlso CBool(column("SMTPSecure")),
+            .SMTPAutoTLS = Not IsDBNull(column("SMTPAutoTLS")) AndAlso CBool(column("SMTPAutoTLS"))}
     End Function
 End Class
