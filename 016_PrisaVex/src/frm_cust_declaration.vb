@@ -29,7 +29,8 @@ Public Class frm_cust_declaration
             Dim SqlConnection1 As New SqlCommand(SQLstr, Code.GetConnection(60))
             SqlConnection1.CommandType = System.Data.CommandType.Text
             ' The declarations of the day in the Date box; a blank box prints every declaration.
-            SqlConnection1.Parameters.AddWithValue("@date", If(MaskedTextBox1.GetDateValue().HasValue, CObj(MaskedTextBox1.GetDateValue().Value), DBNull.Value))
+            Dim declarationDay = MaskedTextBox1.GetDateValue()
+            SqlConnection1.Parameters.AddWithValue("@date", If(declarationDay.HasValue, CObj(declarationDay.Value), DBNull.Value))
 
             Dim dataAdapter As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(SqlConnection1)
             dataAdapter.Fill(ds)
